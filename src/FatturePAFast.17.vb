@@ -1,0 +1,73 @@
+Imports System.Xml
+Imports System.Xml.Schema
+Partial Public Class FatturePAFast
+    Inherits System.Windows.Forms.Form
+
+    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
+        If TextBox15.Text <> "" Then
+            If ValidateXML(TextBox15.Text) = True Then
+                MsgBox("Verifica Formale Superata." & vbCrLf & "NB: Questa verifica si limita al 'formalismo interno' del file.")
+            Else
+                MsgBox(sErrori + ".::Convalida File::.", MsgBoxStyle.Critical)
+            End If
+        End If
+    End Sub
+    Private Function ValidateXML(ByVal FilePath As String) As Boolean
+        Try
+            ' Both fields are shared with the handler, which appends to them, so they are reset on
+            ' every run.
+            sErrori = ""
+            bReturn = True
+            Dim objXmlDoc As New XmlDocument
+            ' With no resolver, loading never fetches external DTDs or entities the file refers
+            ' to.
+            objXmlDoc.XmlResolver = Nothing
+
+            objXmlDoc.Load(FilePath)
+            objXmlDoc.Schemas.Add("", Application.StartupPath & "\" & "FattureElettroniche\schema.xsd")
+
+            Dim eventHandler As ValidationEventHandler = AddressOf ValidationEventHandler
+
+            ' Passing a handler makes Validate report every issue through it instead of throwing
+            ' on the first, so sErrori collects them all.
+            objXmlDoc.Validate(eventHandler)
+
+            Return bReturn
+
+        Catch ex As Exception
+            Return bReturn
+        End Try
+    End Function
+    Private Sub ValidationEventHandler(ByVal sender As Object, ByVal e As System.Xml.Schema.ValidationEventArgs)
+
+        Select Case e.Severity
+            Case XmlSeverityType.Error
+                sErrori = sErrori & "Errore: " & e.Message & vbCrLf & vbCrLf
+                bReturn = False
+
+            Case XmlSeverityType.Warning
+                sErrori = sErrori & "Avviso: " & e.Message & vbCrLf & vbCrLf
+                ' Warnings also fail the check, so a pass means the handler never ran.
+                bReturn = False
+
+        End Select
+
+    End Sub
+
+    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
+        If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            TextBox15.Text = OpenFileDialog1.FileName
+        Else
+            ' Cancelling clears the path, so Button13 then does nothing.
+            TextBox15.Text = ""
+        End If
+    End Sub
+
+    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
+        Process.Start("https://ivaservizi.agenziaentrate.gov.it/portale/")
+    End Sub
+
+    Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
+        Process.Start("https://ivaservizi.agenziaentrate.gov.it/portale/")
+    End Sub
+End Class

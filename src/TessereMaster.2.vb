@@ -1,0 +1,256 @@
+Imports System.Data.OleDb
+Imports System.Drawing.Color
+
+Partial Public Class TessereMaster
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Panel15 As System.Windows.Forms.Panel
+    Friend WithEvents Button12 As System.Windows.Forms.Button
+    Friend WithEvents Button11 As System.Windows.Forms.Button
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents TextBox52 As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents DataGridView5 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn16 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn17 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn18 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn19 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn20 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents TextBox50 As System.Windows.Forms.TextBox
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox11 As System.Windows.Forms.CheckBox
+    Friend WithEvents TextBox51 As System.Windows.Forms.TextBox
+    Friend WithEvents CheckBox12 As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel25 As System.Windows.Forms.Panel
+    Friend WithEvents Panel26 As System.Windows.Forms.Panel
+    Friend WithEvents TextBox62 As System.Windows.Forms.TextBox
+    Friend WithEvents Panel27 As System.Windows.Forms.Panel
+    Friend WithEvents TextBox63 As System.Windows.Forms.TextBox
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents TextBox64 As System.Windows.Forms.TextBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents TextBox65 As System.Windows.Forms.TextBox
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents TextBox66 As System.Windows.Forms.TextBox
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents TextBox67 As System.Windows.Forms.TextBox
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents TextBox68 As System.Windows.Forms.TextBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents TextBox69 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox70 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox78 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox71 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox77 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox72 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox76 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox73 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox75 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox74 As System.Windows.Forms.TextBox
+    Friend WithEvents Button13 As System.Windows.Forms.Button
+    Friend WithEvents Panel28 As System.Windows.Forms.Panel
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents TextBox79 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox80 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox81 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox82 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox83 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox84 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox85 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox86 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox87 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox88 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox89 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox90 As System.Windows.Forms.TextBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents TextBox91 As System.Windows.Forms.TextBox
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents DataGridView6 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn21 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn22 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn23 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn24 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn25 As System.Windows.Forms.DataGridViewTextBoxColumn
+
+    Private Sub TessereMaster_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+
+
+    End Sub
+
+    Private Sub TessereMaster_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
+
+    End Sub
+
+    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
+
+        ' The filter is read from the check boxes and text boxes inside Ricerca, before
+        ' CancellaTutto runs.
+        Call Ricerca()
+
+        ' Azzero
+        Call CancellaTutto()
+
+    End Sub
+
+    Private Sub Ricerca()
+
+
+        ' Each filter starts with an always-true " AND 1" so later clauses can be appended with
+        ' AND. The query's "WHERE 1 " plus this gives e.g. "WHERE 1  AND 1 AND 1  AND 1  AND
+        ' Tmaster<>0 AND TMaster<>1".
+        Dim Filtro As String = " AND 1"
+        Dim Contatore As Integer = 0
+        Dim Origine As String = ""
+
+        ' Svuoto datagrid
+        DataGridView1.Rows.Clear()
+
+        ' Se filtro per cliente
+        If CheckBox1.Checked = False Then
+            Filtro = Filtro & " AND 1 "
+        Else
+            ' A single quote in the typed code is doubled so it does not end the SQL string
+            ' literal.
+            Filtro = Filtro & " AND Codice Like '%" & TextBox1.Text.Replace("'", "''") & "%'"
+        End If
+
+        ' Se filtro per cliente
+        If CheckBox2.Checked = False Then
+            Filtro = Filtro & " AND 1 "
+        Else
+            ' One text box is matched against company name, surname and first name; any one
+            ' matching keeps the row.
+            Filtro = Filtro & " AND (RagioneSociale Like '%" & TextBox2.Text.Replace("'", "''") & "%' OR  Cognome Like '%" & TextBox2.Text.Replace("'", "''") & "%' OR  Nome Like '%" & TextBox2.Text.Replace("'", "''") & "%')"
+        End If
+
+        ' Se filtro per negozio
+        If CheckBox3.Checked = True Then
+            Filtro = Filtro & " AND 1 "
+        Else
+            ' With this box unchecked, cards with Tmaster 0 are dropped.
+            Filtro = Filtro & " AND Tmaster<>0"
+        End If
+
+        ' Se filtro per webshop
+        If CheckBox4.Checked = True Then
+            Filtro = Filtro & " AND 1 "
+        Else
+            ' With this box unchecked, cards with TMaster 1 are dropped. With both boxes
+            ' unchecked, only cards whose TMaster is neither 0 nor 1 remain. With both checked,
+            ' card type is not filtered.
+            Filtro = Filtro & " AND TMaster<>1"
+        End If
+
+
+        ' Apro db se chiuso
+        If objConnection.State = ConnectionState.Closed Then
+            objConnection.Open()
+        End If
+
+
+        ' Conto elementi da visualizzare
+        Dim SQL As String = "SELECT Count(*) FROM TessereFidelity INNER JOIN Anagrafica ON Cint(TessereFidelity.IDCliente)=Anagrafica.ID WHERE 1 " & Filtro
+        Dim cmd As New OleDbCommand(SQL, objConnection)
+        Dim rd As OleDbDataReader
+        rd = cmd.ExecuteReader()
+
+        ' Leggo
+        rd.Read()
+        Dim elementiTrovati As Integer = CInt(rd(0))
+        rd.Close()
+
+
+        ' se trovo documenti
+        If elementiTrovati > 0 Then
+
+            ' Genero elenco
+            SQL = "SELECT * FROM TessereFidelity INNER JOIN Anagrafica ON Cint(TessereFidelity.IDCliente)=Anagrafica.ID WHERE 1 " & Filtro
+
+            Dim cmd2 As New OleDbCommand(SQL, objConnection)
+            Dim rd2 As OleDbDataReader
+            rd2 = cmd2.ExecuteReader()
+
+            ' Scorro recordset
+            For k As Integer = 0 To elementiTrovati - 1
+
+                rd2.Read()
+                Origine = ""
+                ' Columns are taken by position from SELECT * over both joined tables. Adding or
+                ' reordering a column in TessereFidelity shifts every index used here. Column 20
+                ' is prefixed with a trailing space only when it is not empty, e.g. "A B C" or
+                ' just "B C".
+                If rd2(20) <> "" Then Origine = Origine & rd2(20) & " "
+                Origine = Origine & rd2(21) & " " & rd2(22)
+
+                ' Aggiungo riga nel datagrid
+                DataGridView1.Rows.Add(1)
+                DataGridView1.Item(0, DataGridView1.RowCount - 1).Value = rd2(0)
+                DataGridView1.Item(1, DataGridView1.RowCount - 1).Value = rd2(1)
+                DataGridView1.Item(2, DataGridView1.RowCount - 1).Value = rd2(2)
+                DataGridView1.Item(3, DataGridView1.RowCount - 1).Value = Origine
+
+                ' Only 0 shows as "Normale". Every other value shows as "Master".
+                If rd2(18) = 0 Then
+                    DataGridView1.Item(4, DataGridView1.RowCount - 1).Value = "Normale"
+                    DataGridView1.Item(4, DataGridView1.RowCount - 1).Style.BackColor = Green
+                Else
+                    DataGridView1.Item(4, DataGridView1.RowCount - 1).Value = "Master"
+                    DataGridView1.Item(4, DataGridView1.RowCount - 1).Style.BackColor = Red
+                End If
+                ' White text is set for both colours so the label stays readable on green and on
+                ' red.
+                DataGridView1.Item(4, DataGridView1.RowCount - 1).Style.ForeColor = White
+                ' Columns 14 to 17 are joined with no separator.
+                DataGridView1.Item(5, DataGridView1.RowCount - 1).Value = rd2(14) & rd2(15) & rd2(16) & rd2(17)
+
+            Next
+
+            rd2.Close()
+
+        End If
+
+        ' Chiudo db
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
+
+
+        ' The message is shown on every search, including when the count is 0.
+        MsgBox(elementiTrovati & " elementi trovati.", MsgBoxStyle.Information)
+
+    End Sub
+
+    ''' <summary>
+    ''' The four loaders run in this order on every cell click.
+    ''' </summary>
+    Private Sub DataGridView1_CellClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+
+        ' Leggoi dati del cliente selezionato
+        Call SelezionaDaLista()
+
+        ' Leggoi dati del cliente selezionato
+        Call DettaglioCliente()
+
+        ' Leggoi dati della tessera 
+        Call DettaglioTessera()
+
+        ' Leggo dati della tessera Master
+        Call DettaglioTesseraTM()
+
+    End Sub
+
+    Private Sub DataGridView1_CellContentClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
+
+    End Sub
+
+
+End Class

@@ -1,0 +1,88 @@
+Imports System.IO
+Imports System.Data.SqlClient
+Imports System.Xml.XPath
+Imports MySql.Data.MySqlClient
+
+Partial Public Class zModDDT
+    Inherits System.Windows.Forms.Form
+
+    Private ARTIVA As Object
+
+
+    Private Sub modificariga()
+        ' On success execution falls through into ErrorHandler, so the Err.Number check there
+        ' keeps the message and log for real errors only.
+        On Error GoTo ErrorHandler
+        Dim Attenzione As Object, aliqua21 As Integer
+        ' Price text with exactly one comma is kept as is; otherwise ",00" is added, so "12" is
+        ' stored as "12,00".
+        If UBound(Split(TextBox12.Text, ",")) = 1 Then Attenzione = "" Else Attenzione = ",00"
+
+        ' Needs a selected row; with none, CurrentRow is Nothing and the error goes to the
+        ' handler.
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value = ComboBox2.Text
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value = TextBox10.Text
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value = ComboBox5.Text
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value = TextBox11.Text
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value = TextBox12.Text & Attenzione
+        If ComboBox3.Text = "Esente" Then
+            DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value = 0
+            ARTIVA = 1
+
+            ComboBox6.Enabled = False
+        End If
+        ' Any other rate text leaves cell 6 as it was.
+        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+            DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value = ComboBox3.Text
+        End If
+
+        If UBound(Split(TextBox14.Text, ",")) = 1 Then Attenzione = "" Else Attenzione = ",00"
+        ' Multiplying by 1 turns the discount into a number before ",00" is added; non-numeric
+        ' text raises an error here.
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value = 1 * TextBox14.Text & Attenzione
+
+        DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
+        Dim ARTIMPORESC As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+
+        ' Only the whole part is tested, so a discount such as 0,5 takes the Else branch, which
+        ' takes it off each unit before multiplying by quantity.
+        If Int(TextBox14.Text) <> 0 Then
+            Dim ARTIPREZZO As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
+            ' Holds the discount from cell 7 and hides the field of the same name inside this
+            ' block.
+            Dim ARTIVA As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+            Dim ARTIQTA As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
+
+            Select Case ComboBox3.Text
+                Case "Esente"
+                    aliqua21 = 0
+                Case "4"
+                    aliqua21 = 4
+                Case "10"
+                    aliqua21 = 10
+                Case "20"
+                    aliqua21 = 20
+
+            End Select
+            Dim SCONTOUNO As Double = Math.Round(ARTIPREZZO * ARTIQTA - ARTIVA, 2, MidpointRounding.AwayFromZero)
+            Dim IVASCONTAOTTO As Double = Math.Round(SCONTOUNO * aliqua21 / 100, 2, MidpointRounding.AwayFromZero)
+            ' The discount is spread as discount/qty per unit, with VAT on the discounted price.
+            ' Price 12, qty 3, discount 5, rate 10 gives 31 + 3,10 = 34,10.
+            Dim IMPORCONTOTTO As Object = Math.Round((ARTIPREZZO + (ARTIPREZZO - (ARTIVA / ARTIQTA)) * aliqua21 / 100) * ARTIQTA - ARTIVA, 2, MidpointRounding.AwayFromZero)
+
+            DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = IMPORCONTOTTO
+        Else : DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round((DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
+
+        End If
+
+ErrorHandler:
+        If Err.Number <> 0 Then
+            MsgBox("Unexpected error" & Err.Number & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            Dim pathFile As String = Application.StartupPath & "\Error.log"
+            IO.File.AppendAllText(pathFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        Else
+        End If
+
+    End Sub
+
+End Class
