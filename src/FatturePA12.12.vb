@@ -1,6 +1,5 @@
 Imports System.Data.OleDb
 Imports MySql.Data.MySqlClient
-Imports System.Collections.IEnumerable
 Imports System.Drawing.Printing
 Imports Microsoft.Office.Interop
 

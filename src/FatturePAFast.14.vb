@@ -567,7 +567,7 @@ L0:
 
             My.Computer.FileSystem.WriteAllText( _
             Application.StartupPath & "\Error.log", _
-                Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & _
+                DateAndTime.Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & _
                 " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & _
                " - Descrizione Tecnica: " & Err.Description & vbNewLine, _
                True)

@@ -106,7 +106,7 @@ errhandler:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", _
-                Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
+                DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
                 " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " _
                  & Err.Description & vbCrLf)
         Else
@@ -166,7 +166,7 @@ errhandler:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", _
-                Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
+                DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
                 " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " _
                  & Err.Description & vbCrLf)
         Else
@@ -475,7 +475,7 @@ errHandler:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", _
-                Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
+                DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
                 " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " _
                  & Err.Description & vbCrLf)
         Else

@@ -79,7 +79,7 @@ Err_Form:
     Else
         MsgBox("Unexpected error" & Err().Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
-        File.AppendAllText(Application.StartupPath & "\Error.log", Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & " Ora:" & Hour(Date.Now) & ":" & Minute(Date.Now) & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
+        File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & " Ora:" & Hour(Date.Now) & ":" & Minute(Date.Now) & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
     End If
     End Sub
     ''' <summary>
@@ -379,7 +379,7 @@ Err_Form:
     Else
         MsgBox("Unexpected error" & Err().Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
-        File.AppendAllText(Application.StartupPath & "\Error.log", Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & " Ora:" & Hour(Date.Now) & ":" & Minute(Date.Now) & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
+        File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & " Ora:" & Hour(Date.Now) & ":" & Minute(Date.Now) & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
     End If
     End Sub
 End Class

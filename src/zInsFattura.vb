@@ -126,7 +126,7 @@ Partial Public Class zInsFattura
 
 Errore:
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
-        System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
     End Sub
 
@@ -266,7 +266,7 @@ Errore:
 
 Errore:
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
-        System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
     End Sub
 
@@ -303,7 +303,7 @@ Errore:
 
 Errore:
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
-        System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
     End Sub
 

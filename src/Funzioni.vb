@@ -1,0 +1,9 @@
+Module Funzioni
+
+    'CONTATORI DI STAMPA USATI DAI DOCUMENTI: PAGINA IN CORSO, PRIMA E ULTIMA RIGA DELLA PAGINA, RIGHE GIA STAMPATE
+    Public NumPagParziale As Integer
+    Public STARTC As Integer
+    Public ENDC As Integer
+    Public RIGHEfatte As Integer
+
+End Module
