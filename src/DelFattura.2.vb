@@ -31,7 +31,7 @@ Partial Public Class DelFattura
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents TextBox11 As System.Windows.Forms.TextBox
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Private CLIENTE() As Integer
     Dim NumeroRighe, STARTC, ENDC, NumPagine, RIGHEfatte, RigaI, RigheAssegnatePerPagina As Integer
     Private Sub riempidaticlienti()
@@ -45,8 +45,8 @@ Partial Public Class DelFattura
         Dim drit, drid, drF As OleDbDataReader
         Dim IDFATT As Integer
         ' CLIENTE is indexed by the combo's SelectedIndex, so it must stay in the same order as
-        ' ComboBox1's items.
-        sSQLit = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        ' ComboBox8's items.
+        sSQLit = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         cmdit = New OleDbCommand(sSQLit, objConnection)
         drit = cmdit.ExecuteReader()
         drit.Read()
@@ -60,7 +60,7 @@ Partial Public Class DelFattura
         TextBox18.Text = drit.Item(11).ToString
         TextBox8.Text = drit.Item(17).ToString
         TextBox9.Text = drit.Item(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = drit.Item(31).ToString
         drit.Close()
         ' OleDb binds ? placeholders by position, so the parameters must be added in this order:

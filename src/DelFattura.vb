@@ -35,7 +35,7 @@ Partial Public Class DelFattura
     Friend WithEvents Column16 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
-    Private Sub DelFattura_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub DelFattura_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         ' The online lock is released only when neither ModFattura nor InsFattura is visible, so
         ' closing this screen leaves the lock in place while either of them is still shown.
@@ -45,7 +45,7 @@ Partial Public Class DelFattura
         End If
 
     End Sub  'chiude e sblocca la fattura
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Four rows, one per VAT rate. Row j matches IVA1..IVA4 in order, and the loop bound 3
         ' must stay equal to the row count minus one.
         DataGridView2.Rows.Add(4)
@@ -326,6 +326,7 @@ Errore:
         Reader.Close()
 
         If NUMERO > 0 Then
+            ReDim CLIENTE(0 To NUMERO - 1)
             ' Ordering by company name, then surname and first name, fixes the item order.
             ' CLIENTE(j) depends on that order.
             Q = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"

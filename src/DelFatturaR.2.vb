@@ -7,7 +7,7 @@ Imports System.Windows.Forms.LinkLabel
 Partial Public Class DelFatturaR
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim CLIENTE() As Integer
 
     Dim NumeroRighe As Integer

@@ -27,7 +27,7 @@ Partial Public Class DelFatturaR
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
 
-    Private Sub InsFattura_Load(sender As Object, e As EventArgs)
+    Private Sub InsFattura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' One row per VAT rate, in the same order as IVA1 to IVA4. Amounts start at "0,00" in the
         ' comma-decimal format used by the other fields.
@@ -323,6 +323,7 @@ Errore:
             Dim objreader1 As oledb.oledbDataReader = objcommand1.ExecuteReader
 
 
+            ReDim CLIENTE(NumClienti)
             ' The loop reads exactly the number of rows from the count query. When that count is
             ' zero, the second query is never run.
             For i = 0 To NumClienti - 1

@@ -13,7 +13,7 @@ Partial Public Class zDelFatturaR
     End Sub
 
 
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
@@ -348,7 +348,7 @@ ERR_gest_errori:
 
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim impostaIva As Double
         ' Here the tax is compared with the unit price alone, while the TextBox handlers compare

@@ -9,7 +9,7 @@ Imports System.Data.OleDb
 Partial Public Class Principale
     Inherits System.Windows.Forms.Form
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
 
     End Sub
 

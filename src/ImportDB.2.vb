@@ -474,7 +474,7 @@ Err_Handler:
                 ' Sblocco is read again, so the check sees the value as it is after the form.
                 objConnection.Close()
 
-                InsSbloccoDEMO.MdiParent = Me
+                InsSbloccoDEMO.MdiParent = Principale
                 InsSbloccoDEMO.Show()
                 InsSbloccoDEMO.Close()
 

@@ -179,6 +179,38 @@ Partial Public Class ImportDB
         MsgBox("Importazione Terminata.", MsgBoxStyle.Information)
 
     End Sub
+    ''' <summary>
+    ''' Creates again the tables that Elimina dropped by replaying the CREATE TABLE statements of
+    ''' the dump chosen in OpenFileDialog2, so that the INSERT INTO statements of Importa2 find
+    ''' them with the dump's columns. A statement that fails (a table that still exists) is skipped.
+    ''' </summary>
+    Private Sub CREA2()
+
+        Dim cnVER As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+        Dim reader As New StreamReader(OpenFileDialog2.FileName)
+        Dim line As String = reader.ReadLine
+        Dim strComando As String
+
+        cnVER.Open()
+        Do While Not (line Is Nothing)
+            If line.StartsWith("CREATE TABLE ") Then
+                strComando = line
+                Do While Not (line Is Nothing) AndAlso Not line.TrimEnd.EndsWith(";")
+                    line = reader.ReadLine
+                    strComando = strComando & vbLf & line
+                Loop
+                Try
+                    Dim cmd1 As New MySqlCommand(strComando, cnVER)
+                    cmd1.ExecuteNonQuery()
+                Catch ex As Exception
+
+                End Try
+            End If
+            line = reader.ReadLine
+        Loop
+        reader.Close()
+        cnVER.Close()
+    End Sub
     Private Sub importa()
         ' Any runtime error is shown and appended to Error.log in the startup folder.
         On Error GoTo ErrorDescription

@@ -12,7 +12,7 @@ Partial Public Class InsFattura
     Inherits System.Windows.Forms.Form
 
 
-    Private objConnection As OleDb.OleDbConnection
+    Private objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim CLIENTE() As Integer
     Dim NumeroRighe, STARTC, ENDC, NumPagine, RIGHEfatte, RigaI, RigheAssegnatePerPagina As Integer
 
@@ -54,6 +54,7 @@ Partial Public Class InsFattura
         numero = READER.Item(0)
         READER.Close()
         If numero > 0 Then
+            ReDim CLIENTE(0 To numero - 1)
             SQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             Dim COMMAND1 As OleDbCommand
             Dim READER1 As OleDbDataReader

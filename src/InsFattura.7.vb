@@ -387,7 +387,7 @@ ErrorHandler:
     End Sub
 
 
-    Private Sub InsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         controlloDS()
         If Principale.TextDEMO.Text = "1" Then
             Button11.Enabled = False

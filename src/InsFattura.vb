@@ -44,7 +44,7 @@ Partial Public Class InsFattura
     ''' neither ModFattura nor DelFattura is visible. The text is compared with 0 through VB's
     ''' implicit conversion, so a non-numeric value raises an error here.
     ''' </summary>
-    Private Sub InsFattura_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub InsFattura_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If Principale.TextBoxFOL.Text <> 0 Then
             If ModFattura.Visible = False And DelFattura.Visible = False Then
                 Call SbloccaFattureOnline()
@@ -55,7 +55,7 @@ Partial Public Class InsFattura
     ''' Sets up the empty invoice. The fill calls come before numerofattura on purpose, and the PLUS
     ''' check runs last.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         On Error GoTo errHandler
 

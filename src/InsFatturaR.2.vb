@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 Partial Public Class InsFatturaR
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim CLIENTE() As Integer
     Dim NumeroRighe As Integer
     Dim STARTC, ENDC As Integer
@@ -50,6 +50,7 @@ Partial Public Class InsFatturaR
             Dim objCommand As New OleDbCommand(SQLquery, objConnection)
             Dim objDataReader As OleDbDataReader
             objDataReader = objCommand.ExecuteReader()
+            ReDim CLIENTE(Risultato)
             ' The count query comes first so the loop reads exactly that many rows. CLIENTE(j)
             ' stores the ID at the same index as the combo item, and CLIENTE must hold at least
             ' Risultato entries.

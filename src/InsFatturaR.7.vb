@@ -451,7 +451,7 @@ Eout:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As EventArgs)
+    Private Sub InsFattura_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         controlloDS()
 

@@ -120,8 +120,8 @@ Public Class InvioPostMetodoAPPForm
                 Ntel = AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Replace(";", "")
 
                 For idx2 As Integer = 0 To AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Length - 1
-                    If Not IsNumeric(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Item(idx2)) Then
-                        Ntel = Ntel.Replace(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Item(idx2), "")
+                    If Not IsNumeric(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Chars(idx2)) Then
+                        Ntel = Ntel.Replace(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Chars(idx2), "")
                     End If
                 Next
                 Ntel = Ntel.Replace(" ", "")
@@ -177,8 +177,8 @@ Public Class InvioPostMetodoAPPForm
         For idx As Integer = 0 To AnagraficaClienti.DataGridView1.RowCount - 1
             For idx2 As Integer = 0 To AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Length - 1
                 Nome = AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Replace(";", "")
-                If Not IsNumeric(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Item(idx2)) Then
-                    Nome = Nome.Replace(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Item(idx2), "")
+                If Not IsNumeric(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Chars(idx2)) Then
+                    Nome = Nome.Replace(AnagraficaClienti.DataGridView1.Item(6, idx).Value.ToString.Chars(idx2), "")
                 End If
             Next
             Nome = Nome.Replace(" ", "")

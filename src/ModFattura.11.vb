@@ -3,6 +3,8 @@ Imports MySql.Data.MySqlClient
 Partial Public Class ModFattura
     Inherits System.Windows.Forms.Form
 
+    Dim Immediata As Integer
+
     Private Sub ComboBox10_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox10.KeyPress
         ' Swallowing every keypress lets the value change only by picking from the list.
         e.Handled = True

@@ -6,8 +6,9 @@ Imports System.IO
 Partial Public Class ModFattura
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As System.Data.OleDb.OleDbConnection
+    Dim objConnection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim CLIENTE() As Integer
+    Dim CLIENTE_DitaIndividuale As Boolean
     Dim NumeroRighe As Integer
     Dim STARTC As Integer
     Dim ENDC As Integer

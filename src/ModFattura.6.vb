@@ -168,7 +168,7 @@ Partial Public Class ModFattura
         Dim DataIntestazione As OleDbDataAdapter
         DataIntestazione = NFX.ExecuteScalar
 
-        ControlloIncasso = New OleDbCommand("SELECT count(*) FROM Anagrafica WHERE ID=" + CLIENTE(ComboBox1.SelectedIndex).ToString + "", objConnection)
+        ControlloIncasso = New OleDbCommand("SELECT count(*) FROM Anagrafica WHERE ID=" + CLIENTE(ComboBox8.SelectedIndex).ToString + "", objConnection)
         Dim ReaderD As OleDbDataReader
         ReaderD = ControlloIncasso.ExecuteReader()
         ReaderD.Read()
@@ -176,7 +176,7 @@ Partial Public Class ModFattura
         If ReaderD(0) = 1 And CheckBox2.Checked = True Then
 
 
-            ControlloIncasso = New OleDbCommand("SELECT * FROM Anagrafica WHERE ID=" + CLIENTE(ComboBox1.SelectedIndex).ToString + "", objConnection)
+            ControlloIncasso = New OleDbCommand("SELECT * FROM Anagrafica WHERE ID=" + CLIENTE(ComboBox8.SelectedIndex).ToString + "", objConnection)
             Dim Reader3 As OleDbDataReader
             Reader3 = ControlloIncasso.ExecuteReader()
 

@@ -43,7 +43,7 @@ Partial Public Class ModFattura
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
 
-    Private Sub ModFattura_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub ModFattura_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Forms are unlocked only if neither InsFattura nor DelFattura is still visible, so
         ' closing this window does not release them while another invoice window is open.
         If Principale.TextBoxFOL.Text <> 0 Then
@@ -59,7 +59,7 @@ Partial Public Class ModFattura
     ''' Any runtime error jumps to errorhandler, so every fill step after the failing one is skipped
     ''' and the form opens partly filled.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errorhandler
         ' Row i of the VAT grid holds rate IVA(i+1), in the same order riempiiva adds the rates to
         ' ComboBox3. Amounts are stored as comma-decimal text.

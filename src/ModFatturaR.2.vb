@@ -8,7 +8,7 @@ Imports System.Windows.Forms
 Partial Public Class ModFatturaR
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Private CLIENTE() As Integer
     Dim NumeroRighe As Integer
     Dim STARTC, ENDC, NumPagine, RIGHEfatte, RigaI As Integer
@@ -63,8 +63,7 @@ Partial Public Class ModFatturaR
             objConnection.Open()
         End If
 
-        ' The row count is read first because the loop below reads exactly NumR rows, and CLIENTE
-        ' must already hold at least NumR slots.
+        ' The row count is read first because the loop below reads exactly NumR rows.
         StringaSQL = "SELECT count(*) FROM Fornitori"
         OleDbCommand = New OleDbCommand(StringaSQL, objConnection)
         OleDbDataReader = OleDbCommand.ExecuteReader
@@ -77,6 +76,7 @@ Partial Public Class ModFatturaR
             OleDbCommand = New OleDbCommand(StringaSQL, objConnection)
             OleDbDataReader = OleDbCommand.ExecuteReader
 
+            ReDim CLIENTE(NumR)
             ' Combo index i and CLIENTE(i) must stay in step, because riempidaticlienti turns
             ' SelectedIndex back into a supplier ID through CLIENTE.
             For i = 0 To NumR - 1

@@ -161,9 +161,9 @@ Partial Public Class ModFatturaR
         SD.Parameters.AddWithValue("Reg", Regime)
         SD.Parameters.AddWithValue("Logo", Logo)
         amm = SD.ExecuteScalar
-        ' CLIENTE is indexed by ComboBox1's selected position. With no selection the index is -1
+        ' CLIENTE is indexed by ComboBox8's selected position. With no selection the index is -1
         ' and the lookup throws.
-        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         cmodRR = New OleDb.OleDbCommand(sql, objConnection)
         penna = cmodRR.ExecuteReader
         penna.Read()
@@ -171,7 +171,7 @@ Partial Public Class ModFatturaR
         ' Archive data is used only when exactly one supplier row matches and CheckBox2 is
         ' checked. Otherwise the values shown on the form are saved after a warning.
         If penna(0) = 1 And CheckBox2.Checked = True Then
-            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             cmodR1 = New OleDb.OleDbCommand(sql, objConnection)
             pennavV = cmodR1.ExecuteReader
             pennavV.Read()

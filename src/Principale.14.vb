@@ -616,7 +616,7 @@ Partial Public Class Principale
 
         iTabVolantiniTot()
         iTabContenutoVolantini()
-        TabProdottiImmagini()
+        iTabProdottiImmagini()
         iTabAGGxyz()
         iTabNumeroAssistenza()
         iTabFtPa()

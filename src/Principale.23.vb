@@ -117,16 +117,16 @@ Partial Public Class Principale
                 connection.Open()
             End If
             Dim strSQL As String = ""
-            strSQL = "alter table Merce add column MultiBC VARCHAR(255) DEFAULT NOT NULL"
+            strSQL = "alter table Merce add column MultiBC VARCHAR(255) DEFAULT ''"
             Dim command As MySqlCommand = New MySqlCommand(strSQL, connection)
             Dim dataReader As MySqlDataAdapter = command.ExecuteScalar()
 
-            strSQL = "UPDATE Fatture SET MultiBC=Campo1"
+            strSQL = "UPDATE Merce SET MultiBC=Campo1"
             command = New MySqlCommand(strSQL, connection)
             command.ExecuteScalar()
 
 
-            strSQL = "alter table Table20 add column MultiBC VARCHAR(255) DEFAULT NOT NULL"
+            strSQL = "alter table Table20 add column MultiBC VARCHAR(255) DEFAULT ''"
             command = New MySqlCommand(strSQL, connection)
             command.ExecuteScalar()
 

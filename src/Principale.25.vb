@@ -108,6 +108,19 @@ Partial Public Class Principale
                 Dim eseguiEntrato As OleDbDataAdapter = comEntrato.ExecuteScalar
                 If con0.State = ConnectionState.Open Then con0.Close()
                 Exit Sub
+            ElseIf num1 > 1 Then
+                ToolStripMenuItem46.Enabled = True
+                ToolStripMenuItem48.Enabled = False
+                ToolStripMenuItem49.Enabled = False
+                ToolStripMenuItem50.Enabled = False
+                ToolStripMenuItem51.Enabled = False
+                ToolStripMenuItem52.Enabled = False
+                ToolStripMenuItem53.Enabled = False
+                ToolStripMenuItem57.Enabled = False
+                ElencoUtentiToolStripMenuItem.Enabled = False
+                ToolStripMenuItem47.Enabled = True
+                SelUtente.MdiParent = Me
+                SelUtente.Show()
             End If
         Else
             ' Connect Timeout is in seconds, so an unreachable server makes Open fail after about

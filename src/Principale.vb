@@ -18,6 +18,7 @@ Partial Public Class Principale
     Dim NumeroV As Integer = 1000078                            'CONTIENE IL NUMERO DI VERSIONE DEL PRODOTTO 
     '------------------------------------------------------------------------------
     Public NumeroVersione As Integer = NumeroV
+    Dim SystemMSG_Ver As String = My.Application.Info.Version.Major.ToString  'PRIMA CIFRA DELLA VERSIONE REGISTRATA IN ControlloOnLine
     Dim numcell As String = "000/0000000"
     Dim numtel As String = "0000/000000"
     Dim controlloMySqlN As Integer = 0
@@ -106,6 +107,11 @@ Partial Public Class Principale
     Public WithEvents SMS003 As New System.Net.WebClient        'SEND SMS A NR. PER IL CONTROLLO * * * * * * * * * * * * * *
     Public WithEvents TCP00A As New System.Net.WebClient        'NOTIFICHE REALTIME SISTEMA PER ATTIVAZIONI IN CORSO
     Dim InternetCheck As Integer = 0                            'contiene 0 se non c'è connessione null'altro se disponibile
+#End Region
+
+#Region "API"
+    Friend Declare Function GetVolumeInformation Lib "kernel32.dll" Alias "GetVolumeInformation" (ByVal lpRootPathName As String, ByVal lpVolumeNameBuffer As String, ByVal nVolumeNameSize As Integer, ByRef lpVolumeSerialNumber As Integer, ByRef lpMaximumComponentLength As Integer, ByRef lpFileSystemFlags As Integer, ByVal lpFileSystemNameBuffer As String, ByVal nFileSystemNameSize As Integer) As Boolean
+    Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef Description As Int32, ByVal ReservedValue As Int32) As Boolean
 #End Region
 
     ''' <summary>

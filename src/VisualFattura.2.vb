@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class VisualFattura
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim CLIENTE(), NumeroRighe As Integer
     Private STARTC As Integer
     Private ENDC As Integer
@@ -45,6 +45,7 @@ Partial Public Class VisualFattura
         Dim NumeroClienti As Integer = CInt(objReader(0))
         objReader.Close()
         If NumeroClienti > 0 Then
+            ReDim CLIENTE(0 To NumeroClienti - 1)
             sql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             Dim objCommand2 As New OleDbCommand(sql, objConnection)
             Dim objReader2 As OleDbDataReader = objCommand2.ExecuteReader()

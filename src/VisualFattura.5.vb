@@ -333,7 +333,7 @@ Err_:
 
         '******************************************************************************
 
-        sExe3 = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sExe3 = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
         Dim ECommand As OleDbCommand
         ECommand = New OleDbCommand(sExe3, objConnection)
@@ -347,7 +347,7 @@ Err_:
         ' the method.
         If Ereader(0) = 1 Then
 
-            sExe3 = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sExe3 = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
             Dim FCommand As OleDbCommand
             FCommand = New OleDbCommand(sExe3, objConnection)

@@ -45,4 +45,18 @@ errore:
         DataGridView4.Rows.Clear()
         Call riempiGRIGLIAfatture()
     End Sub
+
+    Private Sub ComboBox11_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ComboBox11.KeyPress
+        e.Handled = True
+    End Sub
+
+    Private Sub ComboBox11_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox11.SelectedIndexChanged
+        ' A new series clears the shown invoice and reloads the years and the list for it.
+        ComboBox1.Text = "Selezionare"
+        ComboBox9.Text = "Selezionare"
+        ComboBox7.Text = ""
+        cancellafattura()
+        Call filtroanno()
+        riempiGRIGLIAfatture()
+    End Sub
 End Class

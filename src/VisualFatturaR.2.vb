@@ -54,6 +54,7 @@ Partial Public Class VisualFatturaR
                         "FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             oleDbCommand2 = New OleDb.OleDbCommand(SQLstring, objConnection)
             oleDbDataReader2 = oleDbCommand2.ExecuteReader
+            ReDim CLIENTE(counter)
             ' The loop reads exactly counter rows, the count taken by the first query.
             For i = 0 To counter - 1
                 oleDbDataReader2.Read()
@@ -67,7 +68,6 @@ Partial Public Class VisualFatturaR
                     ComboBox8.Items.Add(oleDbDataReader2(1).ToString) ' Text
                 End If
                 ' CLIENTE is indexed like ComboBox8.Items, since each row adds exactly one item.
-                ' It must already hold at least counter entries.
                 CLIENTE(i) = CInt(oleDbDataReader2(0))
             Next
             oleDbDataReader2.Close()

@@ -5,6 +5,11 @@ Imports System.IO
 Partial Public Class VisualFatturaR
     Inherits Form
 
+    Dim FIVA1 As Integer
+    Dim FIVA2 As Integer
+    Dim FIVA3 As Integer
+    Dim FIVA4 As Integer
+
     ''' <summary>
     ''' Lists the months that have invoices in the year chosen in ComboBox1, counting only rows with
     ''' an empty Numerazione. With none, ComboBox9 is disabled and shows "Nessuna fattura".
@@ -203,6 +208,7 @@ Err_:
             DataGridView2.Rows(1).Cells(1).Value = lettoreiva(1) & "%"
             DataGridView2.Rows(2).Cells(1).Value = lettoreiva(2) & "%"
             DataGridView2.Rows(3).Cells(1).Value = lettoreiva(3) & "%"
+            FIVA1 = lettoreiva(0) : FIVA2 = lettoreiva(1) : FIVA3 = lettoreiva(2) : FIVA4 = lettoreiva(3)
             lettoreiva.Close()
         Catch ex As Exception
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"

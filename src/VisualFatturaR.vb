@@ -44,10 +44,10 @@ Partial Public Class VisualFatturaR
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
 
-    Dim objConnection As System.Data.OleDb.OleDbConnection 'dichiaro una coneessione col database
+    Dim objConnection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False") 'dichiaro una coneessione col database
     Private ARTIVA As Object
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errore
         ' The loop below writes rows 0 to 3, so at least four rows must exist first, one for each
         ' VAT rate.

@@ -4,7 +4,7 @@ Partial Public Class zDelFattura
     Inherits System.Windows.Forms.Form
 
 #Region "Dichiarazioni Varabili"
-    Private objConnectionbis As MySqlConnection
+    Private objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Private CLIENTE() As Integer
     Private NumeroRighe As Integer
     Private STARTC As Integer
@@ -48,9 +48,9 @@ Partial Public Class zDelFattura
         Dim strSQL As String
         Dim CodiceInt As Integer
 
-        ' CLIENTE is indexed by ComboBox1.SelectedIndex, so its entries must line up with the
+        ' CLIENTE is indexed by ComboBox8.SelectedIndex, so its entries must line up with the
         ' combo's items.
-        strSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
         objCommand = New MySqlCommand(strSQL, objConnectionbis)
         objReader = objCommand.ExecuteReader()
@@ -67,7 +67,7 @@ Partial Public Class zDelFattura
         TextBox8.Text = objReader.Item(17).ToString ' Cellulare
         TextBox9.Text = objReader.Item(4).ToString ' Telefono
 
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex) ' Codice Cliente
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex) ' Codice Cliente
 
         TextBox22.Text = objReader.Item(31).ToString ' Banca
 

@@ -30,7 +30,7 @@ Partial Public Class zDelFatturaR
     Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
 
 
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE As Integer()
     Dim NumeroRighe As Integer
     Dim STARTC As Integer

@@ -3,7 +3,7 @@ Partial Public Class zDelFatturaR
     Inherits System.Windows.Forms.Form
 
     'Aprire connessione
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     'dichiarazione variabilidel batch 
 

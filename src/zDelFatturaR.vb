@@ -42,7 +42,7 @@ Partial Public Class zDelFatturaR
     ' **************************************************************************
     ' Caricamenti iniziali
     ' **************************************************************************
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim senit As Integer
 
         ' Four rows, one per VAT rate IVA1 to IVA4 of the main form; the loop below fills rows 0
@@ -355,6 +355,7 @@ ErrorHandler:
             StringaSql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Cm = New MySqlCommand(StringaSql, objConnection)
             Rd = Cm.ExecuteReader
+            ReDim CLIENTE(RigaLetta)
             ' The loop reads exactly the number of rows counted by the earlier query; a read error
             ' jumps to ErrorHandler.
             For i = 0 To RigaLetta - 1 Step 1

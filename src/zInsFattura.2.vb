@@ -5,7 +5,7 @@ Imports Microsoft.Office.Interop
 Partial Public Class zInsFattura
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Private CLIENTE() As Int32
 
     Private NumeroRighe As Int32
@@ -55,6 +55,7 @@ Partial Public Class zInsFattura
         objReader.Close()
 
         If NC > 0 Then
+            ReDim CLIENTE(0 To NC - 1)
             SQLQ = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             objCommand = New MySqlCommand(SQLQ, objConnection)
             objReader = objCommand.ExecuteReader()

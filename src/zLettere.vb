@@ -381,14 +381,14 @@ L0:
         Risposta = reader(0)
         reader.Close()
         ' With no DatiFatture row the letterhead has no data. The form closes whichever answer is
-        ' given, and a Yes also opens DatiFatt.
+        ' given, and a Yes also opens zDatiFatt.
         If Risposta = 0 Then
             If MsgBox("ATTENZIONE!!!" _
                 & vbCr & "Prima di poter stampare una lettera è necessario" _
                 & vbCr & "inserire i Dati Socetari per l'intestazione" _
                 & vbCr & vbCr & "Si vuole Inserire i Dati Socetari ora?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                DatiFatt.MdiParent = Principale
-                DatiFatt.Show()
+                zDatiFatt.MdiParent = Principale
+                zDatiFatt.Show()
                 Me.Close()
             Else
                 Me.Close()

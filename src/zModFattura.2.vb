@@ -25,8 +25,8 @@ Partial Public Class zModFattura
     Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
 
-    Dim objConnection As MySql.Data.MySqlClient.MySqlConnection
-    Dim objConnectionbis As MySql.Data.MySqlClient.MySqlConnection
+    Dim objConnection As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnectionbis As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     Dim NumeroRighe As Integer
     Dim STARTC As Integer
@@ -51,6 +51,7 @@ Partial Public Class zModFattura
         objReader.Close()
 
         If NUMEROCLIENTI > 0 Then
+            ReDim CLIENTE(0 To NUMEROCLIENTI - 1)
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             objCmdSelect = New MySql.Data.MySqlClient.MySqlCommand(strSQL, objConnection)
             objReader = objCmdSelect.ExecuteReader()

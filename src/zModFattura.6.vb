@@ -188,7 +188,7 @@ Partial Public Class zModFattura
         da9 = cmd9.ExecuteScalar()
 
         'CLIENTE
-        CCLIENTE = CLIENTE(ComboBox1.SelectedIndex)
+        CCLIENTE = CLIENTE(ComboBox8.SelectedIndex)
         sql = "SELECT count(*) FROM Anagrafica WHERE ID=" & CCLIENTE & ""
         cmd7 = New MySqlCommand(sql, objConnection)
         dr7 = cmd7.ExecuteReader()

@@ -24,8 +24,8 @@ Partial Public Class zModFatturaR
     Friend WithEvents ComboBox8 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox7 As System.Windows.Forms.ComboBox
 
-    Dim objConnection As MySqlConnection
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     Dim NumeroRighe As Integer
     Dim STARTC As Integer
@@ -52,6 +52,7 @@ Partial Public Class zModFatturaR
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim objCmd2 As New MySqlCommand(strSQL, objConnection)
             Dim objDr2 As MySqlDataReader = objCmd2.ExecuteReader
+            ReDim CLIENTE(numclienti)
             ' Reads exactly the number of rows counted by the first query.
             For f = 0 To numclienti - 1
                 objDr2.Read()
@@ -65,7 +66,7 @@ Partial Public Class zModFatturaR
                     ComboBox8.Items.Add(objDr2(1).ToString)
                 End If
                 ' The ID goes in at the same index as the combo item, so SelectedIndex later maps
-                ' back to the supplier ID. CLIENTE must already hold at least numclienti entries.
+                ' back to the supplier ID.
                 CLIENTE(f) = objDr2(0)
             Next f
             objDr2.Close()

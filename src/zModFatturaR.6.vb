@@ -181,9 +181,9 @@ Partial Public Class zModFatturaR
         comando.Parameters.AddWithValue("@logo", LOGODIT)
         DescrizioneFattura = comando.ExecuteScalar()
 
-        ' The supplier ID comes from CLIENTE at the index selected in ComboBox1. CLIENTE must have
+        ' The supplier ID comes from CLIENTE at the index selected in ComboBox8. CLIENTE must have
         ' an entry for that index, or the lookup raises an error.
-        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         comamdoclientetrovato = New MySqlCommand(sql, objConnection)
         readercliente = comamdoclientetrovato.ExecuteReader
         readercliente.Read()
@@ -194,7 +194,7 @@ Partial Public Class zModFatturaR
         ' CheckBox2 is checked. In every other case the values shown on screen are saved, after a
         ' warning.
         If CLIENTETROVATO = 1 And CheckBox2.Checked = True Then
-            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             comando = New MySqlCommand(sql, objConnection)
             reader = comando.ExecuteReader
             reader.Read()

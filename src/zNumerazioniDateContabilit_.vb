@@ -282,11 +282,11 @@ Public Class zNumerazioniDateContabilità
                     ' The list is reloaded after the UPDATE, and then any open invoice or DDT list
                     ' is refreshed too.
                     ricerca()
-                    If VisualFattura.Visible = True Then
-                        VisualFattura.riempiGRIGLIAfatture()
+                    If zVisualFattura.Visible = True Then
+                        zVisualFattura.riempiGRIGLIAfatture()
                     End If
-                    If VisualDDT.Visible = True Then
-                        VisualDDT.riempiGRIGLIAfatture()
+                    If zVisualDDT.Visible = True Then
+                        zVisualDDT.riempiGRIGLIAfatture()
                     End If
                 End If
             Else

@@ -96,8 +96,8 @@ Public Class zPrimaNota
 
         Dim D1 As Date
         Dim DATA1 As String
-        ' Dots and dashes become slashes before parsing with the current culture. The date is
-        ' stored as D/M/YYYY without zero padding.
+        ' Dots and dashes become slashes before parsing with the current culture. The D/M/YYYY
+        ' text is passed on as a date.
         If Date.TryParse(TextBox2.Text.Replace(".", "/").Replace("-", "/"), D1) Then
             DATA1 = D1.Day & "/" & D1.Month & "/" & D1.Year
         Else
@@ -130,7 +130,7 @@ Public Class zPrimaNota
         Dim SqlStringINSERT As String = "INSERT INTO Table07 (Data01,Note1,CampoA2,CampoV1,CampoV2) VALUES (@Data01,@Note1,@CampoA2,@CampoV1,@CampoV2)"
 
         Dim objCommandINSERT As New MySql.Data.MySqlClient.MySqlCommand(SqlStringINSERT, objConnection)
-        objCommandINSERT.Parameters.AddWithValue("@Data01", DATA1)
+        objCommandINSERT.Parameters.AddWithValue("@Data01", CDate(DATA1))
         objCommandINSERT.Parameters.AddWithValue("@Note1", TextBox3.Text)
         objCommandINSERT.Parameters.AddWithValue("@CampoA2", ComboBox1.Text)
         objCommandINSERT.Parameters.AddWithValue("@CampoV1", TextBox5.Text)
@@ -256,7 +256,7 @@ Public Class zPrimaNota
 
         ' The count sizes the read loop below, so this WHERE and the one in the row query must
         ' stay identical.
-        SQLSTR = "SELECT count(*) FROM Table07 WHERE Data01>#" & DATAStr1.Month & "/" & DATAStr1.Day & "/" & DATAStr1.Year & "# AND  Data01<#" & DATAStr.Month & "/" & DATAStr.Day & "/" & DATAStr.Year & "# AND " & PAR1 & " AND " & PAR2
+        SQLSTR = "SELECT count(*) FROM Table07 WHERE Data01>'" & Principale.DataMySql(DATAStr1.Date, "D") & "' AND  Data01<'" & Principale.DataMySql(DATAStr.Date, "D") & "' AND " & PAR1 & " AND " & PAR2
         Dim objCommand As New MySql.Data.MySqlClient.MySqlCommand(SQLSTR, objConnection)
         rsr = objCommand.ExecuteReader
         rsr.Read()
@@ -266,7 +266,7 @@ Public Class zPrimaNota
 
         If CONTEGGIO > 0 Then
 
-            SQLSTR = "SELECT ID,Data01,Note1,CampoA2,CampoV1,CampoV2 FROM Table07 WHERE Data01>#" & DATAStr1.Month & "/" & DATAStr1.Day & "/" & DATAStr1.Year & "# AND  Data01<#" & DATAStr.Month & "/" & DATAStr.Day & "/" & DATAStr.Year & "#  AND " & PAR1 & " AND " & PAR2 & " ORDER BY Data01"
+            SQLSTR = "SELECT ID,Data01,Note1,CampoA2,CampoV1,CampoV2 FROM Table07 WHERE Data01>'" & Principale.DataMySql(DATAStr1.Date, "D") & "' AND  Data01<'" & Principale.DataMySql(DATAStr.Date, "D") & "'  AND " & PAR1 & " AND " & PAR2 & " ORDER BY Data01"
             Dim objCommand1 As New MySql.Data.MySqlClient.MySqlCommand(SQLSTR, objConnection)
             Dim rst As MySql.Data.MySqlClient.MySqlDataReader
             rst = objCommand1.ExecuteReader()
@@ -418,8 +418,8 @@ ERRORE:
         'RIGA selezionata
         SqlStringMOD = SqlStringMOD & "WHERE (ID = @ID)"
         Dim objCommandMOD As New MySql.Data.MySqlClient.MySqlCommand(SqlStringMOD, objConnection)
-        ' The date text is passed unchanged. TextBox2_Leave has already normalised its separators.
-        objCommandMOD.Parameters.AddWithValue("@Data01", TextBox2.Text)
+        ' TextBox2_Leave has already normalised the separators of the date text.
+        objCommandMOD.Parameters.AddWithValue("@Data01", CDate(TextBox2.Text))
         objCommandMOD.Parameters.AddWithValue("@Note1", TextBox3.Text)
         objCommandMOD.Parameters.AddWithValue("@CampoA2", ComboBox1.Text)
         objCommandMOD.Parameters.AddWithValue("@CampoV1", TextBox5.Text)

@@ -119,7 +119,7 @@ Public Class zScriviMail2
         '18 email
         '19 email pec
 
-        If VisualOrdinazione.DataGridView1.RowCount > 0 Then
+        If zVisualOrdinazione.DataGridView1.RowCount > 0 Then
             Dim MyCommand1 As MySqlCommand
             Dim MyReader3 As MySqlDataReader
             Dim MyQuery3 As String = "SELECT Giorno FROM Ordinazioni WHERE (Numero=@Numero AND Anno=@Anno)"
@@ -155,14 +155,14 @@ Public Class zScriviMail2
             MyReader3.Close()
 
             Dim x As Integer
-            For x = 0 To VisualOrdinazione.DataGridView1.RowCount - 1 Step 1
+            For x = 0 To zVisualOrdinazione.DataGridView1.RowCount - 1 Step 1
                 TextBox3.Text = TextBox3.Text & zVisualOrdinazione.DataGridView1(0, x).Value
                 TextBox3.Text = TextBox3.Text & zVisualOrdinazione.DataGridView1(1, x).Value & " "
                 ' The code column is printed only when it is not empty.
                 If zVisualOrdinazione.DataGridView1(2, x).Value <> "" Then
                     TextBox3.Text = TextBox3.Text & "COD:" & zVisualOrdinazione.DataGridView1(2, x).Value & " - "
                 End If
-                TextBox3.Text = TextBox3.Text & VisualOrdinazione.DataGridView1(3, x).Value & " - "
+                TextBox3.Text = TextBox3.Text & zVisualOrdinazione.DataGridView1(3, x).Value & " - "
                 TextBox3.Text = TextBox3.Text & "Prezzo Un. €" & zVisualOrdinazione.DataGridView1(4, x).Value & " "
                 TextBox3.Text = TextBox3.Text & "Imponibile €" & zVisualOrdinazione.DataGridView1(5, x).Value & " "
                 TextBox3.Text = TextBox3.Text & "iva al " & zVisualOrdinazione.DataGridView1(6, x).Value & "% "

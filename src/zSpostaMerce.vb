@@ -261,12 +261,15 @@ Errore:
             Dim dr3 As MySql.Data.MySqlClient.MySqlDataReader
             Dim nrow As Integer
             Dim valNum2 As Integer
+            If objConnectionbis.State = ConnectionState.Closed Then
+                objConnectionbis.Open()
+            End If
             For nrow = 0 To valNum - 1
                 dr.Read()
                 ' Empty codes are excluded so a blank barcode does not match every item with a
                 ' blank barcode. Only the first matching ID is read; no match makes dr3(0) raise.
                 sSQL = "SELECT ID FROM Merce WHERE ((CODBAR=@codbar AND CODBAR<>'') OR (CODINT=@codint AND CODINT<>'')) " & " AND (" & filtro & ") AND " & MultiBC & ""
-                cmd3 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
+                cmd3 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnectionbis)
                 cmd3.Parameters.AddWithValue("@codbar", dr(2).ToString)
                 cmd3.Parameters.AddWithValue("@codint", dr(3).ToString)
                 AggiungiParametriRicerca(cmd3)
@@ -357,6 +360,9 @@ Errore:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        If objConnectionbis.State = ConnectionState.Closed Then
+            objConnectionbis.Open()
+        End If
         'Impostata la data corrente
         Dim DataDaLavorare As Object = Date.Today
         Dim datatabella As String
@@ -369,11 +375,11 @@ Errore:
         Dim valNum As Integer
         Dim CONTATORE_TOTALE As Integer
         ' Replaces the date set above; the picker date is the cutoff.
-        datatabella = "" & DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year & ""
+        datatabella = Principale.DataMySql(DateTimePicker1.Value.Date, "D")
         ' The else branch runs only when the source text is exactly "Tutti". It sums CARICO minus
         ' SCARICO over all warehouses and ignores SPOSTAMENTO.
         If ComboBox1.Text <> "Tutti" Then
-            sSQL = "SELECT count(*) FROM ( SELECT distinct(Merce) FROM Movimenti WHERE Data<=#" & datatabella & "# and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex) & ")"
+            sSQL = "SELECT count(*) FROM ( SELECT distinct(Merce) FROM Movimenti WHERE Data<='" & datatabella & "' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex) & ") AS T"
             Dim cmd1 As MySql.Data.MySqlClient.MySqlCommand
             Dim dr1 As MySql.Data.MySqlClient.MySqlDataReader
             cmd1 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -382,10 +388,10 @@ Errore:
             valNum = dr1(0)
             dr1.Close()
             If valNum > 0 Then
-                sSQL = "SELECT distinct(Merce) FROM Movimenti WHERE DAta<=#" & datatabella & "# and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sSQL = "SELECT distinct(Merce) FROM Movimenti WHERE DAta<='" & datatabella & "' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 Dim cmd2 As MySql.Data.MySqlClient.MySqlCommand
                 Dim dr2 As MySql.Data.MySqlClient.MySqlDataReader
-                cmd2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
+                cmd2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnectionbis)
                 dr2 = cmd2.ExecuteReader()
                 Dim i As Integer
                 For i = 0 To valNum - 1
@@ -402,7 +408,7 @@ Errore:
                     Dim valNum0 As Integer = dr0(0)
                     dr0.Close()
                     If valNum0 > 0 Then
-                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         Dim cmdr0 As MySql.Data.MySqlClient.MySqlCommand
                         Dim drr0 As MySql.Data.MySqlClient.MySqlDataReader
                         cmdr0 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -415,7 +421,7 @@ Errore:
                         ' sum over no rows yields NULL, which cannot be assigned to a Double, so
                         ' the rows are counted first. With no rows the total stays 0.
                         If valNum > 0 Then
-                            sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                            sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                             Dim cmdr1 As MySql.Data.MySqlClient.MySqlCommand
                             Dim drr1 As MySql.Data.MySqlClient.MySqlDataReader
                             cmdr1 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -425,7 +431,7 @@ Errore:
                             drr1.Close()
                         End If
                         'M SQL SCA
-                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         Dim cmdr2 As MySql.Data.MySqlClient.MySqlCommand
                         Dim drr2 As MySql.Data.MySqlClient.MySqlDataReader
                         cmdr2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -435,7 +441,7 @@ Errore:
                         drr2.Close()
                         Dim QU_MSQLsca As Double = 0
                         If valNum > 0 Then
-                            sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                            sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                             Dim cmdr1 As MySql.Data.MySqlClient.MySqlCommand
                             Dim drr1 As MySql.Data.MySqlClient.MySqlDataReader
                             cmdr1 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -445,7 +451,7 @@ Errore:
                             drr1.Close()
                         End If
                         'M SPO SCA
-                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         Dim cmdrr1 As MySql.Data.MySqlClient.MySqlCommand
                         Dim drrr1 As MySql.Data.MySqlClient.MySqlDataReader
                         cmdrr1 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -455,7 +461,7 @@ Errore:
                         drrr1.Close()
                         Dim QU_MSPsca As Double = 0
                         If valNum > 0 Then
-                            sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                            sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                             Dim cmdrr2 As MySql.Data.MySqlClient.MySqlCommand
                             Dim drrr2 As MySql.Data.MySqlClient.MySqlDataReader
                             cmdrr2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -469,7 +475,7 @@ Errore:
                             drrr2.Close()
                         End If
                         'M SPO CAR
-                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         Dim cmdrr3 As MySql.Data.MySqlClient.MySqlCommand
                         Dim drrr3 As MySql.Data.MySqlClient.MySqlDataReader
                         cmdrr3 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -479,7 +485,7 @@ Errore:
                         drrr3.Close()
                         Dim QU_MSPcar As Double = 0
                         If valNum > 0 Then
-                            sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                            sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                             Dim cmdrr4 As MySql.Data.MySqlClient.MySqlCommand
                             Dim drrr4 As MySql.Data.MySqlClient.MySqlDataReader
                             cmdrr4 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -535,7 +541,7 @@ Errore:
                 dr2.Close()
             End If
         Else
-            sSQL = "SELECT count(*) FROM (SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<=#" & datatabella & "#)"
+            sSQL = "SELECT count(*) FROM (SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<='" & datatabella & "') AS T"
             Dim cmd3 As MySql.Data.MySqlClient.MySqlCommand
             Dim dr4 As MySql.Data.MySqlClient.MySqlDataReader
             cmd3 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -544,16 +550,16 @@ Errore:
             valNum = dr4(0)
             dr4.Close()
             If valNum > 0 Then
-                sSQL = "SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<=#" & datatabella & "#"
+                sSQL = "SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<='" & datatabella & "'"
 
                 Dim cmd2 As MySql.Data.MySqlClient.MySqlCommand
                 Dim dr2 As MySql.Data.MySqlClient.MySqlDataReader
-                cmd2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
+                cmd2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnectionbis)
                 dr2 = cmd2.ExecuteReader()
                 Dim i As Integer
                 For i = 0 To valNum - 1
                     dr2.Read()
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='CARICO'"
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='CARICO'"
                     Dim cmdr0 As MySql.Data.MySqlClient.MySqlCommand
                     Dim drr0 As MySql.Data.MySqlClient.MySqlDataReader
                     cmdr0 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -564,7 +570,7 @@ Errore:
                     'M SQL CAR
                     Dim QU_MSQLcar As Double = 0
                     If valNum > 0 Then
-                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='CARICO'"
+                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='CARICO'"
                         Dim cmdr1 As MySql.Data.MySqlClient.MySqlCommand
                         Dim drr1 As MySql.Data.MySqlClient.MySqlDataReader
                         cmdr1 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -574,7 +580,7 @@ Errore:
                         drr1.Close()
                     End If
                     'M SQL SCA
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SCARICO'"
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SCARICO'"
                     Dim cmdr2 As MySql.Data.MySqlClient.MySqlCommand
                     Dim drr2 As MySql.Data.MySqlClient.MySqlDataReader
                     cmdr2 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -584,7 +590,7 @@ Errore:
                     drr2.Close()
                     Dim QU_MSQLsca As Double = 0
                     If valNum > 0 Then
-                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<=#" & datatabella & "# and Tipologia='SCARICO'"
+                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & dr2(0) & " and DAta<='" & datatabella & "' and Tipologia='SCARICO'"
                         Dim cmdr1 As MySql.Data.MySqlClient.MySqlCommand
                         Dim drr1 As MySql.Data.MySqlClient.MySqlDataReader
                         cmdr1 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
@@ -738,9 +744,9 @@ Errore:
         Dim valOBJ As Object
         Dim valConta As Object
         Dim valData As Object
-        datatabella = "" & DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year & ""
+        datatabella = Principale.DataMySql(DateTimePicker1.Value.Date, "D")
 
-        sSQL = "SELECT count(*) FROM Merce WHERE ID=" & Int(DataGridView1.CurrentRow.Cells(1).Value.ToString()) & ""
+        sSQL = "SELECT count(*) FROM Merce WHERE ID=" & Int(DataGridView1.CurrentRow.Cells(0).Value.ToString()) & ""
         cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
         dr = cmd.ExecuteReader()
         dr.Read()
@@ -753,15 +759,15 @@ Errore:
         If valNum > 0 Then
 
             'Cerco l'artocolo preso in esame
-            valOBJ = Int(DataGridView1.CurrentRow.Cells(1).Value.ToString())
-            sSQL = "SELECT count(*) FROM Movimenti WHERE (Merce=" & valOBJ & ") and (Data>=#" & datatabella & "#) and (Tipologia='SCARICO' or Tipologia='SPOSTAMENTO')"
+            valOBJ = Int(DataGridView1.CurrentRow.Cells(0).Value.ToString())
+            sSQL = "SELECT count(*) FROM Movimenti WHERE (Merce=" & valOBJ & ") and (Data>='" & datatabella & "') and (Tipologia='SCARICO' or Tipologia='SPOSTAMENTO')"
             cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
             dr = cmd.ExecuteReader()
             dr.Read()
             valNum = dr(0)
             dr.Close()
             If valNum > 0 Then
-                sSQL = "SELECT count(*) FROM Movimenti WHERE (Merce=" & valOBJ & ") and (Data<#" & datatabella & "#) and (Tipologia='SCARICO' or Tipologia='SPOSTAMENTO')"
+                sSQL = "SELECT count(*) FROM Movimenti WHERE (Merce=" & valOBJ & ") and (Data<'" & datatabella & "') and (Tipologia='SCARICO' or Tipologia='SPOSTAMENTO')"
                 cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
                 dr = cmd.ExecuteReader()
                 dr.Read()
@@ -769,7 +775,7 @@ Errore:
                 dr.Close()
                 If valConta > 0 Then
                     'c'è un elemento con data precedente a quella oggetto
-                    sSQL = "SELECT Data FROM Movimenti WHERE (Merce=" & valOBJ & ") and Data<#" & datatabella & "# and (Tipologia='SCARICO' or Tipologia='SPOSTAMENTO') ORDER BY Data DESC"
+                    sSQL = "SELECT Data FROM Movimenti WHERE (Merce=" & valOBJ & ") and Data<'" & datatabella & "' and (Tipologia='SCARICO' or Tipologia='SPOSTAMENTO') ORDER BY Data DESC"
                     cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
                     dr = cmd.ExecuteReader()
                     dr.Read()
@@ -870,6 +876,12 @@ Errore:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        If objConnectionbis.State = ConnectionState.Closed Then
+            objConnectionbis.Open()
+        End If
+        If objConnectionbis2.State = ConnectionState.Closed Then
+            objConnectionbis2.Open()
+        End If
 
         Dim cmd2 As MySql.Data.MySqlClient.MySqlCommand
         Dim dr2 As MySql.Data.MySqlClient.MySqlDataAdapter
@@ -882,7 +894,7 @@ Errore:
         dr2 = cmd2.ExecuteScalar()
 
         sSQL = "SELECT * FROM Table20 WHERE CampoN2=" & MAGAZZINO(ComboBox1.SelectedIndex) & " AND CODICE='" & CODICE & "'"
-        cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
+        cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnectionbis)
         dr = cmd.ExecuteReader()
         dr.Read()
 
@@ -900,7 +912,7 @@ Errore:
             sSQL = "SELECT * FROM Table20 WHERE CampoN2=" & MAGAZZINO(ComboBox2.SelectedIndex) & " AND CODICE='" & CODICE & "'"
             Dim cmd4 As MySql.Data.MySqlClient.MySqlCommand
             Dim dr4 As MySql.Data.MySqlClient.MySqlDataReader
-            cmd4 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
+            cmd4 = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnectionbis2)
             dr4 = cmd4.ExecuteReader()
             dr4.Read()
             sSQL = "UPDATE Table20 SET CODICE=@CODICE,"
@@ -987,7 +999,7 @@ Errore:
         ' Magazzino1 is the source and Magazzino2 the destination, matching how riempilista counts
         ' outgoing and incoming moves. Only the date part of the picker is kept.
         sSQL = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) " & _
-        "VALUES(" & CODICE & ",'" & DATA.Day & "/" & DATA.Month & "/" & DATA.Year & "','SPOSTAMENTO','" & TextBox2.Text * 1 & "'," & MAGAZZINO(ComboBox1.SelectedIndex) & "," & MAGAZZINO2(ComboBox2.SelectedIndex) & ")"
+        "VALUES(" & CODICE & ",'" & Principale.DataMySql(DATA, "D") & "','SPOSTAMENTO','" & TextBox2.Text * 1 & "'," & MAGAZZINO(ComboBox1.SelectedIndex) & "," & MAGAZZINO2(ComboBox2.SelectedIndex) & ")"
         cmd = New MySql.Data.MySqlClient.MySqlCommand(sSQL, objConnection)
         dr1 = cmd.ExecuteScalar()
 

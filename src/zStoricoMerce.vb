@@ -4,6 +4,9 @@ Imports MySql.Data.MySqlClient
 Public Class zStoricoMerce
     Dim objConnectionLOC As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Data Source=" & Principale.TextBox5.Text & ";" & "Persist Security Info=False")
     Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";" & "Database=" & Principale.TextBoxiDatabase.Text & ";" & "User=" & Principale.TextBoxiUser.Text & ";" & "Password=" & Principale.TextBoxiPassword.Text & ";" & "Connect Timeout=30;")
+    ' The movements of each product are read on a second connection while rdr111 keeps its reader
+    ' open on objConnection: a MySQL connection runs only one reader at a time.
+    Private objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";" & "Database=" & Principale.TextBoxiDatabase.Text & ";" & "User=" & Principale.TextBoxiUser.Text & ";" & "Password=" & Principale.TextBoxiPassword.Text & ";" & "Connect Timeout=30;")
     Private Sub StoricoMerce_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The ID column is hidden but still filled for each row.
         DataGridView1.Columns(0).Visible = False
@@ -81,6 +84,9 @@ Public Class zStoricoMerce
             Dim cmdSQL111 As MySqlCommand = New MySqlCommand(txtSQL, objConnection)
             cmdSQL111.Parameters.AddWithValue("@codice", codice)
             Dim rdr111 As MySqlDataReader = cmdSQL111.ExecuteReader
+            If objConnection2.State = 0 Then
+                objConnection2.Open()
+            End If
             Dim righe As Integer = 0
             Dim ID As Integer
             Dim CODINT As String
@@ -91,7 +97,7 @@ Public Class zStoricoMerce
                 CODINT = rdr111.Item(3).ToString
                 'MOVIMENTI di carico/scarico della merce ID
                 txtSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & ID
-                Dim cmdSQL112 As MySqlCommand = New MySqlCommand(txtSQL, objConnection)
+                Dim cmdSQL112 As MySqlCommand = New MySqlCommand(txtSQL, objConnection2)
                 Dim rdr112 As MySqlDataReader = cmdSQL112.ExecuteReader
                 rdr112.Read()
                 ContaMerciCarico = rdr112.Item(0)
@@ -102,7 +108,7 @@ Public Class zStoricoMerce
                     ' the previous row's text.
                     Dim testo As String = ""
                     txtSQL = "SELECT * FROM Movimenti WHERE Merce=" & ID
-                    Dim cmdSQL113 As MySqlCommand = New MySqlCommand(txtSQL, objConnection)
+                    Dim cmdSQL113 As MySqlCommand = New MySqlCommand(txtSQL, objConnection2)
                     Dim rdr113 As MySqlDataReader = cmdSQL113.ExecuteReader
                     For j = 0 To ContaMerciCarico - 1
                         rdr113.Read()

@@ -69,7 +69,7 @@ Partial Public Class zVisualFattura
             System.IO.File.AppendAllText(STRERRORE, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End Try
     End Sub
-    Private Sub VisualFattura_Shown(sender As System.Object, e As System.EventArgs)
+    Private Sub VisualFattura_Shown(sender As System.Object, e As System.EventArgs) Handles MyBase.Shown
         Dim percFOL As Double
         ' Non-numeric text fails this implicit conversion, and this handler has no Try.
         percFOL = Principale.TextBoxFOL.Text

@@ -43,6 +43,7 @@ Partial Public Class zVisualFattura
         Totale = objDataReader.Item(0)
         objDataReader.Close()
         If Totale > 0 Then
+            ReDim CLIENTE(0 To Totale - 1)
             varSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             objCommand = New MySql.Data.MySqlClient.MySqlCommand(varSQL, objConnection)
             objDataReader = objCommand.ExecuteReader
@@ -87,7 +88,7 @@ Errore:
         End If
 
         Dim varSQL As String
-        varSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        varSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim objCommand As MySql.Data.MySqlClient.MySqlCommand
         objCommand = New MySql.Data.MySqlClient.MySqlCommand(varSQL, objConnection)
         Dim objDataReader As MySql.Data.MySqlClient.MySqlDataReader

@@ -13,10 +13,10 @@ Partial Public Class zVisualFattura
         ' Swallowing every key means the value can only come from the list.
         e.Handled = True
     End Sub
-    Private Sub ComboBox2_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
-    Private Sub ComboBox1_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox1_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox1.KeyPress
         e.Handled = True
     End Sub
 
@@ -191,7 +191,7 @@ errr:
     ''' <summary>
     ''' Here TextBox14 is compared with TextBox12 alone, without TextBox10.
     ''' </summary>
-    Private Sub ComboBox2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim impDocQtyu As Double = CDbl(TextBox14.Text)
         Dim impDocPqu As Double = CDbl(TextBox12.Text)

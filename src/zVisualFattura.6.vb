@@ -108,7 +108,7 @@ Partial Public Class zVisualFattura
         mycommand1B.Parameters.AddWithValue("@Fattura", IDFattura)
         myadapter1B = mycommand1B.ExecuteScalar()
 
-        sqlString = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sqlString = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim mycommandexists As MySqlCommand
         mycommandexists = New MySqlCommand(sqlString, objConnection)
         Dim myReaderexists As MySqlDataReader
@@ -117,7 +117,7 @@ Partial Public Class zVisualFattura
         'un cliente esistente
         If myReaderexists.Item(0) = 1 Then
             'prendo i dati del cliente e li salvo nella fattura cosi se cambia il cliente la fattura rimane integra
-            sqlStringA = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sqlStringA = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             Dim mycommand1A2 As MySqlCommand
             mycommand1A2 = New MySqlCommand(sqlStringA, objConnection)
             Dim myReader1A2 As MySqlDataReader

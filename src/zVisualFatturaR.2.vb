@@ -48,8 +48,8 @@ Partial Public Class zVisualFatturaR
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             dtcB = New MySqlCommand(strSQL, objConnection)
             dtrB = dtcB.ExecuteReader
-            ' Reads exactly as many rows as the count returned, so CLIENTE must already hold at
-            ' least Selezionate entries.
+            ReDim CLIENTE(Selezionate)
+            ' Reads exactly as many rows as the count returned.
             For i = 0 To Selezionate - 1
                 dtrB.Read()
                 ' Company name with the person in brackets, the person alone when there is no

@@ -23,11 +23,11 @@ Partial Public Class zVisualFatturaR
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox2_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox1_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub ComboBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ComboBox1.KeyPress
         e.Handled = True
     End Sub
 
@@ -290,7 +290,7 @@ ERRORE:
         End If
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim Prezzo As Double, PrezzoPagato As Double, Totale As Double, Quantita As Double
         Prezzo = TextBox14.Text

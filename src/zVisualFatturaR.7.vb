@@ -41,6 +41,7 @@ Partial Public Class zVisualFatturaR
             DataGridView2.Rows(1).Cells(1).Value = objReader1.Item(1) & "%"
             DataGridView2.Rows(2).Cells(1).Value = objReader1.Item(2) & "%"
             DataGridView2.Rows(3).Cells(1).Value = objReader1.Item(3) & "%"
+            FIVA1 = objReader1.Item(0) : FIVA2 = objReader1.Item(1) : FIVA3 = objReader1.Item(2) : FIVA4 = objReader1.Item(3)
             objReader1.Close()
         Catch ex As Exception
             ' This runs when the invoice has no IvaFattureR row: Read returns false and Item

@@ -49,13 +49,13 @@ Partial Public Class zVisualFatturaR
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     ''' <summary>
     ''' Runs on the normal path as well: with no error, execution falls through into error_handler,
     ''' and the Err.Number check there keeps the message and log from firing.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         On Error GoTo error_handler
 
@@ -224,7 +224,7 @@ error_handler:
         Dim objCommand1 As New MySqlCommand
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         objCommand1.Connection = objConnection
-        Strsql = "SELECT count(*) FROM (SELECT DISTINCT Anno FROM FattureR)"
+        Strsql = "SELECT count(*) FROM (SELECT DISTINCT Anno FROM FattureR) as T1"
         Dim objCommand As New MySqlCommand(Strsql, objConnection)
         Dim objReader As MySqlDataReader = objCommand.ExecuteReader
         objReader.Read()
@@ -236,7 +236,7 @@ error_handler:
         ' NrFatture is an Integer, so comparing it with Nothing is the same as testing it against
         ' 0.
         If NrFatture <> Nothing Then
-            Strsql = "SELECT Anno FROM (SELECT DISTINCT Anno FROM FattureR) "
+            Strsql = "SELECT Anno FROM (SELECT DISTINCT Anno FROM FattureR) as T1"
             Dim objCommand2 As New MySqlCommand(Strsql, objConnection)
             Dim MyReader As MySqlDataReader = objCommand2.ExecuteReader
             For i = 0 To NrFatture - 1

@@ -1,0 +1,3 @@
+Public Class Allarm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class AnagraficaFidelity
+
+End Class

@@ -1,0 +1,3 @@
+Public Class AnagraficaFornitori
+
+End Class

@@ -1,0 +1,3 @@
+Public Class AnagraficaRappresentanti
+
+End Class

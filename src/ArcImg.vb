@@ -1,0 +1,3 @@
+Public Class ArcImg
+
+End Class

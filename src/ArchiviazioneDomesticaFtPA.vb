@@ -1,0 +1,3 @@
+Public Class ArchiviazioneDomesticaFtPA
+
+End Class

@@ -1,0 +1,3 @@
+Public Class Calendario
+
+End Class

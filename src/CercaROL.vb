@@ -1,0 +1,3 @@
+Public Class CercaROL
+
+End Class

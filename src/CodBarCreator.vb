@@ -1,0 +1,3 @@
+Public Class CodBarCreator
+
+End Class

@@ -1,0 +1,3 @@
+Public Class CodBarCreatorUPC
+
+End Class

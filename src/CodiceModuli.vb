@@ -1,0 +1,3 @@
+Public Class CodiceModuli
+
+End Class

@@ -1,0 +1,3 @@
+Public Class DatiMail
+
+End Class

@@ -1,0 +1,3 @@
+Public Class DisattivaUtente
+
+End Class

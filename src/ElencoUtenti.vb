@@ -1,0 +1,3 @@
+Public Class ElencoUtenti
+
+End Class

@@ -1,0 +1,3 @@
+Public Class EliminaMerce
+
+End Class

@@ -1,0 +1,3 @@
+Public Class FatturePA
+
+End Class

@@ -1,0 +1,3 @@
+Public Class GestAbbonamenti
+
+End Class

@@ -1,0 +1,3 @@
+Public Class GestIva
+
+End Class

@@ -1,0 +1,3 @@
+Public Class GestTipologiaMerce
+
+End Class

@@ -1,0 +1,3 @@
+Public Class GestioneOfferte
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ImpostazioniFidelity
+
+End Class

@@ -1,0 +1,3 @@
+Public Class InsCliente
+
+End Class

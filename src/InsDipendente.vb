@@ -1,0 +1,3 @@
+Public Class InsDipendente
+
+End Class

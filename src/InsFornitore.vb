@@ -1,0 +1,3 @@
+Public Class InsFornitore
+
+End Class

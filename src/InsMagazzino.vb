@@ -1,0 +1,3 @@
+Public Class InsMagazzino
+
+End Class

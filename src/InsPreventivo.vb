@@ -1,0 +1,3 @@
+Public Class InsPreventivo
+
+End Class

@@ -1,0 +1,3 @@
+Public Class InsRappresentante
+
+End Class

@@ -1,0 +1,3 @@
+Public Class InsRinnovoProdotto
+
+End Class

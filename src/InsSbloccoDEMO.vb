@@ -1,0 +1,3 @@
+Public Class InsSbloccoDEMO
+
+End Class

@@ -1,0 +1,3 @@
+Public Class InsolutiCliente
+
+End Class

@@ -1,0 +1,3 @@
+Public Class InventarioMagazzini
+
+End Class

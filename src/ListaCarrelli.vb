@@ -1,0 +1,3 @@
+Public Class ListaCarrelli
+
+End Class

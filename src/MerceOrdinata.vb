@@ -1,0 +1,3 @@
+Public Class MerceOrdinata
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ModCliente
+
+End Class

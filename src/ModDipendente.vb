@@ -1,0 +1,3 @@
+Public Class ModDipendente
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ModFornitore
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ModPreventivo
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ModRappresentante
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ModRicevutaFiscale
+
+End Class

@@ -1,0 +1,3 @@
+Public Class NoleggioPunti
+
+End Class

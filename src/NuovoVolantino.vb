@@ -1,0 +1,3 @@
+Public Class NuovoVolantino
+
+End Class

@@ -1,0 +1,3 @@
+Public Class OpzioniAvvisi
+
+End Class

@@ -1,0 +1,3 @@
+Public Class PartitaDoppia
+
+End Class

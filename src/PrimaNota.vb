@@ -1,0 +1,3 @@
+Public Class PrimaNota
+
+End Class

@@ -1,0 +1,3 @@
+Public Class RaccoltaPunti
+
+End Class

@@ -1,0 +1,3 @@
+Public Class Regolamento
+
+End Class

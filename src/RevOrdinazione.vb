@@ -1,0 +1,3 @@
+Public Class RevOrdinazione
+
+End Class

@@ -1,0 +1,3 @@
+Public Class RiattivaUtente
+
+End Class

@@ -1,0 +1,3 @@
+Public Class RicercaMerce
+
+End Class

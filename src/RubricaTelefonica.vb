@@ -1,0 +1,3 @@
+Public Class RubricaTelefonica
+
+End Class

@@ -1,0 +1,3 @@
+Public Class Scadenzario
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ScaricoMerce
+
+End Class

@@ -1,0 +1,3 @@
+Public Class SchedaClienteEstetica
+
+End Class

@@ -1,0 +1,3 @@
+Public Class SchedaFornitore
+
+End Class

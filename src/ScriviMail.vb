@@ -1,0 +1,3 @@
+Public Class ScriviMail
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ServerRemoto
+
+End Class

@@ -1,0 +1,3 @@
+Public Class SincronizzaROL
+
+End Class

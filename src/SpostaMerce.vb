@@ -1,0 +1,3 @@
+Public Class SpostaMerce
+
+End Class

@@ -1,0 +1,3 @@
+Public Class StampaTessera
+
+End Class

@@ -1,0 +1,3 @@
+Public Class StatisticheMerce
+
+End Class

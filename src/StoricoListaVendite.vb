@@ -1,0 +1,3 @@
+Public Class StoricoListaVendite
+
+End Class

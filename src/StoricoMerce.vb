@@ -1,0 +1,3 @@
+Public Class StoricoMerce
+
+End Class

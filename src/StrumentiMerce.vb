@@ -1,0 +1,3 @@
+Public Class StrumentiMerce
+
+End Class

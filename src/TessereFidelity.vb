@@ -1,0 +1,3 @@
+Public Class TessereFidelity
+
+End Class

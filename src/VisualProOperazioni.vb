@@ -1,0 +1,3 @@
+Public Class VisualProOperazioni
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zAnagraficaDipendenti
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zAnagraficaFidelity
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zAnagraficaFornitori
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zCodaStampaCodBar
+
+End Class

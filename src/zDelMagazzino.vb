@@ -1,0 +1,3 @@
+Public Class zDelMagazzino
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zElencoUtenti
+
+End Class

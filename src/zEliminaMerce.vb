@@ -1,0 +1,3 @@
+Public Class zEliminaMerce
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zFatturePA
+
+End Class

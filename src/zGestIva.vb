@@ -1,0 +1,3 @@
+Public Class zGestIva
+
+End Class

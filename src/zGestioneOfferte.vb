@@ -1,0 +1,3 @@
+Public Class zGestioneOfferte
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zImpostazioniFidelity
+
+End Class

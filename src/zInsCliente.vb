@@ -1,0 +1,3 @@
+Public Class zInsCliente
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zInsMagazzino
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zInsRappresentante
+
+End Class

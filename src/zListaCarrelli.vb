@@ -1,0 +1,3 @@
+Public Class zListaCarrelli
+
+End Class

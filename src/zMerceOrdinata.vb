@@ -1,0 +1,3 @@
+Public Class zMerceOrdinata
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zModCliente
+
+End Class

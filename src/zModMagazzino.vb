@@ -1,0 +1,3 @@
+Public Class zModMagazzino
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zModPreventivo
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zModRappresentante
+
+End Class

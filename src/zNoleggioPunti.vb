@@ -1,0 +1,3 @@
+Public Class zNoleggioPunti
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zNuovoVolantino
+
+End Class

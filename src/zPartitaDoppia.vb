@@ -1,0 +1,3 @@
+Public Class zPartitaDoppia
+
+End Class

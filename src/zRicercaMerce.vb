@@ -1,0 +1,3 @@
+Public Class zRicercaMerce
+
+End Class

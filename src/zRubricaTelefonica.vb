@@ -1,0 +1,3 @@
+Public Class zRubricaTelefonica
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zScaricoMerce
+
+End Class

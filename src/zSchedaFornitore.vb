@@ -1,0 +1,3 @@
+Public Class zSchedaFornitore
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zScriviMailM
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zSituazioneVendite
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zStoricoListaVendite
+
+End Class

@@ -1,0 +1,3 @@
+Public Class zTessereFidelity
+
+End Class

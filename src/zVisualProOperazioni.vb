@@ -1,0 +1,3 @@
+Public Class zVisualProOperazioni
+
+End Class
