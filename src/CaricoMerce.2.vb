@@ -9,9 +9,10 @@ Partial Public Class CaricoMerce
     ''' objConnection serves Merce and Materiale, and objConnection2 serves Listini. Routines open
     ''' them when closed and close them at the end of the normal path.
     ''' </summary>
-    Dim objConnection As OleDbConnection
-    Dim objConnection2 As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+    Dim objConnection2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim LUNGHEZZA As Integer
+    Dim chiudi As Integer
 
     ''' <summary>
     ''' Raised on every edit, including each typed character and each assignment from code that

@@ -280,6 +280,7 @@ Exit_Err:
         If conta > 0 Then
             Dim Valore As Integer
             STRSQL = "SELECT * FROM Fornitori"
+            ReDim FornitoriID(conta - 1)
 
             Dim objCommand2 As OleDbCommand
             Dim dtrT As OleDbDataReader
@@ -342,6 +343,7 @@ Exit_Err:
             ComboBox1.Enabled = True
             ComboBox1.Text = ""
             sSQL = "SELECT ID,Nome FROM Magazzino WHERE Nome<>'ecommerce' ORDER BY Nome"
+            ReDim MAGAZZINO(conta - 1)
             Dim OleDbComm As OleDbCommand = New OleDbCommand(sSQL, objConnection)
             Dim OleDbRead As OleDbDataReader = OleDbComm.ExecuteReader
 
@@ -520,7 +522,7 @@ Exit_Err:
         End If
     End Sub
 
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox13.KeyPress
         ' Only digits and Backspace are accepted; every other key is swallowed.
         If Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = Keys.Back Then
             e.Handled = True

@@ -26,8 +26,8 @@ Partial Public Class CaricoMerceConFattura
     ''' objConnection serves Merce, Materiale, DatiSoftware, Table19 and Misura, and objConnection2
     ''' serves only Listini. This lets a Listini reader stay open while Merce is queried.
     ''' </summary>
-    Dim objConnection As OleDb.OleDbConnection
-    Dim objConnection2 As OleDb.OleDbConnection
+    Dim objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+    Dim objConnection2 As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     ''' <summary>
     ''' Set to 1 or 0 by ControllaROL when the form loads.
     ''' </summary>
@@ -579,7 +579,7 @@ errorhandler:
     ''' ControllaROL runs before the combos are filled. TextBox4 and Label4 are shown only when
     ''' Principale.TextBox1 reads exactly "Amministratore".
     ''' </summary>
-    Private Sub CaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ControllaROL()
         If Not Principale.TextBox1.Text = "Amministratore" Then
             TextBox4.Visible = False

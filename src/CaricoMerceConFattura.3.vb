@@ -163,6 +163,8 @@ routineERR:
 
         If quanti > 0 Then
             Query = "SELECT ID,NomeMerce FROM Fornitori"
+            ComboBox2.Items.Clear()
+            ReDim FornitoriID(quanti - 1)
             Dim command2 As New OleDb.OleDbCommand(Query, objConnection)
             Dim dataReader2 As OleDb.OleDbDataReader = command2.ExecuteReader()
             Dim div As Integer
@@ -218,6 +220,7 @@ routineERR:
             ' ComboBox1 item i. The list is cleared first to keep that pairing, and the array
             ' needs at least quanti slots.
             Query = "SELECT ID,Nome FROM Magazzino ORDER BY Nome"
+            ReDim MAGAZZINO(quanti - 1)
             Dim command2 As New OleDb.OleDbCommand(Query, objConnection)
             Dim dataReader2 As OleDb.OleDbDataReader = command2.ExecuteReader()
             For i As Integer = 0 To quanti - 1
@@ -408,7 +411,7 @@ routineERR:
             Button1.Enabled = False
         End If
     End Sub
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox13.KeyPress
         ' Every key except digits and backspace (code 8) is discarded.
         If (Not IsNumeric(e.KeyChar)) And (Not Asc(e.KeyChar) = 8) Then
             e.Handled = True
@@ -440,9 +443,9 @@ routineERR:
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        ' When DataGridView1 has rows, one must be picked so that TextBox33 or TextBox35 is
-        ' filled.
-        If TextBox33.Text = "" And DataGridView1.RowCount > 0 And TextBox35.Text = "" Then
+        ' When the identifier grid (DataGridView2) has rows, one must be picked so that
+        ' TextBox33 or TextBox35 is filled.
+        If TextBox33.Text = "" And DataGridView2.RowCount > 0 And TextBox35.Text = "" Then
             MsgBox("Selezionare L'identificativo dalla tabella!", vbExclamation)
             Exit Sub
         End If

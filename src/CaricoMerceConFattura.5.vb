@@ -128,7 +128,7 @@ Catch_Err:
         TextBox12.Text = TextBox12.Text.Replace("'", "''")
         TextBox13.Text = TextBox13.Text.Replace("'", "''")
         ComboBox2.Text = ComboBox2.Text.Replace("'", "''")
-        If TextBox17.Text = "" Then TextBox17.Text = TextBox3.Text
+        If TextBox33.Text = "" Then TextBox33.Text = TextBox3.Text
 
         Sql = "SELECT Count(*) FROM Merce WHERE (CODBAR='" & TextBox1.Text & "' AND CODBAR<>'' AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text & "' AND CODINT<>'' AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "')"
         ObjComm = New OleDb.OleDbCommand(Sql, objConnection)

@@ -173,7 +173,7 @@ Partial Public Class CaricoMerceConFattura
         'fine controllo 2.0
     End Function
 
-    Private Sub CaricoMerce_Shown(sender As Object, e As System.EventArgs)
+    Private Sub CaricoMerce_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
 
         controllo2_0()
         '2.0
@@ -349,6 +349,7 @@ Partial Public Class CaricoMerceConFattura
 
         If num_camp > 0 Then
             nome_campo = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
+            ReDim CLIENTE(num_camp - 1)
             Dim objCmd As New OleDbCommand(nome_campo, objConnection)
             Dim objReader As OleDbDataReader = objCmd.ExecuteReader()
 

@@ -209,7 +209,7 @@ L0:
 
         Dim RigaCaricoTOTALE As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        If Int(TextBox14.Text) <> 0 Then
+        If Int(TextBox28.Text) <> 0 Then
             Dim Img As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             Dim tlx As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             Dim qta As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value

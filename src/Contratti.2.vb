@@ -7,7 +7,7 @@ Partial Public Class Contratti
     ''' One connection is shared by every routine here; each opens it only if it is closed and
     ''' closes it again when it finishes.
     ''' </summary>
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     ''' <summary>
     ''' Set to 1 when the user backs out of inserting a duplicate name. Callers then skip the form
     ''' reset so the input stays, and set it back to 0 afterwards.

@@ -54,9 +54,9 @@ Partial Public Class Contratti
         Dim Provincia As String = TextBox12.Text.Replace("'", "''")
         Dim Stato As String = TextBox13.Text.Replace("'", "''")
         Dim CCIAA As String = TextBox9.Text.Replace("'", "''")
-        Dim Piva As String = TextBox6.Text.Replace("'", "''")
-        Dim CF As String = TextBox6.Text.Replace("'", "''")
-        Dim Logo As String = TextBox6.Text.Replace("'", "''")
+        Dim Piva As String = TextBox14.Text.Replace("'", "''")
+        Dim CF As String = TextBox11.Text.Replace("'", "''")
+        Dim Logo As String = TextBox38.Text.Replace("'", "''")
 
         Dim IDCliente As Object = ComboBox2.Items(ComboBox1.SelectedIndex)
         Dim CDStipula As String
@@ -327,5 +327,269 @@ Partial Public Class Contratti
 
     Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
 
+    End Sub
+
+    Dim Avvio As Integer
+
+    Private Sub RadioButton4_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton4.CheckedChanged
+        LoadContratti()
+    End Sub
+
+    Private Sub RadioButton5_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton5.CheckedChanged
+        LoadContratti()
+    End Sub
+
+    ''' <summary>
+    ''' Fills DataGridView1 with the contracts, all of them or, with RadioButton5 checked, only
+    ''' those of the customer selected in ComboBox1 (its ID in ComboBox2).
+    ''' </summary>
+    Private Sub LoadContratti()
+        If Avvio = 1 Then Exit Sub
+        DataGridView1.Rows.Clear()
+        Dim QueryCliente As String = ""
+        If RadioButton5.Checked = True Then QueryCliente = " WHERE IDCliente=?"
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim objCommand As New OleDbCommand("SELECT * FROM Contratti" & QueryCliente & " ORDER BY ID", objConnection)
+        If QueryCliente <> "" Then objCommand.Parameters.AddWithValue("?", CInt(Val(ComboBox2.Text)))
+        Dim objReader As OleDbDataReader = objCommand.ExecuteReader
+        Dim x As Integer = 0
+        While objReader.Read()
+            DataGridView1.Rows.Add(1)
+            DataGridView1.Item(0, x).Value = objReader.Item(0)
+            Dim objCommand1 As New OleDbCommand("SELECT Nome FROM ContrattiTipologia WHERE ID=?", objConnection)
+            objCommand1.Parameters.AddWithValue("?", objReader.Item(1))
+            DataGridView1.Item(1, x).Value = objCommand1.ExecuteScalar
+            Dim objCommand3 As New OleDbCommand("SELECT RagioneSociale,Cognome,Nome FROM Anagrafica WHERE ID=?", objConnection)
+            objCommand3.Parameters.AddWithValue("?", objReader.Item(2))
+            Dim objReader3 As OleDbDataReader = objCommand3.ExecuteReader
+            If objReader3.Read() Then
+                If objReader3.Item(0).ToString <> "" Then
+                    DataGridView1.Item(2, x).Value = objReader3.Item(0) & " (" & objReader3.Item(1) & " " & objReader3.Item(2) & ")"
+                Else
+                    DataGridView1.Item(2, x).Value = objReader3.Item(1) & " " & objReader3.Item(2)
+                End If
+            End If
+            objReader3.Close()
+            DataGridView1.Item(3, x).Value = objReader.Item(13).ToString
+            DataGridView1.Item(4, x).Value = objReader.Item(4).ToString.Substring(0, 10)
+            DataGridView1.Item(5, x).Value = objReader.Item(6).ToString.Substring(0, 10)
+            DataGridView1.Item(6, x).Value = If(objReader.Item(7) = 0, "NO", "SI")
+            DataGridView1.Item(7, x).Value = If(objReader.Item(8) = 0, "NO", "SI")
+            DataGridView1.Item(8, x).Value = "Nessuna"
+            DataGridView1.Item(9, x).Value = "Nessuno"
+            Dim objCommand2 As New OleDbCommand("SELECT * FROM Fatture WHERE ID=?", objConnection)
+            objCommand2.Parameters.AddWithValue("?", objReader.Item(11))
+            Dim objReader2 As OleDbDataReader = objCommand2.ExecuteReader
+            If objReader2.Read() Then DataGridView1.Item(8, x).Value = "N°" & objReader2.Item(1) & " - " & objReader2.Item(2) & "/" & objReader2.Item(3) & "/" & objReader2.Item(4)
+            objReader2.Close()
+            objCommand2 = New OleDbCommand("SELECT * FROM Preventivi WHERE ID=?", objConnection)
+            objCommand2.Parameters.AddWithValue("?", objReader.Item(12))
+            objReader2 = objCommand2.ExecuteReader
+            If objReader2.Read() Then DataGridView1.Item(9, x).Value = "N°" & objReader2.Item(1) & " - " & objReader2.Item(2) & "/" & objReader2.Item(3) & "/" & objReader2.Item(4)
+            objReader2.Close()
+            x += 1
+        End While
+        objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Saves the type selected in DataGridView2 (its ID in TextBox4) with the name, description,
+    ''' date and attachments now on the form, as InsTipologiaContratto does for a new one.
+    ''' </summary>
+    Private Sub ModTipologia()
+        Dim objCommand As OleDbCommand
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        objCommand = New OleDbCommand("SELECT count(*) FROM ContrattiTipologia WHERE Nome=?", objConnection)
+        objCommand.Parameters.AddWithValue("?", TextBox2.Text)
+        If objCommand.ExecuteScalar > 0 Then
+            ' Answering No stops the change and sets NoReset so the caller keeps the form contents.
+            If MsgBox("Esiste già una Tipologia con questo nome. Proseguire ugualmente?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                NoReset = 1
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
+                Exit Sub
+            End If
+            Dim TotNomi As Integer = New OleDbCommand("SELECT count(*) FROM ContrattiTipologia", objConnection).ExecuteScalar
+            If MsgBox("Rinominare la Tipologia in: '" & TextBox2.Text & "(" & TotNomi + 1 & ")' ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                TextBox2.Text = TextBox2.Text & "(" & TotNomi + 1 & ")"
+            End If
+        End If
+        objCommand = New OleDbCommand("UPDATE ContrattiTipologia SET Nome=?,Descrizione=?,DataCreazione=? WHERE ID=?", objConnection)
+        objCommand.Parameters.AddWithValue("?", TextBox2.Text)
+        objCommand.Parameters.AddWithValue("?", TextBox3.Text)
+        objCommand.Parameters.AddWithValue("?", DateTimePicker1.Value.Date)
+        objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
+        objCommand.ExecuteNonQuery()
+        ' The attachment rows are rebuilt from DataGridView3, which holds the complete set.
+        objCommand = New OleDbCommand("DELETE FROM ContrattiTipologiaAllegati WHERE IDTipologia=?", objConnection)
+        objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
+        objCommand.ExecuteNonQuery()
+        Dim Cartella As String = Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox4.Text & "_" & TextBox2.Text
+        If Not System.IO.Directory.Exists(Cartella) Then System.IO.Directory.CreateDirectory(Cartella)
+        For x As Integer = 0 To DataGridView3.RowCount - 1
+            Dim Origine As String = DataGridView3(3, x).Value.ToString
+            Dim NomeFile As String = Origine.Substring(Origine.LastIndexOf("\") + 1)
+            ' A file already in the type's folder is left where it is; a failed copy is ignored.
+            Try
+                System.IO.File.Copy(Origine, Cartella & "\" & NomeFile, True)
+            Catch ex As Exception
+            End Try
+            objCommand = New OleDbCommand("INSERT INTO ContrattiTipologiaAllegati (IDTipologia,Numero,Descrizione,percorso) VALUES (?,?,?,?)", objConnection)
+            objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
+            objCommand.Parameters.AddWithValue("?", CInt(DataGridView3(1, x).Value))
+            objCommand.Parameters.AddWithValue("?", DataGridView3(2, x).Value.ToString)
+            objCommand.Parameters.AddWithValue("?", Cartella & "\" & NomeFile)
+            objCommand.ExecuteNonQuery()
+        Next
+        objCommand = New OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?)", objConnection)
+        objCommand.Parameters.AddWithValue("?", CStr(Now.Date))
+        objCommand.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
+        objCommand.Parameters.AddWithValue("?", "Modificata la Tipologia di Contratto " & TextBox4.Text & " - " & TextBox2.Text & " - " & TextBox3.Text)
+        objCommand.Parameters.AddWithValue("?", Principale.TextBox6.Text)
+        objCommand.ExecuteNonQuery()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        MsgBox("Tipologia di Contratto Modificata!", MsgBoxStyle.Information)
+    End Sub
+
+    ''' <summary>
+    ''' Modifies the contract loaded with EspandiContratto, with the same check as Button9.
+    ''' </summary>
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
+        If Val(TextBox33.Text) < 1 Then
+            MsgBox("Nessun Contratto Selezionato!", MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        If MsgBox("Modificare il Contratto ID:" & TextBox33.Text & " - " & TextBox32.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            ModContratto()
+            ResetContratto()
+        End If
+    End Sub
+
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
+        ' A contract is saved only when TextBox34 is not empty.
+        If TextBox34.Text <> "" Then
+            InsContratto()
+            ResetContratto()
+        Else
+            MsgBox("Inserire il bene in oggetto!", MsgBoxStyle.Critical)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Saves the form as a new contract: the Contratti row, its letterhead and customer rows and
+    ''' the copies of its type's attachments under PercorsoDati\Contratti\ID, as ModContratto
+    ''' does for an existing one, then logs it.
+    ''' </summary>
+    Private Sub InsContratto()
+        Dim IDCliente As Object = 0
+        If CheckBox8.Checked And ComboBox1.SelectedIndex >= 0 Then IDCliente = ComboBox2.Items(ComboBox1.SelectedIndex)
+        Dim Cifra As Double = Val(TextBox35.Text.Replace(",", "."))
+        Dim ModCifra As String = "Totale"
+        If RadioButton2.Checked Then ModCifra = "Orario"
+        If RadioButton3.Checked Then ModCifra = "Giornaliero"
+        Dim ModPag As String = "Bonifico Bancario"
+        If RadioButton7.Checked Then ModPag = "Bollettino Postale"
+        If RadioButton8.Checked Then ModPag = "Altro"
+        Dim IDTipologia As Object = ComboBox4.Items(ComboBox3.SelectedIndex)
+
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim sql As String = "INSERT INTO Contratti (IDTipologia,IDCliente,IDIntestaztione,DataStipula,DataScadenzaCheck,DataScadenza,Firmato,Saldato,Cifra,Modalitàcifra,IDFattura,IDPreventivo,Oggetto,percorso,ModalitàPagamento,CoordinatePagamento)"
+        sql &= " VALUES (?,?,0,?,?,?,?,?,?,?,?,?,?,'',?,?)"
+        Dim cmd As New OleDbCommand(sql, objConnection)
+        cmd.Parameters.AddWithValue("?", IDTipologia)
+        cmd.Parameters.AddWithValue("?", IDCliente)
+        cmd.Parameters.AddWithValue("?", DateTimePicker3.Value.Date)
+        cmd.Parameters.AddWithValue("?", If(CheckBox9.Checked, 1, 0))
+        cmd.Parameters.AddWithValue("?", DateTimePicker2.Value.Date)
+        cmd.Parameters.AddWithValue("?", If(CheckBox1.Checked, 1, 0))
+        cmd.Parameters.AddWithValue("?", If(CheckBox3.Checked, 1, 0))
+        cmd.Parameters.AddWithValue("?", Cifra)
+        cmd.Parameters.AddWithValue("?", ModCifra)
+        cmd.Parameters.AddWithValue("?", CInt(Val(TextBox31.Text)))
+        cmd.Parameters.AddWithValue("?", CInt(Val(TextBox30.Text)))
+        cmd.Parameters.AddWithValue("?", TextBox34.Text)
+        cmd.Parameters.AddWithValue("?", ModPag)
+        cmd.Parameters.AddWithValue("?", TextBox39.Text)
+        cmd.ExecuteNonQuery()
+        ' The new contract is taken to be the highest ID, as the other forms do after an insert.
+        Dim ID As Integer = New OleDbCommand("SELECT Max(ID) FROM Contratti", objConnection).ExecuteScalar
+
+        Dim Percorso As String = Principale.PercorsoDati & "\Contratti\" & ID
+        If Not IO.Directory.Exists(Percorso) Then IO.Directory.CreateDirectory(Percorso)
+        cmd = New OleDbCommand("UPDATE Contratti SET percorso=? WHERE ID=?", objConnection)
+        cmd.Parameters.AddWithValue("?", Percorso)
+        cmd.Parameters.AddWithValue("?", ID)
+        cmd.ExecuteNonQuery()
+
+        cmd = New OleDbCommand("INSERT INTO ContrattiIntestazione (IDContratto,Nome,Via,N,CAP,Citta,Stato,Piva,CF,CCIAA,Logo) VALUES (?,?,?,?,?,?,?,?,?,?,?)", objConnection)
+        For Each v As Object In New Object() {ID, TextBox6.Text, TextBox7.Text, TextBox8.Text, TextBox10.Text, TextBox12.Text, TextBox13.Text, TextBox14.Text, TextBox11.Text, TextBox9.Text, TextBox38.Text}
+            cmd.Parameters.AddWithValue("?", v)
+        Next
+        cmd.ExecuteNonQuery()
+
+        cmd = New OleDbCommand("INSERT INTO ContrattiCliente (IDContratto,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia) VALUES (?,?,?,?,?,?,?,?,?,?,?,?)", objConnection)
+        For Each v As Object In New Object() {ID, TextBox20.Text, TextBox19.Text, TextBox21.Text, TextBox23.Text, TextBox17.Text, TextBox16.Text, TextBox24.Text, TextBox25.Text, TextBox15.Text, TextBox18.Text, TextBox22.Text}
+            cmd.Parameters.AddWithValue("?", v)
+        Next
+        cmd.ExecuteNonQuery()
+
+        Dim Allegati As New List(Of String())
+        cmd = New OleDbCommand("SELECT Descrizione,percorso FROM ContrattiTipologiaAllegati WHERE IDTipologia=? ORDER BY Numero", objConnection)
+        cmd.Parameters.AddWithValue("?", IDTipologia)
+        Dim rdr As OleDbDataReader = cmd.ExecuteReader()
+        While rdr.Read()
+            Allegati.Add(New String() {rdr(0).ToString, rdr(1).ToString})
+        End While
+        rdr.Close()
+        For i As Integer = 0 To Allegati.Count - 1
+            Dim NomeFile As String = Allegati(i)(1).Substring(Allegati(i)(1).LastIndexOf("\") + 1)
+            Try
+                System.IO.File.Copy(Allegati(i)(1), Percorso & "\" & NomeFile, True)
+            Catch ex As Exception
+            End Try
+            cmd = New OleDbCommand("INSERT INTO ContrattiAllegati (IDContratto,Numero,Descrizione,percorso) VALUES (?,?,?,?)", objConnection)
+            cmd.Parameters.AddWithValue("?", ID)
+            cmd.Parameters.AddWithValue("?", i + 1)
+            cmd.Parameters.AddWithValue("?", Allegati(i)(0))
+            cmd.Parameters.AddWithValue("?", Percorso & "\" & NomeFile)
+            cmd.ExecuteNonQuery()
+        Next
+
+        cmd = New OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?)", objConnection)
+        cmd.Parameters.AddWithValue("?", CStr(Now.Date))
+        cmd.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
+        cmd.Parameters.AddWithValue("?", "Inserito il Contratto ID:" & ID & " - " & TextBox20.Text & " " & TextBox19.Text & " " & TextBox21.Text & " (" & TextBox34.Text & " - " & TextBox35.Text & ")")
+        cmd.Parameters.AddWithValue("?", Principale.TextBox6.Text)
+        cmd.ExecuteNonQuery()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        MsgBox("Contratto Inserito!", MsgBoxStyle.Information)
+    End Sub
+
+    ''' <summary>
+    ''' Clears the contract fields after an insert, change or delete, shows the company letterhead
+    ''' again and reloads the contract list.
+    ''' </summary>
+    Private Sub ResetContratto()
+        TextBox33.Text = "0"
+        TextBox32.Text = ""
+        TextBox34.Text = ""
+        TextBox35.Text = "0"
+        TextBox39.Text = ""
+        TextBox28.Text = ""
+        TextBox29.Text = ""
+        TextBox30.Text = ""
+        TextBox31.Text = ""
+        TextBox36.Text = ""
+        TextBox37.Text = ""
+        DataGridView6.Rows.Clear()
+        CheckBox1.Checked = False
+        CheckBox3.Checked = False
+        CheckBox9.Checked = False
+        RadioButton1.Checked = True
+        RadioButton6.Checked = True
+        DateTimePicker2.Value = Date.Today
+        DateTimePicker3.Value = Date.Today
+        riempicampi()
+        LoadContratti()
     End Sub
 End Class

@@ -105,7 +105,7 @@ Partial Public Class Contratti
         Select Case TipoPagamentoSplit
             Case "Bonifico Bancario"
                 RadioButton6.Checked = True
-            Case "Bonifico Postale"
+            Case "Bollettino Postale"
                 RadioButton7.Checked = True
             Case "Altro"
                 RadioButton8.Checked = True
@@ -132,8 +132,8 @@ Partial Public Class Contratti
         TextBox25.Text = ""
         TextBox15.Text = ""
         TextBox22.Text = ""
-        ' The customer and letterhead rows are looked up with Stato as their IDContratto.
-        queryContratto = "SELECT * FROM ContrattiCliente WHERE IDContratto=" & Stato
+        ' The customer and letterhead rows are looked up by the contract's ID.
+        queryContratto = "SELECT * FROM ContrattiCliente WHERE IDContratto=" & Id
         Dim cmd4 As New OleDb.OleDbCommand(queryContratto, objConnection)
         Dim reader7 As OleDb.OleDbDataReader = cmd4.ExecuteReader
         reader7.Read()
@@ -156,7 +156,7 @@ Partial Public Class Contratti
         TextBox22.Text = reader7(12).ToString()
 
         reader7.Close()
-        queryContratto = "SELECT * FROM ContrattiIntestazione WHERE IDContratto=" & Stato
+        queryContratto = "SELECT * FROM ContrattiIntestazione WHERE IDContratto=" & Id
         Dim cmd6 As New OleDb.OleDbCommand(queryContratto, objConnection)
         Dim reader9 As OleDb.OleDbDataReader = cmd6.ExecuteReader
         reader9.Read()

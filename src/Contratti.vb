@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 Partial Public Class Contratti
     Inherits System.Windows.Forms.Form
 
-    Private Sub Contratti_Load(sender As Object, e As System.EventArgs)
+    Private Sub Contratti_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' Contratti is checked and created before its Allegati subfolder, so the attachments path
         ' always has its parent.
         If Not IO.Directory.Exists(Principale.PercorsoDati & "\Contratti") Then IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Contratti")
@@ -15,7 +15,7 @@ Partial Public Class Contratti
     ''' Runs the loads in a fixed order: contract types, company invoice data, then customers, whose
     ''' selection sets CFCli and PIVACli before the quote and invoice grids read them.
     ''' </summary>
-    Private Sub Contratti_Shown(sender As Object, e As System.EventArgs)
+    Private Sub Contratti_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
         LoadTipologieContratti()
         riempicampi()
         ' Selecting a customer here raises ComboBox1/ComboBox2 SelectedIndexChanged, which already

@@ -5,8 +5,12 @@ Imports System.IO
 Partial Public Class DelDDT
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim ARTIVA
+    Dim CLIENTE() As Integer
+    Dim GIORNO As Integer
+    Dim NumeroRighe As Integer
+    Dim NumPagine As Integer
 
     Friend WithEvents DataGridView2 As System.Windows.Forms.DataGridView
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
@@ -199,7 +203,7 @@ err_handler:
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And RimanePrezzo <= RimaneProvv Then Button5.Enabled = True Else Button5.Enabled = False
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim RimanePrezzo As Double = TextBox14.Text
         Dim RimaneProvv As Double = TextBox12.Text

@@ -510,4 +510,25 @@ ErroreDaGestire:
         controlloradiobutton()
     End Sub
 
+    Private Sub controlloradiobutton()
+        If TextBox20.Text <> "" And (TextBox19.Text <> "" And TextBox21.Text <> "") Then
+            PictureBox3.Visible = True
+            Label29.Visible = True
+            RadioButton1.Visible = True
+            RadioButton2.Visible = True
+        ElseIf TextBox20.Text <> "" And (TextBox19.Text = "" Or TextBox21.Text = "") Then
+            PictureBox3.Visible = False
+            Label29.Visible = False
+            RadioButton1.Visible = False
+            RadioButton2.Visible = False
+            RadioButton1.Checked = True
+        Else
+            PictureBox3.Visible = False
+            Label29.Visible = False
+            RadioButton1.Visible = False
+            RadioButton2.Visible = False
+            RadioButton2.Checked = True
+        End If
+    End Sub
+
 End Class

@@ -25,7 +25,7 @@ Partial Public Class DelDDT
     Friend WithEvents TextBox26 As System.Windows.Forms.TextBox
     Friend WithEvents Label35 As System.Windows.Forms.Label
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo err_InsFattura_Load
 
         ' Four rows, one per VAT class, in the order Esente, 4%, 10%, 20%. Row i matches case i
@@ -203,6 +203,7 @@ err_riempicodici:
         SQLReturnCount = SQLReturnReader.Item(0)
         SQLReturnReader.Close()
         If SQLReturnCount > 0 Then
+            ReDim CLIENTE(0 To SQLReturnCount - 1)
             mysql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim mycommand2 As OleDbCommand
             Dim Myreader2 As OleDbDataReader

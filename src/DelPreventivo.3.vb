@@ -4,7 +4,8 @@ Imports System.Drawing.Printing
 Partial Public Class DelPreventivo
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDb.OleDbConnection
+    Dim objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+    Private CLIENTE() As Integer
     ''' <summary>
     ''' Set to 1 by inserisciriga; while it is 1, ComboBox3 no longer hides the exemption fields.
     ''' </summary>
@@ -31,7 +32,7 @@ Partial Public Class DelPreventivo
         ' Ignoring every key keeps the VAT choice to list items only.
         e.Handled = true
     End Sub
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = true
     End Sub
 
@@ -280,7 +281,7 @@ errhand:
         End If
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim prezzoingresso As Double = TextBox14.Text
         Dim prezzodigresso As Double = TextBox12.Text

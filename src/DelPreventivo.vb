@@ -25,7 +25,7 @@ Partial Public Class DelPreventivo
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Private Sub InsFattura_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub InsFattura_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         ' Adds exactly the four rows, one per VAT rate, that the loop below fills by index 0 to 3.
         DataGridView2.Rows.Add(4)
@@ -315,6 +315,7 @@ errore:
         objDataReader1.Close()
 
         If NumeroRecord > 0 Then
+            ReDim CLIENTE(0 To NumeroRecord - 1)
 
             ' The ORDER BY sets both the alphabetical list and the CLIENTE order, so the two stay
             ' aligned.
@@ -376,7 +377,7 @@ errore:
         Dim SQL As String
         Dim NumeroFattura As Integer
 
-        SQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        SQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
         objCommand1 = New OleDb.OleDbCommand(SQL, objConnection)
         objDataReader1 = objCommand1.ExecuteReader
@@ -394,7 +395,7 @@ errore:
         TextBox18.Text = objDataReader1(11).ToString
         TextBox8.Text = objDataReader1(17).ToString
         TextBox9.Text = objDataReader1(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = objDataReader1(31).ToString
 
         objDataReader1.Close()

@@ -31,7 +31,7 @@ Partial Public Class DelRicevutaFiscale
     ''' Sets up four VAT rows, one per rate from Principale IVA1 to IVA4 in that order, with every
     ''' amount as "0,00" text using a comma decimal separator.
     ''' </summary>
-    Private Sub InsFattura_Load(sender As Object, e As EventArgs)
+    Private Sub InsFattura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         DataGridView2.Rows.Add(4)
         For R = 0 To 3
             DataGridView2.Rows(R).Cells(0).Value = "0,00"
@@ -346,7 +346,7 @@ Handler:
             objConnection.Open()
         End If
         ' The ID is placed into the SQL text as a number.
-        Dim Strsql As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Dim Strsql As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim objcmd2 As New OleDbCommand(Strsql, objConnection)
         Dim objDataReader2 As OleDbDataReader
 
@@ -365,7 +365,7 @@ Handler:
         TextBox18.Text = objDataReader2(11).ToString
         TextBox8.Text = objDataReader2(17).ToString
         TextBox9.Text = objDataReader2(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = objDataReader2(31).ToString
         objDataReader2.Close()
 

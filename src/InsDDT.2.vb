@@ -9,8 +9,9 @@ Partial Public Class InsDDT
     ''' These fields persist across PrintPage calls and carry the paging state from one page to the
     ''' next.
     ''' </summary>
-    Dim objConnection As OleDb.OleDbConnection
+    Dim objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim NumeroRighe, NumPagParziale, STARTC, ENDC, NumPagine, RIGHEfatte As Integer
+    Dim CLIENTE() As Integer
 
     Friend WithEvents TextBox22 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox21 As System.Windows.Forms.TextBox

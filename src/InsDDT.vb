@@ -27,7 +27,7 @@ Partial Public Class InsDDT
     Friend WithEvents Label34 As System.Windows.Forms.Label
     Friend WithEvents Button10 As System.Windows.Forms.Button
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errorhandler
         ' Rows 0 to 3 are the fixed VAT rows: exempt, 4%, 10% and 20%, each starting at "0,00"
         ' with a comma decimal separator.
@@ -186,6 +186,7 @@ errorhandler:
         MyCountCN = lettore(0)
         lettore.Close()
         If MyCountCN > 0 Then
+            ReDim CLIENTE(0 To MyCountCN - 1)
             sSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim cmdGetCN1 As New OleDbCommand(sSQL, objConnection)
             Dim lettore1 As OleDbDataReader

@@ -5,8 +5,8 @@ Imports System.Drawing.Text
 Partial Public Class InsRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As OleDbConnection
-    Private CLIENTE() As Integer
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+    Private CLIENTE(NumeroClienti() + 1) As Integer
     Private NumeroRighe As Integer
     Private STARTC As Integer
     Private ENDC As Integer

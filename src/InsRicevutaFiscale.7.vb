@@ -353,7 +353,7 @@ errore:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As System.EventArgs)
+    Private Sub InsFattura_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
 
         controlloDS()
 

@@ -300,12 +300,12 @@ Partial Public Class ModDDT
       Dim readfatt As OleDbDataReader
       Dim strfatt As String
 
-      strfatt = ("SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & "")
+      strfatt = ("SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & "")
       comfatt = New OleDbCommand(strfatt, objConnection)
       readfatt = comfatt.ExecuteReader
       readfatt.Read()
       If readfatt.Item(0) = 1 And CheckBox2.Checked Then
-         strfatt = ("SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & "")
+         strfatt = ("SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & "")
          COMMESSA = New OleDbCommand(strfatt, objConnection)
          readcommessa = COMMESSA.ExecuteReader()
          readcommessa.Read()

@@ -214,12 +214,12 @@ ControllaErrore:
         Dim dbReader As OleDb.OleDbDataReader
         dbReader = dbQuery.ExecuteReader
         dbReader.Read()
-        ' With both a company name and a surname the entry is "RagSociale (Nome Cognome)". With
-        ' only a surname it is "Nome Cognome". Otherwise it is the company name alone.
+        ' With both a company name and a surname the entry is "RagSociale (Cognome Nome)". With
+        ' only a surname it is "Cognome Nome". Otherwise it is the company name alone.
         If (dbReader(0).ToString <> "" And dbReader(1).ToString <> "") Then
-            ComboBox8.SelectedItem = dbReader(0).ToString & " (" & dbReader(2).ToString & " " & dbReader(1).ToString & ")"
+            ComboBox8.SelectedItem = dbReader(0).ToString & " (" & dbReader(1).ToString & " " & dbReader(2).ToString & ")"
         ElseIf (dbReader(0).ToString = "" And dbReader(1).ToString <> "") Then
-            ComboBox8.SelectedItem = dbReader(2).ToString & " " & dbReader(1).ToString
+            ComboBox8.SelectedItem = dbReader(1).ToString & " " & dbReader(2).ToString
         Else
             ComboBox8.SelectedItem = dbReader(0).ToString
         End If

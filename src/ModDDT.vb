@@ -44,7 +44,7 @@ Partial Public Class ModDDT
     Friend WithEvents Label36 As System.Windows.Forms.Label
     Friend WithEvents Button2 As System.Windows.Forms.Button
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Private CLIENTE() As Integer
 
 
@@ -52,7 +52,7 @@ Partial Public Class ModDDT
     ''' Fills the VAT and totals grids with zeros, loads the lists and sets the default field
     ''' values. On an error the rest of the steps are skipped, the error is shown and it is logged.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' On success, control also falls through to errorLabel. Err.Number is 0 then, so nothing
         ' is shown or logged.
         On Error GoTo errorLabel
@@ -273,6 +273,7 @@ errorLabel:
 
         'carica fornitori
         If conta > 0 Then
+            ReDim CLIENTE(0 To conta - 1)
             Dim sel As String = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim comand As New OleDbCommand(sel, objConnection)
             Dim rea As OleDbDataReader = comand.ExecuteReader

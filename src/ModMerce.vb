@@ -8,7 +8,7 @@ Imports System.Web
 Partial Public Class ModMerce
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As OleDb.OleDbConnection
+    Dim objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
     Friend WithEvents TextBox26 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox12 As System.Windows.Forms.TextBox

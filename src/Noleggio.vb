@@ -8,7 +8,7 @@ Partial Public Class Noleggio
     ''' Shared by every fill and search method: each opens it only if closed and closes it before a
     ''' normal return.
     ''' </summary>
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim ProdottoDaStorico As Integer
 
     Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
@@ -30,6 +30,14 @@ Partial Public Class Noleggio
     Friend WithEvents ComboBox6 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox7 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox8 As System.Windows.Forms.ComboBox
+
+    Private Sub Noleggio_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        ' ComboBox9 is the VAT rate that InsFattura reads for the rental invoice.
+        ComboBox9.Items.AddRange(New Object() {Principale.IVA1.Text, Principale.IVA2.Text, Principale.IVA3.Text, Principale.IVA4.Text})
+        ComboBox9.SelectedIndex = 3
+        ResetPreSelect()
+        riempilistaNoleggio()
+    End Sub
 
     ''' <summary>
     ''' Fills the rental point lists: ComboBox8 with names in alphabetical order, ComboBox7 with

@@ -4,12 +4,4 @@
 ''' </summary>
 Public Class Presentazione
 
-    ''' <summary>
-    ''' Principale_Load tiene occupato il thread da Show fino a Close, quindi la finestra si
-    ''' disegna subito invece di aspettare il ciclo dei messaggi.
-    ''' </summary>
-    Private Sub Presentazione_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.VisibleChanged
-        If Visible Then Refresh()
-    End Sub
-
 End Class

@@ -10,7 +10,7 @@ Imports System.Windows.Forms
 Partial Public Class VisualDDT
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As OleDbConnection
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
 
     Private CLIENTE() As Integer
     Private NumeroRighe As Integer
@@ -46,9 +46,9 @@ Partial Public Class VisualDDT
         Dim objCommand4 As OleDbCommand
         Dim MyReader4 As OleDbDataReader
         Dim Query As String
-        ' The ID is taken from CLIENTE at ComboBox1's selected position, so both must list
+        ' The ID is taken from CLIENTE at ComboBox8's selected position, so both must list
         ' suppliers in the same order.
-        Query = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Query = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
         objCommand4 = New OleDbCommand(Query, objConnection)
         MyReader4 = objCommand4.ExecuteReader()
@@ -69,7 +69,7 @@ Partial Public Class VisualDDT
         TextBox8.Text = MyReader4(17).ToString
         TextBox9.Text = MyReader4(4).ToString
 
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = MyReader4(31).ToString
 
 

@@ -282,7 +282,7 @@ generr:
         Dim dSA As OleDbDataAdapter
         dSA = fEA.ExecuteScalar    'esegue inetstazione fattura
         'modifica cliente fatturazione
-        strSQL = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strSQL = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim fEB As New OleDbCommand(strSQL, objConnection)
         Dim dSB As OleDbDataReader
         dSB = fEB.ExecuteReader
@@ -290,7 +290,7 @@ generr:
         ' When exactly one record exists, the customer data is taken fresh from Fornitori.
         ' Otherwise the values on screen are saved and the user is warned.
         If dSB(0) = 1 Then 'se il cliente esiste nel DB
-            strSQL = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            strSQL = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             Dim fEI As New OleDbCommand(strSQL, objConnection)
             Dim dSI As OleDbDataReader
             dSI = fEI.ExecuteReader

@@ -48,7 +48,7 @@ Partial Public Class VisualPreventivo
 
         ' CLIENTE is indexed by combo position. With no selection the index is -1, and the error
         ' jumps to err_.
-        Dim strselect As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Dim strselect As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         myCommand1 = New OleDbCommand(strselect, objConnection)
         reader1 = myCommand1.ExecuteReader
         ' The result of Read is not checked. If no row matches, the first column access raises an

@@ -46,7 +46,7 @@ Partial Public Class VisualPreventivo
     Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
 
-Dim objConnection As System.data.OleDb.OleDbConnection
+Dim objConnection As New System.data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim CLIENTE() As Integer
     Dim ARTIVA As Object
     Dim FIVA1 As Integer
@@ -54,7 +54,7 @@ Dim objConnection As System.data.OleDb.OleDbConnection
     Dim FIVA3 As Integer
     Dim FIVA4 As Integer
 
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Catch1
         ' There are four rows, one for each rate IVA1 to IVA4 read from Principale, with zero
         ' totals written as comma-decimal text.
@@ -83,6 +83,7 @@ Dim objConnection As System.data.OleDb.OleDbConnection
         ' in Catch1 below.
         riempiartiva()
         riempiGRIGLIAfatture()
+        riempicomboclienti()
 
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"  'totale imponibile
@@ -315,6 +316,7 @@ Catch1:
         numeroRecord = daCount.Item(0)
         daCount.Close()
         If numeroRecord > 0 Then
+            ReDim CLIENTE(0 To numeroRecord - 1)
             Dim i As Integer
             ' The loop reads exactly numeroRecord rows, so this query must return the same rows
             ' that the count above counted.

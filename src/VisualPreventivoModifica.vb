@@ -197,7 +197,7 @@ ErrorHandler:
         objCommand8 = New OleDbCommand(strSQL, objConnection)
         objCommand8.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         objCommand8.Parameters.AddWithValue("@Mese", ComboBox9.Text)
-        objCommand8.Parameters.AddWithValue("@Anno", ComboBox9.Text)
+        objCommand8.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         objCommand8.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
         objCommand8.Parameters.AddWithValue("@ST", TextBox15.Text)
         objCommand8.Parameters.AddWithValue("@SIN", TextBox16.Text)
@@ -231,9 +231,9 @@ ErrorHandler:
         Reg = objDataReader11.Item(9).ToString
         Foto = objDataReader11.Item(10).ToString
         objDataReader11.Close()
-        ' This is an UPDATE only. If IntestazionePreventivo has no row for this ID, nothing is
+        ' This is an UPDATE only. If IntestazionePreventivi has no row for this ID, nothing is
         ' written and no error is raised.
-        strSQL = "UPDATE IntestazionePreventivo SET Nome=?,Via=?,N=?,CAP=?,Citta=?,Stato=?,Piva=?,CF=?,Reg=?,Logo=? WHERE Fattura=" & ID & ""
+        strSQL = "UPDATE IntestazionePreventivi SET Nome=?,Via=?,N=?,CAP=?,Citta=?,Stato=?,Piva=?,CF=?,Reg=?,Logo=? WHERE Fattura=" & ID & ""
         Dim objCommand10 As OleDbCommand
         Dim numero3 As OleDbDataAdapter
         objCommand10 = New OleDbCommand(strSQL, objConnection)
@@ -249,9 +249,9 @@ ErrorHandler:
         objCommand10.Parameters.AddWithValue("@Logo", Foto)
         numero3 = objCommand10.ExecuteScalar
 
-        ' CLIENTE must stay parallel to the items of ComboBox1. A SelectedIndex of -1 or beyond
+        ' CLIENTE must stay parallel to the items of ComboBox8. A SelectedIndex of -1 or beyond
         ' the array throws here.
-        strSQL = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strSQL = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
         Dim objCommand15 As OleDbCommand
         Dim objDataReader15 As OleDbDataReader
@@ -267,7 +267,7 @@ ErrorHandler:
             Dim objDataReader1 As OleDbDataReader
             Dim Prov As Object
             Dim numero2 As OleDbDataAdapter
-            strSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            strSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             objCommand1 = New OleDbCommand(strSQL, objConnection)
             objDataReader1 = objCommand1.ExecuteReader()
             objDataReader1.Read()

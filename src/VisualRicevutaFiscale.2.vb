@@ -26,9 +26,9 @@ Partial Public Class VisualRicevutaFiscale
     Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
 
-    Private objConnection As OleDbConnection
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
 
-    Private CLIENTE() As Integer
+    Private CLIENTE(NumeroClienti() + 1) As Integer
     Private NumeroRighe As Integer
     Private STARTC As Integer
     Private ENDC As Integer
@@ -46,9 +46,9 @@ Partial Public Class VisualRicevutaFiscale
             objConnection.Open()
         End If
         Dim strSQL As String
-        ' CLIENTE is indexed by ComboBox1's position, so it must stay parallel to that list's
+        ' CLIENTE is indexed by ComboBox8's position, so it must stay parallel to that list's
         ' items. A SelectedIndex of -1 raises an error.
-        strSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strSQL = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim objCommand As New OleDbCommand(strSQL, objConnection)
         Dim objCommand1 As OleDbCommand
         Dim objCommand2 As OleDbCommand

@@ -269,14 +269,14 @@ erroreSalvataggio:
         objCommand5.Parameters.AddWithValue("@Logo", LogoI)
         da = objCommand5.ExecuteScalar
 
-        Query = "SELECT count(*) FROM Anagrafica WHERE ID=" & Me.CLIENTE(Me.ComboBox1.SelectedIndex) & ""
+        Query = "SELECT count(*) FROM Anagrafica WHERE ID=" & Me.CLIENTE(Me.ComboBox8.SelectedIndex) & ""
         objCommand3 = New OleDbCommand(Query, objConnection)
         objReader3 = objCommand3.ExecuteReader()
         objReader3.Read()
         ' Stored customer data is used only when exactly one Anagrafica row matches. Zero or
         ' several matches fall through to the fields shown on screen.
         If objReader3.Item(0) = 1 Then
-            Query = "SELECT * FROM Anagrafica WHERE ID=" & Me.CLIENTE(Me.ComboBox1.SelectedIndex) & ""
+            Query = "SELECT * FROM Anagrafica WHERE ID=" & Me.CLIENTE(Me.ComboBox8.SelectedIndex) & ""
             objCommand5 = New OleDbCommand(Query, objConnection)
             objReader = objCommand5.ExecuteReader()
             objReader.Read()

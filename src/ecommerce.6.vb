@@ -206,4 +206,88 @@ errh:
         Else
         End If
     End Sub
+
+    Dim objConnection3 As MySqlConnection
+    Dim NomeLocale As String
+
+    Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef Description As Int32, ByVal ReservedValue As Int32) As Boolean
+
+    Private Sub ConnessioneInternet()
+        Dim Stato As Int32
+        Connessione = InternetGetConnectedState(Stato, 0)
+        StatoInternet = Stato
+    End Sub
+
+    ''' <summary>
+    ''' Records locally a sale made online, as movimentocarico does for a load: a SCARICO movement of
+    ''' QtaDaVendere pieces from the 'ecommerce' warehouse, the network copy when the ROL module is
+    ''' active, and the log entry.
+    ''' </summary>
+    Private Sub movimento(ByVal CodBarTemp, ByVal QtaDaVendere, ByVal NomeOnline, ByVal QtaOnline, ByVal IdentificativoTemp)
+        On Error GoTo errh
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim objCommand As New OleDb.OleDbCommand("SELECT ID FROM Merce WHERE CODBAR=? AND MultiBC=?", objConnection)
+        objCommand.Parameters.AddWithValue("?", CodBarTemp.ToString)
+        objCommand.Parameters.AddWithValue("?", IdentificativoTemp.ToString)
+        Dim leggiID As Integer = objCommand.ExecuteScalar
+        Dim Magazzino1 As Integer = TextBoxIDmagazzino.Text
+        Dim DataNow1 As DateTime = DateTime.Today.Date
+        objCommand = New OleDb.OleDbCommand("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES (?,?,'SCARICO',?,?,?)", objConnection)
+        objCommand.Parameters.AddWithValue("?", leggiID)
+        objCommand.Parameters.AddWithValue("?", DataNow1.Day & "/" & DataNow1.Month & "/" & DataNow1.Year)
+        objCommand.Parameters.AddWithValue("?", QtaDaVendere.ToString)
+        objCommand.Parameters.AddWithValue("?", Magazzino1)
+        objCommand.Parameters.AddWithValue("?", Magazzino1)
+        objCommand.ExecuteNonQuery()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If ModuloROL = 1 Then
+            ConnessioneInternet()
+            If Principale.TextBoxInternetCheck.Text = "1" And Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If IDRete <> "" Then sincronizzacarico(CodBarTemp, -QtaDaVendere, NomeOnline, QtaOnline, IdentificativoTemp)
+            Else
+                MsgBox("Nessuna connessione Internet!" & ControlChars.Cr & "La merce sarà scaricata solamente in locale.", MsgBoxStyle.Critical)
+            End If
+        End If
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        objCommand = New OleDb.OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?)", objConnection)
+        objCommand.Parameters.AddWithValue("?", CStr(Now.Date))
+        objCommand.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
+        objCommand.Parameters.AddWithValue("?", "Movimento SCARICO merce: " & CodBarTemp.ToString & " (" & NomeOnline.ToString & ")  Q.tà " & QtaDaVendere & "  Data " & DateTime.Today.Date & " Magazzino: ecommerce")
+        objCommand.Parameters.AddWithValue("?", Principale.TextBox6.Text)
+        objCommand.ExecuteNonQuery()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+errh:
+        If Err.Number <> 0 Then
+            MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & ControlChars.CrLf & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
+            File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Adds QtaDaVendere pieces (negative for a sale) to the product's row of the ROL network table
+    ''' TAB&lt;IDRete&gt;, or creates the row, as CaricoMerce's sincronizza does for a load.
+    ''' </summary>
+    Private Sub sincronizzacarico(ByVal CodBarTemp, ByVal QtaDaVendere, ByVal NomeOnline, ByVal QtaOnline, ByVal IdentificativoTemp)
+        If objConnection3.State = ConnectionState.Closed Then objConnection3.Open()
+        Dim sqlStr As String = "SELECT count(*) FROM `TAB" & IDRete & "` WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC"
+        Dim myCommand As New MySqlCommand(sqlStr, objConnection3)
+        myCommand.Parameters.AddWithValue("@CodBar", CodBarTemp.ToString)
+        myCommand.Parameters.AddWithValue("@NomeLocale", NomeLocale)
+        myCommand.Parameters.AddWithValue("@MultiBC", IdentificativoTemp.ToString)
+        Dim Oggi As String = Date.Today.Year & "-" & Date.Today.Month & "-" & Date.Today.Day
+        If CInt(myCommand.ExecuteScalar) > 0 Then
+            sqlStr = "UPDATE `TAB" & IDRete & "` SET `Qt`=`Qt`+@Qt, Data=@Data WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC"
+        Else
+            sqlStr = "INSERT INTO `TAB" & IDRete & "` (`ID`, `Qt`, `CodBar`, `Desc`, `NomeLocale`, `Data`, `MultiBC`) VALUES (NULL,@Qt,@CodBar,@Desc,@NomeLocale,@Data,@MultiBC)"
+        End If
+        myCommand = New MySqlCommand(sqlStr, objConnection3)
+        myCommand.Parameters.AddWithValue("@Qt", QtaDaVendere)
+        myCommand.Parameters.AddWithValue("@CodBar", CodBarTemp.ToString)
+        myCommand.Parameters.AddWithValue("@Desc", NomeOnline.ToString)
+        myCommand.Parameters.AddWithValue("@NomeLocale", NomeLocale)
+        myCommand.Parameters.AddWithValue("@Data", Oggi)
+        myCommand.Parameters.AddWithValue("@MultiBC", IdentificativoTemp.ToString)
+        myCommand.ExecuteNonQuery()
+        If objConnection3.State = ConnectionState.Open Then objConnection3.Close()
+    End Sub
 End Class

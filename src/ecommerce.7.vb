@@ -55,7 +55,7 @@ Partial Public Class ecommerce
         End If
     End Sub
 
-    Private Sub ComboBoxNomeImmagine_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBoxNomeImmagine_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBoxNomeImmagine.KeyPress
         e.Handled = True
     End Sub
 
@@ -503,5 +503,41 @@ Partial Public Class ecommerce
 
     Private Sub ComboBoxForFiltroNome_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxForFiltroNome.SelectedIndexChanged
         ComboBoxForFiltroID.SelectedIndex = ComboBoxForFiltroNome.SelectedIndex
+    End Sub
+
+    ''' <summary>
+    ''' Uploads the picture of the selected online product, named in TextBoxNomeImmagine, from the
+    ''' path in TextBoxPercorsoImmagine.
+    ''' </summary>
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
+        If PictureBoxCollegamento.BackColor = Color.Red Then
+            MsgBox("La Connessione non è attiva!", MsgBoxStyle.Exclamation)
+            Return
+        End If
+        If TextBox6.Text = "" Then
+            MsgBox("Nessun prodotto selezionato!", MsgBoxStyle.Exclamation)
+            Return
+        End If
+        ModificaImmagine()
+    End Sub
+
+    ''' <summary>
+    ''' Sends the file at Percorso by FTP to the shop's image folder, under the name Nome, on the host
+    ''' of the shop database with the account of TextBoxUsername and TextBoxPassword. The folder is
+    ''' the one that ComboBoxUrlImmagine shows under TextBoxWebClient.
+    ''' </summary>
+    Private Sub FTPLoad(ByVal Percorso As String, ByVal Nome As String)
+        Dim ftp As New System.Net.WebClient()
+        ftp.Credentials = New System.Net.NetworkCredential(TextBoxUsername.Text, TextBoxPassword.Text)
+        ftp.UploadFile("ftp://" & TextBoxDBHost.Text & "/images/com_hikashop/upload/" & Nome, Percorso)
+    End Sub
+
+    ''' <summary>
+    ''' Sends the same file to the thumbnails folder beside it.
+    ''' </summary>
+    Private Sub FTPLoadThumbnails(ByVal Percorso As String, ByVal Nome As String)
+        Dim ftp As New System.Net.WebClient()
+        ftp.Credentials = New System.Net.NetworkCredential(TextBoxUsername.Text, TextBoxPassword.Text)
+        ftp.UploadFile("ftp://" & TextBoxDBHost.Text & "/images/com_hikashop/upload/thumbnails/" & Nome, Percorso)
     End Sub
 End Class

@@ -303,4 +303,33 @@ Partial Public Class ecommerce
     Private Sub PictureBox6_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox6.MouseLeave
         PictureBox6.Image = PictureBox6.InitialImage
     End Sub
+
+    ''' <summary>
+    ''' Connects to the shop database named in the settings boxes. On success the indicator turns
+    ''' green, the local goods types and suppliers are created online where missing, and the lists
+    ''' and both grids are loaded; otherwise it stays red.
+    ''' </summary>
+    Private Sub Login()
+        PictureBoxCollegamento.BackColor = Color.Red
+        ConnessioneInternet()
+        If Connessione = False Then
+            MsgBox("Nessuna connessione Internet!", MsgBoxStyle.Critical)
+            Exit Sub
+        End If
+        Dim objConnOnline As New MySqlConnection("Data Source=" & TextBoxDBHost.Text & ";Database=" & TextBoxDBName.Text & ";User=" & TextBoxDBUser.Text & ";Password=" & TextBoxDBPass.Text & ";Connect Timeout=5;")
+        Try
+            objConnOnline.Open()
+            objConnOnline.Close()
+        Catch ex As Exception
+            MsgBox("Connessione al negozio online non riuscita!" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
+            Exit Sub
+        End Try
+        PictureBoxCollegamento.BackColor = Color.Green
+        CreaCategorieOnlineDaTipologia()
+        CreaProduttoriOnlineDaMerce()
+        SistemaTABCategoryLeftRight()
+        RiempiCategorieOnline()
+        RiempiFornitoriOnline()
+        AggiornaTutto()
+    End Sub
 End Class

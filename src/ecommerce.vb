@@ -10,7 +10,7 @@ Partial Public Class ecommerce
     ''' This is the local warehouse connection, shared by the methods below. Each method opens it
     ''' only when it is closed.
     ''' </summary>
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim Connessione As Boolean
 
     Friend WithEvents ComboBoxNomeMag As System.Windows.Forms.ComboBox
@@ -34,6 +34,36 @@ Partial Public Class ecommerce
     Friend WithEvents Label16 As System.Windows.Forms.Label
     Friend WithEvents Label17 As System.Windows.Forms.Label
 
+
+    ''' <summary>
+    ''' Until Login reaches the shop database the indicator stays red, so the online actions refuse
+    ''' to run. The local side is ready at once: the saved account, the VAT rates, the warehouses
+    ''' (goods put online move to the 'ecommerce' one, whose ID goes to TextBoxIDmagazzino) and the
+    ''' 2.0 flag that makes the online sales update the stock of Table20 as CaricoMerce does.
+    ''' </summary>
+    Private Sub ecommerce_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        PictureBoxCollegamento.BackColor = Color.Red
+        CaricaAccount()
+        ComboBox1.Items.AddRange(New Object() {Principale.IVA1.Text, Principale.IVA2.Text, Principale.IVA3.Text, Principale.IVA4.Text})
+        ComboBox4.Items.AddRange(New Object() {Principale.IVA1.Text, Principale.IVA2.Text, Principale.IVA3.Text, Principale.IVA4.Text})
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim reader As OleDbDataReader = New OleDbCommand("SELECT ID,Nome FROM Magazzino WHERE Nome<>'ecommerce' ORDER BY Nome", objConnection).ExecuteReader
+        While reader.Read()
+            ComboBoxNomeMag.Items.Add(reader.Item(1))
+            ComboBoxIDMag.Items.Add(reader.Item(0))
+        End While
+        reader.Close()
+        Dim IDecommerce As Object = New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar
+        If IDecommerce Is Nothing Then
+            Call New OleDbCommand("INSERT INTO Magazzino (Nome) VALUES ('ecommerce')", objConnection).ExecuteNonQuery()
+            IDecommerce = New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar
+        End If
+        TextBoxIDmagazzino.Text = IDecommerce.ToString
+        If New OleDbCommand("SELECT count(*) FROM Table19 WHERE CODICE='2.0'", objConnection).ExecuteScalar = 1 Then controlloDUE_ZERO = 1
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        ' Picking the first warehouse fills the local grid through ComboBoxNomeMag_SelectedIndexChanged.
+        If ComboBoxNomeMag.Items.Count > 0 Then ComboBoxNomeMag.SelectedIndex = 0
+    End Sub
 
     Private Sub CreaCategorieOnlineDaTipologia()
         Dim TipoReader As OleDbDataReader

@@ -161,6 +161,18 @@ Err_riempicampi2:
         riempiiva()
     End Sub
 
+    Private Sub CaricoMerce_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        controllo2_0()
+    End Sub
+
+    Private Sub controllo2_0()
+        ' As in CaricoMerce: exactly one Table19 row '2.0' turns on the stock table (CALCOLASTATICO).
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim comando As New MySqlCommand("SELECT count(*) FROM Table19 WHERE CODICE='2.0'", objConnection)
+        If comando.ExecuteScalar() = 1 Then controlloDUE_ZERO = 1 Else controlloDUE_ZERO = 0
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
     Private Sub riempiiva()
         ComboBox4.Items.Add(Principale.IVA1.Text)
         ComboBox4.Items.Add(Principale.IVA2.Text)
@@ -242,6 +254,7 @@ Err_riempicampi2:
 
         If numerorecord > 0 Then
             sql = "SELECT * FROM Fornitori"
+            ReDim FornitoriID(numerorecord - 1)
 
             Dim objCommand3 As New MySqlCommand(sql, objConnection)
             Dim objReader3 As MySqlDataReader
@@ -305,6 +318,7 @@ Err_riempiCombo:
             ComboBox1.Enabled = True
             ComboBox1.Text = ""
             sql = "SELECT ID,Nome FROM Magazzino ORDER BY Nome"
+            ReDim MAGAZZINO(numerorecord - 1)
 
             Dim objCommand As New MySqlCommand(sql, objConnection)
             Dim objReader As MySqlDataReader
@@ -471,7 +485,7 @@ Err_riempiCombo:
         End If
     End Sub
 
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox13.KeyPress
         If (Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = 8) Then
             e.Handled = True
         End If

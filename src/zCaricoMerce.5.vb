@@ -4,6 +4,10 @@ Partial Public Class zCaricoMerce
     Dim StatoInternet As Int32
     Dim Connessione As Boolean
     Dim IDRete As String
+    Dim objConnection3 As MySql.Data.MySqlClient.MySqlConnection
+    Private NomeLocale As String
+
+    Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef Description As Int32, ByVal ReservedValue As Int32) As Boolean
 
     Friend WithEvents Button3 As System.Windows.Forms.Button
     Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
@@ -71,9 +75,8 @@ Partial Public Class zCaricoMerce
         completodata = Today.Date
         completodata = DateTimePicker1.Value.Date
         ' Both warehouse columns get the same ID because calcolagiacenza counts CARICO rows by
-        ' Magazzino2. The date is written day/month/year without zero padding, so day 5 of month 3
-        ' becomes 5/3/ followed by the year.
-        strSQL = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & IdMerce & "','" & completodata.Day & "/" & completodata.Month & "/" & completodata.Year & "','CARICO',@Quantita,'" & ContatoreLocale & "','" & ContatoreLocale & "')"
+        ' Magazzino2.
+        strSQL = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & IdMerce & "','" & Principale.DataMySql(completodata, "D") & "','CARICO',@Quantita,'" & ContatoreLocale & "','" & ContatoreLocale & "')"
         mySqlCmd = New MySql.Data.MySqlClient.MySqlCommand(strSQL, objConnection)
         mySqlCmd.Parameters.AddWithValue("@Quantita", TextBox13.Text.Replace("''", "'"))
         MioDataAdapter = mySqlCmd.ExecuteScalar
@@ -230,10 +233,9 @@ errore:
             Dim myreader11, myreader22 As MySql.Data.MySqlClient.MySqlDataReader
 
             oggi = Date.Today
-            ' The picker date overwrites today's date. It is written month/day/year for the query,
-            ' which is the reverse of the order movimento stores.
+            ' The picker date overwrites today's date, in the server's year-month-day form.
             datainizio = oggi.Month & "/" & oggi.Day & "/" & oggi.Year
-            datainizio = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
+            datainizio = Principale.DataMySql(DateTimePicker1.Value.Date, "D")
 
             sqlmerce = "SELECT count(*) FROM Merce WHERE (CODBAR=@CodBar and MultiBC=@MultiBC ) or (CODINT=@CodInt and MultiBC=@MultiBC)"
             msqlcmd4 = New MySql.Data.MySqlClient.MySqlCommand(sqlmerce, objConnection)
@@ -265,7 +267,7 @@ errore:
                 ' The warehouse ID comes from MAGAZZINO at the combo's index, so that array must
                 ' stay parallel to ComboBox1's items. An index of -1 raises and is handled at
                 ' errore.
-                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 SqlCmdnun1 = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                 mioreadernumov1 = SqlCmdnun1.ExecuteReader 'mioreadernumov1 contiene il numero dei cariichi
                 mioreadernumov1.Read()
@@ -276,7 +278,7 @@ errore:
                 If nummov1 > 0 Then
                     ' Counting first is needed because SUM over no rows gives NULL, which cannot
                     ' be assigned to a Double; with a count of zero carico stays 0.
-                    sqlnummov1 = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sqlnummov1 = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     MultiSql = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                     myReader2 = MultiSql.ExecuteReader
                     myReader2.Read()
@@ -284,7 +286,7 @@ errore:
                     myReader2.Close()
                 End If
 
-                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 SqlCmd3 = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                 myReader_3 = SqlCmd3.ExecuteReader 'myReader_3 contiene il numero degli scarichi
                 myReader_3.Read()
@@ -293,7 +295,7 @@ errore:
 
                 scarico = 0
                 If nummov1 > 0 Then
-                    sqlnummov1 = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sqlnummov1 = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     MultiSql = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                     myReaderSi = MultiSql.ExecuteReader
                     myReaderSi.Read()
@@ -301,7 +303,7 @@ errore:
                     myReaderSi.Close()
                 End If
 
-                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 SqlCmd_2 = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                 myReader_4 = SqlCmd_2.ExecuteReader 'myReader_4 contiene il numero degli spostamenti in uscita
                 myReader_4.Read()
@@ -313,7 +315,7 @@ errore:
                     ' Outgoing transfers are rows whose source (Magazzino1) is this warehouse.
                     ' Incoming transfers below use the destination (Magazzino2). Unloads, like
                     ' loads, are matched on Magazzino2.
-                    sqlnummov1 = "SELECT Quantita FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sqlnummov1 = "SELECT Quantita FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     SqlCmd_2 = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                     myReader_2 = SqlCmd_2.ExecuteReader 'myReader_2 contiene le quantita' spostate in uscita
                     ' The loop reads exactly as many rows as the count query just returned.
@@ -325,7 +327,7 @@ errore:
                     myReader_2.Close()
                 End If
 
-                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sqlnummov1 = "SELECT count(*) FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 SqlCmdnum4 = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                 mioreadernumov4 = SqlCmdnum4.ExecuteReader 'mioreadernumov4 contiene il numero degli spostamenti in entrata
                 mioreadernumov4.Read()
@@ -334,7 +336,7 @@ errore:
 
                 spostamenti2 = 0
                 If nummov1 > 0 Then
-                    sqlnummov1 = "SELECT Quantita FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<=#" & datainizio & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sqlnummov1 = "SELECT Quantita FROM Movimenti WHERE Merce=" & IdMerce & " and DAta<='" & datainizio & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     sqlCodice2 = New MySql.Data.MySqlClient.MySqlCommand(sqlnummov1, objConnection)
                     myreader22 = sqlCodice2.ExecuteReader 'myreader22 contiene le quantita' spostate in entrata
                     For I As Integer = 0 To nummov1 - 1
@@ -444,6 +446,83 @@ errore:
             End If
         End If
 
+    End Sub
+
+    Private Sub geberaCODBAR()
+        ' EAN-13: the first free code of 13 digits beginning with 100.
+        geberaCODBARcifre(13)
+    End Sub
+
+    Private Sub geberaCODBAR2()
+        ' UPC-A: the first free code of 12 digits beginning with 100.
+        geberaCODBARcifre(12)
+    End Sub
+
+    Private Sub geberaCODBARcifre(ByVal cifre As Integer)
+        ' Starts from the highest code of the series in Merce (or 100 followed by zeros) and
+        ' takes the first one whose last digit is its check digit and that Merce does not hold.
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New MySql.Data.MySqlClient.MySqlCommand("SELECT MAX(CODBAR) FROM Merce WHERE CODBAR LIKE '100%' AND LENGTH(CODBAR)=@cifre", objConnection)
+        cmd.Parameters.AddWithValue("@cifre", cifre)
+        Dim massimo As Object = cmd.ExecuteScalar()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        Dim valore As Int64 = CLng("1" & New String("0"c, cifre - 1))
+        If Not IsDBNull(massimo) And Not massimo Is Nothing Then valore = CLng(massimo)
+        Do
+            Dim codice As String = valore.ToString
+            ' The weight 3 falls on the digits at an odd distance from the check digit.
+            Dim somma As Integer = 0
+            For i As Integer = 1 To cifre - 1
+                somma = somma + Int(codice.Chars(i - 1).ToString) * If((cifre - i) Mod 2 = 1, 3, 1)
+            Next
+            If (10 - somma Mod 10) Mod 10 = Int(codice.Chars(cifre - 1).ToString) Then
+                If controlloESISTENZA(valore) = 1 Then
+                    TextBox1.Text = codice
+                    Exit Do
+                End If
+            End If
+            valore = valore + 1
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Returns 1 when no Merce row has this CODBAR and 0 when one or more do.
+    ''' </summary>
+    Public Function controlloESISTENZA(ByVal numero) As Object
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New MySql.Data.MySqlClient.MySqlCommand("SELECT count(*) FROM Merce WHERE CODBAR=@codbar", objConnection)
+        cmd.Parameters.AddWithValue("@codbar", CStr(numero))
+        Dim totale As Object = cmd.ExecuteScalar()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If totale > 0 Then Return 0 Else Return 1
+    End Function
+
+    Private Sub sincronizza()
+        ' The 'Ricerca On Line' table of the network: the loaded quantity is added to this shop's
+        ' row for the barcode and identifier, or a row is made for it.
+        If objConnection3.State = ConnectionState.Closed Then objConnection3.Open()
+        Dim sqlStr As String = "SELECT count(*) FROM `TAB" & IDRete & "` WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC"
+        Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sqlStr, objConnection3)
+        cmd.Parameters.AddWithValue("@CodBar", TextBox1.Text)
+        cmd.Parameters.AddWithValue("@NomeLocale", NomeLocale)
+        cmd.Parameters.AddWithValue("@MultiBC", TextBox17.Text)
+        Dim esiste As Integer = cmd.ExecuteScalar()
+        If esiste > 0 Then
+            sqlStr = "SELECT Qt FROM `TAB" & IDRete & "` WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC"
+            cmd.CommandText = sqlStr
+            Dim quantitaNEW As Integer = cmd.ExecuteScalar() + Int(TextBox13.Text)
+            sqlStr = "UPDATE `TAB" & IDRete & "` SET `Qt`=@Qt, Data=@Data WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC"
+            cmd.CommandText = sqlStr
+            cmd.Parameters.AddWithValue("@Qt", quantitaNEW)
+        Else
+            sqlStr = "INSERT INTO `TAB" & IDRete & "` (`ID`, `Qt`, `CodBar`, `Desc`, `NomeLocale`, `Data`, `MultiBC`) VALUES (NULL,@Qt,@CodBar,@Desc,@NomeLocale,@Data,@MultiBC)"
+            cmd.CommandText = sqlStr
+            cmd.Parameters.AddWithValue("@Qt", TextBox13.Text)
+            cmd.Parameters.AddWithValue("@Desc", TextBox3.Text)
+        End If
+        cmd.Parameters.AddWithValue("@Data", Date.Today)
+        cmd.ExecuteNonQuery()
+        If objConnection3.State = ConnectionState.Open Then objConnection3.Close()
     End Sub
 
 End Class

@@ -8,8 +8,8 @@ Partial Public Class zCaricoMerce
 
 #Region "Variabili"
 
-    Dim objConnection2 As OleDbConnection
-    Dim objConnection As MySqlConnection
+    Dim objConnection2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
 #End Region
 
@@ -36,6 +36,47 @@ Partial Public Class zCaricoMerce
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
 
+    ''' <summary>
+    ''' Looks the typed code up on every change, as CaricoMerce does: a valid UPC-A or EAN-13
+    ''' offers its label print, any other code is looked up without it.
+    ''' </summary>
+    Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
+        Dim upc As Integer = 0
+        Dim ean As Integer = 0
+        If IsNumeric(TextBox1.Text) Then
+            If TextBox1.Text.Length = 12 And controllaseUPC() = 1 Then
+                Button3.Text = "Stampa UPC"
+                upc = 1
+            ElseIf TextBox1.Text.Length = 13 And controllaseEAN() = 1 Then
+                Button3.Text = "Stampa EAN-13"
+                ean = 1
+            End If
+        End If
+        If TextBox1.Text.TrimEnd(" ").Length <> 0 Then
+            ricercalistino()
+            provabottone()
+            attivasecondostep()
+            If upc = 0 And ean = 0 Then Button3.Text = "No Cod Bar"
+            Button3.Enabled = (upc = 1 Or ean = 1)
+        End If
+        calcolagiacenza()
+    End Sub
+
+    Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+        ' As in CaricoMerce: the chosen row gives the identifier (MultiBC) and the Merce ID.
+        If DataGridView1.ColumnCount > 0 Then
+            TextBox16.Text = DataGridView1.Item(2, DataGridView1.CurrentRow.Index).Value
+            TextBox17.Text = TextBox16.Text
+            TextBox15.Text = DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value
+        End If
+    End Sub
+
+    Private Sub TextBox16_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox16.TextChanged
+        If TextBox16.Text <> "" Then
+            Riempicampidamerce2()
+            calcolagiacenza()
+        End If
+    End Sub
 
     Public Function controllaseUPC() ' UPC A
 

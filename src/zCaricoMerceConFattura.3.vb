@@ -4,7 +4,9 @@ Imports System.IO
 Partial Public Class zCaricoMerceConFattura
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    ' Listini is kept in the local Access file only.
+    Private objConnection2 As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim LUNGHEZZA As Integer
     Dim MAGAZZINO() As Integer
     Dim chiudi As Integer
@@ -109,6 +111,8 @@ End If
 
         If contafornitori > 0 Then
             strComumpre = "SELECT ID,NomeMerce FROM Fornitori"
+            ComboBox2.Items.Clear()
+            ReDim FornitoriID(contafornitori - 1)
             Dim comando2 As New MySqlCommand(strComumpre, objConnection)
             Dim risultato2 As MySqlDataReader = comando2.ExecuteReader
             Dim m As Integer
@@ -166,6 +170,7 @@ End If
             ' ORDER BY Nome sets the order of both the combo items and MAGAZZINO, so the two stay
             ' aligned by index.
             strComumpre = "SELECT ID,Nome FROM Magazzino ORDER BY Nome"
+            ReDim MAGAZZINO(contamagazzini - 1)
             Dim comando2 As New MySqlCommand(strComumpre, objConnection)
             Dim risultato2 As MySqlDataReader = comando2.ExecuteReader
             Dim m As Integer
@@ -345,7 +350,7 @@ End If
             Button1.Enabled = False
         End If
     End Sub
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox13.KeyPress
         ' Only digits and backspace (character code 8) get through. Every other key is swallowed.
         If Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = 8 Then
             e.Handled = True
@@ -382,7 +387,7 @@ End If
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' When the table has rows, an identifier must first be picked into TextBox33 or TextBox35.
-        If TextBox33.Text = "" And DataGridView1.RowCount > 0 And TextBox35.Text = "" Then
+        If TextBox33.Text = "" And DataGridView2.RowCount > 0 And TextBox35.Text = "" Then
             MsgBox("Selezionare L'identificativo dalla tabella!", vbExclamation + vbOKOnly)
             Exit Sub
         End If

@@ -194,9 +194,9 @@ Errore:
             objConnection.Open()
         End If
 
-        ' If TextBox17 is empty, it takes the model text.
-        If TextBox17.Text = "" Then
-            TextBox17.Text = TextBox3.Text
+        ' If the identifier (TextBox33) is empty, it takes the model text.
+        If TextBox33.Text = "" Then
+            TextBox33.Text = TextBox3.Text
         End If
 
         ' A product matches on its barcode or its internal code, within the same MultiBC. Empty

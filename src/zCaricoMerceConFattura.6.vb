@@ -43,7 +43,7 @@ Partial Public Class zCaricoMerceConFattura
         reader2.Close()
         Dim ora As New DateTime()
         ora = Date.Today.Date
-        sql = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" + (IDDEL).ToString + "','" + DateTimePicker1.Value.Date.Day.ToString + "/" + DateTimePicker1.Value.Date.Month.ToString + "/" + DateTimePicker1.Value.Date.Year.ToString + "','CARICO','" + TextBox13.Text + "','" + IDMAG.ToString + "','" + IDMAG.ToString + "')"
+        sql = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" + (IDDEL).ToString + "','" + Principale.DataMySql(DateTimePicker1.Value.Date, "D") + "','CARICO','" + TextBox13.Text + "','" + IDMAG.ToString + "','" + IDMAG.ToString + "')"
         Dim comm As New MySqlCommand(sql, objConnection)
         Dim dr As MySqlDataAdapter = comm.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -131,7 +131,7 @@ pippo:
             Dim datago1 As Object = Date.Today
             Dim datago As String = datago1.Month & "/" & datago1.Day & "/" & datago1.Year
 
-            datago = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
+            datago = Principale.DataMySql(DateTimePicker1.Value.Date, "D")
             Dim sql As String = "SELECT count(*) FROM Merce WHERE (CODBAR='" + TextBox1.Text + "' AND MultiBC='" + TextBox35.Text.Replace("'", "''") + "') or (CODINT='" + TextBox2.Text.Replace("'", "''") + "' AND MultiBC='" + TextBox35.Text.Replace("'", "''") + "')"
             Dim cm As New MySqlCommand(sql, objConnection)
             Dim reader As MySqlDataReader = cm.ExecuteReader()
@@ -151,7 +151,7 @@ pippo:
             Dim MERCID As Object = reader2(0)
             reader2.Close()
 
-            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
             Dim cm3 As New MySqlCommand(sql, objConnection)
             Dim reader3 As MySqlDataReader = cm3.ExecuteReader()
             reader3.Read()
@@ -159,14 +159,14 @@ pippo:
             reader3.Close()
             Dim qcari As Double = 0
             If num > 0 Then
-                sql = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sql = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 Dim cm4 As New MySqlCommand(sql, objConnection)
                 Dim reader4 As MySqlDataReader = cm4.ExecuteReader()
                 reader4.Read()
                 qcari = reader4(0)
                 reader4.Close()
             End If
-            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
             Dim cm5 As New MySqlCommand(sql, objConnection)
             Dim reader5 As MySqlDataReader = cm5.ExecuteReader()
             reader5.Read()
@@ -174,14 +174,14 @@ pippo:
             reader5.Close()
             Dim qscari As Double = 0
             If num > 0 Then
-                sql = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sql = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 Dim cm6 As New MySqlCommand(sql, objConnection)
                 Dim reader6 As MySqlDataReader = cm6.ExecuteReader()
                 reader6.Read()
                 qscari = reader6(0)
                 reader6.Close()
             End If
-            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
             Dim cm7 As New MySqlCommand(sql, objConnection)
             Dim reader7 As MySqlDataReader = cm7.ExecuteReader()
             reader7.Read()
@@ -189,7 +189,7 @@ pippo:
             reader7.Close()
             Dim qspostAV As Double = 0
             If num > 0 Then
-                sql = "SELECT Quantita FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sql = "SELECT Quantita FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 Dim cm8 As New MySqlCommand(sql, objConnection)
                 Dim reader8 As MySqlDataReader = cm8.ExecuteReader()
                 For I = 0 To num - 1
@@ -199,7 +199,7 @@ pippo:
                 Next
                 reader8.Close()
             End If
-            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+            sql = "SELECT count(*) FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
             Dim cm9 As New MySqlCommand(sql, objConnection)
             Dim reader9 As MySqlDataReader = cm9.ExecuteReader()
             reader9.Read()
@@ -207,7 +207,7 @@ pippo:
             reader9.Close()
             Dim qspostBT As Double = 0
             If num > 0 Then
-                sql = "SELECT Quantita FROM Movimenti WHERE Merce=" & MERCID & " and DAta<=#" & datago & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                sql = "SELECT Quantita FROM Movimenti WHERE Merce=" & MERCID & " and DAta<='" & datago & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                 Dim cm10 As New MySqlCommand(sql, objConnection)
                 Dim reader10 As MySqlDataReader = cm10.ExecuteReader()
                 For I = 0 To num - 1

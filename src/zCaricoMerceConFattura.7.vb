@@ -12,7 +12,7 @@ Partial Public Class zCaricoMerceConFattura
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        Dim Query As String = "SELECT count(*) FROM Merce WHERE CODBAR LIKE '100%' AND LEN(CODBAR)=13"
+        Dim Query As String = "SELECT count(*) FROM Merce WHERE CODBAR LIKE '100%' AND LENGTH(CODBAR)=13"
         Dim comando As MySqlCommand = New MySqlCommand(Query, objConnection)
         Dim reader As MySqlDataReader = comando.ExecuteReader()
         reader.Read()
@@ -22,7 +22,7 @@ Partial Public Class zCaricoMerceConFattura
         ' is none, it starts from 1000000000000. The starting value is itself tested, so it is
         ' skipped only when invalid or already taken.
         If numeroRecord > 0 Then
-            Query = "SELECT MAX(CODBAR) FROM Merce WHERE CODBAR LIKE '100%' AND LEN(CODBAR)=13"
+            Query = "SELECT MAX(CODBAR) FROM Merce WHERE CODBAR LIKE '100%' AND LENGTH(CODBAR)=13"
             Dim comando0 As MySqlCommand = New MySqlCommand(Query, objConnection)
             Dim reader0 As MySqlDataReader = comando0.ExecuteReader()
             reader0.Read()
@@ -85,14 +85,14 @@ Partial Public Class zCaricoMerceConFattura
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        Dim Query As String = "SELECT count(*) FROM Merce WHERE CODBAR LIKE '100%' AND LEN(CODBAR)=12"
+        Dim Query As String = "SELECT count(*) FROM Merce WHERE CODBAR LIKE '100%' AND LENGTH(CODBAR)=12"
         Dim comando As MySqlCommand = New MySqlCommand(Query, objConnection)
         Dim reader As MySqlDataReader = comando.ExecuteReader()
         reader.Read()
         Dim numeroRecord = reader.Item(0)
         reader.Close()
         If numeroRecord > 0 Then
-            Query = "SELECT MAX(CODBAR) FROM Merce WHERE CODBAR LIKE '100%' AND LEN(CODBAR)=12"
+            Query = "SELECT MAX(CODBAR) FROM Merce WHERE CODBAR LIKE '100%' AND LENGTH(CODBAR)=12"
             Dim comando0 As MySqlCommand = New MySqlCommand(Query, objConnection)
             Dim reader0 As MySqlDataReader = comando0.ExecuteReader()
             reader0.Read()
@@ -166,7 +166,7 @@ Partial Public Class zCaricoMerceConFattura
         End If
     End Function
 
-    Private Sub CaricoMerce_Shown(sender As Object, e As EventArgs)
+    Private Sub CaricoMerce_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         controllo2_0()
 
@@ -308,6 +308,7 @@ Partial Public Class zCaricoMerceConFattura
         reader.Close()
         If countCLIENTI > 0 Then
             Query = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
+            ReDim CLIENTE(countCLIENTI - 1)
             Dim comando0 As MySqlCommand = New MySqlCommand(Query, objConnection)
             Dim reader0 As MySqlDataReader = comando0.ExecuteReader()
             For conta = 0 To countCLIENTI - 1 Step 1

@@ -244,7 +244,7 @@ TastoSinistro:
         PrezzoofferteT1 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
 
-        If Int(Me.TextBox14.Text) <> 0 Then
+        If Int(Me.TextBox28.Text) <> 0 Then
             tradarimettere = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             imp = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             qta = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value

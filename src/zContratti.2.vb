@@ -2,7 +2,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zContratti
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     ''' <summary>
     ''' Set to 1 when the last operation was abandoned and the form fields must stay. Handlers set
     ''' it back to 0 after checking it.

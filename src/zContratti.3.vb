@@ -57,13 +57,13 @@ Partial Public Class zContratti
             End If
         End If
 
-        ' The type row is keyed by TextBox26, while its attachments below are keyed by TextBox4.
+        ' The type row and its attachments are keyed by TextBox4.
         SQLNomi = "UPDATE ContrattiTipologia SET Nome=@Nome,Descrizione=@Descrizione,DataCreazione=@DataCreazione WHERE ID=@ID"
         objCommand = New MySqlCommand(SQLNomi, objConnection)
         objCommand.Parameters.AddWithValue("@Nome", TextBox2.Text)
         objCommand.Parameters.AddWithValue("@Descrizione", TextBox3.Text)
         objCommand.Parameters.AddWithValue("@DataCreazione", Principale.DataMySql(CDate(Dataoggi), "D"))
-        objCommand.Parameters.AddWithValue("@ID", TextBox26.Text)
+        objCommand.Parameters.AddWithValue("@ID", TextBox4.Text)
         objAdapter = objCommand.ExecuteScalar
         ' The attachment rows are deleted and rebuilt from DataGridView3, so the grid must hold
         ' the complete set.
@@ -306,5 +306,156 @@ Partial Public Class zContratti
         Else
             MsgBox("Inserire il bene in oggetto!", MsgBoxStyle.Critical)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Modifies the contract loaded with EspandiContratto, with the same check as Button9.
+    ''' </summary>
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
+        If Val(TextBox33.Text) < 1 Then
+            MsgBox("Nessun Contratto Selezionato!", MsgBoxStyle.Critical)
+            Return
+        End If
+        If MsgBox("Modificare il Contratto ID:" & TextBox33.Text & " - " & TextBox32.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            ModContratto()
+            ResetContratto()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Saves the form as a new contract: the Contratti row, its letterhead and customer rows and
+    ''' the copies of its type's attachments under PercorsoDati\Contratti\ID, as ModContratto
+    ''' does for an existing one, then logs it.
+    ''' </summary>
+    Private Sub InsContratto()
+        Dim IDCliente As Object = 0
+        If CheckBox8.Checked And ComboBox1.SelectedIndex >= 0 Then IDCliente = ComboBox2.Items(ComboBox1.SelectedIndex)
+        Dim Cifra As Double = Val(TextBox35.Text.Replace(",", "."))
+        Dim Modalitàcifra As String = "Totale"
+        If RadioButton2.Checked Then Modalitàcifra = "Orario"
+        If RadioButton3.Checked Then Modalitàcifra = "Giornaliero"
+        Dim ModalitàPagamento As String = "Bonifico Bancario"
+        If RadioButton7.Checked Then ModalitàPagamento = "Bollettino Postale"
+        If RadioButton8.Checked Then ModalitàPagamento = "Altro"
+        Dim IDTipologia As Object = ComboBox4.Items(ComboBox3.SelectedIndex)
+
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim sql As String = "INSERT INTO Contratti (IDTipologia,IDCliente,IDIntestaztione,DataStipula,DataScadenzaCheck,DataScadenza,Firmato,Saldato,Cifra,Modalitàcifra,IDFattura,IDPreventivo,Oggetto,percorso,ModalitàPagamento,CoordinatePagamento)"
+        sql &= " VALUES (@IDTipologia,@IDCliente,0,@DataStipula,@DataScadenzaCheck,@DataScadenza,@Firmato,@Saldato,@Cifra,@Modalitacifra,@IDFattura,@IDPreventivo,@Oggetto,'',@ModalitaPagamento,@CoordinatePagamento)"
+        Dim cmd As New MySqlCommand(sql, objConnection)
+        cmd.Parameters.AddWithValue("@IDTipologia", IDTipologia)
+        cmd.Parameters.AddWithValue("@IDCliente", IDCliente)
+        cmd.Parameters.AddWithValue("@DataStipula", Principale.DataMySql(DateTimePicker3.Value.Date, "D"))
+        cmd.Parameters.AddWithValue("@DataScadenzaCheck", If(CheckBox9.Checked, 1, 0))
+        cmd.Parameters.AddWithValue("@DataScadenza", Principale.DataMySql(DateTimePicker2.Value.Date, "D"))
+        cmd.Parameters.AddWithValue("@Firmato", If(CheckBox1.Checked, 1, 0))
+        cmd.Parameters.AddWithValue("@Saldato", If(CheckBox3.Checked, 1, 0))
+        cmd.Parameters.AddWithValue("@Cifra", Cifra)
+        cmd.Parameters.AddWithValue("@Modalitacifra", Modalitàcifra)
+        cmd.Parameters.AddWithValue("@IDFattura", CInt(Val(TextBox31.Text)))
+        cmd.Parameters.AddWithValue("@IDPreventivo", CInt(Val(TextBox30.Text)))
+        cmd.Parameters.AddWithValue("@Oggetto", TextBox34.Text)
+        cmd.Parameters.AddWithValue("@ModalitaPagamento", ModalitàPagamento)
+        cmd.Parameters.AddWithValue("@CoordinatePagamento", TextBox39.Text)
+        cmd.ExecuteNonQuery()
+        ' The new contract is taken to be the highest ID, as the other forms do after an insert.
+        Dim IDContratto As Integer = New MySqlCommand("SELECT Max(ID) FROM Contratti", objConnection).ExecuteScalar()
+
+        Dim Percorso As String = Principale.PercorsoDati & "\Contratti\" & IDContratto
+        If Not System.IO.Directory.Exists(Percorso) Then System.IO.Directory.CreateDirectory(Percorso)
+        cmd = New MySqlCommand("UPDATE Contratti SET percorso=@Percorso WHERE ID=@ID", objConnection)
+        cmd.Parameters.AddWithValue("@Percorso", Percorso)
+        cmd.Parameters.AddWithValue("@ID", IDContratto)
+        cmd.ExecuteNonQuery()
+
+        cmd = New MySqlCommand("INSERT INTO ContrattiIntestazione (IDContratto,Nome,Via,N,CAP,Citta,Stato,Piva,CF,CCIAA,Logo) VALUES (@IDContratto,@Nome,@Via,@N,@CAP,@Citta,@Stato,@Piva,@CF,@CCIAA,@Logo)", objConnection)
+        cmd.Parameters.AddWithValue("@IDContratto", IDContratto)
+        cmd.Parameters.AddWithValue("@Nome", TextBox6.Text)
+        cmd.Parameters.AddWithValue("@Via", TextBox7.Text)
+        cmd.Parameters.AddWithValue("@N", TextBox8.Text)
+        cmd.Parameters.AddWithValue("@CAP", TextBox10.Text)
+        cmd.Parameters.AddWithValue("@Citta", TextBox12.Text)
+        cmd.Parameters.AddWithValue("@Stato", TextBox13.Text)
+        cmd.Parameters.AddWithValue("@Piva", TextBox14.Text)
+        cmd.Parameters.AddWithValue("@CF", TextBox11.Text)
+        cmd.Parameters.AddWithValue("@CCIAA", TextBox9.Text)
+        cmd.Parameters.AddWithValue("@Logo", TextBox38.Text)
+        cmd.ExecuteNonQuery()
+
+        cmd = New MySqlCommand("INSERT INTO ContrattiCliente (IDContratto,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia) VALUES (@IDContratto,@RagSociale,@Cognome,@Nome,@Via,@N,@CAP,@Citta,@Piva,@CF,@Stato,@Provincia)", objConnection)
+        cmd.Parameters.AddWithValue("@IDContratto", IDContratto)
+        cmd.Parameters.AddWithValue("@RagSociale", TextBox20.Text)
+        cmd.Parameters.AddWithValue("@Cognome", TextBox19.Text)
+        cmd.Parameters.AddWithValue("@Nome", TextBox21.Text)
+        cmd.Parameters.AddWithValue("@Via", TextBox23.Text)
+        cmd.Parameters.AddWithValue("@N", TextBox17.Text)
+        cmd.Parameters.AddWithValue("@CAP", TextBox16.Text)
+        cmd.Parameters.AddWithValue("@Citta", TextBox24.Text)
+        cmd.Parameters.AddWithValue("@Piva", TextBox25.Text)
+        cmd.Parameters.AddWithValue("@CF", TextBox15.Text)
+        cmd.Parameters.AddWithValue("@Stato", TextBox18.Text)
+        cmd.Parameters.AddWithValue("@Provincia", TextBox22.Text)
+        cmd.ExecuteNonQuery()
+
+        ' The type's attachments are read before the inserts, since a MySQL connection serves one
+        ' open reader at a time.
+        Dim Allegati As New List(Of String())
+        cmd = New MySqlCommand("SELECT Descrizione,percorso FROM ContrattiTipologiaAllegati WHERE IDTipologia=@IDTipologia ORDER BY Numero", objConnection)
+        cmd.Parameters.AddWithValue("@IDTipologia", IDTipologia)
+        Dim rdr As MySqlDataReader = cmd.ExecuteReader()
+        While rdr.Read()
+            Allegati.Add(New String() {rdr(0).ToString, rdr(1).ToString})
+        End While
+        rdr.Close()
+        For i As Integer = 0 To Allegati.Count - 1
+            Dim NomeFile As String = Allegati(i)(1).Substring(Allegati(i)(1).LastIndexOf("\") + 1)
+            Try
+                System.IO.File.Copy(Allegati(i)(1), Percorso & "\" & NomeFile, True)
+            Catch ex As Exception
+            End Try
+            cmd = New MySqlCommand("INSERT INTO ContrattiAllegati (IDContratto,Numero,Descrizione,percorso) VALUES (@IDContratto,@Numero,@Descrizione,@Percorso)", objConnection)
+            cmd.Parameters.AddWithValue("@IDContratto", IDContratto)
+            cmd.Parameters.AddWithValue("@Numero", i + 1)
+            cmd.Parameters.AddWithValue("@Descrizione", Allegati(i)(0))
+            cmd.Parameters.AddWithValue("@Percorso", Percorso & "\" & NomeFile)
+            cmd.ExecuteNonQuery()
+        Next
+
+        cmd = New MySqlCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (@Data,@Ora,@Testo,@Utente);", objConnection)
+        cmd.Parameters.AddWithValue("@Data", Principale.DataMySql(Now.Date, "D"))
+        cmd.Parameters.AddWithValue("@Ora", Principale.DataMySql(Now.Hour & ":" & Now.Minute, ""))
+        cmd.Parameters.AddWithValue("@Testo", "Inserito il Contratto ID:" & IDContratto & " - " & TextBox20.Text & " " & TextBox19.Text & " " & TextBox21.Text & " (" & TextBox34.Text & " - " & TextBox35.Text & ")")
+        cmd.Parameters.AddWithValue("@Utente", Principale.TextBox6.Text)
+        cmd.ExecuteNonQuery()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        MsgBox("Contratto Inserito!", MsgBoxStyle.Information)
+    End Sub
+
+    ''' <summary>
+    ''' Clears the contract fields after an insert, change or delete, shows the company letterhead
+    ''' again and reloads the contract list.
+    ''' </summary>
+    Private Sub ResetContratto()
+        TextBox33.Text = "0"
+        TextBox32.Text = ""
+        TextBox34.Text = ""
+        TextBox35.Text = "0"
+        TextBox39.Text = ""
+        TextBox28.Text = ""
+        TextBox29.Text = ""
+        TextBox30.Text = ""
+        TextBox31.Text = ""
+        TextBox36.Text = ""
+        TextBox37.Text = ""
+        DataGridView6.Rows.Clear()
+        CheckBox1.Checked = False
+        CheckBox3.Checked = False
+        CheckBox9.Checked = False
+        RadioButton1.Checked = True
+        RadioButton6.Checked = True
+        DateTimePicker2.Value = Date.Today
+        DateTimePicker3.Value = Date.Today
+        riempicampi()
+        LoadContratti()
     End Sub
 End Class

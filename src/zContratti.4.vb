@@ -48,9 +48,9 @@ Partial Public Class zContratti
         Dim Città As String = TextBox12.Text
         Dim Stato As String = TextBox13.Text
         Dim CCIAA As String = TextBox9.Text
-        Dim Piva As String = TextBox6.Text
-        Dim CF As String = TextBox6.Text
-        Dim Logo As String = TextBox6.Text
+        Dim Piva As String = TextBox14.Text
+        Dim CF As String = TextBox11.Text
+        Dim Logo As String = TextBox38.Text
         ' ComboBox2 holds the client IDs at the same positions as the entries shown in ComboBox1,
         ' so the two lists must stay aligned. With nothing selected the index is -1 and this line
         ' raises.

@@ -125,7 +125,7 @@ Partial Public Class zContratti
         Select Case Pagamento
             Case "Bonifico Bancario"
                 RadioButton6.Checked = True
-            Case "Bonifico Postale"
+            Case "Bollettino Postale"
                 RadioButton7.Checked = True
             Case "Altro"
                 RadioButton8.Checked = True
@@ -154,9 +154,8 @@ Partial Public Class zContratti
         TextBox15.Text = ""
         TextBox22.Text = ""
 
-        ' The client and letterhead rows are keyed by IDContratto, not by the contract number.
-        ' They are queried even when IDContratto is 0.
-        strSQL = "SELECT * FROM ContrattiCliente WHERE IDContratto=" & IDContratto
+        ' The client and letterhead rows are keyed by the contract number.
+        strSQL = "SELECT * FROM ContrattiCliente WHERE IDContratto=" & Numero
         Dim objCommand4 As New MySqlCommand(strSQL, objConnection)
         Dim objDataReader4 As MySqlDataReader
         objDataReader4 = objCommand4.ExecuteReader()
@@ -180,7 +179,7 @@ Partial Public Class zContratti
         TextBox22.Text = objDataReader4.Item(12).ToString
         objDataReader4.Close()
 
-        strSQL = "SELECT * FROM ContrattiIntestazione WHERE IDContratto=" & IDContratto
+        strSQL = "SELECT * FROM ContrattiIntestazione WHERE IDContratto=" & Numero
         Dim objCommand3 As New MySqlCommand(strSQL, objConnection)
         Dim objDataReader3 As MySqlDataReader
         objDataReader3 = objCommand3.ExecuteReader()

@@ -1,7 +1,7 @@
 Partial Public Class zContratti
     Inherits System.Windows.Forms.Form
 
-    Private Sub Contratti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Contratti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Contratti is checked before Allegati, its subfolder. Each folder is created only when
         ' missing.
         If IO.Directory.Exists(Principale.PercorsoDati & "\Contratti") = False Then
@@ -11,7 +11,7 @@ Partial Public Class zContratti
             IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Contratti\Allegati")
         End If
     End Sub
-    Private Sub Contratti_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Contratti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ' Order matters: riempicomboclienti selects a customer, which raises the selection events
         ' that set CFCli and PIVACli before the two grid loaders run.
         LoadTipologieContratti()

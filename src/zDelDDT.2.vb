@@ -3,7 +3,7 @@ Imports System.Drawing.Printing
 Partial Public Class zDelDDT
     Inherits System.Windows.Forms.Form
 
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim NumeroRighe As Integer
     Dim NumPagine As Integer
 

@@ -17,7 +17,7 @@ Partial Public Class zDelDDT
     ''' <summary>
     ''' Swallowing every key stops typed text, so the value can only come from the list.
     ''' </summary>
-    Private Sub ComboBox2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
@@ -365,7 +365,7 @@ errhandler:
     ''' Here the bound is TextBox12 alone, not multiplied by TextBox10 as in the TextChanged
     ''' handlers.
     ''' </summary>
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim prezza, imponib As Double
         prezza = Me.TextBox14.Text

@@ -26,7 +26,7 @@ Partial Public Class zDelDDT
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox16 As System.Windows.Forms.TextBox
@@ -40,7 +40,7 @@ Partial Public Class zDelDDT
     Friend WithEvents ComboBox8 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' A failure here skips every remaining step, including the default text box values. Errors
         ' inside the fill methods are handled there and do not reach this handler.
@@ -278,6 +278,7 @@ chiudiapp:
         leggo.Close()
 
         If xyz > 0 Then
+            ReDim CLIENTE(0 To xyz - 1)
             sSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim comando01 As New MySqlCommand(sSQL, objConnection)
             Dim leggo01 As MySqlDataReader

@@ -257,9 +257,9 @@ ErrHandl:
             End If
 
             If Principale.TextBoxFOL.Text <> 0 Then
-                ' SbloccaFattureOnline is called only when neither ModFattura nor InsFattura is
+                ' SbloccaFattureOnline is called only when neither zModFattura nor zInsFattura is
                 ' visible.
-                If ModFattura.Visible = False And InsFattura.Visible = False Then
+                If zModFattura.Visible = False And zInsFattura.Visible = False Then
                     Call SbloccaFattureOnline()
                 End If
 

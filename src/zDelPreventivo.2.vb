@@ -20,7 +20,9 @@ Partial Public Class zDelPreventivo
     Friend WithEvents ComboBox4 As System.Windows.Forms.ComboBox
     Friend WithEvents Button3 As System.Windows.Forms.Button
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Private objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Private CLIENTE() As Integer
     Dim ARTIVA
 
 
@@ -28,7 +30,7 @@ Partial Public Class zDelPreventivo
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox2_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
@@ -374,7 +376,7 @@ MsgErr:
         End If
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim prezzo As Double
         Dim prezzo2 As Double

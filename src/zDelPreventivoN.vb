@@ -23,7 +23,7 @@ Partial Public Class zDelPreventivo
     Friend WithEvents Column7 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Column8 As System.Windows.Forms.DataGridViewTextBoxColumn
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' One row per VAT rate, in the same order as IVA1 to IVA4, with every amount starting at
         ' "0,00" in comma-decimal form.
@@ -250,6 +250,7 @@ GestioneErrore:
         Numero = reader.Item(0)
         reader.Close()
         If Numero > 0 Then
+            ReDim CLIENTE(0 To Numero - 1)
             ' Rows are read in name order, so combo items and CLIENTE entries are filled in the
             ' same sequence.
             q = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
@@ -290,9 +291,9 @@ GestioneErrore:
             objConnectionbis.Open()
         End If
 
-        ' The ID comes from CLIENTE at the index selected in ComboBox1. Fields below are read by
+        ' The ID comes from CLIENTE at the index selected in ComboBox8. Fields below are read by
         ' column position from SELECT *, so they depend on the column order of Anagrafica.
-        Dim q1 As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Dim q1 As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim Comando1 As New MySql.Data.MySqlClient.MySqlCommand(q1, objConnectionbis)
         Dim reader1 As MySql.Data.MySqlClient.MySqlDataReader
         reader1 = Comando1.ExecuteReader
@@ -308,7 +309,7 @@ GestioneErrore:
         TextBox18.Text = reader1.Item(11).ToString() 'Fax
         TextBox8.Text = reader1.Item(17).ToString() 'Email
         TextBox9.Text = reader1.Item(4).ToString() '--> Indirizzo
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = reader1.Item(31).ToString() '--> Codice Fiscale
         reader1.Close()
 

@@ -4,6 +4,9 @@ Imports System.Math
 Partial Public Class zDelRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
+    Dim GIORNO As Integer
+    Dim FIVA1, FIVA2, FIVA3, FIVA4 As Integer
+
     ''' <summary>
     ''' Fills ComboBox7 with the receipt numbers for the chosen year and month, or disables it when
     ''' there are none.

@@ -25,7 +25,7 @@ Partial Public Class zDelRicevutaFiscale
     ''' Builds four VAT rows, one per rate in Principale IVA1 to IVA4, plus one totals row. Amounts
     ''' are text with a comma decimal separator.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Four rows are added because the loop below indexes rows 0 to 3.
         Me.DataGridView2.Rows.Add(4)
         Dim c As Integer
@@ -425,7 +425,7 @@ finally_:
 
         ' SELECT * is read by column position below, so the column order of Anagrafica must not
         ' change. Index 31 needs at least 32 columns.
-        TestoInv = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(Me.ComboBox1.SelectedIndex) & ""
+        TestoInv = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(Me.ComboBox8.SelectedIndex) & ""
 
         SQLcommand = New MySqlCommand(TestoInv, objConnectionbis)
         objReader = SQLcommand.ExecuteReader
@@ -449,7 +449,7 @@ finally_:
 
         'cliente fatture
         TextBox9.Text = objReader(4).ToString  'codcliente 
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
 
 
         TextBox22.Text = objReader(31).ToString  'mail

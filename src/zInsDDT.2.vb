@@ -9,6 +9,8 @@ Partial Public Class zInsDDT
 
     Dim NumeroRighe As Integer
     Dim NumPagine As Integer
+    Dim CLIENTE() As Integer
+    Dim Immediata As Integer
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 

@@ -8,7 +8,7 @@ Partial Public Class zInsDDT
     ''' The load methods open this connection only if it is closed, and close it again before they
     ''' return.
     ''' </summary>
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim ARTIVA
 
     Friend WithEvents Button3 As System.Windows.Forms.Button

@@ -36,7 +36,7 @@ Partial Public Class zInsDDT
         ' Called only after modificariga has rewritten the row.
         aggiornatotali()
 
-        Button2.Visible = False
+        Button10.Visible = False
 
     End Sub
 

@@ -31,7 +31,7 @@ Partial Public Class zInsDDT
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Error_Handler
         '' METTO 4 NELLA DATAGRID PER CAD ALIQUOTA IVA
         DataGridView2.Rows.Add(4)
@@ -244,6 +244,7 @@ Partial Public Class zInsDDT
 
         ''Se ci sono clienti
         If p > 0 Then
+            ReDim CLIENTE(0 To p - 1)
             ''SERVE PER RIEMPIERE IL COMBOBOX CON I CLIENTI DQELLA DITTA
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"      ''PRENDO LE COLONNE DEL CLIENTE
             Dim cmd = New MySqlCommand(strSQL, objConnection)

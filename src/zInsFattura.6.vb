@@ -252,12 +252,12 @@ Err_:
 
         objReader2.Close()
 
-        ' With no company header rows, the form always closes. Yes opens DatiFatt first, No just
+        ' With no company header rows, the form always closes. Yes opens zDatiFatt first, No just
         ' closes.
         If num = 0 Then
             If MsgBox("ATTENZIONE!!!" & vbCr & "Prima di poter Emettere Fatture è necessario" & vbCr & "inserire i Dati Socetari per l'intestazione" & vbCr & vbCr & "Si vuole Inserire i Dati Socetari ora?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                DatiFatt.MdiParent = Principale
-                DatiFatt.Show()
+                zDatiFatt.MdiParent = Principale
+                zDatiFatt.Show()
                 Me.Close()
             Else
                 Me.Close()

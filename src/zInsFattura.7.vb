@@ -537,7 +537,7 @@ L0:
             MsgBox("Fattura emessa")
             richiedistampa()
             If Principale.TextBoxFOL.Text <> 0 Then
-                If Not ModFattura.Visible And Not DelFattura.Visible Then
+                If Not zModFattura.Visible And Not zDelFattura.Visible Then
                     SbloccaFattureOnline()
                 End If
                 Me.Close()

@@ -2,354 +2,1141 @@
 Partial Class zInsFatturaR
     Inherits System.Windows.Forms.Form
 
+    'Form esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     'Richiesto da Progettazione Windows Form
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents Button7 As System.Windows.Forms.Button
-    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
-    Friend WithEvents ComboBox3 As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
-    Friend WithEvents Button3 As System.Windows.Forms.Button
-    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
-    Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox11 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox12 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox14 As System.Windows.Forms.TextBox
-    Friend WithEvents Button5 As System.Windows.Forms.Button
-    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
-    Friend WithEvents Button8 As System.Windows.Forms.Button
-    Friend WithEvents ComboBox4 As System.Windows.Forms.ComboBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox
-    Friend WithEvents Button6 As System.Windows.Forms.Button
-    Friend WithEvents TextBox15 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox16 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Button4 As System.Windows.Forms.Button
-    Friend WithEvents Button9 As System.Windows.Forms.Button
-    Friend WithEvents Button10 As System.Windows.Forms.Button
-    Friend WithEvents ComboBox6 As System.Windows.Forms.ComboBox
-    Friend WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
-    Friend WithEvents ComboBox7 As System.Windows.Forms.ComboBox
-    Friend WithEvents TextBox20 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox19 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox21 As System.Windows.Forms.TextBox
-    Friend WithEvents Label24 As System.Windows.Forms.Label
-    Friend WithEvents TextBox24 As System.Windows.Forms.TextBox
-    Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
-    Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
-
+    'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Button7 = New System.Windows.Forms.Button()
-        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
-        Me.ComboBox3 = New System.Windows.Forms.ComboBox()
-        Me.ComboBox2 = New System.Windows.Forms.ComboBox()
+        Me.Label24 = New System.Windows.Forms.Label()
+        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        Me.Label31 = New System.Windows.Forms.Label()
+        Me.ComboBox7 = New System.Windows.Forms.ComboBox()
+        Me.Label32 = New System.Windows.Forms.Label()
+        Me.TextBox24 = New System.Windows.Forms.TextBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.TextBox2 = New System.Windows.Forms.TextBox()
+        Me.DateTimePicker1 = New System.Windows.Forms.DateTimePicker()
+        Me.CheckBox3 = New System.Windows.Forms.CheckBox()
+        Me.DateTimePicker2 = New System.Windows.Forms.DateTimePicker()
+        Me.Label2 = New System.Windows.Forms.Label()
         Me.ComboBox1 = New System.Windows.Forms.ComboBox()
         Me.Button3 = New System.Windows.Forms.Button()
         Me.CheckBox1 = New System.Windows.Forms.CheckBox()
-        Me.TextBox10 = New System.Windows.Forms.TextBox()
-        Me.TextBox11 = New System.Windows.Forms.TextBox()
-        Me.TextBox12 = New System.Windows.Forms.TextBox()
-        Me.TextBox14 = New System.Windows.Forms.TextBox()
-        Me.Button5 = New System.Windows.Forms.Button()
-        Me.DataGridView1 = New System.Windows.Forms.DataGridView()
-        Me.Button8 = New System.Windows.Forms.Button()
-        Me.ComboBox4 = New System.Windows.Forms.ComboBox()
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.ComboBox5 = New System.Windows.Forms.ComboBox()
-        Me.Button6 = New System.Windows.Forms.Button()
-        Me.TextBox15 = New System.Windows.Forms.TextBox()
-        Me.TextBox16 = New System.Windows.Forms.TextBox()
-        Me.TextBox17 = New System.Windows.Forms.TextBox()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button4 = New System.Windows.Forms.Button()
-        Me.Button9 = New System.Windows.Forms.Button()
-        Me.Button10 = New System.Windows.Forms.Button()
-        Me.ComboBox6 = New System.Windows.Forms.ComboBox()
-        Me.PrintDocument2 = New System.Drawing.Printing.PrintDocument()
-        Me.ComboBox7 = New System.Windows.Forms.ComboBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.TextBox6 = New System.Windows.Forms.TextBox()
+        Me.Label4 = New System.Windows.Forms.Label()
         Me.TextBox20 = New System.Windows.Forms.TextBox()
+        Me.Label5 = New System.Windows.Forms.Label()
         Me.TextBox19 = New System.Windows.Forms.TextBox()
+        Me.Label6 = New System.Windows.Forms.Label()
         Me.TextBox21 = New System.Windows.Forms.TextBox()
-        Me.Label24 = New System.Windows.Forms.Label()
-        Me.TextBox24 = New System.Windows.Forms.TextBox()
-        Me.DateTimePicker1 = New System.Windows.Forms.DateTimePicker()
-        Me.CheckBox3 = New System.Windows.Forms.CheckBox()
+        Me.Label7 = New System.Windows.Forms.Label()
+        Me.TextBox4 = New System.Windows.Forms.TextBox()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.TextBox5 = New System.Windows.Forms.TextBox()
+        Me.Label9 = New System.Windows.Forms.Label()
+        Me.TextBox7 = New System.Windows.Forms.TextBox()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.TextBox3 = New System.Windows.Forms.TextBox()
+        Me.Label16 = New System.Windows.Forms.Label()
+        Me.TextBox22 = New System.Windows.Forms.TextBox()
+        Me.Label19 = New System.Windows.Forms.Label()
+        Me.TextBox18 = New System.Windows.Forms.TextBox()
+        Me.Label20 = New System.Windows.Forms.Label()
+        Me.TextBox8 = New System.Windows.Forms.TextBox()
+        Me.Label21 = New System.Windows.Forms.Label()
+        Me.TextBox9 = New System.Windows.Forms.TextBox()
+        Me.PictureBox3 = New System.Windows.Forms.PictureBox()
+        Me.Label28 = New System.Windows.Forms.Label()
+        Me.RadioButton1 = New System.Windows.Forms.RadioButton()
+        Me.RadioButton2 = New System.Windows.Forms.RadioButton()
+        Me.Column1 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column2 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column15 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column3 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column4 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column5 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column6 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column7 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column8 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Column16 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridView1 = New System.Windows.Forms.DataGridView()
+        Me.Label22 = New System.Windows.Forms.Label()
+        Me.Label13 = New System.Windows.Forms.Label()
+        Me.Label11 = New System.Windows.Forms.Label()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.Label15 = New System.Windows.Forms.Label()
+        Me.Label23 = New System.Windows.Forms.Label()
+        Me.ComboBox5 = New System.Windows.Forms.ComboBox()
+        Me.TextBox11 = New System.Windows.Forms.TextBox()
+        Me.ComboBox2 = New System.Windows.Forms.ComboBox()
+        Me.TextBox10 = New System.Windows.Forms.TextBox()
+        Me.TextBox12 = New System.Windows.Forms.TextBox()
+        Me.Button4 = New System.Windows.Forms.Button()
+        Me.ComboBox3 = New System.Windows.Forms.ComboBox()
+        Me.TextBox14 = New System.Windows.Forms.TextBox()
+        Me.Button9 = New System.Windows.Forms.Button()
+        Me.Button5 = New System.Windows.Forms.Button()
+        Me.Button10 = New System.Windows.Forms.Button()
+        Me.Button8 = New System.Windows.Forms.Button()
+        Me.Label17 = New System.Windows.Forms.Label()
+        Me.ComboBox6 = New System.Windows.Forms.ComboBox()
+        Me.Label18 = New System.Windows.Forms.Label()
+        Me.TextBox13 = New System.Windows.Forms.TextBox()
+        Me.Label26 = New System.Windows.Forms.Label()
+        Me.Label27 = New System.Windows.Forms.Label()
+        Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn3 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn4 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridView2 = New System.Windows.Forms.DataGridView()
+        Me.DataGridViewTextBoxColumn5 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridViewTextBoxColumn6 = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridView3 = New System.Windows.Forms.DataGridView()
+        Me.Label25 = New System.Windows.Forms.Label()
+        Me.ComboBox4 = New System.Windows.Forms.ComboBox()
+        Me.Label29 = New System.Windows.Forms.Label()
+        Me.TextBox15 = New System.Windows.Forms.TextBox()
+        Me.Label30 = New System.Windows.Forms.Label()
+        Me.TextBox16 = New System.Windows.Forms.TextBox()
+        Me.Label33 = New System.Windows.Forms.Label()
+        Me.TextBox17 = New System.Windows.Forms.TextBox()
+        Me.Label34 = New System.Windows.Forms.Label()
+        Me.TextBox23 = New System.Windows.Forms.TextBox()
+        Me.Button2 = New System.Windows.Forms.Button()
+        Me.Button6 = New System.Windows.Forms.Button()
+        Me.Button7 = New System.Windows.Forms.Button()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.PictureBox2 = New System.Windows.Forms.PictureBox()
+        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
+        Me.PrintDocument2 = New System.Drawing.Printing.PrintDocument()
+        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DataGridView2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.DataGridView3, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
-        '
-        'Button7
-        '
-        Me.Button7.Location = New System.Drawing.Point(12, 12)
-        Me.Button7.Name = "Button7"
-        Me.Button7.Size = New System.Drawing.Size(110, 28)
-        Me.Button7.Text = "Button7"
-        '
-        'ComboBox3
-        '
-        Me.ComboBox3.Location = New System.Drawing.Point(130, 12)
-        Me.ComboBox3.Name = "ComboBox3"
-        Me.ComboBox3.Size = New System.Drawing.Size(150, 22)
-        '
-        'ComboBox2
-        '
-        Me.ComboBox2.Location = New System.Drawing.Point(288, 12)
-        Me.ComboBox2.Name = "ComboBox2"
-        Me.ComboBox2.Size = New System.Drawing.Size(150, 22)
-        '
-        'ComboBox1
-        '
-        Me.ComboBox1.Location = New System.Drawing.Point(446, 12)
-        Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.Size = New System.Drawing.Size(150, 22)
-        '
-        'Button3
-        '
-        Me.Button3.Location = New System.Drawing.Point(604, 12)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(110, 28)
-        Me.Button3.Text = "Button3"
-        '
-        'CheckBox1
-        '
-        Me.CheckBox1.AutoSize = True
-        Me.CheckBox1.Location = New System.Drawing.Point(722, 12)
-        Me.CheckBox1.Name = "CheckBox1"
-        Me.CheckBox1.Size = New System.Drawing.Size(120, 20)
-        Me.CheckBox1.Text = "CheckBox1"
-        '
-        'TextBox10
-        '
-        Me.TextBox10.Location = New System.Drawing.Point(850, 12)
-        Me.TextBox10.Name = "TextBox10"
-        Me.TextBox10.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox11
-        '
-        Me.TextBox11.Location = New System.Drawing.Point(12, 48)
-        Me.TextBox11.Name = "TextBox11"
-        Me.TextBox11.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox12
-        '
-        Me.TextBox12.Location = New System.Drawing.Point(170, 48)
-        Me.TextBox12.Name = "TextBox12"
-        Me.TextBox12.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox14
-        '
-        Me.TextBox14.Location = New System.Drawing.Point(328, 48)
-        Me.TextBox14.Name = "TextBox14"
-        Me.TextBox14.Size = New System.Drawing.Size(150, 22)
-        '
-        'Button5
-        '
-        Me.Button5.Location = New System.Drawing.Point(486, 48)
-        Me.Button5.Name = "Button5"
-        Me.Button5.Size = New System.Drawing.Size(110, 28)
-        Me.Button5.Text = "Button5"
-        '
-        'DataGridView1
-        '
-        Me.DataGridView1.AllowUserToAddRows = False
-        Me.DataGridView1.Columns.Add("Column0", "")
-        Me.DataGridView1.Columns.Add("Column1", "")
-        Me.DataGridView1.Columns.Add("Column2", "")
-        Me.DataGridView1.Columns.Add("Column3", "")
-        Me.DataGridView1.Columns.Add("Column4", "")
-        Me.DataGridView1.Columns.Add("Column5", "")
-        Me.DataGridView1.Columns.Add("Column6", "")
-        Me.DataGridView1.Columns.Add("Column7", "")
-        Me.DataGridView1.Columns.Add("Column8", "")
-        Me.DataGridView1.Columns.Add("Column9", "")
-        Me.DataGridView1.Location = New System.Drawing.Point(12, 84)
-        Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.Size = New System.Drawing.Size(960, 180)
-        '
-        'Button8
-        '
-        Me.Button8.Location = New System.Drawing.Point(12, 272)
-        Me.Button8.Name = "Button8"
-        Me.Button8.Size = New System.Drawing.Size(110, 28)
-        Me.Button8.Text = "Button8"
-        '
-        'ComboBox4
-        '
-        Me.ComboBox4.Location = New System.Drawing.Point(130, 272)
-        Me.ComboBox4.Name = "ComboBox4"
-        Me.ComboBox4.Size = New System.Drawing.Size(150, 22)
-        '
-        'Button1
-        '
-        Me.Button1.Location = New System.Drawing.Point(288, 272)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(110, 28)
-        Me.Button1.Text = "Button1"
-        '
-        'ComboBox5
-        '
-        Me.ComboBox5.Location = New System.Drawing.Point(406, 272)
-        Me.ComboBox5.Name = "ComboBox5"
-        Me.ComboBox5.Size = New System.Drawing.Size(150, 22)
-        '
-        'Button6
-        '
-        Me.Button6.Location = New System.Drawing.Point(564, 272)
-        Me.Button6.Name = "Button6"
-        Me.Button6.Size = New System.Drawing.Size(110, 28)
-        Me.Button6.Text = "Button6"
-        '
-        'TextBox15
-        '
-        Me.TextBox15.Location = New System.Drawing.Point(682, 272)
-        Me.TextBox15.Name = "TextBox15"
-        Me.TextBox15.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox16
-        '
-        Me.TextBox16.Location = New System.Drawing.Point(840, 272)
-        Me.TextBox16.Name = "TextBox16"
-        Me.TextBox16.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox17
-        '
-        Me.TextBox17.Location = New System.Drawing.Point(12, 308)
-        Me.TextBox17.Name = "TextBox17"
-        Me.TextBox17.Size = New System.Drawing.Size(150, 22)
-        '
-        'Button2
-        '
-        Me.Button2.Location = New System.Drawing.Point(170, 308)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(110, 28)
-        Me.Button2.Text = "Button2"
-        '
-        'Button4
-        '
-        Me.Button4.Location = New System.Drawing.Point(288, 308)
-        Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(110, 28)
-        Me.Button4.Text = "Button4"
-        '
-        'Button9
-        '
-        Me.Button9.Location = New System.Drawing.Point(406, 308)
-        Me.Button9.Name = "Button9"
-        Me.Button9.Size = New System.Drawing.Size(110, 28)
-        Me.Button9.Text = "Button9"
-        '
-        'Button10
-        '
-        Me.Button10.Location = New System.Drawing.Point(524, 308)
-        Me.Button10.Name = "Button10"
-        Me.Button10.Size = New System.Drawing.Size(110, 28)
-        Me.Button10.Text = "Button10"
-        '
-        'ComboBox6
-        '
-        Me.ComboBox6.Location = New System.Drawing.Point(642, 308)
-        Me.ComboBox6.Name = "ComboBox6"
-        Me.ComboBox6.Size = New System.Drawing.Size(150, 22)
-        '
-        'ComboBox7
-        '
-        Me.ComboBox7.Location = New System.Drawing.Point(800, 308)
-        Me.ComboBox7.Name = "ComboBox7"
-        Me.ComboBox7.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox20
-        '
-        Me.TextBox20.Location = New System.Drawing.Point(12, 344)
-        Me.TextBox20.Name = "TextBox20"
-        Me.TextBox20.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox19
-        '
-        Me.TextBox19.Location = New System.Drawing.Point(170, 344)
-        Me.TextBox19.Name = "TextBox19"
-        Me.TextBox19.Size = New System.Drawing.Size(150, 22)
-        '
-        'TextBox21
-        '
-        Me.TextBox21.Location = New System.Drawing.Point(328, 344)
-        Me.TextBox21.Name = "TextBox21"
-        Me.TextBox21.Size = New System.Drawing.Size(150, 22)
         '
         'Label24
         '
         Me.Label24.AutoSize = True
-        Me.Label24.Location = New System.Drawing.Point(486, 344)
+        Me.Label24.Location = New System.Drawing.Point(12, 15)
         Me.Label24.Name = "Label24"
-        Me.Label24.Size = New System.Drawing.Size(120, 20)
-        Me.Label24.Text = "Label24"
+        Me.Label24.TabIndex = 0
+        Me.Label24.Text = "N° Reg."
+        '
+        'TextBox1
+        '
+        Me.TextBox1.Location = New System.Drawing.Point(70, 12)
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.ReadOnly = True
+        Me.TextBox1.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox1.TabIndex = 1
+        '
+        'Label31
+        '
+        Me.Label31.AutoSize = True
+        Me.Label31.Location = New System.Drawing.Point(145, 15)
+        Me.Label31.Name = "Label31"
+        Me.Label31.TabIndex = 2
+        Me.Label31.Text = "Numerazione"
+        '
+        'ComboBox7
+        '
+        Me.ComboBox7.Location = New System.Drawing.Point(225, 12)
+        Me.ComboBox7.Name = "ComboBox7"
+        Me.ComboBox7.Size = New System.Drawing.Size(45, 21)
+        Me.ComboBox7.TabIndex = 3
+        '
+        'Label32
+        '
+        Me.Label32.AutoSize = True
+        Me.Label32.Location = New System.Drawing.Point(285, 15)
+        Me.Label32.Name = "Label32"
+        Me.Label32.TabIndex = 4
+        Me.Label32.Text = "N° Fattura"
         '
         'TextBox24
         '
-        Me.TextBox24.Location = New System.Drawing.Point(614, 344)
+        Me.TextBox24.Location = New System.Drawing.Point(350, 12)
         Me.TextBox24.Name = "TextBox24"
-        Me.TextBox24.Size = New System.Drawing.Size(150, 22)
+        Me.TextBox24.Size = New System.Drawing.Size(90, 20)
+        Me.TextBox24.TabIndex = 5
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(455, 15)
+        Me.Label1.Name = "Label1"
+        Me.Label1.TabIndex = 6
+        Me.Label1.Text = "Data"
+        '
+        'TextBox2
+        '
+        Me.TextBox2.Location = New System.Drawing.Point(490, 12)
+        Me.TextBox2.Name = "TextBox2"
+        Me.TextBox2.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox2.TabIndex = 7
         '
         'DateTimePicker1
         '
-        Me.DateTimePicker1.Location = New System.Drawing.Point(772, 344)
+        Me.DateTimePicker1.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.DateTimePicker1.Location = New System.Drawing.Point(575, 12)
         Me.DateTimePicker1.Name = "DateTimePicker1"
-        Me.DateTimePicker1.Size = New System.Drawing.Size(150, 22)
+        Me.DateTimePicker1.Size = New System.Drawing.Size(100, 20)
+        Me.DateTimePicker1.TabIndex = 8
         '
         'CheckBox3
         '
         Me.CheckBox3.AutoSize = True
-        Me.CheckBox3.Location = New System.Drawing.Point(12, 374)
+        Me.CheckBox3.Location = New System.Drawing.Point(700, 14)
         Me.CheckBox3.Name = "CheckBox3"
-        Me.CheckBox3.Size = New System.Drawing.Size(120, 20)
-        Me.CheckBox3.Text = "CheckBox3"
+        Me.CheckBox3.TabIndex = 9
+        Me.CheckBox3.Text = "Pagata il"
+        Me.CheckBox3.UseVisualStyleBackColor = True
+        '
+        'DateTimePicker2
+        '
+        Me.DateTimePicker2.Enabled = False
+        Me.DateTimePicker2.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.DateTimePicker2.Location = New System.Drawing.Point(775, 12)
+        Me.DateTimePicker2.Name = "DateTimePicker2"
+        Me.DateTimePicker2.Size = New System.Drawing.Size(100, 20)
+        Me.DateTimePicker2.TabIndex = 10
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(12, 49)
+        Me.Label2.Name = "Label2"
+        Me.Label2.TabIndex = 11
+        Me.Label2.Text = "Fornitore"
+        '
+        'ComboBox1
+        '
+        Me.ComboBox1.Location = New System.Drawing.Point(110, 46)
+        Me.ComboBox1.Name = "ComboBox1"
+        Me.ComboBox1.Size = New System.Drawing.Size(330, 21)
+        Me.ComboBox1.TabIndex = 12
+        '
+        'Button3
+        '
+        Me.Button3.Enabled = False
+        Me.Button3.Location = New System.Drawing.Point(450, 46)
+        Me.Button3.Name = "Button3"
+        Me.Button3.Size = New System.Drawing.Size(125, 26)
+        Me.Button3.TabIndex = 13
+        Me.Button3.Text = "Modifica Anagrafica"
+        Me.Button3.UseVisualStyleBackColor = True
+        '
+        'CheckBox1
+        '
+        Me.CheckBox1.AutoSize = True
+        Me.CheckBox1.Location = New System.Drawing.Point(590, 48)
+        Me.CheckBox1.Name = "CheckBox1"
+        Me.CheckBox1.TabIndex = 14
+        Me.CheckBox1.Text = "Ricarica dati fornitore"
+        Me.CheckBox1.UseVisualStyleBackColor = True
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(760, 49)
+        Me.Label3.Name = "Label3"
+        Me.Label3.TabIndex = 15
+        Me.Label3.Text = "Cod. Fornitore"
+        '
+        'TextBox6
+        '
+        Me.TextBox6.Location = New System.Drawing.Point(845, 46)
+        Me.TextBox6.Name = "TextBox6"
+        Me.TextBox6.ReadOnly = True
+        Me.TextBox6.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox6.TabIndex = 16
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(12, 75)
+        Me.Label4.Name = "Label4"
+        Me.Label4.TabIndex = 17
+        Me.Label4.Text = "Ragione Sociale"
+        '
+        'TextBox20
+        '
+        Me.TextBox20.Location = New System.Drawing.Point(110, 72)
+        Me.TextBox20.Name = "TextBox20"
+        Me.TextBox20.Size = New System.Drawing.Size(290, 20)
+        Me.TextBox20.TabIndex = 18
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(415, 75)
+        Me.Label5.Name = "Label5"
+        Me.Label5.TabIndex = 19
+        Me.Label5.Text = "Cognome"
+        '
+        'TextBox19
+        '
+        Me.TextBox19.Location = New System.Drawing.Point(475, 72)
+        Me.TextBox19.Name = "TextBox19"
+        Me.TextBox19.Size = New System.Drawing.Size(170, 20)
+        Me.TextBox19.TabIndex = 20
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Location = New System.Drawing.Point(660, 75)
+        Me.Label6.Name = "Label6"
+        Me.Label6.TabIndex = 21
+        Me.Label6.Text = "Nome"
+        '
+        'TextBox21
+        '
+        Me.TextBox21.Location = New System.Drawing.Point(700, 72)
+        Me.TextBox21.Name = "TextBox21"
+        Me.TextBox21.Size = New System.Drawing.Size(170, 20)
+        Me.TextBox21.TabIndex = 22
+        '
+        'Label7
+        '
+        Me.Label7.AutoSize = True
+        Me.Label7.Location = New System.Drawing.Point(12, 101)
+        Me.Label7.Name = "Label7"
+        Me.Label7.TabIndex = 23
+        Me.Label7.Text = "Via"
+        '
+        'TextBox4
+        '
+        Me.TextBox4.Location = New System.Drawing.Point(110, 98)
+        Me.TextBox4.Name = "TextBox4"
+        Me.TextBox4.Size = New System.Drawing.Size(290, 20)
+        Me.TextBox4.TabIndex = 24
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Location = New System.Drawing.Point(415, 101)
+        Me.Label8.Name = "Label8"
+        Me.Label8.TabIndex = 25
+        Me.Label8.Text = "N°"
+        '
+        'TextBox5
+        '
+        Me.TextBox5.Location = New System.Drawing.Point(440, 98)
+        Me.TextBox5.Name = "TextBox5"
+        Me.TextBox5.Size = New System.Drawing.Size(50, 20)
+        Me.TextBox5.TabIndex = 26
+        '
+        'Label9
+        '
+        Me.Label9.AutoSize = True
+        Me.Label9.Location = New System.Drawing.Point(505, 101)
+        Me.Label9.Name = "Label9"
+        Me.Label9.TabIndex = 27
+        Me.Label9.Text = "CAP"
+        '
+        'TextBox7
+        '
+        Me.TextBox7.Location = New System.Drawing.Point(540, 98)
+        Me.TextBox7.Name = "TextBox7"
+        Me.TextBox7.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox7.TabIndex = 28
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Location = New System.Drawing.Point(615, 101)
+        Me.Label10.Name = "Label10"
+        Me.Label10.TabIndex = 29
+        Me.Label10.Text = "Città"
+        '
+        'TextBox3
+        '
+        Me.TextBox3.Location = New System.Drawing.Point(655, 98)
+        Me.TextBox3.Name = "TextBox3"
+        Me.TextBox3.Size = New System.Drawing.Size(150, 20)
+        Me.TextBox3.TabIndex = 30
+        '
+        'Label16
+        '
+        Me.Label16.AutoSize = True
+        Me.Label16.Location = New System.Drawing.Point(815, 101)
+        Me.Label16.Name = "Label16"
+        Me.Label16.TabIndex = 31
+        Me.Label16.Text = "Prov."
+        '
+        'TextBox22
+        '
+        Me.TextBox22.Location = New System.Drawing.Point(855, 98)
+        Me.TextBox22.Name = "TextBox22"
+        Me.TextBox22.Size = New System.Drawing.Size(40, 20)
+        Me.TextBox22.TabIndex = 32
+        '
+        'Label19
+        '
+        Me.Label19.AutoSize = True
+        Me.Label19.Location = New System.Drawing.Point(12, 127)
+        Me.Label19.Name = "Label19"
+        Me.Label19.TabIndex = 33
+        Me.Label19.Text = "Stato"
+        '
+        'TextBox18
+        '
+        Me.TextBox18.Location = New System.Drawing.Point(110, 124)
+        Me.TextBox18.Name = "TextBox18"
+        Me.TextBox18.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox18.TabIndex = 34
+        '
+        'Label20
+        '
+        Me.Label20.AutoSize = True
+        Me.Label20.Location = New System.Drawing.Point(245, 127)
+        Me.Label20.Name = "Label20"
+        Me.Label20.TabIndex = 35
+        Me.Label20.Text = "P.IVA"
+        '
+        'TextBox8
+        '
+        Me.TextBox8.Location = New System.Drawing.Point(285, 124)
+        Me.TextBox8.Name = "TextBox8"
+        Me.TextBox8.Size = New System.Drawing.Size(115, 20)
+        Me.TextBox8.TabIndex = 36
+        '
+        'Label21
+        '
+        Me.Label21.AutoSize = True
+        Me.Label21.Location = New System.Drawing.Point(415, 127)
+        Me.Label21.Name = "Label21"
+        Me.Label21.TabIndex = 37
+        Me.Label21.Text = "C.F."
+        '
+        'TextBox9
+        '
+        Me.TextBox9.Location = New System.Drawing.Point(445, 124)
+        Me.TextBox9.Name = "TextBox9"
+        Me.TextBox9.Size = New System.Drawing.Size(145, 20)
+        Me.TextBox9.TabIndex = 38
+        '
+        'PictureBox3
+        '
+        Me.PictureBox3.Location = New System.Drawing.Point(765, 123)
+        Me.PictureBox3.Name = "PictureBox3"
+        Me.PictureBox3.Size = New System.Drawing.Size(20, 20)
+        Me.PictureBox3.TabIndex = 39
+        Me.PictureBox3.Visible = False
+        '
+        'Label28
+        '
+        Me.Label28.AutoSize = True
+        Me.Label28.Location = New System.Drawing.Point(787, 127)
+        Me.Label28.Name = "Label28"
+        Me.Label28.TabIndex = 40
+        Me.Label28.Text = "Intestazione:"
+        Me.Label28.Visible = False
+        '
+        'RadioButton1
+        '
+        Me.RadioButton1.AutoSize = True
+        Me.RadioButton1.Location = New System.Drawing.Point(865, 126)
+        Me.RadioButton1.Name = "RadioButton1"
+        Me.RadioButton1.TabIndex = 41
+        Me.RadioButton1.Text = "Ragione Sociale"
+        Me.RadioButton1.UseVisualStyleBackColor = True
+        Me.RadioButton1.Visible = False
+        '
+        'RadioButton2
+        '
+        Me.RadioButton2.AutoSize = True
+        Me.RadioButton2.Location = New System.Drawing.Point(865, 144)
+        Me.RadioButton2.Name = "RadioButton2"
+        Me.RadioButton2.TabIndex = 42
+        Me.RadioButton2.Text = "Cognome e Nome"
+        Me.RadioButton2.UseVisualStyleBackColor = True
+        Me.RadioButton2.Visible = False
+        '
+        'Column1
+        '
+        Me.Column1.HeaderText = "U.M."
+        Me.Column1.Name = "Column1"
+        Me.Column1.Width = 50
+        '
+        'Column2
+        '
+        Me.Column2.HeaderText = "Quantità"
+        Me.Column2.Name = "Column2"
+        Me.Column2.Width = 65
+        '
+        'Column15
+        '
+        Me.Column15.HeaderText = "Codice"
+        Me.Column15.Name = "Column15"
+        Me.Column15.Width = 100
+        '
+        'Column3
+        '
+        Me.Column3.HeaderText = "Descrizione"
+        Me.Column3.Name = "Column3"
+        Me.Column3.Width = 300
+        '
+        'Column4
+        '
+        Me.Column4.HeaderText = "Prezzo Unitario"
+        Me.Column4.Name = "Column4"
+        Me.Column4.Width = 85
+        '
+        'Column5
+        '
+        Me.Column5.HeaderText = "Importo"
+        Me.Column5.Name = "Column5"
+        Me.Column5.Width = 80
+        '
+        'Column6
+        '
+        Me.Column6.HeaderText = "IVA %"
+        Me.Column6.Name = "Column6"
+        Me.Column6.Width = 50
+        '
+        'Column7
+        '
+        Me.Column7.HeaderText = "Sconto"
+        Me.Column7.Name = "Column7"
+        Me.Column7.Width = 70
+        '
+        'Column8
+        '
+        Me.Column8.HeaderText = "Totale"
+        Me.Column8.Name = "Column8"
+        Me.Column8.Width = 85
+        '
+        'Column16
+        '
+        Me.Column16.HeaderText = "Prezzo (3 dec.)"
+        Me.Column16.Name = "Column16"
+        Me.Column16.Width = 85
+        '
+        'DataGridView1
+        '
+        Me.DataGridView1.AllowUserToAddRows = False
+        Me.DataGridView1.AllowUserToDeleteRows = False
+        Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridView1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column2, Me.Column15, Me.Column3, Me.Column4, Me.Column5, Me.Column6, Me.Column7, Me.Column8, Me.Column16})
+        Me.DataGridView1.Location = New System.Drawing.Point(12, 169)
+        Me.DataGridView1.MultiSelect = False
+        Me.DataGridView1.Name = "DataGridView1"
+        Me.DataGridView1.ReadOnly = True
+        Me.DataGridView1.RowHeadersVisible = False
+        Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DataGridView1.Size = New System.Drawing.Size(976, 175)
+        Me.DataGridView1.TabIndex = 43
+        '
+        'Label22
+        '
+        Me.Label22.AutoSize = True
+        Me.Label22.Location = New System.Drawing.Point(12, 352)
+        Me.Label22.Name = "Label22"
+        Me.Label22.TabIndex = 44
+        Me.Label22.Text = "Codice"
+        '
+        'Label13
+        '
+        Me.Label13.AutoSize = True
+        Me.Label13.Location = New System.Drawing.Point(140, 352)
+        Me.Label13.Name = "Label13"
+        Me.Label13.TabIndex = 45
+        Me.Label13.Text = "Descrizione"
+        '
+        'Label11
+        '
+        Me.Label11.AutoSize = True
+        Me.Label11.Location = New System.Drawing.Point(450, 352)
+        Me.Label11.Name = "Label11"
+        Me.Label11.TabIndex = 46
+        Me.Label11.Text = "U.M."
+        '
+        'Label12
+        '
+        Me.Label12.AutoSize = True
+        Me.Label12.Location = New System.Drawing.Point(520, 352)
+        Me.Label12.Name = "Label12"
+        Me.Label12.TabIndex = 47
+        Me.Label12.Text = "Quantità"
+        '
+        'Label14
+        '
+        Me.Label14.AutoSize = True
+        Me.Label14.Location = New System.Drawing.Point(590, 352)
+        Me.Label14.Name = "Label14"
+        Me.Label14.TabIndex = 48
+        Me.Label14.Text = "Prezzo"
+        '
+        'Label15
+        '
+        Me.Label15.AutoSize = True
+        Me.Label15.Location = New System.Drawing.Point(780, 352)
+        Me.Label15.Name = "Label15"
+        Me.Label15.TabIndex = 49
+        Me.Label15.Text = "IVA %"
+        '
+        'Label23
+        '
+        Me.Label23.AutoSize = True
+        Me.Label23.Location = New System.Drawing.Point(850, 352)
+        Me.Label23.Name = "Label23"
+        Me.Label23.TabIndex = 50
+        Me.Label23.Text = "Sconto"
+        '
+        'ComboBox5
+        '
+        Me.ComboBox5.Location = New System.Drawing.Point(12, 370)
+        Me.ComboBox5.Name = "ComboBox5"
+        Me.ComboBox5.Size = New System.Drawing.Size(120, 21)
+        Me.ComboBox5.TabIndex = 51
+        '
+        'TextBox11
+        '
+        Me.TextBox11.Location = New System.Drawing.Point(140, 370)
+        Me.TextBox11.Name = "TextBox11"
+        Me.TextBox11.Size = New System.Drawing.Size(300, 20)
+        Me.TextBox11.TabIndex = 52
+        '
+        'ComboBox2
+        '
+        Me.ComboBox2.Location = New System.Drawing.Point(450, 370)
+        Me.ComboBox2.Name = "ComboBox2"
+        Me.ComboBox2.Size = New System.Drawing.Size(60, 21)
+        Me.ComboBox2.TabIndex = 53
+        '
+        'TextBox10
+        '
+        Me.TextBox10.Location = New System.Drawing.Point(520, 370)
+        Me.TextBox10.Name = "TextBox10"
+        Me.TextBox10.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox10.TabIndex = 54
+        '
+        'TextBox12
+        '
+        Me.TextBox12.Location = New System.Drawing.Point(590, 370)
+        Me.TextBox12.Name = "TextBox12"
+        Me.TextBox12.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox12.TabIndex = 55
+        '
+        'Button4
+        '
+        Me.Button4.Enabled = False
+        Me.Button4.Location = New System.Drawing.Point(675, 370)
+        Me.Button4.Name = "Button4"
+        Me.Button4.Size = New System.Drawing.Size(95, 26)
+        Me.Button4.TabIndex = 56
+        Me.Button4.Text = "Scorpora IVA"
+        Me.Button4.UseVisualStyleBackColor = True
+        '
+        'ComboBox3
+        '
+        Me.ComboBox3.Location = New System.Drawing.Point(780, 370)
+        Me.ComboBox3.Name = "ComboBox3"
+        Me.ComboBox3.Size = New System.Drawing.Size(60, 21)
+        Me.ComboBox3.TabIndex = 57
+        '
+        'TextBox14
+        '
+        Me.TextBox14.Location = New System.Drawing.Point(850, 370)
+        Me.TextBox14.Name = "TextBox14"
+        Me.TextBox14.Size = New System.Drawing.Size(60, 20)
+        Me.TextBox14.TabIndex = 58
+        '
+        'Button9
+        '
+        Me.Button9.Enabled = False
+        Me.Button9.Location = New System.Drawing.Point(915, 370)
+        Me.Button9.Name = "Button9"
+        Me.Button9.Size = New System.Drawing.Size(73, 26)
+        Me.Button9.TabIndex = 59
+        Me.Button9.Text = "Sconto %"
+        Me.Button9.UseVisualStyleBackColor = True
+        '
+        'Button5
+        '
+        Me.Button5.Enabled = False
+        Me.Button5.Location = New System.Drawing.Point(12, 399)
+        Me.Button5.Name = "Button5"
+        Me.Button5.Size = New System.Drawing.Size(110, 26)
+        Me.Button5.TabIndex = 60
+        Me.Button5.Text = "Inserisci Riga"
+        Me.Button5.UseVisualStyleBackColor = True
+        '
+        'Button10
+        '
+        Me.Button10.Location = New System.Drawing.Point(130, 399)
+        Me.Button10.Name = "Button10"
+        Me.Button10.Size = New System.Drawing.Size(110, 26)
+        Me.Button10.TabIndex = 61
+        Me.Button10.Text = "Modifica Riga"
+        Me.Button10.UseVisualStyleBackColor = True
+        Me.Button10.Visible = False
+        '
+        'Button8
+        '
+        Me.Button8.Location = New System.Drawing.Point(248, 399)
+        Me.Button8.Name = "Button8"
+        Me.Button8.Size = New System.Drawing.Size(110, 26)
+        Me.Button8.TabIndex = 62
+        Me.Button8.Text = "Cancella Tutto"
+        Me.Button8.UseVisualStyleBackColor = True
+        '
+        'Label17
+        '
+        Me.Label17.AutoSize = True
+        Me.Label17.Location = New System.Drawing.Point(380, 404)
+        Me.Label17.Name = "Label17"
+        Me.Label17.TabIndex = 63
+        Me.Label17.Text = "Esente per"
+        Me.Label17.Visible = False
+        '
+        'ComboBox6
+        '
+        Me.ComboBox6.Location = New System.Drawing.Point(450, 401)
+        Me.ComboBox6.Name = "ComboBox6"
+        Me.ComboBox6.Size = New System.Drawing.Size(150, 21)
+        Me.ComboBox6.TabIndex = 64
+        Me.ComboBox6.Visible = False
+        '
+        'Label18
+        '
+        Me.Label18.AutoSize = True
+        Me.Label18.Location = New System.Drawing.Point(610, 404)
+        Me.Label18.Name = "Label18"
+        Me.Label18.TabIndex = 65
+        Me.Label18.Text = "Note"
+        Me.Label18.Visible = False
+        '
+        'TextBox13
+        '
+        Me.TextBox13.Location = New System.Drawing.Point(650, 401)
+        Me.TextBox13.Name = "TextBox13"
+        Me.TextBox13.Size = New System.Drawing.Size(338, 20)
+        Me.TextBox13.TabIndex = 66
+        Me.TextBox13.Visible = False
+        '
+        'Label26
+        '
+        Me.Label26.AutoSize = True
+        Me.Label26.Location = New System.Drawing.Point(12, 435)
+        Me.Label26.Name = "Label26"
+        Me.Label26.TabIndex = 67
+        Me.Label26.Text = "Riepilogo IVA"
+        '
+        'Label27
+        '
+        Me.Label27.AutoSize = True
+        Me.Label27.Location = New System.Drawing.Point(445, 435)
+        Me.Label27.Name = "Label27"
+        Me.Label27.TabIndex = 68
+        Me.Label27.Text = "Totali"
+        '
+        'DataGridViewTextBoxColumn1
+        '
+        Me.DataGridViewTextBoxColumn1.HeaderText = "Imponibile"
+        Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
+        Me.DataGridViewTextBoxColumn1.Width = 110
+        '
+        'DataGridViewTextBoxColumn2
+        '
+        Me.DataGridViewTextBoxColumn2.HeaderText = "Aliquota"
+        Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
+        Me.DataGridViewTextBoxColumn2.Width = 90
+        '
+        'DataGridViewTextBoxColumn3
+        '
+        Me.DataGridViewTextBoxColumn3.HeaderText = "Sconto"
+        Me.DataGridViewTextBoxColumn3.Name = "DataGridViewTextBoxColumn3"
+        Me.DataGridViewTextBoxColumn3.Width = 100
+        '
+        'DataGridViewTextBoxColumn4
+        '
+        Me.DataGridViewTextBoxColumn4.HeaderText = "Totale"
+        Me.DataGridViewTextBoxColumn4.Name = "DataGridViewTextBoxColumn4"
+        Me.DataGridViewTextBoxColumn4.Width = 110
+        '
+        'DataGridView2
+        '
+        Me.DataGridView2.AllowUserToAddRows = False
+        Me.DataGridView2.AllowUserToDeleteRows = False
+        Me.DataGridView2.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridView2.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn1, Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4})
+        Me.DataGridView2.Location = New System.Drawing.Point(12, 453)
+        Me.DataGridView2.MultiSelect = False
+        Me.DataGridView2.Name = "DataGridView2"
+        Me.DataGridView2.ReadOnly = True
+        Me.DataGridView2.RowHeadersVisible = False
+        Me.DataGridView2.Size = New System.Drawing.Size(420, 118)
+        Me.DataGridView2.TabIndex = 69
+        '
+        'DataGridViewTextBoxColumn5
+        '
+        Me.DataGridViewTextBoxColumn5.HeaderText = "Totale Sconto"
+        Me.DataGridViewTextBoxColumn5.Name = "DataGridViewTextBoxColumn5"
+        Me.DataGridViewTextBoxColumn5.Width = 110
+        '
+        'DataGridViewTextBoxColumn6
+        '
+        Me.DataGridViewTextBoxColumn6.HeaderText = "Totale Fattura"
+        Me.DataGridViewTextBoxColumn6.Name = "DataGridViewTextBoxColumn6"
+        Me.DataGridViewTextBoxColumn6.Width = 115
+        '
+        'DataGridView3
+        '
+        Me.DataGridView3.AllowUserToAddRows = False
+        Me.DataGridView3.AllowUserToDeleteRows = False
+        Me.DataGridView3.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridView3.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn5, Me.DataGridViewTextBoxColumn6})
+        Me.DataGridView3.Location = New System.Drawing.Point(445, 453)
+        Me.DataGridView3.MultiSelect = False
+        Me.DataGridView3.Name = "DataGridView3"
+        Me.DataGridView3.ReadOnly = True
+        Me.DataGridView3.RowHeadersVisible = False
+        Me.DataGridView3.Size = New System.Drawing.Size(230, 50)
+        Me.DataGridView3.TabIndex = 70
+        '
+        'Label25
+        '
+        Me.Label25.AutoSize = True
+        Me.Label25.Location = New System.Drawing.Point(690, 456)
+        Me.Label25.Name = "Label25"
+        Me.Label25.TabIndex = 71
+        Me.Label25.Text = "Pagamento"
+        '
+        'ComboBox4
+        '
+        Me.ComboBox4.Location = New System.Drawing.Point(790, 453)
+        Me.ComboBox4.Name = "ComboBox4"
+        Me.ComboBox4.Size = New System.Drawing.Size(198, 21)
+        Me.ComboBox4.TabIndex = 72
+        '
+        'Label29
+        '
+        Me.Label29.AutoSize = True
+        Me.Label29.Location = New System.Drawing.Point(690, 484)
+        Me.Label29.Name = "Label29"
+        Me.Label29.TabIndex = 73
+        Me.Label29.Text = "Spese Trasporto"
+        '
+        'TextBox15
+        '
+        Me.TextBox15.Location = New System.Drawing.Point(790, 481)
+        Me.TextBox15.Name = "TextBox15"
+        Me.TextBox15.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox15.TabIndex = 74
+        '
+        'Label30
+        '
+        Me.Label30.AutoSize = True
+        Me.Label30.Location = New System.Drawing.Point(690, 510)
+        Me.Label30.Name = "Label30"
+        Me.Label30.TabIndex = 75
+        Me.Label30.Text = "Spese Incasso"
+        '
+        'TextBox16
+        '
+        Me.TextBox16.Location = New System.Drawing.Point(790, 507)
+        Me.TextBox16.Name = "TextBox16"
+        Me.TextBox16.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox16.TabIndex = 76
+        '
+        'Label33
+        '
+        Me.Label33.AutoSize = True
+        Me.Label33.Location = New System.Drawing.Point(690, 536)
+        Me.Label33.Name = "Label33"
+        Me.Label33.TabIndex = 77
+        Me.Label33.Text = "Spese Imballo"
+        '
+        'TextBox17
+        '
+        Me.TextBox17.Location = New System.Drawing.Point(790, 533)
+        Me.TextBox17.Name = "TextBox17"
+        Me.TextBox17.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox17.TabIndex = 78
+        '
+        'Label34
+        '
+        Me.Label34.AutoSize = True
+        Me.Label34.Location = New System.Drawing.Point(690, 562)
+        Me.Label34.Name = "Label34"
+        Me.Label34.TabIndex = 79
+        Me.Label34.Text = "N° sc."
+        '
+        'TextBox23
+        '
+        Me.TextBox23.Location = New System.Drawing.Point(790, 559)
+        Me.TextBox23.Name = "TextBox23"
+        Me.TextBox23.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox23.TabIndex = 80
+        '
+        'Button2
+        '
+        Me.Button2.Location = New System.Drawing.Point(12, 585)
+        Me.Button2.Name = "Button2"
+        Me.Button2.Size = New System.Drawing.Size(130, 30)
+        Me.Button2.TabIndex = 81
+        Me.Button2.Text = "Registra Fattura"
+        Me.Button2.UseVisualStyleBackColor = True
+        '
+        'Button6
+        '
+        Me.Button6.Location = New System.Drawing.Point(150, 585)
+        Me.Button6.Name = "Button6"
+        Me.Button6.Size = New System.Drawing.Size(130, 30)
+        Me.Button6.TabIndex = 82
+        Me.Button6.Text = "Registra Fattura"
+        Me.Button6.UseVisualStyleBackColor = True
+        Me.Button6.Visible = False
+        '
+        'Button7
+        '
+        Me.Button7.Location = New System.Drawing.Point(290, 585)
+        Me.Button7.Name = "Button7"
+        Me.Button7.Size = New System.Drawing.Size(130, 30)
+        Me.Button7.TabIndex = 83
+        Me.Button7.Text = "Anteprima di Stampa"
+        Me.Button7.UseVisualStyleBackColor = True
+        '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(430, 585)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(130, 30)
+        Me.Button1.TabIndex = 84
+        Me.Button1.Text = "Imposta Stampante"
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'PictureBox2
+        '
+        Me.PictureBox2.Location = New System.Drawing.Point(880, 585)
+        Me.PictureBox2.Name = "PictureBox2"
+        Me.PictureBox2.Size = New System.Drawing.Size(30, 30)
+        Me.PictureBox2.TabIndex = 85
         '
         'zInsFatturaR
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1024, 414)
-        Me.Controls.Add(Me.CheckBox3)
-        Me.Controls.Add(Me.DateTimePicker1)
-        Me.Controls.Add(Me.TextBox24)
-        Me.Controls.Add(Me.Label24)
-        Me.Controls.Add(Me.TextBox21)
-        Me.Controls.Add(Me.TextBox19)
-        Me.Controls.Add(Me.TextBox20)
-        Me.Controls.Add(Me.ComboBox7)
-        Me.Controls.Add(Me.ComboBox6)
-        Me.Controls.Add(Me.Button10)
-        Me.Controls.Add(Me.Button9)
-        Me.Controls.Add(Me.Button4)
-        Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.TextBox17)
-        Me.Controls.Add(Me.TextBox16)
-        Me.Controls.Add(Me.TextBox15)
-        Me.Controls.Add(Me.Button6)
-        Me.Controls.Add(Me.ComboBox5)
+        Me.ClientSize = New System.Drawing.Size(1000, 627)
+        Me.Controls.Add(Me.PictureBox2)
         Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.Button7)
+        Me.Controls.Add(Me.Button6)
+        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.TextBox23)
+        Me.Controls.Add(Me.Label34)
+        Me.Controls.Add(Me.TextBox17)
+        Me.Controls.Add(Me.Label33)
+        Me.Controls.Add(Me.TextBox16)
+        Me.Controls.Add(Me.Label30)
+        Me.Controls.Add(Me.TextBox15)
+        Me.Controls.Add(Me.Label29)
         Me.Controls.Add(Me.ComboBox4)
+        Me.Controls.Add(Me.Label25)
+        Me.Controls.Add(Me.DataGridView3)
+        Me.Controls.Add(Me.DataGridView2)
+        Me.Controls.Add(Me.Label27)
+        Me.Controls.Add(Me.Label26)
+        Me.Controls.Add(Me.TextBox13)
+        Me.Controls.Add(Me.Label18)
+        Me.Controls.Add(Me.ComboBox6)
+        Me.Controls.Add(Me.Label17)
         Me.Controls.Add(Me.Button8)
-        Me.Controls.Add(Me.DataGridView1)
+        Me.Controls.Add(Me.Button10)
         Me.Controls.Add(Me.Button5)
+        Me.Controls.Add(Me.Button9)
         Me.Controls.Add(Me.TextBox14)
+        Me.Controls.Add(Me.ComboBox3)
+        Me.Controls.Add(Me.Button4)
         Me.Controls.Add(Me.TextBox12)
-        Me.Controls.Add(Me.TextBox11)
         Me.Controls.Add(Me.TextBox10)
+        Me.Controls.Add(Me.ComboBox2)
+        Me.Controls.Add(Me.TextBox11)
+        Me.Controls.Add(Me.ComboBox5)
+        Me.Controls.Add(Me.Label23)
+        Me.Controls.Add(Me.Label15)
+        Me.Controls.Add(Me.Label14)
+        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.Label13)
+        Me.Controls.Add(Me.Label22)
+        Me.Controls.Add(Me.DataGridView1)
+        Me.Controls.Add(Me.RadioButton2)
+        Me.Controls.Add(Me.RadioButton1)
+        Me.Controls.Add(Me.Label28)
+        Me.Controls.Add(Me.PictureBox3)
+        Me.Controls.Add(Me.TextBox9)
+        Me.Controls.Add(Me.Label21)
+        Me.Controls.Add(Me.TextBox8)
+        Me.Controls.Add(Me.Label20)
+        Me.Controls.Add(Me.TextBox18)
+        Me.Controls.Add(Me.Label19)
+        Me.Controls.Add(Me.TextBox22)
+        Me.Controls.Add(Me.Label16)
+        Me.Controls.Add(Me.TextBox3)
+        Me.Controls.Add(Me.Label10)
+        Me.Controls.Add(Me.TextBox7)
+        Me.Controls.Add(Me.Label9)
+        Me.Controls.Add(Me.TextBox5)
+        Me.Controls.Add(Me.Label8)
+        Me.Controls.Add(Me.TextBox4)
+        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.TextBox21)
+        Me.Controls.Add(Me.Label6)
+        Me.Controls.Add(Me.TextBox19)
+        Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.TextBox20)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.TextBox6)
+        Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.CheckBox1)
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.ComboBox1)
-        Me.Controls.Add(Me.ComboBox2)
-        Me.Controls.Add(Me.ComboBox3)
-        Me.Controls.Add(Me.Button7)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.DateTimePicker2)
+        Me.Controls.Add(Me.CheckBox3)
+        Me.Controls.Add(Me.DateTimePicker1)
+        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.TextBox24)
+        Me.Controls.Add(Me.Label32)
+        Me.Controls.Add(Me.ComboBox7)
+        Me.Controls.Add(Me.Label31)
+        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.Label24)
         Me.Name = "zInsFatturaR"
-        Me.Text = "zInsFatturaR"
+        Me.Text = "iNet - Registra Fattura"
+        CType(Me.PictureBox3, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DataGridView2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.DataGridView3, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBox2, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
 
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents TextBox23 As System.Windows.Forms.TextBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
+    Friend WithEvents Column1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column15 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Column16 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBox3 As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBox4 As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBox6 As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBox7 As System.Windows.Forms.ComboBox
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridView2 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridView3 As System.Windows.Forms.DataGridView
+    Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DateTimePicker2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
+    Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
+    Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox7 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox11 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox12 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox13 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox14 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox15 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox16 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox18 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox19 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox20 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox21 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox22 As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox24 As System.Windows.Forms.TextBox
 End Class

@@ -2,7 +2,6 @@ Imports MySql.Data.MySqlClient
 Imports System.IO
 Imports System.Drawing.Printing
 Imports System.Globalization
-Imports System.Math
 
 ''' <summary>
 ''' Registers a received invoice (FattureR and its rows) on the MySQL server. It is the twin of
@@ -121,14 +120,14 @@ Err1:
             TextBox11.MaxLength = 200
             Label31.Visible = True
             ComboBox7.Visible = True
-            Me.Text = "Registra Fattura Plus"
+            Me.Text = "iNet - Registra Fattura Plus"
 
         End If
         If Principale.TextBox7.Text = "NO" Then
             TextBox11.MaxLength = 36
             Label31.Visible = False
             ComboBox7.Visible = False
-            Me.Text = "Registra Fattura"
+            Me.Text = "iNet - Registra Fattura"
         End If
     End Sub
     Private Sub riempiartiva()
@@ -183,8 +182,9 @@ Err1:
         objCommand2.Connection = objConnection
         ' Only invoices of this year in the blank series are counted; the count comes first
         ' because Max over no rows gives Null, which cannot go into an Integer.
-        strSql = "SELECT count(*) FROM FattureR WHERE Anno=" & a & " AND Numerazione=''"
+        strSql = "SELECT count(*) FROM FattureR WHERE Anno=@Anno AND Numerazione=''"
         cmm = New MySqlCommand(strSql, objConnection)
+        cmm.Parameters.AddWithValue("@Anno", a)
         myReader = cmm.ExecuteReader()
         myReader.Read()
         Stringadb = myReader(0)
@@ -194,8 +194,9 @@ Err1:
         If Stringadb = 0 Then
             max = Stringadb
         Else
-            strSql = "SELECT max(numero) FROM FattureR WHERE Anno=" & a & " AND Numerazione=''"
+            strSql = "SELECT max(numero) FROM FattureR WHERE Anno=@Anno AND Numerazione=''"
             cmm = New MySqlCommand(strSql, objConnection)
+            cmm.Parameters.AddWithValue("@Anno", a)
             myReader = cmm.ExecuteReader()
 
             myReader.Read()
@@ -289,13 +290,13 @@ Err1:
         Risultato = objDataReader1(0)
         objDataReader1.Close()
         If Risultato > 0 Then
+            ReDim CLIENTE(0 To Risultato - 1)
             SQLquery = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim objCommand As New MySqlCommand(SQLquery, objConnection)
             Dim objDataReader As MySqlDataReader
             objDataReader = objCommand.ExecuteReader()
             ' The count query comes first so the loop reads exactly that many rows. CLIENTE(j)
-            ' stores the ID at the same index as the combo item, and CLIENTE must hold at least
-            ' Risultato entries.
+            ' stores the ID at the same index as the combo item.
             For j As Integer = 0 To Risultato - 1
                 objDataReader.Read()
                 ' Suppliers with a company name are listed as "company (surname name)"; the others
@@ -325,8 +326,9 @@ ErrorHandler:
         Dim objDataReader1 As MySqlDataReader
         ' Works only if the combo order still matches CLIENTE; with nothing selected the lookup
         ' fails and the error handler runs.
-        SQLquery = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        SQLquery = "SELECT * FROM Fornitori WHERE ID=@ID"
         objCommand1 = New MySqlCommand(SQLquery, objConnection)
+        objCommand1.Parameters.AddWithValue("@ID", CLIENTE(ComboBox1.SelectedIndex))
         objDataReader1 = objCommand1.ExecuteReader()
         objDataReader1.Read()
         ' Fields are read by column position, so this depends on the column order of Fornitori.
@@ -1837,10 +1839,9 @@ errore:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        strSQL = "SELECT * FROM Materiale WHERE CodEsterno=?"
+        strSQL = "SELECT * FROM Materiale WHERE CodEsterno=@CodEsterno"
         objCmdSelect = New MySqlCommand(strSQL, objConnection)
-        ' OLE DB binds "?" parameters by position, so the name given here is ignored.
-        objCmdSelect.Parameters.AddWithValue("?", CodArco)
+        objCmdSelect.Parameters.AddWithValue("@CodEsterno", CodArco)
         objDR = objCmdSelect.ExecuteReader()
         ' Columns are read by position, so reordering the Materiale columns changes what lands in
         ' TextBox11 and TextBox12.
@@ -2013,28 +2014,32 @@ err_err:
         AA = dataCasuale.Year
 
         'I valori vengono passati come parametri
-        sq = "INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis,Pagata,DataPag) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)"
+        sq = "INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis,Pagata,DataPag) VALUES (@Numero,@Giorno,@Mese,@Anno,@Pagamento,@ST,@SIN,@SIM,@ARTIVA,@Numerazione,@NumeroRBis,@Pagata,@DataPag)"
         cmINSERProt = New MySqlCommand(sq, objConnection)
-        cmINSERProt.Parameters.AddWithValue("?", anno)
-        cmINSERProt.Parameters.AddWithValue("?", GG)
-        cmINSERProt.Parameters.AddWithValue("?", MM)
-        cmINSERProt.Parameters.AddWithValue("?", AA)
-        cmINSERProt.Parameters.AddWithValue("?", ComboBox4.Text)
-        cmINSERProt.Parameters.AddWithValue("?", TextBox15.Text)
-        cmINSERProt.Parameters.AddWithValue("?", TextBox16.Text)
-        cmINSERProt.Parameters.AddWithValue("?", TextBox17.Text)
-        cmINSERProt.Parameters.AddWithValue("?", ComboBox6.Text)
-        cmINSERProt.Parameters.AddWithValue("?", ComboBox7.Text)
-        cmINSERProt.Parameters.AddWithValue("?", TextBox24.Text)
-        cmINSERProt.Parameters.AddWithValue("?", consegna)
-        cmINSERProt.Parameters.AddWithValue("?", dataconsegna)
+        cmINSERProt.Parameters.AddWithValue("@Numero", anno)
+        cmINSERProt.Parameters.AddWithValue("@Giorno", GG)
+        cmINSERProt.Parameters.AddWithValue("@Mese", MM)
+        cmINSERProt.Parameters.AddWithValue("@Anno", AA)
+        cmINSERProt.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
+        ' MySQL reads numbers with a dot, so the comma of the "0,00" amounts becomes a dot.
+        cmINSERProt.Parameters.AddWithValue("@ST", TextBox15.Text.Replace(",", "."))
+        cmINSERProt.Parameters.AddWithValue("@SIN", TextBox16.Text.Replace(",", "."))
+        cmINSERProt.Parameters.AddWithValue("@SIM", TextBox17.Text.Replace(",", "."))
+        cmINSERProt.Parameters.AddWithValue("@ARTIVA", ComboBox6.Text)
+        cmINSERProt.Parameters.AddWithValue("@Numerazione", ComboBox7.Text)
+        cmINSERProt.Parameters.AddWithValue("@NumeroRBis", TextBox24.Text)
+        cmINSERProt.Parameters.AddWithValue("@Pagata", consegna)
+        cmINSERProt.Parameters.AddWithValue("@DataPag", CDate(dataconsegna))
         ADAPT = cmINSERProt.ExecuteScalar
 
         'Recupera l'ID della fattura
 
-        sq = "SELECT ID FROM FattureR WHERE Numero=? AND Anno=" & AA & " AND Numerazione=''"
+        ' The series is the one just stored, as in zInsFattura.
+        sq = "SELECT ID FROM FattureR WHERE Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione"
         cmconta = New MySqlCommand(sq, objConnection)
-        cmconta.Parameters.AddWithValue("?", anno)
+        cmconta.Parameters.AddWithValue("@Numero", anno)
+        cmconta.Parameters.AddWithValue("@Anno", AA)
+        cmconta.Parameters.AddWithValue("@Numerazione", ComboBox7.Text)
         rs = cmconta.ExecuteReader()
         rs.Read()
         num = rs.Item(0)
@@ -2072,32 +2077,32 @@ err_err:
 
         ' Values bind by position, so the order of the calls below decides which column each one
         ' fills.
-        sq = "INSERT INTO IntestazioneFatturaR (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (?,?,?,?,?,?,?,?,?,?,?)"
+        sq = "INSERT INTO IntestazioneFatturaR (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (@Fattura,@Nome,@Via,@N,@CAP,@Citta,@Stato,@Piva,@CF,@Reg,@Logo)"
 
         cmINSERProt = New MySqlCommand(sq, objConnection)
-        cmINSERProt.Parameters.AddWithValue("?", num)
-        cmINSERProt.Parameters.AddWithValue("?", NomeAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", ViaAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", NumeroAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", CittaAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", StatoAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", PivaAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", CodFiscaleAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", RegimeAzienda)
-        cmINSERProt.Parameters.AddWithValue("?", AbilitaLogoStamp)
-        cmINSERProt.Parameters.AddWithValue("?", nome)
+        cmINSERProt.Parameters.AddWithValue("@Fattura", num)
+        cmINSERProt.Parameters.AddWithValue("@Nome", NomeAzienda)
+        cmINSERProt.Parameters.AddWithValue("@Via", ViaAzienda)
+        cmINSERProt.Parameters.AddWithValue("@N", NumeroAzienda)
+        cmINSERProt.Parameters.AddWithValue("@CAP", CittaAzienda)
+        cmINSERProt.Parameters.AddWithValue("@Citta", StatoAzienda)
+        cmINSERProt.Parameters.AddWithValue("@Stato", PivaAzienda)
+        cmINSERProt.Parameters.AddWithValue("@Piva", CodFiscaleAzienda)
+        cmINSERProt.Parameters.AddWithValue("@CF", RegimeAzienda)
+        cmINSERProt.Parameters.AddWithValue("@Reg", AbilitaLogoStamp)
+        cmINSERProt.Parameters.AddWithValue("@Logo", nome)
         ADAPT = cmINSERProt.ExecuteScalar
 
         'ora registro le aliquote iva
-        sq = "INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (?,?,?,?,?)"
+        sq = "INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (@IDFattura,@IVA1,@IVA2,@IVA3,@IVA4)"
         Dim cmInsertIVA As MySqlCommand = New MySqlCommand(sq, objConnection)
-        cmInsertIVA.Parameters.AddWithValue("?", num)
+        cmInsertIVA.Parameters.AddWithValue("@IDFattura", num)
         ' The rates are parsed with the invariant culture, so their text must use a dot as decimal
         ' separator whatever the user's culture.
-        cmInsertIVA.Parameters.AddWithValue("?", Double.Parse(Principale.IVA1.Text, CultureInfo.InvariantCulture))
-        cmInsertIVA.Parameters.AddWithValue("?", Double.Parse(Principale.IVA2.Text, CultureInfo.InvariantCulture))
-        cmInsertIVA.Parameters.AddWithValue("?", Double.Parse(Principale.IVA3.Text, CultureInfo.InvariantCulture))
-        cmInsertIVA.Parameters.AddWithValue("?", Double.Parse(Principale.IVA4.Text, CultureInfo.InvariantCulture))
+        cmInsertIVA.Parameters.AddWithValue("@IVA1", Double.Parse(Principale.IVA1.Text, CultureInfo.InvariantCulture))
+        cmInsertIVA.Parameters.AddWithValue("@IVA2", Double.Parse(Principale.IVA2.Text, CultureInfo.InvariantCulture))
+        cmInsertIVA.Parameters.AddWithValue("@IVA3", Double.Parse(Principale.IVA3.Text, CultureInfo.InvariantCulture))
+        cmInsertIVA.Parameters.AddWithValue("@IVA4", Double.Parse(Principale.IVA4.Text, CultureInfo.InvariantCulture))
         Dim adapterIVA As MySqlDataAdapter = cmInsertIVA.ExecuteScalar
 
         'Inserisci destinatario fattura
@@ -2111,22 +2116,27 @@ err_err:
         End If
 
 
-        ' numeroCliente is concatenated, not bound as a parameter. It is always a number here,
-        ' either from CLIENTE or 0.
-        sq = "SELECT count(*) FROM Fornitori WHERE ID=" & numeroCliente & ""
+        ' numeroCliente is always a number here, either from CLIENTE or 0.
+        sq = "SELECT count(*) FROM Fornitori WHERE ID=@ID"
         Dim cmContaDest As MySqlCommand = New MySqlCommand(sq, objConnection)
+        cmContaDest.Parameters.AddWithValue("@ID", numeroCliente)
         Dim rsD As MySqlDataReader = cmContaDest.ExecuteReader()
         rsD.Read()
+        ' Connector/NET allows one open reader per connection, so the count is kept and the
+        ' reader closed before the next command.
+        Dim FornitoriTrovati As Integer = rsD.Item(0)
+        rsD.Close()
         Dim consultaCliente As String = ""
         Dim consultaFornitore As String = ""
 
 
         ' Only an exact single match uses the stored supplier. Otherwise the header is built from
         ' the text boxes typed on the form.
-        If rsD.Item(0) = 1 Then 'Cliente da database
+        If FornitoriTrovati = 1 Then 'Cliente da database
 
-            consultaCliente = "SELECT * FROM Fornitori WHERE ID=" & numeroCliente & ""
+            consultaCliente = "SELECT * FROM Fornitori WHERE ID=@ID"
             Dim cmSelectDest As MySqlCommand = New MySqlCommand(consultaCliente, objConnection)
+            cmSelectDest.Parameters.AddWithValue("@ID", numeroCliente)
             Dim dtrCliente As MySqlDataReader
             dtrCliente = cmSelectDest.ExecuteReader
             dtrCliente.Read()
@@ -2159,22 +2169,22 @@ err_err:
 
             End If
 
-            sq = "INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)"
+            sq = "INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (@Fattura,@RagSociale,@Cognome,@Nome,@Via,@N,@CAP,@Citta,@Piva,@CF,@Stato,@Provincia,@Intestazione)"
 
             Dim cmInsertIntestazioneCliente As MySqlCommand = New MySqlCommand(sq, objConnection)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", num)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", RAgSociale)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", Cognome)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", NomeCliente)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", Stato)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", Provincia)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", CAPS)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", Via)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", Citta)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", PivaCliente)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", Altro)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", CF)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", IntestazioneCliente)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Fattura", num)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@RagSociale", RAgSociale)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Cognome", Cognome)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Nome", NomeCliente)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Via", Stato)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@N", Provincia)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@CAP", CAPS)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Citta", Via)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Piva", Citta)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@CF", PivaCliente)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Stato", Altro)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Provincia", CF)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Intestazione", IntestazioneCliente)
             Dim AdapterIntestazioneCliente As MySqlDataAdapter = cmInsertIntestazioneCliente.ExecuteScalar
         Else
 
@@ -2185,22 +2195,22 @@ err_err:
                 IntestazioneCliente = "CN"
             End If
 
-            sq = "INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?)"
+            sq = "INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (@Fattura,@RagSociale,@Cognome,@Nome,@Via,@N,@CAP,@Citta,@Piva,@CF,@Stato,@Provincia,@Intestazione)"
 
             Dim cmInsertIntestazioneCliente As MySqlCommand = New MySqlCommand(sq, objConnection)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", num)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox20.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox19.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox21.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox4.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox5.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox7.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox3.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox8.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox9.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox18.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", TextBox22.Text)
-            cmInsertIntestazioneCliente.Parameters.AddWithValue("?", IntestazioneCliente)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Fattura", num)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@RagSociale", TextBox20.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Cognome", TextBox19.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Nome", TextBox21.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Via", TextBox4.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@N", TextBox5.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@CAP", TextBox7.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Citta", TextBox3.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Piva", TextBox8.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@CF", TextBox9.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Stato", TextBox18.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Provincia", TextBox22.Text)
+            cmInsertIntestazioneCliente.Parameters.AddWithValue("@Intestazione", IntestazioneCliente)
             Dim AdapterIntestazioneCliente As MySqlDataAdapter = cmInsertIntestazioneCliente.ExecuteScalar
         End If
 
@@ -2228,19 +2238,20 @@ err_err:
             ' Columns map by position: cell 3 to Descrizione, cell 0 to Un, cell 1 to Quantità,
             ' cell 4 to PrezzoUni, the fraction to AliquotaIVA, cell 7 to Sconto, cell 2 to CODICE
             ' and cell 9 to Prez3.
-            sq = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (?,?,?,?,?,?,?,?,?)"
+            sq = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto,@Codice,@Prez3)"
 
             Dim cmInsertCont As MySqlCommand = New MySqlCommand(sq, objConnection)
-            cmInsertCont.Parameters.AddWithValue("?", num)
-            cmInsertCont.Parameters.AddWithValue("?", S1)
-            cmInsertCont.Parameters.AddWithValue("?", c)
+            cmInsertCont.Parameters.AddWithValue("@Fattura", num)
+            cmInsertCont.Parameters.AddWithValue("@Descrizione", S1)
+            cmInsertCont.Parameters.AddWithValue("@Un", c)
             ' If() turns empty (Nothing) cells into "". S1 and c are passed without this.
-            cmInsertCont.Parameters.AddWithValue("?", If(um, ""))
-            cmInsertCont.Parameters.AddWithValue("?", If(IVA, ""))
-            cmInsertCont.Parameters.AddWithValue("?", CStr(PESO))
-            cmInsertCont.Parameters.AddWithValue("?", If(DescX, ""))
-            cmInsertCont.Parameters.AddWithValue("?", If(IVASI, ""))
-            cmInsertCont.Parameters.AddWithValue("?", If(Sottoconto, ""))
+            ' Numbers go to MySQL with a dot, as in zInsFattura: "12,50" becomes "12.50".
+            cmInsertCont.Parameters.AddWithValue("@Quantita", If(um, "").Replace(",", "."))
+            cmInsertCont.Parameters.AddWithValue("@PrezzoUni", If(IVA, "").Replace(",", "."))
+            cmInsertCont.Parameters.AddWithValue("@AliquotaIVA", PESO)
+            cmInsertCont.Parameters.AddWithValue("@Sconto", If(DescX, "").Replace(",", "."))
+            cmInsertCont.Parameters.AddWithValue("@Codice", If(IVASI, ""))
+            cmInsertCont.Parameters.AddWithValue("@Prez3", If(Sottoconto, "").Replace(",", "."))
             Dim Adaptercont As MySqlDataAdapter = cmInsertCont.ExecuteScalar
 
         Next
@@ -2264,19 +2275,23 @@ err_err:
 
         ' The description uses the values stored in FattureR, read back by ID, rather than the
         ' form fields.
-        sq = "SELECT ID,Giorno,Mese,Anno,Numero FROM FattureR WHERE ID=" & num
+        sq = "SELECT ID,Giorno,Mese,Anno,Numero FROM FattureR WHERE ID=@ID"
         cmd = New MySqlCommand(sq, objConnection)
+        cmd.Parameters.AddWithValue("@ID", num)
 
         dtrDaper = cmd.ExecuteReader()
         dtrDaper.Read()
-        sq = "INSERT INTO Protocollo (NumProtocollo,Descrizione,Provenienza,IDProvenienza,Nota) VALUES (" & Numprotocollo & ",?,'FattureRicevute'," & num & ",'')"
+        ' Date parts are not padded, so day 3, month 7 gives "3/7/" followed by the year. The
+        ' reader is closed before the insert runs on the same connection.
+        Dim DescrizioneProtocollo As String = "Fattura Ricevuta N" & dtrDaper.Item(4).ToString & " " & dtrDaper.Item(1) & "/" & dtrDaper.Item(2) & "/" & dtrDaper.Item(3)
+        dtrDaper.Close()
+        sq = "INSERT INTO Protocollo (NumProtocollo,Descrizione,Provenienza,IDProvenienza,Nota) VALUES (@NumProtocollo,@Descrizione,'FattureRicevute',@IDProvenienza,'')"
 
         cmINSERProt = New MySqlCommand(sq, objConnection)
-        ' Date parts are not padded, so day 3, month 7 gives "3/7/" followed by the year.
-        cmINSERProt.Parameters.AddWithValue("?", "Fattura Ricevuta N" & dtrDaper.Item(4).ToString & " " & dtrDaper.Item(1) & "/" & dtrDaper.Item(2) & "/" & dtrDaper.Item(3))
+        cmINSERProt.Parameters.AddWithValue("@NumProtocollo", Numprotocollo)
+        cmINSERProt.Parameters.AddWithValue("@IDProvenienza", num)
+        cmINSERProt.Parameters.AddWithValue("@Descrizione", DescrizioneProtocollo)
         ADAPT = cmINSERProt.ExecuteScalar
-        ' The reader stays open until the description has been built from it.
-        dtrDaper.Close()
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -2289,21 +2304,18 @@ err_err:
         Dim utente As String = Principale.TextBox6.Text
         Dim comOPERAZIONE As MySqlCommand
         Dim RSop As MySqlDataAdapter
-        sq = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?);"
+        sq = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (@Data,@Ora,@Testo,@Utente);"
         comOPERAZIONE = New MySqlCommand(sq, objConnection)
-        comOPERAZIONE.Parameters.AddWithValue("?", CStr(Now.Date))
-        ' Hour and minute are not zero-padded, so 9:05 is stored as "9:5".
-        comOPERAZIONE.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
-        comOPERAZIONE.Parameters.AddWithValue("?", "Registrata la Fattura N°" & TextBox1.Text & " del " & TextBox2.Text)
-        comOPERAZIONE.Parameters.AddWithValue("?", utente)
+        ' Date and time are written the way zInsFattura writes them on MySQL.
+        comOPERAZIONE.Parameters.AddWithValue("@Data", Principale.DataMySql(Now.Date, "D"))
+        comOPERAZIONE.Parameters.AddWithValue("@Ora", Principale.DataMySql(Now.Date, "D") & " " & Now.Hour & ":" & Now.Minute & ":" & Now.Second)
+        comOPERAZIONE.Parameters.AddWithValue("@Testo", "Registrata la Fattura N°" & TextBox1.Text & " del " & TextBox2.Text)
+        comOPERAZIONE.Parameters.AddWithValue("@Utente", utente)
         RSop = comOPERAZIONE.ExecuteScalar
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-
-        ' rsD stays open from the supplier count until here.
-        rsD.Close()
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -2801,8 +2813,7 @@ L0:
         ''''' ARTICOLI
         Dim CERCA As String
         CERCA = ComboBox6.Text
-        ' OleDb binds ? parameters by position, so the name "@ARTIVA" is ignored.
-        Dim SqlArt = "SELECT CONTENUTO FROM ARTIVA WHERE ARTIVA=?"
+        Dim SqlArt = "SELECT CONTENUTO FROM ARTIVA WHERE ARTIVA=@ARTIVA"
         Dim commandogruppo As New MySqlCommand(SqlArt, objConnection)
         commandogruppo.Parameters.AddWithValue("@ARTIVA", CERCA)
         Dim ReaderArt As MySqlDataReader = commandogruppo.ExecuteReader()

@@ -384,7 +384,7 @@ errore:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As EventArgs)
+    Private Sub InsFattura_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         controlloDS()
     End Sub
 

@@ -36,7 +36,7 @@ Partial Public Class zInsPreventivo
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     Dim ARTIVA
 
@@ -45,7 +45,7 @@ Partial Public Class zInsPreventivo
     ''' their own handlers, and loading goes on. An error in riempiartiva or riempiiva jumps
     ''' straight to the handler below and skips every later step, including the default totals.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo ErrorHandler
 
         ' Four rows, one per rate IVA1 to IVA4, in the same order that riempiiva adds the rates to
@@ -287,6 +287,7 @@ ErrorHandler:
         Items = objDataReader(0)
         objDataReader.Close()
         If Items > 0 Then
+            ReDim CLIENTE(0 To Items - 1)
             ' The sort order decides the index at which each customer lands in both ComboBox1 and
             ' CLIENTE.
             Strsql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"

@@ -420,7 +420,7 @@ errprog:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As System.EventArgs)
+    Private Sub InsFattura_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
         controlloDS()
     End Sub
 

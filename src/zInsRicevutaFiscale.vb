@@ -43,9 +43,9 @@ Partial Public Class zInsRicevutaFiscale
     Friend WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' riempiartiva, riempiiva and controllomoduloPLUS have no handler of their own, so their
         ' errors arrive here. The steps after the failing call are skipped, so a failure in
         ' riempiartiva leaves the receipt number, the default boxes and the date unset.
@@ -263,7 +263,7 @@ err_:
         ComboBox3.Items.Add(Principale.IVA3.Text)
         ComboBox3.Items.Add(Principale.IVA4.Text)
     End Sub
-    Dim CLIENTE() As Integer
+    Dim CLIENTE(NumeroClienti() + 1) As Integer
     Private Sub riempicomboclienti()
         On Error GoTo err_
         ComboBox1.Items.Clear()

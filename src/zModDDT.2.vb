@@ -25,7 +25,7 @@ Partial Public Class zModDDT
 
 
 #Region "variabili per la stampa"
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim NumeroRighe, NumPagine As Integer
 #End Region
 

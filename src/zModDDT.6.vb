@@ -180,9 +180,9 @@ Partial Public Class zModDDT
         strSQL = "SELECT count(*) FROM Fornitori WHERE ID=@ID"
 
         cmd5 = New MySqlCommand(strSQL, objConnection)
-        ' The ID comes from CLIENTE at ComboBox1's selected index. An index of -1, or one past the
+        ' The ID comes from CLIENTE at ComboBox8's selected index. An index of -1, or one past the
         ' array's end, throws.
-        cmd5.Parameters.AddWithValue("@ID", CLIENTE(ComboBox1.SelectedIndex))
+        cmd5.Parameters.AddWithValue("@ID", CLIENTE(ComboBox8.SelectedIndex))
 
 
         objReader1 = cmd5.ExecuteReader
@@ -198,7 +198,7 @@ Partial Public Class zModDDT
             'LEGGE TABELLE FORNITORI
             strSQL = "SELECT * FROM Fornitori WHERE ID=@ID"
             cmd = New MySqlCommand(strSQL, objConnection)
-            cmd.Parameters.AddWithValue("@ID", CLIENTE(ComboBox1.SelectedIndex))
+            cmd.Parameters.AddWithValue("@ID", CLIENTE(ComboBox8.SelectedIndex))
             objReader = cmd.ExecuteReader
             objReader.Read()
             ' Fornitori columns are read by position and not in order (for example, Nome is column

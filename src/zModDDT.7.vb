@@ -321,12 +321,12 @@ errorHandler:
             reader3 = cmd3.ExecuteReader()
             'Read the first row
             reader3.Read()
-            ' The display text is "RagSociale (Nome Cognome)" when both company and surname are
-            ' set, "Nome Cognome" when only the surname is set, and the company alone otherwise.
+            ' The display text is "RagSociale (Cognome Nome)" when both company and surname are
+            ' set, "Cognome Nome" when only the surname is set, and the company alone otherwise.
             If (reader3(0)).ToString <> "" And (reader3(1)).ToString <> "" Then
-                ComboBox8.SelectedItem = (reader3(0)).ToString & " (" & (reader3(2)).ToString & " " & (reader3(1)).ToString & ")"
+                ComboBox8.SelectedItem = (reader3(0)).ToString & " (" & (reader3(1)).ToString & " " & (reader3(2)).ToString & ")"
             ElseIf (reader3(0)).ToString = "" And (reader3(1)).ToString <> "" Then
-                ComboBox8.SelectedItem = (reader3(2)).ToString & " " & (reader3(1)).ToString
+                ComboBox8.SelectedItem = (reader3(1)).ToString & " " & (reader3(2)).ToString
 
             Else
                 ComboBox8.SelectedItem = (reader3(0)).ToString

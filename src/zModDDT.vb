@@ -43,13 +43,13 @@ Partial Public Class zModDDT
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     ''' <summary>
     ''' Fills every list and resets every amount when the form opens. objConnection must already be
     ''' created before this runs, because each fill method only opens it when it is Closed.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Normal completion also falls through to L0. Err.Number is 0 then, so nothing is shown or
         ' logged.
         On Error GoTo L0
@@ -261,6 +261,7 @@ L0:     If Err.Number Then
         dr2.Close()
 
         If Numerorecord > 0 Then
+            ReDim CLIENTE(0 To Numerorecord - 1)
             SQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim cmd As New MySqlCommand(SQL, objConnection)
             Dim dr As MySqlDataReader = cmd.ExecuteReader()

@@ -29,11 +29,11 @@ Partial Public Class zModFattura
         End If
 
         MsgBox("Fattura modificata")
-        NumerazioniDateContabilità.ricerca()
+        zNumerazioniDateContabilità.ricerca()
 
         If Principale.TextBoxFOL.Text <> 0 Then
-            ' Online invoices are unlocked only when neither InsFattura nor DelFattura is visible.
-            If InsFattura.Visible = False And DelFattura.Visible = False Then
+            ' Online invoices are unlocked only when neither zInsFattura nor zDelFattura is visible.
+            If zInsFattura.Visible = False And zDelFattura.Visible = False Then
                 SbloccaFattureOnline()
             End If
 

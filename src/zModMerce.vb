@@ -7,7 +7,7 @@ Imports System.IO
 Partial Public Class zModMerce
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Private objConnection3 As MySqlConnection
     Private IDRete As String
     Private NomeLocale As String
@@ -331,5 +331,75 @@ Partial Public Class zModMerce
         ' Clearing the path and showing the no-photo image together removes the picture.
         TextBoxImg.Text = ""
         PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+    End Sub
+
+    ''' <summary>
+    ''' The search of Button4, as in ModMerce: the code typed (barcode with RadioButton1, internal
+    ''' code with RadioButton2) is looked up in Merce and its identifiers listed. One identifier
+    ''' is shown at once (TextBox16_TextChanged); with several, the grid is shown to pick one.
+    ''' </summary>
+    Private Sub ricercamerce()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim myCommand As New MySqlCommand("SELECT count(*) FROM Merce WHERE " & If(RadioButton1.Checked, "CODBAR=@Codice", "CODINT=@Codice"), objConnection)
+        myCommand.Parameters.AddWithValue("@Codice", If(RadioButton1.Checked, TextBox1.Text, TextBox2.Text))
+        Dim trovati As Integer = myCommand.ExecuteScalar()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        TextBox15.Text = ""
+        TextBox16.Text = ""
+        TextBox17.Text = ""
+        CheckBox2.Checked = (trovati > 1)
+        If trovati = 0 Then
+            DataGridView1.Rows.Clear()
+            MsgBox("Nessun prodotto trovato.", MsgBoxStyle.Information)
+        Else
+            RiempiIdentificativi(trovati)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the Merce row of the code and the identifier in TextBox16: its ID (TextBox15),
+    ''' codes, description, VAT and image.
+    ''' </summary>
+    Private Sub RiempiCampiDaMerce2()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim myCommand As New MySqlCommand("SELECT * FROM Merce WHERE " & If(RadioButton1.Checked, "CODBAR=@Codice", "CODINT=@Codice") & " AND MultiBC=@MultiBC", objConnection)
+        myCommand.Parameters.AddWithValue("@Codice", If(RadioButton1.Checked, TextBox1.Text, TextBox2.Text))
+        myCommand.Parameters.AddWithValue("@MultiBC", TextBox16.Text)
+        Dim myReader As MySqlDataReader = myCommand.ExecuteReader()
+        If myReader.Read() Then
+            TextBox15.Text = myReader.Item(0).ToString()
+            TextBox1.Text = myReader.Item(1).ToString()
+            TextBox2.Text = myReader.Item(2).ToString()
+            TextBox3.Text = myReader.Item(3).ToString()
+            TextBoxImg.Text = myReader.Item(19).ToString()
+            If TextBoxImg.Text <> "" And File.Exists(TextBoxImg.Text) Then
+                PictureBoxImg.Load(TextBoxImg.Text)
+            Else
+                PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+            End If
+            myReader.Close()
+            Dim ivaCommand As New MySqlCommand("SELECT IVAConsigliata FROM Materiale WHERE Merce=@Merce", objConnection)
+            ivaCommand.Parameters.AddWithValue("@Merce", TextBox15.Text)
+            ComboBox4.Text = Convert.ToString(ivaCommand.ExecuteScalar())
+        Else
+            myReader.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Stock of the product shown (TextBox15) over all warehouses: loads minus sales. The form
+    ''' has no warehouse choice, and moves between warehouses cancel out.
+    ''' </summary>
+    Private Sub calcolagiacenza()
+        TextBox14.Text = ""
+        If TextBox15.Text = "" Then Exit Sub
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim myCommand As New MySqlCommand("SELECT SUM(CASE Tipologia WHEN 'CARICO' THEN Quantita WHEN 'SCARICO' THEN -Quantita ELSE 0 END) FROM Movimenti WHERE Merce=@Merce", objConnection)
+        myCommand.Parameters.AddWithValue("@Merce", TextBox15.Text)
+        Dim giacenza As Object = myCommand.ExecuteScalar()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If IsDBNull(giacenza) Then giacenza = 0
+        TextBox14.Text = giacenza
     End Sub
 End Class

@@ -4,8 +4,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zModRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
-    Dim objConnectionbis As MySqlConnection
-    Dim CLIENTE() As Integer
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim NumeroRighe As Integer
     Dim STARTC As Integer
     Dim ENDC As Integer

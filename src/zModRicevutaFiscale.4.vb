@@ -12,7 +12,8 @@ Partial Public Class zModRicevutaFiscale
     ''' Shared by riempiMisura and riempiPagamento, which open it only when closed and close it at
     ''' the end of a normal run. It must be assigned before either is called.
     ''' </summary>
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim CLIENTE(NumeroClienti() + 1) As Integer
 
     Dim ARTIVA
 
@@ -32,7 +33,7 @@ Partial Public Class zModRicevutaFiscale
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
@@ -368,7 +369,7 @@ Errore:
         End If
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
 
         Dim val2 As Double

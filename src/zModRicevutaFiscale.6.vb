@@ -137,7 +137,7 @@ Partial Public Class zModRicevutaFiscale
 
         myVar = "SELECT count(*) FROM Anagrafica WHERE ID=@id"
         Dim coml As New MySqlCommand(myVar, objConnection)
-        coml.Parameters.AddWithValue("@id", CLIENTE(ComboBox1.SelectedIndex))
+        coml.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
         Dim reader44 As MySqlDataReader
         Dim Contatore7 As Integer
         reader44 = coml.ExecuteReader
@@ -150,7 +150,7 @@ Partial Public Class zModRicevutaFiscale
 
             myVar = "SELECT * FROM Anagrafica WHERE ID=@id"
             Dim Command As New MySqlCommand(myVar, objConnection)
-            Command.Parameters.AddWithValue("@id", CLIENTE(ComboBox1.SelectedIndex))
+            Command.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
             Dim Rag230, NaN230, Pro4, Citt5, Cap230, Web230, Fz230, Pag230, Col230, CodCF, Prof230 As String
             Dim cod As Object
             Dim mysqlreader2samita As MySqlDataReader

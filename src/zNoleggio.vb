@@ -9,13 +9,16 @@ Partial Public Class zNoleggio
     ''' objConnection is shared by every fill method, and each one opens it and closes it around its
     ''' queries.
     ''' </summary>
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     ''' <summary>
     ''' objConnection2 is used only for lookups that run while a reader is still open on
     ''' objConnection.
     ''' </summary>
-    Private objConnection2 As MySqlConnection
+    Private objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+
+    Private objConnection3 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Private objConnection4 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     Private ProdottoDaStorico As Int32
 
@@ -38,6 +41,11 @@ Partial Public Class zNoleggio
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
+
+    Private Sub zNoleggio_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+        ResetPreSelect()
+        riempilistaNoleggio()
+    End Sub
 
     Private Sub riempicomboPuntiNoleggio()
         On Error GoTo err_

@@ -21,7 +21,7 @@ Partial Public Class zVisualDDT
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
 
 #Region "Variabili Private"
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Private CLIENTE() As Integer
     Private NumeroRighe As Integer
     Private NumPagine As Integer
@@ -41,7 +41,7 @@ Partial Public Class zVisualDDT
 
         Dim objCommand As MySqlCommand
         Dim REader As MySqlDataReader
-        Dim ssql As String = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Dim ssql As String = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         objCommand = New MySqlCommand(ssql, objConnection)
 
         REader = objCommand.ExecuteReader
@@ -59,7 +59,7 @@ Partial Public Class zVisualDDT
         TextBox18.Text = REader.Item(11).ToString
         TextBox8.Text = REader.Item(17).ToString
         TextBox9.Text = REader.Item(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = REader.Item(31).ToString
 
         ' Each reader is closed before the next command runs, because the connection allows only

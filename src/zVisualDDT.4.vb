@@ -3,6 +3,8 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zVisualDDT
     Inherits System.Windows.Forms.Form
 
+    Dim ARTIVA
+
     Private Sub cancellariga()
         TextBox10.Text = ""
         TextBox11.Text = ""
@@ -275,10 +277,10 @@ Err_Testo:
         'IMMISSIONE DATI CLIENTE E DESTINATARIO
         Dim READER3 As MySqlDataReader
         ' The count tells whether the supplier still exists. CLIENTE is indexed by
-        ' ComboBox1.SelectedIndex, so its entries must line up with the ComboBox1 items.
+        ' ComboBox8.SelectedIndex, so its entries must line up with the ComboBox8 items.
         SQL = "SELECT count(*) FROM Fornitori WHERE ID=@ID"
         Dim CMD10 As New MySqlCommand(SQL, objConnection)
-        CMD10.Parameters.AddWithValue("@ID", CStr(CLIENTE(ComboBox1.SelectedIndex)))
+        CMD10.Parameters.AddWithValue("@ID", CStr(CLIENTE(ComboBox8.SelectedIndex)))
         READER3 = CMD10.ExecuteReader()
         READER3.Read()
         Dim CONTA As Object = READER3(0)
@@ -290,7 +292,7 @@ Err_Testo:
             'SELEZIONO I DATI DEL CLIENTE E DEL DESTINATARIO SE IL CLIENTE RISULTA REGISTRATO NELLA TABELLA
             SQL = "SELECT * FROM Fornitori WHERE ID=@ID"
             Dim CMD6 As New MySqlCommand(SQL, objConnection)
-            CMD6.Parameters.AddWithValue("@ID", CStr(CLIENTE(ComboBox1.SelectedIndex)))
+            CMD6.Parameters.AddWithValue("@ID", CStr(CLIENTE(ComboBox8.SelectedIndex)))
             Dim READER4 As MySqlDataReader
             READER4 = CMD6.ExecuteReader()
 
@@ -472,6 +474,166 @@ Err_Testo:
             ComboBox7.Text = ""
             cancellafattura()
         End If
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ModCliente.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Digits, backspace (8) and comma (44) only, for quantity, price and discount.
+    ''' </summary>
+    Private Sub TextBox10_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox10.KeyPress, TextBox12.KeyPress, TextBox14.KeyPress
+        If Not IsNumeric(e.KeyChar) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 44 Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub TextBox10_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox10.Leave
+        If UBound(Split(TextBox10.Text, ",")) > 1 Then
+            TextBox10.Text = ""
+            MsgBox("Quantità NON corretta")
+        End If
+    End Sub
+
+    Private Sub TextBox12_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox12.Leave
+        If TextBox12.Text = "" Then TextBox12.Text = "0,00"
+        If UBound(Split(TextBox12.Text, ",")) > 1 Then
+            TextBox12.Text = "0,00"
+            MsgBox("Cifra NON corretta")
+        End If
+    End Sub
+
+    Private Sub TextBox14_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox14.Leave
+        If TextBox14.Text = "" Then TextBox14.Text = "0,00"
+        If UBound(Split(TextBox14.Text, ",")) > 1 Then
+            TextBox14.Text = "0,00"
+            MsgBox("Cifra NON corretta")
+        End If
+    End Sub
+
+    Private Sub TextBox12_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox12.MouseClick
+        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+    End Sub
+
+    Private Sub TextBox14_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox14.MouseClick
+        If TextBox14.Text = "0,00" Then TextBox14.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' Button5 adds the line only when every line field is filled and the discount does not exceed
+    ''' price × quantity.
+    ''' </summary>
+    Private Sub TextBox10_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox10.TextChanged, TextBox11.TextChanged, TextBox12.TextChanged, TextBox14.TextChanged
+        On Error Resume Next
+        Dim prezzototale As Double
+        Dim Importo As Double
+        prezzototale = CDbl(TextBox14.Text) * 1
+        Importo = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
+            ComboBox3.Text <> "" And prezzototale <= Importo Then
+            Button5.Enabled = True
+        Else
+            Button5.Enabled = False
+        End If
+    End Sub
+
+    Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
+        On Error Resume Next
+        Dim prezzototale As Double
+        Dim prezzoriga As Double
+        prezzototale = CDbl(TextBox14.Text)
+        prezzoriga = CDbl(TextBox12.Text)
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
+            ComboBox3.Text <> "" And prezzototale <= prezzoriga Then
+            Button5.Enabled = True
+        Else
+            Button5.Enabled = False
+        End If
+        If ComboBox3.Text = "Esente" Then
+            ComboBox6.Visible = True
+            TextBox13.Visible = True
+            Label17.Visible = True
+            Label18.Visible = True
+        ElseIf ARTIVA = 0 Then
+            ComboBox6.Visible = False
+            TextBox13.Visible = False
+            Label17.Visible = False
+            Label18.Visible = False
+        End If
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        If Button3.Enabled = True And ComboBox4.Text <> "" Then
+            Button6.Enabled = True
+        Else
+            Button6.Enabled = False
+        End If
+        inserisciriga()
+        aggiornatotali()
+    End Sub
+
+    ''' <summary>
+    ''' Adds the last line of DataGridView1 to its VAT row of DataGridView2 (Esente, 4, 10, 20) and
+    ''' to the totals of DataGridView3.
+    ''' </summary>
+    Private Sub aggiornatotali()
+        On Error GoTo ErrorHandler
+        Dim tasso As Integer = 0
+        Select Case ComboBox3.Text
+            Case "4"
+                tasso = 1
+            Case "10"
+                tasso = 2
+            Case "20"
+                tasso = 3
+        End Select
+        With DataGridView1.Rows(DataGridView1.Rows.Count - 1)
+            DataGridView2.Rows(tasso).Cells(0).Value = (DataGridView2.Rows(tasso).Cells(0).Value + .Cells(5).Value) * 1
+            DataGridView2.Rows(tasso).Cells(2).Value = DataGridView2.Rows(tasso).Cells(2).Value + .Cells(7).Value * 1
+            DataGridView2.Rows(tasso).Cells(3).Value = (DataGridView2.Rows(tasso).Cells(3).Value + .Cells(8).Value) * 1
+            DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + .Cells(7).Value * 1
+            DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + .Cells(8).Value * 1
+        End With
+        Exit Sub
+ErrorHandler:
+        MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+        IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+    End Sub
+
+    ''' <summary>
+    ''' Appends the line typed in the line fields: 0 unit, 1 quantity, 2 code, 3 description, 4 unit
+    ''' price, 5 amount, 6 VAT, 7 discount, 8 total with VAT.
+    ''' </summary>
+    Private Sub inserisciriga()
+        On Error GoTo ErrorHandler
+        DataGridView1.Rows.Add(1)
+        Dim virgola As String
+        With DataGridView1.Rows(DataGridView1.Rows.Count - 1)
+            If UBound(Split(TextBox12.Text, ",")) = 1 Then virgola = "" Else virgola = ",00"
+            .Cells(0).Value = ComboBox2.Text
+            .Cells(1).Value = TextBox10.Text
+            .Cells(2).Value = ComboBox5.Text
+            .Cells(3).Value = TextBox11.Text
+            .Cells(4).Value = TextBox12.Text & virgola
+            If ComboBox3.Text = "Esente" Then
+                .Cells(6).Value = 0
+                ARTIVA = 1
+                ComboBox6.Enabled = False
+            End If
+            If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+                .Cells(6).Value = ComboBox3.Text
+            End If
+            If UBound(Split(TextBox14.Text, ",")) = 1 Then virgola = "" Else virgola = ",00"
+            .Cells(7).Value = 1 * CDbl(TextBox14.Text) & virgola
+            .Cells(5).Value = .Cells(1).Value * .Cells(4).Value
+            Dim imponibile As Double = .Cells(5).Value - .Cells(7).Value
+            .Cells(8).Value = imponibile + imponibile * (.Cells(6).Value / 100)
+        End With
+        Exit Sub
+ErrorHandler:
+        MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+        IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
     End Sub
 
 End Class

@@ -11,7 +11,7 @@ Partial Public Class zVisualDDT
     ''' Second connection, so the outer DDT reader can stay open while the per-row ClienteDDT
     ''' queries run on objConnection. Connector/NET allows only one open reader per connection.
     ''' </summary>
-    Private objConnectionbis As MySqlConnection
+    Private objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     Friend WithEvents ComboBox10 As System.Windows.Forms.ComboBox
     Friend WithEvents DataGridView4 As System.Windows.Forms.DataGridView
@@ -397,5 +397,61 @@ ERR_ACTIONPERFORMED:
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         DaDDTaFattura()
+    End Sub
+
+    Private Sub ComboBox10_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox10.SelectedIndexChanged
+        DataGridView4.Rows.Clear()
+        riempiGRIGLIAfatture()
+    End Sub
+
+    ''' <summary>
+    ''' Opens zInsFattura with the supplier data and the lines of the DDT shown, summing the lines
+    ''' into its VAT and total grids.
+    ''' </summary>
+    Private Sub DaDDTaFattura()
+        zInsFattura.MdiParent = Principale
+        zInsFattura.Show()
+
+        zInsFattura.TextBox20.Text = Me.TextBox20.Text
+        zInsFattura.TextBox19.Text = Me.TextBox19.Text
+        zInsFattura.TextBox21.Text = Me.TextBox21.Text
+        zInsFattura.TextBox3.Text = Me.TextBox3.Text
+        zInsFattura.TextBox4.Text = Me.TextBox4.Text
+        zInsFattura.TextBox5.Text = Me.TextBox5.Text
+        zInsFattura.TextBox7.Text = Me.TextBox7.Text
+        zInsFattura.TextBox18.Text = Me.TextBox18.Text
+        zInsFattura.TextBox8.Text = Me.TextBox8.Text
+        zInsFattura.TextBox9.Text = Me.TextBox9.Text
+        zInsFattura.TextBox22.Text = Me.TextBox22.Text
+
+        Dim NumeroDiRighe As Integer = Me.DataGridView1.RowCount
+        zInsFattura.DataGridView1.Rows.Add(NumeroDiRighe)
+        zInsFattura.DataGridView2.Rows.Add(4)
+        zInsFattura.DataGridView3.Rows.Add(1)
+
+        For i As Integer = 0 To NumeroDiRighe - 1
+            For y As Integer = 0 To 8
+                zInsFattura.DataGridView1.Rows(i).Cells(y).Value = Me.DataGridView1.Rows(i).Cells(y).Value
+            Next
+            zInsFattura.DataGridView1.Rows(i).Cells(9).Value = Me.DataGridView1.Rows(i).Cells(4).Value
+
+            Dim conta As Integer = 0
+            Select Case zInsFattura.ComboBox3.Text
+                Case Me.FIVA1
+                    conta = 0
+                Case Me.FIVA2
+                    conta = 1
+                Case Me.FIVA3
+                    conta = 2
+                Case Me.FIVA4
+                    conta = 3
+            End Select
+            zInsFattura.DataGridView2.Rows(conta).Cells(0).Value = (zInsFattura.DataGridView2.Rows(conta).Cells(0).Value + zInsFattura.DataGridView1.Rows(i).Cells(5).Value) * 1
+            zInsFattura.DataGridView2.Rows(conta).Cells(2).Value = zInsFattura.DataGridView2.Rows(conta).Cells(2).Value + (zInsFattura.DataGridView1.Rows(i).Cells(7).Value * 1)
+            zInsFattura.DataGridView2.Rows(conta).Cells(3).Value = (zInsFattura.DataGridView2.Rows(conta).Cells(3).Value + zInsFattura.DataGridView1.Rows(i).Cells(8).Value) * 1
+            zInsFattura.DataGridView3.Rows(0).Cells(0).Value = zInsFattura.DataGridView3.Rows(0).Cells(0).Value + (zInsFattura.DataGridView1.Rows(i).Cells(7).Value * 1)
+            zInsFattura.DataGridView3.Rows(0).Cells(1).Value = zInsFattura.DataGridView3.Rows(0).Cells(1).Value + (zInsFattura.DataGridView1.Rows(i).Cells(8).Value * 1)
+        Next
+        MsgBox("Dati trasportati da DDT a FATTURA." & Chr(13) & "Modificare manualmente, se necessario, le singole righe" & Chr(13) & "ed inserire i dati relativi alla fatturazione.", vbInformation)
     End Sub
 End Class

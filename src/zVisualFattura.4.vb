@@ -21,7 +21,7 @@ Partial Public Class zVisualFattura
     End Sub
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
-        ModCliente.Show()
+        zModCliente.Show()
     End Sub
     Private Sub ComboBox1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
         Button3.Enabled = True

@@ -46,9 +46,9 @@ Partial Public Class zVisualPreventivo
 
         Dim numero As Integer
 
-        ' CLIENTE must hold the IDs in the same order as the items of ComboBox1; a SelectedIndex
+        ' CLIENTE must hold the IDs in the same order as the items of ComboBox8; a SelectedIndex
         ' of -1 raises an error here.
-        Dim strSQl As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Dim strSQl As String = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         objCommand = New MySqlCommand(strSQl, objConnection)
         objReader = objCommand.ExecuteReader()
         ' The result of Read is not checked: with no matching row, Item raises an error, which

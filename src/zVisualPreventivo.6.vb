@@ -73,7 +73,7 @@ Partial Public Class zVisualPreventivo
         cmdupdateHD.Parameters.AddWithValue("@numero", ComboBox7.Text)
         cmdupdateHD.Parameters.AddWithValue("@giorno", GIORNO)
         cmdupdateHD.Parameters.AddWithValue("@mese", ComboBox9.Text)
-        cmdupdateHD.Parameters.AddWithValue("@anno", ComboBox9.Text)
+        cmdupdateHD.Parameters.AddWithValue("@anno", ComboBox1.Text)
         cmdupdateHD.Parameters.AddWithValue("@pagamento", ComboBox4.Text)
         cmdupdateHD.Parameters.AddWithValue("@st", TextBox15.Text)
         cmdupdateHD.Parameters.AddWithValue("@sin", TextBox16.Text)
@@ -117,7 +117,7 @@ Partial Public Class zVisualPreventivo
 
         MrD.Close()
 
-        sqlstrupdateHD = "UPDATE IntestazionePreventivo SET Nome=@nome," &
+        sqlstrupdateHD = "UPDATE IntestazionePreventivi SET Nome=@nome," &
                     "Via=@via,N=@n,CAP=@cap,Citta=@citta,Stato=@stato,Piva=@piva,CF=@cf,Reg=@reg,Logo=@logo WHERE Fattura=@fattura"
         cmdupdateHD = New MySqlCommand(sqlstrupdateHD, objConnection)
         cmdupdateHD.Parameters.AddWithValue("@nome", nomeeditore)
@@ -136,9 +136,9 @@ Partial Public Class zVisualPreventivo
         ' Controllo Anagrafica ClientePreventivo
         Dim controlloanag As MySqlCommand
         controlloanag = New MySqlCommand("SELECT count(*) FROM Anagrafica WHERE ID=@id", objConnection)
-        ' The ID is taken from CLIENTE at the position selected in ComboBox1, so CLIENTE must be
+        ' The ID is taken from CLIENTE at the position selected in ComboBox8, so CLIENTE must be
         ' kept in the same order as that combo's items.
-        controlloanag.Parameters.AddWithValue("@id", CLIENTE(ComboBox1.SelectedIndex))
+        controlloanag.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
         Dim mycontroranag As MySqlDataReader
         mycontroranag = controlloanag.ExecuteReader()
         mycontroranag.Read()
@@ -152,7 +152,7 @@ Partial Public Class zVisualPreventivo
             Dim myanagraficaEditore As MySqlDataReader
             Dim prov As Object
             queryanagEditore = New MySqlCommand("SELECT * FROM Anagrafica WHERE ID=@id", objConnection)
-            queryanagEditore.Parameters.AddWithValue("@id", CLIENTE(ComboBox1.SelectedIndex))
+            queryanagEditore.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
             myanagraficaEditore = queryanagEditore.ExecuteReader()
             myanagraficaEditore.Read()
             ' Columns are read by position, including 11 and 31, so Anagrafica must have at least

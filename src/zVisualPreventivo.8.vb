@@ -2,7 +2,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zVisualPreventivo
     Inherits System.Windows.Forms.Form
 
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     Friend WithEvents DataGridView4 As System.Windows.Forms.DataGridView
     Friend WithEvents ComboBox9 As System.Windows.Forms.ComboBox
@@ -144,17 +144,17 @@ Error_Renamed:
                 RecIns2Pro = REcInsPro(0)
                 REcInsPro.Close()
                 If RecIns2Pro <= 0 Then
-                    stringaSQLselect = "SELECT count(*) FROM Datipreventivi"
+                    stringaSQLselect = "SELECT count(*) FROM DatiPreventivi"
                     Dim objcmdConta As New MySqlCommand(stringaSQLselect, objConnection)
                     Dim pippoconta As MySqlDataReader
                     pippoconta = objcmdConta.ExecuteReader
                     pippoconta.Read()
                     Dim rc As Object = pippoconta(0)
                     pippoconta.Close()
-                    ' The header is copied from Datipreventivi only when that table has exactly
+                    ' The header is copied from DatiPreventivi only when that table has exactly
                     ' one row. With zero or several rows the quote gets a blank header.
                     If rc = 1 Then
-                        stringaSQLselect = "SELECT * FROM Datipreventivi"
+                        stringaSQLselect = "SELECT * FROM DatiPreventivi"
                         Dim objcmd4 As New MySqlCommand(stringaSQLselect, objConnection)
                         Dim pippo4 As MySqlDataReader
                         pippo4 = objcmd4.ExecuteReader

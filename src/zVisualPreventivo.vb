@@ -34,12 +34,12 @@ Partial Public Class zVisualPreventivo
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
 
-    Private objConnection As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     Dim ARTIVA As Object
     Dim FIVA1, FIVA2, FIVA3, FIVA4 As Integer
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Both success and failure reach msgerror, so the Err.Number check alone decides whether
         ' anything is reported.
@@ -73,6 +73,7 @@ Partial Public Class zVisualPreventivo
         DataGridView3.Rows(0).Cells(1).Value = "0,00"
         riempiartiva()
         riempiGRIGLIAfatture()
+        riempicomboclienti()
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"
 
@@ -330,6 +331,7 @@ msgerror:
         objreader1.Close()
 
         If Rs > 0 Then
+            ReDim CLIENTE(0 To Rs - 1)
 
             ' This sort order sets the combo order, and CLIENTE follows the same order.
             sql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"

@@ -37,7 +37,7 @@ Partial Public Class zVisualRicevutaFiscale
         Dim CliF As Integer
         SQLQuery = "SELECT * FROM Anagrafica WHERE ID=@ID"
         COMMAND = New MySqlCommand(SQLQuery, objConnection)
-        COMMAND.Parameters.AddWithValue("@ID", CLIENTE(ComboBox1.SelectedIndex))
+        COMMAND.Parameters.AddWithValue("@ID", CLIENTE(ComboBox8.SelectedIndex))
         READER = COMMAND.ExecuteReader
 
         ' The result of Read is not checked. If no row matches, Item raises an error and control

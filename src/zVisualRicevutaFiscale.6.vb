@@ -101,7 +101,7 @@ Partial Public Class zVisualRicevutaFiscale
         ' current Anagrafica row; any other count uses the values shown on the form.
         Dim query3 As String = "SELECT count(*) FROM Anagrafica WHERE ID=@id"
         Dim cmd1 As New MySqlCommand(query3, objConnection)
-        cmd1.Parameters.AddWithValue("@id", CStr(CLIENTE(ComboBox1.SelectedIndex)))
+        cmd1.Parameters.AddWithValue("@id", CStr(CLIENTE(ComboBox8.SelectedIndex)))
         Dim readerC As MySqlDataReader = cmd1.ExecuteReader 'reader della lista di clienti
         readerC.Read() 'primo record
 
@@ -110,7 +110,7 @@ Partial Public Class zVisualRicevutaFiscale
             '----------------------------------------Aggiorno la CLIENTE------------------------------------------------
             Dim query4 As String = "SELECT * FROM Anagrafica WHERE ID=@id"
             Dim cmd5 As New MySqlCommand(query4, objConnection)
-            cmd5.Parameters.AddWithValue("@id", CStr(CLIENTE(ComboBox1.SelectedIndex)))
+            cmd5.Parameters.AddWithValue("@id", CStr(CLIENTE(ComboBox8.SelectedIndex)))
             Dim lettura1 As MySqlDataReader = cmd5.ExecuteReader
             Dim nome1 As String
             Dim via1 As String

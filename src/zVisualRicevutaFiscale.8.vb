@@ -4,7 +4,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zVisualRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     Friend WithEvents ComboBox10 As System.Windows.Forms.ComboBox
     Friend WithEvents DataGridView4 As System.Windows.Forms.DataGridView

@@ -34,15 +34,15 @@ Partial Public Class zVisualRicevutaFiscale
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 #Region "variabili"
-    Dim CLIENTE() As Integer
+    Dim CLIENTE(NumeroClienti() + 1) As Integer
     Dim FIVA1 As Integer
     Dim FIVA2 As Integer
     Dim FIVA3 As Integer
     Dim FIVA4 As Integer
 #End Region
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This handler also catches errors from called procedures that have no handler of their
         ' own, such as riempiartiva, so those are reported under this form's name.
         On Error GoTo Errore
