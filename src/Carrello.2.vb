@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class Carrello
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As OleDb.OleDbConnection
+    Private objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents DataGridView2 As System.Windows.Forms.DataGridView
     Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
@@ -278,7 +278,7 @@ Partial Public Class Carrello
                     If totricerca = 0 Then GoTo Nonmostrare
 
 
-                    DataGridView1.Rows.Add(1)
+                    DataGridView2.Rows.Add(1)
 
                     tstr = "SELECT * FROM Merce WHERE ID=" & idnumeric
 
@@ -287,28 +287,28 @@ Partial Public Class Carrello
                     objDRSearch3 = objCMDSearch3.ExecuteReader
                     objDRSearch3.Read()
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(0).Value = objDRSearch3.Item(0)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(1).Value = objDRSearch3.Item(0)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(2).Value = objDRSearch3.Item(1)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(0).Value = objDRSearch3.Item(0)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(1).Value = objDRSearch3.Item(0)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(2).Value = objDRSearch3.Item(1)
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(4).Value = objDRSearch3.Item(3)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(4).Value = objDRSearch3.Item(3)
 
-                    ' Cell 3 is filled only when Item(4) and Item(46) differ. When it is left
+                    ' Cell 3 is filled only when Item(3) and Item(20) differ. When it is left
                     ' unset, RiempiSelezionato drops it from the description if it compares equal
                     ' to "".
-                    If objDRSearch3.Item(4) <> objDRSearch3.Item(46) Then
-                        DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(3).Value = objDRSearch3.Item(20)
+                    If objDRSearch3.Item(3) <> objDRSearch3.Item(20) Then
+                        DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(3).Value = objDRSearch3.Item(20)
                         icol = icol + 1
                     End If
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(5).Value = objDRSearch3.Item(17)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(5).Value = objDRSearch3.Item(17)
 
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(6).Value = objDRSearch3.Item(4)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(6).Value = objDRSearch3.Item(4)
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(7).Value = objDRSearch3.Item(9)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(7).Value = objDRSearch3.Item(9)
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(8).Value = "S"
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(8).Value = "S"
 
                     Dim ObjDRS As OleDb.OleDbDataReader
                     Dim objCMDS As OleDb.OleDbCommand
@@ -319,13 +319,13 @@ Partial Public Class Carrello
                     objCMDS = New OleDb.OleDbCommand(tstr, objConnection)
                     ObjDRS = objCMDS.ExecuteReader
                     ObjDRS.Read()
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(9).Value = ObjDRS.Item(0).ToString()
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(9).Value = ObjDRS.Item(0).ToString()
                     ObjDRS.Close()
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(10).Value = gtimest
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(10).Value = gtimest
 
                     ' This stores the warehouse ID, because ComboBox3 holds IDs.
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(11).Value = ComboBox3.Items(ComboBox3.SelectedIndex).ToString()
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(11).Value = ComboBox3.Items(ComboBox3.SelectedIndex).ToString()
 
                     objDRSearch3.Close()
 

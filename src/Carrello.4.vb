@@ -8,6 +8,8 @@ Partial Public Class Carrello
 
     Dim objConnection3 As MySql.Data.MySqlClient.MySqlConnection
 
+    Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef Description As Integer, ByVal ReservedValue As Integer) As Boolean
+
     '###     VERIFICA CONNESSIONE INTERNET    ###
     Dim StatoInternet As Integer
     Dim Connessione As Boolean

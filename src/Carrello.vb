@@ -16,9 +16,10 @@ Partial Public Class Carrello
     Friend WithEvents Column17 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Column14 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Column15 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Dim Apertura As Integer
 
     'Gestisco la chiusura del form "SchedaCliente" e invio un messaggio al form "Principale"
-    Private Sub Carrello_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Carrello_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' The customer card is reopened as an MDI child only when this form was opened with a
         ' customer ID.
         If TextBoxIDCli.Text <> "" Then
@@ -29,7 +30,7 @@ Partial Public Class Carrello
     End Sub
 
     'Visualizzo solo a chi è Amministratore il campo IVA
-    Private Sub Carrello_Load(sender As Object, e As System.EventArgs)
+    Private Sub Carrello_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' Only the "Amministratore" role sees the VAT column, the VAT checkbox and the VAT total.
         If Principale.TextBox1.Text <> "Amministratore" Then
             DataGridView2.Columns(6).Visible = False
@@ -43,7 +44,7 @@ Partial Public Class Carrello
     End Sub
 
     'Carico la combobox e carico il carrello
-    Private Sub Carrello_Shown(sender As Object, e As System.EventArgs)
+    Private Sub Carrello_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
         'Controllo se sono nel programma nuovo o vecchio
         controllo2_0()
         riempicomboclienti()

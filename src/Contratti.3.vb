@@ -419,11 +419,11 @@ Partial Public Class Contratti
         objCommand.Parameters.AddWithValue("?", TextBox3.Text)
         objCommand.Parameters.AddWithValue("?", DateTimePicker1.Value.Date)
         objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
-        objCommand.ExecuteNonQuery()
+        objCommand.ExecuteScalar()
         ' The attachment rows are rebuilt from DataGridView3, which holds the complete set.
         objCommand = New OleDbCommand("DELETE FROM ContrattiTipologiaAllegati WHERE IDTipologia=?", objConnection)
         objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
-        objCommand.ExecuteNonQuery()
+        objCommand.ExecuteScalar()
         Dim Cartella As String = Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox4.Text & "_" & TextBox2.Text
         If Not System.IO.Directory.Exists(Cartella) Then System.IO.Directory.CreateDirectory(Cartella)
         For x As Integer = 0 To DataGridView3.RowCount - 1
@@ -439,14 +439,14 @@ Partial Public Class Contratti
             objCommand.Parameters.AddWithValue("?", CInt(DataGridView3(1, x).Value))
             objCommand.Parameters.AddWithValue("?", DataGridView3(2, x).Value.ToString)
             objCommand.Parameters.AddWithValue("?", Cartella & "\" & NomeFile)
-            objCommand.ExecuteNonQuery()
+            objCommand.ExecuteScalar()
         Next
         objCommand = New OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?)", objConnection)
         objCommand.Parameters.AddWithValue("?", CStr(Now.Date))
         objCommand.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
         objCommand.Parameters.AddWithValue("?", "Modificata la Tipologia di Contratto " & TextBox4.Text & " - " & TextBox2.Text & " - " & TextBox3.Text)
         objCommand.Parameters.AddWithValue("?", Principale.TextBox6.Text)
-        objCommand.ExecuteNonQuery()
+        objCommand.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Tipologia di Contratto Modificata!", MsgBoxStyle.Information)
     End Sub
@@ -510,7 +510,7 @@ Partial Public Class Contratti
         cmd.Parameters.AddWithValue("?", TextBox34.Text)
         cmd.Parameters.AddWithValue("?", ModPag)
         cmd.Parameters.AddWithValue("?", TextBox39.Text)
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
         ' The new contract is taken to be the highest ID, as the other forms do after an insert.
         Dim ID As Integer = New OleDbCommand("SELECT Max(ID) FROM Contratti", objConnection).ExecuteScalar
 
@@ -519,19 +519,19 @@ Partial Public Class Contratti
         cmd = New OleDbCommand("UPDATE Contratti SET percorso=? WHERE ID=?", objConnection)
         cmd.Parameters.AddWithValue("?", Percorso)
         cmd.Parameters.AddWithValue("?", ID)
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
 
         cmd = New OleDbCommand("INSERT INTO ContrattiIntestazione (IDContratto,Nome,Via,N,CAP,Citta,Stato,Piva,CF,CCIAA,Logo) VALUES (?,?,?,?,?,?,?,?,?,?,?)", objConnection)
         For Each v As Object In New Object() {ID, TextBox6.Text, TextBox7.Text, TextBox8.Text, TextBox10.Text, TextBox12.Text, TextBox13.Text, TextBox14.Text, TextBox11.Text, TextBox9.Text, TextBox38.Text}
             cmd.Parameters.AddWithValue("?", v)
         Next
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
 
         cmd = New OleDbCommand("INSERT INTO ContrattiCliente (IDContratto,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia) VALUES (?,?,?,?,?,?,?,?,?,?,?,?)", objConnection)
         For Each v As Object In New Object() {ID, TextBox20.Text, TextBox19.Text, TextBox21.Text, TextBox23.Text, TextBox17.Text, TextBox16.Text, TextBox24.Text, TextBox25.Text, TextBox15.Text, TextBox18.Text, TextBox22.Text}
             cmd.Parameters.AddWithValue("?", v)
         Next
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
 
         Dim Allegati As New List(Of String())
         cmd = New OleDbCommand("SELECT Descrizione,percorso FROM ContrattiTipologiaAllegati WHERE IDTipologia=? ORDER BY Numero", objConnection)
@@ -552,7 +552,7 @@ Partial Public Class Contratti
             cmd.Parameters.AddWithValue("?", i + 1)
             cmd.Parameters.AddWithValue("?", Allegati(i)(0))
             cmd.Parameters.AddWithValue("?", Percorso & "\" & NomeFile)
-            cmd.ExecuteNonQuery()
+            cmd.ExecuteScalar()
         Next
 
         cmd = New OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?)", objConnection)
@@ -560,7 +560,7 @@ Partial Public Class Contratti
         cmd.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
         cmd.Parameters.AddWithValue("?", "Inserito il Contratto ID:" & ID & " - " & TextBox20.Text & " " & TextBox19.Text & " " & TextBox21.Text & " (" & TextBox34.Text & " - " & TextBox35.Text & ")")
         cmd.Parameters.AddWithValue("?", Principale.TextBox6.Text)
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Contratto Inserito!", MsgBoxStyle.Information)
     End Sub

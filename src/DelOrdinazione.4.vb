@@ -7,7 +7,8 @@ Imports Microsoft.Office.Interop
 Partial Public Class DelOrdinazione
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As System.Data.OleDb.OleDbConnection
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+    Private CLIENTE() As Integer
 
     Friend WithEvents Label18 As System.Windows.Forms.Label
     Friend WithEvents TextBox13 As System.Windows.Forms.TextBox
@@ -36,7 +37,7 @@ Partial Public Class DelOrdinazione
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         'Disabilita la digitazione nella textbox
         e.Handled = True
     End Sub
@@ -327,7 +328,7 @@ ErrorHandler:
         End If
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
 
         ' Here the discount is compared with the unit price alone, not multiplied by the quantity.

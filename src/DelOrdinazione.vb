@@ -26,7 +26,7 @@ Partial Public Class DelOrdinazione
     Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
     Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' There is one row per VAT rate: row i shows the rate from Principale.IVA(i+1), and its
         ' amount columns start at "0,00". Values are strings that use a comma as the decimal
         ' separator.
@@ -277,6 +277,7 @@ DefinError_Error:
         num = drSelect.Item(0)
         drSelect.Close()
         If num > 0 Then
+            ReDim CLIENTE(0 To num - 1)
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim cmdSelect2 As New OleDb.OleDbCommand(strSQL, objConnection)
             Dim drSelect2 As OleDb.OleDbDataReader = cmdSelect2.ExecuteReader()
@@ -332,7 +333,7 @@ DefinError_Error:
         Dim cmdSelect As OleDb.OleDbCommand
         Dim drSelect As OleDb.OleDbDataReader
         Dim num1 As Integer
-        strSQL = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strSQL = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
 
         cmdSelect = New OleDb.OleDbCommand(strSQL, objConnection)
 
@@ -352,7 +353,7 @@ DefinError_Error:
         TextBox18.Text = drSelect.Item(11).ToString
         TextBox8.Text = drSelect.Item(17).ToString
         TextBox9.Text = drSelect.Item(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = drSelect.Item(31).ToString
 
         drSelect.Close()

@@ -226,7 +226,7 @@ Partial Public Class FatturePA12
         numerofattura()
     End Sub
 
-    Private Sub Button30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button30.Click
         ' Two confirmations are needed before DeleteALL. The grid is reloaded afterwards so the
         ' deleted document no longer shows.
         If MsgBox("Eliminare il Documento N°" & TextBox208.Text & " dell'anno: " & TextBox72.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -432,11 +432,11 @@ Partial Public Class FatturePA12
         End If
     End Sub
 
-    Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
 
     End Sub
 
-    Private Sub DataGridView20_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView20_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView20.CellClick
         ' Columns 1 and 2 are the document number and the year that Button30_Click uses for
         ' deletion. The row comes from CurrentRow, not from the event arguments.
         TextBox208.Text = DataGridView20.Item(1, DataGridView20.CurrentRow.Index).Value
@@ -444,12 +444,12 @@ Partial Public Class FatturePA12
 
     End Sub
 
-    Private Sub DataGridView20_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView20_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView20.CellContentClick
 
     End Sub
 
 
-    Private Sub DataGridView20_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView20_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView20.CellDoubleClick
         If MsgBox("Caricare i dati del Documento: " & DataGridView20.Item(1, DataGridView20.CurrentRow.Index).Value & " Anno: " & DataGridView20.Item(2, DataGridView20.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' A TextBox9 value of "0" means no document is loaded. Any other value asks first,
             ' because unsaved data would be lost.

@@ -28,7 +28,7 @@ Partial Public Class FatturePA12
 
     End Sub
 
-    Private Sub DataGridView3_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView3_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView3.CellMouseDown
         If e.Button = MouseButtons.Right Then
             ' Both the prompt and the removal use CurrentRow, not the row under the pointer
             ' (e.RowIndex). The ID shown in the prompt is therefore the one that gets deleted.
@@ -147,7 +147,7 @@ Partial Public Class FatturePA12
         TextBox163.Text = "0.00"
     End Sub
 
-    Private Sub DataGridView16_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView16_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView16.CellMouseDown
         If e.Button = MouseButtons.Right Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare lo Sconto/Maggiorazione del dettaglio di linea ID_Riga " & DataGridView16(0, DataGridView16.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
@@ -156,7 +156,7 @@ Partial Public Class FatturePA12
         End If
     End Sub
 
-    Private Sub DataGridView16_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView16_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView16.CellContentClick
 
     End Sub
 
@@ -423,7 +423,7 @@ Partial Public Class FatturePA12
     End Sub
 
 
-    Private Sub DataGridView18_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView18_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView18.CellMouseDown
         If e.Button = MouseButtons.Right Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Altri Dati Gentionali ID_Riga " & DataGridView18(0, DataGridView18.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
@@ -520,11 +520,11 @@ Partial Public Class FatturePA12
 
     End Sub
 
-    Private Sub DataGridView7_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView7_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView7.CellContentClick
 
     End Sub
 
-    Private Sub DataGridView7_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView7_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView7.CellMouseDown
         If e.Button = MouseButtons.Right Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Ordine Acquisto ID_Riga " & DataGridView7(0, DataGridView7.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
@@ -533,7 +533,7 @@ Partial Public Class FatturePA12
         End If
     End Sub
 
-    Private Sub DataGridView8_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView8_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView8.CellMouseDown
         If e.Button = MouseButtons.Right Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Contratto ID_Riga " & DataGridView8(0, DataGridView8.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
@@ -543,7 +543,7 @@ Partial Public Class FatturePA12
     End Sub
 
 
-    Private Sub DataGridView9_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView9_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView9.CellMouseDown
         If e.Button = MouseButtons.Right Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Convenzione ID_Riga " & DataGridView9(0, DataGridView9.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then

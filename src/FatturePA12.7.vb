@@ -449,7 +449,7 @@ Partial Public Class FatturePA12
         TextBox206.Text = ""
     End Sub
 
-    Private Sub DataGridView21_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView21_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView21.CellMouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim mousestate As Integer = MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Pagamento ID_Riga " & DataGridView21.Item(0, DataGridView21.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)
             If mousestate = MsgBoxResult.Yes Then
@@ -458,7 +458,7 @@ Partial Public Class FatturePA12
         End If
     End Sub
 
-    Private Sub DataGridView22_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView22_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView22.CellMouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Dim mousestate As Integer = MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Allegato ID_Riga " & DataGridView22.Item(0, DataGridView22.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)
             If mousestate = MsgBoxResult.Yes Then

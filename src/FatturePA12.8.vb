@@ -21,7 +21,7 @@ Partial Public Class FatturePA12
         If objConnection.State = 1 Then objConnection.Close()
     End Sub
 
-    Private Sub NumericUpDown4_ValueChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub NumericUpDown4_ValueChanged(sender As System.Object, e As System.EventArgs) Handles NumericUpDown4.ValueChanged
 
         Try
             ' The control holds seconds and Interval takes milliseconds, e.g. 2.5 becomes 2500. A

@@ -195,6 +195,21 @@ Partial Public Class FatturePAFast
         ModificaFtPR()
     End Sub
 
+    ''' <summary>
+    ''' Inserts the number/year row of the document into DocFtPA plus the transmission type, as
+    ''' FatturePR12 does for its own table.
+    ''' </summary>
+    Private Sub SalvaDOC()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim SQL As String = "INSERT INTO DocFtPA" & TipoTrasmissione & " (Numero,Anno) VALUES (?,?)"
+        Dim myCommand0 As OleDb.OleDbCommand = New OleDb.OleDbCommand(SQL, objConnection)
+        ' Positional binding: the same order as the "?" placeholders.
+        myCommand0.Parameters.AddWithValue("@Numero", CInt(TextBox57.Text))
+        myCommand0.Parameters.AddWithValue("@Anno", CInt(TextBox147.Text))
+        myCommand0.ExecuteScalar()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
     Private Sub ResetDestinatario()
         ComboBox3.SelectedItem = "IT"
         TextBox56.Text = ""
@@ -371,6 +386,19 @@ Partial Public Class FatturePAFast
             Panel22.Visible = True
         End If
         ' The preview is rebuilt after CodPagamento is set, so it uses the new code.
+        VisualizzazioneXML()
+    End Sub
+
+    Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged, RadioButton6.CheckedChanged
+        ' The IBAN check above picks the payment code again from the button now checked.
+        TextBox196_TextChanged(sender, e)
+    End Sub
+
+    Private Sub RadioButton15_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton15.CheckedChanged, RadioButton16.CheckedChanged, RadioButton17.CheckedChanged
+        ' The buttons CaricaDocumento checks for TP01, TP03 and TP02.
+        If RadioButton15.Checked Then CodCondizioniPagamento = "TP01"
+        If RadioButton17.Checked Then CodCondizioniPagamento = "TP02"
+        If RadioButton16.Checked Then CodCondizioniPagamento = "TP03"
         VisualizzazioneXML()
     End Sub
 

@@ -97,9 +97,9 @@ Partial Public Class FatturePAFast
 
         'anno della fattura per directory
         Dim hddir As String
-        ' The date in column 5 must follow the dd/MM/yyyy layout: characters 6-9 are the year
-        ' folder and 3-4 the month. A shorter value throws.
-        hddir = DataGridView4(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(6, 4)
+        ' The date in column 5 is yyyy-MM-dd, as RiempiElencoFatture writes it: characters 0-3 are
+        ' the year folder and 5-6 the month. A shorter value throws.
+        hddir = DataGridView4(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(0, 4)
 
         If System.IO.Directory.Exists(Application.StartupPath & "\FattureElettroniche" & "\" & hddir) = True Then
             'ok
@@ -109,7 +109,7 @@ Partial Public Class FatturePAFast
 
         'mese della fattura per subdirectory
         Dim hdsubdir As String
-        hdsubdir = DataGridView4(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(3, 2)
+        hdsubdir = DataGridView4(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(5, 2)
 
         If System.IO.Directory.Exists(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir) = True Then
             'ok
@@ -120,25 +120,25 @@ Partial Public Class FatturePAFast
 
         'numero della fattura
         Dim NumAppoggio As String
-        NumAppoggio = DataGridView4(2, DataGridView4.CurrentRow.Index).Value.ToString.Substring(DataGridView4(2, DataGridView4.CurrentRow.Index).Value.ToString.Length - 9, 5)
+        NumAppoggio = DataGridView4(8, DataGridView4.CurrentRow.Index).Value.ToString.Substring(DataGridView4(8, DataGridView4.CurrentRow.Index).Value.ToString.Length - 9, 5)
         If NumAppoggio.Length > 4 Then
-            NumAppoggio = DataGridView4(2, DataGridView4.CurrentRow.Index).Value.ToString.Substring(DataGridView4(2, DataGridView4.CurrentRow.Index).Value.ToString.Length - 9, 5)
+            NumAppoggio = DataGridView4(8, DataGridView4.CurrentRow.Index).Value.ToString.Substring(DataGridView4(8, DataGridView4.CurrentRow.Index).Value.ToString.Length - 9, 5)
         End If
 
-        ' The archive file is named from column 2 and filled from column 7. If overwrite is
+        ' The archive file is named from column 8 and filled from column 7. If overwrite is
         ' declined, nothing is written and no message is shown.
-        If System.IO.File.Exists(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(2, DataGridView4.CurrentRow.Index).Value) = True Then
-            If MsgBox("Il file " & DataGridView4(2, DataGridView4.CurrentRow.Index).Value & " è già presente, SOVRASCRIVERLO??", vbYesNo) = MsgBoxResult.Yes Then
-                System.IO.File.Delete(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(2, DataGridView4.CurrentRow.Index).Value)
+        If System.IO.File.Exists(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(8, DataGridView4.CurrentRow.Index).Value) = True Then
+            If MsgBox("Il file " & DataGridView4(8, DataGridView4.CurrentRow.Index).Value & " è già presente, SOVRASCRIVERLO??", vbYesNo) = MsgBoxResult.Yes Then
+                System.IO.File.Delete(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(8, DataGridView4.CurrentRow.Index).Value)
 
                 'salvataggio del file XML e della tabella elenco su db
-                System.IO.File.AppendAllText(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(2, DataGridView4.CurrentRow.Index).Value, DataGridView4(7, DataGridView4.CurrentRow.Index).Value)
+                System.IO.File.AppendAllText(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(8, DataGridView4.CurrentRow.Index).Value, DataGridView4(7, DataGridView4.CurrentRow.Index).Value)
             End If
 
         Else
 
             'salvataggio del file XML e della tabella elenco su db
-            System.IO.File.AppendAllText(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(2, DataGridView4.CurrentRow.Index).Value, DataGridView4(7, DataGridView4.CurrentRow.Index).Value)
+            System.IO.File.AppendAllText(Application.StartupPath & "\FattureElettroniche" & "\" & hddir & "\" & hdsubdir & "\" & DataGridView4(8, DataGridView4.CurrentRow.Index).Value, DataGridView4(7, DataGridView4.CurrentRow.Index).Value)
 
         End If
 

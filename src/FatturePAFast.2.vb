@@ -73,7 +73,11 @@ Partial Public Class FatturePAFast
         riempicomboclienti()
     End Sub
     Private Sub FatturePAFast_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        WebBrowser1.Navigate("https://sdi.fatturapa.gov.it/SdI2FatturaPAWeb/AccediAlServizioAction.do?pagina=controlla_fattura")
+        ' Mono's WebBrowser has no engine here and throws; the page stays empty, as without internet.
+        Try
+            WebBrowser1.Navigate("https://sdi.fatturapa.gov.it/SdI2FatturaPAWeb/AccediAlServizioAction.do?pagina=controlla_fattura")
+        Catch ex As Exception
+        End Try
         RiempiComboIDPaese()
 
         ComboBox15.Items.Add("NO")
@@ -93,7 +97,10 @@ Partial Public Class FatturePAFast
         DateTimePicker1.Value = Date.Today
         NumericUpDown1.Value = Date.Today.Year
         CaricaIBAN()
-        WebBrowser2.Navigate("https://sdi.fatturapa.gov.it/SdI2FatturaPAWeb/AccediAlServizioAction.do?pagina=visualizza_file_sdi")
+        Try
+            WebBrowser2.Navigate("https://sdi.fatturapa.gov.it/SdI2FatturaPAWeb/AccediAlServizioAction.do?pagina=visualizza_file_sdi")
+        Catch ex As Exception
+        End Try
         AvvioCompleto = 1
     End Sub
     Private Sub riempicomboNumerazione()

@@ -451,6 +451,19 @@ Partial Public Class FatturePAFast
 
     End Sub
 
+    Private Sub ComboBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox9.KeyPress
+        ' List only, so the position below always names one of the six types.
+        e.Handled = True
+    End Sub
+
+    Private Sub ComboBox9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox9.SelectedIndexChanged
+        ' Positions 0 to 5 are TD01 to TD06, the order CaricaDocumento maps back.
+        If ComboBox9.SelectedIndex >= 0 Then
+            CodTipoDocumento = "TD0" & (ComboBox9.SelectedIndex + 1).ToString
+        End If
+        VisualizzazioneXML()
+    End Sub
+
     Private Sub RiempiComboboxRegimeFiscale()
         ComboBox61.Items.Clear()
         ComboBox61.Items.Add("RF01 Ordinario")

@@ -123,6 +123,16 @@ Partial Public Class FatturePAFast
         VisualizzazioneXML()
     End Sub
 
+    Private Sub TextBox14_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox14.TextChanged
+        ' Required like the other seller fields: red while empty, as CaricaIntestazione colours it.
+        If TextBox14.Text = "" Then
+            TextBox14.BackColor = Color.Red
+        Else
+            TextBox14.BackColor = Color.White
+        End If
+        VisualizzazioneXML()
+    End Sub
+
     Private Sub TextBox4_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox4.TextChanged
         ' The box is red when it holds the literal "NNNNN" or has fewer than five characters.
         If TextBox4.Text = "NNNNN" Or TextBox4.TextLength < 5 Then
@@ -489,6 +499,48 @@ SegnalaErrore:
 
         File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds every total from all the lines, where aggiornatotali and aggiornatotaliMOD add one
+    ''' line to the running sums, so it may run any number of times: DataGridView2 per rate (0
+    ''' taxable, 2 discount, 3 total with VAT) and DataGridView3 (0 discount, 1 total). A line goes
+    ''' to the rate row its cell 6 matches, or to the first one, as in modificariga.
+    ''' </summary>
+    Private Sub AggiornaTotaliAssoluta()
+        ' The rate and total rows come from Inizializzagriglie; before it has run (CaricaIVA at
+        ' Load) there is nothing to total.
+        If DataGridView2.Rows.Count < 4 Or DataGridView3.Rows.Count < 1 Then Exit Sub
+        Dim Imponibile(3), Sconto(3), Totale(3) As Double
+        Dim TotSconto As Double = 0
+        Dim TotFattura As Double = 0
+        Dim RigaIva As Integer
+        For i As Integer = 0 To DataGridView1.Rows.Count - 1
+            RigaIva = 0
+            Select Case DataGridView1.Rows(i).Cells(6).Value.ToString.Replace(".", ",")
+                Case Principale.IVA1.Text
+                    RigaIva = 0
+                Case Principale.IVA2.Text
+                    RigaIva = 1
+                Case Principale.IVA3.Text
+                    RigaIva = 2
+                Case Principale.IVA4.Text
+                    RigaIva = 3
+            End Select
+            ' Cells hold comma or dot decimals; "* 1" reads them under the current culture.
+            Imponibile(RigaIva) += DataGridView1.Rows(i).Cells(5).Value.ToString.Replace(".", ",") * 1
+            Sconto(RigaIva) += DataGridView1.Rows(i).Cells(7).Value.ToString.Replace(".", ",") * 1
+            Totale(RigaIva) += DataGridView1.Rows(i).Cells(8).Value.ToString.Replace(".", ",") * 1
+        Next
+        For r As Integer = 0 To 3
+            DataGridView2.Rows(r).Cells(0).Value = ControlloDecimali(Math.Round(Imponibile(r), 2, MidpointRounding.AwayFromZero))
+            DataGridView2.Rows(r).Cells(2).Value = ControlloDecimali(Math.Round(Sconto(r), 2, MidpointRounding.AwayFromZero))
+            DataGridView2.Rows(r).Cells(3).Value = ControlloDecimali(Math.Round(Totale(r), 2, MidpointRounding.AwayFromZero))
+            TotSconto += Sconto(r)
+            TotFattura += Totale(r)
+        Next
+        DataGridView3.Rows(0).Cells(0).Value = ControlloDecimali(Math.Round(TotSconto, 2, MidpointRounding.AwayFromZero))
+        DataGridView3.Rows(0).Cells(1).Value = ControlloDecimali(Math.Round(TotFattura, 2, MidpointRounding.AwayFromZero))
     End Sub
 
     ''' <summary>

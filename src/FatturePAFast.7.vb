@@ -330,7 +330,7 @@ Errore:
         On Error GoTo Errore
         ' A right-click with rows present asks for confirmation before deleting the current row.
         If e.Button = Windows.Forms.MouseButtons.Right And DataGridView1.Rows.Count > 0 Then
-            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(3).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
                 ' Called only after the row is removed, so it sees the remaining rows.
                 AggiornaTotaliAssoluta()

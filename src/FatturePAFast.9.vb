@@ -51,6 +51,50 @@ Partial Public Class FatturePAFast
         End Try
     End Sub
 
+    ''' <summary>
+    ''' With CheckBox1 checked the price in TextBox5 includes VAT, and TextBox162 gets it without
+    ''' the VAT of the rate in ComboBox4, to three decimals, as the "Scorpora IVA" button of the
+    ''' invoice forms does: 12,20 at 22 gives 10. Unchecked, TextBox162 keeps the price as copied.
+    ''' </summary>
+    Private Sub ScopropoIVA()
+        If Not CheckBox1.Checked Then Exit Sub
+        Dim Lordo As Double
+        Dim PercIVA As Double
+        If Not Double.TryParse(TextBox5.Text.Replace(".", ","), Lordo) Then Exit Sub
+        Double.TryParse(ComboBox4.Text.Replace(".", ","), PercIVA)
+        TextBox162.Text = Math.Round(Lordo / (1 + (PercIVA / 100)), 3, MidpointRounding.AwayFromZero)
+    End Sub
+
+    ''' <summary>
+    ''' A new document, as the form stands once opened: FatturaCaricata is cleared first so the date
+    ''' and numbering routines run again; the seller comes back from the saved header, the buyer,
+    ''' lines, withholding and fund are emptied, and date and numbers are today's next.
+    ''' </summary>
+    Private Sub ResettaDocumento()
+        FatturaCaricata = 0
+        TipoTrasmissionePreModifica = TipoTrasmissione
+        TextBox9.Text = ""
+        Inizializzagriglie()
+        cancellariga()
+        Button10.Visible = False
+        CheckBox3.Checked = False
+        CaricaIntestazione()
+        ResetDestinatario()
+        CaricaIBAN()
+        RadioButton5.Checked = True
+        RadioButton17.Checked = True
+        ResetRitenuta()
+        ResetPrevidenza()
+        riempicomboNumerazione()
+        ComboBox9.SelectedIndex = ComboBox9.SelectionStart
+        Button51.Text = "NUOVO DOCUMENTO"
+        Button51.BackColor = SystemColors.Control
+        DateTimePicker1.Value = Date.Today
+        DocumentoAttuale()
+        numerofattura()
+        VisualizzazioneXML()
+    End Sub
+
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If MsgBox("La funzione si preparerà per l'inserimento di un nuovo documento." + vbNewLine + "Tutti i dati inseriti e non salvati andranno persi. Continuare?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ResettaDocumento()
@@ -508,11 +552,11 @@ Partial Public Class FatturePAFast
             End If
         End If
 
-        ' Only TD01, TD02 and TD03 select a radio button. Any other value leaves them as they
+        ' Only TP01, TP02 and TP03 select a radio button. Any other value leaves them as they
         ' were.
-        If objREADER30.Item(3) = "TD01" Then RadioButton15.Checked = True
-        If objREADER30.Item(3) = "TD02" Then RadioButton17.Checked = True
-        If objREADER30.Item(3) = "TD03" Then RadioButton16.Checked = True
+        If objREADER30.Item(3) = "TP01" Then RadioButton15.Checked = True
+        If objREADER30.Item(3) = "TP02" Then RadioButton17.Checked = True
+        If objREADER30.Item(3) = "TP03" Then RadioButton16.Checked = True
         objREADER30.Close()
 
         '---------------------> CORPO DATI GENERALI DELLE FATTURE

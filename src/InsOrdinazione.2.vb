@@ -52,6 +52,7 @@ Partial Public Class InsOrdinazione
         objDataReader.Close()
 
         If count > 0 Then
+            ReDim CLIENTE(0 To count - 1)
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim objcommand As OleDbCommand = New OleDbCommand(strSQL, objConnection)
             Dim objReader As OleDbDataReader = objcommand.ExecuteReader

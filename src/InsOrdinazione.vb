@@ -34,7 +34,7 @@ Partial Public Class InsOrdinazione
     Friend WithEvents Label32 As System.Windows.Forms.Label
     Friend WithEvents ComboBox7 As System.Windows.Forms.ComboBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim ARTIVA As Object
     Friend WithEvents ComboBox6 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox
@@ -50,7 +50,7 @@ Partial Public Class InsOrdinazione
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
 
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         On Error GoTo eh
 
         ' There is one row per VAT rate. Row i shows rate IVA1 to IVA4 in that order, and all

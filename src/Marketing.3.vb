@@ -204,6 +204,7 @@ Partial Public Class Marketing
                 Query = "SELECT CampoN2 FROM (SELECT Distinct CampoN2 FROM Table20)"
                 Dim Comando1 As OleDbCommand = New OleDbCommand(Query, objConnection)
                 Dim Righe1 As OleDbDataReader = Comando1.ExecuteReader
+                ReDim NomeMagazzino(Contatore2)
                 For ContatoreX = 1 To Contatore2
                     Righe1.Read()
 

@@ -29,15 +29,15 @@ Partial Public Class Marketing
     Friend WithEvents DataGridViewTextBoxColumn13 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn14 As System.Windows.Forms.DataGridViewTextBoxColumn
 
-    Dim objConnection As OleDbConnection
+    Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
 
-    Private Sub Marketing_Load(sender As Object, e As EventArgs)
+    Private Sub Marketing_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Load runs before Shown, and SituazioneMerce3 in Shown reads ComboBox1.Text, so the combo
         ' is prepared here first.
         riempiCombo()
     End Sub
 
-    Private Sub Marketing_Shown(sender As Object, e As EventArgs)
+    Private Sub Marketing_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         SituazioneAnagrafica()
         SituazioneMerce()
         SituazioneMerce3()

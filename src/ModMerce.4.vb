@@ -348,6 +348,7 @@ Partial Public Class ModMerce
         End If
         ' As in CaricoMerce, a 12-digit barcode is printed as UPC, any other as EAN-13.
         If TextBox1.Text.Length = 12 Then Button3.Text = "Stampa UPC" Else Button3.Text = "Stampa EAN-13"
+        provabottone()
     End Sub
 
     ''' <summary>

@@ -126,7 +126,10 @@ Partial Public Class Noleggio
         TextBox19.Text = ""
         NumericUpDown2.Value = 0
         NumericUpDown1.Value = 1
-        PictureBoxImg.Image.Dispose()
+        ' ArcImg's no-photo picture is shared, so only a picture of this form is disposed; a disposed
+        ' picture left in the box would fail at its next paint.
+        If PictureBoxImg.Image IsNot ArcImg.PictureBoxNoFoto.Image Then PictureBoxImg.Image.Dispose()
+        PictureBoxImg.Image = Nothing
         riempilista()
         CercaProdottiNoleggio()
         riempicomboprodotti()
@@ -536,7 +539,8 @@ Partial Public Class Noleggio
         NumericUpDown2.Value = 0
         NumericUpDown1.Value = 1
         Try
-            PictureBoxImg.Image.Dispose()
+            If PictureBoxImg.Image IsNot ArcImg.PictureBoxNoFoto.Image Then PictureBoxImg.Image.Dispose()
+            PictureBoxImg.Image = Nothing
         Catch ex As Exception
         End Try
         riempilista()

@@ -156,7 +156,7 @@ Public Class NumerazioniDateContabilità
                     ' A missing header row is created here, as the MySQL twin does.
                     Dim command As New OleDbCommand("INSERT INTO " & ClienteDocumento & " (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (?,'Nessun Dato','','','','','','','','','','','R')", objConnectiontris)
                     command.Parameters.AddWithValue("@Fattura", ObjDrGenerale.Item(0))
-                    command.ExecuteNonQuery()
+                    command.ExecuteScalar()
                 End If
                 If objConnectiontris.State = ConnectionState.Open Then
                     objConnectiontris.Close()
@@ -242,7 +242,7 @@ Public Class NumerazioniDateContabilità
             ordine.CommandText = "UPDATE " & Documento & " SET Numero=?,Giorno=?,Mese=? WHERE ID=?"
         End If
         ordine.Parameters.AddWithValue("@ID", IDM)
-        ordine.ExecuteNonQuery()
+        ordine.ExecuteScalar()
 
         If objConnectionbis.State = ConnectionState.Open Then
             objConnectionbis.Close()

@@ -4,7 +4,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class Vendita
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As OleDbConnection 'per il database Access
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False") 'per il database Access
     ''' <summary>
     ''' Entry i holds the database ID of the item at index i in ComboBox2. The array and the
     ''' combobox must be filled in the same order. A SelectedIndex of -1 throws.

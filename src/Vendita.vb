@@ -38,8 +38,13 @@ Partial Public Class Vendita
     Friend WithEvents ComboBoxMagazzinoStorno As System.Windows.Forms.ComboBox
     Friend WithEvents Label29 As System.Windows.Forms.Label
     Public WithEvents TCP00 As System.Net.WebClient
+    Dim PresenzaClienti As Integer
+    Dim objConnection3 As MySql.Data.MySqlClient.MySqlConnection
+    Private NomeLocale As String
 
-    Private Sub Vendita_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef Description As Int32, ByVal ReservedValue As Int32) As Boolean
+
+    Private Sub Vendita_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         'se ci sono righe nel carrello
         If DataGridView1.Rows.Count > 0 Then
             ' The cart is saved on closing only when it holds at least one row.
@@ -47,7 +52,7 @@ Partial Public Class Vendita
         End If
     End Sub
 
-    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'modalità ROL
 
@@ -71,6 +76,8 @@ Partial Public Class Vendita
         ' Starting from "0" means selling without entering a quantity triggers the prompt in
         ' Vendi.
         TextBox13.Text = "0"
+        riempicombomagazzini()
+        riempicombodipendenticlienti()
 
 
     End Sub
@@ -158,6 +165,7 @@ Partial Public Class Vendita
             ' This reads exactly the number of rows counted above. MAGAZZINO(i), ComboBox1 and
             ' ComboBoxMagazzinoStornoID share index i, so the names and IDs stay paired in the
             ' Nome order.
+            ReDim MAGAZZINO(conta - 1)
             For i = 0 To conta - 1
                 Lettore5.Read()
                 ComboBox1.Items.Add(Lettore5.Item(1))
@@ -225,7 +233,7 @@ errorhandler:
         Return 0
     End Function
 
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox13.KeyPress
         ' Only digits and backspace (8) get through, so the quantity is a whole number with no
         ' sign or separator.
         If Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = 8 Then
@@ -385,5 +393,166 @@ errorhandler:
 
         canc()
 
+    End Sub
+
+    ''' <summary>
+    ''' Fills the operator list (ComboBox2, DIPENDENTE) and the customer list (ComboBox3,
+    ''' CLIENTE) in the same way as Carrello. PresenzaClienti is 1 when there are customers, so
+    ''' that the sale can be written to their statistics.
+    ''' </summary>
+    Private Sub riempicombodipendenticlienti()
+        ComboBox2.Items.Clear()
+        ComboBox3.Items.Clear()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim conta As Integer = New OleDbCommand("SELECT count(*) FROM Dipendenti", objConnection).ExecuteScalar()
+        If conta > 0 Then
+            ReDim DIPENDENTE(conta - 1)
+            Dim rd As OleDbDataReader = New OleDbCommand("SELECT ID,Nome,Cognome FROM Dipendenti ORDER BY Cognome", objConnection).ExecuteReader()
+            For i As Integer = 0 To conta - 1
+                rd.Read()
+                ComboBox2.Items.Add(rd(2) & " " & rd(1))
+                DIPENDENTE(i) = rd(0)
+            Next
+            rd.Close()
+            ComboBox2.SelectedIndex = 0
+        Else
+            ComboBox2.Enabled = False
+            ComboBox2.Text = "Nessun Dipendente"
+            MsgBox("Prima di poter vendere la merce" & vbCr & "bisogna inserire almeno un Dipendente.", MsgBoxStyle.Information)
+        End If
+        conta = New OleDbCommand("SELECT count(*) FROM Anagrafica", objConnection).ExecuteScalar()
+        If conta > 0 Then
+            PresenzaClienti = 1
+            ReDim CLIENTE(conta - 1)
+            Dim rd As OleDbDataReader = New OleDbCommand("SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome", objConnection).ExecuteReader()
+            For i As Integer = 0 To conta - 1
+                rd.Read()
+                If rd(1).ToString <> "" Then
+                    ComboBox3.Items.Add(rd(1) & " (" & rd(2) & " " & rd(3) & ")")
+                Else
+                    ComboBox3.Items.Add(rd(2) & " " & rd(3))
+                End If
+                CLIENTE(i) = rd(0)
+            Next
+            rd.Close()
+            ComboBox3.SelectedIndex = 0
+        Else
+            PresenzaClienti = 0
+        End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
+        ' As in CaricoMerce, a code typed by barcode is looked up at once.
+        If RadioButton1.Checked And TextBox1.Text.TrimEnd(" ") <> "" Then
+            cercaprodotto()
+        End If
+    End Sub
+
+    Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
+        If RadioButton2.Checked And TextBox2.Text <> "" Then
+            cercaprodotto()
+        End If
+    End Sub
+
+    Private Sub cercaprodotto()
+        ' The article of the code is shown (riempicampidamerce3 picks the single row or lists the
+        ' identifiers), with the stock of the warehouse and the sale enabled.
+        TextBox22.Text = ""
+        riempicampidamerce3()
+        calcolagiacenza()
+        provabottone()
+        attivasecondostep()
+        If TextBox1.Text.Length = 12 Then Button3.Text = "Stampa UPC" Else Button3.Text = "Stampa EAN-13"
+    End Sub
+
+    Private Sub riempicampidamerce2()
+        ' The internal code chosen in ComboBox5 is in TextBox2 with RadioButton2 checked, so the
+        ' article is looked up by it.
+        riempicampidamerce3()
+    End Sub
+
+    Private Sub provabottone()
+        ' The sale needs a warehouse and a code; Vendi asks for the quantity when it is 0.
+        If ComboBox1.Enabled And ComboBox1.Text <> "" And (TextBox1.Text.TrimEnd(" ") <> "" Or TextBox2.Text <> "") Then
+            Button1.Enabled = True
+        Else
+            Button1.Enabled = False
+        End If
+    End Sub
+
+    Private Sub attivasecondostep()
+        TextBox13.Enabled = True
+        DateTimePicker1.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Clears the article fields after a sale, keeping the list of sales and its totals.
+    ''' </summary>
+    Private Sub canc()
+        TextBox1.Text = ""
+        TextBox2.Text = ""
+        TextBox3.Text = ""
+        TextBox4.Text = ""
+        TextBox5.Text = ""
+        TextBox6.Text = ""
+        TextBox7.Text = ""
+        TextBox8.Text = ""
+        TextBox9.Text = ""
+        TextBox10.Text = ""
+        TextBox11.Text = ""
+        TextBox12.Text = ""
+        TextBox13.Text = "0"
+        TextBox14.Text = ""
+        TextBox17.Text = ""
+        TextBox19.Text = ""
+        TextBox22.Text = ""
+        TextBox23.Text = ""
+        TextBox26.Text = ""
+        TextBoxImg.Text = ""
+        PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+        DataGridView2.Rows.Clear()
+        CheckBox3.Checked = False
+        RadioButton1.Checked = True
+        TextBox1.Focus()
+        Button1.Enabled = False
+    End Sub
+
+    Private Sub sincronizza()
+        ' The 'Ricerca On Line' table of the network: the sold quantity is taken off this shop's
+        ' row for the barcode and identifier.
+        If objConnection3.State = ConnectionState.Closed Then objConnection3.Open()
+        Dim cmd As New MySql.Data.MySqlClient.MySqlCommand("UPDATE `TAB" & IDRete & "` SET `Qt`=`Qt`-@Qt, Data=@Data WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC", objConnection3)
+        cmd.Parameters.AddWithValue("@Qt", Int(TextBox13.Text))
+        cmd.Parameters.AddWithValue("@Data", Date.Today)
+        cmd.Parameters.AddWithValue("@CodBar", TextBox1.Text)
+        cmd.Parameters.AddWithValue("@NomeLocale", NomeLocale)
+        cmd.Parameters.AddWithValue("@MultiBC", TextBox22.Text)
+        cmd.ExecuteNonQuery()
+        If objConnection3.State = ConnectionState.Open Then objConnection3.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the sales of the list to StoricoListaVendite under one new IDLista, as Carrello
+    ''' does for its cart. Cells: 0 article ID, 1 description, 2 quantity, 3 price, 4 internal
+    ''' code, 5 S/N, 6 VAT, 7 payment.
+    ''' </summary>
+    Private Sub SalvaListaVendite()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim idx As Integer = 0
+        If New OleDbCommand("SELECT count(*) FROM StoricoListaVendite", objConnection).ExecuteScalar() > 0 Then
+            idx = New OleDbCommand("SELECT max(IDLista) FROM StoricoListaVendite", objConnection).ExecuteScalar() + 1
+        End If
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            Dim cmd As New OleDbCommand("INSERT INTO StoricoListaVendite (IDLista,IDMerce,Descrizione,Qta,PrezzoUnitario,CodiceInterno,CH,IVA,DataLista,ModPag) VALUES (?,?,?,?,?,?,?,?,?,?)", objConnection)
+            cmd.Parameters.AddWithValue("?", idx)
+            For c As Integer = 0 To 6
+                cmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1.Item(c, r).Value))
+            Next
+            cmd.Parameters.AddWithValue("?", Date.Today)
+            cmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1.Item(7, r).Value))
+            cmd.ExecuteScalar()
+        Next
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 End Class

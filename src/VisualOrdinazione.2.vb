@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class VisualOrdinazione
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As OleDbConnection
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Private CLIENTE() As Integer
     Private NumeroRighe As Integer
     Private NumPagine As Integer
@@ -46,6 +46,7 @@ Partial Public Class VisualOrdinazione
             ComboBox11.Items.Add("Selezionare Fornitore")
             ' Slot 0 matches the placeholder item, so list index i maps to CLIENTE(i). CLIENTE
             ' must hold at least y + 1 entries.
+            ReDim CLIENTE(y)
             CLIENTE(0) = 0
             TestoQuery = "SELECT ID,RagioneSociale FROM Fornitori ORDER BY RagioneSociale"
             cmd2 = New OleDbCommand(TestoQuery, objConnection)

@@ -114,11 +114,11 @@ Partial Public Class VisualOrdinazione
             End Select
             ' Each pass adds onto what the cell already holds, so 10 then 15 gives 25. Cell 1 of
             ' the summary row is left untouched.
-            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(InsFatturaR.DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
-            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(2).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(2).Value + InsFatturaR.DataGridView1.Rows.Item(InsFatturaR.DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
-            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value + InsFatturaR.DataGridView1.Rows.Item(InsFatturaR.DataGridView1.Rows.Count - 1).Cells(8).Value) * 1
-            InsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value = (InsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(InsFatturaR.DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
-            InsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value = (InsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value + InsFatturaR.DataGridView1.Rows.Item(InsFatturaR.DataGridView1.Rows.Count - 1).Cells(8).Value * 1)
+            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(5).Value) * 1
+            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(2).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(2).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(7).Value * 1)
+            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(8).Value) * 1
+            InsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value = (InsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(7).Value * 1)
+            InsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value = (InsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(8).Value * 1)
 
         Next
         MsgBox("Dati trasportati da Ordinazione a FATTURA Ricevuta." & vbCr & "Modificare manualmente, se necessario, le singole righe" & vbCr & "ed inserire i dati relativi alla fatturazione.", MsgBoxStyle.Information)

@@ -1,7 +1,7 @@
 Partial Public Class zRevOrdinazione
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As MySql.Data.MySqlClient.MySqlConnection
+    Private objConnection As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Private NumeroRighe As Integer
     Private NumPagine As Integer
     Private FIVA1 As Integer

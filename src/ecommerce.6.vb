@@ -238,7 +238,7 @@ errh:
         objCommand.Parameters.AddWithValue("?", QtaDaVendere.ToString)
         objCommand.Parameters.AddWithValue("?", Magazzino1)
         objCommand.Parameters.AddWithValue("?", Magazzino1)
-        objCommand.ExecuteNonQuery()
+        objCommand.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If ModuloROL = 1 Then
             ConnessioneInternet()
@@ -254,7 +254,7 @@ errh:
         objCommand.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
         objCommand.Parameters.AddWithValue("?", "Movimento SCARICO merce: " & CodBarTemp.ToString & " (" & NomeOnline.ToString & ")  Q.tà " & QtaDaVendere & "  Data " & DateTime.Today.Date & " Magazzino: ecommerce")
         objCommand.Parameters.AddWithValue("?", Principale.TextBox6.Text)
-        objCommand.ExecuteNonQuery()
+        objCommand.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 errh:
         If Err.Number <> 0 Then

@@ -55,7 +55,7 @@ Partial Public Class ecommerce
         reader.Close()
         Dim IDecommerce As Object = New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar
         If IDecommerce Is Nothing Then
-            Call New OleDbCommand("INSERT INTO Magazzino (Nome) VALUES ('ecommerce')", objConnection).ExecuteNonQuery()
+            Call New OleDbCommand("INSERT INTO Magazzino (Nome) VALUES ('ecommerce')", objConnection).ExecuteScalar()
             IDecommerce = New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar
         End If
         TextBoxIDmagazzino.Text = IDecommerce.ToString

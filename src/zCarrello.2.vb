@@ -103,7 +103,7 @@ Partial Public Class zCarrello
 
         ' The count is read first because it fixes how many rows the loop below reads. The second
         ' query must return the same set of goods.
-        ApreMagazzinoMovimenti = "SELECT count(*) FROM (SELECT DISTINCT(Merce) FROM Movimenti WHERE Magazzino2=@Magazzino)"
+        ApreMagazzinoMovimenti = "SELECT count(*) FROM (SELECT DISTINCT(Merce) FROM Movimenti WHERE Magazzino2=@Magazzino) AS T"
         CMD = New MySqlCommand(ApreMagazzinoMovimenti, objConnection)
         CMD.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
         objDR = CMD.ExecuteReader
@@ -111,7 +111,7 @@ Partial Public Class zCarrello
         ContaMagazzinoMovimenti = objDR.Item(0)
         objDR.Close()
         If ContaMagazzinoMovimenti > 0 Then
-            ApreMagazzinoMovimenti = "SELECT DISTINCT(Merce) FROM Movimenti WHERE Magazzino2=@Magazzino)"
+            ApreMagazzinoMovimenti = "SELECT DISTINCT(Merce) FROM Movimenti WHERE Magazzino2=@Magazzino"
             CMDMagazzinoMovimenti = New MySqlCommand(ApreMagazzinoMovimenti, objConnection)
             CMDMagazzinoMovimenti.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
             objDRMagazzinoMovimenti = CMDMagazzinoMovimenti.ExecuteReader
@@ -119,7 +119,7 @@ Partial Public Class zCarrello
             ' tested.
             For Bx As Integer = 0 To ContaMagazzinoMovimenti - 1
                 objDRMagazzinoMovimenti.Read()
-                ApreMovimentoAlfa = "SELECT count(*) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='CARICO' AND  Magazzino2=@Magazzino)"
+                ApreMovimentoAlfa = "SELECT count(*) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='CARICO' AND  Magazzino2=@Magazzino"
                 CMDMovimento = New MySqlCommand(ApreMovimentoAlfa, objConnection)
                 CMDMovimento.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
                 objDRMovimento = CMDMovimento.ExecuteReader
@@ -131,7 +131,7 @@ Partial Public Class zCarrello
                 ' NULL when no rows match and cannot be stored in a Double.
                 MovimentoQuantita = 0
                 If ContaMovimenti > 0 Then
-                    ApreMovimentoAlfa = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='CARICO' AND  Magazzino2=@Magazzino)"
+                    ApreMovimentoAlfa = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='CARICO' AND  Magazzino2=@Magazzino"
                     CMDMovimentoAlfa = New MySqlCommand(ApreMovimentoAlfa, objConnection)
                     CMDMovimentoAlfa.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
                     objDRMovimentoAlfa = CMDMovimentoAlfa.ExecuteReader
@@ -139,7 +139,7 @@ Partial Public Class zCarrello
                     MovimentoQuantita = objDRMovimentoAlfa.Item(0)
                     objDRMovimentoAlfa.Close()
                 End If
-                ApreMovimentoAlfa = "SELECT count(*) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='SCARICO' AND  Magazzino2=@Magazzino)"
+                ApreMovimentoAlfa = "SELECT count(*) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='SCARICO' AND  Magazzino2=@Magazzino"
                 CMDMovimentoAlfa = New MySqlCommand(ApreMovimentoAlfa, objConnection)
                 CMDMovimentoAlfa.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
                 objDRMovimentoAlfa = CMDMovimentoAlfa.ExecuteReader
@@ -148,7 +148,7 @@ Partial Public Class zCarrello
                 objDRMovimentoAlfa.Close()
                 MovimentoQuantitaAlfa = 0
                 If ContaMovimenti > 0 Then
-                    ApreMovimentoAlfa = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='SCARICO' AND  Magazzino2=@Magazzino)"
+                    ApreMovimentoAlfa = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & objDRMagazzinoMovimenti.Item(0) & " and Tipologia='SCARICO' AND  Magazzino2=@Magazzino"
                     CMDMovimentoAlfa = New MySqlCommand(ApreMovimentoAlfa, objConnection)
                     CMDMovimentoAlfa.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
                     objDRMovimentoAlfa = CMDMovimentoAlfa.ExecuteReader
@@ -185,7 +185,7 @@ Partial Public Class zCarrello
                     ConsentiRiempimento = 0
                 End If
                 If ConsentiRiempimento <> 0 Then
-                    DataGridView1.Rows.Add(1)
+                    DataGridView2.Rows.Add(1)
                     CMDRiempi = New MySqlCommand("SELECT * FROM Merce WHERE ID=" + Contatore.ToString,
                     objConnection)
                     objDR = CMDRiempi.ExecuteReader
@@ -194,23 +194,23 @@ Partial Public Class zCarrello
                     ' Column layout that RiempiSelezionato depends on: 1 is the ID, 3, 4 and 5
                     ' build the description, 7 is the price, and 10 is the net stock. Keep the two
                     ' in step.
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(0).Value = objDR.Item(0)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(1).Value = objDR.Item(0)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(2).Value = objDR.Item(1)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(4).Value = objDR.Item(3)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(0).Value = objDR.Item(0)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(1).Value = objDR.Item(0)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(2).Value = objDR.Item(1)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(4).Value = objDR.Item(3)
 
                     'CODICE EAN ESTERO
-                    If objDR.Item(4) <> objDR.Item(46) Then
-                        ' Column 3 is filled only when fields 4 and 46 differ. Otherwise it stays
+                    If objDR.Item(3) <> objDR.Item(20) Then
+                        ' Column 3 is filled only when fields 3 and 20 differ. Otherwise it stays
                         ' empty, which RiempiSelezionato tests with = "".
-                        DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(3).Value = objDR.Item(20) 'CODICEALFANUMERICO
+                        DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(3).Value = objDR.Item(20) 'CODICEALFANUMERICO
                         Conta += 1
                     End If
 
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(5).Value = objDR.Item(17)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(6).Value = objDR.Item(4)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(7).Value = objDR.Item(9)
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(8).Value = "S"
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(5).Value = objDR.Item(17)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(6).Value = objDR.Item(4)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(7).Value = objDR.Item(9)
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(8).Value = "S"
                     Dim SelScorciatoia As String
                     SelScorciatoia = "SELECT IVAConsigliata FROM Materiale WHERE Merce=" & objDR.Item(0)
                     Dim cmdScorciatoia As MySqlCommand
@@ -219,12 +219,12 @@ Partial Public Class zCarrello
                     objdrScorciatoia = cmdScorciatoia.ExecuteReader
                     objdrScorciatoia.Read()
                     ' ToString turns a NULL rate into an empty cell.
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(9).Value = objdrScorciatoia.Item(0).ToString
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(9).Value = objdrScorciatoia.Item(0).ToString
                     objdrScorciatoia.Close()
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(10).Value = ContaMovimenti
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(10).Value = ContaMovimenti
                     ' Requires a selected warehouse, because an index of -1 throws and control
                     ' goes to the handler.
-                    DataGridView2.Rows(DataGridView1.RowCount - 1).Cells(11).Value = Me.ComboBox3.Items(Me.ComboBox3.SelectedIndex).ToString
+                    DataGridView2.Rows(DataGridView2.RowCount - 1).Cells(11).Value = Me.ComboBox3.Items(Me.ComboBox3.SelectedIndex).ToString
                     objDR.Close()
                 End If
             Next

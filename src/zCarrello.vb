@@ -10,7 +10,7 @@ Partial Public Class zCarrello
     ''' Every method opens this connection if it is closed and closes it before returning. Callers
     ''' cannot rely on it staying open between calls.
     ''' </summary>
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     ''' <summary>
     ''' This is 1 only when exactly one Table19 row has CODICE '2.0'. Two or more such rows also
@@ -57,7 +57,7 @@ Partial Public Class zCarrello
     ''' This runs only when the cart was opened for a specific customer. The customer card is closed
     ''' and shown again as an MDI child of Principale.
     ''' </summary>
-    Private Sub Carrello_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Carrello_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         If TextBoxIDCli.Text <> "" Then
             SchedaCliente.Close()
@@ -72,7 +72,7 @@ Partial Public Class zCarrello
     ''' "Amministratore". Column 6 of the search grid, CheckBox6 and the TOT2 box TextBox21 are
     ''' shown only then.
     ''' </summary>
-    Private Sub Carrello_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub Carrello_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         If Principale.TextBox1.Text <> "Amministratore" Then
 
             DataGridView2.Columns(6).Visible = False
@@ -88,7 +88,7 @@ Partial Public Class zCarrello
         End If
     End Sub
 
-    Private Sub Carrello_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Carrello_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' This must run before any product search, because the search path depends on
         ' controlloDUE_ZERO.

@@ -4,6 +4,11 @@ Partial Public Class zContratti
 
     Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     ''' <summary>
+    ''' Reads the outer lists while objConnection looks up each row: one MySQL connection serves one
+    ''' open reader at a time.
+    ''' </summary>
+    Dim objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    ''' <summary>
     ''' Set to 1 when the last operation was abandoned and the form fields must stay. Handlers set
     ''' it back to 0 after checking it.
     ''' </summary>

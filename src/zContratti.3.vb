@@ -213,7 +213,8 @@ Partial Public Class zContratti
         ' fine
         If Totale > 0 Then
             Query = "SELECT * FROM  Contratti " & QueryCliente
-            Dim objCommand5 As New MySqlCommand(Query, objConnection)
+            If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+            Dim objCommand5 As New MySqlCommand(Query, objConnection2)
             objCommand5.Parameters.AddWithValue("@IDCliente", ComboBox2.SelectedText)
             Dim objReader4 As MySqlDataReader = objCommand5.ExecuteReader
             For x = 0 To Totale - 1
@@ -291,6 +292,7 @@ Partial Public Class zContratti
                 End Try
             Next
             objReader4.Close()
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
         End If
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()

@@ -173,7 +173,8 @@ Partial Public Class zContratti
             Dim cmdi As New MySql.Data.MySqlClient.MySqlCommand(sql, objConnection)
             Dim dai As MySql.Data.MySqlClient.MySqlDataAdapter = cmdi.ExecuteScalar()
             sql = "SELECT * FROM  ContrattiTipologiaAllegati WHERE IDTipologia=" & ComboBox4.Items(ComboBox3.SelectedIndex)
-            Dim cmdmodifica2 As New MySql.Data.MySqlClient.MySqlCommand(sql, objConnection)
+            If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+            Dim cmdmodifica2 As New MySql.Data.MySqlClient.MySqlCommand(sql, objConnection2)
             Dim rdr2 As MySql.Data.MySqlClient.MySqlDataReader = cmdmodifica2.ExecuteReader()
             Dim nomefile As String = ""
             ' The loop reads exactly as many rows as the earlier count returned, so the count and
@@ -198,6 +199,7 @@ Partial Public Class zContratti
                 Dim dai2 As MySql.Data.MySqlClient.MySqlDataAdapter = cmdi2.ExecuteScalar()
             Next
             rdr2.Close()
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()

@@ -100,12 +100,13 @@ Partial Public Class zContratti
         objReader.Close()
         If numerodoc > 0 Then
             CMDsqlviaggi = "SELECT * FROM ClientePreventivo WHERE (CF=@CF AND CF<>'') OR (Piva=@Piva AND Piva<>'')"
-            objCommand = New MySql.Data.MySqlClient.MySqlCommand(CMDsqlviaggi, objConnection)
+            If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+            objCommand = New MySql.Data.MySqlClient.MySqlCommand(CMDsqlviaggi, objConnection2)
             objCommand.Parameters.AddWithValue("@CF", CFCli)
             objCommand.Parameters.AddWithValue("@Piva", PIVACli)
             objReader = objCommand.ExecuteReader()
-            ' The outer reader gives the document ID. The matching Preventivi row is read from a
-            ' second reader on the same connection.
+            ' The outer reader, on objConnection2, gives the document ID. The matching Preventivi row
+            ' is read on objConnection.
             For i As Integer = 0 To CInt(numerodoc - 1)
                 objReader.Read()
                 DataGridView4.Rows.Add(1)
@@ -122,6 +123,7 @@ Partial Public Class zContratti
                 objrd.Close()
             Next
             objReader.Close()
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If
@@ -159,7 +161,8 @@ VENERE:
         objReader.Close()
         If numerodoc > 0 Then
             CMDsqlviaggi = "SELECT * FROM ClienteFattura WHERE (CF=@CF AND CF<>'') OR (Piva=@Piva AND Piva<>'')"
-            objCommand = New MySql.Data.MySqlClient.MySqlCommand(CMDsqlviaggi, objConnection)
+            If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+            objCommand = New MySql.Data.MySqlClient.MySqlCommand(CMDsqlviaggi, objConnection2)
             objCommand.Parameters.AddWithValue("@CF", CFCli)
             objCommand.Parameters.AddWithValue("@Piva", PIVACli)
             objReader = objCommand.ExecuteReader()
@@ -181,6 +184,7 @@ VENERE:
                 objrd.Close()
             Next
             objReader.Close()
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If

@@ -4,7 +4,11 @@ Imports System.IO
 Partial Public Class zDelOrdinazione
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim CLIENTE() As Integer
+    Dim GIORNO As Integer
+    Dim FIVA1, FIVA2, FIVA3, FIVA4 As Integer
     ''' <summary>
     ''' Becomes 1 once an "Esente" line is added. After that, the exemption fields stay visible
     ''' whatever rate is chosen.
@@ -38,7 +42,7 @@ Partial Public Class zDelOrdinazione
     End Sub
 
 
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
@@ -313,7 +317,7 @@ errore:
     ''' <summary>
     ''' Here the discount limit is the unit price alone, without the quantity.
     ''' </summary>
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         Dim PrezzoRif As Double
         Dim PrezzoInserito As Double
         On Error Resume Next

@@ -25,7 +25,7 @@ Partial Public Class zDelOrdinazione
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
 
-    Private Sub InsFattura_Load(sender As Object, e As EventArgs)
+    Private Sub InsFattura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' There are four rows, one per VAT rate, in the order IVA1 to IVA4. Amounts start as
         ' comma-decimal text "0,00".
@@ -297,6 +297,7 @@ Err:    If Err.Number <> 0 Then
         lettore.Close()
 
         If nclienti > 0 Then
+            ReDim CLIENTE(0 To nclienti - 1)
             ' The sort order fixes which ID lands at each index. A row with a company name shows
             ' as "Name (Surname Forename)", and a row without one shows as "Surname Forename".
             stringa = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
@@ -345,7 +346,7 @@ Err:    If Err.Number <> 0 Then
         Dim stringa As String
         ' SELECT * is read by column position (1, 2, 3, 4, 7 to 11, 17, 31), so adding, removing
         ' or reordering columns in Fornitori shifts every one of these fields.
-        stringa = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        stringa = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         cmd = New MySql.Data.MySqlClient.MySqlCommand(stringa, objConnectionbis)
         lettore = cmd.ExecuteReader
         lettore.Read()
@@ -359,7 +360,7 @@ Err:    If Err.Number <> 0 Then
         TextBox18.Text = lettore(11).ToString
         TextBox8.Text = lettore(17).ToString
         TextBox9.Text = lettore(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = lettore(31).ToString
         lettore.Close()
         Dim ID As Integer

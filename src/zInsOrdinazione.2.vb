@@ -46,6 +46,7 @@ Partial Public Class zInsOrdinazione
         NumRecord = dtr.Item(0)
         dtr.Close()
         If NumRecord > 0 Then
+            ReDim CLIENTE(0 To NumRecord - 1)
             Sql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim CMDd As New MySqlCommand(Sql, objConnection)
             Dim DTRd As MySqlDataReader = CMDd.ExecuteReader

@@ -47,7 +47,7 @@ Partial Public Class zInsOrdinazione
     Friend WithEvents Label31 As System.Windows.Forms.Label
     Friend WithEvents PictureBox7 As System.Windows.Forms.PictureBox
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim ARTIVA As Object
 
     ''' <summary>
@@ -55,7 +55,7 @@ Partial Public Class zInsOrdinazione
     ''' fills the lists and proposes the order number. Any error stops the remaining steps, shows a
     ''' message and appends a line to Error.log in the startup folder.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo err_Renamed
         DataGridView2.Rows.Add(4)
         Dim i As Integer

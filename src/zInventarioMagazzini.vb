@@ -3,6 +3,13 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zInventarioMagazzini
     Inherits Form
 
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Private objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    ''' <summary>
+    ''' Warehouse IDs at the indexes of their names in ComboBox1, as in zSpostaMerce.
+    ''' </summary>
+    Private MAGAZZINO(50000) As Integer
+
     ''' <summary>
     ''' Fills DataGridView1 with each item's stock as of the date in DateTimePicker1. It covers the
     ''' warehouse chosen in ComboBox1, or all warehouses when "Tutti" is chosen, and then updates
@@ -16,6 +23,9 @@ Partial Public Class zInventarioMagazzini
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        ' The item list is read on objConnectionbis while the counts run on objConnection: one
+        ' MySQL connection serves one open reader at a time.
+        If objConnectionbis.State = ConnectionState.Closed Then objConnectionbis.Open()
         Dim sDate As String
         Dim dataOggi As Object = Date.Today
         sDate = dataOggi.Month & "/" & dataOggi.Day & "/" & dataOggi.Year
@@ -27,9 +37,9 @@ Partial Public Class zInventarioMagazzini
         Dim reader, reader0 As MySqlDataReader
         Dim k, h, w As Integer, b As Object, x As Integer, y As Object
         Dim res As Integer
-        ' This replaces the value set above. The date is built as month/day/year with no zero
-        ' padding and goes between # marks in the SQL.
-        sDate = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
+        ' This replaces the value set above, in the server's year-month-day form, between quotes in
+        ' the SQL.
+        sDate = Principale.DataMySql(DateTimePicker1.Value.Date, "D")
 
         ' An empty filter means no text condition. If CheckBox16 is checked but neither radio
         ' button is, no filter is applied.
@@ -48,7 +58,7 @@ Partial Public Class zInventarioMagazzini
             ' This count sets how many rows the loop below reads, so it must keep the same WHERE
             ' as the list query. Only items with a movement into this warehouse (Magazzino2) are
             ' listed.
-            sSQL = "SELECT count(*) FROM ( SELECT distinct(Merce) FROM Movimenti WHERE Data<=#" & sDate & "# and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex) & ")"
+            sSQL = "SELECT count(*) FROM ( SELECT distinct(Merce) FROM Movimenti WHERE Data<='" & sDate & "' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex) & ") AS T"
             com = New MySqlCommand(sSQL, objConnection)
             reader = com.ExecuteReader
 
@@ -57,13 +67,13 @@ Partial Public Class zInventarioMagazzini
             reader.Close()
 
             If res > 0 Then
-                sSQL = "SELECT distinct(Merce) FROM Movimenti WHERE DAta<=#" & sDate & "# and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
-                com = New MySqlCommand(sSQL, objConnection)
+                sSQL = "SELECT distinct(Merce) FROM Movimenti WHERE DAta<='" & sDate & "' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                com = New MySqlCommand(sSQL, objConnectionbis)
                 reader = com.ExecuteReader
                 For k = 0 To res - 1
                     reader.Read()
                     'controllo carichi
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     com = New MySqlCommand(sSQL, objConnection)
                     reader0 = com.ExecuteReader
 
@@ -73,7 +83,7 @@ Partial Public Class zInventarioMagazzini
                     Dim totCarico As Double
                     totCarico = 0
                     If Carico > 0 Then
-                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='CARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         com = New MySqlCommand(sSQL, objConnection)
                         reader0 = com.ExecuteReader
 
@@ -84,7 +94,7 @@ Partial Public Class zInventarioMagazzini
 
 
                     'controllo scarichi
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     com = New MySqlCommand(sSQL, objConnection)
                     reader0 = com.ExecuteReader
 
@@ -94,7 +104,7 @@ Partial Public Class zInventarioMagazzini
                     Dim totScarico As Double
                     totScarico = 0
                     If Scarico > 0 Then
-                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SCARICO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         com = New MySqlCommand(sSQL, objConnection)
                         reader0 = com.ExecuteReader
 
@@ -104,7 +114,7 @@ Partial Public Class zInventarioMagazzini
                     End If
 
                     'controllo spostamenti_RIMOSSI
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     com = New MySqlCommand(sSQL, objConnection)
                     reader0 = com.ExecuteReader
 
@@ -116,7 +126,7 @@ Partial Public Class zInventarioMagazzini
                     Dim totSC3 As Double
                     totSC3 = 0
                     If Scarico > 0 Then
-                        sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         com = New MySqlCommand(sSQL, objConnection)
                         reader0 = com.ExecuteReader
 
@@ -131,7 +141,7 @@ Partial Public Class zInventarioMagazzini
                     End If
 
                     'controllo spostamenti_INSERITI
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                     com = New MySqlCommand(sSQL, objConnection)
                     reader0 = com.ExecuteReader
 
@@ -143,7 +153,7 @@ Partial Public Class zInventarioMagazzini
                     Dim totSP3 As Double
                     totSP3 = 0
                     If Carico > 0 Then
-                        sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+                        sSQL = "SELECT Quantita FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
                         com = New MySqlCommand(sSQL, objConnection)
                         reader0 = com.ExecuteReader
                         For w = 0 To Carico - 1
@@ -227,7 +237,7 @@ Partial Public Class zInventarioMagazzini
         Else
             ' Here only loads and unloads are counted. Across all warehouses a transfer removes
             ' and adds the same quantity, so it does not change the total.
-            sSQL = "SELECT count(*) FROM (SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<=#" & sDate & "#)"
+            sSQL = "SELECT count(*) FROM (SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<='" & sDate & "') AS T"
             com = New MySqlCommand(sSQL, objConnection)
             reader = com.ExecuteReader
 
@@ -236,13 +246,13 @@ Partial Public Class zInventarioMagazzini
             reader.Close()
 
             If res > 0 Then
-                sSQL = "SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<=#" & sDate & "#"
-                com = New MySqlCommand(sSQL, objConnection)
+                sSQL = "SELECT DISTINCT(Merce) FROM Movimenti WHERE DAta<='" & sDate & "'"
+                com = New MySqlCommand(sSQL, objConnectionbis)
                 reader = com.ExecuteReader
                 For k = 0 To res - 1
                     reader.Read()
                     'controllo carichi
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='CARICO'"
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='CARICO'"
                     com = New MySqlCommand(sSQL, objConnection)
                     reader0 = com.ExecuteReader
 
@@ -252,7 +262,7 @@ Partial Public Class zInventarioMagazzini
                     Dim totCarico As Double
                     totCarico = 0
                     If Carico > 0 Then
-                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='CARICO'"
+                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='CARICO'"
                         com = New MySqlCommand(sSQL, objConnection)
                         reader0 = com.ExecuteReader
 
@@ -263,7 +273,7 @@ Partial Public Class zInventarioMagazzini
 
 
                     'controllo scarichi
-                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SCARICO'"
+                    sSQL = "SELECT count(*) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SCARICO'"
                     com = New MySqlCommand(sSQL, objConnection)
                     reader0 = com.ExecuteReader
 
@@ -273,7 +283,7 @@ Partial Public Class zInventarioMagazzini
                     Dim totScarico As Double
                     totScarico = 0
                     If Scarico > 0 Then
-                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<=#" & sDate & "# and Tipologia='SCARICO'"
+                        sSQL = "SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & reader.Item(0) & " and DAta<='" & sDate & "' and Tipologia='SCARICO'"
                         com = New MySqlCommand(sSQL, objConnection)
                         reader0 = com.ExecuteReader
 
@@ -354,6 +364,7 @@ Partial Public Class zInventarioMagazzini
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
 
 errorHandler:
         ' The handler is also reached when the method ends normally. Err.Number is 0 then, so
@@ -364,5 +375,31 @@ errorHandler:
             ' unless the failing statement has a numeric line label, and none here do.
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills ComboBox1 with the warehouses in name order, their IDs in MAGAZZINO at the same
+    ''' indexes, and "Tutti" last.
+    ''' </summary>
+    Private Sub zInventarioMagazzini_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ComboBox1.Items.Clear()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim reader As MySqlDataReader = New MySqlCommand("SELECT ID,Nome FROM Magazzino ORDER BY Nome", objConnection).ExecuteReader
+        While reader.Read()
+            MAGAZZINO(ComboBox1.Items.Count) = reader.Item(0)
+            ComboBox1.Items.Add(reader.Item(1))
+        End While
+        reader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        ComboBox1.Items.Add("Tutti")
+        ComboBox1.SelectedIndex = ComboBox1.Items.Count - 1
+    End Sub
+
+    ''' <summary>
+    ''' riempilista adds to the rows already shown, so the list is emptied first.
+    ''' </summary>
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        DataGridView1.Rows.Clear()
+        riempilista()
     End Sub
 End Class

@@ -183,12 +183,12 @@ Partial Public Class zMarketing
 
     End Sub
 
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         ' Swallows every key so the category can only be picked from the list.
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         SituazioneMerce5()
     End Sub
 
@@ -248,6 +248,7 @@ Partial Public Class zMarketing
                 End If
                 ' Names are stored at positions 1 to temp6 in read order, not at the CampoN2 value
                 ' itself.
+                ReDim NomeMagazzino(temp6)
                 For px As Integer = 1 To temp6
                     reader8.Read()
                     query = "SELECT NOME FROM Magazzino WHERE ID=" & reader8(0)
@@ -452,7 +453,7 @@ Partial Public Class zMarketing
 
     End Function
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         SituazioneMerce5()
     End Sub
 
@@ -460,30 +461,30 @@ Partial Public Class zMarketing
     ''' The dates only change the result while CheckBox1 is checked, so no refresh is needed
     ''' otherwise.
     ''' </summary>
-    Private Sub DateTimePicker1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DateTimePicker1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.ValueChanged
         If CheckBox1.Checked Then
             SituazioneMerce5()
         End If
     End Sub
 
-    Private Sub DateTimePicker2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DateTimePicker2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker2.ValueChanged
         If CheckBox1.Checked Then
             SituazioneMerce5()
         End If
     End Sub
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
         SituazioneMerce5()
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         zModMerce.MdiParent = Principale
         zModMerce.Show()
         ' Needs a current row; with an empty grid CurrentRow is Nothing and this throws.
         zModMerce.TextBox1.Text = DataGridView3.Item(1, DataGridView3.CurrentRow.Index).Value
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         SituazioneFornitori()
     End Sub
 

@@ -36,16 +36,16 @@ Partial Public Class zMarketing
     Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
 
-    Dim objConnection As MySqlConnection
-    Dim objConnectionbis As MySqlConnection
-    Dim objConnectiontris As MySqlConnection
-    Dim objConnectionquod As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnectiontris As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnectionquod As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub Marketing_Load(sender As Object, e As EventArgs)
+    Private Sub Marketing_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         riempiCombo()
     End Sub
 
-    Private Sub Marketing_Shown(sender As Object, e As EventArgs)
+    Private Sub Marketing_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         SituazioneAnagrafica()
 

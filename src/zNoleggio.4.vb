@@ -96,7 +96,10 @@ Partial Public Class zNoleggio
 
         NumericUpDown2.Value = 0
         NumericUpDown1.Value = 1
-        Me.PictureBoxImg.Image.Dispose()
+        ' ArcImg's no-photo picture is shared, so only a picture of this form is disposed; a disposed
+        ' picture left in the box would fail at its next paint.
+        If PictureBoxImg.Image IsNot ArcImg.PictureBoxNoFoto.Image Then PictureBoxImg.Image.Dispose()
+        PictureBoxImg.Image = Nothing
 
         Call riempilista()
         Call CercaProdottiNoleggio()
@@ -447,7 +450,9 @@ Partial Public Class zNoleggio
 
         NumericUpDown2.Value = 0
         NumericUpDown1.Value = 1
-        Try : Me.PictureBoxImg.Image.Dispose() : Catch ex As Exception : End Try
+        Try : If PictureBoxImg.Image IsNot ArcImg.PictureBoxNoFoto.Image Then PictureBoxImg.Image.Dispose()
+        Catch ex As Exception : End Try
+        PictureBoxImg.Image = Nothing
 
         Call riempilista()
         Call CercaProdottiNoleggio()

@@ -3,7 +3,7 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zRevOrdinazione
     Inherits System.Windows.Forms.Form
 
-    Dim objConnectionbis As MySqlConnection
+    Dim objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     ''' <summary>
     ''' Supplier IDs, indexed like the entries of ComboBox8; a valid SelectedIndex is required, and
     ''' -1 raises an error that goes to Err_Handler.

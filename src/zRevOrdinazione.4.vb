@@ -31,7 +31,7 @@ Partial Public Class zRevOrdinazione
     End Sub
 
     'impedisce che qualunque carattere venga inserito nella ComboBox
-    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
         e.Handled = True
     End Sub
 
@@ -308,7 +308,7 @@ Fine:
 
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim numCumulo As Double = CDbl(TextBox14.Text)
         Dim denoTotale As Double = CDbl(TextBox12.Text)

@@ -146,7 +146,7 @@ Partial Public Class zRevOrdinazione
 
         'Apro la tabella Clienti e verifico se esiste il record che rappresenta il mio ClienteFornitore
 
-        command = New MySqlCommand("SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & "", objConnection)
+        command = New MySqlCommand("SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & "", objConnection)
         dataRes = command.ExecuteReader
         dataRes.Read()
         Dim ris As Integer = dataRes.Item(0)
@@ -156,7 +156,7 @@ Partial Public Class zRevOrdinazione
         ' The stored supplier is used only when its record exists and CheckBox5 is checked.
         ' Otherwise the recipient typed on the form is saved.
         If ris = 1 And CheckBox5.Checked = True Then
-            Query = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            Query = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             command = New MySqlCommand(Query, objConnection)
             dataRes = command.ExecuteReader
             dataRes.Read()

@@ -44,7 +44,7 @@ Partial Public Class zRevOrdinazione
     ''' (riempiartiva, riempiiva) pass errors up to this handler, which then skips every later step,
     ''' including the text box defaults.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo ErrHandler
         ' Rows 0-3 below are the rows added here, so the grid has to start empty.
         DataGridView2.Rows.Add(4)
@@ -276,6 +276,7 @@ ErrHandler:
         Dim totalefornitore As Integer = objDR(0)
         objDR.Close()
         If totalefornitore > 0 Then
+            ReDim CLIENTE(0 To totalefornitore - 1)
             ' The ORDER BY fixes the order of the combo items. CLIENTE(i) takes the ID of the row
             ' shown at combo index i, so the two stay parallel only if both are filled in this
             ' same loop.

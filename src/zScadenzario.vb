@@ -3,18 +3,18 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zScadenzario
     Inherits System.Windows.Forms.Form
 
-    Private objConnection As MySqlConnection
-    Private objConnectionbis As MySqlConnection
+    Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Private objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     ''' <summary>
     ''' Dates from Monday to Sunday of the shown week, written by impostadati. The array must hold
     ''' at least 7 entries.
     ''' </summary>
-    Private GiorniSettimana() As Date
+    Private GiorniSettimana(6) As Date
     ''' <summary>
     ''' SQL fragments appended after the date conditions, picked by ComboBox4.SelectedIndex. Entries
     ''' 0 to 5 are cleared in rimepigriglia.
     ''' </summary>
-    Private CampiComboFiltro() As String
+    Private CampiComboFiltro(5) As String
     Private primavolta As Integer
 
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
@@ -526,4 +526,87 @@ errore:
         DataGridView4.Rows.Clear()
     End Sub
 
+    ''' <summary>
+    ''' Fills the hour lists, the filters and the week of today, shown 24 hours a day.
+    ''' </summary>
+    Private Sub zScadenzario_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        rimpicomboora2()
+        ' A 12-hour view starts at the picked hour, so the last start is 12:00 (12:00 to 23:00).
+        For i As Integer = 0 To 12
+            ComboBox1.Items.Add(CStr(i) & ":00")
+        Next
+        modcombofiltro()
+        DateTimePicker1.Value = Date.Today
+        RadioButton1.Checked = True
+    End Sub
+
+    ''' <summary>
+    ''' Fills ComboBox4 with the filters and CampiComboFiltro with the SQL fragment of each, at the
+    ''' same index. "Singola Data" takes the date picked in DateTimePicker1, so it is rebuilt when
+    ''' the date changes.
+    ''' </summary>
+    Private Sub modcombofiltro()
+        Dim Scelta As Integer = ComboBox4.SelectedIndex
+        ComboBox4.Items.Clear()
+        ComboBox4.Items.Add("Fatte")
+        CampiComboFiltro(0) = " AND Fatto='S'"
+        ComboBox4.Items.Add("Da Fare")
+        CampiComboFiltro(1) = " AND (Fatto IS NULL OR Fatto<>'S')"
+        ComboBox4.Items.Add("Singola Data")
+        CampiComboFiltro(2) = " AND Data='" & Principale.DataMySql(DateTimePicker1.Value.Date, "D") & "'"
+        ComboBox4.SelectedIndex = Scelta
+    End Sub
+
+    ''' <summary>
+    ''' Empties the fields of the appointment.
+    ''' </summary>
+    Private Sub cancellacampi()
+        TextBox5.Text = ""
+        ComboBox2.Text = ""
+        CheckBox1.Checked = False
+    End Sub
+
+    Private Sub disattivacampi()
+        TextBox5.Enabled = False
+        ComboBox2.Enabled = False
+        CheckBox1.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Fills DataGridView4 with the appointments of the day and hour of the selected block, with the
+    ''' active filter, blue when done and red when still to do, as zSchedaCliente does for a client.
+    ''' </summary>
+    Private Sub riempilistaappuntamenti()
+        On Error GoTo Err_Handler
+        Dim Colonna As Integer = DataGridView1.CurrentCell.ColumnIndex
+        Dim Giorno As Date = CDate(DataGridView1.Columns(Colonna).HeaderText.Substring(DataGridView1.Columns(Colonna).HeaderText.Length - 10, 10))
+        Dim Ora As Integer = CInt(Replace(DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).Cells(0).Value, ":00", ""))
+        Dim filtro As String = ""
+        If CheckBox2.Checked = True And ComboBox4.SelectedIndex <> -1 Then filtro = CampiComboFiltro(ComboBox4.SelectedIndex)
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim myCommand As New MySqlCommand("SELECT * FROM Scadenzario WHERE Data=@data AND Orario=@orario " & filtro & " ORDER BY Fatto, Datainserimento ASC", objConnection)
+        myCommand.Parameters.AddWithValue("@data", Principale.DataMySql(Giorno, "D"))
+        myCommand.Parameters.AddWithValue("@orario", Ora)
+        Dim objReader As MySqlDataReader = myCommand.ExecuteReader()
+        Dim Data As Date
+        Dim i As Integer = 0
+        While objReader.Read()
+            DataGridView4.Rows.Add(1)
+            Data = CType(objReader.Item(1).ToString, Date)
+            DataGridView4.Item(0, i).Value = objReader.Item(0)
+            DataGridView4.Item(1, i).Value = Data.Day & "/" & Data.Month & "/" & Data.Year
+            DataGridView4.Item(2, i).Value = objReader.Item(3).ToString
+            DataGridView4.Item(3, i).Value = objReader.Item(13).ToString
+            DataGridView4.Item(4, i).Value = objReader.Item(6).ToString & objReader.Item(7).ToString & objReader.Item(8).ToString & objReader.Item(9).ToString
+            DataGridView4.Rows(i).DefaultCellStyle.ForeColor = If(objReader.Item(11).ToString = "S", Color.Blue, Color.Red)
+            i += 1
+        End While
+        objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+Err_Handler:
+        If Err.Number <> 0 Then
+            MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
+            IO.File.AppendAllText(Application.StartupPath & "\Error.log", Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        End If
+    End Sub
 End Class

@@ -79,7 +79,7 @@ Partial Public Class zVendita
         ' A CARICO movement puts the reversed quantity back into stock.
         SQLString = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" &
             LVCod & "','" &
-            DataToInsert & "','" &
+            Principale.DataMySql(DataToInsert, "D") & "','" &
             "CARICO" & "',@quantita,'" &
             NewMovimento &
       "','" & NewMovimento &

@@ -44,7 +44,7 @@ Partial Public Class zVendita
     Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
     Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
 
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Public WithEvents TCP00 As WebClient
 
     ''' <summary>
@@ -57,14 +57,14 @@ Partial Public Class zVendita
     Dim VenditaOK As Integer    'variale per vedere se la vendita è avvenuta con successo
     Dim PresenzaClienti As Integer  'verifica se bisogna inserire la vendita nella tabella StatCli
 
-    Private Sub Vendita_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Vendita_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' A non-empty sales list is saved when the form closes so that recorded rows are kept.
         If DataGridView1.Rows.Count > 0 Then
             SalvaListaVendite()
         End If
     End Sub
 
-    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ControllaROL()
         ' Only the "Amministratore" user sees TextBox4, Label4 and CheckBox1. The other branch
         ' leaves TextBox9 in its current enabled state.
@@ -81,6 +81,8 @@ Partial Public Class zVendita
 
         RadioButton1.Checked = True
         TextBox13.Text = "0"
+        riempicombomagazzini()
+        riempicombodipendenticlienti()
 
     End Sub
     Private Sub ControllaROL()
@@ -147,6 +149,7 @@ Partial Public Class zVendita
             ComboBox1.Enabled = True
             ComboBox1.Text = ""
             sqlstr = "SELECT ID,Nome FROM Magazzino ORDER BY Nome"
+            ReDim MAGAZZINO(numeromag - 1)
             Dim mycommand As MySqlCommand = New MySqlCommand(sqlstr, objConnection)
             Dim myreader As MySqlDataReader = mycommand.ExecuteReader()
             ' MAGAZZINO(I) holds the ID of combo item I, so a selection's ID is
@@ -157,6 +160,7 @@ Partial Public Class zVendita
                 MAGAZZINO(I) = myreader.Item(0)
             Next
             myreader.Close()
+            ComboBox1.SelectedIndex = 0
         Else
             ComboBox1.Enabled = False
             ComboBox1.Text = "Nessun magazzino"
@@ -176,7 +180,7 @@ errorsubmagazzini:
         Else
         End If
     End Sub
-    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBox13_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox13.KeyPress
         ' Only digits and backspace (code 8) are accepted, so the quantity cannot hold a separator
         ' or a minus sign.
         If Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = 8 Then e.Handled = True
@@ -408,4 +412,238 @@ errorsubmagazzini:
         End If
     End Sub
 
+    ''' <summary>
+    ''' Fills the operator list (ComboBox2, DIPENDENTE) and the customer list (ComboBox3,
+    ''' CLIENTE) as Vendita does. PresenzaClienti is 1 when there are customers, so that the sale
+    ''' can be written to their statistics.
+    ''' </summary>
+    Private Sub riempicombodipendenticlienti()
+        ComboBox2.Items.Clear()
+        ComboBox3.Items.Clear()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim conta As Integer = New MySqlCommand("SELECT count(*) FROM Dipendenti", objConnection).ExecuteScalar()
+        If conta > 0 Then
+            ReDim DIPENDENTE(conta - 1)
+            Dim rd As MySqlDataReader = New MySqlCommand("SELECT ID,Nome,Cognome FROM Dipendenti ORDER BY Cognome", objConnection).ExecuteReader()
+            For i As Integer = 0 To conta - 1
+                rd.Read()
+                ComboBox2.Items.Add(rd(2) & " " & rd(1))
+                DIPENDENTE(i) = rd(0)
+            Next
+            rd.Close()
+            ComboBox2.SelectedIndex = 0
+        Else
+            ComboBox2.Enabled = False
+            ComboBox2.Text = "Nessun Dipendente"
+            MsgBox("Prima di poter vendere la merce" & vbCr & "bisogna inserire almeno un Dipendente.", MsgBoxStyle.Information)
+        End If
+        conta = New MySqlCommand("SELECT count(*) FROM Anagrafica", objConnection).ExecuteScalar()
+        If conta > 0 Then
+            PresenzaClienti = 1
+            ReDim CLIENTE(conta - 1)
+            Dim rd As MySqlDataReader = New MySqlCommand("SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome", objConnection).ExecuteReader()
+            For i As Integer = 0 To conta - 1
+                rd.Read()
+                If rd(1).ToString <> "" Then
+                    ComboBox3.Items.Add(rd(1) & " (" & rd(2) & " " & rd(3) & ")")
+                Else
+                    ComboBox3.Items.Add(rd(2) & " " & rd(3))
+                End If
+                CLIENTE(i) = rd(0)
+            Next
+            rd.Close()
+            ComboBox3.SelectedIndex = 0
+        Else
+            PresenzaClienti = 0
+        End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
+        ' As in Vendita, a code typed by barcode is looked up at once.
+        If RadioButton1.Checked And TextBox1.Text.TrimEnd(" ") <> "" Then
+            cercaprodotto()
+        End If
+    End Sub
+
+    Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
+        If RadioButton2.Checked And TextBox2.Text <> "" Then
+            cercaprodotto()
+        End If
+    End Sub
+
+    Private Sub TextBox1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
+        If Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = 8 And Not Asc(e.KeyChar) = 13 Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
+        If CheckBox2.Checked Then TextBox1.Focus()
+    End Sub
+
+    Private Sub cercaprodotto()
+        ' The article of the code is shown (riempicampidamerce3 picks the single row or lists the
+        ' identifiers), with the stock of the warehouse and the sale enabled.
+        TextBox22.Text = ""
+        riempicampidamerce3()
+        calcolagiacenza()
+        provabottone()
+        TextBox13.Enabled = True
+    End Sub
+
+    Private Sub provabottone()
+        ' The sale needs a warehouse and a code; Vendi asks for the quantity when it is 0.
+        If ComboBox1.Enabled And ComboBox1.Text <> "" And (TextBox1.Text.TrimEnd(" ") <> "" Or TextBox2.Text <> "") Then
+            Button1.Enabled = True
+        Else
+            Button1.Enabled = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Stock of the article on screen in the chosen warehouse at the picker date: loads and moves
+    ''' in, less sales and moves out. TextBox17 takes the article ID, which the sale records.
+    ''' </summary>
+    Private Sub calcolagiacenza()
+        TextBox14.Text = ""
+        TextBox17.Text = ""
+        If (TextBox1.Text = "" And TextBox2.Text = "") Or ComboBox1.SelectedIndex < 0 Then Exit Sub
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New MySqlCommand("SELECT ID FROM Merce WHERE ((CODBAR=@CodBar AND CODBAR<>'') OR (CODINT=@CodInt AND CODINT<>'')) AND MultiBC=@MultiBC", objConnection)
+        cmd.Parameters.AddWithValue("@CodBar", TextBox1.Text)
+        cmd.Parameters.AddWithValue("@CodInt", TextBox2.Text)
+        cmd.Parameters.AddWithValue("@MultiBC", TextBox22.Text)
+        Dim idMerce As Object = cmd.ExecuteScalar()
+        If idMerce Is Nothing Then
+            TextBox14.Text = "0"
+        Else
+            TextBox17.Text = idMerce.ToString
+            TextBox13.Enabled = True
+            cmd = New MySqlCommand("SELECT SUM(CASE WHEN Tipologia='CARICO' AND Magazzino2=@Mag THEN Quantita WHEN Tipologia='SCARICO' AND Magazzino2=@Mag THEN -Quantita " &
+                                   "WHEN Tipologia='SPOSTAMENTO' AND Magazzino2=@Mag THEN Quantita WHEN Tipologia='SPOSTAMENTO' AND Magazzino1=@Mag THEN -Quantita ELSE 0 END) " &
+                                   "FROM Movimenti WHERE Merce=@Merce AND Data<=@Data", objConnection)
+            cmd.Parameters.AddWithValue("@Mag", MAGAZZINO(ComboBox1.SelectedIndex))
+            cmd.Parameters.AddWithValue("@Merce", idMerce)
+            cmd.Parameters.AddWithValue("@Data", Principale.DataMySql(DateTimePicker1.Value.Date, "D"))
+            Dim giacenza As Object = cmd.ExecuteScalar()
+            If IsDBNull(giacenza) Then giacenza = 0
+            TextBox14.Text = giacenza
+        End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' As in Vendita: the sale becomes a SCARICO movement of the warehouse, logged in Operazioni;
+    ''' it is then given to the operator (StatDip), and controlloDUE_ZERO tells whether the stock
+    ''' table (Table20) is kept.
+    ''' </summary>
+    Private Sub movimento()
+        On Error GoTo Errore
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New MySqlCommand("SELECT ID FROM Magazzino WHERE Nome=@Nome", objConnection)
+        cmd.Parameters.AddWithValue("@Nome", ComboBox1.Text)
+        Dim idMagazzino As Object = cmd.ExecuteScalar()
+        cmd = New MySqlCommand("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES (@Merce,@Data,'SCARICO',@Quantita,@Mag,@Mag)", objConnection)
+        cmd.Parameters.AddWithValue("@Merce", TextBox17.Text)
+        cmd.Parameters.AddWithValue("@Data", Principale.DataMySql(DateTimePicker1.Value.Date, "D"))
+        cmd.Parameters.AddWithValue("@Quantita", TextBox13.Text)
+        cmd.Parameters.AddWithValue("@Mag", idMagazzino)
+        cmd.ExecuteNonQuery()
+        cmd = New MySqlCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (@Data,@Ora,@Testo,@Utente)", objConnection)
+        cmd.Parameters.AddWithValue("@Data", Principale.DataMySql(Now.Date, "D"))
+        cmd.Parameters.AddWithValue("@Ora", Now.Hour & ":" & Now.Minute)
+        cmd.Parameters.AddWithValue("@Testo", "Movimento VENDITA merce: " & TextBox1.Text & "  Q.tà " & TextBox13.Text & "  Data " & DateTimePicker1.Value & " Magazzino: " & ComboBox1.Text)
+        cmd.Parameters.AddWithValue("@Utente", Principale.TextBox6.Text)
+        cmd.ExecuteNonQuery()
+        Dim righe2_0 As Object = New MySqlCommand("SELECT count(*) FROM Table19 WHERE CODICE='2.0'", objConnection).ExecuteScalar()
+        If righe2_0 = 1 Then controlloDUE_ZERO = 1 Else controlloDUE_ZERO = 0
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        assegnaVENDITADip()
+Errore:
+        If Err.Number <> 0 Then
+            MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The stock table (Table20) row of the article in this warehouse, found by barcode or else
+    ''' by internal code, loses the sold quantity and keeps the selling price, as in zCarrello.
+    ''' </summary>
+    Private Sub CALCOLASTATICO()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim idMagazzino As Integer = MAGAZZINO(ComboBox1.SelectedIndex)
+        Dim cmd As New MySqlCommand("UPDATE Table20 SET CampoV2=@Prezzo, CampoN1=CampoN1-@Qta WHERE CampoA1=@CodBar AND CampoA1<>'' AND CampoN2=@Mag AND MultiBC=@MultiBC", objConnection)
+        cmd.Parameters.AddWithValue("@Prezzo", If(RadioButton6.Checked, TextBox9.Text, TextBox10.Text))
+        cmd.Parameters.AddWithValue("@Qta", Int(TextBox13.Text))
+        cmd.Parameters.AddWithValue("@CodBar", TextBox1.Text)
+        cmd.Parameters.AddWithValue("@CodInt", TextBox2.Text)
+        cmd.Parameters.AddWithValue("@Mag", idMagazzino)
+        cmd.Parameters.AddWithValue("@MultiBC", TextBox22.Text)
+        If cmd.ExecuteNonQuery() = 0 Then
+            cmd.CommandText = "UPDATE Table20 SET CampoV2=@Prezzo, CampoN1=CampoN1-@Qta WHERE CampoA2=@CodInt AND CampoA2<>'' AND CampoN2=@Mag AND MultiBC=@MultiBC"
+            cmd.ExecuteNonQuery()
+        End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Clears the article fields after a sale, keeping the list of sales and its totals.
+    ''' </summary>
+    Private Sub canc()
+        TextBox1.Text = ""
+        TextBox2.Text = ""
+        TextBox3.Text = ""
+        TextBox4.Text = ""
+        TextBox5.Text = ""
+        TextBox6.Text = ""
+        TextBox7.Text = ""
+        TextBox8.Text = ""
+        TextBox9.Text = ""
+        TextBox10.Text = ""
+        TextBox11.Text = ""
+        TextBox12.Text = ""
+        TextBox13.Text = "0"
+        TextBox14.Text = ""
+        TextBox15.Text = ""
+        TextBox17.Text = ""
+        TextBox19.Text = ""
+        TextBox22.Text = ""
+        TextBox26.Text = ""
+        TextBoxImg.Text = ""
+        PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+        DataGridView2.Rows.Clear()
+        CheckBox3.Checked = False
+        RadioButton1.Checked = True
+        TextBox1.Focus()
+        Button1.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Writes the sales of the list to StoricoListaVendite under one new IDLista, as zCarrello
+    ''' does for its cart. Cells: 0 article ID, 1 description, 2 quantity, 3 price, 4 internal
+    ''' code, 5 S/N, 6 VAT.
+    ''' </summary>
+    Private Sub SalvaListaVendite()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim idx As Integer = 0
+        If New MySqlCommand("SELECT count(*) FROM StoricoListaVendite", objConnection).ExecuteScalar() > 0 Then
+            idx = New MySqlCommand("SELECT max(IDLista) FROM StoricoListaVendite", objConnection).ExecuteScalar() + 1
+        End If
+        For r As Integer = 0 To DataGridView1.Rows.Count - 1
+            Dim cmd As New MySqlCommand("INSERT INTO StoricoListaVendite (IDLista,IDMerce,Descrizione,Qta,PrezzoUnitario,CodiceInterno,CH,IVA,DataLista) VALUES (@IDLista,@IDMerce,@Descrizione,@Qta,@Prezzo,@CodInt,@CH,@IVA,@Data)", objConnection)
+            cmd.Parameters.AddWithValue("@IDLista", idx)
+            cmd.Parameters.AddWithValue("@IDMerce", Convert.ToString(DataGridView1.Item(0, r).Value))
+            cmd.Parameters.AddWithValue("@Descrizione", Convert.ToString(DataGridView1.Item(1, r).Value))
+            cmd.Parameters.AddWithValue("@Qta", Convert.ToString(DataGridView1.Item(2, r).Value))
+            cmd.Parameters.AddWithValue("@Prezzo", Convert.ToString(DataGridView1.Item(3, r).Value))
+            cmd.Parameters.AddWithValue("@CodInt", Convert.ToString(DataGridView1.Item(4, r).Value))
+            cmd.Parameters.AddWithValue("@CH", Convert.ToString(DataGridView1.Item(5, r).Value))
+            cmd.Parameters.AddWithValue("@IVA", Convert.ToString(DataGridView1.Item(6, r).Value))
+            cmd.Parameters.AddWithValue("@Data", Principale.DataMySql(Date.Today, "D"))
+            cmd.ExecuteNonQuery()
+        Next
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
 End Class

@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class zVisualOrdinazione
     Inherits System.Windows.Forms.Form
 
-    Dim objConnection As MySql.Data.MySqlClient.MySqlConnection
+    Dim objConnection As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim CLIENTE() As Integer
     Dim NumeroRighe As Integer, NumPagine As Integer
 
@@ -47,6 +47,7 @@ Partial Public Class zVisualOrdinazione
             ' Item 0 of the combo is the placeholder, so slot 0 maps to ID 0. Supplier i sits at
             ' item i+1, which lets CLIENTE be indexed directly by SelectedIndex. CLIENTE needs at
             ' least Contatore+1 elements.
+            ReDim CLIENTE(Contatore)
             CLIENTE(0) = 0
             strSQL = "SELECT ID,RagioneSociale FROM Fornitori ORDER BY RagioneSociale"
             objCommand = New MySql.Data.MySqlClient.MySqlCommand(strSQL, objConnection)

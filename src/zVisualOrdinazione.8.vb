@@ -9,7 +9,7 @@ Partial Public Class zVisualOrdinazione
     Friend WithEvents ComboBox9 As System.Windows.Forms.ComboBox
 
     'Riferimento alla nostra connessione
-    Private objConnectionbis As MySqlConnection
+    Private objConnectionbis As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     'Procedura che riempe la finestra con i campi solo se il Numero e l'Anno ha il Cliente 
     Private Sub riempicampicliente()
@@ -366,14 +366,14 @@ ErrorHandler:
                     FIVA = FIVA4
             End Select
             'Riempio con ciò che trovo la griglia della FIVA
-            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(My.Forms.zInsFatturaR.DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
+            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(5).Value) * 1
             ' Multiplying by 1 turns the cell value into a number so + adds instead of joining
             ' text. For example, an empty cell plus "12" * 1 gives 12.
-            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(2).Value = My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(2).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(My.Forms.zInsFatturaR.DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
-            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(My.Forms.zInsFatturaR.DataGridView1.Rows.Count - 1).Cells(8).Value) * 1
+            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(2).Value = My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(2).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(7).Value * 1)
+            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(8).Value) * 1
             'Riempio con la griglia del Totale
-            My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value = My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(My.Forms.zInsFatturaR.DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
-            My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value = My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(My.Forms.zInsFatturaR.DataGridView1.Rows.Count - 1).Cells(8).Value * 1)
+            My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value = My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(7).Value * 1)
+            My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value = My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(8).Value * 1)
         Next
         'Conclusione e informazione
         MsgBox("Dati trasportati da Ordinazione a FATTURA Ricevuta." & vbCr & "Modificare manualmente, se necessario, le singole righe" & vbCr & "ed inserire i dati relativi alla fatturazione.", MsgBoxStyle.Information)
