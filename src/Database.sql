@@ -10,7 +10,7 @@
 -- Table20.MultiBC, Contenuto*.Prez3 ...) come after these, in its call order.
 --
 -- Types for the stand-in: INTEGER PRIMARY KEY AUTOINCREMENT = COUNTER, LONG, DOUBLE, CURRENCY, TEXT(n)
--- and MEMO (compared ignoring case, as Jet does), DATETIME stored as 'YYYY-MM-DD HH:MM:SS'.
+-- and LONGTEXT (compared ignoring case, as Jet does), DATETIME stored as 'YYYY-MM-DD HH:MM:SS'.
 
 BEGIN;
 
@@ -475,7 +475,7 @@ CREATE TABLE ClienteBollettini (
 );
 
 CREATE TABLE ARTIVA (
-  ARTIVA TEXT(255) COLLATE NOCASE, CONTENUTO MEMO COLLATE NOCASE
+  ARTIVA TEXT(255) COLLATE NOCASE, CONTENUTO LONGTEXT COLLATE NOCASE
 );
 
 CREATE TABLE Misura (

@@ -897,19 +897,19 @@ Partial Class FatturePA12
         Me.TabPage47 = New System.Windows.Forms.TabPage()
         Me.TabPage48 = New System.Windows.Forms.TabPage()
         Me.TextBox172 = New System.Windows.Forms.TextBox()
+        Me.Button30 = New System.Windows.Forms.Button()
         Me.Button56 = New System.Windows.Forms.Button()
+        Me.TabPage44 = New System.Windows.Forms.TabPage()
         Me.TabControl3 = New System.Windows.Forms.TabControl()
-        Me.TabPage8 = New System.Windows.Forms.TabPage()
         Me.TabPage16 = New System.Windows.Forms.TabPage()
         Me.TabPage17 = New System.Windows.Forms.TabPage()
-        Me.TabPage18 = New System.Windows.Forms.TabPage()
         Me.TabPage19 = New System.Windows.Forms.TabPage()
+        Me.TabPage18 = New System.Windows.Forms.TabPage()
         Me.TabPage20 = New System.Windows.Forms.TabPage()
+        Me.TabPage8 = New System.Windows.Forms.TabPage()
         Me.TabPage21 = New System.Windows.Forms.TabPage()
-        Me.TabPage44 = New System.Windows.Forms.TabPage()
         Me.TabPage3 = New System.Windows.Forms.TabPage()
         Me.RadioButton4 = New System.Windows.Forms.RadioButton()
-        Me.Button30 = New System.Windows.Forms.Button()
         Me.DataGridViewTextBoxColumn12 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.DataGridViewTextBoxColumn13 = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.Column91 = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -1293,15 +1293,15 @@ Partial Class FatturePA12
         Me.TabPage23.SuspendLayout()
         Me.TabPage47.SuspendLayout()
         Me.TabPage48.SuspendLayout()
+        Me.TabPage44.SuspendLayout()
         Me.TabControl3.SuspendLayout()
-        Me.TabPage8.SuspendLayout()
         Me.TabPage16.SuspendLayout()
         Me.TabPage17.SuspendLayout()
-        Me.TabPage18.SuspendLayout()
         Me.TabPage19.SuspendLayout()
+        Me.TabPage18.SuspendLayout()
         Me.TabPage20.SuspendLayout()
+        Me.TabPage8.SuspendLayout()
         Me.TabPage21.SuspendLayout()
-        Me.TabPage44.SuspendLayout()
         Me.TabPage3.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -1904,7 +1904,7 @@ Partial Class FatturePA12
         Me.Label264.Location = New System.Drawing.Point(8, 119)
         Me.Label264.Name = "Label264"
         Me.Label264.TabIndex = 39
-        Me.Label264.Text = "Data iscrizione albo (AAAA-MM-GG)"
+        Me.Label264.Text = "Data iscrizione albo"
         '
         'Label265
         '
@@ -3711,7 +3711,7 @@ Partial Class FatturePA12
         Me.Label427.Location = New System.Drawing.Point(672, 38)
         Me.Label427.Name = "Label427"
         Me.Label427.TabIndex = 21
-        Me.Label427.Text = "Data documento (AAAA-MM-GG)"
+        Me.Label427.Text = "Data documento"
         '
         'Label409
         '
@@ -8751,7 +8751,7 @@ Partial Class FatturePA12
         Me.Label203.Location = New System.Drawing.Point(8, 11)
         Me.Label203.Name = "Label203"
         Me.Label203.TabIndex = 3
-        Me.Label203.Text = "Fattura (codice del documento a cui si aggiungono i dati)"
+        Me.Label203.Text = "Fattura (codice)"
         '
         'TabPage42
         '
@@ -10613,19 +10613,12 @@ Partial Class FatturePA12
         '
         Me.Panel113.Controls.Add(Me.TextBox57)
         Me.Panel113.Controls.Add(Me.TextBox147)
-        Me.Panel113.Controls.Add(Me.TextBox9)
         Me.Panel113.Controls.Add(Me.Panel40)
         Me.Panel113.Controls.Add(Me.Panel23)
         Me.Panel113.Controls.Add(Me.Panel41)
         Me.Panel113.Controls.Add(Me.DataGridView20)
-        Me.Panel113.Controls.Add(Me.TextBox208)
-        Me.Panel113.Controls.Add(Me.TextBox72)
-        Me.Panel113.Controls.Add(Me.Button30)
         Me.Panel113.Controls.Add(Me.Label204)
         Me.Panel113.Controls.Add(Me.Label198)
-        Me.Panel113.Controls.Add(Me.Label428)
-        Me.Panel113.Controls.Add(Me.Label250)
-        Me.Panel113.Controls.Add(Me.Label407)
         Me.Panel113.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel113.Dock = System.Windows.Forms.DockStyle.Top
         Me.Panel113.Name = "Panel113"
@@ -10643,29 +10636,20 @@ Partial Class FatturePA12
         '
         Me.TextBox147.Location = New System.Drawing.Point(490, 8)
         Me.TextBox147.Name = "TextBox147"
-        Me.TextBox147.Size = New System.Drawing.Size(170, 21)
+        Me.TextBox147.Size = New System.Drawing.Size(80, 21)
         Me.TextBox147.TabIndex = 1
-        '
-        'TextBox9
-        '
-        Me.TextBox9.Location = New System.Drawing.Point(822, 8)
-        Me.TextBox9.Name = "TextBox9"
-        Me.TextBox9.ReadOnly = True
-        Me.TextBox9.Size = New System.Drawing.Size(170, 21)
-        Me.TextBox9.TabIndex = 2
-        Me.TextBox9.Text = "0"
         '
         'Panel40
         '
         Me.Panel40.Controls.Add(Me.ComboBox66)
         Me.Panel40.Controls.Add(Me.TextBox340)
         Me.Panel40.Controls.Add(Me.Label406)
-        Me.Panel40.Controls.Add(Me.Label201)
+        Me.Panel40.Controls.Add(Me.Label428)
         Me.Panel40.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel40.Location = New System.Drawing.Point(8, 34)
         Me.Panel40.Name = "Panel40"
-        Me.Panel40.Size = New System.Drawing.Size(520, 40)
-        Me.Panel40.TabIndex = 3
+        Me.Panel40.Size = New System.Drawing.Size(640, 40)
+        Me.Panel40.TabIndex = 2
         '
         'ComboBox66
         '
@@ -10691,41 +10675,65 @@ Partial Class FatturePA12
         Me.Label406.TabIndex = 2
         Me.Label406.Text = "Numerazione"
         '
-        'Label201
+        'Label428
         '
-        Me.Label201.AutoSize = True
-        Me.Label201.Location = New System.Drawing.Point(8, 38)
-        Me.Label201.Name = "Label201"
-        Me.Label201.TabIndex = 3
-        Me.Label201.Text = "Numerazione scelta"
+        Me.Label428.AutoSize = True
+        Me.Label428.Location = New System.Drawing.Point(8, 38)
+        Me.Label428.Name = "Label428"
+        Me.Label428.TabIndex = 3
+        Me.Label428.Text = "Numerazione scelta"
         '
         'Panel23
         '
+        Me.Panel23.Controls.Add(Me.TextBox9)
         Me.Panel23.Controls.Add(Me.NumericUpDown4)
+        Me.Panel23.Controls.Add(Me.Label250)
         Me.Panel23.Controls.Add(Me.Label202)
         Me.Panel23.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel23.Location = New System.Drawing.Point(8, 80)
         Me.Panel23.Name = "Panel23"
-        Me.Panel23.Size = New System.Drawing.Size(520, 40)
-        Me.Panel23.TabIndex = 4
+        Me.Panel23.Size = New System.Drawing.Size(640, 40)
+        Me.Panel23.TabIndex = 3
+        '
+        'TextBox9
+        '
+        Me.TextBox9.Location = New System.Drawing.Point(158, 8)
+        Me.TextBox9.Name = "TextBox9"
+        Me.TextBox9.ReadOnly = True
+        Me.TextBox9.Size = New System.Drawing.Size(60, 21)
+        Me.TextBox9.TabIndex = 0
+        Me.TextBox9.Text = "0"
         '
         'NumericUpDown4
         '
-        Me.NumericUpDown4.Location = New System.Drawing.Point(158, 8)
+        Me.NumericUpDown4.Location = New System.Drawing.Point(380, 8)
         Me.NumericUpDown4.Name = "NumericUpDown4"
         Me.NumericUpDown4.Size = New System.Drawing.Size(80, 21)
-        Me.NumericUpDown4.TabIndex = 0
+        Me.NumericUpDown4.TabIndex = 1
+        '
+        'Label250
+        '
+        Me.Label250.AutoSize = True
+        Me.Label250.Location = New System.Drawing.Point(8, 11)
+        Me.Label250.Name = "Label250"
+        Me.Label250.TabIndex = 2
+        Me.Label250.Text = "ID documento"
         '
         'Label202
         '
         Me.Label202.AutoSize = True
-        Me.Label202.Location = New System.Drawing.Point(8, 11)
+        Me.Label202.Location = New System.Drawing.Point(230, 11)
         Me.Label202.Name = "Label202"
-        Me.Label202.TabIndex = 1
+        Me.Label202.TabIndex = 3
         Me.Label202.Text = "Intervallo (secondi)"
         '
         'Panel41
         '
+        Me.Panel41.Controls.Add(Me.TextBox208)
+        Me.Panel41.Controls.Add(Me.TextBox72)
+        Me.Panel41.Controls.Add(Me.Button30)
+        Me.Panel41.Controls.Add(Me.Label407)
+        Me.Panel41.Controls.Add(Me.Label201)
         Me.Panel41.Controls.Add(Me.NumericUpDown1)
         Me.Panel41.Controls.Add(Me.Button16)
         Me.Panel41.Controls.Add(Me.DataGridView4)
@@ -10735,10 +10743,51 @@ Partial Class FatturePA12
         Me.Panel41.Controls.Add(Me.RadioButton12)
         Me.Panel41.Controls.Add(Me.RadioButton11)
         Me.Panel41.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel41.Location = New System.Drawing.Point(540, 8)
+        Me.Panel41.Location = New System.Drawing.Point(1000, 4)
         Me.Panel41.Name = "Panel41"
-        Me.Panel41.Size = New System.Drawing.Size(10, 10)
-        Me.Panel41.TabIndex = 5
+        Me.Panel41.Size = New System.Drawing.Size(240, 118)
+        Me.Panel41.TabIndex = 4
+        '
+        'TextBox208
+        '
+        Me.TextBox208.Location = New System.Drawing.Point(98, 8)
+        Me.TextBox208.Name = "TextBox208"
+        Me.TextBox208.ReadOnly = True
+        Me.TextBox208.Size = New System.Drawing.Size(60, 21)
+        Me.TextBox208.TabIndex = 0
+        '
+        'TextBox72
+        '
+        Me.TextBox72.Location = New System.Drawing.Point(98, 35)
+        Me.TextBox72.Name = "TextBox72"
+        Me.TextBox72.ReadOnly = True
+        Me.TextBox72.Size = New System.Drawing.Size(60, 21)
+        Me.TextBox72.TabIndex = 1
+        '
+        'Button30
+        '
+        Me.Button30.Location = New System.Drawing.Point(8, 62)
+        Me.Button30.Name = "Button30"
+        Me.Button30.Size = New System.Drawing.Size(129, 25)
+        Me.Button30.TabIndex = 2
+        Me.Button30.Text = "Elimina documento"
+        Me.Button30.UseVisualStyleBackColor = True
+        '
+        'Label407
+        '
+        Me.Label407.AutoSize = True
+        Me.Label407.Location = New System.Drawing.Point(8, 11)
+        Me.Label407.Name = "Label407"
+        Me.Label407.TabIndex = 3
+        Me.Label407.Text = "Documento N°"
+        '
+        'Label201
+        '
+        Me.Label201.AutoSize = True
+        Me.Label201.Location = New System.Drawing.Point(8, 38)
+        Me.Label201.Name = "Label201"
+        Me.Label201.TabIndex = 4
+        Me.Label201.Text = "Anno"
         '
         'NumericUpDown1
         '
@@ -10746,7 +10795,7 @@ Partial Class FatturePA12
         Me.NumericUpDown1.Name = "NumericUpDown1"
         Me.NumericUpDown1.Size = New System.Drawing.Size(100, 21)
         Me.NumericUpDown1.Visible = False
-        Me.NumericUpDown1.TabIndex = 0
+        Me.NumericUpDown1.TabIndex = 5
         '
         'Button16
         '
@@ -10754,7 +10803,7 @@ Partial Class FatturePA12
         Me.Button16.Name = "Button16"
         Me.Button16.Size = New System.Drawing.Size(100, 21)
         Me.Button16.Visible = False
-        Me.Button16.TabIndex = 1
+        Me.Button16.TabIndex = 6
         Me.Button16.Text = ""
         Me.Button16.UseVisualStyleBackColor = True
         '
@@ -10770,7 +10819,7 @@ Partial Class FatturePA12
         Me.DataGridView4.Name = "DataGridView4"
         Me.DataGridView4.Size = New System.Drawing.Size(10, 10)
         Me.DataGridView4.Visible = False
-        Me.DataGridView4.TabIndex = 2
+        Me.DataGridView4.TabIndex = 7
         '
         'DataGridViewTextBoxColumn12
         '
@@ -10796,7 +10845,7 @@ Partial Class FatturePA12
         Me.Button17.Name = "Button17"
         Me.Button17.Size = New System.Drawing.Size(100, 21)
         Me.Button17.Visible = False
-        Me.Button17.TabIndex = 3
+        Me.Button17.TabIndex = 8
         Me.Button17.Text = ""
         Me.Button17.UseVisualStyleBackColor = True
         '
@@ -10806,15 +10855,15 @@ Partial Class FatturePA12
         Me.TextBox176.Name = "TextBox176"
         Me.TextBox176.Size = New System.Drawing.Size(100, 21)
         Me.TextBox176.Visible = False
-        Me.TextBox176.TabIndex = 4
+        Me.TextBox176.TabIndex = 9
         '
         'Label205
         '
         Me.Label205.AutoSize = True
-        Me.Label205.Location = New System.Drawing.Point(8, 11)
+        Me.Label205.Location = New System.Drawing.Point(147, 65)
         Me.Label205.Name = "Label205"
         Me.Label205.Size = New System.Drawing.Size(24, 20)
-        Me.Label205.TabIndex = 5
+        Me.Label205.TabIndex = 10
         '
         'RadioButton12
         '
@@ -10823,7 +10872,7 @@ Partial Class FatturePA12
         Me.RadioButton12.Name = "RadioButton12"
         Me.RadioButton12.Size = New System.Drawing.Size(100, 21)
         Me.RadioButton12.Visible = False
-        Me.RadioButton12.TabIndex = 6
+        Me.RadioButton12.TabIndex = 11
         Me.RadioButton12.Text = ""
         '
         'RadioButton11
@@ -10833,7 +10882,7 @@ Partial Class FatturePA12
         Me.RadioButton11.Name = "RadioButton11"
         Me.RadioButton11.Size = New System.Drawing.Size(100, 21)
         Me.RadioButton11.Visible = False
-        Me.RadioButton11.TabIndex = 7
+        Me.RadioButton11.TabIndex = 12
         Me.RadioButton11.Text = ""
         '
         'DataGridView20
@@ -10844,10 +10893,10 @@ Partial Class FatturePA12
         Me.DataGridView20.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn104, Me.DataGridViewTextBoxColumn105, Me.DataGridViewTextBoxColumn106})
         Me.DataGridView20.ReadOnly = True
         Me.DataGridView20.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.DataGridView20.Location = New System.Drawing.Point(650, 4)
+        Me.DataGridView20.Location = New System.Drawing.Point(660, 4)
         Me.DataGridView20.Name = "DataGridView20"
         Me.DataGridView20.Size = New System.Drawing.Size(330, 118)
-        Me.DataGridView20.TabIndex = 6
+        Me.DataGridView20.TabIndex = 5
         '
         'DataGridViewTextBoxColumn104
         '
@@ -10867,37 +10916,12 @@ Partial Class FatturePA12
         Me.DataGridViewTextBoxColumn106.Name = "DataGridViewTextBoxColumn106"
         Me.DataGridViewTextBoxColumn106.ReadOnly = True
         '
-        'TextBox208
-        '
-        Me.TextBox208.Location = New System.Drawing.Point(158, 35)
-        Me.TextBox208.Name = "TextBox208"
-        Me.TextBox208.ReadOnly = True
-        Me.TextBox208.Size = New System.Drawing.Size(170, 21)
-        Me.TextBox208.TabIndex = 7
-        '
-        'TextBox72
-        '
-        Me.TextBox72.Location = New System.Drawing.Point(490, 35)
-        Me.TextBox72.Name = "TextBox72"
-        Me.TextBox72.ReadOnly = True
-        Me.TextBox72.Size = New System.Drawing.Size(170, 21)
-        Me.TextBox72.TabIndex = 8
-        '
-        'Button30
-        '
-        Me.Button30.Location = New System.Drawing.Point(672, 35)
-        Me.Button30.Name = "Button30"
-        Me.Button30.Size = New System.Drawing.Size(129, 25)
-        Me.Button30.TabIndex = 9
-        Me.Button30.Text = "Elimina documento"
-        Me.Button30.UseVisualStyleBackColor = True
-        '
         'Label204
         '
         Me.Label204.AutoSize = True
         Me.Label204.Location = New System.Drawing.Point(8, 11)
         Me.Label204.Name = "Label204"
-        Me.Label204.TabIndex = 10
+        Me.Label204.TabIndex = 6
         Me.Label204.Text = "Documento N°"
         '
         'Label198
@@ -10905,32 +10929,8 @@ Partial Class FatturePA12
         Me.Label198.AutoSize = True
         Me.Label198.Location = New System.Drawing.Point(340, 11)
         Me.Label198.Name = "Label198"
-        Me.Label198.TabIndex = 11
+        Me.Label198.TabIndex = 7
         Me.Label198.Text = "Anno"
-        '
-        'Label428
-        '
-        Me.Label428.AutoSize = True
-        Me.Label428.Location = New System.Drawing.Point(672, 11)
-        Me.Label428.Name = "Label428"
-        Me.Label428.TabIndex = 12
-        Me.Label428.Text = "ID documento"
-        '
-        'Label250
-        '
-        Me.Label250.AutoSize = True
-        Me.Label250.Location = New System.Drawing.Point(8, 38)
-        Me.Label250.Name = "Label250"
-        Me.Label250.TabIndex = 13
-        Me.Label250.Text = "Documento N°"
-        '
-        'Label407
-        '
-        Me.Label407.AutoSize = True
-        Me.Label407.Location = New System.Drawing.Point(340, 38)
-        Me.Label407.Name = "Label407"
-        Me.Label407.TabIndex = 14
-        Me.Label407.Text = "Anno"
         '
         'Timer1
         '
@@ -11008,23 +11008,23 @@ Partial Class FatturePA12
         CType(Me.NumericUpDown4, System.ComponentModel.ISupportInitialize).EndInit()
         Me.TabPage3.ResumeLayout(False)
         Me.TabPage3.PerformLayout()
-        Me.TabPage44.ResumeLayout(False)
-        Me.TabPage44.PerformLayout()
         Me.TabPage21.ResumeLayout(False)
         Me.TabPage21.PerformLayout()
+        Me.TabPage8.ResumeLayout(False)
+        Me.TabPage8.PerformLayout()
         Me.TabPage20.ResumeLayout(False)
         Me.TabPage20.PerformLayout()
-        Me.TabPage19.ResumeLayout(False)
-        Me.TabPage19.PerformLayout()
         Me.TabPage18.ResumeLayout(False)
         Me.TabPage18.PerformLayout()
+        Me.TabPage19.ResumeLayout(False)
+        Me.TabPage19.PerformLayout()
         Me.TabPage17.ResumeLayout(False)
         Me.TabPage17.PerformLayout()
         Me.TabPage16.ResumeLayout(False)
         Me.TabPage16.PerformLayout()
-        Me.TabPage8.ResumeLayout(False)
-        Me.TabPage8.PerformLayout()
         Me.TabControl3.ResumeLayout(False)
+        Me.TabPage44.ResumeLayout(False)
+        Me.TabPage44.PerformLayout()
         Me.TabPage48.ResumeLayout(False)
         Me.TabPage48.PerformLayout()
         Me.TabPage47.ResumeLayout(False)
@@ -11312,19 +11312,19 @@ Partial Class FatturePA12
     Friend WithEvents TabPage47 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage48 As System.Windows.Forms.TabPage
     Friend WithEvents TextBox172 As System.Windows.Forms.TextBox
+    Friend WithEvents Button30 As System.Windows.Forms.Button
     Friend WithEvents Button56 As System.Windows.Forms.Button
+    Friend WithEvents TabPage44 As System.Windows.Forms.TabPage
     Friend WithEvents TabControl3 As System.Windows.Forms.TabControl
-    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage16 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage17 As System.Windows.Forms.TabPage
-    Friend WithEvents TabPage18 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage19 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage18 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage20 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage21 As System.Windows.Forms.TabPage
-    Friend WithEvents TabPage44 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
-    Friend WithEvents Button30 As System.Windows.Forms.Button
     Friend WithEvents DataGridViewTextBoxColumn123 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn124 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridViewTextBoxColumn125 As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -211,7 +211,7 @@ Partial Public Class FatturePAFast
     End Sub
 
     Private Sub ResetDestinatario()
-        ComboBox3.SelectedItem = "IT"
+        ComboBox7.SelectedItem = "IT"
         TextBox56.Text = ""
         TextBox54.Text = ""
         TextBox209.Text = ""

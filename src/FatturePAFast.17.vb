@@ -35,7 +35,10 @@ Partial Public Class FatturePAFast
             Return bReturn
 
         Catch ex As Exception
-            Return bReturn
+            ' A file that cannot be read or checked (not well formed, or no schema.xsd) does not
+            ' pass; the message says why.
+            sErrori = sErrori & "Errore: " & ex.Message & vbCrLf & vbCrLf
+            Return False
         End Try
     End Function
     Private Sub ValidationEventHandler(ByVal sender As Object, ByVal e As System.Xml.Schema.ValidationEventArgs)

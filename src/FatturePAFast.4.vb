@@ -124,7 +124,9 @@ End Sub
         Else
             TextBox54.Text = objReader.Item(1).ToString 'contiene Anagrafica.RagioneSociale 
         End If
-        ComboBox2.SelectedItem = (objReader.Item(11).ToString) 'Anagrafica.Indirizzo                sede di Anagrafica.IndirizzoCitta
+        ' Mono's ComboBox drops the selection for a value not in the list, where Windows keeps it,
+        ' and that would reload this record with no ID: only a listed value is selected.
+        If ComboBox2.Items.Contains(objReader.Item(11).ToString) Then ComboBox2.SelectedItem = (objReader.Item(11).ToString) 'Anagrafica.Indirizzo                sede di Anagrafica.IndirizzoCitta
         TextBox56.Text = objReader.Item(17).ToString.Replace(" ", "") 'Anagrafica.Provincia
         ' Falls back to the city column when the province is empty.
         If TextBox56.Text = "" Then TextBox56.Text = objReader.Item(4).ToString.Replace(" ", "") 'contiene Anagrafica.Citta

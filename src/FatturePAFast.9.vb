@@ -78,6 +78,7 @@ Partial Public Class FatturePAFast
         cancellariga()
         Button10.Visible = False
         CheckBox3.Checked = False
+        RiempiComboboxRegimeFiscale()
         CaricaIntestazione()
         ResetDestinatario()
         CaricaIBAN()
@@ -87,7 +88,7 @@ Partial Public Class FatturePAFast
         ResetPrevidenza()
         riempicomboNumerazione()
         ComboBox9.SelectedIndex = ComboBox9.SelectionStart
-        Button51.Text = "NUOVO DOCUMENTO"
+        Button51.Text = "INSERIMENTO DOCUMENTO"
         Button51.BackColor = SystemColors.Control
         DateTimePicker1.Value = Date.Today
         DocumentoAttuale()
@@ -389,7 +390,8 @@ Partial Public Class FatturePAFast
         End If
         objREADER4.Close()
 
-        ComboBox2.SelectedItem = DataGridView4.Item(6, DataGridView4.CurrentRow.Index).Value
+        ' Only a listed value, as in riempidaticlienti (Mono drops the selection for others).
+        If ComboBox2.Items.Contains(DataGridView4.Item(6, DataGridView4.CurrentRow.Index).Value) Then ComboBox2.SelectedItem = DataGridView4.Item(6, DataGridView4.CurrentRow.Index).Value
 
         ' Clearing and then setting TextBox6 again leaves it holding the seller record's value,
         ' whatever the selections above put there.

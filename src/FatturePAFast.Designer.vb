@@ -476,9 +476,9 @@ Partial Class FatturePAFast
         'Button1
         '
         Me.Button1.Text = "Nuovo Documento"
-        Me.Button1.Location = New System.Drawing.Point(1000, 5)
+        Me.Button1.Location = New System.Drawing.Point(900, 5)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(160, 23)
+        Me.Button1.Size = New System.Drawing.Size(150, 23)
         Me.Button1.TabIndex = 7
         Me.Button1.UseVisualStyleBackColor = True
         '
@@ -580,10 +580,10 @@ Partial Class FatturePAFast
         '
         'Button51
         '
-        Me.Button51.Text = "NUOVO DOCUMENTO"
-        Me.Button51.Location = New System.Drawing.Point(1000, 33)
+        Me.Button51.Text = "INSERIMENTO DOCUMENTO"
+        Me.Button51.Location = New System.Drawing.Point(900, 33)
         Me.Button51.Name = "Button51"
-        Me.Button51.Size = New System.Drawing.Size(160, 23)
+        Me.Button51.Size = New System.Drawing.Size(150, 23)
         Me.Button51.TabIndex = 20
         '
         'Label7
@@ -622,68 +622,68 @@ Partial Class FatturePAFast
         Me.TextBox2.ReadOnly = True
         Me.TextBox2.Location = New System.Drawing.Point(128, 82)
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(120, 20)
+        Me.TextBox2.Size = New System.Drawing.Size(100, 20)
         Me.TextBox2.TabIndex = 25
         '
         'Label9
         '
         Me.Label9.AutoSize = True
         Me.Label9.Text = "Id Codice"
-        Me.Label9.Location = New System.Drawing.Point(260, 85)
+        Me.Label9.Location = New System.Drawing.Point(240, 85)
         Me.Label9.Name = "Label9"
         Me.Label9.TabIndex = 26
         '
         'TextBox14
         '
-        Me.TextBox14.Location = New System.Drawing.Point(322, 82)
+        Me.TextBox14.Location = New System.Drawing.Point(302, 82)
         Me.TextBox14.Name = "TextBox14"
-        Me.TextBox14.Size = New System.Drawing.Size(130, 20)
+        Me.TextBox14.Size = New System.Drawing.Size(110, 20)
         Me.TextBox14.TabIndex = 27
         '
         'Label10
         '
         Me.Label10.AutoSize = True
         Me.Label10.Text = "Progressivo Invio"
-        Me.Label10.Location = New System.Drawing.Point(464, 85)
+        Me.Label10.Location = New System.Drawing.Point(424, 85)
         Me.Label10.Name = "Label10"
         Me.Label10.TabIndex = 28
         '
         'TextBox4
         '
         Me.TextBox4.Text = "NNNNN"
-        Me.TextBox4.Location = New System.Drawing.Point(574, 82)
+        Me.TextBox4.Location = New System.Drawing.Point(534, 82)
         Me.TextBox4.Name = "TextBox4"
-        Me.TextBox4.Size = New System.Drawing.Size(70, 20)
+        Me.TextBox4.Size = New System.Drawing.Size(60, 20)
         Me.TextBox4.TabIndex = 29
         '
         'Label11
         '
         Me.Label11.AutoSize = True
-        Me.Label11.Text = "Codice Destinatario"
-        Me.Label11.Location = New System.Drawing.Point(656, 85)
+        Me.Label11.Text = "Cod. Destinatario"
+        Me.Label11.Location = New System.Drawing.Point(606, 85)
         Me.Label11.Name = "Label11"
         Me.Label11.TabIndex = 30
         '
         'TextBox6
         '
-        Me.TextBox6.Location = New System.Drawing.Point(778, 82)
+        Me.TextBox6.Location = New System.Drawing.Point(716, 82)
         Me.TextBox6.Name = "TextBox6"
-        Me.TextBox6.Size = New System.Drawing.Size(70, 20)
+        Me.TextBox6.Size = New System.Drawing.Size(60, 20)
         Me.TextBox6.TabIndex = 31
         '
         'Label12
         '
         Me.Label12.AutoSize = True
         Me.Label12.Text = "PEC Destinatario"
-        Me.Label12.Location = New System.Drawing.Point(860, 85)
+        Me.Label12.Location = New System.Drawing.Point(788, 85)
         Me.Label12.Name = "Label12"
         Me.Label12.TabIndex = 32
         '
         'TextBox209
         '
-        Me.TextBox209.Location = New System.Drawing.Point(964, 82)
+        Me.TextBox209.Location = New System.Drawing.Point(892, 82)
         Me.TextBox209.Name = "TextBox209"
-        Me.TextBox209.Size = New System.Drawing.Size(210, 20)
+        Me.TextBox209.Size = New System.Drawing.Size(150, 20)
         Me.TextBox209.TabIndex = 33
         '
         'Label13
@@ -729,28 +729,28 @@ Partial Class FatturePAFast
         '
         Me.TextBox13.Location = New System.Drawing.Point(282, 130)
         Me.TextBox13.Name = "TextBox13"
-        Me.TextBox13.Size = New System.Drawing.Size(330, 20)
+        Me.TextBox13.Size = New System.Drawing.Size(290, 20)
         Me.TextBox13.TabIndex = 39
         '
         'Label21
         '
         Me.Label21.AutoSize = True
         Me.Label21.Text = "Regime Fiscale"
-        Me.Label21.Location = New System.Drawing.Point(624, 133)
+        Me.Label21.Location = New System.Drawing.Point(584, 133)
         Me.Label21.Name = "Label21"
         Me.Label21.TabIndex = 40
         '
         'ComboBox61
         '
-        Me.ComboBox61.Location = New System.Drawing.Point(716, 130)
+        Me.ComboBox61.Location = New System.Drawing.Point(676, 130)
         Me.ComboBox61.Name = "ComboBox61"
-        Me.ComboBox61.Size = New System.Drawing.Size(280, 21)
+        Me.ComboBox61.Size = New System.Drawing.Size(270, 21)
         Me.ComboBox61.TabIndex = 41
         '
         'TextBox22
         '
         Me.TextBox22.ReadOnly = True
-        Me.TextBox22.Location = New System.Drawing.Point(1008, 130)
+        Me.TextBox22.Location = New System.Drawing.Point(958, 130)
         Me.TextBox22.Name = "TextBox22"
         Me.TextBox22.Size = New System.Drawing.Size(40, 20)
         Me.TextBox22.TabIndex = 42
@@ -767,20 +767,20 @@ Partial Class FatturePAFast
         '
         Me.TextBox23.Location = New System.Drawing.Point(72, 156)
         Me.TextBox23.Name = "TextBox23"
-        Me.TextBox23.Size = New System.Drawing.Size(300, 20)
+        Me.TextBox23.Size = New System.Drawing.Size(250, 20)
         Me.TextBox23.TabIndex = 44
         '
         'Label24
         '
         Me.Label24.AutoSize = True
         Me.Label24.Text = "N. Civico"
-        Me.Label24.Location = New System.Drawing.Point(384, 159)
+        Me.Label24.Location = New System.Drawing.Point(334, 159)
         Me.Label24.Name = "Label24"
         Me.Label24.TabIndex = 45
         '
         'TextBox24
         '
-        Me.TextBox24.Location = New System.Drawing.Point(446, 156)
+        Me.TextBox24.Location = New System.Drawing.Point(396, 156)
         Me.TextBox24.Name = "TextBox24"
         Me.TextBox24.Size = New System.Drawing.Size(50, 20)
         Me.TextBox24.TabIndex = 46
@@ -789,13 +789,13 @@ Partial Class FatturePAFast
         '
         Me.Label25.AutoSize = True
         Me.Label25.Text = "CAP"
-        Me.Label25.Location = New System.Drawing.Point(508, 159)
+        Me.Label25.Location = New System.Drawing.Point(458, 159)
         Me.Label25.Name = "Label25"
         Me.Label25.TabIndex = 47
         '
         'TextBox25
         '
-        Me.TextBox25.Location = New System.Drawing.Point(534, 156)
+        Me.TextBox25.Location = New System.Drawing.Point(484, 156)
         Me.TextBox25.Name = "TextBox25"
         Me.TextBox25.Size = New System.Drawing.Size(60, 20)
         Me.TextBox25.TabIndex = 48
@@ -804,13 +804,13 @@ Partial Class FatturePAFast
         '
         Me.Label26.AutoSize = True
         Me.Label26.Text = "Comune"
-        Me.Label26.Location = New System.Drawing.Point(606, 159)
+        Me.Label26.Location = New System.Drawing.Point(556, 159)
         Me.Label26.Name = "Label26"
         Me.Label26.TabIndex = 49
         '
         'TextBox26
         '
-        Me.TextBox26.Location = New System.Drawing.Point(650, 156)
+        Me.TextBox26.Location = New System.Drawing.Point(600, 156)
         Me.TextBox26.Name = "TextBox26"
         Me.TextBox26.Size = New System.Drawing.Size(200, 20)
         Me.TextBox26.TabIndex = 50
@@ -819,13 +819,13 @@ Partial Class FatturePAFast
         '
         Me.Label27.AutoSize = True
         Me.Label27.Text = "Provincia"
-        Me.Label27.Location = New System.Drawing.Point(862, 159)
+        Me.Label27.Location = New System.Drawing.Point(812, 159)
         Me.Label27.Name = "Label27"
         Me.Label27.TabIndex = 51
         '
         'TextBox27
         '
-        Me.TextBox27.Location = New System.Drawing.Point(924, 156)
+        Me.TextBox27.Location = New System.Drawing.Point(874, 156)
         Me.TextBox27.Name = "TextBox27"
         Me.TextBox27.Size = New System.Drawing.Size(40, 20)
         Me.TextBox27.TabIndex = 52
@@ -834,13 +834,13 @@ Partial Class FatturePAFast
         '
         Me.Label28.AutoSize = True
         Me.Label28.Text = "Nazione"
-        Me.Label28.Location = New System.Drawing.Point(976, 159)
+        Me.Label28.Location = New System.Drawing.Point(926, 159)
         Me.Label28.Name = "Label28"
         Me.Label28.TabIndex = 53
         '
         'TextBox7
         '
-        Me.TextBox7.Location = New System.Drawing.Point(1026, 156)
+        Me.TextBox7.Location = New System.Drawing.Point(976, 156)
         Me.TextBox7.Name = "TextBox7"
         Me.TextBox7.Size = New System.Drawing.Size(40, 20)
         Me.TextBox7.TabIndex = 54
@@ -941,7 +941,7 @@ Partial Class FatturePAFast
         'ComboBox3
         '
         Me.ComboBox3.Visible = False
-        Me.ComboBox3.Location = New System.Drawing.Point(1100, 236)
+        Me.ComboBox3.Location = New System.Drawing.Point(1000, 236)
         Me.ComboBox3.Name = "ComboBox3"
         Me.ComboBox3.Size = New System.Drawing.Size(60, 21)
         Me.ComboBox3.TabIndex = 58
@@ -1126,7 +1126,7 @@ Partial Class FatturePAFast
         Me.Panel17.Controls.Add(Me.Panel21)
         Me.Panel17.Location = New System.Drawing.Point(8, 336)
         Me.Panel17.Name = "Panel17"
-        Me.Panel17.Size = New System.Drawing.Size(1160, 112)
+        Me.Panel17.Size = New System.Drawing.Size(1050, 112)
         Me.Panel17.TabIndex = 82
         '
         'Panel20
@@ -1146,7 +1146,7 @@ Partial Class FatturePAFast
         Me.Panel20.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel20.Location = New System.Drawing.Point(0, 0)
         Me.Panel20.Name = "Panel20"
-        Me.Panel20.Size = New System.Drawing.Size(470, 110)
+        Me.Panel20.Size = New System.Drawing.Size(426, 110)
         Me.Panel20.TabIndex = 0
         '
         'CheckBox2
@@ -1237,7 +1237,7 @@ Partial Class FatturePAFast
         '
         Me.TextBox78.Location = New System.Drawing.Point(173, 82)
         Me.TextBox78.Name = "TextBox78"
-        Me.TextBox78.Size = New System.Drawing.Size(290, 20)
+        Me.TextBox78.Size = New System.Drawing.Size(240, 20)
         Me.TextBox78.TabIndex = 11
         '
         'Panel21
@@ -1264,9 +1264,9 @@ Partial Class FatturePAFast
         Me.Panel21.Controls.Add(Me.Label41)
         Me.Panel21.Controls.Add(Me.TextBox86)
         Me.Panel21.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel21.Location = New System.Drawing.Point(476, 0)
+        Me.Panel21.Location = New System.Drawing.Point(430, 0)
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Size = New System.Drawing.Size(684, 110)
+        Me.Panel21.Size = New System.Drawing.Size(620, 110)
         Me.Panel21.TabIndex = 1
         '
         'CheckBox10
@@ -1297,20 +1297,20 @@ Partial Class FatturePAFast
         '
         Me.ComboBox16.Location = New System.Drawing.Point(74, 30)
         Me.ComboBox16.Name = "ComboBox16"
-        Me.ComboBox16.Size = New System.Drawing.Size(260, 21)
+        Me.ComboBox16.Size = New System.Drawing.Size(190, 21)
         Me.ComboBox16.TabIndex = 3
         '
         'Label102
         '
         Me.Label102.AutoSize = True
         Me.Label102.Text = "Aliquota Cassa %"
-        Me.Label102.Location = New System.Drawing.Point(346, 33)
+        Me.Label102.Location = New System.Drawing.Point(276, 33)
         Me.Label102.Name = "Label102"
         Me.Label102.TabIndex = 4
         '
         'TextBox82
         '
-        Me.TextBox82.Location = New System.Drawing.Point(450, 30)
+        Me.TextBox82.Location = New System.Drawing.Point(380, 30)
         Me.TextBox82.Name = "TextBox82"
         Me.TextBox82.Size = New System.Drawing.Size(50, 20)
         Me.TextBox82.TabIndex = 5
@@ -1319,13 +1319,13 @@ Partial Class FatturePAFast
         '
         Me.Label106.AutoSize = True
         Me.Label106.Text = "IVA di riferimento"
-        Me.Label106.Location = New System.Drawing.Point(512, 33)
+        Me.Label106.Location = New System.Drawing.Point(442, 33)
         Me.Label106.Name = "Label106"
         Me.Label106.TabIndex = 6
         '
         'ComboBox5
         '
-        Me.ComboBox5.Location = New System.Drawing.Point(628, 30)
+        Me.ComboBox5.Location = New System.Drawing.Point(558, 30)
         Me.ComboBox5.Name = "ComboBox5"
         Me.ComboBox5.Size = New System.Drawing.Size(45, 21)
         Me.ComboBox5.TabIndex = 7
@@ -1342,35 +1342,35 @@ Partial Class FatturePAFast
         '
         Me.TextBox81.Location = New System.Drawing.Point(110, 56)
         Me.TextBox81.Name = "TextBox81"
-        Me.TextBox81.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox81.Size = New System.Drawing.Size(60, 20)
         Me.TextBox81.TabIndex = 9
         '
         'Label104
         '
         Me.Label104.AutoSize = True
         Me.Label104.Text = "Importo Contributo"
-        Me.Label104.Location = New System.Drawing.Point(202, 59)
+        Me.Label104.Location = New System.Drawing.Point(182, 59)
         Me.Label104.Name = "Label104"
         Me.Label104.TabIndex = 10
         '
         'TextBox83
         '
-        Me.TextBox83.Location = New System.Drawing.Point(318, 56)
+        Me.TextBox83.Location = New System.Drawing.Point(298, 56)
         Me.TextBox83.Name = "TextBox83"
-        Me.TextBox83.Size = New System.Drawing.Size(80, 20)
+        Me.TextBox83.Size = New System.Drawing.Size(60, 20)
         Me.TextBox83.TabIndex = 11
         '
         'Label105
         '
         Me.Label105.AutoSize = True
-        Me.Label105.Text = "Aliquota IVA %"
-        Me.Label105.Location = New System.Drawing.Point(410, 59)
+        Me.Label105.Text = "Aliquota IVA"
+        Me.Label105.Location = New System.Drawing.Point(370, 59)
         Me.Label105.Name = "Label105"
         Me.Label105.TabIndex = 12
         '
         'TextBox84
         '
-        Me.TextBox84.Location = New System.Drawing.Point(502, 56)
+        Me.TextBox84.Location = New System.Drawing.Point(450, 56)
         Me.TextBox84.Name = "TextBox84"
         Me.TextBox84.Size = New System.Drawing.Size(50, 20)
         Me.TextBox84.TabIndex = 13
@@ -1379,13 +1379,13 @@ Partial Class FatturePAFast
         '
         Me.Label107.AutoSize = True
         Me.Label107.Text = "Ritenuta"
-        Me.Label107.Location = New System.Drawing.Point(564, 59)
+        Me.Label107.Location = New System.Drawing.Point(512, 59)
         Me.Label107.Name = "Label107"
         Me.Label107.TabIndex = 14
         '
         'ComboBox15
         '
-        Me.ComboBox15.Location = New System.Drawing.Point(620, 56)
+        Me.ComboBox15.Location = New System.Drawing.Point(568, 56)
         Me.ComboBox15.Name = "ComboBox15"
         Me.ComboBox15.Size = New System.Drawing.Size(45, 21)
         Me.ComboBox15.TabIndex = 15
@@ -1402,13 +1402,13 @@ Partial Class FatturePAFast
         '
         Me.ComboBox62.Location = New System.Drawing.Point(50, 82)
         Me.ComboBox62.Name = "ComboBox62"
-        Me.ComboBox62.Size = New System.Drawing.Size(170, 21)
+        Me.ComboBox62.Size = New System.Drawing.Size(150, 21)
         Me.ComboBox62.TabIndex = 17
         '
         'TextBox85
         '
         Me.TextBox85.ReadOnly = True
-        Me.TextBox85.Location = New System.Drawing.Point(232, 82)
+        Me.TextBox85.Location = New System.Drawing.Point(212, 82)
         Me.TextBox85.Name = "TextBox85"
         Me.TextBox85.Size = New System.Drawing.Size(30, 20)
         Me.TextBox85.TabIndex = 18
@@ -1417,13 +1417,13 @@ Partial Class FatturePAFast
         '
         Me.Label41.AutoSize = True
         Me.Label41.Text = "Rif. Amministrazione"
-        Me.Label41.Location = New System.Drawing.Point(274, 85)
+        Me.Label41.Location = New System.Drawing.Point(254, 85)
         Me.Label41.Name = "Label41"
         Me.Label41.TabIndex = 19
         '
         'TextBox86
         '
-        Me.TextBox86.Location = New System.Drawing.Point(402, 82)
+        Me.TextBox86.Location = New System.Drawing.Point(382, 82)
         Me.TextBox86.Name = "TextBox86"
         Me.TextBox86.Size = New System.Drawing.Size(150, 20)
         Me.TextBox86.TabIndex = 20
@@ -1452,7 +1452,7 @@ Partial Class FatturePAFast
         Me.Panel29.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel29.Location = New System.Drawing.Point(8, 474)
         Me.Panel29.Name = "Panel29"
-        Me.Panel29.Size = New System.Drawing.Size(420, 26)
+        Me.Panel29.Size = New System.Drawing.Size(380, 26)
         Me.Panel29.TabIndex = 85
         '
         'RadioButton15
@@ -1468,17 +1468,16 @@ Partial Class FatturePAFast
         '
         Me.RadioButton17.AutoSize = True
         Me.RadioButton17.Text = "Completo (TP02)"
-        Me.RadioButton17.Location = New System.Drawing.Point(120, 4)
+        Me.RadioButton17.Location = New System.Drawing.Point(112, 4)
         Me.RadioButton17.Name = "RadioButton17"
         Me.RadioButton17.TabIndex = 1
         Me.RadioButton17.UseVisualStyleBackColor = True
-        Me.RadioButton17.Checked = True
         '
         'RadioButton16
         '
         Me.RadioButton16.AutoSize = True
         Me.RadioButton16.Text = "Anticipo (TP03)"
-        Me.RadioButton16.Location = New System.Drawing.Point(250, 4)
+        Me.RadioButton16.Location = New System.Drawing.Point(240, 4)
         Me.RadioButton16.Name = "RadioButton16"
         Me.RadioButton16.TabIndex = 2
         Me.RadioButton16.UseVisualStyleBackColor = True
@@ -1487,21 +1486,21 @@ Partial Class FatturePAFast
         '
         Me.Label43.AutoSize = True
         Me.Label43.Text = "IBAN"
-        Me.Label43.Location = New System.Drawing.Point(440, 480)
+        Me.Label43.Location = New System.Drawing.Point(400, 480)
         Me.Label43.Name = "Label43"
         Me.Label43.TabIndex = 86
         '
         'TextBox196
         '
-        Me.TextBox196.Location = New System.Drawing.Point(472, 477)
+        Me.TextBox196.Location = New System.Drawing.Point(432, 477)
         Me.TextBox196.Name = "TextBox196"
-        Me.TextBox196.Size = New System.Drawing.Size(220, 20)
+        Me.TextBox196.Size = New System.Drawing.Size(210, 20)
         Me.TextBox196.TabIndex = 87
         '
         'Button11
         '
         Me.Button11.Text = "Salva IBAN"
-        Me.Button11.Location = New System.Drawing.Point(698, 476)
+        Me.Button11.Location = New System.Drawing.Point(648, 476)
         Me.Button11.Name = "Button11"
         Me.Button11.Size = New System.Drawing.Size(90, 23)
         Me.Button11.TabIndex = 88
@@ -1512,9 +1511,9 @@ Partial Class FatturePAFast
         Me.Panel22.Controls.Add(Me.RadioButton5)
         Me.Panel22.Controls.Add(Me.RadioButton6)
         Me.Panel22.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel22.Location = New System.Drawing.Point(798, 474)
+        Me.Panel22.Location = New System.Drawing.Point(748, 474)
         Me.Panel22.Name = "Panel22"
-        Me.Panel22.Size = New System.Drawing.Size(300, 26)
+        Me.Panel22.Size = New System.Drawing.Size(280, 26)
         Me.Panel22.TabIndex = 89
         '
         'RadioButton5
@@ -1525,13 +1524,12 @@ Partial Class FatturePAFast
         Me.RadioButton5.Name = "RadioButton5"
         Me.RadioButton5.TabIndex = 0
         Me.RadioButton5.UseVisualStyleBackColor = True
-        Me.RadioButton5.Checked = True
         '
         'RadioButton6
         '
         Me.RadioButton6.AutoSize = True
         Me.RadioButton6.Text = "Carta di pagamento (MP08)"
-        Me.RadioButton6.Location = New System.Drawing.Point(130, 4)
+        Me.RadioButton6.Location = New System.Drawing.Point(120, 4)
         Me.RadioButton6.Name = "RadioButton6"
         Me.RadioButton6.TabIndex = 1
         Me.RadioButton6.UseVisualStyleBackColor = True
@@ -1563,7 +1561,7 @@ Partial Class FatturePAFast
         Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridView1.Location = New System.Drawing.Point(8, 528)
         Me.DataGridView1.Name = "DataGridView1"
-        Me.DataGridView1.Size = New System.Drawing.Size(1160, 160)
+        Me.DataGridView1.Size = New System.Drawing.Size(1050, 160)
         Me.DataGridView1.TabIndex = 92
         '
         'DataGridViewTextBoxColumn1
@@ -1935,7 +1933,7 @@ Partial Class FatturePAFast
         Me.TextBox172.WordWrap = False
         Me.TextBox172.Location = New System.Drawing.Point(8, 912)
         Me.TextBox172.Name = "TextBox172"
-        Me.TextBox172.Size = New System.Drawing.Size(1160, 260)
+        Me.TextBox172.Size = New System.Drawing.Size(1050, 260)
         Me.TextBox172.TabIndex = 122
         '
         'TabPage2
@@ -2044,7 +2042,7 @@ Partial Class FatturePAFast
         Me.DataGridView4.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.DataGridView4.Location = New System.Drawing.Point(8, 38)
         Me.DataGridView4.Name = "DataGridView4"
-        Me.DataGridView4.Size = New System.Drawing.Size(1160, 300)
+        Me.DataGridView4.Size = New System.Drawing.Size(1050, 300)
         Me.DataGridView4.TabIndex = 8
         '
         'DataGridViewTextBoxColumn18
@@ -2133,13 +2131,13 @@ Partial Class FatturePAFast
         Me.TextBox10.WordWrap = False
         Me.TextBox10.Location = New System.Drawing.Point(8, 362)
         Me.TextBox10.Name = "TextBox10"
-        Me.TextBox10.Size = New System.Drawing.Size(900, 250)
+        Me.TextBox10.Size = New System.Drawing.Size(800, 250)
         Me.TextBox10.TabIndex = 11
         '
         'Button6
         '
         Me.Button6.Text = "Genera File XML in una cartella"
-        Me.Button6.Location = New System.Drawing.Point(920, 362)
+        Me.Button6.Location = New System.Drawing.Point(820, 362)
         Me.Button6.Name = "Button6"
         Me.Button6.Size = New System.Drawing.Size(230, 23)
         Me.Button6.TabIndex = 12
@@ -2148,7 +2146,7 @@ Partial Class FatturePAFast
         'Button15
         '
         Me.Button15.Text = "Portale Fatture e Corrispettivi"
-        Me.Button15.Location = New System.Drawing.Point(920, 392)
+        Me.Button15.Location = New System.Drawing.Point(820, 392)
         Me.Button15.Name = "Button15"
         Me.Button15.Size = New System.Drawing.Size(230, 23)
         Me.Button15.TabIndex = 13
@@ -2166,13 +2164,13 @@ Partial Class FatturePAFast
         '
         Me.TextBox15.Location = New System.Drawing.Point(148, 624)
         Me.TextBox15.Name = "TextBox15"
-        Me.TextBox15.Size = New System.Drawing.Size(560, 20)
+        Me.TextBox15.Size = New System.Drawing.Size(500, 20)
         Me.TextBox15.TabIndex = 15
         '
         'Button14
         '
         Me.Button14.Text = "Sfoglia..."
-        Me.Button14.Location = New System.Drawing.Point(714, 623)
+        Me.Button14.Location = New System.Drawing.Point(654, 623)
         Me.Button14.Name = "Button14"
         Me.Button14.Size = New System.Drawing.Size(90, 23)
         Me.Button14.TabIndex = 16
@@ -2181,7 +2179,7 @@ Partial Class FatturePAFast
         'Button13
         '
         Me.Button13.Text = "Verifica File XML"
-        Me.Button13.Location = New System.Drawing.Point(814, 623)
+        Me.Button13.Location = New System.Drawing.Point(754, 623)
         Me.Button13.Name = "Button13"
         Me.Button13.Size = New System.Drawing.Size(150, 23)
         Me.Button13.TabIndex = 17
@@ -2189,7 +2187,7 @@ Partial Class FatturePAFast
         '
         'PictureBox15
         '
-        Me.PictureBox15.Location = New System.Drawing.Point(970, 626)
+        Me.PictureBox15.Location = New System.Drawing.Point(910, 626)
         Me.PictureBox15.Name = "PictureBox15"
         Me.PictureBox15.Size = New System.Drawing.Size(16, 16)
         Me.PictureBox15.TabIndex = 18
@@ -2258,6 +2256,13 @@ Partial Class FatturePAFast
         Me.Label52.Name = "Label52"
         Me.Label52.TabIndex = 0
         '
+        'Checked last: their handlers read the other controls and the grids
+        '
+        Me.RadioButton1.Checked = True
+        Me.RadioButton17.Checked = True
+        Me.RadioButton5.Checked = True
+        Me.RadioButton4.Checked = True
+        '
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "File XML (*.xml)|*.xml|Tutti i file (*.*)|*.*"
@@ -2266,7 +2271,7 @@ Partial Class FatturePAFast
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1200, 740)
+        Me.ClientSize = New System.Drawing.Size(1090, 690)
         Me.Controls.Add(Me.TabControl1)
         Me.Name = "FatturePAFast"
         Me.Text = "Fatturazione Elettronica Rapida v1.2"

@@ -163,7 +163,7 @@ Partial Public Class FatturePR12
 
         NumeroFattura()
     End Sub
-    Private Sub Button30_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button30_Click(sender As System.Object, e As System.EventArgs) Handles Button30.Click
         ' Two separate confirmations are required before DeleteALL. Number and year come from
         ' TextBox208 and TextBox72, which DataGridView20_CellClick fills.
         If MsgBox("Eliminare il Documento N°" & TextBox208.Text & " dell'anno: " & TextBox72.Text & "?", vbYesNo) = vbYes Then
@@ -316,18 +316,18 @@ Partial Public Class FatturePR12
 
     End Sub
 
-    Private Sub DataGridView20_CellClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView20_CellClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView20.CellClick
         ' Column 1 holds the document number and column 2 the year. They are kept here for the
         ' delete button.
         TextBox208.Text = DataGridView20.Item(1, DataGridView20.CurrentRow.Index).Value
         TextBox72.Text = DataGridView20.Item(2, DataGridView20.CurrentRow.Index).Value
     End Sub
 
-    Private Sub DataGridView20_CellContentClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView20_CellContentClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView20.CellContentClick
 
     End Sub
 
-    Private Sub DataGridView20_CellDoubleClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView20_CellDoubleClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView20.CellDoubleClick
         If MsgBox("Caricare i dati del Documento: " & DataGridView20.Item(1, DataGridView20.CurrentRow.Index).Value & " Anno: " & DataGridView20.Item(2, DataGridView20.CurrentRow.Index).Value & "?", vbYesNo) = vbYes Then
             ' When TextBox9 holds anything other than "0", a document is already shown, so a
             ' second confirmation is asked before replacing it.

@@ -754,7 +754,7 @@ Partial Public Class FatturePR12
 
     End Sub
 
-    Private Sub Panel1_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Panel1_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
 
     End Sub
 

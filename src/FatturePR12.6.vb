@@ -209,7 +209,7 @@ Partial Public Class FatturePR12
         TabControl3.SelectedTab = TabPage20
         MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
     End Sub
-    Private Sub DataGridView12_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView12_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView12.CellMouseDown
         If e.Button = MouseButtons.Right Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare Dati SAL ID_Riga " & DataGridView12.Item(0, DataGridView12.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 DataGridView12.Rows.RemoveAt(DataGridView12.CurrentRow.Index)
@@ -271,14 +271,14 @@ Partial Public Class FatturePR12
         TextBox187.Text = "AAAA-MM-GG"
         TextBox185.Text = ""
     End Sub
-    Private Sub DataGridView19_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView19_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView19.CellMouseDown
         If e.Button = MouseButtons.Right Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare Dati Veicoli ID_Riga " & DataGridView19.Item(0, DataGridView19.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 DataGridView19.Rows.RemoveAt(DataGridView19.CurrentRow.Index)
             End If
         End If
     End Sub
-    Private Sub DataGridView13_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView13_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView13.CellMouseDown
         If e.Button = MouseButtons.Right Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare il DDT ID_Riga " & DataGridView13.Item(0, DataGridView13.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
@@ -418,10 +418,10 @@ Partial Public Class FatturePR12
     Private Sub TextBox127_TextChanged(sender As Object, e As EventArgs) Handles TextBox127.TextChanged
 
     End Sub
-    Private Sub DataGridView12_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView12_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView12.CellContentClick
 
     End Sub
-    Private Sub DataGridView13_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DataGridView13_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView13.CellContentClick
 
     End Sub
     Private Sub ComboBox25_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox25.SelectedIndexChanged

@@ -449,7 +449,7 @@ Partial Public Class FatturePR12
         TextBox206.Text = ""
     End Sub
 
-    Private Sub DataGridView21_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView21_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView21.CellMouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' Both the ID shown and the row removed come from CurrentRow, not from e.RowIndex.
             Dim risposta As MsgBoxResult = MsgBox("ATTENZIONE!!!" & Chr(13) & Chr(10) & "Eliminare Dati Pagamento ID_Riga " & DataGridView21.Item(0, DataGridView21.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo, Nothing)
@@ -459,7 +459,7 @@ Partial Public Class FatturePR12
         End If
     End Sub
 
-    Private Sub DataGridView22_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub DataGridView22_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView22.CellMouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' As in DataGridView21: CurrentRow, not e.RowIndex, decides which attachment is shown
             ' and removed.

@@ -18,7 +18,7 @@ Partial Public Class FatturePR12
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 
-    Private Sub NumericUpDown4_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub NumericUpDown4_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown4.ValueChanged
 
         Try
             ' The control's value is in seconds and the timer needs milliseconds. For example,

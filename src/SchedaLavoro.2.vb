@@ -37,17 +37,28 @@ Partial Public Class SchedaLavoro
     ''' StatisticheClienti, but as a bare number against Anagrafica.
     ''' </summary>
     Private CLIENTElista3 As Integer
-    Private objConnection As OleDbConnection
+    ''' <summary>
+    ''' Client picked in the search list (DataGridView2), the one Button1 puts in the waiting list.
+    ''' </summary>
+    Private CLIENTElista2 As Integer
+    Private aperta As Integer
+    Private Avvio As Boolean
+    Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     ''' <summary>
     ''' Parallel to the items of ComboBox1, ComboBox2 and ComboBox3. InLavorazione and scarica index
     ''' them with SelectedIndex, so each array must stay in the same order as its combo.
     ''' </summary>
-    Private IDServizi() As Integer
-    Private IDProdotti() As Integer
-    Private IDOperatori() As Integer
+    Private IDServizi(0) As Integer
+    Private IDProdotti(0) As Integer
+    Private IDOperatori(0) As Integer
     Private StatoInternet As Integer
     Private Connessione As Boolean
     Private IDRete As String
+    Private NomeLocale As String
+    ''' <summary>
+    ''' The network (ROL) database, the same server Seleziona Rete uses.
+    ''' </summary>
+    Private objConnection3 As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxDominioMySql.Text & ";Database=" & Principale.TextBoxDataBaseMySql.Text & ";User=" & Principale.TextBoxUserMySql.Text & ";Password=" & Principale.TextBoxPassMySql.Text & ";Connect Timeout=30;")
     '-----------------------------------
     '---- VERIFICA CONNESSIONE ----
     '-----------------------------------
@@ -465,6 +476,87 @@ Partial Public Class SchedaLavoro
         ' zero.
         Connessione = InternetGetConnectedState(flags, 0&)
         StatoInternet = flags
+    End Sub
+
+    ''' <summary>
+    ''' Sets ModuloROL as the other stock forms do: 1 only when exactly one ROL licence row matches
+    ''' this installation's Sblocco code.
+    ''' </summary>
+    Private Sub ControllaROL()
+        On Error Resume Next
+        If objConnection.State = ConnectionState.Closed Then
+            objConnection.Open()
+        End If
+        Dim Sbl As String
+        Dim cmdSbl As New OleDbCommand("SELECT Sblocco FROM DatiSoftware WHERE ID=0", objConnection)
+        Dim readerSbl As OleDbDataReader = cmdSbl.ExecuteReader
+        readerSbl.Read()
+        Sbl = readerSbl(0)
+        readerSbl.Close()
+
+        Dim row As Integer
+        Dim cmdSb As New OleDbCommand("SELECT Count(*) FROM Table19 WHERE (CODICE='ROL' AND CampoA2='B') and Note2=?", objConnection)
+        cmdSb.Parameters.AddWithValue("?", Sbl & "MMS")
+        Dim readerSb As OleDbDataReader = cmdSb.ExecuteReader
+        readerSb.Read()
+        row = readerSb(0)
+        readerSb.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
+
+        If row = 1 Then
+            ModuloROL = 1
+        Else
+            ModuloROL = 0
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The product picked in ComboBox2 has left the local stock: one less on the network.
+    ''' </summary>
+    Private Sub sincronizzaScarico()
+        sincronizzaRete(IDProdotti(ComboBox2.SelectedIndex), -1)
+    End Sub
+
+    ''' <summary>
+    ''' The product of the row removed from DataGridView1 is back in the local stock: one more on
+    ''' the network.
+    ''' </summary>
+    Private Sub sincronizzaCarico()
+        sincronizzaRete(DataGridView1.Item(4, DataGridView1.CurrentRow.Index).Value, 1)
+    End Sub
+
+    ''' <summary>
+    ''' Moves by Delta this shop's row of the item in the network table TAB + IDRete, adding the
+    ''' row when it is missing, as the stock forms do. objConnection is left as the caller has it.
+    ''' </summary>
+    Private Sub sincronizzaRete(ByVal IDMerce As Object, ByVal Delta As Integer)
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New OleDbCommand("SELECT CODBAR,Campo1 FROM Merce WHERE ID=?", objConnection)
+        cmd.Parameters.AddWithValue("?", CInt(IDMerce))
+        Dim rd As OleDbDataReader = cmd.ExecuteReader
+        rd.Read()
+        Dim CodBar As String = rd(0).ToString
+        Dim Desc As String = rd(1).ToString
+        rd.Close()
+
+        If objConnection3.State = ConnectionState.Closed Then objConnection3.Open()
+        Dim cmd3 As New MySql.Data.MySqlClient.MySqlCommand("SELECT count(*) FROM `TAB" & IDRete & "` WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale", objConnection3)
+        cmd3.Parameters.AddWithValue("@CodBar", CodBar)
+        cmd3.Parameters.AddWithValue("@NomeLocale", NomeLocale)
+        If CInt(cmd3.ExecuteScalar()) > 0 Then
+            cmd3 = New MySql.Data.MySqlClient.MySqlCommand("UPDATE `TAB" & IDRete & "` SET `Qt`=`Qt`+@Qt, `Data`=@Data WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale", objConnection3)
+        Else
+            cmd3 = New MySql.Data.MySqlClient.MySqlCommand("INSERT INTO `TAB" & IDRete & "` (`ID`, `Qt`, `CodBar`, `Desc`, `NomeLocale`, `Data`) VALUES (NULL,@Qt,@CodBar,@Desc,@NomeLocale,@Data)", objConnection3)
+            cmd3.Parameters.AddWithValue("@Desc", Desc)
+        End If
+        cmd3.Parameters.AddWithValue("@Qt", Delta)
+        cmd3.Parameters.AddWithValue("@CodBar", CodBar)
+        cmd3.Parameters.AddWithValue("@NomeLocale", NomeLocale)
+        cmd3.Parameters.AddWithValue("@Data", Date.Today)
+        cmd3.ExecuteNonQuery()
+        If objConnection3.State = ConnectionState.Open Then objConnection3.Close()
     End Sub
 
 End Class

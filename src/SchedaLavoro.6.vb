@@ -464,8 +464,8 @@ Partial Public Class SchedaLavoro
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
-        ' Needs a selected item, because index -1 is outside IDProdotti.
-        Dim ind As Integer = IDProdotti(ComboBox2.SelectedIndex)
+        ' Selecting the same item again reruns ComboBox2_SelectedIndexChanged, which reloads the stock.
+        Dim ind As Integer = ComboBox2.SelectedIndex
         ComboBox2.SelectedIndex = ComboBox2.SelectionStart
         ComboBox2.SelectedIndex = ind
     End Sub

@@ -326,4 +326,24 @@ Partial Public Class SchedaLavoro
         insClienteOccasionale()
     End Sub
 
+    ''' <summary>
+    ''' Adds an Anagrafica row for a walk-in customer, with the RagioneSociale 'Cliente Occasionale'
+    ''' that CaricaClienti leaves out unless CheckBox3 is ticked, and puts it in the waiting list
+    ''' through Button1 as a picked customer.
+    ''' </summary>
+    Private Sub insClienteOccasionale()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New OleDbCommand("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,Data) VALUES (?,?,?,?)", objConnection)
+        cmd.Parameters.AddWithValue("?", "Cliente Occasionale")
+        cmd.Parameters.AddWithValue("?", "Cliente")
+        cmd.Parameters.AddWithValue("?", "Occasionale")
+        cmd.Parameters.AddWithValue("?", Date.Today)
+        cmd.ExecuteNonQuery()
+        Dim cmd1 As New OleDbCommand("SELECT MAX(ID) FROM Anagrafica", objConnection)
+        CLIENTElista2 = CInt(cmd1.ExecuteScalar())
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        TextBox1.Text = "Cliente Occasionale"
+        Button1.PerformClick()
+    End Sub
+
 End Class

@@ -51,11 +51,11 @@ Partial Public Class SchedaLavoro
     Friend WithEvents Column14 As System.Windows.Forms.DataGridViewTextBoxColumn
     Public WithEvents TCP00 As System.Net.WebClient
 
-    Private Sub SchedaLavoro_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub SchedaLavoro_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         SalvaSituazione()
     End Sub
 
-    Private Sub SchedaLavoro_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SchedaLavoro_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ControllaROL()
 
@@ -71,7 +71,7 @@ Partial Public Class SchedaLavoro
 
     End Sub
 
-    Private Sub SchedaLavoro_Shown(sender As Object, e As System.EventArgs)
+    Private Sub SchedaLavoro_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
 
         ' Load has already set DateTimePicker1 to today, so both pickers start on the same date.
         DateTimePicker2.Value = DateTimePicker1.Value
@@ -163,6 +163,7 @@ Partial Public Class SchedaLavoro
         objreader = objcmd.ExecuteReader
         objreader.Read()
         NumRec = objreader(0)
+        ReDim IDServizi(NumRec)
         objreader.Close()
 
         If NumRec > 0 Then
@@ -213,6 +214,7 @@ Partial Public Class SchedaLavoro
         objreader = objcmd.ExecuteReader
         objreader.Read()
         NumRec = objreader(0)
+        ReDim IDProdotti(NumRec)
         objreader.Close()
 
         If NumRec > 0 Then
@@ -265,6 +267,7 @@ Partial Public Class SchedaLavoro
         objreader = objcmd.ExecuteReader
         objreader.Read()
         NumRec = objreader(0)
+        ReDim IDOperatori(NumRec)
         objreader.Close()
 
         If NumRec > 0 Then

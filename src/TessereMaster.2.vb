@@ -253,4 +253,227 @@ Partial Public Class TessereMaster
     End Sub
 
 
+    ''' <summary>
+    ''' Clears the cards picked for association and the detail of the selected card.
+    ''' </summary>
+    Private Sub CancellaTutto()
+        TextBox30.Text = ""
+        TextBox31.Text = ""
+        TextBox32.Text = ""
+        TextBox33.Text = ""
+        TextBox35.Text = ""
+        TextBox34.Text = ""
+        TextBox36.Text = ""
+        TextBox37.Text = ""
+        TextBox38.Text = ""
+        TextBox39.Text = ""
+        TextBox40.Text = ""
+        TextBox41.Text = ""
+        TextBox42.Text = ""
+        TextBox43.Text = ""
+        TextBox44.Text = ""
+        TextBox45.Text = ""
+        TextBox46.Text = ""
+        TextBox47.Text = ""
+        TextBox48.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' Takes the card clicked in DataGridView1: a Master card becomes the master in use
+    ''' (TextBox30), a Normal card goes to TextBox34 when it is already associated with that master
+    ''' (the one Button8 removes), else to TextBox33 (the one Button7 associates).
+    ''' </summary>
+    Private Sub SelezionaDaLista()
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        Dim riga As Integer = DataGridView1.CurrentRow.Index
+        If DataGridView1.Item(4, riga).Value.ToString = "Master" Then
+            TextBox30.Text = DataGridView1.Item(0, riga).Value.ToString
+            TextBox31.Text = DataGridView1.Item(1, riga).Value.ToString
+            TextBox32.Text = DataGridView1.Item(3, riga).Value.ToString
+            Exit Sub
+        End If
+        Dim associata As Integer = 0
+        If TextBox30.Text <> "" Then
+            If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+            Dim cmd As New OleDbCommand("SELECT Count(*) FROM TessereTMasterAssociazione WHERE IDTesseraMaster=? AND IDTesseraAssociata=?", objConnection)
+            cmd.Parameters.AddWithValue("?", CInt(TextBox30.Text))
+            cmd.Parameters.AddWithValue("?", CInt(DataGridView1.Item(0, riga).Value))
+            associata = CInt(cmd.ExecuteScalar())
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End If
+        If associata > 0 Then
+            TextBox34.Text = DataGridView1.Item(0, riga).Value.ToString
+            TextBox36.Text = DataGridView1.Item(1, riga).Value.ToString
+        Else
+            TextBox33.Text = DataGridView1.Item(0, riga).Value.ToString
+            TextBox35.Text = DataGridView1.Item(1, riga).Value.ToString
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Customer of the card clicked in DataGridView1, with the same Anagrafica columns as the
+    ''' master detail.
+    ''' </summary>
+    Private Sub DettaglioCliente()
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New OleDbCommand("SELECT * FROM Anagrafica WHERE ID=?", objConnection)
+        cmd.Parameters.AddWithValue("?", CInt(DataGridView1.Item(2, DataGridView1.CurrentRow.Index).Value))
+        Dim rd As OleDbDataReader = cmd.ExecuteReader
+        If rd.Read() Then
+            TextBox37.Text = rd(2).ToString
+            TextBox38.Text = rd(3).ToString
+            TextBox39.Text = rd(4).ToString
+            TextBox40.Text = rd(20).ToString
+            TextBox41.Text = rd(24).ToString
+            TextBox42.Text = rd(18).ToString
+        End If
+        rd.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Points of the card clicked in DataGridView1, added up per level as
+    ''' RiempiDettaglioTesseraAssegnata does: Gold A1+A4+A7, Silver A2+A5+A8, Ivory A3+A6+A9, Star A10.
+    ''' </summary>
+    Private Sub DettaglioTessera()
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New OleDbCommand("SELECT * FROM TessereFidelity WHERE ID=?", objConnection)
+        cmd.Parameters.AddWithValue("?", CInt(DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value))
+        Dim rd As OleDbDataReader = cmd.ExecuteReader
+        If rd.Read() Then
+            TextBox43.Text = (Val(rd(4).ToString) + Val(rd(7).ToString) + Val(rd(10).ToString)).ToString
+            TextBox44.Text = (Val(rd(5).ToString) + Val(rd(8).ToString) + Val(rd(11).ToString)).ToString
+            TextBox45.Text = (Val(rd(6).ToString) + Val(rd(9).ToString) + Val(rd(12).ToString)).ToString
+            TextBox46.Text = Val(rd(13).ToString).ToString
+        End If
+        rd.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Master card the clicked card is associated with, if any.
+    ''' </summary>
+    Private Sub DettaglioTesseraTM()
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        TextBox47.Text = "Nessuna"
+        TextBox48.Text = ""
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New OleDbCommand("SELECT IDTesseraMaster FROM TessereTMasterAssociazione WHERE IDTesseraAssociata=?", objConnection)
+        cmd.Parameters.AddWithValue("?", CInt(DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value))
+        Dim master As Object = cmd.ExecuteScalar()
+        If master IsNot Nothing AndAlso Not IsDBNull(master) Then
+            Dim cmd1 As New OleDbCommand("SELECT * FROM TessereFidelity INNER JOIN Anagrafica ON Cint(TessereFidelity.IDCliente)=Anagrafica.ID WHERE TessereFidelity.ID=?", objConnection)
+            cmd1.Parameters.AddWithValue("?", CInt(master))
+            Dim rd As OleDbDataReader = cmd1.ExecuteReader
+            If rd.Read() Then
+                TextBox47.Text = rd(1).ToString
+                TextBox48.Text = (rd(20).ToString & " " & rd(21).ToString & " " & rd(22).ToString).Trim
+            End If
+            rd.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Lists in DataGridView1 the Normal cards not yet associated with any master, filtered by code
+    ''' (CheckBox5) and customer (CheckBox6).
+    ''' </summary>
+    Private Sub SelezioneTessereAssegnabili()
+        Dim Filtro As String = " AND TMaster=0 AND TessereFidelity.ID NOT IN (SELECT IDTesseraAssociata FROM TessereTMasterAssociazione)"
+        Dim Valori As New List(Of Object)
+        If CheckBox5.Checked = True Then
+            Filtro = Filtro & " AND Codice Like ?"
+            Valori.Add("%" & TextBox26.Text & "%")
+        End If
+        If CheckBox6.Checked = True Then
+            Filtro = Filtro & " AND (RagioneSociale Like ? OR Cognome Like ? OR Nome Like ?)"
+            Valori.Add("%" & TextBox27.Text & "%")
+            Valori.Add("%" & TextBox27.Text & "%")
+            Valori.Add("%" & TextBox27.Text & "%")
+        End If
+        TextBox33.Text = ""
+        TextBox35.Text = ""
+        ElencaTessere(Filtro, Valori)
+    End Sub
+
+    ''' <summary>
+    ''' Lists in DataGridView1 the cards associated with the master in TextBox30, filtered by code
+    ''' (CheckBox7).
+    ''' </summary>
+    Private Sub SelezioneTessereAssegnate()
+        If TextBox30.Text = "" Then Exit Sub
+        Dim Filtro As String = " AND TessereFidelity.ID IN (SELECT IDTesseraAssociata FROM TessereTMasterAssociazione WHERE IDTesseraMaster=?)"
+        Dim Valori As New List(Of Object)
+        Valori.Add(CInt(TextBox30.Text))
+        If CheckBox7.Checked = True Then
+            Filtro = Filtro & " AND Codice Like ?"
+            Valori.Add("%" & TextBox25.Text & "%")
+        End If
+        TextBox34.Text = ""
+        TextBox36.Text = ""
+        ElencaTessere(Filtro, Valori)
+    End Sub
+
+    ''' <summary>
+    ''' Fills DataGridView1 as Ricerca does, from the cards that match Filtro, whose ? take Valori
+    ''' in order.
+    ''' </summary>
+    Private Sub ElencaTessere(ByVal Filtro As String, ByVal Valori As List(Of Object))
+        DataGridView1.Rows.Clear()
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim cmd As New OleDbCommand("SELECT * FROM TessereFidelity INNER JOIN Anagrafica ON Cint(TessereFidelity.IDCliente)=Anagrafica.ID WHERE 1 " & Filtro, objConnection)
+        For Each v As Object In Valori
+            cmd.Parameters.AddWithValue("?", v)
+        Next
+        Dim rd As OleDbDataReader = cmd.ExecuteReader
+        While rd.Read()
+            Dim Origine As String = ""
+            If rd(20).ToString <> "" Then Origine = rd(20).ToString & " "
+            Origine = Origine & rd(21).ToString & " " & rd(22).ToString
+            DataGridView1.Rows.Add(1)
+            Dim r As Integer = DataGridView1.RowCount - 1
+            DataGridView1.Item(0, r).Value = rd(0)
+            DataGridView1.Item(1, r).Value = rd(1)
+            DataGridView1.Item(2, r).Value = rd(2)
+            DataGridView1.Item(3, r).Value = Origine
+            If Val(rd(18).ToString) = 0 Then
+                DataGridView1.Item(4, r).Value = "Normale"
+                DataGridView1.Item(4, r).Style.BackColor = Green
+            Else
+                DataGridView1.Item(4, r).Value = "Master"
+                DataGridView1.Item(4, r).Style.BackColor = Red
+            End If
+            DataGridView1.Item(4, r).Style.ForeColor = White
+            DataGridView1.Item(5, r).Value = rd(14).ToString & rd(15).ToString & rd(16).ToString & rd(17).ToString
+        End While
+        rd.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        If TextBox30.Text = "" Or TextBox33.Text = "" Then
+            Exit Sub
+        End If
+        AssegnaTessera()
+        SelezioneTessereAssegnabili()
+        SelezioneTessereAssegnate()
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        SelezioneTessereAssegnabili()
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        SelezioneTessereAssegnate()
+    End Sub
+
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        If TextBox62.Text = "" Then
+            Exit Sub
+        End If
+        RiempiTessereAssegnate()
+    End Sub
+
 End Class

@@ -266,7 +266,7 @@ Partial Public Class TessereMaster
         End If
         Dim sql As String = "SELECT * FROM Anagrafica WHERE ID=?"
         Dim iCmd As New OleDbCommand(sql, objConnection)
-        iCmd.Parameters.AddWithValue("?", CInt(TextBox62.Text))
+        iCmd.Parameters.AddWithValue("?", CInt(DataGridView5.Item(2, DataGridView5.CurrentRow.Index).Value))
         iDbread = iCmd.ExecuteReader
         iDbread.Read()
 
@@ -302,29 +302,29 @@ Partial Public Class TessereMaster
             Dim iDbread As OleDbDataReader
             iDbread = iCmd.ExecuteReader
             iDbread.Read()
-            TextBox52.Text = iDbread(4)
-            TextBox53.Text = iDbread(5)
-            TextBox54.Text = iDbread(6)
-            TextBox55.Text = iDbread(7)
-            TextBox56.Text = iDbread(8)
-            TextBox57.Text = iDbread(9)
-            TextBox58.Text = iDbread(10)
-            TextBox59.Text = iDbread(11)
-            TextBox60.Text = iDbread(12)
-            TextBox61.Text = iDbread(13)
+            TextBox52.Text = iDbread(2)
+            TextBox53.Text = iDbread(3)
+            TextBox54.Text = iDbread(4)
+            TextBox55.Text = iDbread(5)
+            TextBox56.Text = iDbread(6)
+            TextBox57.Text = iDbread(7)
+            TextBox58.Text = iDbread(8)
+            TextBox59.Text = iDbread(9)
+            TextBox60.Text = iDbread(10)
+            TextBox61.Text = iDbread(11)
 
-            ' The baseline fields take the same columns 4 to 13 as the boxes above, in the same
+            ' The baseline fields take the same columns 2 to 11 as the boxes above, in the same
             ' order: TextBox52 with GPr through TextBox61 with STa.
-            GPr = iDbread(4)
-            GSe = iDbread(5)
-            GBo = iDbread(6)
-            SPr = iDbread(7)
-            SSe = iDbread(8)
-            SBo = iDbread(9)
-            IPr = iDbread(10)
-            ISe = iDbread(11)
-            IBo = iDbread(12)
-            STa = iDbread(13)
+            GPr = iDbread(2)
+            GSe = iDbread(3)
+            GBo = iDbread(4)
+            SPr = iDbread(5)
+            SSe = iDbread(6)
+            SBo = iDbread(7)
+            IPr = iDbread(8)
+            ISe = iDbread(9)
+            IBo = iDbread(10)
+            STa = iDbread(11)
 
             iDbread.Close()
         Catch ex As Exception

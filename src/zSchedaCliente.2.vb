@@ -136,7 +136,7 @@ Partial Public Class zSchedaCliente
     ''' <summary>
     ''' Customer data are saved on every click. The card is saved only while TESSERA is 0.
     ''' </summary>
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         salvamodificheanagarafica()
         If TESSERA = 0 Then
             salvatessera()
@@ -433,7 +433,7 @@ Partial Public Class zSchedaCliente
 
     End Sub
 
-    Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
 
     End Sub
 

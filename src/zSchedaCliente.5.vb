@@ -98,7 +98,7 @@ Partial Public Class zSchedaCliente
         ScriviMail.Show()
     End Sub
 
-    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         InsolutiCliente.Close()
         InsolutiCliente.MdiParent = Principale
         InsolutiCliente.Show()
@@ -109,7 +109,7 @@ Partial Public Class zSchedaCliente
     ''' current row. It reads services (ABBControlS), then products (ABBControlP), then the
     ''' package terms.
     ''' </summary>
-    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         Dim msg As String
         Dim ID_Pacchetto As Integer
         ID_Pacchetto = 0
@@ -371,6 +371,58 @@ Partial Public Class zSchedaCliente
 
     Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
 
+    End Sub
+
+    ''' <summary>
+    ''' Loads the card of the customer selected in zAnagraficaClienti, as SchedaCliente_Load does
+    ''' for the local card.
+    ''' </summary>
+    Private Sub zSchedaCliente_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If zAnagraficaClienti.Visible = True Then
+            ID = zAnagraficaClienti.DataGridView1.Item(0, zAnagraficaClienti.DataGridView1.CurrentRow.Index).Value
+        End If
+
+        ' Only the "Amministratore" user sees CheckBox3.
+        If Principale.TextBox1.Text <> "Amministratore" Then
+            CheckBox3.Visible = False
+        Else
+            CheckBox3.Visible = True
+        End If
+        TextBox35.Text = ID
+
+        DateTimePicker2.Value = "01/" & Date.Today.Month & "/" & Date.Today.Year
+        DateTimePicker3.Value = Date.Today.AddMonths(1).AddDays(0 - Date.DaysInMonth(Date.Today.Year, Date.Today.Month)).Date
+
+        riempicampianagrafica()
+        cotrolloprivacy()
+        rimpicomboora()
+        riempilistaappuntamenti()
+        Mostra()
+        DataGridView2.Rows.Clear()
+        Riempilista2()
+        controlloINSOLUTI()
+    End Sub
+
+    ''' <summary>
+    ''' Shows Button11 only when the customer has at least one unpaid entry (negative Insoluto).
+    ''' </summary>
+    Private Sub controlloINSOLUTI()
+        If objConnection.State = ConnectionState.Closed Then
+            objConnection.Open()
+        End If
+        Dim cmd As New MySqlCommand("SELECT count(*) FROM Servito WHERE IDCliente=@IDCliente AND (Insoluto*(-1))>0", objConnection)
+        cmd.Parameters.AddWithValue("@IDCliente", ID)
+        Dim numInsoluti As Integer = CInt(cmd.ExecuteScalar())
+
+        If numInsoluti > 0 Then
+            Button11.Visible = True
+        Else
+            Button11.Visible = False
+        End If
+
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
 
 End Class

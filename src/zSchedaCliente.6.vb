@@ -5,12 +5,12 @@ Partial Public Class zSchedaCliente
     Inherits System.Windows.Forms.Form
 
     Dim NumeroRighe As Integer
-    Dim NumPagParziale As Integer
+    Dim NumPagParziale As Integer = 1
     Dim STARTC As Integer
     Dim ENDC As Integer
     Dim NumPagine As Integer
     Dim RIGHEfatte As Integer
-    Dim SRighe
+    Dim SRighe = 20
 
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
@@ -195,7 +195,7 @@ ERR1:
         PrintPreviewDialog1.ShowDialog()
     End Sub
 
-    Private Sub PrintDocument2_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub PrintDocument2_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument2.PrintPage
         On Error GoTo ERR1
         Dim Command4 As New MySql.Data.MySqlClient.MySqlCommand()
         If objConnection.State = ConnectionState.Closed Then

@@ -8,7 +8,7 @@ Partial Public Class zSchedaCliente
     ''' </summary>
     Dim ID As Integer
     Dim TESSERA As Integer
-    Dim objConnection As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     Friend WithEvents TextBox18 As System.Windows.Forms.TextBox
     Friend WithEvents DataGridView4 As System.Windows.Forms.DataGridView

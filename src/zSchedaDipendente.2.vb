@@ -171,10 +171,10 @@ Partial Public Class zSchedaDipendente
         RadioButton3.Checked = True
     End Sub
 
-    Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
 
     End Sub
-    Private Sub DataGridView3_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub DataGridView3_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView3.MouseClick
 
         ' Only a left click on a grid that has rows loads the record and enables Button14.
         If e.Button = Windows.Forms.MouseButtons.Left And DataGridView3.Rows.Count > 0 Then

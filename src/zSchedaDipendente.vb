@@ -14,8 +14,8 @@ Partial Public Class zSchedaDipendente
     ''' <summary>
     ''' objConnection is the local database; objConnection3 is the shared network database.
     ''' </summary>
-    Dim objConnection As MySqlConnection
-    Dim objConnection3 As MySqlConnection
+    Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnection3 As New MySqlConnection("Data Source=" & Principale.TextBoxDominioMySql.Text & ";Database=" & Principale.TextBoxDataBaseMySql.Text & ";User=" & Principale.TextBoxUserMySql.Text & ";Password=" & Principale.TextBoxPassMySql.Text & ";Connect Timeout=30;")
     Dim StatoInternet As Integer
     Dim Connessione As Boolean
     Dim ModuloROL As Integer
@@ -333,6 +333,7 @@ EH:
     Dim ID As Integer
     Dim IDRete As String
     Dim NomeLocale As String
+    Private Declare Function InternetGetConnectedState Lib "wininet.dll" (ByRef Description As Integer, ByVal ReservedValue As Integer) As Boolean
     Private Sub ConnessioneInternet()
         Dim Descrizione As Integer
         ' InternetGetConnectedState fills Descrizione with its state flags; Connessione is True
