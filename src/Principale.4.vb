@@ -87,9 +87,10 @@ Partial Public Class Principale
 
     ''' <summary>
     ''' DownloadFile is synchronous and blocks the UI thread until the transfer ends. A failed
-    ''' transfer throws to the caller.
+    ''' transfer leaves no sound file and the start goes on.
     ''' </summary>
     Private Sub downloadAudio()
+        On Error Resume Next
         If Not System.IO.Directory.Exists(Application.StartupPath & "\Sound\") Then
             System.IO.Directory.CreateDirectory(Application.StartupPath & "\Sound\")
         End If
@@ -127,8 +128,7 @@ Partial Public Class Principale
                 k = 1
             End If
         Next
-        ' From here on, any error jumps to ErrH and skips the remaining steps. Errors raised above
-        ' this line, such as from the sound download, are not routed there.
+        ' From here on, any error jumps to ErrH and skips the remaining steps.
         On Error GoTo ErrH
         '####################      PROVA INTERNET        ####################
         ProvaInternet()
