@@ -338,7 +338,7 @@ Partial Public Class SchedaLavoro
         cmd.Parameters.AddWithValue("?", "Cliente")
         cmd.Parameters.AddWithValue("?", "Occasionale")
         cmd.Parameters.AddWithValue("?", Date.Today)
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
         Dim cmd1 As New OleDbCommand("SELECT MAX(ID) FROM Anagrafica", objConnection)
         CLIENTElista2 = CInt(cmd1.ExecuteScalar())
         If objConnection.State = ConnectionState.Open Then objConnection.Close()

@@ -324,7 +324,7 @@ Namespace Global.System.Data.OleDb
                         End Using
                     Catch ex As SqliteException
                         For Each t As Type In {GetType(JetFnInt), GetType(JetFnNum), GetType(JetFnDate), GetType(JetFnBool), GetType(JetFnText),
-                                               GetType(JetFnIsNull), GetType(JetFnLen), GetType(JetFnCInt)}
+                                               GetType(JetFnIsNull), GetType(JetFnLen), GetType(JetFnCInt), GetType(JetNoCase)}
                             SqliteFunction.RegisterFunction(t)
                         Next
                     End Try
@@ -416,6 +416,16 @@ Namespace Global.System.Data.OleDb
                                          If d < Short.MinValue OrElse d > Short.MaxValue Then Throw New OleDbException("Overflow numerico.")
                                          Return CLng(d)
                                      End Function)
+        End Function
+    End Class
+
+    ' Jet compares text ignoring case (accented letters too) and trailing spaces: this comparison
+    ' takes the place of SQLite's own NOCASE, which the schema and the translated DDL declare.
+    <SqliteFunction(Name:="NOCASE", FuncType:=FunctionType.Collation)>
+    Friend Class JetNoCase
+        Inherits SqliteFunction
+        Public Overrides Function Compare(param1 As String, param2 As String) As Integer
+            Return String.Compare(param1.TrimEnd(" "c), param2.TrimEnd(" "c), Globalization.CultureInfo.CurrentCulture, Globalization.CompareOptions.IgnoreCase)
         End Function
     End Class
 

@@ -217,13 +217,6 @@ Namespace Global.System.Data.OleDb
             Return Esegui("ExecuteReader")
         End Function
 
-        ' The rows written by INSERT, UPDATE or DELETE; -1 for other statements.
-        Public Function ExecuteNonQuery() As Integer
-            Dim r As OleDbDataReader = Esegui("ExecuteNonQuery")
-            r.Close()
-            Return r.RecordsAffected
-        End Function
-
         ' The first column of the first row of a query (Nothing without rows); other statements
         ' run and give Nothing.
         Public Function ExecuteScalar() As Object
@@ -275,8 +268,8 @@ Namespace Global.System.Data.OleDb
                         c.Parameters.Add(New SqliteParameter With {.Value = v})
                     Next
                     If Not piano.Righe Then
-                        Dim scritte As Integer = c.ExecuteNonQuery()
-                        Return New OleDbDataReader(cn, New String() {}, New List(Of Object())) With {.RecordsAffected = scritte}
+                        c.ExecuteNonQuery()
+                        Return New OleDbDataReader(cn, New String() {}, New List(Of Object()))
                     End If
                     ' The rows are read at once: several readers stay open on one connection, and
                     ' no statement is left running in the file while the program writes.
@@ -340,7 +333,6 @@ Namespace Global.System.Data.OleDb
         Private ReadOnly _cn As OleDbConnection
         Private ReadOnly _nomi() As String
         Private ReadOnly _righe As List(Of Object())
-        Friend RecordsAffected As Integer = -1
         Private _posizione As Integer = -1
         Private _chiuso As Boolean
 
