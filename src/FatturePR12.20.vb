@@ -151,7 +151,7 @@ Partial Public Class FatturePR12
         Dim cmd As New OleDbCommand("UPDATE PdAPR12 SET NomeArchivio=?,Archiviato='SI' WHERE ID=?", objConnection)
         cmd.Parameters.AddWithValue("?", NomeArchivio)
         cmd.Parameters.AddWithValue("?", TextBox367.Text)
-        cmd.ExecuteNonQuery()
+        cmd.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 
