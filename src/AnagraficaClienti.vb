@@ -1414,21 +1414,13 @@ L0:
                     ColName2 = DataGridView1.Item(2, I).Value
                     CellNumber = DataGridView1.Item(6, I).Value
                     AltroTelefono = ""
-                    If (DataGridView1.Item(10, I).Value <> "") Then
-                        If (DataGridView1.Item(11, I).Value <> "") Then
-                            Note = DataGridView1.Item(10, I).Value & ", " & DataGridView1.Item(11, I).Value
-                        Else
-                            Note = DataGridView1.Item(10, I).Value
-                        End If
-                    Else
-                        Note = ""
-                    End If
+                    Note = DataGridView1.Item(9, I).Value
 
                     DataNascita = DataGridView1.Item(8, I).Value
-                    Telefono = DataGridView1.Item(9, I).Value
+                    Telefono = ""
                     Email = ""
                     Citta = DataGridView1.Item(5, I).Value
-                    SMSComp = DataGridView1.Item(13, I).Value
+                    SMSComp = DataGridView1.Item(10, I).Value
                     genereStra = ""
                     AnnoCorr = ""
 

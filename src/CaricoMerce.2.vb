@@ -11,7 +11,7 @@ Partial Public Class CaricoMerce
     ''' </summary>
     Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim objConnection2 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
-    Dim LUNGHEZZA As Integer
+    Dim LUNGHEZZA As Integer = 13
     Dim chiudi As Integer
 
     ''' <summary>

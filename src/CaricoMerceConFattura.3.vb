@@ -3,7 +3,7 @@ Imports System.IO
 Partial Public Class CaricoMerceConFattura
     Inherits System.Windows.Forms.Form
 
-    Dim LUNGHEZZA As Integer
+    Dim LUNGHEZZA As Integer = 13
     Dim MAGAZZINO As Integer()
     Dim chiudi As Integer
     Dim FornitoriID As Object()
@@ -421,6 +421,7 @@ routineERR:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        If TextBoxImg.Text = "" Then Exit Sub
         ' The extension is the last three characters of the chosen path: "x.png" gives "png", but
         ' "x.jpeg" gives "peg". Paths shorter than three characters make Substring throw.
         Dim newpath As String = Principale.PercorsoDati & "\Item\" & TextBox1.Text & "." & TextBoxImg.Text.Substring(TextBoxImg.Text.Length - 3, 3)

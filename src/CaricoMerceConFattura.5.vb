@@ -39,7 +39,7 @@ Partial Public Class CaricoMerceConFattura
         PrezzoA = TextBox4.Text
         If PrezzoA = "" Then PrezzoA = 0
         CodEst = TextBox8.Text
-        IVA = ComboBox4.Text.Replace("'", "''")
+        IVA = ComboBox8.Text.Replace("'", "''")
         Sql = "SELECT count(*) FROM Materiale WHERE Merce=" & TextBox15.Text
         ObjComm = New OleDb.OleDbCommand(Sql, objConnection)
         ExecRead = ObjComm.ExecuteReader()

@@ -204,7 +204,7 @@ Partial Public Class FatturePR12
                     SQLString = SQLString & "SOCAP,SOComune,SOProvincia,"
                     SQLString = SQLString & "RaprFisc,RFIDPaese,RFIDCodice,FRAnagrafica,RFDenominazione,"
                     SQLString = SQLString & "RFNome,RFCognime"
-                    SQLString = SQLString & " FROM FattureElettronichePA12IntestazioneSalvaCC WHERE IDFattura=" & CStr(IdDocumento) & ""
+                    SQLString = SQLString & " FROM FattureElettronichePR12IntestazioneSalvaCC WHERE IDFattura=" & CStr(IdDocumento) & ""
                     Dim objCommandd As OleDbCommand = New OleDbCommand(SQLString, objConnection)
                     Dim objDataReaderD As OleDbDataReader = objCommandd.ExecuteReader()
                     objDataReaderD.Read()

@@ -216,7 +216,7 @@ Err_aggiornatotaliMOD:
 
         Else
             Double.TryParse(TextBox12.Text, Prezzo)
-            Prezzo = Math.Round(Prezzo, 3, MidpointRounding.AwayFromZero).ToString & Decimali
+            Prezzo = Math.Round(Prezzo, 3, MidpointRounding.AwayFromZero)
             ' Unlike the branch above, the discount is taken off each unit after VAT, and the
             ' rounded unit amount is then multiplied by quantity. Example: price 10, rate 22,
             ' discount 0, quantity 3 gives 12.20 × 3 = 36.60.

@@ -134,11 +134,11 @@ Public Class SituazioneVendite
                 ' but left out of every sum.
                 Select Case drReport2.Item(9).ToString
                     Case "Contanti"
-                        TOTcontanti += DataGridView1.Item(5, flaga).Value
+                        TOTcontanti += DataGridView1.Item(7, flaga).Value
                     Case "Assegni"
-                        TOTAssegni += DataGridView1.Item(5, flaga).Value
+                        TOTAssegni += DataGridView1.Item(7, flaga).Value
                     Case "Carta"
-                        TOTCarta += DataGridView1.Item(5, flaga).Value
+                        TOTCarta += DataGridView1.Item(7, flaga).Value
                 End Select
 
 

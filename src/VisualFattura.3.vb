@@ -133,8 +133,7 @@ Partial Class VisualFattura
         Logo = "Fattura"
         e.Graphics.DrawString(Logo, font4, Brushes.Black, 40, 175)
         ' Before 2013 the number is shown as number/series from ComboBox11. From 2013 it is
-        ' number/year/suffix from ComboBox10. A single space in either box means no series or
-        ' suffix.
+        ' number/year/series. A single space means no series.
         If Int(ComboBox1.Text) < 2013 Then
             If ComboBox11.Text <> " " Then
                 Logo = (ComboBox7.Text) & "/" & (ComboBox11.Text)
@@ -143,8 +142,8 @@ Partial Class VisualFattura
             End If
             e.Graphics.DrawString(Logo, font4, Brushes.Black, 210, 175)
         Else
-            If ComboBox10.Text <> " " Then
-                Logo = (ComboBox7.Text) & "/" & ComboBox1.Text & "/" & (ComboBox10.Text)
+            If ComboBox11.Text <> " " Then
+                Logo = (ComboBox7.Text) & "/" & ComboBox1.Text & "/" & (ComboBox11.Text)
             Else
                 Logo = (ComboBox7.Text) & "/" & ComboBox1.Text
             End If

@@ -208,8 +208,8 @@ Partial Public Class VisualFattura
             e.Graphics.DrawString(sql, FontIntest, Brushes.Black, 210, 175)
 
         Else
-            If Not ComboBox10.Text = " " Then
-                sql = ComboBox7.Text & "/" & ComboBox1.Text & "/" & ComboBox10.Text
+            If Not ComboBox11.Text = " " Then
+                sql = ComboBox7.Text & "/" & ComboBox1.Text & "/" & ComboBox11.Text
             Else
                 sql = ComboBox7.Text & "/" & ComboBox1.Text
             End If

@@ -452,4 +452,9 @@ err_Renamed:
         End If
     End Sub
 
+    Private Sub ComboBox10_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox10.SelectedIndexChanged
+        ' Another year lists that year's orders (riempiGRIGLIAfatture empties the grid first).
+        riempiGRIGLIAfatture()
+    End Sub
+
 End Class

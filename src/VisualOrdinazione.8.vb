@@ -85,9 +85,6 @@ Partial Public Class VisualOrdinazione
 
         Dim RCount As Integer = DataGridView1.RowCount
         InsFatturaR.DataGridView1.Rows.Add(RCount)
-        ' There is one summary row per rate, FIVA1 to FIVA4, addressed by CNTR 0 to 3.
-        InsFatturaR.DataGridView2.Rows.Add(4)
-        InsFatturaR.DataGridView3.Rows.Add(1)
 
         For I = 0 To RCount - 1
             ' Columns 0 to 8 are copied one to one, and column 9 takes column 4 again.
@@ -95,10 +92,11 @@ Partial Public Class VisualOrdinazione
                 InsFatturaR.DataGridView1.Rows.Item(I).Cells(Y).Value = DataGridView1.Rows.Item(I).Cells(Y).Value
             Next
             InsFatturaR.DataGridView1.Rows.Item(I).Cells(9).Value = DataGridView1.Rows.Item(I).Cells(4).Value
-            ' If the combo text matches no rate, the sums go to row 0. The first equal rate wins.
+            ' The line's rate picks the summary row, FIVA1 to FIVA4 as CNTR 0 to 3 (row 0 when none
+            ' matches). The first equal rate wins.
             Dim CNTR As Integer = 0
             Dim RATE As Integer
-            Select Case InsFatturaR.ComboBox3.Text
+            Select Case DataGridView1.Rows.Item(I).Cells(6).Value.ToString
                 Case FIVA1
                     CNTR = 0
                     RATE = FIVA1
@@ -114,9 +112,9 @@ Partial Public Class VisualOrdinazione
             End Select
             ' Each pass adds onto what the cell already holds, so 10 then 15 gives 25. Cell 1 of
             ' the summary row is left untouched.
-            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(5).Value) * 1
+            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(5).Value * 1)
             InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(2).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(2).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(7).Value * 1)
-            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(8).Value) * 1
+            InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value = (InsFatturaR.DataGridView2.Rows.Item(CNTR).Cells(3).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(8).Value * 1)
             InsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value = (InsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(7).Value * 1)
             InsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value = (InsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value + InsFatturaR.DataGridView1.Rows.Item(I).Cells(8).Value * 1)
 

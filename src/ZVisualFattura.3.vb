@@ -190,10 +190,10 @@ Partial Public Class zVisualFattura
             End If
             e.Graphics.DrawString(Testo, stdFont10, System.Drawing.Brushes.Black, 210, 175)
         Else
-            ' From 2013 the year goes into the number. A single space in ComboBox10 means no
+            ' From 2013 the year goes into the number. A single space in ComboBox11 means no
             ' suffix.
-            If ComboBox10.Text <> " " Then
-                Testo = ComboBox7.Text & "/" & ComboBox1.Text & "/" & ComboBox10.Text
+            If ComboBox11.Text <> " " Then
+                Testo = ComboBox7.Text & "/" & ComboBox1.Text & "/" & ComboBox11.Text
             Else
                 Testo = ComboBox7.Text & "/" & ComboBox1.Text
             End If

@@ -7,7 +7,7 @@ Partial Public Class zCaricoMerceConFattura
     Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     ' Listini is kept in the local Access file only.
     Private objConnection2 As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
-    Dim LUNGHEZZA As Integer
+    Dim LUNGHEZZA As Integer = 13
     Dim MAGAZZINO() As Integer
     Dim chiudi As Integer
     Dim FornitoriID() As Object
@@ -362,6 +362,7 @@ End If
             objConnection.Open()
         End If
 
+        If TextBoxImg.Text = "" Then Exit Sub
         ' The file is named after TextBox1, and the extension is taken from the last three
         ' characters of the picked file. For example, "C:\foto\a.jpg" gives
         ' PercorsoDati\Item\<code>.jpg, while a ".jpeg" file gives ".peg".

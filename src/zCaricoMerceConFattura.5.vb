@@ -54,7 +54,7 @@ Partial Public Class zCaricoMerceConFattura
         PrezzoA = TextBox4.Text
         If PrezzoA = "" Then PrezzoA = 0
         CodiceEsterno = TextBox8.Text
-        IVAConsigliata = ComboBox4.Text
+        IVAConsigliata = ComboBox8.Text
 
         ' Materiale holds at most one row per Merce ID. The count decides whether to update that
         ' row or insert it.

@@ -206,7 +206,7 @@ Partial Public Class zVisualFattura
             End If
             e.Graphics.DrawString(Spazio1, font2, Brushes.Black, 210, 175)
         Else
-            If ComboBox10.Text <> " " Then
+            If ComboBox11.Text <> " " Then
                 Dim stringapre(4) As String
                 stringapre(0) = ComboBox7.Text
                 stringapre(1) = "/"

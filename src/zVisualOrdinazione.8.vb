@@ -328,9 +328,6 @@ ErrorHandler:
 
         'aggiungo tante righe quante sono quelle della griglia inviata in NOVA FATTURA
         My.Forms.zInsFatturaR.DataGridView1.Rows.Add(aaa)
-        'aggiungo griglie due e tre
-        My.Forms.zInsFatturaR.DataGridView2.Rows.Add(4)
-        My.Forms.zInsFatturaR.DataGridView3.Rows.Add(1)
 
         'Trasporto ora le righe di dettaglio  devo fare COPY MANUALE (NON RIESCO CON DATAGRIDVIEW.rows.ADDYpE IN QUANTO DI TIPI DIVERSI
         Dim J As Integer    'Gestione punto di riga d'inviio
@@ -349,9 +346,9 @@ ErrorHandler:
             'Scelgo in base a qualche aliquota iva inserire i dati
             IV = 0
             Dim FIVA As Integer
-            ' The text of ComboBox3 is matched against the four rates to pick the DataGridView2
-            ' row. If none matches, IV stays 0 and the line is added to the first row.
-            Select Case My.Forms.zInsFatturaR.ComboBox3.Text      'ComboBox 3 è la combo dei valori pl di iva
+            ' The line's rate is matched against the four rates to pick the DataGridView2 row. If
+            ' none matches, IV stays 0 and the line is added to the first row.
+            Select Case DataGridView1.Rows(J).Cells(6).Value.ToString
                 Case FIVA1
                     IV = 0
                     FIVA = FIVA1
@@ -366,11 +363,11 @@ ErrorHandler:
                     FIVA = FIVA4
             End Select
             'Riempio con ciò che trovo la griglia della FIVA
-            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(5).Value) * 1
+            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(0).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(5).Value * 1)
             ' Multiplying by 1 turns the cell value into a number so + adds instead of joining
             ' text. For example, an empty cell plus "12" * 1 gives 12.
             My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(2).Value = My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(2).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(7).Value * 1)
-            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(8).Value) * 1
+            My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value = (My.Forms.zInsFatturaR.DataGridView2.Rows.Item(IV).Cells(3).Value + My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(8).Value * 1)
             'Riempio con la griglia del Totale
             My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value = My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(0).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(7).Value * 1)
             My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value = My.Forms.zInsFatturaR.DataGridView3.Rows.Item(0).Cells(1).Value + (My.Forms.zInsFatturaR.DataGridView1.Rows(J).Cells(8).Value * 1)
@@ -378,6 +375,11 @@ ErrorHandler:
         'Conclusione e informazione
         MsgBox("Dati trasportati da Ordinazione a FATTURA Ricevuta." & vbCr & "Modificare manualmente, se necessario, le singole righe" & vbCr & "ed inserire i dati relativi alla fatturazione.", MsgBoxStyle.Information)
 
+    End Sub
+
+    Private Sub ComboBox10_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox10.SelectedIndexChanged
+        ' Another year lists that year's orders (riempiGRIGLIAfatture empties the grid first).
+        riempiGRIGLIAfatture()
     End Sub
 
 End Class

@@ -1,0 +1,242 @@
+Imports System.Collections.Concurrent
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports Mono.Data.Sqlite
+
+' The program's forms share state through their default instances, and those are per thread.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program as a user does, inside the test run: one UI thread for the whole run (all form
+''' work goes through Ui), the program's own start (Principale_Load and Shown) on databases made
+''' from src/Database.sql and src/FTPADB.sql in the folder the program reads as its own
+''' (Application.StartupPath: ./test copies the test build and the xunit runner into a temporary
+''' folder and starts the runner there), and every message box answered: a UI timer records its
+''' text and presses the button a test asked for with Risposte, else OK, else No, else Cancel.
+''' README-harness.md tells how to write a test with it.
+''' </summary>
+Public Module Harness
+
+    Private ReadOnly mostrati As New List(Of String)
+    Private ReadOnly errori As New List(Of Exception)
+    Private ReadOnly risposteAttese As New ConcurrentQueue(Of MsgBoxResult)
+    Private ponte As Control
+    Private amministratoreSalvato As Boolean
+
+    ''' <summary>The folder the program reads as its own (its Database.mdb, logs, images).</summary>
+    Public ReadOnly Property Cartella As String
+        Get
+            Return Application.StartupPath
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Runs azione on the UI thread and waits for it; an exception it throws, or one that a handler
+    ''' of the program let escape to the message loop meanwhile, fails the calling test.
+    ''' </summary>
+    Public Sub Ui(azione As Action)
+        Dim errore As Exception = Nothing
+        Dim fatto As New ManualResetEventSlim()
+        Avviaui().BeginInvoke(New MethodInvoker(
+            Sub()
+                Try
+                    azione()
+                Catch ex As Exception
+                    errore = ex
+                Finally
+                    fatto.Set()
+                End Try
+            End Sub))
+        If Not fatto.Wait(TimeSpan.FromSeconds(120)) Then
+            Throw New TimeoutException("L'interfaccia non risponde da 120 s. Messaggi: " & String.Join(" | ", mostrati))
+        End If
+        If errore IsNot Nothing Then ExceptionDispatchInfo.Capture(errore).Throw()
+        SyncLock errori
+            If errori.Count > 0 Then
+                Dim primo As Exception = errori(0)
+                errori.Clear()
+                Throw New InvalidOperationException("Eccezione non gestita nel programma: " & primo.Message, primo)
+            End If
+        End SyncLock
+    End Sub
+
+    Public Function Ui(Of T)(f As Func(Of T)) As T
+        Dim r As T
+        Ui(Sub() r = f())
+        Return r
+    End Function
+
+    ''' <summary>The texts of the message boxes shown since the last call, in order.</summary>
+    Public Function Messaggi() As List(Of String)
+        SyncLock mostrati
+            Dim l As New List(Of String)(mostrati)
+            mostrati.Clear()
+            Return l
+        End SyncLock
+    End Function
+
+    ''' <summary>The buttons to press on the next message boxes, one a box.</summary>
+    Public Sub Risposte(ParamArray r As MsgBoxResult())
+        For Each x In r
+            risposteAttese.Enqueue(x)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Deletes Database.mdb and FTPADB.mdb in Cartella and makes them again from the schema scripts,
+    ''' as the build does. Call Avvia after it for a first start.
+    ''' </summary>
+    Public Sub NuoviDatabase()
+        If Not File.Exists(Path.Combine(Cartella, "Principale.exe")) Then
+            Throw New InvalidOperationException("Application.StartupPath (" & Cartella & ") is not the test build: run the tests with ./test")
+        End If
+        Ui(AddressOf Chiudi)
+        For Each nome In {"Database", "FTPADB"}
+            Dim mdb As String = Path.Combine(Cartella, nome & ".mdb")
+            File.Delete(mdb)
+            Dim psi As New ProcessStartInfo("sqlite3", "-bail """ & mdb & """") With {
+                .UseShellExecute = False, .RedirectStandardInput = True}
+            Using p As Process = Process.Start(psi)
+                p.StandardInput.Write(File.ReadAllText(Path.Combine(Cartella, nome & ".sql")))
+                p.StandardInput.Close()
+                p.WaitForExit()
+                If p.ExitCode <> 0 Then Throw New InvalidOperationException("sqlite3 failed on " & nome & ".sql")
+            End Using
+        Next
+        amministratoreSalvato = False
+    End Sub
+
+    ''' <summary>
+    ''' Closes the running program, if any, and starts it again on the databases as they are, as the
+    ''' application framework does (My.Forms.Principale shown: Principale_Load, then Shown).
+    ''' Returns the started form, disposed when the start closed the program (My.Forms.Principale
+    ''' makes a new one once this one is closed).
+    ''' </summary>
+    Public Function Avvia() As Form
+        amministratoreSalvato = False
+        Ui(AddressOf Chiudi)
+        Messaggi()
+        Return Ui(Function()
+                      Dim p As Form = My.Forms.Principale
+                      Try
+                          p.Show()
+                      Catch ex As ObjectDisposedException When p.IsDisposed
+                          ' Me.Close in Principale_Load: under Mono Show then fails on the closed form.
+                      End Try
+                      Return p
+                  End Function)
+    End Function
+
+    ''' <summary>
+    ''' The program started and its administrator saved, as after a user's first start: the first
+    ''' call, and the first after a test that called Avvia or NuoviDatabase, makes a first start on
+    ''' fresh databases and saves "Mario Rossi" (password "pass1") through InsUtente.
+    ''' </summary>
+    Public Sub Pronto()
+        If amministratoreSalvato Then Return
+        NuoviDatabase()
+        Avvia()
+        Amministratore()
+        Messaggi()
+    End Sub
+
+    ''' <summary>Fills the administrator in the open InsUtente and saves it (its Button1).</summary>
+    Public Sub Amministratore()
+        Ui(Sub()
+               Dim f = My.Forms.InsUtente
+               f.TextBox1.Text = "Mario"
+               f.TextBox2.Text = "Rossi"
+               f.TextBox3.Text = "pass1"
+               f.TextBox4.Text = "pass1"
+               f.Button1.PerformClick()
+           End Sub)
+        amministratoreSalvato = True
+    End Sub
+
+    ''' <summary>The first column of the first row of a query on Database.mdb, read with SQLite.</summary>
+    Public Function Valore(sql As String) As Object
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(Cartella, "Database.mdb"))
+            c.Open()
+            Using k As New SqliteCommand(sql, c)
+                Dim v = k.ExecuteScalar()
+                Return If(TypeOf v Is DBNull, Nothing, v)
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Runs a statement on Database.mdb with SQLite (to set up a case).</summary>
+    Public Sub Esegui(sql As String)
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(Cartella, "Database.mdb"))
+            c.Open()
+            Using k As New SqliteCommand(sql, c)
+                k.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ' Disposes every open form (the program's closing prompts are a job of their own).
+    Private Sub Chiudi()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+    End Sub
+
+    Private Function Avviaui() As Control
+        SyncLock errori
+            If ponte Is Nothing Then
+                Dim creato As New ManualResetEventSlim()
+                Dim t As New Thread(
+                    Sub()
+                        Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                        AddHandler Application.ThreadException,
+                            Sub(s, e)
+                                SyncLock errori
+                                    errori.Add(e.Exception)
+                                End SyncLock
+                            End Sub
+                        Dim c As New Control()
+                        c.CreateControl()
+                        Dim h = c.Handle
+                        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                        AddHandler timer.Tick, AddressOf Rispondi
+                        timer.Start()
+                        ponte = c
+                        creato.Set()
+                        Application.Run()
+                    End Sub)
+                t.SetApartmentState(ApartmentState.STA)
+                t.IsBackground = True
+                t.Start()
+                creato.Wait()
+            End If
+            Return ponte
+        End SyncLock
+    End Function
+
+    ' Under Mono a message box is a MessageBoxForm shown modal; this timer runs in its loop.
+    Private Sub Rispondi(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name <> "MessageBoxForm" OrElse Not f.Visible OrElse f.Tag IsNot Nothing Then Continue For
+            f.Tag = "risposto"
+            Dim testo = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+            SyncLock mostrati
+                mostrati.Add(testo)
+            End SyncLock
+            Dim voluta As MsgBoxResult
+            Dim nomi As String() = If(risposteAttese.TryDequeue(voluta), {voluta.ToString()}, {"OK", "No", "Cancel"})
+            Dim bottoni = f.Controls.OfType(Of Button)().ToList()
+            Dim b = nomi.Select(Function(n) bottoni.FirstOrDefault(Function(x) String.Equals(x.Text, n, StringComparison.OrdinalIgnoreCase))).
+                FirstOrDefault(Function(x) x IsNot Nothing)
+            If b Is Nothing Then
+                SyncLock errori
+                    errori.Add(New InvalidOperationException("Nessun pulsante " & nomi(0) & " nel messaggio: " & testo))
+                End SyncLock
+                b = bottoni.Last()
+            End If
+            b.PerformClick()
+        Next
+    End Sub
+
+End Module

@@ -1,0 +1,34 @@
+''' <summary>The Jet rules the jobs rest on, through the program's own calls.</summary>
+Public Class JetTest
+
+    <Fact>
+    Public Sub AggiornaDB_RicreaUnaTabellaMancante()
+        Pronto()
+        Esegui("DROP TABLE Allarme")
+        Ui(Sub() My.Forms.Principale.AggiornaDB())
+        Assert.Equal(5L, Valore("SELECT count(*) FROM Allarme"))
+        ' '01/01/yyyy' into a date column is a date.
+        Assert.Equal(Date.Today.Year & "-01-01 00:00:00", Valore("SELECT min(Data1) FROM Allarme"))
+    End Sub
+
+    <Fact>
+    Public Sub ArchivioOperazioni_LeggeLaDataMeseGiornoAnno()
+        Pronto()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem53.PerformClick())
+        Dim anno = Date.Today.Year + 1
+        Try
+            Esegui("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & anno & "-03-05 00:00:00','1899-12-30 10:00:00','cinque marzo','Mario')")
+            Esegui("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & anno & "-05-03 00:00:00','1899-12-30 10:00:00','tre maggio','Mario')")
+            Dim righe = Ui(Function()
+                               Dim f = My.Forms.ArchivioOperazioni
+                               f.DateTimePicker1.Value = New Date(anno, 3, 5)
+                               f.Button1.PerformClick()
+                               Return f.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                           End Function)
+            Assert.Equal({"cinque marzo"}, righe)
+        Finally
+            Esegui("DELETE FROM Operazioni WHERE Data>='" & anno & "-01-01'")
+        End Try
+    End Sub
+
+End Class
