@@ -405,7 +405,7 @@ Fine:
         '#############################################################################
 
 
-        Dim SQL = "INSERT INTO StatCli(IDCliente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeCli,IDDipendente,NomeDip,Listino,MultiBC) VALUES " & "(" & IDCliente & ",?,?,'" & PrezzoPieno & "',#" & DateTime.Today.Month & "/" & DateTime.Today.Day & "/" & DateTime.Today.Year & "#,#" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & ":" & DateTime.Now.Second & "#,?,?,?," & IDProdotto & ",?," & IDDipendente & ",?,'" & PrezzoAcquisto & "',?)"
+        Dim SQL = "INSERT INTO StatCli(IDCliente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeCli,IDDipendente,NomeDip,PrezzoListino,MultiBC) VALUES " & "(" & IDCliente & ",?,?,'" & PrezzoPieno & "',#" & DateTime.Today.Month & "/" & DateTime.Today.Day & "/" & DateTime.Today.Year & "#,#" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & ":" & DateTime.Now.Second & "#,?,?,?," & IDProdotto & ",?," & IDDipendente & ",?,'" & PrezzoAcquisto & "',?)"
         sqlcmd = New OleDb.OleDbCommand(SQL, objConnection)
         sqlcmd.Parameters.AddWithValue("?", CodBar)
         sqlcmd.Parameters.AddWithValue("?", DataGridView1.Item(2, ii).Value.ToString())

@@ -34,11 +34,23 @@ Public Class Controllo_Amministratore
         rdAmm.Read()
         Dim quanti As Integer = CInt(rdAmm.Item(0))
         rdAmm.Close()
+        ' In server mode the accounts are on the MySQL server, where zInsUtente saves them.
+        If Principale.TextBoxiAccount.Text <> "0" Then
+            Dim conMy As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+            conMy.Open()
+            quanti = CInt(New MySql.Data.MySqlClient.MySqlCommand(sql, conMy).ExecuteScalar())
+            conMy.Close()
+        End If
 
         ' With no active users, the user-entry form is opened as an MDI child of Principale.
         If quanti = 0 Then
-            InsUtente.MdiParent = Principale
-            InsUtente.Show()
+            If Principale.TextBoxiAccount.Text = "0" Then
+                InsUtente.MdiParent = Principale
+                InsUtente.Show()
+            Else
+                zInsUtente.MdiParent = Principale
+                zInsUtente.Show()
+            End If
             Me.Close()
         Else
 

@@ -55,9 +55,9 @@ Public Class DatiFatt
         SQL = "SELECT * FROM DatiFatture"
         Dim ObjCommand1 As OleDbCommand = New OleDbCommand(SQL, objConnection)
         Dim ObjReader1 As OleDbDataReader = ObjCommand1.ExecuteReader()
-        ' Only the first row is read. The positional indexes below assume the columns are stored
-        ' in the same order as the INSERT list in salva: 8 is CF, 9 is Reg, 10 is Logo and 14 is
-        ' ProgressivoInvio.
+        ' Only the first row is read. The positional indexes below assume the table's column
+        ' order: 8 is CF, 9 is Reg, 10 is Logo and 17 is ProgressivoInvio (after Nota, Provincia,
+        ' Comune and the three REA columns), the position FatturePAFast reads too.
         ObjReader1.Read()
 
         TextBox1.Text = ObjReader1.Item(1).ToString
@@ -71,7 +71,7 @@ Public Class DatiFatt
 
         TextBox9.Text = ObjReader1.Item(8).ToString
         TextBox8.Text = ObjReader1.Item(9).ToString
-        TextBox15.Text = ObjReader1.Item(14).ToString
+        TextBox15.Text = ObjReader1.Item(17).ToString
         ' The logo is shown only when the stored path is non-empty and the file still exists.
         ' Otherwise PictureBox1 keeps its current image and LOGO keeps its previous value.
         If ObjReader1.Item(10) <> "" Then

@@ -66,7 +66,7 @@ ErrorHandler:
         End If
     End Sub
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        If DataGridView1.CurrentRow.Index <> DataGridView1.RowCount - 1 Then 'è stata inserita la riga sopra a quella che e l'ultima riga x bloccare
+        If Not DataGridView1.CurrentRow.IsNewRow Then
             '
             Button3.Enabled = False
             ' TextBox1 keeps the selected code as the key for the WHERE clauses in modifica and

@@ -19,7 +19,7 @@ Partial Public Class InsRicevutaFiscale
 
             PrintPreviewDialog1 = New System.Windows.Forms.PrintPreviewDialog
 
-            PrintPreviewDialog1.Document = PrintDocument1
+            PrintPreviewDialog1.Document = PrintDocument2
             ' Each Print call prints one copy, so the two calls give the two copies. The preview
             ' dialog is never shown and only holds the document.
             PrintPreviewDialog1.Document.Print()

@@ -47,7 +47,7 @@ Partial Public Class ModMerce
         'scrittura nella tabella movimenti.
         Dim str_sql As String
         str_sql = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) " & _
-        "VALUES ('" & MERCE & "',#" & DateTimePicker1.Value.Date & "#," & _
+        "VALUES ('" & MERCE & "',#" & DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year & "#," & _
         "'CARICO','" & TextBox13.Text & "','" & Magazzino1 & "','" & Magazzino1 & "')"
         Dim cmd_Mov As New OleDb.OleDbCommand
         cmd_Mov = New OleDb.OleDbCommand(str_sql, objConnection)
@@ -142,7 +142,7 @@ errori:
 
         Dim datadata
         datadata = Date.Today
-        datadata = DateTimePicker1.Value
+        datadata = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
         Dim Str_sql As String
         Str_sql = "SELECT count(*) FROM Merce WHERE CODBAR='" & TextBox1.Text.Replace("'", "''") & "' or CODINT='" & TextBox2.Text.Replace("'", "''") & "'"
         Dim cmd = New OleDb.OleDbCommand(Str_sql, objConnection)

@@ -251,7 +251,8 @@ Partial Public Class Noleggio
 
                 'NOME PUNTO RESTITUITO
                 If objReader.Item(10) <> 0 Then
-                    Query = "SELECT * FROM NoleggioPuntiPerStorico WHERE ID=" & objReader.Item(10)
+                    ' Concludi and Modifica store the NoleggioPunti ID of the return point.
+                    Query = "SELECT * FROM NoleggioPunti WHERE ID=" & objReader.Item(10)
                     Dim CmdPunto2 As New System.Data.OleDb.OleDbCommand(Query, objConnection)
                     Dim objReaderPunto2 As OleDbDataReader
                     objReaderPunto2 = CmdPunto2.ExecuteReader()

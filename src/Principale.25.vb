@@ -176,6 +176,11 @@ Partial Public Class Principale
                 ElencoUtentiToolStripMenuItem.Enabled = True
                 ToolStripMenuItem47.Enabled = False
                 TextBox1.Text = "Amministratore"
+                ToolStripMenuItem49.Visible = True
+                ToolStripMenuItem50.Visible = True
+                ElencoUtentiToolStripMenuItem.Visible = True
+                ToolStripMenuItem51.Visible = True
+                ToolStripMenuItem52.Visible = True
 
                 Sql = "SELECT Nome FROM Utente"
                 objCommand2 = New MySqlCommand(Sql, con0)
@@ -219,7 +224,7 @@ Partial Public Class Principale
             ElseIf num1 > 1 Then
 
                 ' Only items 46 and 47 stay enabled. The admin items are also hidden until a user
-                ' is chosen in SelUtente.
+                ' is chosen in zSelUtente.
                 ToolStripMenuItem46.Enabled = True
                 ToolStripMenuItem48.Enabled = False
                 ToolStripMenuItem49.Enabled = False
@@ -243,8 +248,8 @@ Partial Public Class Principale
                 ToolStripMenuItem51.Visible = False
                 ToolStripMenuItem52.Visible = False
 
-                SelUtente.MdiParent = Me
-                SelUtente.Show()
+                zSelUtente.MdiParent = Me
+                zSelUtente.Show()
             End If
         End If
 

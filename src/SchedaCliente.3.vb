@@ -349,9 +349,9 @@ Errore:
         Me.TextBox2.Text = dr(3).ToString
         Me.TextBox3.Text = dr(12).ToString
         datacalve = dr(5)
-        ' The date is rebuilt as month/day/year text and parsed with the current culture; the
-        ' stored value is used unchanged only if that parse fails.
-        If DateTime.TryParse(datacalve.Month & "/" & datacalve.Day & "/" & datacalve.Year, riformatoa) = True Then
+        ' The date is rebuilt as day/month/year text and parsed with the current (Italian) culture;
+        ' the stored value is used unchanged only if that parse fails.
+        If DateTime.TryParse(datacalve.Day & "/" & datacalve.Month & "/" & datacalve.Year, riformatoa) = True Then
             Me.DateTimePicker1.Value = riformatoa
         Else
             Me.DateTimePicker1.Value = datacalve

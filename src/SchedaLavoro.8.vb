@@ -333,10 +333,11 @@ Partial Public Class SchedaLavoro
     ''' </summary>
     Private Sub insClienteOccasionale()
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
-        Dim cmd As New OleDbCommand("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,Data) VALUES (?,?,?,?)", objConnection)
+        Dim cmd As New OleDbCommand("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita,Data) VALUES (?,?,?,?,?)", objConnection)
         cmd.Parameters.AddWithValue("?", "Cliente Occasionale")
         cmd.Parameters.AddWithValue("?", "Cliente")
         cmd.Parameters.AddWithValue("?", "Occasionale")
+        cmd.Parameters.AddWithValue("?", Date.Today)
         cmd.Parameters.AddWithValue("?", Date.Today)
         cmd.ExecuteScalar()
         Dim cmd1 As New OleDbCommand("SELECT MAX(ID) FROM Anagrafica", objConnection)

@@ -128,7 +128,7 @@ Partial Public Class Vendita
         query = "INSERT INTO StatDip (IDDipendente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeDip) VALUES "
         ' OLE DB ignores the "?" names and binds by position. The five values below must follow
         ' CodBar, Descrizione, Prezzo, Qta, NomeDip. The time keeps only hour and minute.
-        query = query & "(" & DIPENDENTE(ComboBox2.SelectedIndex) & ",?,?,?,#" & DateTimePicker1.Value.Date & "#,#" & Date.Now.Hour & ":" & Date.Now.Minute & "#,?,'" & FATTURATO & "','" & PAGAMENTO & "'," & Val(TextBox17.Text) & ",?)"
+        query = query & "(" & DIPENDENTE(ComboBox2.SelectedIndex) & ",?,?,?,#" & DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year & "#,#" & Date.Now.Hour & ":" & Date.Now.Minute & "#,?,'" & FATTURATO & "','" & PAGAMENTO & "'," & Val(TextBox17.Text) & ",?)"
 
         command = New OleDbCommand(query, objConnection)
         command.Parameters.AddWithValue("?", TextBox1.Text)

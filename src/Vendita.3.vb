@@ -118,6 +118,12 @@ Partial Public Class Vendita
         TextBox13.Text = TextBox13.Text.Replace("''", "'")
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
+        ' As the comment in Vendi says: the 2.0 check and the sale to the employee (StatDip).
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        If New OleDbCommand("SELECT count(*) FROM Table19 WHERE CODICE='2.0'", objConnection).ExecuteScalar = 1 Then controlloDUE_ZERO = 1 Else controlloDUE_ZERO = 0
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        assegnaVENDITADip()
+
 Errore:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf _

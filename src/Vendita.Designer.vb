@@ -563,7 +563,6 @@ Partial Class Vendita
         Me.Panel6.Size = New System.Drawing.Size(192, 190)
         Me.Panel6.TabIndex = 13
         Me.Panel6.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel6.Visible = False
         '
         'DataGridView2
         '

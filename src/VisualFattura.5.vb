@@ -272,7 +272,7 @@ Err_:
         myCommandExe.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         myCommandExe.Parameters.AddWithValue("@Giorno", GIORNO)
         myCommandExe.Parameters.AddWithValue("@Mese", ComboBox9.Text)
-        myCommandExe.Parameters.AddWithValue("@Anno", ComboBox9.Text)
+        myCommandExe.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         myCommandExe.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
         myCommandExe.Parameters.AddWithValue("@ST", TextBox15.Text)
         myCommandExe.Parameters.AddWithValue("@SIN", TextBox16.Text)

@@ -185,7 +185,7 @@ errore:
         ' stay in the same order as the placeholders in the SQL text.
         nuovonum.Parameters.AddWithValue("?", ComboBox7.Text)
         nuovonum.Parameters.AddWithValue("?", ComboBox9.Text)
-        nuovonum.Parameters.AddWithValue("?", ComboBox9.Text)
+        nuovonum.Parameters.AddWithValue("?", ComboBox1.Text)
         nuovonum.Parameters.AddWithValue("?", ComboBox4.Text)
         nuovonum.Parameters.AddWithValue("?", TextBox15.Text)
         nuovonum.Parameters.AddWithValue("?", TextBox16.Text)

@@ -185,7 +185,7 @@ Err_Renamed:
             objDR41.Read()
             Dim idr As Integer = CInt(objDR41.Item(0))
             objDR41.Close()
-            If idr > 0 Then
+            If count2 > 0 Then
                 sSQL = "UPDATE Utente2 SET NOME=? WHERE ID=1"
             Else
                 sSQL = "INSERT INTO Utente2 (ID,NOME) VALUES (1 ,?)"

@@ -359,9 +359,9 @@ MyErrorHandler:
         ' An empty DatiDDT table closes this form, whether or not DatiFatt is opened.
         If VerifDS = 0 Then
             If MsgBox("ATTENZIONE!!!" & Chr(13) & "Prima di poter Emettere DDT è necessario" & Chr(13) & "inserire i Dati Socetari per l'intestazione" & Chr(13) & Chr(13) & "Si vuole Inserire i Dati Socetari ora?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                ' DatiFatt opens as an MDI child of Principale before this form closes.
-                DatiFatt.MdiParent = Principale
-                DatiFatt.Show()
+                ' zDatiFatt opens as an MDI child of Principale before this form closes.
+                zDatiFatt.MdiParent = Principale
+                zDatiFatt.Show()
                 Me.Close()
             Else
                 Me.Close()

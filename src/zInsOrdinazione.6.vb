@@ -132,8 +132,8 @@ ERR:
         dataReader.Close()
         If numero_uno = 0 Then
             If MsgBox("ATTENZIONE!!!" & Chr(13) & "Prima di poter effettuare Ordinazioni è necessario" & Chr(13) & "inserire i Dati Socetari per l'intestazione" & Chr(13) & Chr(13) & "Si vuole Inserire i Dati Socetari ora?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                DatiFatt.MdiParent = Principale
-                DatiFatt.Show()
+                zDatiFatt.MdiParent = Principale
+                zDatiFatt.Show()
                 ' Execution still continues below after Close, so the connection is closed either
                 ' way.
                 Close()

@@ -139,8 +139,8 @@ ExitHere:
         ' window.
         If num = 0 Then
             If MsgBox("ATTENZIONE!!!" & Chr(13) & "Prima di poter Emettere il preventivo è necessario" & Chr(13) & "inserire i Dati Socetari per l'intestazione" & Chr(13) & Chr(13) & "Si vuole Inserire i Dati Socetari ora?", vbYesNo) = vbYes Then
-                DatiFatt.MdiParent = Principale
-                DatiFatt.Show()
+                zDatiFatt.MdiParent = Principale
+                zDatiFatt.Show()
                 Me.Close()
 
             Else

@@ -155,8 +155,8 @@ Err_CMD_APRI_Click:
         ' the form closes whichever answer is given.
         If num = 0 Then
             If MsgBox("ATTENZIONE!!!" & vbCr & "Prima di poter Emettere Ricevute Fiscali è necessario" & vbCr & "inserire i Dati Socetari per l'intestazione" & vbCr & vbCr & "Si vuole Inserire i Dati Socetari ora?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                DatiFatt.MdiParent = Principale
-                DatiFatt.Show()
+                zDatiFatt.MdiParent = Principale
+                zDatiFatt.Show()
                 ' Close does not end this method, so execution continues and the connection is
                 ' closed below.
                 Me.Close()

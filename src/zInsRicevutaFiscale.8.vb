@@ -65,7 +65,7 @@ Partial Public Class zInsRicevutaFiscale
 
             PrintPreviewDialog1 = New System.Windows.Forms.PrintPreviewDialog
 
-            PrintPreviewDialog1.Document = PrintDocument1
+            PrintPreviewDialog1.Document = PrintDocument2
             ' Each Print call prints one copy, so the two calls give the two copies. The preview
             ' dialog is never shown and only holds the document.
             PrintPreviewDialog1.Document.Print()
@@ -277,7 +277,7 @@ Partial Public Class zInsRicevutaFiscale
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = TOT
         Else
             Double.TryParse(TextBox12.Text, R)
-            R = Math.Round(R, 3, MidpointRounding.AwayFromZero).ToString & ST
+            R = Math.Round(R, 3, MidpointRounding.AwayFromZero)
 
             ' Here the discount is taken off each unit before multiplying by quantity. Example:
             ' price 10, rate 22, discount 0, quantity 3 gives (10 + 2,2 - 0) * 3 = 36,6.

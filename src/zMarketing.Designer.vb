@@ -517,7 +517,6 @@ Partial Class zMarketing
         Me.RadioButton1.TabIndex = 6
         Me.RadioButton1.Text = "Venduto dalle statistiche clienti"
         Me.RadioButton1.UseVisualStyleBackColor = True
-        Me.RadioButton1.Checked = True
         '
         'RadioButton2
         '
@@ -542,6 +541,7 @@ Partial Class zMarketing
         Me.DataGridView3.ReadOnly = True
         Me.DataGridView3.RowHeadersVisible = False
         Me.DataGridView3.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.RadioButton1.Checked = True
         '
         'Label11
         '

@@ -220,7 +220,8 @@ Partial Public Class zNoleggio
                 End If
                 ' A zero closing point skips the lookup and shows "---".
                 If myReader1(10) <> 0 Then
-                    myQuery = "SELECT * FROM NoleggioPuntiPerStorico WHERE ID=" & myReader1(10)
+                    ' Concludi and Modifica store the NoleggioPunti ID of the return point.
+                    myQuery = "SELECT * FROM NoleggioPunti WHERE ID=" & myReader1(10)
                     Dim myCommand51 As MySqlCommand = New MySqlCommand(myQuery, objConnection2)
                     Dim myReader51 As MySqlDataReader
                     myReader51 = myCommand51.ExecuteReader

@@ -152,8 +152,8 @@ Partial Public Class zSchedaCliente
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         Dim query As String
 
-        ' The date goes to Principale.DataMySql in month/day/year order with mode "D".
-        query = "INSERT INTO TessereFidelity (Codice,IDCliente,DataIN,note1,note2,note3,note4) VALUES " & "(@Codice,'" & ID & "','" & Principale.DataMySql(DateTime.Today.Month & "/" & DateTime.Today.Day & "/" & DateTime.Today.Year, "D") & "','','','','')"
+        ' The date goes to Principale.DataMySql as day/month/year text with mode "D".
+        query = "INSERT INTO TessereFidelity (Codice,IDCliente,DataIN,note1,note2,note3,note4) VALUES " & "(@Codice,'" & ID & "','" & Principale.DataMySql(DateTime.Today.Day & "/" & DateTime.Today.Month & "/" & DateTime.Today.Year, "D") & "','','','','')"
 
 
         Dim objCmd_ As MySqlCommand = New MySqlCommand(query, objConnection)
@@ -192,8 +192,8 @@ Partial Public Class zSchedaCliente
 
         Next i
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
-        ' The birth date is also passed to DataMySql in month/day/year order.
-        Dim DATA As String = DateTimePicker1.Value.Date.Month & "/" & DateTimePicker1.Value.Date.Day & "/" & DateTimePicker1.Value.Date.Year
+        ' The birth date is passed to DataMySql as day/month/year text, read in the current culture.
+        Dim DATA As String = DateTimePicker1.Value.Date.Day & "/" & DateTimePicker1.Value.Date.Month & "/" & DateTimePicker1.Value.Date.Year
 
         Dim query As String = "UPDATE Anagrafica SET RagioneSociale=@RagioneSociale,Cognome=@Cognome,Nome=@Nome,DomCitta=@DomCitta,DataNascita='" & Principale.DataMySql(DATA, "D") & "',Tel2=@Tel2,Cell1=@Cell1,Nota1=@Nota1,Nota2=@Nota2,Nota3=@Nota3,Nota4=@Nota4,Mail1=@Mail1 WHERE ID=" & ID & ""
         comando = New MySqlCommand(query, objConnection)
@@ -272,7 +272,7 @@ Partial Public Class zSchedaCliente
             intervento = ""
         Else : intervento = " AND Checkx='NO'"
         End If
-        Dim query As String = "SELECT count(*) FROM StatCli WHERE IDCliente='" & ID & "' AND (DATA>'" & Principale.DataMySql(Data_In, "D") & "' AND DATA<'" & Principale.DataMySql(Data_Out, "D") & "')" & intervento
+        Dim query As String = "SELECT count(*) FROM StatisticheClienti WHERE IDCliente='" & ID & "' AND (DATA>'" & Principale.DataMySql(Data_In, "D") & "' AND DATA<'" & Principale.DataMySql(Data_Out, "D") & "')" & intervento
         Dim objCmd_0 As MySqlCommand = New MySqlCommand(query, objConnection)
         Dim dr_0 As MySqlDataReader = objCmd_0.ExecuteReader()
         dr_0.Read()
@@ -283,7 +283,7 @@ Partial Public Class zSchedaCliente
             ' Rows are created from the count and then filled by index, so the count and the
             ' SELECT must keep the same filter.
             DataGridView1.Rows.Add(numero)
-            Ordine = "SELECT * FROM StatCli WHERE IDCliente='" & ID & "' AND (DATA>'" & Principale.DataMySql(Data_In, "D") & "' AND DATA<'" & Principale.DataMySql(Data_Out, "D") & "')" & intervento & " ORDER BY DATA DESC"
+            Ordine = "SELECT * FROM StatisticheClienti WHERE IDCliente='" & ID & "' AND (DATA>'" & Principale.DataMySql(Data_In, "D") & "' AND DATA<'" & Principale.DataMySql(Data_Out, "D") & "')" & intervento & " ORDER BY DATA DESC"
             Dim objCommand As MySqlCommand = New MySqlCommand(Ordine, objConnection)
             Dim objReader As MySqlDataReader = objCommand.ExecuteReader()
 
@@ -292,7 +292,7 @@ Partial Public Class zSchedaCliente
 
 
 
-                ' StatCli columns are read by position: 3 is the service ID, 4 the Table20 code, 5
+                ' StatisticheClienti columns are read by position: 3 is the service ID, 4 the Table20 code, 5
                 ' the employee ID, 6 the package ID (empty when none), 8 the quantity, 9 the SI
                 ' flag, and 10 and 11 are percentages.
                 objReader.Read()

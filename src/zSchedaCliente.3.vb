@@ -49,14 +49,14 @@ Partial Public Class zSchedaCliente
 
         Dim xxx As Date = DateTimePicker4.Value
         Dim fine As Date = xxx.Date
-        ' The date is built month first without leading zeros, so month 3, day 5 gives "3/5/"
-        ' followed by the year.
-        Dim inserimento As Object = fine.Month & "/" & fine.Day & "/" & fine.Year
+        ' The date is built day first without leading zeros, so day 5 of month 3 gives "5/3/"
+        ' followed by the year, as DataMySql reads it in the current culture.
+        Dim inserimento As Object = fine.Day & "/" & fine.Month & "/" & fine.Year
         ' Only ":00" is removed, so "9:00" is stored as "9", while "9:30" keeps its minutes.
         Dim hhh As Object = Replace(ComboBox2.Text, ":00", "")
         Dim xxx1 As Date = DateTimePicker5.Value
         Dim fine1 As Date = xxx1.Date
-        Dim scad As Object = fine1.Month & "/" & fine1.Day & "/" & fine1.Year
+        Dim scad As Object = fine1.Day & "/" & fine1.Month & "/" & fine1.Year
         Description1 = "INSERT INTO Scadenzario (Data,Orario,Campo1,Campo2,Campo3,Nota1,Nota2,Nota3,Nota4,Datainserimento,Campo4,Campo5,Campo6,Cliente) VALUES (@Data,@Orario,@Campo1,@Campo2,@Campo3,@Nota1,@Nota2,@Nota3,@Nota4,@Datainserimento,@Campo4,@Campo5,@Campo6,@Cliente)"
         mycmd1 = New MySqlCommand(Description1, objConnection)
         mycmd1.Parameters.AddWithValue("@Data", Principale.DataMySql(scad, "D"))
@@ -112,8 +112,8 @@ Label1:
     End Sub
 
     ''' <summary>
-    ''' Inserts a copy of the current appointment for client ID, using DateTimePicker2 as the due
-    ''' date and DateTimePicker3 as the insertion date, then logs the copy in Operazioni.
+    ''' Inserts a copy of the current appointment for client ID, using DateTimePicker5 as the due
+    ''' date and DateTimePicker4 as the insertion date, then logs the copy in Operazioni.
     ''' </summary>
     Private Sub duplica()
         On Error GoTo Label1
@@ -149,20 +149,20 @@ Label1:
         If CheckBox1.Visible = True And CheckBox1.Enabled = True Then
             fatto = "S"
             ' When the checkbox is active, TextBox12 is read as dd/mm/yyyy at fixed positions and
-            ' rebuilt month first, so "05/03/2024" becomes "03/05/2024". Text shorter than 10
-            ' characters throws here, and the handler at Label1 catches it.
-            bordo = TextBox12.Text.Substring(3, 2) & "/" & TextBox12.Text.Substring(0, 2) & "/" & TextBox12.Text.Substring(6, 4)
+            ' kept day first, as DataMySql reads it. Text shorter than 10 characters throws here,
+            ' and the handler at Label1 catches it.
+            bordo = TextBox12.Text.Substring(0, 2) & "/" & TextBox12.Text.Substring(3, 2) & "/" & TextBox12.Text.Substring(6, 4)
         Else
             fatto = ""
-            bordo = DateTime.Today.Month & "/" & DateTime.Today.Day & "/" & DateTime.Today.Year
+            bordo = DateTime.Today.Day & "/" & DateTime.Today.Month & "/" & DateTime.Today.Year
             bordo = bordo.ToString
 
         End If
-        Dim xxx As Date = DateTimePicker3.Value
+        Dim xxx As Date = DateTimePicker4.Value
         Dim fine = xxx.Date
         Dim inserimento As String = Principale.DataMySql(fine, "D")
         Dim hhh As Object = Replace(ComboBox2.Text, ":00", "")
-        Dim xxx1 As Date = DateTimePicker2.Value
+        Dim xxx1 As Date = DateTimePicker5.Value
         Dim fine1 = xxx1.Date
         Dim scad As String = Principale.DataMySql(fine1, "D")
         Description1 = "INSERT INTO Scadenzario (Data,Orario,Campo1,Campo2,Campo3,Nota1,Nota2,Nota3,Nota4,Datainserimento,Campo4,Campo5,Campo6,Fatto,Datafatto,Cliente) VALUES (@Data,@Orario,@Campo1,@Campo2,@Campo3,@Nota1,@Nota2,@Nota3,@Nota4,@Datainserimento,@Campo4,@Campo5,@Campo6,@Fatto,@Datafatto,@Cliente)"

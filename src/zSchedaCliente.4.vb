@@ -52,13 +52,13 @@ Partial Public Class zSchedaCliente
             Call objConnection.Open()
         End If
 
-        dataapp = DateTimePicker3.Value
+        dataapp = DateTimePicker4.Value
         dataapps = Principale.DataMySql(dataapp, "D")
         ' Every ":00" is stripped before saving Orario, and loading appends ":00" again, so a
         ' "10:00" entry is stored as "10" and shown again as "10:00".
         elimina1 = Replace(ComboBox2.Text, ":00", "", 1, -1, CompareMethod.Binary)
 
-        dataent = DateTimePicker2.Value
+        dataent = DateTimePicker5.Value
         dataents = Principale.DataMySql(dataent, "D")
 
         ' The record ID is column 0 of the grid's current row. With no current row this raises,

@@ -412,8 +412,8 @@ Err_Handler:
 
 
         Dim result As Date
-        ' If the rebuilt month/day/year text does not parse, the stored date is used unchanged.
-        If DateTime.TryParse(newDate1.Month & "/" & newDate1.Day & "/" & newDate1.Year, result) Then
+        ' If the rebuilt day/month/year text does not parse, the stored date is used unchanged.
+        If DateTime.TryParse(newDate1.Day & "/" & newDate1.Month & "/" & newDate1.Year, result) Then
             DateTimePicker1.Value = result
         Else
             DateTimePicker1.Value = newDate1

@@ -152,6 +152,12 @@ Public Class zSelUtente
         Principale.ToolStripMenuItem47.Enabled = False
 
         If RUOLO = "Amministratore" Then
+            Principale.ToolStripMenuItem49.Visible = True
+            Principale.ToolStripMenuItem50.Visible = True
+            Principale.ToolStripMenuItem51.Visible = True
+            Principale.ToolStripMenuItem52.Visible = True
+            Principale.ToolStripMenuItem53.Visible = True
+            Principale.ElencoUtentiToolStripMenuItem.Visible = True
             Principale.ClientiToolStripMenuItem.Enabled = True
             Principale.MerceToolStripMenuItem.Enabled = True
             Principale.MagazzinoToolStripMenuItem.Enabled = True

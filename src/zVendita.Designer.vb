@@ -528,7 +528,6 @@ Partial Class zVendita
         Me.Panel6.Size = New System.Drawing.Size(192, 190)
         Me.Panel6.TabIndex = 11
         Me.Panel6.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel6.Visible = False
         '
         'DataGridView2
         '

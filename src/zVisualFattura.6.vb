@@ -59,7 +59,7 @@ Partial Public Class zVisualFattura
         mycommand.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         mycommand.Parameters.AddWithValue("@Giorno", GIORNO)
         mycommand.Parameters.AddWithValue("@Mese", ComboBox9.Text)
-        mycommand.Parameters.AddWithValue("@Anno", ComboBox9.Text)
+        mycommand.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         mycommand.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
         mycommand.Parameters.AddWithValue("@ST", TextBox15.Text)
         mycommand.Parameters.AddWithValue("@SIN", TextBox16.Text)

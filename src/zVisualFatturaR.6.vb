@@ -62,7 +62,7 @@ Partial Public Class zVisualFatturaR
         myCommand8.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         myCommand8.Parameters.AddWithValue("@Giorno", GIORNO)
         myCommand8.Parameters.AddWithValue("@Mese", ComboBox9.Text)
-        myCommand8.Parameters.AddWithValue("@Anno", ComboBox9.Text)
+        myCommand8.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         myCommand8.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
         myCommand8.Parameters.AddWithValue("@ST", TextBox15.Text)
         myCommand8.Parameters.AddWithValue("@SIN", TextBox16.Text)

@@ -1,0 +1,521 @@
+Imports System.IO
+Imports System.Net.Sockets
+
+''' <summary>Customers, warehouses, rentals, sales situations, mail, database export and import.</summary>
+Public Class AnagraficheTest
+
+    ' Presses the button captioned testo in the next file or folder dialog that a job opens (the
+    ' harness answers message boxes only); the dialog runs its own modal loop, where this timer ticks.
+    Private Shared Sub NelDialogo(testo As String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+        AddHandler t.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If Not f.Visible OrElse f.GetType().Assembly IsNot GetType(Form).Assembly OrElse f.GetType().Name = "MessageBoxForm" Then Continue For
+                    Dim b = Bottoni(f).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), testo, StringComparison.OrdinalIgnoreCase))
+                    If b Is Nothing Then Continue For
+                    t.Enabled = False
+                    b.PerformClick()
+                    Return
+                Next
+            End Sub
+        t.Start()
+    End Sub
+
+    ' A user's click on a row of a grid: the current cell moves there, then the form's CellClick handler runs.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer)
+        g.CurrentCell = g.Rows(riga).Cells(1)
+        f.GetType().GetMethod(g.Name & "_CellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
+    End Sub
+
+    Private Shared Function Bottoni(c As Control) As IEnumerable(Of Button)
+        Return c.Controls.OfType(Of Button)().Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Bottoni(x)))
+    End Function
+
+    Private Shared Function Cartella2(nome As String) As String
+        Dim d = Path.Combine(Path.GetTempPath(), "anagrafiche-" & nome & "-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    Private Shared Sub Clienti()
+        Esegui("DELETE FROM Anagrafica WHERE Cognome IN ('Bianchi','Verdi','Rossetti','Neri')")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DomCitta,DomVia,Mail1,Tel1,Tel2,Cell1,Nota1) VALUES " &
+               "('','Bianchi','Luca','','Bologna','Via Roma 1','luca@example.org','0511234','0511234','3331112222','nota b')," &
+               "('','Verdi','Anna','','Modena','Via Po 2','anna@example.org','0517654','0517654','3334445555','nota v')," &
+               "('','Rossetti','Gino','','Parma','Via Emilia 3','','0519999','0519999','','')")
+    End Sub
+
+    <Fact>
+    Public Sub AnagraficaClienti_Cerca_Elimina()
+        Pronto()
+        Clienti()
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.RadioButton2.Checked = True
+               f.TextBox1.Text = "ross"
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Equal({"Rossetti"}, Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray()))
+        ' The notes search looks in Nota1..Nota4.
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.RadioButton5.Checked = True
+               f.TextBox1.Text = "nota v"
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Equal({"Verdi"}, Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray()))
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.RadioButton2.Checked = True
+               f.TextBox1.Text = "ross"
+               f.Button4.PerformClick()
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(2)
+           End Sub)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.AnagraficaClienti.Button3.PerformClick())
+        Assert.Equal({"Eliminare  Rossetti Gino ?"}, Messaggi().ToArray())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Anagrafica WHERE Cognome='Rossetti'"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Operazioni WHERE Testo LIKE 'Eliminato il cliente  (Rossetti Gino)%'"))
+        Assert.Equal(0, Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Count))
+    End Sub
+
+    <Fact>
+    Public Sub AnagraficaClienti_Rubrica_EsportaImporta_ElencoPerSMS()
+        Pronto()
+        Clienti()
+        Dim d = Cartella2("rubrica")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               My.Forms.AnagraficaClienti.FolderBrowserDialog1.SelectedPath = d
+               NelDialogo("OK")
+               My.Forms.AnagraficaClienti.Button19.PerformClick()
+           End Sub)
+        Dim vcf = File.ReadAllText(Path.Combine(d, "Rubrica.vcf"))
+        ' Only customers with a mobile number are written.
+        Assert.Contains("N:Bianchi Luca;;;;", vcf)
+        Assert.Contains("TEL;CELLULARE:3334445555", vcf)
+        Assert.DoesNotContain("Rossetti", vcf)
+
+        ' Import: a new contact is added, one whose number is already known is skipped.
+        File.WriteAllText(Path.Combine(d, "imp.vcf"),
+            "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "N:Neri;Paolo;;;" & vbCrLf & "FN:Paolo Neri" & vbCrLf & "TEL;type=CELL:3337778888" & vbCrLf & "END:VCARD" & vbCrLf &
+            "BEGIN:VCARD" & vbCrLf & "VERSION:3.0" & vbCrLf & "N:Bianchi;Luca;;;" & vbCrLf & "FN:Luca Bianchi" & vbCrLf & "TEL;type=CELL:3331112222" & vbCrLf & "END:VCARD" & vbCrLf)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               My.Forms.AnagraficaClienti.OpenFileDialog1.FileName = Path.Combine(d, "imp.vcf")
+               NelDialogo("Open")
+               My.Forms.AnagraficaClienti.Button20.PerformClick()
+           End Sub)
+        Assert.Contains("Importati 1 contatti dalla rubrica.", Messaggi())
+        Assert.Equal("3337778888", Valore("SELECT Cell1 FROM Anagrafica WHERE Cognome='Neri' AND Nome='Paolo'"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Anagrafica WHERE Cognome='Bianchi'"))
+
+        ' The list for SMS: one line a listed customer, each value under its header. Its button sits
+        ' on a panel that the form keeps hidden, so its handler is called as the click would.
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.FolderBrowserDialog2.SelectedPath = d
+               NelDialogo("OK")
+               f.GetType().GetMethod("Button22_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f.Button22, EventArgs.Empty})
+           End Sub)
+        Dim righe = File.ReadAllLines(Directory.GetFiles(d, "Rubrica_*.xls").Single())
+        Dim titoli = righe(0).Split(ChrW(9))
+        Dim bianchi = righe.Single(Function(r) r.Contains("Bianchi")).Split(ChrW(9))
+        Assert.Equal("Luca", bianchi(Array.IndexOf(titoli, "Nome")))
+        Assert.Equal("3331112222", bianchi(Array.IndexOf(titoli, "Cellulare")))
+        Assert.Equal("Via Roma 1", bianchi(Array.IndexOf(titoli, "Indirizzo")))
+        Assert.Equal("Bologna", bianchi(Array.IndexOf(titoli, "Citta")))
+        Assert.Equal("0511234", bianchi(Array.IndexOf(titoli, "Telefono")))
+        Assert.Equal("luca@example.org", bianchi(Array.IndexOf(titoli, "Email")))
+        Assert.Equal(1 + Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Count), righe.Length)
+    End Sub
+
+    <Fact>
+    Public Sub Magazzino_Modifica_Elimina_NonIlPrincipaleNeUnoPieno()
+        Pronto()
+        Esegui("INSERT INTO Magazzino (Nome,Citta,Via,N,Cap,Provincia,Stato,Tel,Fax,Cel,Mail,Nota1,Nota2,Nota3,Nota4) VALUES " &
+               "('Deposito Nord','Milano','Via Torino','5','20100','MI','Italia','02123','','','','','','','')," &
+               "('Deposito Sud','Napoli','Via Toledo','9','80100','NA','Italia','081123','','','','','','','')")
+        Esegui("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2,Peso) VALUES (1,'2024-01-01 00:00:00','CARICO',5,3,3,'')")
+        Ui(Sub() My.Forms.Principale.ModificaMagazzinoToolStripMenuItem.PerformClick())
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.ModMagazzino
+               f.ComboBox1.SelectedItem = "Deposito Nord"
+               Assert.Equal("Milano", f.TextBox2.Text)
+               f.TextBox1.Text = ""
+               Assert.False(f.Button1.Enabled)
+               f.TextBox1.Text = "Deposito Monza"
+               f.TextBox2.Text = "Monza"
+               f.TextBox12.Text = "Merce ingombrante"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("Monza|Merce ingombrante", Valore("SELECT Citta || '|' || Nota1 FROM Magazzino WHERE Nome='Deposito Monza'"))
+
+        Ui(Sub() My.Forms.Principale.CancellaMagazzinoToolStripMenuItem.PerformClick())
+        Messaggi()
+        For Each nome In {"Magazzino", "Deposito Sud"}
+            Ui(Sub()
+                   My.Forms.DelMagazzino.ComboBox1.SelectedItem = nome
+                   My.Forms.DelMagazzino.Button1.PerformClick()
+               End Sub)
+        Next
+        Assert.Equal({"Questo magazzino è il magazzino principale e non può essere eliminato.",
+                      "Impossibile eliminare il magazzino" & vbCr & "E' necessario svuotare il magazzino prima di poterlo eliminare"}, Messaggi().ToArray())
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               My.Forms.DelMagazzino.ComboBox1.SelectedItem = "Deposito Monza"
+               My.Forms.DelMagazzino.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("Magazzino,Deposito Sud", Valore("SELECT group_concat(Nome) FROM (SELECT Nome FROM Magazzino ORDER BY ID)"))
+    End Sub
+
+    <Fact>
+    Public Sub NoleggioProdotti_Carica_Modifica_Elimina()
+        Pronto()
+        Esegui("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Centro','051111','Via Roma 1'),('Punto Mare','0541222','Lungomare 5')")
+        Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.NoleggioProdotti
+               f.TextBox3.Text = "Bicicletta"
+               f.Button1.PerformClick()
+               f.TextBox2.Text = "BIKE01"
+               f.TextBox3.Text = "Bicicletta"
+               f.TextBox1.Text = "AB123"
+               f.TextBox12.Text = "Rosso"
+               f.Button1.PerformClick()
+               f.TextBox2.Text = "KAYAK7"
+               f.TextBox3.Text = "Kayak"
+               f.ComboBox1.SelectedItem = "Punto Mare"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal({"Impossibile Caricare il Prodotto per il Noleggio con Identificativo Nullo!!!",
+                      "Prodotto per il Noleggio BIKE01 Caricato!", "Prodotto per il Noleggio KAYAK7 Caricato!"}, Messaggi().ToArray())
+        Assert.Equal("BIKE01 Punto Centro,KAYAK7 Punto Mare", Valore("SELECT group_concat(p.Identificativo || ' ' || n.Denominazione) FROM NoleggioProdotti p JOIN NoleggioPunti n ON n.ID=p.IDPunto"))
+        Assert.Equal(2, Ui(Function() My.Forms.NoleggioProdotti.DataGridView1.Rows.Count))
+
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.NoleggioProdotti
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(1)
+               Clic(f, f.DataGridView1, 0)
+               f.TextBox12.Text = "Blu"
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Equal("Blu", Valore("SELECT Colore FROM NoleggioProdotti WHERE Identificativo='BIKE01'"))
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.NoleggioProdotti
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(1).Cells(1)
+               Clic(f, f.DataGridView1, 1)
+               f.Button3.PerformClick()
+           End Sub)
+        Assert.Equal("BIKE01", Valore("SELECT group_concat(Identificativo) FROM NoleggioProdotti"))
+    End Sub
+
+    <Fact>
+    Public Sub SituazioneVendite_PerData_Cliente_Operatore_TotaliPerPagamento()
+        Pronto()
+        Clienti()
+        Esegui("INSERT INTO Dipendenti (RagioneSociale,Cognome,Nome) VALUES ('','Operatrice','Giulia')")
+        Dim oggi = Date.Today.ToString("yyyy-MM-dd") & " 00:00:00"
+        Esegui("INSERT INTO StatCli (IDCliente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeCli,IDDipendente,NomeDip,PrezzoListino,MultiBC) VALUES " &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Bianchi'),'111','Penna',2.5,'" & oggi & "','1899-12-30 10:00:00',3,'S','Contanti',1,'Bianchi Luca',(SELECT max(ID) FROM Dipendenti),'Operatrice Giulia',3,'')," &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Verdi'),'222','Quaderno',4,'" & oggi & "','1899-12-30 11:00:00',2,'S','Carta',2,'Verdi Anna',(SELECT max(ID) FROM Dipendenti),'Operatrice Giulia',4,'')," &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Verdi'),'333','Zaino',30,'" & oggi & "','1899-12-30 12:00:00',1,'S','Assegni',3,'Verdi Anna',1,'OPERATORE DEMO',35,'')," &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Bianchi'),'444','Gomma',1,'2001-01-01 00:00:00','1899-12-30 12:00:00',1,'S','Contanti',4,'Bianchi Luca',1,'OPERATORE DEMO',1,'')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem1.PerformClick())
+        Dim totali = Function() Ui(Function()
+                                       Dim f = My.Forms.SituazioneVendite
+                                       f.Button4.PerformClick()
+                                       Return String.Join(" ", f.DataGridView1.Rows.Count, f.TextBox2.Text, f.TextBox3.Text, f.TextBox4.Text, f.TextBox1.Text)
+                                   End Function)
+        ' Cash 3 x 2,50, card 2 x 4, cheques 30: the totals count the quantities.
+        Assert.Equal("3 7,5 30 8 45,5", totali())
+        Ui(Sub()
+               Dim f = My.Forms.SituazioneVendite
+               f.ComboBoxNomeCli.SelectedItem = "Verdi Anna"
+               f.CheckBoxCli.Checked = True
+           End Sub)
+        Assert.Equal("2 0 30 8 38", totali())
+        Ui(Sub()
+               Dim f = My.Forms.SituazioneVendite
+               f.CheckBoxCli.Checked = False
+               f.ComboBoxNomeDip.SelectedItem = "Operatrice Giulia"
+               f.CheckBoxDip.Checked = True
+           End Sub)
+        Assert.Equal("2 7,5 0 8 15,5", totali())
+    End Sub
+
+    <Fact>
+    Public Sub SituazionePagamenti_RinumeraUnPagamento()
+        Pronto()
+        Esegui("INSERT INTO Bollettini (CODBAR,IDCliente,Contenuto,Importo,NumPag,Pagato,Anno) VALUES ('B1',1,'Rata 1',100,1,'SI'," & Date.Today.Year & "),('B2',1,'Rata 2',50,2,'SI'," & Date.Today.Year & "),('B3',1,'Rata 3',70,3,'NO'," & Date.Today.Year & ")")
+        Ui(Sub()
+               My.Forms.SituazionePagamenti.MdiParent = My.Forms.Principale
+               My.Forms.SituazionePagamenti.Show()
+               My.Forms.SituazionePagamenti.CheckBox1.Checked = True
+               My.Forms.SituazionePagamenti.Button4.PerformClick()
+           End Sub)
+        Assert.Equal(2, Ui(Function() My.Forms.SituazionePagamenti.DataGridView6.Rows.Cast(Of DataGridViewRow)().Count(Function(r) r.Cells(0).Value IsNot Nothing)))
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.SituazionePagamenti
+               f.DataGridView6.CurrentCell = f.DataGridView6.Rows(1).Cells(1)
+               Clic(f, f.DataGridView6, 1)
+               f.TextBox2.Text = "1"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal({"Il numero inserito risulta essere già assegnato ad un altro pagamento."}, Messaggi().ToArray())
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               My.Forms.SituazionePagamenti.TextBox2.Text = "9"
+               My.Forms.SituazionePagamenti.Button1.PerformClick()
+           End Sub)
+        Assert.Equal(9L, Valore("SELECT NumPag FROM Bollettini WHERE CODBAR='B2'"))
+    End Sub
+
+    <Fact>
+    Public Sub ArchivioSituazioni_ServitiDelGiornoETotale()
+        Pronto()
+        Clienti()
+        Dim oggi = Date.Today.ToString("yyyy-MM-dd") & " 00:00:00"
+        Esegui("INSERT INTO Servito (IDCliente,Pagato,Insoluto,ModPagamento,Data,Note1,Note2,Note3,Note4,Checkx) VALUES " &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Bianchi'),20,0,'Contanti','" & oggi & "','','','','','NO')," &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Verdi'),15.5,0,'Carta','" & oggi & "','','','','','NO')," &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Verdi'),99,0,'Carta','2001-01-01 00:00:00','','','','','NO')")
+        ' The amount of a customer's visit is the sum of its lines of the day: quantity x price.
+        Esegui("INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',10),('P1','Piega',15.5)")
+        Esegui("INSERT INTO StatisticheClienti (IDServito,IDCliente,IDServizio,IDProdotto,IDOperatore,IDPacchetto,Data,QTA,Checkx,IVA,Sconto) " &
+               "SELECT s.ID,s.IDCliente,v.ID,'','1','','" & oggi & "',CASE v.Codice WHEN 'T1' THEN 2 ELSE 1 END,'NO',0,0 FROM Servito s JOIN ServiziOLD v " &
+               "ON (v.Codice='T1' AND s.Pagato=20) OR (v.Codice='P1' AND s.Pagato=15.5) WHERE v.ID=(SELECT max(ID) FROM ServiziOLD WHERE Codice=v.Codice)")
+        Ui(Sub()
+               My.Forms.ArchivioSituazioni.MdiParent = My.Forms.Principale
+               My.Forms.ArchivioSituazioni.Show()
+               My.Forms.ArchivioSituazioni.Button4.PerformClick()
+           End Sub)
+        Assert.Equal("35,50", Ui(Function() My.Forms.ArchivioSituazioni.TextBox1.Text))
+        Assert.Equal({"Bianchi Luca", "Verdi Anna"}, Ui(Function() My.Forms.ArchivioSituazioni.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).OrderBy(Function(x) x).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub ScriviMailM_MailAiClientiTramiteSMTP()
+        Pronto()
+        Clienti()
+        Using server = Smtp.Avvia()
+            Esegui("INSERT INTO SMTP (ID,SMTP) VALUES (0,'127.0.0.1')")
+            Esegui("INSERT INTO DatiMail (ID,Mail,Nome) VALUES (0,'negozio@example.org','Negozio')")
+            Ui(Sub()
+                   Dim f = My.Forms.ScriviMailM
+                   f.MdiParent = My.Forms.Principale
+                   f.Show()
+                   f.TextBox2.Text = ""
+               End Sub)
+            ' Without a sender address nothing is sent.
+            Messaggi()
+            Ui(Sub()
+                   Dim f = My.Forms.ScriviMailM
+                   f.TextBox2.Text = "senza chiocciola"
+                   f.CheckBox2.Checked = True
+               End Sub)
+            Invia()
+            Assert.Contains("non è conforme", String.Join("|", Messaggi()))
+            Ui(Sub()
+                   Dim f = My.Forms.ScriviMailM
+                   f.TextBox2.Text = "negozio@example.org"
+                   f.TextBox6.Text = "Saldi di fine anno"
+                   f.TextBox3.Text = "Sconti del 20%"
+               End Sub)
+            Invia()
+            Assert.Contains("Inviate Correttamente tutte le 2 e-mail.", Messaggi())
+            Dim posta = server.Posta()
+            Assert.Contains("luca@example.org", posta)
+            Assert.Contains("anna@example.org", posta)
+            Assert.Contains("Saldi di fine anno", posta)
+        End Using
+    End Sub
+
+    ' ScriviMailM sends from its BackgroundWorker: press INVIA and wait for the worker to end.
+    Private Shared Sub Invia()
+        Ui(Sub() My.Forms.ScriviMailM.Button1.PerformClick())
+        Dim limite = Date.Now.AddSeconds(60)
+        Do While Ui(Function() My.Forms.ScriviMailM.BackgroundWorker1.IsBusy) AndAlso Date.Now < limite
+            Threading.Thread.Sleep(200)
+        Loop
+    End Sub
+
+    <Fact>
+    Public Sub Backup_CopiaConDataEOra_ImportDB_Sostituisce()
+        Pronto()
+        Clienti()
+        Dim d = Cartella2("backup")
+        Ui(Sub() My.Forms.Principale.EsportaToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               My.Forms.Backup.FolderBrowserDialog1.SelectedPath = d
+               NelDialogo("OK")
+               My.Forms.Backup.Button1.PerformClick()
+           End Sub)
+        Dim copia = Directory.GetFiles(d, "Database*.mdb").Single()
+        Assert.Matches("Database" & Date.Today.Year & Date.Today.Month & Date.Today.Day & "\d+\.mdb$", copia)
+        Assert.Contains("I Dati sono stati copiati nella directory : " & d, Messaggi())
+
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Verdi'")
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Principale.ImportaToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               My.Forms.ImportDB.OpenFileDialog1.FileName = copia
+               NelDialogo("Open")
+               My.Forms.ImportDB.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("I dati sono stati importati.", Messaggi())
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Anagrafica WHERE Cognome='Verdi'"))
+        ' The licence rows come with the file, and the checks run on them again.
+        Assert.Equal("1", Ui(Function() My.Forms.Principale.TextDEMO.Text))
+    End Sub
+
+    <Fact>
+    Public Sub NumerazioniDateContabilita_CambiaLaDataDiUnaFattura()
+        Pronto()
+        Dim anno = 2001
+        Esegui("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Numerazione) VALUES (1,5,3," & anno & ",' '),(2,10,3," & anno & ",' ')")
+        Esegui("INSERT OR REPLACE INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Intestazione) SELECT ID,'','Bianchi','Luca','P' FROM Fatture WHERE Numero=1 AND Anno=2001")
+        Ui(Sub() My.Forms.Principale.NumerazioniDateToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.NumerazioniDateContabilità
+               f.NumericUpDown1.Value = anno
+               f.Button2.PerformClick()
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal({"Nessun elemento selezionato!"}, Messaggi().ToArray())
+        Assert.Equal({"Nessun Dato", "Bianchi Luca"}, Ui(Function() My.Forms.NumerazioniDateContabilità.DataGridView4.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(6).Value)).ToArray()))
+        ' Invoice 2 of 10 March moves to 12 March; a day that is no date is refused.
+        Ui(Sub()
+               Dim f = My.Forms.NumerazioniDateContabilità
+               Clic(f, f.DataGridView4, 0)
+               f.TextBox3.Text = "31"
+               f.TextBox2.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal({"Le modifiche richieste non sono possibili."}, Messaggi().ToArray())
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.NumerazioniDateContabilità
+               f.TextBox2.Text = "3"
+               f.TextBox3.Text = "12"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("12/3", Valore("SELECT Giorno || '/' || Mese FROM Fatture WHERE Numero=2 AND Anno=2001"))
+    End Sub
+
+    <Fact>
+    Public Sub CaclocaCodFisc_CalcolaEScriveNellaScheda()
+        Pronto()
+        ' The form reads the 10284 towns of its Comuni table: Roma and as many others.
+        Esegui("DELETE FROM Comuni")
+        Esegui("INSERT INTO Comuni (Codice,Descrizione) VALUES ('H501','Roma')")
+        Esegui("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<10283) INSERT INTO Comuni (Codice,Descrizione) SELECT 'Z' || substr('000' || (i % 1000), -3), 'Comune ' || substr('0000' || i, -5) FROM n")
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.CaclocaCodFisc
+               f.MdiParent = My.Forms.Principale
+               f.Show()
+               f.ComboBox4.SelectedItem = "Roma"
+               f.ComboBox1.SelectedItem = "01"
+               f.ComboBox2.SelectedItem = "01"
+               f.ComboBox3.SelectedItem = "80"
+               f.opzM.Checked = True
+               f.txtNome.Text = "Mario"
+               f.cmdCalcolaCF.PerformClick()
+           End Sub)
+        Assert.Equal("Dati mancanti", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text))
+        Ui(Sub()
+               My.Forms.CaclocaCodFisc.txtCognome.Text = "Rossi"
+               My.Forms.CaclocaCodFisc.cmdCalcolaCF.PerformClick()
+           End Sub)
+        Assert.Equal("RSSMRA80A01H501U", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text))
+        ' A woman: day plus 40; a name with four consonants takes the 1st, 3rd and 4th.
+        Ui(Sub()
+               Dim f = My.Forms.CaclocaCodFisc
+               f.txtCognome.Text = "De Angelis"
+               f.txtNome.Text = "Francesca"
+               f.ComboBox1.SelectedItem = "25"
+               f.ComboBox2.SelectedItem = "12"
+               f.ComboBox3.SelectedItem = "99"
+               f.opzF.Checked = True
+               f.cmdCalcolaCF.PerformClick()
+           End Sub)
+        Assert.Equal("DNGFNC99T65H501", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text).Substring(0, 15))
+        Assert.Empty(Messaggi())
+        ' Closing hands the code to the customer card being filled.
+        Dim cf = Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text)
+        Ui(Sub() My.Forms.CaclocaCodFisc.Close())
+        Assert.Equal(cf, Ui(Function() My.Forms.InsCliente.TextBox4.Text))
+    End Sub
+
+End Class
+
+''' <summary>A Debian exim4 on 127.0.0.1:25 for one test, delivering every message into one file.</summary>
+Friend Class Smtp
+    Implements IDisposable
+
+    Private ReadOnly dir As String
+    Private ReadOnly demone As Process
+
+    Private Sub New()
+        If Risponde() Then Throw New InvalidOperationException("127.0.0.1:25 è già occupata da un altro server SMTP")
+        dir = Path.Combine(Path.GetTempPath(), "smtp-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim cfg = Path.Combine(dir, "exim.conf")
+        File.WriteAllText(cfg, String.Join(vbLf,
+            "primary_hostname = localhost", "daemon_smtp_ports = 25", "local_interfaces = 127.0.0.1",
+            "exim_user = root", "exim_group = root", "never_users =",
+            "spool_directory = " & dir & "/spool", "log_file_path = " & dir & "/%slog",
+            "acl_smtp_rcpt = rcpt", "begin acl", "rcpt:", "  accept", "begin routers", "tutto:", "  driver = accept",
+            "  transport = casella", "begin transports", "casella:", "  driver = appendfile", "  file = " & dir & "/mbox",
+            "  user = mail", "  group = mail", "  mode = 0666", "begin retry", "* * F,1h,5m", ""))
+        Process.Start("chmod", "777 " & dir).WaitForExit()
+        demone = Process.Start(New ProcessStartInfo("/usr/sbin/exim4", "-C " & cfg & " -bdf -odi") With {.UseShellExecute = False})
+        For i = 1 To 50
+            If demone.HasExited Then Throw New InvalidOperationException("exim4 non è partito su 127.0.0.1:25")
+            If Risponde() Then Return
+            Threading.Thread.Sleep(200)
+        Next
+    End Sub
+
+    Private Shared Function Risponde() As Boolean
+        Try
+            Using c As New TcpClient("127.0.0.1", 25)
+                Return True
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
+    Public Shared Function Avvia() As Smtp
+        Return New Smtp()
+    End Function
+
+    Public Function Posta() As String
+        Dim f = Path.Combine(dir, "mbox")
+        For i = 1 To 50
+            If File.Exists(f) Then Return File.ReadAllText(f)
+            Threading.Thread.Sleep(200)
+        Next
+        Return ""
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not demone.HasExited Then demone.Kill()
+        demone.WaitForExit()
+    End Sub
+
+End Class
