@@ -150,7 +150,6 @@ Partial Class Contratti
         Me.TextBox37 = New System.Windows.Forms.TextBox()
         Me.TextBox36 = New System.Windows.Forms.TextBox()
         Me.Button14 = New System.Windows.Forms.Button()
-        Me.Button11 = New System.Windows.Forms.Button()
         Me.Button10 = New System.Windows.Forms.Button()
         Me.Button9 = New System.Windows.Forms.Button()
         Me.Button15 = New System.Windows.Forms.Button()
@@ -984,7 +983,6 @@ Partial Class Contratti
         Me.GroupBox4.Controls.Add(Me.TextBox37)
         Me.GroupBox4.Controls.Add(Me.TextBox36)
         Me.GroupBox4.Controls.Add(Me.Button14)
-        Me.GroupBox4.Controls.Add(Me.Button11)
         Me.GroupBox4.Controls.Add(Me.Button10)
         Me.GroupBox4.Controls.Add(Me.Button9)
         Me.GroupBox4.Controls.Add(Me.Button15)
@@ -1496,15 +1494,6 @@ Partial Class Contratti
         Me.Button14.Text = "Apri Allegato"
         Me.Button14.UseVisualStyleBackColor = True
         '
-        'Button11
-        '
-        Me.Button11.Location = New System.Drawing.Point(10, 498)
-        Me.Button11.Name = "Button11"
-        Me.Button11.Size = New System.Drawing.Size(140, 30)
-        Me.Button11.TabIndex = 124
-        Me.Button11.Text = "Nuovo Contratto"
-        Me.Button11.UseVisualStyleBackColor = True
-        '
         'Button10
         '
         Me.Button10.Location = New System.Drawing.Point(156, 498)
@@ -1687,7 +1676,6 @@ Partial Class Contratti
     Friend WithEvents Button8 As System.Windows.Forms.Button
     Friend WithEvents Button9 As System.Windows.Forms.Button
     Friend WithEvents Button10 As System.Windows.Forms.Button
-    Friend WithEvents Button11 As System.Windows.Forms.Button
     Friend WithEvents Button12 As System.Windows.Forms.Button
     Friend WithEvents Button13 As System.Windows.Forms.Button
     Friend WithEvents Button14 As System.Windows.Forms.Button

@@ -24,6 +24,9 @@ Partial Public Class FatturePA12
         objData.Read()
         conta = objData(0)
         objData.Close()
+        ' The form is made at the start (Principale calls TabFtPa12), so the customers added since
+        ' then need room too.
+        ReDim CLIENTE(conta + 1)
 
 
         If conta > 0 Then

@@ -29,6 +29,9 @@ Partial Public Class FatturePR12
         RDR.Read()
         num = RDR(0)
         RDR.Close()
+        ' The form is made at the start (Principale calls TabFtPr12), so the customers added since
+        ' then need room too.
+        ReDim CLIENTE(num + 1)
         If num > 0 Then
 
             query = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"

@@ -10,6 +10,10 @@ Partial Public Class FatturePR12
     ''' from it.
     ''' </summary>
     Private Sub VisualizzazioneCiaro()
+        ' The boxes below reach both previews (this one and VisualizzazioneXML) through these copies.
+        VARCombobox2 = ComboBox2.Text : VARCombobox4 = ComboBox4.Text : VARCombobox5 = ComboBox5.Text
+        VARCombobox6 = ComboBox6.Text : VARCombobox7 = ComboBox7.Text : VARCombobox8 = ComboBox8.Text
+        VARCombobox9 = ComboBox9.Text : VARCombobox10 = ComboBox10.Text : VARCombobox34 = ComboBox34.Text
         Dim Indice As Integer
         Dim I, J As Integer
         Dim ArrayLineeG As String()

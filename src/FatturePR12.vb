@@ -50,8 +50,8 @@ Partial Public Class FatturePR12
     Public WithEvents TCP00 As New WebClient
     Dim NewNum As Integer = 0
     ''' <summary>
-    ''' Sized once when the form is built; the bound is the last index, so a NumeroClienti() result
-    ''' of 10 gives indices 0 to 11, twelve slots.
+    ''' Sized when the form is built and again by riempicomboclienti; the bound is the last index, so
+    ''' a NumeroClienti() result of 10 gives indices 0 to 11, twelve slots.
     ''' </summary>
     Private CLIENTE(NumeroClienti() + 1) As Integer
     Private toolTip1 As New ToolTip()

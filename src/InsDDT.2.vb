@@ -10,7 +10,7 @@ Partial Public Class InsDDT
     ''' next.
     ''' </summary>
     Dim objConnection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
-    Dim NumeroRighe, NumPagParziale, STARTC, ENDC, NumPagine, RIGHEfatte As Integer
+    Dim NumeroRighe, STARTC, ENDC, NumPagine, RIGHEfatte As Integer
     Dim CLIENTE() As Integer
 
     Friend WithEvents TextBox22 As System.Windows.Forms.TextBox

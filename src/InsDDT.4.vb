@@ -250,6 +250,7 @@ errorHandler:
         TextBox22.Text = ""
         TextBox4.Text = ""
         TextBox5.Text = ""
+        TextBox7.Text = ""
         TextBox18.Text = ""
         TextBox8.Text = ""
         TextBox9.Text = ""

@@ -67,7 +67,7 @@ Partial Public Class Noleggio
             ' drops the colon a one-digit hour or minute leaves behind, so "9:" becomes "9".
             NumericUpDown6.Value = DataGridView3.Item(15, DataGridView3.CurrentRow.Index).Value.ToString.Substring(13, 2).Replace(":", "")
             NumericUpDown5.Value = DataGridView3.Item(15, DataGridView3.CurrentRow.Index).Value.ToString.Substring(DataGridView3.Item(15, DataGridView3.CurrentRow.Index).Value.ToString.Length - 2, 2).Replace(":", "")
-            ComboBox8.SelectedItem = DataGridView3.Item(12, DataGridView3.CurrentRow.Index).Value
+            ComboBox8.SelectedItem = DataGridView3.Item(16, DataGridView3.CurrentRow.Index).Value
         End If
         'SELEZIONA CUSTOM DATE FINE PRESTITO
 

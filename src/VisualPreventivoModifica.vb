@@ -271,15 +271,16 @@ ErrorHandler:
             objCommand1 = New OleDbCommand(strSQL, objConnection)
             objDataReader1 = objCommand1.ExecuteReader()
             objDataReader1.Read()
-            Nome = objDataReader1.Item(1).ToString
-            Via = objDataReader1.Item(2).ToString
-            N = objDataReader1.Item(3).ToString
-            Cap = objDataReader1.Item(4).ToString
-            Città = objDataReader1.Item(5).ToString
-            Piva = objDataReader1.Item(6).ToString
-            cf = objDataReader1.Item(7).ToString
-            ' Anagrafica is read by column position, with Prov at 31 and Stato at 11. Its column
-            ' order differs from DatiPreventivi, so the two tables cannot share one mapping.
+            Nome = objDataReader1.Item(3).ToString
+            Via = objDataReader1.Item(8).ToString
+            N = objDataReader1.Item(9).ToString
+            Cap = objDataReader1.Item(10).ToString
+            Città = objDataReader1.Item(7).ToString
+            Piva = objDataReader1.Item(17).ToString
+            cf = objDataReader1.Item(4).ToString
+            ' Anagrafica is read by column position (3 Nome, 4 CodiceFiscale, 7 ResCitta, 8 ResVia,
+            ' 9 ResN, 10 ResCap, 11 ResStato, 17 Piva, 31 ResProvincia). Its column order differs
+            ' from DatiPreventivi, so the two tables cannot share one mapping.
             Prov = objDataReader1.Item(31).ToString
             Stato = objDataReader1.Item(11).ToString
             objDataReader1.Close()
@@ -352,25 +353,11 @@ ErrorHandler:
             DESCR = DataGridView1.Rows(i).Cells(4).Value
             AL = DataGridView1.Rows(i).Cells(6).Value
             SCONTI = DataGridView1.Rows(i).Cells(7).Value
-            ' The rate text maps to a fraction: "4" gives 0.04, "10" gives 0.1, "20" gives 0.2 and
-            ' "Esente" gives 0. Any other text keeps the previous row's Valore because it is
-            ' declared outside the loop. For example, a row "10" followed by a row "22" stores 0.1
-            ' for both, and the first row defaults to 0.
-            If AL = "4" Then
-                Valore = 0.04
-            End If
-            If AL = "10" Then
-                Valore = 0.1
-            End If
-            If AL = "20" Then
-                Valore = 0.2
-            End If
-            If AL = "Esente" Then
-                Valore = 0.0
-            End If
-            ' ID is concatenated into the text. The six ? marks take the six values below in
+            ' The rate text becomes a fraction: "22" gives 0.22 and "Esente" gives 0.
+            Valore = Val(AL) / 100
+            ' ID is concatenated into the text. The eight ? marks take the eight values below in
             ' order, and a Nothing cell is sent as an empty string.
-            strSQL = "INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & ID & ",?,?,?,?,?,?)"
+            strSQL = "INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & ID & ",?,?,?,?,?,?,?,?)"
             Dim objCommand3 As OleDbCommand
             Dim dataadapterdett1 As OleDbDataAdapter
             objCommand3 = New OleDbCommand(strSQL, objConnection)
@@ -382,6 +369,8 @@ ErrorHandler:
             ' "0,1".
             objCommand3.Parameters.AddWithValue("@AliquotaIVA", CStr(Valore))
             objCommand3.Parameters.AddWithValue("@Sconto", If(SCONTI, ""))
+            objCommand3.Parameters.AddWithValue("@CODICE", If(PU, ""))
+            objCommand3.Parameters.AddWithValue("@Prez3", If(DESCR, ""))
             dataadapterdett1 = objCommand3.ExecuteScalar
         Next
         If objConnection.State = ConnectionState.Closed Then

@@ -53,12 +53,7 @@ Partial Public Class ecommerce
             ComboBoxIDMag.Items.Add(reader.Item(0))
         End While
         reader.Close()
-        Dim IDecommerce As Object = New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar
-        If IDecommerce Is Nothing Then
-            Call New OleDbCommand("INSERT INTO Magazzino (Nome) VALUES ('ecommerce')", objConnection).ExecuteScalar()
-            IDecommerce = New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar
-        End If
-        TextBoxIDmagazzino.Text = IDecommerce.ToString
+        TextBoxIDmagazzino.Text = Convert.ToString(New OleDbCommand("SELECT ID FROM Magazzino WHERE Nome='ecommerce'", objConnection).ExecuteScalar)
         If New OleDbCommand("SELECT count(*) FROM Table19 WHERE CODICE='2.0'", objConnection).ExecuteScalar = 1 Then controlloDUE_ZERO = 1
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' Picking the first warehouse fills the local grid through ComboBoxNomeMag_SelectedIndexChanged.

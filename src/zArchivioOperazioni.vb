@@ -122,7 +122,9 @@ Public Class zArchivioOperazioni
                 objReaderOperazioni.Read()
 
 
-                DatoData = (CDate(objReaderOperazioni.Item(2).ToString()))
+                ' Ora is written as the date, a space and the time (DataMySql(Now.Date, "D") gives
+                ' "2024-3-7 0:0:0", then " 9:5:3" follows), so the time is its last part.
+                DatoData = (CDate(objReaderOperazioni.Item(2).ToString().Split(" "c).Last()))
                 DatoOrarioA = (CDate(objReaderOperazioni.Item(1).ToString()))
 
                 ' The date comes from column 1 and the time from column 2; the parts are not

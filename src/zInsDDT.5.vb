@@ -266,6 +266,7 @@ MyErrorHandler:
         TextBox22.Text = ""
         TextBox4.Text = ""
         TextBox5.Text = ""
+        TextBox7.Text = ""
         TextBox18.Text = ""
 
         TextBox8.Text = ""

@@ -57,6 +57,7 @@ Partial Public Class zInsRicevutaFiscale
         TextBox22.Text = ""
         TextBox4.Text = ""
         TextBox5.Text = ""
+        TextBox7.Text = ""
         TextBox18.Text = ""
         TextBox8.Text = ""
         TextBox9.Text = ""

@@ -137,7 +137,8 @@ Partial Public Class zModRicevutaFiscale
 
         myVar = "SELECT count(*) FROM Anagrafica WHERE ID=@id"
         Dim coml As New MySqlCommand(myVar, objConnection)
-        coml.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
+        ' With no customer picked from the list, ID 0 matches no row and the data shown is saved.
+        coml.Parameters.AddWithValue("@id", If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)))
         Dim reader44 As MySqlDataReader
         Dim Contatore7 As Integer
         reader44 = coml.ExecuteReader

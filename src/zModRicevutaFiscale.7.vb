@@ -244,13 +244,13 @@ fine:
             objReaderc3.Read()
 
 
-            ' ComboBox8 shows "RagSociale (Nome Cognome)" when both company and surname are set,
-            ' "Nome Cognome" when only the surname is set, and otherwise the company name alone.
+            ' ComboBox8 shows "RagSociale (Cognome Nome)" when both company and surname are set,
+            ' "Cognome Nome" when only the surname is set, and otherwise the company name alone.
             ' The text must match an existing list item to be selected.
             If objReaderc3.Item(0).ToString <> "" And objReaderc3.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = objReaderc3.Item(0).ToString & " (" & objReaderc3.Item(2).ToString & " " & objReaderc3.Item(1).ToString & ")"
+                ComboBox8.SelectedItem = objReaderc3.Item(0).ToString & " (" & objReaderc3.Item(1).ToString & " " & objReaderc3.Item(2).ToString & ")"
             ElseIf objReaderc3.Item(0).ToString = "" And objReaderc3.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = objReaderc3.Item(2).ToString & " " & objReaderc3.Item(1).ToString
+                ComboBox8.SelectedItem = objReaderc3.Item(1).ToString & " " & objReaderc3.Item(2).ToString
             Else
                 ComboBox8.SelectedItem = objReaderc3.Item(0).ToString
             End If

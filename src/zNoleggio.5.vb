@@ -100,7 +100,7 @@ Partial Public Class zNoleggio
             ' Minimum and Maximum.
             NumericUpDown6.Value = DataGridView3.Item(15, DataGridView3.CurrentRow.Index).Value.ToString.Substring(13, 2).Replace(":", "")
             NumericUpDown5.Value = DataGridView3.Item(15, DataGridView3.CurrentRow.Index).Value.ToString.Substring(DataGridView3.Item(15, DataGridView3.CurrentRow.Index).Value.ToString.Length - 2, 2).Replace(":", "")
-            ComboBox8.SelectedItem = DataGridView3.Item(12, DataGridView3.CurrentRow.Index).Value 'AM/PM
+            ComboBox8.SelectedItem = DataGridView3.Item(16, DataGridView3.CurrentRow.Index).Value
         End If
         ' Popolo le caselle Immagine e le informazioni sul Prodotto 
         NumericUpDown1.Value = DataGridView3.Item(7, DataGridView3.CurrentRow.Index).Value 'Prezzo

@@ -153,12 +153,12 @@ Partial Public Class zRevOrdinazione
 
             riempifatturaRD03.Read()
             If riempifatturaRD03.Item(0).ToString <> "" And riempifatturaRD03.Item(1).ToString <> "" Then
-                ' The text must match a ComboBox8 item exactly. It is "RagSociale (Nome Cognome)"
-                ' when company and surname are both set, "Nome Cognome" when only the surname is
-                ' set, and RagSociale alone otherwise.
-                ComboBox8.SelectedItem = riempifatturaRD03.Item(0).ToString & " (" & riempifatturaRD03.Item(2).ToString & " " & riempifatturaRD03.Item(1).ToString & ")"
+                ' The text must match a ComboBox8 item exactly, as riempicomboclienti writes it:
+                ' "RagSociale (Cognome Nome)" when company and surname are both set, "Cognome Nome"
+                ' when only the surname is set, and RagSociale alone otherwise.
+                ComboBox8.SelectedItem = riempifatturaRD03.Item(0).ToString & " (" & riempifatturaRD03.Item(1).ToString & " " & riempifatturaRD03.Item(2).ToString & ")"
             ElseIf riempifatturaRD03.Item(0).ToString = "" And riempifatturaRD03.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = riempifatturaRD03.Item(2).ToString & " " & riempifatturaRD03.Item(1).ToString
+                ComboBox8.SelectedItem = riempifatturaRD03.Item(1).ToString & " " & riempifatturaRD03.Item(2).ToString
             Else
                 ComboBox8.SelectedItem = riempifatturaRD03.Item(0).ToString
             End If

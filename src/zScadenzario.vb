@@ -536,24 +536,21 @@ errore:
             ComboBox1.Items.Add(CStr(i) & ":00")
         Next
         modcombofiltro()
-        DateTimePicker1.Value = Date.Today
+        ' The grid is built first: a change of date refills the blocks it already has.
         RadioButton1.Checked = True
+        DateTimePicker1.Value = Date.Today
     End Sub
 
     ''' <summary>
-    ''' Fills ComboBox4 with the filters and CampiComboFiltro with the SQL fragment of each, at the
-    ''' same index. "Singola Data" takes the date picked in DateTimePicker1, so it is rebuilt when
+    ''' Fills ComboBox4 with the filter and CampiComboFiltro with its SQL fragment, at the same
+    ''' index. "Singola Data" takes the date picked in DateTimePicker1, so it is rebuilt when
     ''' the date changes.
     ''' </summary>
     Private Sub modcombofiltro()
         Dim Scelta As Integer = ComboBox4.SelectedIndex
         ComboBox4.Items.Clear()
-        ComboBox4.Items.Add("Fatte")
-        CampiComboFiltro(0) = " AND Fatto='S'"
-        ComboBox4.Items.Add("Da Fare")
-        CampiComboFiltro(1) = " AND (Fatto IS NULL OR Fatto<>'S')"
         ComboBox4.Items.Add("Singola Data")
-        CampiComboFiltro(2) = " AND Data='" & Principale.DataMySql(DateTimePicker1.Value.Date, "D") & "'"
+        CampiComboFiltro(0) = " AND Data='" & Principale.DataMySql(DateTimePicker1.Value.Date, "D") & "'"
         ComboBox4.SelectedIndex = Scelta
     End Sub
 

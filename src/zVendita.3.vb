@@ -64,7 +64,8 @@ Partial Public Class zVendita
         TextBox9.Text = objData.Item(9).ToString
 
         StrSQL = "SELECT IVACONSIGLIATA FROM Materiale WHERE Merce=@Merce"
-        objCommand2 = New MySql.Data.MySqlClient.MySqlCommand(StrSQL, objConnection)
+        If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+        objCommand2 = New MySql.Data.MySqlClient.MySqlCommand(StrSQL, objConnection2)
         ' The first column of the Merce record is the key into Materiale.
         objCommand2.Parameters.AddWithValue("@Merce", objData.Item(0))
         objData2 = objCommand2.ExecuteReader()

@@ -45,6 +45,9 @@ Partial Public Class zVendita
     Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
 
     Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    ' The VAT of Materiale is read while the Merce reader is open: one MySQL connection serves one
+    ' open reader at a time.
+    Dim objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Public WithEvents TCP00 As WebClient
 
     ''' <summary>

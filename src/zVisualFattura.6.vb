@@ -53,8 +53,8 @@ Partial Public Class zVisualFattura
         Dim mycommand As MySqlCommand
         Dim myadapter As MySqlDataAdapter
 
-        sqlString = "UPDATE Fatture SET (Numero=@Numero,Giorno=@Giorno,Mese=@Mese,Anno=@Anno" & _
-        ",Pagamento=@Pagamento,ST=@ST,SIN=@SIN,SIM=@SIM) WHERE ID=@ID"
+        sqlString = "UPDATE Fatture SET Numero=@Numero,Giorno=@Giorno,Mese=@Mese,Anno=@Anno" & _
+        ",Pagamento=@Pagamento,ST=@ST,SIN=@SIN,SIM=@SIM WHERE ID=@ID"
         mycommand = New MySqlCommand(sqlString, objConnection)
         mycommand.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         mycommand.Parameters.AddWithValue("@Giorno", GIORNO)
@@ -93,7 +93,7 @@ Partial Public Class zVisualFattura
         Dim myadapter1B As MySqlDataAdapter
         ' The company data is copied into the invoice rather than referenced, so the invoice keeps
         ' these values even if DatiFatture changes later.
-        sqlStringB = "UPDATE IntestazioneFattura SET (Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Citta=@Citta,Stato=@Stato,Piva=@Piva,CF=@CF,Reg=@Reg,Logo=@Logo) WHERE Fattura=@Fattura"
+        sqlStringB = "UPDATE IntestazioneFattura SET Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Citta=@Citta,Stato=@Stato,Piva=@Piva,CF=@CF,Reg=@Reg,Logo=@Logo WHERE Fattura=@Fattura"
         mycommand1B = New MySqlCommand(sqlStringB, objConnection)
         mycommand1B.Parameters.AddWithValue("@Nome", NOME1)
         mycommand1B.Parameters.AddWithValue("@Via", VIA1)

@@ -155,15 +155,15 @@ Partial Public Class zVisualPreventivo
             queryanagEditore.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
             myanagraficaEditore = queryanagEditore.ExecuteReader()
             myanagraficaEditore.Read()
-            ' Columns are read by position, including 11 and 31, so Anagrafica must have at least
-            ' 32 columns in this order.
-            nomeeditore = myanagraficaEditore(1).ToString
-            viaeditore = myanagraficaEditore(2).ToString
-            numeroeditore = myanagraficaEditore(3).ToString
-            capeditore = myanagraficaEditore(4).ToString
-            città = myanagraficaEditore(5).ToString
-            piva = myanagraficaEditore(6).ToString
-            cf = myanagraficaEditore(7).ToString
+            ' Columns are read by position (3 Nome, 4 CodiceFiscale, 7 ResCitta, 8 ResVia, 9 ResN,
+            ' 10 ResCap, 11 ResStato, 17 Piva, 31 ResProvincia), so Anagrafica must keep this order.
+            nomeeditore = myanagraficaEditore(3).ToString
+            viaeditore = myanagraficaEditore(8).ToString
+            numeroeditore = myanagraficaEditore(9).ToString
+            capeditore = myanagraficaEditore(10).ToString
+            città = myanagraficaEditore(7).ToString
+            piva = myanagraficaEditore(17).ToString
+            cf = myanagraficaEditore(4).ToString
             prov = myanagraficaEditore(31).ToString
             pstate = myanagraficaEditore(11).ToString
 
@@ -244,32 +244,31 @@ Partial Public Class zVisualPreventivo
 
             piva_r = DataGridView1.Rows(d).Cells(3).Value
             descrizione_r = DataGridView1.Rows(d).Cells(0).Value
-            a = DataGridView1.Rows(d).Cells(1).Value
+            ' Commas become dots, as in zInsPreventivo, so that MySQL reads "0,50" as 0.5 and not 0.
+            a = DataGridView1.Rows(d).Cells(1).Value.ToString.Replace(",", ".")
             b = DataGridView1.Rows(d).Cells(2).Value
-            c = DataGridView1.Rows(d).Cells(4).Value
+            c = DataGridView1.Rows(d).Cells(4).Value.ToString.Replace(",", ".")
             Dim piva_s As String = DataGridView1.Rows(d).Cells(6).Value
-            Dim percconiva As String = DataGridView1.Rows(d).Cells(7).Value
+            Dim percconiva As String = DataGridView1.Rows(d).Cells(7).Value.ToString.Replace(",", ".")
 
-            ' The rate text maps to a fraction, e.g. "10" becomes 0.1. Any other text leaves
-            ' iva_value as it was on the previous row, or 0 on the first row.
-            If piva_s = "4" Then iva_value = 0.04
-            If piva_s = "10" Then iva_value = 0.1
-            If piva_s = "20" Then iva_value = 0.2
-            If piva_s = "Esente" Then iva_value = 0
+            ' The rate text becomes a fraction, e.g. "22" becomes 0.22 and "Esente" 0.
+            iva_value = Val(piva_s) / 100
 
-            sqlstrinsertCP = "INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) " &
-                       "VALUES (@fattura,@descrizione,@un,@quantita,@prezzouni,@aliquotaiva,@sconto)"
+            sqlstrinsertCP = "INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) " &
+                       "VALUES (@fattura,@descrizione,@un,@quantita,@prezzouni,@aliquotaiva,@sconto,@codice,@prez3)"
             cmdinsertCP = New MySqlCommand(sqlstrinsertCP, objConnection)
             cmdinsertCP.Parameters.AddWithValue("@fattura", IDPREV)
             ' Grid cells map to columns by position: cell 3 goes to Descrizione, 0 to Un, 1 to
-            ' Quantità, 4 to PrezzoUni and 7 to Sconto. Reordering grid columns changes what is
-            ' stored.
+            ' Quantità, 4 to PrezzoUni and Prez3, 7 to Sconto and 2 to CODICE. Reordering grid
+            ' columns changes what is stored.
             cmdinsertCP.Parameters.AddWithValue("@descrizione", piva_r)
             cmdinsertCP.Parameters.AddWithValue("@un", descrizione_r)
             cmdinsertCP.Parameters.AddWithValue("@quantita", a)
             cmdinsertCP.Parameters.AddWithValue("@prezzouni", c)
             cmdinsertCP.Parameters.AddWithValue("@aliquotaiva", iva_value)
             cmdinsertCP.Parameters.AddWithValue("@sconto", percconiva)
+            cmdinsertCP.Parameters.AddWithValue("@codice", b)
+            cmdinsertCP.Parameters.AddWithValue("@prez3", c)
             bsdinsertCP = cmdinsertCP.ExecuteScalar()
 
         Next

@@ -137,16 +137,19 @@ Partial Public Class zVisualPreventivo
         MySqlReaderSelect2.Read()
         ' The built label must match an item of ComboBox8 exactly. It is "RagSociale (Cognome
         ' Nome)" when both are set, "Cognome Nome" when RagSociale is empty, and RagSociale alone
-        ' otherwise.
+        ' otherwise. It is selected once the reader is closed, because the selection runs
+        ' riempidaticlienti, which reads on the same connection.
+        Dim voce As String
         If MySqlReaderSelect2(0).ToString <> "" And MySqlReaderSelect2(1).ToString <> "" Then 'se c'è ragsociale
-            ComboBox8.SelectedItem = (MySqlReaderSelect2(0).ToString & " (" & MySqlReaderSelect2(1).ToString & " " & MySqlReaderSelect2(2).ToString & ")")
+            voce = (MySqlReaderSelect2(0).ToString & " (" & MySqlReaderSelect2(1).ToString & " " & MySqlReaderSelect2(2).ToString & ")")
         ElseIf MySqlReaderSelect2(0).ToString = "" And MySqlReaderSelect2(1).ToString <> "" Then 'Se non c'è ragsociale ,carica in combo cognome e nome
-            ComboBox8.SelectedItem = (MySqlReaderSelect2(1).ToString & " " & MySqlReaderSelect2(2).ToString)
+            voce = (MySqlReaderSelect2(1).ToString & " " & MySqlReaderSelect2(2).ToString)
         Else
-            ComboBox8.SelectedItem = (MySqlReaderSelect2(0).ToString)
+            voce = (MySqlReaderSelect2(0).ToString)
         End If
 
         MySqlReaderSelect2.Close()
+        ComboBox8.SelectedItem = voce
 
 
         If objConnection.State = ConnectionState.Closed Then
