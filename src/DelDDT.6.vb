@@ -79,14 +79,14 @@ Riordina:
         objDataReader.Read()
 
         ' The built text must match the format of ComboBox8's items for the selection to land on
-        ' an item. The three forms are "RagSociale (Nome Cognome)", "Nome Cognome" when there is
+        ' an item. The three forms are "RagSociale (Cognome Nome)", "Cognome Nome" when there is
         ' no company name, or RagSociale alone.
         If objDataReader(0).ToString <> "" And objDataReader(1).ToString <> "" Then
             ' Selecting raises SelectedIndexChanged, which calls riempidaticlienti. The fields
             ' filled below from ClienteDDT replace anything that call put in them.
-            ComboBox8.SelectedItem = objDataReader(0).ToString & " (" & objDataReader(2).ToString & " " & objDataReader(1).ToString & ")"
+            ComboBox8.SelectedItem = objDataReader(0).ToString & " (" & objDataReader(1).ToString & " " & objDataReader(2).ToString & ")"
         ElseIf objDataReader(0).ToString = "" And objDataReader(1).ToString <> "" Then
-            ComboBox8.SelectedItem = objDataReader(2).ToString & " " & objDataReader(1).ToString
+            ComboBox8.SelectedItem = objDataReader(1).ToString & " " & objDataReader(2).ToString
         Else
             ComboBox8.SelectedItem = objDataReader(0).ToString
         End If

@@ -229,7 +229,7 @@ Partial Public Class FatturePR12
                     ' This walks backwards so each RemoveAt only shifts rows that were already
                     ' checked. Every row of this invoice is removed before the replacement is
                     ' added.
-                    For x = DataGridView19.RowCount - 1 To 0 Step -1
+                    For x As Integer = DataGridView19.RowCount - 1 To 0 Step -1
                         ' Value is an Object compared late-bound with a String, so an empty cell
                         ' (Nothing) counts as equal to "". An empty invoice number therefore
                         ' matches rows whose column 1 is empty.
@@ -250,7 +250,7 @@ Partial Public Class FatturePR12
     ''' DataGridView19 carries the current invoice number (TextBox41) in column 1.
     ''' </summary>
     Function FattibilitaInserimentoDatiVeicoli()
-        For x = 0 To DataGridView19.RowCount - 1
+        For x As Integer = 0 To DataGridView19.RowCount - 1
             If DataGridView19.Item(1, x).Value = TextBox41.Text Then
                 Return False
             End If

@@ -177,7 +177,7 @@ Errore:
                     NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
                 End If
                 PrintPreviewDialog1 = New PrintPreviewDialog
-                PrintPreviewDialog1.Document = PrintDocument1
+                PrintPreviewDialog1.Document = PrintDocument2
                 If Principale.TextBox8.Text <> "" Then
                     PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
                 End If
@@ -215,7 +215,7 @@ Errore:
                     NumPagine = Int(1 + (NumeroRighe / RigheAssegnatePerPagina - 0.01))
                 End If
                 PrintPreviewDialog1 = New PrintPreviewDialog
-                PrintPreviewDialog1.Document = PrintDocument2
+                PrintPreviewDialog1.Document = PrintDocument1
                 If Principale.TextBox8.Text <> "" Then
                     PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
                 End If

@@ -437,7 +437,7 @@ Partial Class InsFattura
         '
         Me.RadioButton1.AutoSize = True
         Me.RadioButton1.Visible = False
-        Me.RadioButton1.Location = New System.Drawing.Point(800, 132)
+        Me.RadioButton1.Location = New System.Drawing.Point(800, 126)
         Me.RadioButton1.Name = "RadioButton1"
         Me.RadioButton1.TabIndex = 40
         Me.RadioButton1.Text = "Ragione Sociale"
@@ -446,7 +446,7 @@ Partial Class InsFattura
         '
         Me.RadioButton2.AutoSize = True
         Me.RadioButton2.Visible = False
-        Me.RadioButton2.Location = New System.Drawing.Point(800, 150)
+        Me.RadioButton2.Location = New System.Drawing.Point(800, 144)
         Me.RadioButton2.Name = "RadioButton2"
         Me.RadioButton2.TabIndex = 41
         Me.RadioButton2.Text = "Cognome e Nome"

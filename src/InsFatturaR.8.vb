@@ -53,8 +53,8 @@ Partial Public Class InsFatturaR
     Private Sub richiedistampa()
 
         If MsgBox("Si desidera stampare 2 copie della fattura appena registrata?", 4) = MsgBoxResult.Yes Then
-            ' A MaxLength of 36 selects the PrintDocument1 layout. Any other value selects the
-            ' wrapped layout of PrintDocument2.
+            ' A MaxLength of 36 selects the one-line-a-row layout of PrintDocument2, as the preview
+            ' does. Any other value selects the wrapped layout of PrintDocument1.
             If TextBox11.MaxLength = 36 Then
                 If Me.DataGridView1.Rows.Count = 0 Then
                     NumPagine = 1
@@ -66,7 +66,7 @@ Partial Public Class InsFatturaR
                     NumPagine = Int(1 + ((Me.DataGridView1.Rows.Count / 20) - 0.01))
                 End If
                 PrintPreviewDialog1 = New PrintPreviewDialog
-                PrintPreviewDialog1.Document = PrintDocument1
+                PrintPreviewDialog1.Document = PrintDocument2
                 If Principale.TextBox8.Text <> "" Then
                     PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
                 End If
@@ -103,7 +103,7 @@ Partial Public Class InsFatturaR
 
                 End If
                 PrintPreviewDialog1 = New PrintPreviewDialog
-                PrintPreviewDialog1.Document = PrintDocument2
+                PrintPreviewDialog1.Document = PrintDocument1
                 If Principale.TextBox8.Text <> "" Then
                     PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
                 End If

@@ -225,7 +225,7 @@ ERRORE:
                 ' Once the last line is gone, the totals are reset to "0,00" rather than left with
                 ' whatever the subtractions produced.
                 If DataGridView1.Rows.Count = 0 Then
-                    For x = 0 To 3
+                    For x As Integer = 0 To 3
                         DataGridView2.Rows(x).Cells(0).Value = "0,00"
                         DataGridView2.Rows(x).Cells(2).Value = "0,00"
                         DataGridView2.Rows(x).Cells(3).Value = "0,00"

@@ -484,7 +484,7 @@ Partial Class ModFattura
         '
         Me.RadioButton1.AutoSize = True
         Me.RadioButton1.Visible = False
-        Me.RadioButton1.Location = New System.Drawing.Point(830, 132)
+        Me.RadioButton1.Location = New System.Drawing.Point(830, 126)
         Me.RadioButton1.Name = "RadioButton1"
         Me.RadioButton1.TabIndex = 45
         Me.RadioButton1.Text = "Ragione Sociale"
@@ -493,7 +493,7 @@ Partial Class ModFattura
         '
         Me.RadioButton2.AutoSize = True
         Me.RadioButton2.Visible = False
-        Me.RadioButton2.Location = New System.Drawing.Point(830, 150)
+        Me.RadioButton2.Location = New System.Drawing.Point(830, 144)
         Me.RadioButton2.Name = "RadioButton2"
         Me.RadioButton2.TabIndex = 46
         Me.RadioButton2.Text = "Cognome e Nome"

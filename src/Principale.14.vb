@@ -773,12 +773,12 @@ Partial Public Class Principale
             ccmd1 = New MySqlCommand(ssql1, MyConnection)
             ccmd1.ExecuteScalar()
 
-            ' DataReg is filled the same way as DataPag on Fatture, from Giorno, Mese and Anno.
-            ssql1 = "alter table FattureR add column DataReg Date"
+            ' DataPag is filled the same way as on Fatture, from Giorno, Mese and Anno.
+            ssql1 = "alter table FattureR add column DataPag Date"
             ccmd1 = New MySqlCommand(ssql1, MyConnection)
             ccmd1.ExecuteScalar()
 
-            ssql1 = "UPDATE FattureR SET DataReg=STR_TO_DATE(CONCAT(Giorno,'/',Mese,'/',Anno),'%d/%m/%Y')"
+            ssql1 = "UPDATE FattureR SET DataPag=STR_TO_DATE(CONCAT(Giorno,'/',Mese,'/',Anno),'%d/%m/%Y')"
             ccmd1 = New MySqlCommand(ssql1, MyConnection)
             ccmd1.ExecuteScalar()
 

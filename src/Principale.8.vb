@@ -62,7 +62,7 @@ Partial Public Class Principale
         End Try
     End Sub
     ''' <summary>
-    ''' Adds payment columns to Fatture, FattureR and RicevuteFiscali, plus Protocollo and DataReg
+    ''' Adds payment columns to Fatture, FattureR and RicevuteFiscali, plus Protocollo and DataPag
     ''' on FattureR. Only Fatture.Pagata is probed, so all of these changes happen in a single pass.
     ''' Once Fatture.Pagata exists, none of the later steps run again, even if an earlier pass
     ''' stopped partway through with an exception.
@@ -132,11 +132,11 @@ Partial Public Class Principale
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
-            Query = "alter table FattureR add column DataReg Date"
+            Query = "alter table FattureR add column DataPag Date"
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
-            Query = "UPDATE FattureR SET DataReg=Giorno/Mese/Anno"
+            Query = "UPDATE FattureR SET DataPag=Giorno/Mese/Anno"
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 

@@ -25,10 +25,8 @@ Partial Class VisualDDT
         Dim NumeroDiRighe As Integer
         NumeroDiRighe = Me.DataGridView1.RowCount
         ' These empty rows must exist before the loop writes into Rows(i) by index.
+        ' The VAT rows and the totals row are the ones InsFattura's Load already added.
         InsFattura.DataGridView1.Rows.Add(NumeroDiRighe)                 ' PRIMA GRIGLIA
-        ' There is one row per VAT rate.
-        InsFattura.DataGridView2.Rows.Add(4)                             ' SECONDA GRIGLIA
-        InsFattura.DataGridView3.Rows.Add(1)                             ' TERZA GRIGLIA
 
         For i As Integer = 0 To NumeroDiRighe - 1
             For y As Integer = 0 To 8
@@ -40,7 +38,7 @@ Partial Class VisualDDT
             Dim conta As Integer = 0
             Dim iva As Integer
             '''' sommo per seconda griglia totali
-            Select Case InsFattura.ComboBox3.Text
+            Select Case Me.DataGridView1.Rows(i).Cells(6).Value.ToString
                 Case Me.FIVA1
                     conta = 0
                     iva = FIVA1

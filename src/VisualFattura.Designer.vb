@@ -418,7 +418,7 @@ Partial Class VisualFattura
         '
         Me.RadioButton1.AutoSize = True
         Me.RadioButton1.Visible = False
-        Me.RadioButton1.Location = New System.Drawing.Point(830, 292)
+        Me.RadioButton1.Location = New System.Drawing.Point(830, 286)
         Me.RadioButton1.Name = "RadioButton1"
         Me.RadioButton1.TabIndex = 37
         Me.RadioButton1.Text = "Ragione Sociale"
@@ -427,7 +427,7 @@ Partial Class VisualFattura
         '
         Me.RadioButton2.AutoSize = True
         Me.RadioButton2.Visible = False
-        Me.RadioButton2.Location = New System.Drawing.Point(830, 310)
+        Me.RadioButton2.Location = New System.Drawing.Point(830, 304)
         Me.RadioButton2.Name = "RadioButton2"
         Me.RadioButton2.TabIndex = 38
         Me.RadioButton2.Text = "Cognome e Nome"

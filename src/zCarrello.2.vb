@@ -112,7 +112,8 @@ Partial Public Class zCarrello
         objDR.Close()
         If ContaMagazzinoMovimenti > 0 Then
             ApreMagazzinoMovimenti = "SELECT DISTINCT(Merce) FROM Movimenti WHERE Magazzino2=@Magazzino"
-            CMDMagazzinoMovimenti = New MySqlCommand(ApreMagazzinoMovimenti, objConnection)
+            If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+            CMDMagazzinoMovimenti = New MySqlCommand(ApreMagazzinoMovimenti, objConnection2)
             CMDMagazzinoMovimenti.Parameters.AddWithValue("@Magazzino", ComboBox3.Text)
             objDRMagazzinoMovimenti = CMDMagazzinoMovimenti.ExecuteReader
             ' Read is called exactly ContaMagazzinoMovimenti times, and its return value is not
@@ -215,6 +216,7 @@ Partial Public Class zCarrello
                     SelScorciatoia = "SELECT IVAConsigliata FROM Materiale WHERE Merce=" & objDR.Item(0)
                     Dim cmdScorciatoia As MySqlCommand
                     Dim objdrScorciatoia As MySqlDataReader
+                    objDR.Close()
                     cmdScorciatoia = New MySqlCommand(SelScorciatoia, objConnection)
                     objdrScorciatoia = cmdScorciatoia.ExecuteReader
                     objdrScorciatoia.Read()
@@ -229,6 +231,7 @@ Partial Public Class zCarrello
                 End If
             Next
             objDRMagazzinoMovimenti.Close()
+            objConnection2.Close()
         End If
 
         If objConnection.State = ConnectionState.Open Then

@@ -11,6 +11,9 @@ Partial Public Class zCarrello
     ''' cannot rely on it staying open between calls.
     ''' </summary>
     Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    ' VECCHIORIEMPI reads the goods of the warehouse here while objConnection looks up each one: one
+    ' MySQL connection serves one open reader at a time.
+    Dim objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
     ''' <summary>
     ''' This is 1 only when exactly one Table19 row has CODICE '2.0'. Two or more such rows also

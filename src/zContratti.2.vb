@@ -144,9 +144,6 @@ Partial Public Class zContratti
         Dim dbAdp As MySqlDataAdapter
         Dim objSQL As Object
         Dim dbRead As MySqlDataReader
-        ' Built as month/day/year and parsed back with CDate. For example, 5 March 2021 becomes
-        ' "3/5/2021".
-        Dim Data As String = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
         Dim nomeallegato As String = ""
         Dim Conta As Integer
         ' The folder name is built from TextBox1 and TextBox2 as they are before any "(n)" suffix
@@ -199,7 +196,7 @@ Partial Public Class zContratti
         objCmd = New MySqlCommand(objSQL, objConnection)
         objCmd.Parameters.AddWithValue("@Nome", TextBox2.Text)
         objCmd.Parameters.AddWithValue("@Descrizione", TextBox3.Text)
-        objCmd.Parameters.AddWithValue("@DataCreazione", Principale.DataMySql(CDate(Data), "D"))
+        objCmd.Parameters.AddWithValue("@DataCreazione", Principale.DataMySql(DateTimePicker1.Value.Date, "D"))
         dbAdp = objCmd.ExecuteScalar()
         Dim nome As String = ""
         For c As Integer = 0 To DataGridView3.RowCount - 1

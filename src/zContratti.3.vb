@@ -15,7 +15,6 @@ Partial Public Class zContratti
         Dim objCommand, objCommand1, objCommand3 As MySqlCommand
         Dim objAdapter, objadapter1 As MySqlDataAdapter
         Dim SQLNomi As String
-        Dim Dataoggi As String = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
         Dim FlagNome As String = ""
         Dim SQLNomePers As String = ""
         Dim objreader As MySqlDataReader
@@ -62,7 +61,7 @@ Partial Public Class zContratti
         objCommand = New MySqlCommand(SQLNomi, objConnection)
         objCommand.Parameters.AddWithValue("@Nome", TextBox2.Text)
         objCommand.Parameters.AddWithValue("@Descrizione", TextBox3.Text)
-        objCommand.Parameters.AddWithValue("@DataCreazione", Principale.DataMySql(CDate(Dataoggi), "D"))
+        objCommand.Parameters.AddWithValue("@DataCreazione", Principale.DataMySql(DateTimePicker1.Value.Date, "D"))
         objCommand.Parameters.AddWithValue("@ID", TextBox4.Text)
         objAdapter = objCommand.ExecuteScalar
         ' The attachment rows are deleted and rebuilt from DataGridView3, so the grid must hold
@@ -217,7 +216,7 @@ Partial Public Class zContratti
             Dim objCommand5 As New MySqlCommand(Query, objConnection2)
             objCommand5.Parameters.AddWithValue("@IDCliente", ComboBox2.SelectedText)
             Dim objReader4 As MySqlDataReader = objCommand5.ExecuteReader
-            For x = 0 To Totale - 1
+            For x As Integer = 0 To Totale - 1
                 objReader4.Read()
                 DataGridView1.Rows.Add(1)
                 ' The fields are read by position. Item(0) is the ID, 1 the type ID, 2 the

@@ -55,10 +55,6 @@ Partial Public Class zContratti
         ' so the two lists must stay aligned. With nothing selected the index is -1 and this line
         ' raises.
         Dim IDCliente As Object = ComboBox2.Items(ComboBox1.SelectedIndex)
-        ' The date is built as month/day/year without zero padding, and CDate parses it back
-        ' below.
-        Dim DataS As String = DateTimePicker3.Value.Month & "/" & DateTimePicker3.Value.Day & "/" & DateTimePicker3.Value.Year
-        Dim DataSca As String = DateTimePicker2.Value.Month & "/" & DateTimePicker2.Value.Day & "/" & DateTimePicker2.Value.Year
         Dim datascacheck As Integer = 0
         Dim firmato As Integer = 0
         Dim saldato As Integer = 0
@@ -125,8 +121,8 @@ Partial Public Class zContratti
         sqlmod = sqlmod & "percorso=@Percorso,ModalitàPagamento=@ModalitaPagamento,CoordinatePagamento=@CoordinatePagamento WHERE ID=" & IDContratto
 
         Dim cmdm As New MySql.Data.MySqlClient.MySqlCommand(sqlmod, objConnection)
-        cmdm.Parameters.AddWithValue("@DataStipula", Principale.DataMySql(CDate(DataS), "D"))
-        cmdm.Parameters.AddWithValue("@DataScadenza", Principale.DataMySql(CDate(DataSca), "D"))
+        cmdm.Parameters.AddWithValue("@DataStipula", Principale.DataMySql(DateTimePicker3.Value.Date, "D"))
+        cmdm.Parameters.AddWithValue("@DataScadenza", Principale.DataMySql(DateTimePicker2.Value.Date, "D"))
         cmdm.Parameters.AddWithValue("@Cifra", CStr(Cifra))
         cmdm.Parameters.AddWithValue("@Modalitacifra", Modalitàcifra)
         cmdm.Parameters.AddWithValue("@Oggetto", Oggetto)

@@ -291,7 +291,7 @@ Partial Public Class zContratti
             Dim myreader1 As MySqlDataReader = command1.ExecuteReader
 
             'raccogliamo i dati in myreader1
-            For x = 0 To Cnt - 1
+            For x As Integer = 0 To Cnt - 1
                 myreader1.Read()
                 ' Columns 2 and 3 are taken by position from SELECT *, so this depends on the
                 ' column order of ContrattiTipologiaAllegati.

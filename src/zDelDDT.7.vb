@@ -215,12 +215,12 @@ Err_Form:
             dataclienteadattprossima = cmdClienteDDTpaginaprossima.ExecuteReader
             dataclienteadattprossima.Read()
             ' The list text depends on which names are filled. RagSociale plus Cognome gives
-            ' "RagSociale (Nome Cognome)", Cognome alone gives "Nome Cognome", and otherwise
+            ' "RagSociale (Cognome Nome)", Cognome alone gives "Cognome Nome", and otherwise
             ' RagSociale alone is used. The string must equal an item in ComboBox8 to select it.
             If dataclienteadattprossima(0).ToString <> "" And dataclienteadattprossima(1).ToString <> "" Then
-                ComboBox8.SelectedItem = dataclienteadattprossima(0).ToString & " (" & dataclienteadattprossima(2).ToString & " " & dataclienteadattprossima(1).ToString & ")"
+                ComboBox8.SelectedItem = dataclienteadattprossima(0).ToString & " (" & dataclienteadattprossima(1).ToString & " " & dataclienteadattprossima(2).ToString & ")"
             ElseIf dataclienteadattprossima(0).ToString = "" And dataclienteadattprossima(1).ToString <> "" Then
-                ComboBox8.SelectedItem = dataclienteadattprossima(2).ToString & " " & dataclienteadattprossima(1).ToString
+                ComboBox8.SelectedItem = dataclienteadattprossima(1).ToString & " " & dataclienteadattprossima(2).ToString
             Else
                 ComboBox8.SelectedItem = dataclienteadattprossima(0).ToString
             End If

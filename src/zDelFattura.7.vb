@@ -49,7 +49,7 @@ Partial Public Class zDelFattura
             Dim objReader7 As MySqlDataReader
             objReader7 = objCommand7.ExecuteReader()
             Dim aliquota As Integer
-            For x = 0 To righe - 1
+            For x As Integer = 0 To righe - 1
                 objReader7.Read()
                 ' Columns are read by position from SELECT *, so the column order of
                 ' ContenutoFattura must stay as these indexes expect.

@@ -102,7 +102,7 @@ Partial Public Class zInsFattura
                 End If
 
                 PrintPreviewDialog1 = New PrintPreviewDialog
-                PrintPreviewDialog1.Document = PrintDocument1
+                PrintPreviewDialog1.Document = PrintDocument2
 
                 If Principale.TextBox8.Text <> "" Then
 
@@ -141,7 +141,7 @@ Partial Public Class zInsFattura
                 Else
 
                     NumeroRighe = 0
-                    For X = 0 To DataGridView1.Rows.Count - 1
+                    For X As Integer = 0 To DataGridView1.Rows.Count - 1
 
                         ' Each description takes Int(length/35)+1 printed lines. For example, 70
                         ' characters take 3 lines.
@@ -162,7 +162,7 @@ Partial Public Class zInsFattura
                 End If
 
                 PrintPreviewDialog1 = New PrintPreviewDialog
-                PrintPreviewDialog1.Document = PrintDocument2
+                PrintPreviewDialog1.Document = PrintDocument1
 
 
                 If Principale.TextBox8.Text <> "" Then
@@ -282,7 +282,7 @@ Partial Public Class zInsFattura
 
         Dim DD As String = ""
         ' DataGridView2 rows 0 to 3 are padded in columns 0, 2 and 3. Column 1 is skipped.
-        For X = 0 To 3
+        For X As Integer = 0 To 3
             For Y = 0 To 3
                 If Not Y = 1 Then
                     DD = DataGridView2.Rows(X).Cells(Y).Value
@@ -309,7 +309,7 @@ Partial Public Class zInsFattura
 
         DD = ""
         ' Only the two cells of DataGridView3 row 0 are padded.
-        For X = 0 To 1
+        For X As Integer = 0 To 1
             DD = DataGridView3.Rows(0).Cells(X).Value
             p = ""
             If UBound(Split(DD, ",")) = 1 Then

@@ -261,7 +261,7 @@ Partial Public Class zInsOrdinazione
         End If
         ' A cell whose Value is Nothing fails on ToString. The error jumps to Fine, leaving
         ' earlier rows inserted and later rows missing.
-        For X = 0 To DataGridView1.RowCount - 1 Step 1
+        For X As Integer = 0 To DataGridView1.RowCount - 1 Step 1
             Dim DES As String
             Dim UNIM As String
             Dim QTA As String
@@ -394,7 +394,7 @@ Fine:
         ' equal.
         Dim dataConsegnaReale As String = GiornoInsC & "/" & MeseInsC & "/" & AnnoInsC
 
-        For X = 0 To DataGridView1.Rows.Count - 1
+        For X As Integer = 0 To DataGridView1.Rows.Count - 1
             Dim Articolo As String = DataGridView1(2, X).Value.ToString
             ' Rows whose cell 2 is empty or only spaces are skipped.
             If Articolo.TrimEnd(" "c) <> "" Then

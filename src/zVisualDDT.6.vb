@@ -425,9 +425,8 @@ ERR_ACTIONPERFORMED:
         zInsFattura.TextBox22.Text = Me.TextBox22.Text
 
         Dim NumeroDiRighe As Integer = Me.DataGridView1.RowCount
+        ' The VAT rows and the totals row are the ones zInsFattura's Load already added.
         zInsFattura.DataGridView1.Rows.Add(NumeroDiRighe)
-        zInsFattura.DataGridView2.Rows.Add(4)
-        zInsFattura.DataGridView3.Rows.Add(1)
 
         For i As Integer = 0 To NumeroDiRighe - 1
             For y As Integer = 0 To 8
@@ -436,7 +435,7 @@ ERR_ACTIONPERFORMED:
             zInsFattura.DataGridView1.Rows(i).Cells(9).Value = Me.DataGridView1.Rows(i).Cells(4).Value
 
             Dim conta As Integer = 0
-            Select Case zInsFattura.ComboBox3.Text
+            Select Case Me.DataGridView1.Rows(i).Cells(6).Value.ToString
                 Case Me.FIVA1
                     conta = 0
                 Case Me.FIVA2

@@ -82,7 +82,7 @@ errore:
     End Sub
 
     Private Sub controlloartiva()
-        For x = 0 To DataGridView1.RowCount - 1
+        For x As Integer = 0 To DataGridView1.RowCount - 1
             ' This matches the integer 0 stored for exempt rows. The first exempt row sets the
             ' exempt state and leaves, so ARTIVA ends as 1 if any row is exempt and 0 otherwise.
             ' An empty grid leaves everything unchanged.

@@ -176,6 +176,49 @@ Public Module Harness
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The first value of a statement on the server-mode database (principale on 127.0.0.1, as
+    ''' README.md "Server mode" sets it up); Nothing for Null or no row.
+    ''' </summary>
+    Public Function Server(sql As String) As Object
+        Using c As New MySql.Data.MySqlClient.MySqlConnection("Data Source=127.0.0.1;Database=principale;User=principale;Password=principale")
+            c.Open()
+            Using k As New MySql.Data.MySqlClient.MySqlCommand(sql, c)
+                Dim v = k.ExecuteScalar()
+                Return If(TypeOf v Is DBNull, Nothing, v)
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A new server for server mode: the tables of the principale database are dropped and
+    ''' src/schema-mysql.sql is loaded again, then Database.mdb gets the iNET row that points at it,
+    ''' so that the next Avvia starts in server mode on a server no other test has written.
+    ''' </summary>
+    Public Sub NuovoServer()
+        Dim tabelle As New List(Of String)
+        Using c As New MySql.Data.MySqlClient.MySqlConnection("Data Source=127.0.0.1;Database=principale;User=principale;Password=principale")
+            c.Open()
+            Using k As New MySql.Data.MySqlClient.MySqlCommand("SELECT table_name FROM information_schema.tables WHERE table_schema=DATABASE()", c)
+                Using r = k.ExecuteReader()
+                    While r.Read()
+                        tabelle.Add("`" & r.GetString(0) & "`")
+                    End While
+                End Using
+            End Using
+            If tabelle.Count > 0 Then
+                Using k As New MySql.Data.MySqlClient.MySqlCommand("DROP TABLE " & String.Join(",", tabelle), c)
+                    k.ExecuteNonQuery()
+                End Using
+            End If
+            Using k As New MySql.Data.MySqlClient.MySqlCommand(File.ReadAllText(Path.Combine(Cartella, "schema-mysql.sql")), c)
+                k.ExecuteNonQuery()
+            End Using
+        End Using
+        Esegui("INSERT INTO Table19 (CODICE,CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6,CampoA7,CampoA8,CampoA9,CampoA10,CampoA11) VALUES " &
+               "('iNET','ON','127.0.0.1','principale','principale','principale','SI','SI','SI','SI','SI','SI')")
+    End Sub
+
     ' Disposes every open form (the program's closing prompts are a job of their own).
     Private Sub Chiudi()
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()

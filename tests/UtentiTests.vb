@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports MySql.Data.MySqlClient
 
 ''' <summary>
 ''' The main window's own jobs, the user accounts and the operation log, the company data and the
@@ -372,16 +371,6 @@ Public Class UtentiTest
 
     ' ---------------------------------------------------------------- server mode (z forms)
 
-    Private Shared Function Server(sql As String) As Object
-        Using c As New MySqlConnection("Data Source=127.0.0.1;Database=principale;User=principale;Password=principale")
-            c.Open()
-            Using k As New MySqlCommand(sql, c)
-                Dim v = k.ExecuteScalar()
-                Return If(TypeOf v Is DBNull, Nothing, v)
-            End Using
-        End Using
-    End Function
-
     ' The password as the z forms store it: every character moved on by 4.
     Private Shared Function Codificata(p As String) As String
         Return New String(p.Select(Function(c) ChrW(AscW(c) + 4)).ToArray())
@@ -397,11 +386,7 @@ Public Class UtentiTest
         serverUsato = True
         NuoviDatabase()
         If usatoInLocale Then Pronto()
-        For Each t In {"Utente", "Operazioni", "Misura", "Pagamento", "ARTIVA", "DatiFatture", "DatiPreventivi", "DatiOrdinazione", "DatiDDT", "Protocollo"}
-            If CLng(Server("SELECT count(*) FROM information_schema.tables WHERE table_schema=DATABASE() AND table_name='" & t & "'")) > 0 Then Server("TRUNCATE TABLE " & t)
-        Next
-        Esegui("INSERT INTO Table19 (CODICE,CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6,CampoA7,CampoA8,CampoA9,CampoA10,CampoA11) VALUES " &
-               "('iNET','ON','127.0.0.1','principale','principale','principale','SI','SI','SI','SI','SI','SI')")
+        NuovoServer()
         Avvia()
         Assert.Contains("Per prima cosa inserire i dati dell'Utente Amministratore", Messaggi())
         Ui(Sub()
@@ -599,11 +584,9 @@ Public Class UtentiTest
         Assert.Equal("1000000000|Documento Rimosso;1000000001|Contratto leasing 2027", Server("SELECT group_concat(concat(NumProtocollo,'|',Descrizione) ORDER BY ID SEPARATOR ';') FROM Protocollo"))
     End Sub
 
-    ' A server mode test leaves the server without users, as a first start finds it, and the next
-    ' test starts on fresh databases.
+    ' After a server mode test the next test starts on fresh databases.
     Public Sub Dispose() Implements IDisposable.Dispose
         If serverUsato Then
-            Server("TRUNCATE TABLE Utente")
             NuoviDatabase()
         End If
     End Sub

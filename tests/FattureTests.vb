@@ -1,0 +1,310 @@
+Imports System.Globalization
+Imports System.Reflection
+
+''' <summary>Invoices issued and received: issue, modify, delete and list, with VAT totals and numbering.</summary>
+Public Class FattureTest
+
+    ' The company data, units, payments, two customers and a supplier that the invoice forms read;
+    ' the invoice tables start empty.
+    Private Shared Sub Archivi()
+        ' Each test opens its forms anew, so that their Load fills them from these rows.
+        Ui(Sub()
+               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Name.Contains("Fattura") AndAlso x.Name <> "Principale").ToList()
+                   f.Close()
+               Next
+           End Sub)
+        For Each t In {"Fatture", "ContenutoFattura", "ClienteFattura", "IntestazioneFattura", "IvaFatture", "Table01", "Table03",
+                       "FattureR", "ContenutoFatturaR", "ClienteFatturaR", "IntestazioneFatturaR", "IvaFattureR", "DatiFatture"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Protocollo WHERE Provenienza='FattureRicevute'")
+        Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        For Each m In {"PZ", "KG"}
+            Esegui("INSERT INTO Misura (Nome) SELECT '" & m & "' WHERE NOT EXISTS (SELECT 1 FROM Misura WHERE Nome='" & m & "')")
+        Next
+        Esegui("INSERT INTO Pagamento (Nome) SELECT 'Contanti' WHERE NOT EXISTS (SELECT 1 FROM Pagamento WHERE Nome='Contanti')")
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Fatturato'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Fatturato','Primo','Milano','Via Milano','5','20100'),('','Fatturato','Secondo','Torino','Corso Francia','12','10100')")
+        Esegui("DELETE FROM Fornitori WHERE RagioneSociale='Ingrosso Fatture Spa'")
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,Piva) VALUES ('Ingrosso Fatture Spa','','','Bergamo','09876543210')")
+    End Sub
+
+    ' An issued invoice of this year stored as InsFattura stores it: number n, customer, lines (qty, description, price, VAT %).
+    Private Shared Function Fattura(n As Integer, cognome As String, nome As String, righe As Object()()) As Long
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,Pagata,DataPag) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ','NO','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
+        Dim id = CLng(Valore("SELECT max(ID) FROM Fatture"))
+        Esegui("INSERT INTO IntestazioneFattura (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Esegui("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Esegui("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'','" & cognome & "','" & nome & "','Via Milano','5','20100','Milano','CN')")
+        Esegui("INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & id & "','')")
+        For Each r In righe
+            Esegui("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'" & r(1) & "','PZ'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,''," & Inv(r(2)) & ")")
+        Next
+        Return id
+    End Function
+
+    Private Shared Function Inv(x As Object) As String
+        Return Convert.ToString(x, CultureInfo.InvariantCulture)
+    End Function
+
+    ' A control of an invoice form by its name.
+    Private Shared Function C(f As Form, nome As String) As Object
+        Return f.Controls.Find(nome, True).Single()
+    End Function
+
+    ' A line typed in the entry fields of an invoice form, then "Inserisci Riga" (Button5).
+    Private Shared Sub Riga(f As Form, um As String, qta As String, descrizione As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), um)
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
+        C(f, "Button5").PerformClick()
+    End Sub
+
+    ' Picks the item of a list shown as testo, as a user does (the lists hold texts or numbers).
+    Private Shared Sub Voce(cb As ComboBox, testo As Object)
+        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
+    End Sub
+
+    ' Chooses year, month and number in the pickers of a modify/delete form (ComboBox1, 9, 7).
+    Private Shared Sub Scegli(f As Form, anno As Integer, mese As Integer, numero As Integer)
+        Voce(C(f, "ComboBox1"), anno)
+        Voce(C(f, "ComboBox9"), mese)
+        Voce(C(f, "ComboBox7"), numero)
+    End Sub
+
+    Private Shared Function Totale(f As Form) As Double
+        Return Math.Round(CDbl(C(f, "DataGridView3").Rows(0).Cells(1).Value), 2)
+    End Function
+
+    <Fact>
+    Public Sub EmettiFattura_RigheConIvaTotaleESalvataggio()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem12.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsFattura
+               Assert.Equal("1", f.TextBox1.Text)
+               Voce(f.ComboBox1, "Fatturato Primo")
+               Riga(f, "PZ", "3", "Cavo HDMI", "10", "22", "0,00")
+               Riga(f, "PZ", "2", "Tastiera", "15,50", "10", "1,00")
+               Riga(f, "KG", "1", "Libro", "12,35", "4", "0,00")
+           End Sub)
+        ' 3 x 10 + 22% = 36,60; (31 - 1) + 10% = 33,00; 12,35 + 4% = 12,844 -> 12,84.
+        Assert.Equal({36.6, 33.0, 12.84}, Ui(Function() My.Forms.InsFattura.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CDbl(r.Cells(8).Value)).ToArray()))
+        Assert.Equal(82.44, Ui(Function() Totale(My.Forms.InsFattura)))
+        Assert.Equal(1.0, Ui(Function() CDbl(My.Forms.InsFattura.DataGridView3.Rows(0).Cells(0).Value)))
+        ' Summary by rate: taxable and total of the 10% and 22% rows.
+        Assert.Equal({31.0, 33.0}, Ui(Function() {CDbl(My.Forms.InsFattura.DataGridView2.Rows(2).Cells(0).Value), CDbl(My.Forms.InsFattura.DataGridView2.Rows(2).Cells(3).Value)}))
+        Assert.Equal({30.0, 36.6}, Ui(Function() {CDbl(My.Forms.InsFattura.DataGridView2.Rows(3).Cells(0).Value), CDbl(My.Forms.InsFattura.DataGridView2.Rows(3).Cells(3).Value)}))
+
+        ' Without a payment the invoice is refused.
+        Ui(Sub() My.Forms.InsFattura.Button2.PerformClick())
+        Assert.Contains("Dati insufficienti per emettere la Fattura!!!", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Fatture"))
+
+        Dim operazioni = CLng(Valore("SELECT count(*) FROM Operazioni WHERE Testo LIKE 'Emessa la Fattura N°1 del %'"))
+        Ui(Sub()
+               Voce(My.Forms.InsFattura.ComboBox4, "Contanti")
+               My.Forms.InsFattura.Button2.PerformClick()
+           End Sub)
+        Assert.Contains("Fattura emessa", Messaggi())
+        Dim id = Valore("SELECT ID FROM Fatture WHERE Numero=1 AND Anno=" & Date.Today.Year)
+        Assert.NotNull(id)
+        Assert.Equal("Contanti", Valore("SELECT Pagamento FROM Fatture WHERE ID=" & id))
+        Assert.Equal(3L, Valore("SELECT count(*) FROM ContenutoFattura WHERE Fattura=" & id))
+        Assert.Equal(0.1, Valore("SELECT AliquotaIVA FROM ContenutoFattura WHERE Descrizione='Tastiera'"))
+        Assert.Equal(1.0, Valore("SELECT Sconto FROM ContenutoFattura WHERE Descrizione='Tastiera'"))
+        Assert.Equal("Fatturato", Valore("SELECT Cognome FROM ClienteFattura WHERE Fattura=" & id))
+        Assert.Equal("Negozio Prova Srl", Valore("SELECT Nome FROM IntestazioneFattura WHERE Fattura=" & id))
+        Assert.Equal(22L, Valore("SELECT IVA4 FROM IvaFatture WHERE IDFattura=" & id))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Table01 WHERE CampoA1='" & id & "'"))
+        Assert.Equal(operazioni + 1, Valore("SELECT count(*) FROM Operazioni WHERE Testo LIKE 'Emessa la Fattura N°1 del %'"))
+        ' The form is emptied and proposes the next number.
+        Assert.Equal("2", Ui(Function() My.Forms.InsFattura.TextBox1.Text))
+        Assert.Equal(0, Ui(Function() My.Forms.InsFattura.DataGridView1.Rows.Count))
+    End Sub
+
+    <Fact>
+    Public Sub NumerazioneFatture_MassimoDellAnnoPiuUno()
+        Pronto()
+        Archivi()
+        Fattura(1, "Fatturato", "Primo", {New Object() {1, "A", 10, 22}})
+        Fattura(3, "Fatturato", "Primo", {New Object() {1, "B", 10, 22}})
+        ' An invoice of last year with a higher number does not count.
+        Esegui("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,Numerazione) VALUES (9,1,1," & Date.Today.Year - 1 & ",'Contanti',' ')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem12.PerformClick())
+        Assert.Equal("4", Ui(Function() My.Forms.InsFattura.TextBox1.Text))
+    End Sub
+
+    <Fact>
+    Public Sub ModificaFattura_RigheECliente()
+        Pronto()
+        Archivi()
+        Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Ui(Sub() Scegli(My.Forms.ModFattura, Date.Today.Year, Date.Today.Month, 1))
+        Assert.Equal(2, Ui(Function() My.Forms.ModFattura.DataGridView1.Rows.Count))
+        Assert.Equal(49.44, Ui(Function() Totale(My.Forms.ModFattura)))
+        Ui(Sub()
+               Dim f = My.Forms.ModFattura
+               Riga(f, "PZ", "4", "Mouse", "8", "22", "0,00")
+               Voce(f.ComboBox8, "Fatturato Secondo")
+           End Sub)
+        Assert.Equal(88.48, Ui(Function() Totale(My.Forms.ModFattura)))
+        Messaggi()
+        Ui(Sub() My.Forms.ModFattura.Button6.PerformClick())
+        Assert.Contains("Fattura modificata", Messaggi())
+        Assert.Equal(3L, Valore("SELECT count(*) FROM ContenutoFattura WHERE Fattura=" & id))
+        Assert.Equal(32.0, CDbl(Valore("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id & " AND Descrizione='Mouse'")))
+        Assert.Equal("Secondo", Valore("SELECT Nome FROM ClienteFattura WHERE Fattura=" & id))
+        Assert.Equal("Torino", Valore("SELECT Città FROM ClienteFattura WHERE Fattura=" & id))
+        Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
+    End Sub
+
+    <Fact>
+    Public Sub CancellaFattura_TogliFatturaERighe()
+        Pronto()
+        Archivi()
+        Fattura(1, "Fatturato", "Primo", {New Object() {1, "A", 10, 22}})
+        Dim id = Fattura(2, "Fatturato", "Secondo", {New Object() {2, "B", 5, 10}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Ui(Sub() Scegli(My.Forms.DelFattura, Date.Today.Year, Date.Today.Month, 2))
+        Assert.Equal(11.0, Ui(Function() Totale(My.Forms.DelFattura)))
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelFattura.Button6.PerformClick())
+        Assert.Contains("Eliminare la Fattura N°2 dell'anno " & Date.Today.Year & " ?", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Fatture WHERE ID=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoFattura WHERE Fattura=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Table01 WHERE CampoA1='" & id & "'"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Fatture"))
+    End Sub
+
+    <Fact>
+    Public Sub ListaFatture_MostraLaFatturaELaSalvaNelSuoAnno()
+        Pronto()
+        Archivi()
+        Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.VisualFattura
+               Assert.Equal(1, f.DataGridView4.Rows.Count)
+               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(0)
+               f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+           End Sub)
+        Assert.Equal({"Cavo HDMI", "Libro"}, Ui(Function() My.Forms.VisualFattura.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        Assert.Equal(49.44, Ui(Function() Totale(My.Forms.VisualFattura)))
+        ' Saving from the list keeps the invoice in its year.
+        Ui(Sub() My.Forms.VisualFattura.Button6.PerformClick())
+        Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
+        Assert.Equal(CLng(Date.Today.Month), Valore("SELECT Mese FROM Fatture WHERE ID=" & id))
+    End Sub
+
+    ' A received invoice stored as InsFatturaR stores it, with its protocol row.
+    Private Shared Function FatturaR(n As Integer, numeroFornitore As String, righe As Object()()) As Long
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis,Pagata,DataPag) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ','" & numeroFornitore & "','NO','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
+        Dim id = CLng(Valore("SELECT max(ID) FROM FattureR"))
+        Esegui("INSERT INTO IntestazioneFatturaR (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Esegui("INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Esegui("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Città,Intestazione) VALUES (" & id & ",'Ingrosso Fatture Spa','','','Bergamo','R')")
+        Esegui("INSERT INTO Protocollo (NumProtocollo,Descrizione,Provenienza,IDProvenienza,Nota) VALUES (" & 1000000000 + id & ",'Fattura Ricevuta','FattureRicevute'," & id & ",'')")
+        For Each r In righe
+            Esegui("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'" & r(1) & "','PZ'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,''," & Inv(r(2)) & ")")
+        Next
+        Return id
+    End Function
+
+    <Fact>
+    Public Sub RegistraFatturaRicevuta_RigheIvaProtocolloENumero()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem16.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsFatturaR
+               Assert.Equal("1", f.TextBox1.Text)
+               f.TextBox24.Text = "A-123"
+               Voce(f.ComboBox1, "Ingrosso Fatture Spa ( )")
+               Riga(f, "PZ", "10", "Risme carta", "4,50", "22", "0,00")
+               Riga(f, "PZ", "1", "Toner", "35", "22", "5")
+           End Sub)
+        ' 10 x 4,50 + 22% = 54,90; (35 - 5) + 22% = 36,60.
+        Assert.Equal(91.5, Ui(Function() Totale(My.Forms.InsFatturaR)))
+        Ui(Sub() My.Forms.InsFatturaR.Button2.PerformClick())
+        Assert.Contains("Fattura registrata", Messaggi())
+        Dim id = Valore("SELECT ID FROM FattureR WHERE Numero=1 AND Anno=" & Date.Today.Year)
+        Assert.NotNull(id)
+        Assert.Equal("A-123", Valore("SELECT NumeroRBis FROM FattureR WHERE ID=" & id))
+        Assert.Equal(2L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & id))
+        Assert.Equal(5.0, Valore("SELECT Sconto FROM ContenutoFatturaR WHERE Descrizione='Toner'"))
+        Assert.Equal("Ingrosso Fatture Spa", Valore("SELECT RagSociale FROM ClienteFatturaR WHERE Fattura=" & id))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Protocollo WHERE Provenienza='FattureRicevute' AND IDProvenienza=" & id))
+        Assert.Equal("2", Ui(Function() My.Forms.InsFatturaR.TextBox1.Text))
+    End Sub
+
+    <Fact>
+    Public Sub ModificaFatturaRicevuta_RigheENumeroFornitore()
+        Pronto()
+        Archivi()
+        Dim id = FatturaR(1, "778", {New Object() {2, "Sedia", 60, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem17.PerformClick())
+        Ui(Sub() Scegli(My.Forms.ModFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        Assert.Equal(146.4, Ui(Function() Totale(My.Forms.ModFatturaR)))
+        Ui(Sub()
+               Dim f = My.Forms.ModFatturaR
+               f.TextBox24.Text = "778/B"
+               Riga(f, "PZ", "1", "Lampada", "20", "10", "0,00")
+           End Sub)
+        Assert.Equal(168.4, Ui(Function() Totale(My.Forms.ModFatturaR)))
+        Messaggi()
+        Ui(Sub() My.Forms.ModFatturaR.Button6.PerformClick())
+        Assert.Contains("Fattura modificata", Messaggi())
+        Assert.Equal("778/B", Valore("SELECT NumeroRBis FROM FattureR WHERE ID=" & id))
+        Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM FattureR WHERE ID=" & id))
+        Assert.Equal(2L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & id))
+        Assert.Equal(0.1, Valore("SELECT AliquotaIVA FROM ContenutoFatturaR WHERE Descrizione='Lampada'"))
+    End Sub
+
+    <Fact>
+    Public Sub CancellaFatturaRicevuta_TogliFatturaRigheEProtocollo()
+        Pronto()
+        Archivi()
+        Dim id = FatturaR(1, "F-55", {New Object() {1, "Toner", 35, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
+        Ui(Sub() Scegli(My.Forms.DelFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelFatturaR.Button6.PerformClick())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM FattureR WHERE ID=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Protocollo WHERE Provenienza='FattureRicevute' AND IDProvenienza=" & id))
+    End Sub
+
+    <Fact>
+    Public Sub ListaFattureRicevute_MostraLaFatturaELaSalvaNelSuoAnno()
+        Pronto()
+        Archivi()
+        Dim id = FatturaR(1, "F-55", {New Object() {10, "Risme carta", 4.5, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem19.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.VisualFatturaR
+               Assert.Equal(1, f.DataGridView4.Rows.Count)
+               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(0)
+               f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+           End Sub)
+        Assert.Equal("F-55", Ui(Function() My.Forms.VisualFatturaR.TextBox24.Text))
+        Assert.Equal(54.9, Ui(Function() Totale(My.Forms.VisualFatturaR)))
+        Ui(Sub() My.Forms.VisualFatturaR.Button6.PerformClick())
+        Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM FattureR WHERE ID=" & id))
+    End Sub
+
+End Class

@@ -1,0 +1,342 @@
+
+''' <summary>Goods and sales, rentals, contracts, agenda and inventory (issues 15 and 17).</summary>
+Public Class MerceTest
+
+    Private Const PENNA As String = "8001234567897"
+    Private Const QUADERNO As String = "8001234567903"
+
+    ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, Optional evento As String = "CellClick")
+        g.CurrentCell = g.Rows(riga).Cells(1)
+        f.GetType().GetMethod(g.Name & "_" & evento, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
+    End Sub
+
+    ' Loads quantita pieces of a product through Prodotti > Carico Prodotti, as a user types them.
+    Private Shared Sub Carica(codbar As String, descrizione As String, quantita As Integer)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox1.Text = codbar
+               If f.TextBox3.Text = "" Then
+                   f.TextBox3.Text = descrizione
+                   f.TextBox4.Text = "1,50"
+                   f.TextBox9.Text = "3,00"
+               End If
+               f.TextBox13.Text = CStr(quantita)
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    ' Local database with the 2.0 stock table (Table19 '2.0'), 10 pens and 20 notebooks loaded.
+    Private Shared Sub Magazzino()
+        Pronto()
+        If CLng(Valore("SELECT count(*) FROM Merce WHERE CODBAR='" & PENNA & "'")) > 0 Then Return
+        Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Carica(PENNA, "Penna blu", 10)
+        Carica(QUADERNO, "Quaderno A4", 20)
+        Messaggi()
+    End Sub
+
+    Private Shared Function Scarichi(codbar As String) As Object
+        Return Valore("SELECT sum(m.Quantita) FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & codbar & "' AND m.Tipologia='SCARICO'")
+    End Function
+
+    <Fact>
+    Public Sub CaricoMerce_NuovoArticolo_PoiAltriPezzi()
+        Pronto()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub() My.Forms.CaricoMerce.TextBox1.Text = "8001234567910")
+        ' A valid 13-digit code is an EAN-13 barcode that can be printed.
+        Assert.Equal("Stampa EAN-13", Ui(Function() My.Forms.CaricoMerce.Button3.Text))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox3.Text = "Righello"
+               f.TextBox4.Text = "0,50"
+               f.TextBox9.Text = "1,50"
+               f.TextBox13.Text = "6"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("La merce è stata caricata.", Messaggi())
+        Dim id = Valore("SELECT ID FROM Merce WHERE CODBAR='8001234567910'")
+        Assert.Equal("Righello", Valore("SELECT Campo1 FROM Merce WHERE ID=" & id))
+        Assert.Equal("22", Valore("SELECT IVAConsigliata FROM Materiale WHERE Merce=" & id))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox1.Text = "8001234567910"
+               f.TextBox13.Text = "4"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal(2L, Valore("SELECT count(*) FROM Movimenti WHERE Merce=" & id & " AND Tipologia='CARICO'"))
+        Assert.Equal(10.0, Valore("SELECT sum(Quantita) FROM Movimenti WHERE Merce=" & id & " AND Tipologia='CARICO'"))
+        Ui(Sub() My.Forms.CaricoMerce.TextBox1.Text = "8001234567910")
+        Assert.Equal("10", Ui(Function() My.Forms.CaricoMerce.TextBox14.Text))
+    End Sub
+
+    <Fact>
+    Public Sub CaricoMerceConFattura_SenzaImmagine_RigaInFattura()
+        Pronto()
+        Esegui("DELETE FROM Misura")
+        Esegui("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.TextBox1.Text = "8001234567927"
+               f.TextBox3.Text = "Squadra"
+               f.TextBox4.Text = "0,70"
+               f.TextBox9.Text = "2,10"
+               f.ComboBox8.SelectedItem = "10"
+               f.TextBox13.Text = "8"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("La merce è stata caricata.", Messaggi())
+        Dim id = Valore("SELECT ID FROM Merce WHERE CODBAR='8001234567927'")
+        ' The VAT of reference is the one stored for the article.
+        Assert.Equal("10", Valore("SELECT IVAConsigliata FROM Materiale WHERE Merce=" & id))
+        Assert.Equal(8.0, Valore("SELECT Quantita FROM Movimenti WHERE Merce=" & id & " AND Tipologia='CARICO'"))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.ComboBox6.SelectedItem = "22"
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"PZ", "8", "Squadra "}, Ui(Function()
+                                                      Dim r = My.Forms.CaricoMerceConFattura.DataGridView1.Rows(0)
+                                                      Return {CStr(r.Cells(0).Value), CStr(r.Cells(1).Value), CStr(r.Cells(3).Value)}
+                                                  End Function))
+    End Sub
+
+    <Fact>
+    Public Sub ModMerce_CaricoAllaDataScelta()
+        Magazzino()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem29.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.ModMerce
+               f.TextBox1.Text = PENNA
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Equal("Penna blu", Ui(Function() My.Forms.ModMerce.TextBox3.Text))
+        ' A day below 13 must stay the day: 5 March, not 3 May.
+        Dim giorno As New Date(Date.Today.Year, 3, 5)
+        Ui(Sub()
+               Dim f = My.Forms.ModMerce
+               f.TextBox9.Text = "3,20"
+               f.DateTimePicker1.Value = giorno
+               f.TextBox13.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("Le modifiche sono state salvate.", Messaggi())
+        Assert.Equal("3,20", Valore("SELECT Campo7 FROM Merce WHERE CODBAR='" & PENNA & "'"))
+        Assert.Equal(giorno, Valore("SELECT m.Data FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & PENNA & "' ORDER BY m.ID DESC LIMIT 1"))
+    End Sub
+
+    <Fact>
+    Public Sub Vendita_ScaricaIlMagazzino()
+        Magazzino()
+        Dim prima = If(Scarichi(QUADERNO), 0.0)
+        Dim statico = CDbl(Valore("SELECT CampoN1 FROM Table20 WHERE CampoA1='" & QUADERNO & "'"))
+        Dim dip = CLng(Valore("SELECT count(*) FROM StatDip"))
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem11.PerformClick())
+        Ui(Sub() My.Forms.Vendita.TextBox1.Text = QUADERNO)
+        Assert.Equal("Quaderno A4", Ui(Function() My.Forms.Vendita.TextBox3.Text))
+        Dim giacenza = CDbl(Ui(Function() My.Forms.Vendita.TextBox14.Text))
+        ' A quantity of 0 asks first; the default answer No leaves the stock as it is.
+        Messaggi()
+        Ui(Sub() My.Forms.Vendita.Button1.PerformClick())
+        Assert.Contains("Vendita non eseguita.", Messaggi())
+        Ui(Sub()
+               Dim f = My.Forms.Vendita
+               f.TextBox13.Text = "3"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("La merce è stata Venduta.", Messaggi())
+        Assert.Equal(prima + 3, Scarichi(QUADERNO))
+        Assert.Equal(statico - 3, Valore("SELECT CampoN1 FROM Table20 WHERE CampoA1='" & QUADERNO & "'"))
+        Assert.Equal(dip + 1, Valore("SELECT count(*) FROM StatDip"))
+        Ui(Sub() My.Forms.Vendita.TextBox1.Text = QUADERNO)
+        Assert.Equal(CStr(giacenza - 3), Ui(Function() My.Forms.Vendita.TextBox14.Text))
+        Assert.Equal(1, Ui(Function() My.Forms.Vendita.DataGridView1.Rows.Count))
+    End Sub
+
+    <Fact>
+    Public Sub Carrello_AggiungiConfermaEVendi()
+        Magazzino()
+        Dim statico = CDbl(Valore("SELECT CampoN1 FROM Table20 WHERE CampoA1='" & PENNA & "'"))
+        Dim cli = CLng(Valore("SELECT count(*) FROM StatCli"))
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.Carrello
+               Dim riga = f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = PENNA).Index
+               Clic(f, f.DataGridView2, riga, "CellDoubleClick")
+               f.TextBox8.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Carrelli WHERE Concluso=0"))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Carrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Carrelli WHERE Concluso=0"))
+        Assert.Equal(statico - 2, Valore("SELECT CampoN1 FROM Table20 WHERE CampoA1='" & PENNA & "'"))
+        Assert.Equal(cli + 1, Valore("SELECT count(*) FROM StatCli"))
+        ' The list price of the sale is the selling price of the article.
+        Assert.Equal(CDbl(Valore("SELECT Campo7 FROM Merce WHERE CODBAR='" & PENNA & "'")), Valore("SELECT PrezzoListino FROM StatCli ORDER BY ID DESC LIMIT 1"))
+    End Sub
+
+    <Fact>
+    Public Sub Marketing_SiApreConIlVendutoDellaLinea()
+        Magazzino()
+        Ui(Sub() My.Forms.Principale.StatisticheVenditeToolStripMenuItem.PerformClick())
+        Assert.True(Ui(Function() My.Forms.Marketing.RadioButton1.Checked))
+        Assert.Equal(Valore("SELECT count(*) FROM Table20"), CLng(Ui(Function() My.Forms.Marketing.DataGridView3.Rows.Count)))
+    End Sub
+
+    <Fact>
+    Public Sub Noleggio_NoleggiaERestituisci()
+        Pronto()
+        Esegui("DELETE FROM Noleggio")
+        Esegui("DELETE FROM NoleggioProdotti")
+        Esegui("DELETE FROM NoleggioPunti")
+        Esegui("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Centro','051111','Via Roma 1'),('Punto Mare','0541222','Lungomare 5')")
+        Esegui("INSERT INTO NoleggioProdotti (Identificativo,Targa,Modello,NSerie,Colore,Descrizione,Immagine,IDPunto) SELECT 'BICI01','','','','','Bicicletta','',ID FROM NoleggioPunti WHERE Denominazione='Punto Centro'")
+        Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
+        Messaggi()
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Noleggio
+               Clic(f, f.DataGridView1, 0)
+               Clic(f, f.DataGridView2, 0)
+           End Sub)
+        ' The card number is required.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Noleggio.Button2.PerformClick())
+        Assert.Contains("Numero Carta Mancante!", Messaggi())
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Noleggio
+               f.Button8.PerformClick()
+               f.TextBox3.Text = "4111111111111111"
+               f.NumericUpDown2.Value = 10
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Noleggio WHERE Concluso=0"))
+        Risposte(MsgBoxResult.Yes)
+        Dim riconsegna = Ui(Function()
+                                Dim f = My.Forms.Noleggio
+                                Clic(f, f.DataGridView3, 0)
+                                f.ComboBox8.SelectedItem = "Punto Mare"
+                                Dim punto = f.ComboBox8.Text
+                                f.Button4.PerformClick()
+                                Return punto
+                            End Function)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Noleggio WHERE Concluso=1"))
+        ' The list shows the point where the item came back, and nothing fails on the way.
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(riconsegna, Ui(Function() CStr(My.Forms.Noleggio.DataGridView3.Rows(0).Cells(16).Value)))
+    End Sub
+
+    <Fact>
+    Public Sub Contratti_TipologiaDiContratto()
+        Pronto()
+        Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.Contratti
+               f.TextBox2.Text = "Noleggio attrezzatura"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("Inserire Una Tipologia ed una Descrizione!", Messaggi())
+        Ui(Sub()
+               Dim f = My.Forms.Contratti
+               f.TextBox3.Text = "Contratto tipo"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("Tipologia di Contratto Inserita!", Messaggi())
+        Assert.Equal("Contratto tipo", Valore("SELECT Descrizione FROM ContrattiTipologia WHERE Nome='Noleggio attrezzatura'"))
+    End Sub
+
+    ' ---------------------------------------------------------------- server mode (z forms)
+
+    ' Database.mdb switched to the principale server with its administrator; the server holds one
+    ' operator, one customer and the pen loaded with 10 pieces.
+    Private Shared Sub ModoServer()
+        Pronto()
+        NuovoServer()
+        Avvia()
+        If Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zInsUtente")) Then
+            Ui(Sub()
+                   Dim u = My.Forms.zInsUtente
+                   u.TextBox1.Text = "Mario"
+                   u.TextBox2.Text = "Rossi"
+                   u.TextBox3.Text = "pass1"
+                   u.TextBox4.Text = "pass1"
+                   u.Button1.PerformClick()
+               End Sub)
+        End If
+        Messaggi()
+        If CLng(Server("SELECT count(*) FROM Dipendenti")) = 0 Then Server("INSERT INTO Dipendenti (Cognome,Nome) VALUES ('OPERATORE','UNO')")
+        If CLng(Server("SELECT count(*) FROM Anagrafica WHERE Cognome='Neri'")) = 0 Then
+            Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita) VALUES ('','Neri','Ugo','','1980-05-04')")
+        End If
+        If CLng(Server("SELECT count(*) FROM Merce WHERE CODBAR='" & PENNA & "'")) = 0 Then
+            Server("INSERT INTO Merce (CODBAR,CODINT,Campo1,Campo2,Campo7,FornitoreNome,FornitoreID,MultiBC) VALUES ('" & PENNA & "','PEN1','Penna blu','1,50','3,00','Non definito',-1,'Penna blu')")
+            Dim id = Server("SELECT ID FROM Merce WHERE CODBAR='" & PENNA & "'")
+            Server("INSERT INTO Materiale (Nome,CodInterno,PrezzoV,PrezzoA,CodEsterno,Merce,IVAconsigliata) VALUES ('Penna blu','PEN1','3,00','1,50',''," & id & ",'22')")
+            Server("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES (" & id & ",CURDATE(),'CARICO',10,1,1)")
+        End If
+    End Sub
+
+    <Fact>
+    Public Sub zVenditaEzCarrello_LeggonoLArticolo()
+        ModoServer()
+        Dim giacenza = CDbl(Server("SELECT sum(CASE Tipologia WHEN 'CARICO' THEN Quantita WHEN 'SCARICO' THEN -Quantita ELSE 0 END) FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & PENNA & "'"))
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem11.PerformClick())
+        Ui(Sub() My.Forms.zVendita.TextBox1.Text = PENNA)
+        Assert.Equal({"Penna blu", "22", CStr(giacenza)}, Ui(Function() {My.Forms.zVendita.TextBox3.Text, My.Forms.zVendita.TextBox19.Text, My.Forms.zVendita.TextBox14.Text}))
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Contains(PENNA, Ui(Function() My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub zContratti_TipologiaEContratto()
+        ModoServer()
+        Server("DELETE FROM Contratti WHERE Oggetto='Assistenza cassa'")
+        Server("DELETE FROM ContrattiTipologia WHERE Nome='Assistenza annuale'")
+        Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zContratti
+               f.DateTimePicker1.Value = New Date(Date.Today.Year, 12, 15)
+               f.TextBox2.Text = "Assistenza annuale"
+               f.TextBox3.Text = "Contratto di assistenza"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal(New Date(Date.Today.Year, 12, 15), Server("SELECT DataCreazione FROM ContrattiTipologia WHERE Nome='Assistenza annuale'"))
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zContratti
+               f.ComboBox3.SelectedItem = "Assistenza annuale"
+               f.TextBox34.Text = "Assistenza cassa"
+               f.TextBox35.Text = "120,00"
+               f.DateTimePicker3.Value = New Date(Date.Today.Year, 4, 2)
+               f.Button11.PerformClick()
+           End Sub)
+        Assert.Contains("Contratto Inserito!", Messaggi())
+        Assert.Equal(New Date(Date.Today.Year, 4, 2), Server("SELECT DataStipula FROM Contratti WHERE Oggetto='Assistenza cassa'"))
+        Assert.Equal(120.0, CDbl(Server("SELECT Cifra FROM Contratti WHERE Oggetto='Assistenza cassa'")))
+        Assert.Contains("Assistenza cassa", Ui(Function() My.Forms.zContratti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub zScadenzarioEzInventario_SiApronoConIDati()
+        ModoServer()
+        Server("DELETE FROM Scadenzario WHERE Campo1='Prova agenda'")
+        Server("INSERT INTO Scadenzario (Data,Orario,Campo1,Nota1,Datainserimento,Fatto) VALUES (CURDATE(),5,'Prova agenda','Consegna',CURDATE(),'N')")
+        Ui(Sub() My.Forms.Principale.ScadenzarioToolStripMenuItem.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(72, Ui(Function() My.Forms.zScadenzario.DataGridView1.Rows.Count))
+        Ui(Sub() My.Forms.Principale.InventarioMagazzinoToolStripMenuItem.PerformClick())
+        Ui(Sub() My.Forms.zInventarioMagazzini.Button1.PerformClick())
+        Dim giacenza = CDbl(Server("SELECT sum(CASE Tipologia WHEN 'CARICO' THEN Quantita WHEN 'SCARICO' THEN -Quantita ELSE 0 END) FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & PENNA & "'"))
+        Assert.Equal(CStr(giacenza), Ui(Function() CStr(My.Forms.zInventarioMagazzini.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = PENNA).Cells(1).Value)))
+    End Sub
+
+End Class

@@ -1,0 +1,402 @@
+
+''' <summary>Supplier orders and quotes, in local mode and (z forms) in server mode.</summary>
+Public Class OrdiniPreventiviTest
+
+    ' ---------------------------------------------------------------- helpers
+
+    ' Two suppliers (Bianchi with a company name, Verdi without), two goods, a unit, a payment and
+    ' the shop's own data where none is saved yet, so the order, quote and received-invoice forms open
+    ' without asking for them. The documents of these jobs are emptied.
+    Private Shared Sub DatiLocali()
+        Esegui("DELETE FROM Table01 WHERE CampoA3 IS NOT NULL OR CampoA5 IS NOT NULL")
+        For Each t In {"Ordinazioni", "IntestazioneOrdinazione", "IvaOrdinazioni", "ClienteOrdinazione", "ContenutoOrdinazione",
+                       "MerceOrdinata", "Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo",
+                       "ContenutoPreventivo", "FattureR", "ContenutoFatturaR", "ClienteFatturaR"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Fornitori WHERE Cognome IN ('Bianchi','Verdi')")
+        Esegui("DELETE FROM Merce WHERE CODINT IN ('VITE10','TRAP01')")
+        Esegui("DELETE FROM Materiale WHERE CodInterno IN ('VITE10','TRAP01')")
+        Esegui("DELETE FROM Misura WHERE Nome='pz'")
+        Esegui("DELETE FROM Pagamento WHERE Nome='Bonifico 30 gg'")
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap,ResStato,Piva,CodiceFiscale,ResProvincia) VALUES " &
+               "('Ferramenta Bianchi srl','Bianchi','Luca','Torino','Via Roma','12','10100','Italia','01234567890','BNCLCU70A01L219X','TO')," &
+               "('','Verdi','Anna','Milano','Corso Como','3','20100','Italia','09876543210','','MI')")
+        Esegui("INSERT INTO Merce (CODBAR,CODINT,Campo1,FornitoreNome,FornitoreID,MultiBC) VALUES ('8001','VITE10','Vite 10mm','',0,''),('8002','TRAP01','Trapano','',0,'')")
+        Esegui("INSERT INTO Materiale (Nome,CodInterno,PrezzoV,PrezzoA,CodEsterno,Merce,IVAConsigliata) VALUES " &
+               "('Vite 10mm','VITE10','0,50','0,61','',1,'22'),('Trapano','TRAP01','89,90','55,00','',2,'10')")
+        Esegui("INSERT INTO Misura (Nome) VALUES ('pz')")
+        Esegui("INSERT INTO Pagamento (Nome) VALUES ('Bonifico 30 gg')")
+        For Each t In {"DatiOrdinazione", "DatiPreventivi", "DatiFatture"}
+            If CLng(Valore("SELECT count(*) FROM " & t)) = 0 Then
+                Esegui("INSERT INTO " & t & " (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (0,'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+            End If
+        Next
+    End Sub
+
+    ' A line typed as a user does: code (its description, purchase price without VAT and VAT come
+    ' from Materiale), unit, quantity, discount; then Inserisci Riga (Button5).
+    Private Shared Sub Riga(f As InsOrdinazione, codice As String, quantita As String, Optional sconto As String = "0,00")
+        f.ComboBox5.SelectedIndex = f.ComboBox5.FindStringExact(codice)
+        f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+        f.TextBox10.Text = quantita
+        f.TextBox14.Text = sconto
+        f.Button5.PerformClick()
+    End Sub
+
+    Private Shared Function Celle(g As DataGridView, colonna As Integer) As String()
+        Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(colonna).Value)).ToArray()
+    End Function
+
+    ' Chooses year, month and number in the Anno/Mese/Numero combos of the forms that show one
+    ' document (ComboBox1, ComboBox9, ComboBox7); picking the number loads it. A new month
+    ' preselects its first number and clears the form again, so the number is picked anew, as a
+    ' user's click in the list does.
+    Private Shared Sub Scegli(f As Form, anno As ComboBox, mese As ComboBox, numero As ComboBox, n As String)
+        anno.SelectedIndex = anno.FindStringExact(Date.Today.Year.ToString)
+        mese.SelectedIndex = mese.FindStringExact(Date.Today.Month.ToString)
+        Dim i = numero.FindStringExact(n)
+        If numero.SelectedIndex <> i Then
+            numero.SelectedIndex = i
+        Else
+            f.GetType().GetMethod(numero.Name & "_SelectedIndexChanged", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                Invoke(f, {numero, EventArgs.Empty})
+        End If
+    End Sub
+
+    ' A user's click on row riga of a list grid whose form loads the document on MouseClick.
+    Private Shared Sub ClicLista(f As Form, g As DataGridView, riga As Integer)
+        g.CurrentCell = g.Rows(riga).Cells(0)
+        f.GetType().GetMethod(g.Name & "_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+    End Sub
+
+    ' Order 1 of Bianchi, confirmed: 100 screws at 0,50 + VAT 22% and 2 drills at 50,00 + VAT 10%
+    ' with 10,00 off, saved through Nuova Ordinazione.
+    Private Shared Sub NuovaOrdinazione()
+        Ui(Sub() My.Forms.Principale.NuovaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.InsOrdinazione
+               f.ComboBox1.SelectedIndex = f.ComboBox1.FindStringExact("Ferramenta Bianchi srl (Bianchi Luca)")
+               f.ComboBox4.SelectedIndex = f.ComboBox4.FindStringExact("Bonifico 30 gg")
+               f.TextBox23.Text = "30 giorni"
+               f.CheckBox4.Checked = True
+               Riga(f, "VITE10", "100")
+               Riga(f, "TRAP01", "2", "10")
+           End Sub)
+    End Sub
+
+    ' ---------------------------------------------------------------- local mode
+
+    <Fact>
+    Public Sub InsOrdinazione_RigheIvaTotali_Salva()
+        Pronto()
+        DatiLocali()
+        ' A mistake the form checks: emitting with no supplier.
+        Ui(Sub() My.Forms.Principale.NuovaOrdinazioneToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub() My.Forms.InsOrdinazione.Button2.PerformClick())
+        Assert.Equal({"Dati insufficienti per emettere l'Ordinazione!!!"}, Messaggi().ToArray())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+
+        NuovaOrdinazione()
+        Ui(Sub()
+               Dim f = My.Forms.InsOrdinazione
+               ' Materiale holds the purchase price with VAT: 0,61 / 1,22 = 0,50 and 55,00 / 1,10 = 50,00.
+               Assert.Equal({"0,50", "50,00"}, Celle(f.DataGridView1, 4))
+               ' Amount, VAT rate, discount, total with VAT: 2 x 50 - 10 = 90, + 10% = 99.
+               Assert.Equal({"50,00", "100,00"}, Celle(f.DataGridView1, 5))
+               Assert.Equal({"22", "10"}, Celle(f.DataGridView1, 6))
+               Assert.Equal({"61,00", "99,00"}, Celle(f.DataGridView1, 8))
+               ' VAT summary by rate (rows 0%, 4%, 10%, 22%) and the order's totals.
+               Assert.Equal({"0,00", "0,00", "100,00", "50,00"}, Celle(f.DataGridView2, 0))
+               Assert.Equal({"0,00", "0,00", "99,00", "61,00"}, Celle(f.DataGridView2, 3))
+               Assert.Equal("10,00", CStr(f.DataGridView3.Rows(0).Cells(0).Value))
+               Assert.Equal("160,00", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Assert.Equal({"Ordinazione salvata", "Si desidera stampare 2 copie dell'ordinazione appena emessa?"}, Messaggi().ToArray())
+
+        Dim id = Valore("SELECT ID FROM Ordinazioni WHERE Numero=1")
+        Assert.Equal("Bonifico 30 gg|30 giorni|SI", Valore("SELECT Pagamento||'|'||Validita||'|'||Confermato FROM Ordinazioni WHERE ID=" & id))
+        Assert.Equal("Ferramenta Bianchi srl|Bianchi|Luca|Torino", Valore("SELECT RagSociale||'|'||Cognome||'|'||Nome||'|'||Città FROM ClienteOrdinazione WHERE Fattura=" & id))
+        Assert.Equal(Valore("SELECT Nome FROM DatiOrdinazione"), Valore("SELECT Nome FROM IntestazioneOrdinazione WHERE Fattura=" & id))
+        Assert.Equal("Vite 10mm|100|0.50|0.22|0.00|VITE10,Trapano|2|50.00|0.1|10.00|TRAP01",
+                     Valore("SELECT group_concat(Descrizione||'|'||Quantità||'|'||printf('%.2f',PrezzoUni)||'|'||AliquotaIVA||'|'||printf('%.2f',Sconto)||'|'||CODICE) FROM (SELECT * FROM ContenutoOrdinazione WHERE Fattura=" & id & " ORDER BY ID)"))
+        ' A confirmed order books its goods as ordered, not yet delivered.
+        Assert.Equal("100|NO,2|NO", Valore("SELECT group_concat(Qta||'|'||Consegnata) FROM (SELECT * FROM MerceOrdinata WHERE IDOrdinazione=" & id & " ORDER BY ID)"))
+        ' The next order takes the next number.
+        Assert.Equal("2", Ui(Function() My.Forms.InsOrdinazione.TextBox1.Text))
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+    End Sub
+
+    <Fact>
+    Public Sub VisualOrdinazione_ListaERegistraFatturaRicevuta()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.VisualOrdinazione
+               Assert.Equal({"Bianchi Luca"}, Celle(f.DataGridView4, 4))
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal("160,00", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
+           End Sub)
+        Messaggi()
+        ' Registra Fattura Ricevuta: the received invoice opens with the order's lines, each in the
+        ' VAT row of its own rate.
+        Ui(Sub() My.Forms.VisualOrdinazione.Button2.PerformClick())
+        Assert.Contains("Dati trasportati da Ordinazione a FATTURA Ricevuta." & vbCr & "Modificare manualmente, se necessario, le singole righe" & vbCr & "ed inserire i dati relativi alla fatturazione.", Messaggi())
+        Ui(Sub()
+               Dim r = My.Forms.InsFatturaR
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(r.DataGridView1, 3))
+               Assert.Equal("Ferramenta Bianchi srl", r.TextBox20.Text)
+               Assert.Equal(4, r.DataGridView2.Rows.Count)
+               Assert.Equal({0.0, 0.0, 100.0, 50.0}, r.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDbl(x.Cells(0).Value)).ToArray())
+               Assert.Equal({0.0, 0.0, 99.0, 61.0}, r.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDbl(x.Cells(3).Value)).ToArray())
+               Assert.Equal(160.0, CDbl(r.DataGridView3.Rows(0).Cells(1).Value))
+               r.Close()
+           End Sub)
+        Ui(Sub() My.Forms.VisualOrdinazione.Close())
+    End Sub
+
+    <Fact>
+    Public Sub DelOrdinazione_Elimina()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Dim id = Valore("SELECT ID FROM Ordinazioni WHERE Numero=1")
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.DelOrdinazione
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+           End Sub)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelOrdinazione.Button6.PerformClick())
+        Assert.Equal("Eliminare l'ordinazione N°1 dell'anno " & Date.Today.Year & " ?", Messaggi().First())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Ordinazioni"))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoOrdinazione WHERE Fattura=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Table01 WHERE CampoA3='" & id & "'"))
+        Ui(Sub() My.Forms.DelOrdinazione.Close())
+    End Sub
+
+    ' Quote 1 of Gialli (Bar Centrale snc) as zInsPreventivo stores one: 10 screws at 0,50 + 22%,
+    ' 1 drill at 89,90 + 10% with 5,00 off.
+    Private Shared Sub PreventivoLocale()
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,ResCitta,ResVia,ResN,ResCap,ResStato,Piva,ResProvincia) VALUES " &
+               "('Bar Centrale snc','Gialli','Marco','GLLMRC80A01A479Z','Asti','Piazza Alfieri','1','14100','Italia','05556667778','AT')")
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id = Valore("SELECT ID FROM Preventivi WHERE Numero=1")
+        Esegui("INSERT INTO IntestazionePreventivi VALUES (" & id & ",'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        Esegui("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Esegui("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
+               ",'Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100','05556667778','GLLMRC80A01A479Z','Italia','AT','R')")
+        Esegui("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES " &
+               "(" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'VITE10',0.5),(" & id & ",'Trapano','pz',1,89.9,0.1,5,'TRAP01',89.9)")
+        Esegui("INSERT INTO Table01 (CampoA5,CampoA6) VALUES ('" & id & "','30')")
+    End Sub
+
+    <Fact>
+    Public Sub VisualPreventivo_ModificaERicarica()
+        Pronto()
+        DatiLocali()
+        PreventivoLocale()
+        ' The local menu has no quote entry form: Nuovo preventivo opens an empty window.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem22.PerformClick())
+        Assert.True(Ui(Function() My.Forms.InsPreventivo.Visible))
+        Ui(Sub() My.Forms.InsPreventivo.Close())
+
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.VisualPreventivo
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"6,10", "93,39"}, Celle(f.DataGridView1, 8))
+               Assert.Equal("99,49", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
+               f.TextBox15.Text = "7,50"
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.VisualPreventivo.Button6.PerformClick())
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Dim id = Valore("SELECT ID FROM Preventivi WHERE Numero=1")
+        Assert.Equal(7.5, Valore("SELECT ST FROM Preventivi WHERE ID=" & id))
+        ' The lines are written again whole: code, 3-decimal price and the 22% rate kept.
+        Assert.Equal("VITE10|0.5|0.22,TRAP01|89.9|0.1",
+                     Valore("SELECT group_concat(CODICE||'|'||Prez3||'|'||AliquotaIVA) FROM (SELECT * FROM ContenutoPreventivo WHERE Fattura=" & id & " ORDER BY ID)"))
+        Assert.Equal("Marco|Piazza Alfieri|14100|Asti", Valore("SELECT Nome||'|'||Via||'|'||CAP||'|'||Città FROM ClientePreventivo WHERE Fattura=" & id))
+        ' And the modified quote loads again with the same lines and totals.
+        Ui(Sub()
+               Dim f = My.Forms.VisualPreventivo
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal({"6,10", "93,39"}, Celle(f.DataGridView1, 8))
+               f.Close()
+           End Sub)
+        Assert.Empty(Messaggi())
+    End Sub
+
+    <Fact>
+    Public Sub DelPreventivo_Elimina()
+        Pronto()
+        DatiLocali()
+        PreventivoLocale()
+        Dim id = Valore("SELECT ID FROM Preventivi WHERE Numero=1")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.DelPreventivo
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+           End Sub)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelPreventivo.Button6.PerformClick())
+        Assert.Equal("Eliminare il preventivo N°1 dell'anno " & Date.Today.Year & " ?", Messaggi().First())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Preventivi"))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoPreventivo WHERE Fattura=" & id))
+        Ui(Sub() My.Forms.DelPreventivo.Close())
+    End Sub
+
+    ' ---------------------------------------------------------------- server mode (z forms)
+
+    ' Database.mdb switched to the principale server (README.md, "Server mode") with one active
+    ' administrator, saved through zInsUtente as the start asks; then the server holds the same
+    ' suppliers, goods, unit, payment and shop data as DatiLocali, and a customer for the quote.
+    Private Shared Sub ModoServer()
+        Pronto()
+        NuovoServer()
+        Avvia()
+        Ui(Sub()
+               Dim u = My.Forms.zInsUtente
+               u.TextBox1.Text = "Mario"
+               u.TextBox2.Text = "Rossi"
+               u.TextBox3.Text = "pass1"
+               u.TextBox4.Text = "pass1"
+               u.Button1.PerformClick()
+           End Sub)
+        Messaggi()
+        Server("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap,ResStato,Piva,CodiceFiscale,ResProvincia) VALUES " &
+               "('Ferramenta Bianchi srl','Bianchi','Luca','Torino','Via Roma','12','10100','Italia','01234567890','BNCLCU70A01L219X','TO')," &
+               "('','Verdi','Anna','Milano','Corso Como','3','20100','Italia','09876543210','','MI')")
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,ResCitta,ResVia,ResN,ResCap,ResStato,Piva,ResProvincia) VALUES " &
+               "('Bar Centrale snc','Gialli','Marco','GLLMRC80A01A479Z','Asti','Piazza Alfieri','1','14100','Italia','05556667778','AT')")
+        Server("INSERT INTO Materiale (Nome,CodInterno,PrezzoV,PrezzoA,CodEsterno,Merce,IVAConsigliata) VALUES " &
+               "('Vite 10mm','VITE10','0,50','0,61','',1,'22'),('Trapano','TRAP01','89,90','55,00','',2,'10')")
+        Server("INSERT INTO Misura (Nome) VALUES ('pz')")
+        Server("INSERT INTO Pagamento (Nome) VALUES ('Bonifico 30 gg')")
+        For Each t In {"DatiOrdinazione", "DatiPreventivi", "DatiFatture"}
+            If CLng(Server("SELECT count(*) FROM " & t)) = 0 Then
+                Server("INSERT INTO " & t & " (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (0,'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+            End If
+        Next
+    End Sub
+
+    ' Order 1 of Bianchi on the server, as zInsOrdinazione stores it (the lines of NuovaOrdinazione).
+    Private Shared Function OrdinazioneServer() As Long
+        Dim oggi = Date.Today
+        Server("INSERT INTO Ordinazioni (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Validita,Confermato) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'','30 giorni','SI')")
+        Dim id = CLng(Server("SELECT ID FROM Ordinazioni WHERE Numero=1"))
+        Server("INSERT INTO IntestazioneOrdinazione (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & id & ",'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        Server("INSERT INTO IvaOrdinazioni (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
+               ",'Ferramenta Bianchi srl','Bianchi','Luca','Torino','Via Roma','12','10100','01234567890','BNCLCU70A01L219X','Italia','TO','CN')")
+        Server("INSERT INTO ContenutoOrdinazione (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES " &
+               "(" & id & ",'Vite 10mm','pz',100,0.5,0.22,0,'VITE10',0.5),(" & id & ",'Trapano','pz',2,50,0.1,10,'TRAP01',50)")
+        Server("INSERT INTO Table01 (CampoA3,CampoA4) VALUES ('" & id & "','30 giorni')")
+        Return id
+    End Function
+
+    <Fact>
+    Public Sub zVisualOrdinazione_RegistraFatturaRicevuta()
+        ModoServer()
+        OrdinazioneServer()
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zVisualOrdinazione
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"61,00", "99,00"}, Celle(f.DataGridView1, 8))
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.zVisualOrdinazione.Button2.PerformClick())
+        Assert.Equal(1, Messaggi().Count)
+        Ui(Sub()
+               Dim r = My.Forms.zInsFatturaR
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(r.DataGridView1, 3))
+               Assert.Equal(4, r.DataGridView2.Rows.Count)
+               Assert.Equal({0.0, 0.0, 99.0, 61.0}, r.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(x) CDbl(x.Cells(3).Value)).ToArray())
+               Assert.Equal(160.0, CDbl(r.DataGridView3.Rows(0).Cells(1).Value))
+               r.Close()
+           End Sub)
+        Ui(Sub() My.Forms.zVisualOrdinazione.Close())
+    End Sub
+
+    <Fact>
+    Public Sub zRevOrdinazione_RevisioneAllArrivo()
+        ModoServer()
+        Dim id = OrdinazioneServer()
+        Ui(Sub() My.Forms.Principale.ModificaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zRevOrdinazione
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               ' The stored supplier is selected again in the list of suppliers.
+               Assert.Equal("Ferramenta Bianchi srl (Bianchi Luca)", f.ComboBox8.Text)
+               ' Only 1 drill of 2 arrived: the line is picked, changed and saved.
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(1).Cells(1)
+               f.GetType().GetMethod("DataGridView1_CellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(1, 1)})
+               f.TextBox10.Text = "1"
+               f.Button2.PerformClick()
+               Assert.Equal({"61,00", "44,00"}, Celle(f.DataGridView1, 8))
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.zRevOrdinazione.Button6.PerformClick())
+        Assert.Equal("Ordinazione modificata", Messaggi().Last())
+        Assert.Equal("100,1", CStr(Server("SELECT group_concat(CAST(Quantità AS CHAR) ORDER BY ID) FROM ContenutoOrdinazione WHERE Fattura=" & id)))
+        Assert.Equal("100,1", CStr(Server("SELECT group_concat(CAST(Qta AS CHAR) ORDER BY ID) FROM MerceOrdinata WHERE IDOrdinazione=" & id)))
+        Ui(Sub() My.Forms.zRevOrdinazione.Close())
+    End Sub
+
+    <Fact>
+    Public Sub zVisualPreventivo_SalvaERicarica()
+        ModoServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id = CLng(Server("SELECT ID FROM Preventivi WHERE Numero=1"))
+        Server("INSERT INTO IntestazionePreventivi (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & id & ",'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        Server("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
+               ",'Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100','05556667778','GLLMRC80A01A479Z','Italia','AT','R')")
+        Server("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES " &
+               "(" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'VITE10',0.5),(" & id & ",'Trapano','pz',1,89.9,0.1,5,'TRAP01',89.9)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zVisualPreventivo
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"6,10", "93,39"}, Celle(f.DataGridView1, 8))
+           End Sub)
+        ' Loading selects the customer, which reads the customer card while the quote is read.
+        Assert.Empty(Messaggi())
+        Ui(Sub() My.Forms.zVisualPreventivo.Button6.PerformClick())
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("VITE10|0.50|0.5000|0.2200,TRAP01|89.90|89.9000|0.1000",
+                     CStr(Server("SELECT group_concat(CODICE,'|',PrezzoUni,'|',Prez3,'|',AliquotaIVA ORDER BY ID) FROM ContenutoPreventivo WHERE Fattura=" & id)))
+        Assert.Equal("Marco|Piazza Alfieri|1|14100|Asti", CStr(Server("SELECT concat_ws('|',Nome,Via,N,CAP,Città) FROM ClientePreventivo WHERE Fattura=" & id)))
+        Ui(Sub()
+               Dim f = My.Forms.zVisualPreventivo
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"6,10", "93,39"}, Celle(f.DataGridView1, 8))
+               f.Close()
+           End Sub)
+        Assert.Empty(Messaggi())
+    End Sub
+
+End Class

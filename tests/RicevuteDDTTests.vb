@@ -1,0 +1,400 @@
+Imports System.Globalization
+Imports System.Reflection
+Imports MySql.Data.MySqlClient
+
+''' <summary>Receipts and delivery notes: issue, modify, delete, list, and a DDT carried into an invoice.</summary>
+Public Class RicevuteDDTTest
+
+    ' Company data, units, payments, a customer and two suppliers; receipts and DDTs start empty.
+    Private Shared Sub Archivi()
+        Ui(Sub()
+               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Name <> "Principale" AndAlso x.IsMdiChild).ToList()
+                   f.Close()
+               Next
+           End Sub)
+        For Each t In {"RicevuteFiscali", "ContenutoRicevutaFiscale", "ClienteRicevutaFiscale", "IntestazioneRicevutaFiscale", "IvaRicFisc",
+                       "Table01", "Table03RF", "DDT", "ContenutoDDT", "ClienteDDT", "IntestazioneDDT", "Table02", "IvaFatture",
+                       "Fatture", "ContenutoFattura", "ClienteFattura", "IntestazioneFattura", "DatiFatture", "DatiDDT"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Esegui("INSERT INTO DatiDDT (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        For Each m In {"pz", "kg"}
+            Esegui("INSERT INTO Misura (Nome) SELECT '" & m & "' WHERE NOT EXISTS (SELECT 1 FROM Misura WHERE Nome='" & m & "')")
+        Next
+        Esegui("INSERT INTO Pagamento (Nome) SELECT 'Contanti' WHERE NOT EXISTS (SELECT 1 FROM Pagamento WHERE Nome='Contanti')")
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Ricevuto'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Ricevuto','Primo','Milano','Via Milano','5','20100')")
+        Esegui("DELETE FROM Fornitori WHERE RagioneSociale='Cartiera Prova Spa' OR Cognome='Spedito'")
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap,Piva) VALUES ('Cartiera Prova Spa','','','Bergamo','Via Carso','3','24100','09876543210'),('','Spedito','Paolo','Pavia','Corso Cavour','8','27100','')")
+    End Sub
+
+    ' A receipt of this year stored as InsRicevutaFiscale stores it; lines are (qty, description, price, VAT %).
+    Private Shared Function Ricevuta(n As Integer, cognome As String, nome As String, righe As Object()()) As Long
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Pagata,DataPag) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','NO','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
+        Dim id = CLng(Valore("SELECT max(ID) FROM RicevuteFiscali"))
+        Esegui("INSERT INTO IntestazioneRicevutaFiscale (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+        Esegui("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Esegui("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'','" & cognome & "','" & nome & "','Via Milano','5','20100','Milano','CN')")
+        Esegui("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
+        For Each r In righe
+            Esegui("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'" & r(1) & "','pz'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,''," & Inv(r(2)) & ")")
+        Next
+        Return id
+    End Function
+
+    ' A DDT of this year stored as InsDDT stores it, to supplier (ragione sociale, cognome, nome).
+    Private Shared Function Ddt(n As Integer, fornitore As String(), righe As Object()()) As Long
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO DDT (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,nota01) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','Vendita')")
+        Dim id = CLng(Valore("SELECT max(ID) FROM DDT"))
+        Esegui("INSERT INTO IntestazioneDDT (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+        Esegui("INSERT INTO ClienteDDT (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'" & fornitore(0) & "','" & fornitore(1) & "','" & fornitore(2) & "','Corso Cavour','8','27100','Pavia','CN')")
+        Esegui("INSERT INTO Table02 (CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,Data01) VALUES ('" & id & "','Vendita','Mittente','Franco','Sede','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
+        For Each r In righe
+            Esegui("INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & id & ",'" & r(1) & "','pz'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,'')")
+        Next
+        Return id
+    End Function
+
+    Private Shared Function Inv(x As Object) As String
+        Return Convert.ToString(x, CultureInfo.InvariantCulture)
+    End Function
+
+    Private Shared Function C(f As Form, nome As String) As Object
+        Return f.Controls.Find(nome, True).Single()
+    End Function
+
+    ' A line typed in the entry fields, then "Inserisci Riga" (Button5).
+    Private Shared Sub Riga(f As Form, qta As String, descrizione As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
+        C(f, "Button5").PerformClick()
+    End Sub
+
+    Private Shared Sub Voce(cb As ComboBox, testo As Object)
+        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
+    End Sub
+
+    ' Year, month and number in the pickers of a modify/delete/list form.
+    Private Shared Sub Scegli(f As Form, numero As Integer)
+        Voce(C(f, "ComboBox1"), Date.Today.Year)
+        Voce(C(f, "ComboBox9"), Date.Today.Month)
+        Voce(C(f, "ComboBox7"), numero)
+    End Sub
+
+    ' A click on a line of the grid, as the user does to edit it.
+    Private Shared Sub Clic(f As Form, riga As Integer)
+        Dim g As DataGridView = C(f, "DataGridView1")
+        g.CurrentCell = g.Rows(riga).Cells(3)
+        f.GetType().GetMethod("DataGridView1_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {g, New DataGridViewCellEventArgs(3, riga)})
+    End Sub
+
+    Private Shared Function Colonna(f As Form, griglia As String, cella As Integer) As Double()
+        Return CType(C(f, griglia), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) Math.Round(CDbl(r.Cells(cella).Value), 2)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub EmettiRicevuta_RigheIvaTotaliESalvataggio()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem7.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsRicevutaFiscale
+               Assert.Equal("1", f.TextBox1.Text)
+               Voce(f.ComboBox1, "Ricevuto Primo")
+               Riga(f, "3", "Penna", "2,50", "22", "0,00")
+               Riga(f, "2", "Quaderno", "10", "10", "1")
+               ' A discount typed as "0" (no decimals).
+               Riga(f, "1", "Libro", "15,99", "4", "0")
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        ' 3 x 2,50 + 22% = 9,15; (20 - 1) + 10% = 20,90; 15,99 + 4% = 16,63.
+        Assert.Equal({9.15, 20.9, 16.63}, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView1", 8)))
+        Assert.Equal(46.68, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView3", 1)(0)))
+        Assert.Equal({0, 16.63, 20.9, 9.15}, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView2", 3)))
+
+        ' Without a payment the receipt is refused.
+        Ui(Sub() My.Forms.InsRicevutaFiscale.Button2.PerformClick())
+        Assert.Contains("Dati insufficienti per emettere la Rivevuta Fiscale!!!", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM RicevuteFiscali"))
+
+        Ui(Sub()
+               Voce(My.Forms.InsRicevutaFiscale.ComboBox4, "Contanti")
+               My.Forms.InsRicevutaFiscale.Button2.PerformClick()
+           End Sub)
+        Assert.Contains("Rivevuta Fiscale emessa", Messaggi())
+        Dim id = Valore("SELECT ID FROM RicevuteFiscali WHERE Numero=1 AND Anno=" & Date.Today.Year)
+        Assert.NotNull(id)
+        Assert.Equal(3L, Valore("SELECT count(*) FROM ContenutoRicevutaFiscale WHERE Fattura=" & id))
+        Assert.Equal(0.1, CDbl(Valore("SELECT AliquotaIVA FROM ContenutoRicevutaFiscale WHERE Descrizione='Quaderno'")))
+        Assert.Equal("Ricevuto", Valore("SELECT Cognome FROM ClienteRicevutaFiscale WHERE Fattura=" & id))
+        Assert.Equal("20100", Valore("SELECT CAP FROM ClienteRicevutaFiscale WHERE Fattura=" & id))
+        Assert.Equal("Bottega Prova Srl", Valore("SELECT Nome FROM IntestazioneRicevutaFiscale WHERE Fattura=" & id))
+        Assert.Equal(22L, Valore("SELECT IVA4 FROM IvaRicFisc WHERE IDFattura=" & id))
+        ' The form proposes the next number with no lines and no customer left, its CAP included.
+        Assert.Equal({"2", "", ""}, Ui(Function() {My.Forms.InsRicevutaFiscale.TextBox1.Text, My.Forms.InsRicevutaFiscale.TextBox19.Text, My.Forms.InsRicevutaFiscale.TextBox7.Text}))
+        Assert.Equal(0, Ui(Function() My.Forms.InsRicevutaFiscale.DataGridView1.Rows.Count))
+    End Sub
+
+    <Fact>
+    Public Sub Ricevuta_ScontoPercentualeEModificaRiga()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem7.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsRicevutaFiscale
+               f.TextBox11.Text = "Cacciavite"
+               Voce(f.ComboBox2, "pz")
+               f.TextBox10.Text = "2"
+               f.TextBox12.Text = "12"
+               Voce(f.ComboBox3, "22")
+               f.TextBox14.Text = "10"
+               ' "Sconto %": 10% of 2 x 12 is a discount of 2,40.
+               f.Button9.PerformClick()
+               Assert.Equal(2.4, CDbl(f.TextBox14.Text))
+               f.Button5.PerformClick()
+               Riga(f, "1", "Penna", "2,50", "22", "0,00")
+           End Sub)
+        ' (24 - 2,40) + 22% = 26,35; 2,50 + 22% = 3,05.
+        Assert.Equal({26.35, 3.05}, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView1", 8)))
+        ' The first line taken back, three pieces without discount, and "Modifica Riga".
+        Ui(Sub()
+               Dim f = My.Forms.InsRicevutaFiscale
+               Clic(f, 0)
+               Assert.True(f.Button10.Visible)
+               f.TextBox10.Text = "3"
+               f.TextBox14.Text = "0"
+               f.Button10.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        ' 12 + 22% = 14,64 x 3 = 43,92; the totals lose the old line and take the new one.
+        Assert.Equal({43.92, 3.05}, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView1", 8)))
+        Assert.Equal(46.97, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView3", 1)(0)))
+        Assert.Equal(0.0, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView3", 0)(0)))
+        Assert.Equal({38.5, 46.97}, Ui(Function() {Colonna(My.Forms.InsRicevutaFiscale, "DataGridView2", 0)(3), Colonna(My.Forms.InsRicevutaFiscale, "DataGridView2", 3)(3)}))
+    End Sub
+
+    <Fact>
+    Public Sub CancellaEListaRicevute()
+        Pronto()
+        Archivi()
+        Ricevuta(1, "Ricevuto", "Primo", {New Object() {3, "Penna", 2.5, 22}})
+        Dim id2 = Ricevuta(2, "Ricevuto", "Primo", {New Object() {2, "Quaderno", 10, 10}, New Object() {1, "Libro", 16, 4}})
+        ' Lista: both receipts listed, the second opened from the list with its total.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
+        Assert.Equal(2, Ui(Function() My.Forms.VisualRicevutaFiscale.DataGridView4.Rows.Count))
+        Ui(Sub() Scegli(My.Forms.VisualRicevutaFiscale, 2))
+        Assert.Equal(2, Ui(Function() My.Forms.VisualRicevutaFiscale.DataGridView1.Rows.Count))
+        ' 20 + 10% = 22; 16 + 4% = 16,64.
+        Assert.Equal(38.64, Ui(Function() Colonna(My.Forms.VisualRicevutaFiscale, "DataGridView3", 1)(0)))
+        ' Cancella: receipt 2 with its lines and Table01 row.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.DelRicevutaFiscale, 2))
+        Assert.Equal("Ricevuto", Ui(Function() My.Forms.DelRicevutaFiscale.TextBox19.Text))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelRicevutaFiscale.Button6.PerformClick())
+        Assert.Contains("Ricevuta Fiscale eliminata", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM RicevuteFiscali WHERE ID=" & id2))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoRicevutaFiscale WHERE Fattura=" & id2))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Table01 WHERE CampoA7='" & id2 & "'"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM RicevuteFiscali"))
+    End Sub
+
+    <Fact>
+    Public Sub EmettiDDT_FornitoreRigheTrasportoENumerazione()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.EmettiToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsDDT
+               Assert.Equal("1", f.TextBox1.Text)
+               Voce(f.ComboBox1, "Cartiera Prova Spa ( )")
+               Voce(f.ComboBox4, "Contanti")
+               Riga(f, "10", "Carta A4", "3,20", "20", "0")
+               Riga(f, "100", "Buste", "0,05", "4", "2")
+               f.TextBox23.Text = "Conto visione"
+               f.TextBox26.Text = "Mittente"
+               f.TextBox25.Text = "Franco"
+               f.TextBox24.Text = "Magazzino Bergamo"
+           End Sub)
+        ' 32 + 20% = 38,40; (5 - 2) + 4% = 3,12.
+        Assert.Equal({38.4, 3.12}, Ui(Function() Colonna(My.Forms.InsDDT, "DataGridView1", 8)))
+        Ui(Sub()
+               Assert.True(My.Forms.InsDDT.Button6.Enabled)
+               My.Forms.InsDDT.Button6.PerformClick()
+           End Sub)
+        Assert.Contains("DDT emesso", Messaggi())
+        Dim id = Valore("SELECT ID FROM DDT WHERE Numero=1 AND Anno=" & Date.Today.Year)
+        Assert.NotNull(id)
+        Assert.Equal("Cartiera Prova Spa", Valore("SELECT RagSociale FROM ClienteDDT WHERE Fattura=" & id))
+        Assert.Equal(0.04, CDbl(Valore("SELECT AliquotaIVA FROM ContenutoDDT WHERE Descrizione='Buste'")))
+        Assert.Equal(2.0, CDbl(Valore("SELECT Sconto FROM ContenutoDDT WHERE Descrizione='Buste'")))
+        Assert.Equal({"Conto visione", "Mittente", "Franco", "Magazzino Bergamo"},
+                     {Valore("SELECT CampoA2 FROM Table02 WHERE CampoA1='" & id & "'"), Valore("SELECT CampoA3 FROM Table02 WHERE CampoA1='" & id & "'"),
+                      Valore("SELECT CampoA4 FROM Table02 WHERE CampoA1='" & id & "'"), Valore("SELECT CampoA5 FROM Table02 WHERE CampoA1='" & id & "'")})
+        Assert.Equal({"2", ""}, Ui(Function() {My.Forms.InsDDT.TextBox1.Text, My.Forms.InsDDT.TextBox7.Text}))
+
+        ' The next DDT to a recipient typed on screen, not picked from the list.
+        Ui(Sub()
+               Dim f = My.Forms.InsDDT
+               f.TextBox19.Text = "Bianchi"
+               f.TextBox21.Text = "Anna"
+               f.TextBox3.Text = "Lodi"
+               Riga(f, "1", "Manuale", "12", "Esente", "0")
+               Voce(f.ComboBox4, "Contanti")
+               Assert.True(f.Button6.Enabled)
+               f.Button6.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Dim id2 = Valore("SELECT ID FROM DDT WHERE Numero=2 AND Anno=" & Date.Today.Year)
+        Assert.Equal({"Bianchi", "Lodi"}, {Valore("SELECT Cognome FROM ClienteDDT WHERE Fattura=" & id2), Valore("SELECT Città FROM ClienteDDT WHERE Fattura=" & id2)})
+        Assert.Equal(1L, Valore("SELECT count(*) FROM ContenutoDDT WHERE Fattura=" & id2))
+    End Sub
+
+    <Fact>
+    Public Sub ListaDDT_DaDDTaFattura()
+        Pronto()
+        Archivi()
+        Dim id = Ddt(1, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
+        ' The rates the list reads for the DDT.
+        Esegui("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,20)")
+        Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
+        Ui(Sub() Scegli(My.Forms.VisualDDT, 1))
+        Assert.Equal(2, Ui(Function() My.Forms.VisualDDT.DataGridView1.Rows.Count))
+        Messaggi()
+        Ui(Sub() My.Forms.VisualDDT.Button2.PerformClick())
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Dati trasportati da DDT a FATTURA."))
+        Assert.Equal({"Toner", "Cartucce"}, Ui(Function() My.Forms.InsFattura.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        Assert.Equal({"Spedito", "Paolo"}, Ui(Function() {My.Forms.InsFattura.TextBox19.Text, My.Forms.InsFattura.TextBox21.Text}))
+        ' The invoice keeps its four VAT rows; each line adds to the row of its own rate.
+        Assert.Equal(4, Ui(Function() My.Forms.InsFattura.DataGridView2.Rows.Count))
+        Assert.Equal({0.0, 31.2, 0.0, 108.0}, Ui(Function() Colonna(My.Forms.InsFattura, "DataGridView2", 3)))
+        Assert.Equal(139.2, Ui(Function() Colonna(My.Forms.InsFattura, "DataGridView3", 1)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub ModificaECancellaDDT()
+        Pronto()
+        Archivi()
+        Dim id = Ddt(1, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}})
+        Ddt(2, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
+        ' Modifica: the line taken back with three pieces, the carrier changed, then saved.
+        Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.ModDDT
+               Scegli(f, 1)
+               Clic(f, 0)
+               f.TextBox10.Text = "3"
+               f.Button2.PerformClick()
+               f.TextBox26.Text = "Corriere"
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.ModDDT.Button6.PerformClick())
+        Assert.Contains("DDT modificato", Messaggi())
+        Assert.Equal(3.0, CDbl(Valore("SELECT Quantità FROM ContenutoDDT WHERE Fattura=" & id)))
+        Assert.Equal("Corriere", Valore("SELECT CampoA3 FROM Table02 WHERE CampoA1='" & id & "'"))
+        ' Cancella: the supplier of the DDT is the one picked in the list.
+        Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
+        Ui(Sub() Scegli(My.Forms.DelDDT, 1))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Spedito Paolo", Ui(Function() CStr(My.Forms.DelDDT.ComboBox8.SelectedItem)))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelDDT.Button6.PerformClick())
+        Assert.Contains("DDT eliminato", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM DDT WHERE ID=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoDDT WHERE Fattura=" & id))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Table02 WHERE CampoA1='" & id & "'"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM DDT"))
+    End Sub
+
+    ' ---------------------------------------------------------------- server mode (z forms)
+
+    Private Shared Function Server(sql As String) As Object
+        Using c As New MySqlConnection("Data Source=127.0.0.1;Database=principale;User=principale;Password=principale")
+            c.Open()
+            Using k As New MySqlCommand(sql, c)
+                Dim v = k.ExecuteScalar()
+                Return If(TypeOf v Is DBNull, Nothing, v)
+            End Using
+        End Using
+    End Function
+
+    ' Database.mdb switched to the principale server, its administrator saved there.
+    Private Shared Sub ModoServer()
+        Pronto()
+        Archivi()
+        Esegui("INSERT INTO Table19 (CODICE,CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6,CampoA7,CampoA8,CampoA9,CampoA10,CampoA11) VALUES " &
+               "('iNET','ON','127.0.0.1','principale','principale','principale','SI','SI','SI','SI','SI','SI')")
+        Avvia()
+        If Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zInsUtente")) Then
+            Ui(Sub()
+                   Dim u = My.Forms.zInsUtente
+                   u.TextBox1.Text = "Mario"
+                   u.TextBox2.Text = "Rossi"
+                   u.TextBox3.Text = "pass1"
+                   u.TextBox4.Text = "pass1"
+                   u.Button1.PerformClick()
+               End Sub)
+        End If
+        Messaggi()
+    End Sub
+
+    <Fact>
+    Public Sub zRicevute_DatiSocietariEModifica()
+        ModoServer()
+        ' Without company data on the server, the receipt form offers the server's company form.
+        Server("DELETE FROM DatiFatture")
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem7.PerformClick())
+        Assert.True(Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zDatiFatt")))
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+
+        For Each t In {"RicevuteFiscali", "ContenutoRicevutaFiscale", "ClienteRicevutaFiscale", "IntestazioneRicevutaFiscale", "IvaRicFisc", "Table01", "Table03RF"}
+            Server("DELETE FROM " & t)
+        Next
+        Server("DELETE FROM Anagrafica WHERE Cognome IN ('Verdi','Rossi')")
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Verdi','Luca','Roma')")
+        Dim oggi = Date.Today
+        Dim ids As New List(Of Object)
+        For Each cliente In {"Verdi", "Rossi"}
+            Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (" & (ids.Count + 1) & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+            Dim id = Server("SELECT max(ID) FROM RicevuteFiscali")
+            ids.Add(id)
+            Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+            Server("INSERT INTO IntestazioneRicevutaFiscale (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+            Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','" & cliente & "','" & If(cliente = "Verdi", "Luca", "Anna") & "','','','','','','','','','CN')")
+            Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','pz',3,2.5,0.22,0,'',2.5)")
+            Server("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
+        Next
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem8.PerformClick())
+        For n = 1 To 2
+            Dim numero = n
+            Ui(Sub()
+                   Dim f = My.Forms.zModRicevutaFiscale
+                   Scegli(f, numero)
+                   Clic(f, 0)
+                   f.TextBox10.Text = "5"
+                   f.Button2.PerformClick()
+               End Sub)
+            ' The customer on file is the one picked in the list; the other one is not on file.
+            Assert.Equal(If(n = 1, "Verdi Luca", ""), Ui(Function() CStr(My.Forms.zModRicevutaFiscale.ComboBox8.SelectedItem)))
+            Messaggi()
+            Ui(Sub() My.Forms.zModRicevutaFiscale.Button6.PerformClick())
+            Assert.Contains("Ricevuta Fiscale modificata", Messaggi())
+            Assert.Equal(5.0, CDbl(Server("SELECT Quantità FROM ContenutoRicevutaFiscale WHERE Fattura=" & ids(n - 1))))
+        Next
+        Assert.Equal("Anna", Server("SELECT Nome FROM ClienteRicevutaFiscale WHERE Fattura=" & ids(1)))
+    End Sub
+
+End Class
