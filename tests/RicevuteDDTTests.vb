@@ -1,6 +1,5 @@
 Imports System.Globalization
 Imports System.Reflection
-Imports MySql.Data.MySqlClient
 
 ''' <summary>Receipts and delivery notes: issue, modify, delete, list, and a DDT carried into an invoice.</summary>
 Public Class RicevuteDDTTest
@@ -19,9 +18,8 @@ Public Class RicevuteDDTTest
         Next
         Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
         Esegui("INSERT INTO DatiDDT (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
-        For Each m In {"pz", "kg"}
-            Esegui("INSERT INTO Misura (Nome) SELECT '" & m & "' WHERE NOT EXISTS (SELECT 1 FROM Misura WHERE Nome='" & m & "')")
-        Next
+        Esegui("DELETE FROM Misura")
+        Esegui("INSERT INTO Misura (Nome) VALUES ('PZ'),('KG')")
         Esegui("INSERT INTO Pagamento (Nome) SELECT 'Contanti' WHERE NOT EXISTS (SELECT 1 FROM Pagamento WHERE Nome='Contanti')")
         Esegui("DELETE FROM Anagrafica WHERE Cognome='Ricevuto'")
         Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Ricevuto','Primo','Milano','Via Milano','5','20100')")
@@ -39,7 +37,7 @@ Public Class RicevuteDDTTest
         Esegui("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'','" & cognome & "','" & nome & "','Via Milano','5','20100','Milano','CN')")
         Esegui("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
         For Each r In righe
-            Esegui("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'" & r(1) & "','pz'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,''," & Inv(r(2)) & ")")
+            Esegui("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'" & r(1) & "','PZ'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,''," & Inv(r(2)) & ")")
         Next
         Return id
     End Function
@@ -53,7 +51,7 @@ Public Class RicevuteDDTTest
         Esegui("INSERT INTO ClienteDDT (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'" & fornitore(0) & "','" & fornitore(1) & "','" & fornitore(2) & "','Corso Cavour','8','27100','Pavia','CN')")
         Esegui("INSERT INTO Table02 (CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,Data01) VALUES ('" & id & "','Vendita','Mittente','Franco','Sede','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
         For Each r In righe
-            Esegui("INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & id & ",'" & r(1) & "','pz'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,'')")
+            Esegui("INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & id & ",'" & r(1) & "','PZ'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,'')")
         Next
         Return id
     End Function
@@ -69,7 +67,7 @@ Public Class RicevuteDDTTest
     ' A line typed in the entry fields, then "Inserisci Riga" (Button5).
     Private Shared Sub Riga(f As Form, qta As String, descrizione As String, prezzo As String, iva As String, sconto As String)
         C(f, "TextBox11").Text = descrizione
-        Voce(C(f, "ComboBox2"), "pz")
+        Voce(C(f, "ComboBox2"), "PZ")
         C(f, "TextBox10").Text = qta
         C(f, "TextBox12").Text = prezzo
         Voce(C(f, "ComboBox3"), iva)
@@ -94,6 +92,13 @@ Public Class RicevuteDDTTest
         Dim g As DataGridView = C(f, "DataGridView1")
         g.CurrentCell = g.Rows(riga).Cells(3)
         f.GetType().GetMethod("DataGridView1_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {g, New DataGridViewCellEventArgs(3, riga)})
+    End Sub
+
+    ' A click on the row of the list (DataGridView4) that shows number n, as the user opens a document.
+    Private Shared Sub DallaLista(f As Form, n As Integer)
+        Dim g As DataGridView = C(f, "DataGridView4")
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(3).Value) = CStr(n)).Cells(0)
+        f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {g, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
     End Sub
 
     Private Shared Function Colonna(f As Form, griglia As String, cella As Integer) As Double()
@@ -153,7 +158,7 @@ Public Class RicevuteDDTTest
         Ui(Sub()
                Dim f = My.Forms.InsRicevutaFiscale
                f.TextBox11.Text = "Cacciavite"
-               Voce(f.ComboBox2, "pz")
+               Voce(f.ComboBox2, "PZ")
                f.TextBox10.Text = "2"
                f.TextBox12.Text = "12"
                Voce(f.ComboBox3, "22")
@@ -192,7 +197,7 @@ Public Class RicevuteDDTTest
         ' Lista: both receipts listed, the second opened from the list with its total.
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
         Assert.Equal(2, Ui(Function() My.Forms.VisualRicevutaFiscale.DataGridView4.Rows.Count))
-        Ui(Sub() Scegli(My.Forms.VisualRicevutaFiscale, 2))
+        Ui(Sub() DallaLista(My.Forms.VisualRicevutaFiscale, 2))
         Assert.Equal(2, Ui(Function() My.Forms.VisualRicevutaFiscale.DataGridView1.Rows.Count))
         ' 20 + 10% = 22; 16 + 4% = 16,64.
         Assert.Equal(38.64, Ui(Function() Colonna(My.Forms.VisualRicevutaFiscale, "DataGridView3", 1)(0)))
@@ -270,7 +275,7 @@ Public Class RicevuteDDTTest
         ' The rates the list reads for the DDT.
         Esegui("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,20)")
         Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
-        Ui(Sub() Scegli(My.Forms.VisualDDT, 1))
+        Ui(Sub() DallaLista(My.Forms.VisualDDT, 1))
         Assert.Equal(2, Ui(Function() My.Forms.VisualDDT.DataGridView1.Rows.Count))
         Messaggi()
         Ui(Sub() My.Forms.VisualDDT.Button2.PerformClick())
@@ -287,13 +292,14 @@ Public Class RicevuteDDTTest
     Public Sub ModificaECancellaDDT()
         Pronto()
         Archivi()
-        Dim id = Ddt(1, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}})
-        Ddt(2, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
+        ' Choosing the month opens the first DDT and empties the form again, so the second is chosen.
+        Ddt(1, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
+        Dim id = Ddt(2, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}})
         ' Modifica: the line taken back with three pieces, the carrier changed, then saved.
         Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.ModDDT
-               Scegli(f, 1)
+               Scegli(f, 2)
                Clic(f, 0)
                f.TextBox10.Text = "3"
                f.Button2.PerformClick()
@@ -306,7 +312,7 @@ Public Class RicevuteDDTTest
         Assert.Equal("Corriere", Valore("SELECT CampoA3 FROM Table02 WHERE CampoA1='" & id & "'"))
         ' Cancella: the supplier of the DDT is the one picked in the list.
         Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
-        Ui(Sub() Scegli(My.Forms.DelDDT, 1))
+        Ui(Sub() Scegli(My.Forms.DelDDT, 2))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal("Spedito Paolo", Ui(Function() CStr(My.Forms.DelDDT.ComboBox8.SelectedItem)))
         Risposte(MsgBoxResult.Yes)
@@ -320,22 +326,11 @@ Public Class RicevuteDDTTest
 
     ' ---------------------------------------------------------------- server mode (z forms)
 
-    Private Shared Function Server(sql As String) As Object
-        Using c As New MySqlConnection("Data Source=127.0.0.1;Database=principale;User=principale;Password=principale")
-            c.Open()
-            Using k As New MySqlCommand(sql, c)
-                Dim v = k.ExecuteScalar()
-                Return If(TypeOf v Is DBNull, Nothing, v)
-            End Using
-        End Using
-    End Function
-
-    ' Database.mdb switched to the principale server, its administrator saved there.
+    ' Database.mdb switched to a new server, its administrator saved there.
     Private Shared Sub ModoServer()
         Pronto()
         Archivi()
-        Esegui("INSERT INTO Table19 (CODICE,CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6,CampoA7,CampoA8,CampoA9,CampoA10,CampoA11) VALUES " &
-               "('iNET','ON','127.0.0.1','principale','principale','principale','SI','SI','SI','SI','SI','SI')")
+        NuovoServer()
         Avvia()
         If Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zInsUtente")) Then
             Ui(Sub()
@@ -354,16 +349,11 @@ Public Class RicevuteDDTTest
     Public Sub zRicevute_DatiSocietariEModifica()
         ModoServer()
         ' Without company data on the server, the receipt form offers the server's company form.
-        Server("DELETE FROM DatiFatture")
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem7.PerformClick())
         Assert.True(Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zDatiFatt")))
         Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
 
-        For Each t In {"RicevuteFiscali", "ContenutoRicevutaFiscale", "ClienteRicevutaFiscale", "IntestazioneRicevutaFiscale", "IvaRicFisc", "Table01", "Table03RF"}
-            Server("DELETE FROM " & t)
-        Next
-        Server("DELETE FROM Anagrafica WHERE Cognome IN ('Verdi','Rossi')")
         Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Verdi','Luca','Roma')")
         Dim oggi = Date.Today
         Dim ids As New List(Of Object)
@@ -374,11 +364,12 @@ Public Class RicevuteDDTTest
             Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
             Server("INSERT INTO IntestazioneRicevutaFiscale (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
             Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','" & cliente & "','" & If(cliente = "Verdi", "Luca", "Anna") & "','','','','','','','','','CN')")
-            Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','pz',3,2.5,0.22,0,'',2.5)")
+            Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
             Server("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
         Next
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem8.PerformClick())
-        For n = 1 To 2
+        ' Receipt 2 first: choosing the month opens receipt 1 and empties the form again.
+        For Each n In {2, 1}
             Dim numero = n
             Ui(Sub()
                    Dim f = My.Forms.zModRicevutaFiscale
@@ -388,7 +379,7 @@ Public Class RicevuteDDTTest
                    f.Button2.PerformClick()
                End Sub)
             ' The customer on file is the one picked in the list; the other one is not on file.
-            Assert.Equal(If(n = 1, "Verdi Luca", ""), Ui(Function() CStr(My.Forms.zModRicevutaFiscale.ComboBox8.SelectedItem)))
+            Assert.Equal(If(n = 1, "Verdi Luca", Nothing), Ui(Function() CStr(My.Forms.zModRicevutaFiscale.ComboBox8.SelectedItem)))
             Messaggi()
             Ui(Sub() My.Forms.zModRicevutaFiscale.Button6.PerformClick())
             Assert.Contains("Ricevuta Fiscale modificata", Messaggi())
