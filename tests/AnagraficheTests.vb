@@ -418,16 +418,13 @@ Public Class AnagraficheTest
     <Fact>
     Public Sub CaclocaCodFisc_CalcolaEScriveNellaScheda()
         Pronto()
-        ' The form reads the 10284 towns of its Comuni table: Roma and as many others.
-        Esegui("DELETE FROM Comuni")
-        Esegui("INSERT INTO Comuni (Codice,Descrizione) VALUES ('H501','Roma')")
-        Esegui("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i+1 FROM n WHERE i<10283) INSERT INTO Comuni (Codice,Descrizione) SELECT 'Z' || substr('000' || (i % 1000), -3), 'Comune ' || substr('0000' || i, -5) FROM n")
+        ' The form lists the first 10284 towns of the Comuni table the build fills.
         Messaggi()
         Ui(Sub()
                Dim f = My.Forms.CaclocaCodFisc
                f.MdiParent = My.Forms.Principale
                f.Show()
-               f.ComboBox4.SelectedItem = "Roma"
+               f.ComboBox4.SelectedItem = "ROMA"
                f.ComboBox1.SelectedItem = "01"
                f.ComboBox2.SelectedItem = "01"
                f.ComboBox3.SelectedItem = "80"
@@ -441,9 +438,12 @@ Public Class AnagraficheTest
                My.Forms.CaclocaCodFisc.cmdCalcolaCF.PerformClick()
            End Sub)
         Assert.Equal("RSSMRA80A01H501U", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text))
-        ' A woman: day plus 40; a name with four consonants takes the 1st, 3rd and 4th.
+        ' A woman: day plus 40; a name with four consonants takes the 1st, 3rd and 4th. Venezia
+        ' lies past the first 10284 towns: the initials typed in TextBox1 list it.
         Ui(Sub()
                Dim f = My.Forms.CaclocaCodFisc
+               f.TextBox1.Text = "VENEZ"
+               f.ComboBox4.SelectedItem = "VENEZIA"
                f.txtCognome.Text = "De Angelis"
                f.txtNome.Text = "Francesca"
                f.ComboBox1.SelectedItem = "25"
@@ -452,7 +452,7 @@ Public Class AnagraficheTest
                f.opzF.Checked = True
                f.cmdCalcolaCF.PerformClick()
            End Sub)
-        Assert.Equal("DNGFNC99T65H501", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text).Substring(0, 15))
+        Assert.Equal("DNGFNC99T65L736", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text).Substring(0, 15))
         Assert.Empty(Messaggi())
         ' Closing hands the code to the customer card being filled.
         Dim cf = Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text)

@@ -100,6 +100,7 @@ Public Module Harness
                 .UseShellExecute = False, .RedirectStandardInput = True}
             Using p As Process = Process.Start(psi)
                 p.StandardInput.Write(File.ReadAllText(Path.Combine(Cartella, nome & ".sql")))
+                If nome = "Database" Then p.StandardInput.Write(vbLf & ".import --csv '" & Path.Combine(Cartella, "Comuni.csv") & "' Comuni" & vbLf)
                 p.StandardInput.Close()
                 p.WaitForExit()
                 If p.ExitCode <> 0 Then Throw New InvalidOperationException("sqlite3 failed on " & nome & ".sql")
