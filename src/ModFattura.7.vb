@@ -320,12 +320,12 @@ ERRORE:
             rdrM23 = cmdM23.ExecuteReader
             rdrM23.Read()
             ' The text must match an item in ComboBox8 for it to be selected. With both names it
-            ' has the form "RagSociale (Nome Cognome)". With only a surname it is "Nome Cognome".
+            ' has the form "RagSociale (Cognome Nome)". With only a surname it is "Cognome Nome".
             ' Otherwise it is RagSociale alone.
             If rdrM23.Item(0).ToString <> "" And rdrM23.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = rdrM23.Item(0).ToString & " (" & rdrM23.Item(2).ToString & " " & rdrM23.Item(1).ToString & ")"
+                ComboBox8.SelectedItem = rdrM23.Item(0).ToString & " (" & rdrM23.Item(1).ToString & " " & rdrM23.Item(2).ToString & ")"
             ElseIf rdrM23.Item(0).ToString = "" And rdrM23.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = rdrM23.Item(2).ToString & " " & rdrM23.Item(1).ToString
+                ComboBox8.SelectedItem = rdrM23.Item(1).ToString & " " & rdrM23.Item(2).ToString
             Else
                 ComboBox8.SelectedItem = rdrM23.Item(0).ToString
             End If

@@ -250,16 +250,16 @@ err:
         Dim daCliente As OleDbDataReader = Cliente.ExecuteReader
 
         daCliente.Read()
-        ' Both company name and surname give "company (first last)", a surname alone gives "first
-        ' last", and anything else gives the company name alone. SelectedItem picks the ComboBox8
+        ' Both company name and surname give "company (last first)", a surname alone gives "last
+        ' first", and anything else gives the company name alone. SelectedItem picks the ComboBox8
         ' entry equal to this text.
         If daCliente(0).ToString <> "" And daCliente(1).ToString <> "" Then
             'se ho sia la ragione sociale sia il nome e il cognome
-            ComboBox8.SelectedItem = daCliente(0).ToString & " (" & daCliente(2).ToString & " " & daCliente(1).ToString & ")"
+            ComboBox8.SelectedItem = daCliente(0).ToString & " (" & daCliente(1).ToString & " " & daCliente(2).ToString & ")"
         Else
             If daCliente(0).ToString = "" And daCliente(1).ToString <> "" Then
                 'se ho NOME E COGNOME
-                ComboBox8.SelectedItem = daCliente(2).ToString & " " & daCliente(1).ToString
+                ComboBox8.SelectedItem = daCliente(1).ToString & " " & daCliente(2).ToString
             Else
                 'se ho solo la ragione sociale
                 ComboBox8.SelectedItem = daCliente(0).ToString

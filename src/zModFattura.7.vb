@@ -279,13 +279,13 @@ ErrorHandler:  ' Error-handling routine.
             Dim objCommand3 As New MySqlCommand(stringa, objConnection)
             Dim objReader3 As MySqlDataReader = objCommand3.ExecuteReader()
             objReader3.Read()
-            ' The text built here must match a ComboBox8 item exactly. It is "RagSociale (Nome
-            ' Cognome)" when both RagSociale and Cognome are set, and "Nome Cognome" when only
+            ' The text built here must match a ComboBox8 item exactly. It is "RagSociale (Cognome
+            ' Nome)" when both RagSociale and Cognome are set, and "Cognome Nome" when only
             ' Cognome is set. Otherwise it is RagSociale alone.
             If objReader3.Item(0).ToString <> "" And objReader3.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = objReader3.Item(0).ToString & " (" & objReader3.Item(2).ToString & " " & objReader3.Item(1).ToString & ")"
+                ComboBox8.SelectedItem = objReader3.Item(0).ToString & " (" & objReader3.Item(1).ToString & " " & objReader3.Item(2).ToString & ")"
             ElseIf objReader3.Item(0).ToString = "" And objReader3.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = objReader3.Item(2).ToString & " " & objReader3.Item(1).ToString
+                ComboBox8.SelectedItem = objReader3.Item(1).ToString & " " & objReader3.Item(2).ToString
             Else
                 ComboBox8.SelectedItem = objReader3.Item(0).ToString
             End If

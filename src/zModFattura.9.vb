@@ -278,7 +278,7 @@ EXITSUB:
 
             Double.TryParse(TextBox12.Text, Prezzo)
 
-            Prezzo = Math.Round(Prezzo, 3, MidpointRounding.AwayFromZero).ToString & Decimali
+            Prezzo = Math.Round(Prezzo, 3, MidpointRounding.AwayFromZero)
 
             ' This computes (P + P9 * F/100 - d), rounded, times cell 1, then rounded again. For
             ' P=10, F=22, d=0 and cell 1 = 2: 12,20 * 2 = 24,40.

@@ -251,15 +251,15 @@ errore:
             dareader = mycommand5N.ExecuteReader
             dareader.Read()
             ' "x.ToString = "" = False" is read as (x = "") = False, which means the field is not
-            ' empty. With both a company name and a surname, the entry is "RagSociale (Nome
-            ' Cognome)". With only a surname it is "Nome Cognome". Otherwise it is the company
+            ' empty. With both a company name and a surname, the entry is "RagSociale (Cognome
+            ' Nome)". With only a surname it is "Cognome Nome". Otherwise it is the company
             ' name alone.
             If dareader(0).ToString = "" = False And dareader(1).ToString = "" = False Then
                 ' SelectedItem only takes effect when ComboBox8 holds exactly this composed
                 ' string.
-                ComboBox8.SelectedItem = dareader(0).ToString & " (" & dareader(2).ToString & " " & dareader(1).ToString & ")"
+                ComboBox8.SelectedItem = dareader(0).ToString & " (" & dareader(1).ToString & " " & dareader(2).ToString & ")"
             ElseIf dareader(0).ToString = "" = True And dareader(1).ToString = "" = False Then
-                ComboBox8.SelectedItem = dareader(2).ToString & " " & dareader(1).ToString
+                ComboBox8.SelectedItem = dareader(1).ToString & " " & dareader(2).ToString
             Else
                 ComboBox8.SelectedItem = dareader(0).ToString
             End If

@@ -151,6 +151,7 @@ Public Class FattureTest
         Ui(Sub() Scegli(My.Forms.ModFattura, Date.Today.Year, Date.Today.Month, 1))
         Assert.Equal(2, Ui(Function() My.Forms.ModFattura.DataGridView1.Rows.Count))
         Assert.Equal(49.44, Ui(Function() Totale(My.Forms.ModFattura)))
+        Assert.Equal("Fatturato Primo", Ui(Function() My.Forms.ModFattura.ComboBox8.SelectedItem))
         Ui(Sub()
                Dim f = My.Forms.ModFattura
                Riga(f, "PZ", "4", "Mouse", "8", "22", "0,00")
@@ -305,6 +306,41 @@ Public Class FattureTest
         Assert.Equal(54.9, Ui(Function() Totale(My.Forms.VisualFatturaR)))
         Ui(Sub() My.Forms.VisualFatturaR.Button6.PerformClick())
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM FattureR WHERE ID=" & id))
+    End Sub
+
+    <Fact>
+    Public Sub zModificaFattura_RigaConPrezzoDecimale()
+        RicevuteDDTTest.ModoServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Fatturato','Primo','Milano')")
+        Dim oggi = Date.Today
+        Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ',0,'NO')")
+        Dim id = Server("SELECT max(ID) FROM Fatture")
+        Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneFattura (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','','','','Milano','','','','','CN')")
+        Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Cavo HDMI','PZ',3,12.5,0.22,0,'',12.5)")
+        Server("INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & id & "','')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Messaggi()
+        ' The customer on file is picked in the list; "Modifica Riga" recomputes a line whose price
+        ' has decimals and whose discount is typed without them.
+        Ui(Sub()
+               Dim f = My.Forms.zModFattura
+               Scegli(f, oggi.Year, oggi.Month, 1)
+               Assert.Equal("Fatturato Primo", f.ComboBox8.SelectedItem)
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(3)
+               f.GetType().GetMethod("DataGridView1_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(3, 0)})
+               f.TextBox10.Text = "4"
+               f.TextBox14.Text = "0"
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        Assert.Equal(61.0, Ui(Function() CDbl(My.Forms.zModFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        Ui(Sub() My.Forms.zModFattura.Button6.PerformClick())
+        Assert.Contains("Fattura modificata", Messaggi())
+        Assert.Equal(50.0, CDbl(Server("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id)))
     End Sub
 
 End Class

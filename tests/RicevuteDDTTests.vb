@@ -327,7 +327,7 @@ Public Class RicevuteDDTTest
     ' ---------------------------------------------------------------- server mode (z forms)
 
     ' Database.mdb switched to a new server, its administrator saved there.
-    Private Shared Sub ModoServer()
+    Friend Shared Sub ModoServer()
         Pronto()
         Archivi()
         NuovoServer()
