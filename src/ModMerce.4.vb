@@ -108,7 +108,7 @@ Partial Public Class ModMerce
         e.Handled = True
     End Sub
 
-    Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
+    Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
     Private Sub ButtonImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonImg.Click

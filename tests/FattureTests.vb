@@ -310,7 +310,8 @@ Public Class FattureTest
 
     <Fact>
     Public Sub zModificaFattura_RigaConPrezzoDecimale()
-        RicevuteDDTTest.ModoServer()
+        Pronto()
+        AvviaServer()
         Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
         Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Fatturato','Primo','Milano')")
         Dim oggi = Date.Today

@@ -192,6 +192,26 @@ Public Module Harness
     End Function
 
     ''' <summary>
+    ''' Starts again in server mode on a new server (NuovoServer), its administrator Mario Rossi,
+    ''' password pass1, saved in zInsUtente when the start asks for one.
+    ''' </summary>
+    Public Sub AvviaServer()
+        NuovoServer()
+        Avvia()
+        If Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zInsUtente")) Then
+            Ui(Sub()
+                   Dim u = My.Forms.zInsUtente
+                   u.TextBox1.Text = "Mario"
+                   u.TextBox2.Text = "Rossi"
+                   u.TextBox3.Text = "pass1"
+                   u.TextBox4.Text = "pass1"
+                   u.Button1.PerformClick()
+               End Sub)
+        End If
+        Messaggi()
+    End Sub
+
+    ''' <summary>
     ''' A new server for server mode: the tables of the principale database are dropped and
     ''' src/schema-mysql.sql is loaded again, then Database.mdb gets the iNET row that points at it,
     ''' so that the next Avvia starts in server mode on a server no other test has written.

@@ -259,19 +259,7 @@ Public Class MerceTest
     ' operator, one customer and the pen loaded with 10 pieces.
     Private Shared Sub ModoServer()
         Pronto()
-        NuovoServer()
-        Avvia()
-        If Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zInsUtente")) Then
-            Ui(Sub()
-                   Dim u = My.Forms.zInsUtente
-                   u.TextBox1.Text = "Mario"
-                   u.TextBox2.Text = "Rossi"
-                   u.TextBox3.Text = "pass1"
-                   u.TextBox4.Text = "pass1"
-                   u.Button1.PerformClick()
-               End Sub)
-        End If
-        Messaggi()
+        AvviaServer()
         If CLng(Server("SELECT count(*) FROM Dipendenti")) = 0 Then Server("INSERT INTO Dipendenti (Cognome,Nome) VALUES ('OPERATORE','UNO')")
         If CLng(Server("SELECT count(*) FROM Anagrafica WHERE Cognome='Neri'")) = 0 Then
             Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita) VALUES ('','Neri','Ugo','','1980-05-04')")

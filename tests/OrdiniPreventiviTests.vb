@@ -272,17 +272,7 @@ Public Class OrdiniPreventiviTest
     ' suppliers, goods, unit, payment and shop data as DatiLocali, and a customer for the quote.
     Private Shared Sub ModoServer()
         Pronto()
-        NuovoServer()
-        Avvia()
-        Ui(Sub()
-               Dim u = My.Forms.zInsUtente
-               u.TextBox1.Text = "Mario"
-               u.TextBox2.Text = "Rossi"
-               u.TextBox3.Text = "pass1"
-               u.TextBox4.Text = "pass1"
-               u.Button1.PerformClick()
-           End Sub)
-        Messaggi()
+        AvviaServer()
         Server("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap,ResStato,Piva,CodiceFiscale,ResProvincia) VALUES " &
                "('Ferramenta Bianchi srl','Bianchi','Luca','Torino','Via Roma','12','10100','Italia','01234567890','BNCLCU70A01L219X','TO')," &
                "('','Verdi','Anna','Milano','Corso Como','3','20100','Italia','09876543210','','MI')")

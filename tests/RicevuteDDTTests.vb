@@ -327,22 +327,10 @@ Public Class RicevuteDDTTest
     ' ---------------------------------------------------------------- server mode (z forms)
 
     ' Database.mdb switched to a new server, its administrator saved there.
-    Friend Shared Sub ModoServer()
+    Private Shared Sub ModoServer()
         Pronto()
         Archivi()
-        NuovoServer()
-        Avvia()
-        If Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "zInsUtente")) Then
-            Ui(Sub()
-                   Dim u = My.Forms.zInsUtente
-                   u.TextBox1.Text = "Mario"
-                   u.TextBox2.Text = "Rossi"
-                   u.TextBox3.Text = "pass1"
-                   u.TextBox4.Text = "pass1"
-                   u.Button1.PerformClick()
-               End Sub)
-        End If
-        Messaggi()
+        AvviaServer()
     End Sub
 
     <Fact>
