@@ -466,6 +466,8 @@ End Class
 Friend Class Smtp
     Implements IDisposable
 
+    ' ./test ends an exim that a run which died left behind, by this file.
+    Private Const Pid As String = "/tmp/principale-test-exim.pid"
     Private ReadOnly dir As String
     Private ReadOnly demone As Process
 
@@ -476,6 +478,7 @@ Friend Class Smtp
         Dim cfg = Path.Combine(dir, "exim.conf")
         File.WriteAllText(cfg, String.Join(vbLf,
             "primary_hostname = localhost", "daemon_smtp_ports = 25", "local_interfaces = 127.0.0.1",
+            "pid_file_path = " & Pid,
             "exim_user = root", "exim_group = root", "never_users =",
             "spool_directory = " & dir & "/spool", "log_file_path = " & dir & "/%slog",
             "acl_smtp_rcpt = rcpt", "begin acl", "rcpt:", "  accept", "begin routers", "tutto:", "  driver = accept",

@@ -279,7 +279,8 @@ Public Module Harness
         End SyncLock
     End Function
 
-    ' Under Mono a message box is a MessageBoxForm shown modal; this timer runs in its loop.
+    ' Under Mono a message box is a MessageBoxForm shown modal; this timer runs in the UI thread's loops
+    ' and presses the button on the thread that owns the box.
     Private Sub Rispondi(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.GetType().Name <> "MessageBoxForm" OrElse Not f.Visible OrElse f.Tag IsNot Nothing Then Continue For
@@ -299,7 +300,8 @@ Public Module Harness
                 End SyncLock
                 b = bottoni.Last()
             End If
-            b.PerformClick()
+            ' A box shown from another thread (a BackgroundWorker's MsgBox) runs its own loop there.
+            f.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
         Next
     End Sub
 
