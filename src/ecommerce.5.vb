@@ -10,12 +10,10 @@ Partial Public Class ecommerce
         Dim sql As String
         Dim varIDmerce As Object
 
+        varIDmerce = RicavaIDtab20(TextBox2.Text, DataGridViewOnline.CurrentRow.Cells(9).Value.ToString)
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-
-
-        varIDmerce = RicavaIDmerce(RicavaIDtab20(TextBox2.Text, DataGridViewMagazzino.CurrentRow.Cells(9).Value.ToString))
 
 
         Dim objCmd, objCmd2 As OleDbCommand

@@ -97,8 +97,8 @@ Partial Public Class ecommerce
                         If controlloDUE_ZERO = 1 Then CALCOLASTATICOonline(qtadaonline, QtaDaAggiornare, CodiceIdentificativo)
                     ElseIf QtaDaAggiornare > QtaLocale Then
                         If MsgBox("La Qtà Online è superiore alla Qtà in Locale di " & differenza & "pz." & ControlChars.NewLine & "Aumentare la Qtà Locale?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                            movimentocarico(qtadaonline, QtaDaAggiornare, nomeonline, QtaDaAggiornare, CodiceIdentificativo)
-                            If controlloDUE_ZERO = 1 Then CALCOLASTATICOcarico(qtadaonline, differenza, CodiceIdentificativo)
+                            movimentocarico(qtadaonline, differenza, nomeonline, QtaDaAggiornare, CodiceIdentificativo)
+                            If controlloDUE_ZERO = 1 Then CALCOLASTATICOcarico(qtadaonline, QtaDaAggiornare, CodiceIdentificativo)
                         End If
                     End If
                 End If
