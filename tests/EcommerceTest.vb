@@ -148,6 +148,9 @@ Public Class EcommerceTest
         Assert.Equal(8.0, Giacenza(PENNA, "Magazzino"))
         Assert.Equal(2.0, Giacenza(PENNA, "ecommerce"))
         Assert.Equal("3.0 Magazzino>ecommerce; 1.0 ecommerce>Magazzino", Movimento(PENNA, "SPOSTAMENTO"))
+        ' Opened again, the form shows the saved account.
+        Ui(Sub() My.Forms.Principale.EcommerceToolStripMenuItem.PerformClick())
+        Assert.Equal("negozio", Ui(Function() My.Forms.ecommerce.TextBoxUsername.Text))
     End Sub
 
     <Fact>
