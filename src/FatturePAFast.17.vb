@@ -70,6 +70,37 @@ Partial Public Class FatturePAFast
         Process.Start("https://ivaservizi.agenziaentrate.gov.it/portale/")
     End Sub
 
+    ''' <summary>
+    ''' The icons beside the parts of the form tell, as DatiFatt's icon does, what the part is for:
+    ''' the block of the XML file it fills, or the form's own hint where it has one.
+    ''' </summary>
+    Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click, PictureBox2.Click, PictureBox3.Click, PictureBox4.Click, PictureBox5.Click, PictureBox6.Click, PictureBox7.Click, PictureBox8.Click, PictureBox9.Click, PictureBox10.Click, PictureBox11.Click, PictureBox12.Click, PictureBox13.Click, PictureBox14.Click, PictureBox15.Click
+        Dim Testo As String
+        Select Case CType(sender, PictureBox).Name
+            Case "PictureBox1" : Testo = "<DatiTrasmissione>"
+            Case "PictureBox2" : Testo = "<CedentePrestatore>"
+            Case "PictureBox3" : Testo = "<IscrizioneREA>"
+            Case "PictureBox4" : Testo = "<CessionarioCommittente>"
+            Case "PictureBox5" : Testo = "<DatiRitenuta> e <DatiCassaPrevidenziale>"
+            Case "PictureBox6" : Testo = "<DatiRitenuta>"
+            Case "PictureBox7" : Testo = "<DatiCassaPrevidenziale>"
+            Case "PictureBox8" : Testo = "<DatiPagamento>"
+            Case "PictureBox9"
+                MsgBox("Per inserire una riga usare gli appositi campi in basso e poi premere il tasto ""inserisci riga"".", MsgBoxStyle.Information)
+                Exit Sub
+            Case "PictureBox10" : Testo = "<DettaglioLinee>"
+            Case "PictureBox11" : Testo = "<DatiRiepilogo>"
+            Case "PictureBox13"
+                MsgBox("Doppio clic su un documento dell'elenco per caricarlo.", MsgBoxStyle.Information)
+                Exit Sub
+            Case "PictureBox15"
+                MsgBox("NB: Questa verifica si limita al 'formalismo interno' del file.", MsgBoxStyle.Information)
+                Exit Sub
+            Case Else : Testo = "<p:FatturaElettronica>"
+        End Select
+        MsgBox("Dati del blocco " & Testo & " del file XML.", MsgBoxStyle.Information)
+    End Sub
+
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
         Process.Start("https://ivaservizi.agenziaentrate.gov.it/portale/")
     End Sub

@@ -236,6 +236,11 @@ Partial Public Class FatturePAFast
         Call TastoInserisciRiga()
     End Sub
 
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
+        ' Adds a line from the line fields, as Button5 does and as Button12 does in FatturePA12.
+        Call TastoInserisciRiga()
+    End Sub
+
     ''' <summary>
     ''' The order is: check the row, insert it, run the cassa and ritenuta checks on the new state,
     ''' and then refresh the preview.

@@ -168,6 +168,20 @@ Partial Public Class SchedaLavoro
         Resto()
     End Sub
 
+    Private Sub CheckBox4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox4.CheckedChanged
+        ' Totali adds the VAT only when CheckBox4 (IVA inclusa) is not ticked.
+        Totali()
+        Resto()
+    End Sub
+
+    Private Sub ComboBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox5.SelectedIndexChanged
+        ' As Button8 does: a card payment is taken as exactly the amount due.
+        If ComboBox5.Text = "Carta" Then
+            TextBox15.Text = TextBox10.Text
+        End If
+        Resto()
+    End Sub
+
 
     Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
         Dim guadv As Integer = 0
@@ -290,6 +304,32 @@ Partial Public Class SchedaLavoro
 
     Private Sub TextBox15_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox15.TextChanged
         Resto()
+    End Sub
+
+    ' TextBox22 takes an amount added to the day's cash float after the first one, which
+    ' CaricaSituazione asks when the day's sheet is made. It is typed as TextBox15 is.
+    Private Sub TextBox22_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox22.KeyPress
+        If Not (IsNumeric(e.KeyChar)) And Not (Asc(e.KeyChar) = 8) And Not (Asc(e.KeyChar) = 44) Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub TextBox22_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox22.Leave
+        If TextBox22.Text = "" Then TextBox22.Text = "0,00"
+        If UBound(Split(TextBox22.Text, ",")) > 1 Then
+            TextBox22.Text = "0,00"
+            MsgBox("Cifra NON corretta")
+        End If
+    End Sub
+
+    Private Sub TextBox22_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox22.MouseClick
+        If TextBox22.Text = "0,00" Then TextBox22.Text = ""
+    End Sub
+
+    Private Sub TextBox22_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox22.TextChanged
+        ' Button10 adds the amount only when it reads as a number, as Resto reads TextBox15.
+        Dim ver As Double
+        Button10.Enabled = Double.TryParse(TextBox22.Text, ver) And ver <> 0
     End Sub
     Private Sub Resto()
         Dim ver As Double

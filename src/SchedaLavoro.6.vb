@@ -502,6 +502,32 @@ Partial Public Class SchedaLavoro
         ServitoOccupato = 0
     End Sub
 
+    ''' <summary>
+    ''' Adds TextBox22 to the day's cash float and logs it, as the first float is logged.
+    ''' SalvaResoconto and SalvaSituazione store FondoCassa with the day's sheet.
+    ''' </summary>
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
+        FondoCassa = FondoCassa + TextBox22.Text * 1
+        TextBox17.Text = Format(FondoCassa, "0.00")
+        If objConnection.State = ConnectionState.Closed Then
+            objConnection.Open()
+        End If
+        Dim Dati As New OleDb.OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?)", objConnection)
+        Dati.Parameters.AddWithValue("?", Now.Date)
+        Dati.Parameters.AddWithValue("?", Now.Hour & ":" & Now.Minute)
+        Dati.Parameters.AddWithValue("?", "Inserito fondo cassa di €" & TextBox22.Text)
+        Dati.Parameters.AddWithValue("?", My.Forms.Principale.TextBox6.Text)
+        Dati.ExecuteScalar()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
+        TextBox22.Text = "0,00"
+    End Sub
+
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
+        stampa()
+    End Sub
+
     Private Sub stampa()
         'verifica
         If MsgBox("Si desidera stampare 2 copie della fattura appena emessa?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then

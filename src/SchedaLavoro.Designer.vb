@@ -171,6 +171,9 @@ Partial Class SchedaLavoro
         Me.TextBox20 = New System.Windows.Forms.TextBox()
         Me.Label30 = New System.Windows.Forms.Label()
         Me.TextBox21 = New System.Windows.Forms.TextBox()
+        Me.TextBox22 = New System.Windows.Forms.TextBox()
+        Me.Button10 = New System.Windows.Forms.Button()
+        Me.Button11 = New System.Windows.Forms.Button()
         Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
         CType(Me.DataGridView2, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.DataGridView3, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -1067,6 +1070,32 @@ Partial Class SchedaLavoro
         Me.TextBox21.Size = New System.Drawing.Size(90, 20)
         Me.TextBox21.TabIndex = 79
         '
+        'TextBox22
+        '
+        Me.TextBox22.Location = New System.Drawing.Point(90, 612)
+        Me.TextBox22.Name = "TextBox22"
+        Me.TextBox22.Size = New System.Drawing.Size(90, 20)
+        Me.TextBox22.TabIndex = 80
+        Me.TextBox22.Text = "0,00"
+        '
+        'Button10
+        '
+        Me.Button10.Location = New System.Drawing.Point(185, 610)
+        Me.Button10.Name = "Button10"
+        Me.Button10.Size = New System.Drawing.Size(130, 23)
+        Me.Button10.TabIndex = 81
+        Me.Button10.Text = "Aggiungi al fondo cassa"
+        Me.Button10.UseVisualStyleBackColor = True
+        '
+        'Button11
+        '
+        Me.Button11.Location = New System.Drawing.Point(712, 588)
+        Me.Button11.Name = "Button11"
+        Me.Button11.Size = New System.Drawing.Size(250, 28)
+        Me.Button11.TabIndex = 82
+        Me.Button11.Text = "Stampa"
+        Me.Button11.UseVisualStyleBackColor = True
+        '
         'PrintDocument1
         '
         '
@@ -1075,6 +1104,9 @@ Partial Class SchedaLavoro
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1200, 720)
+        Me.Controls.Add(Me.Button11)
+        Me.Controls.Add(Me.Button10)
+        Me.Controls.Add(Me.TextBox22)
         Me.Controls.Add(Me.TextBox21)
         Me.Controls.Add(Me.Label30)
         Me.Controls.Add(Me.TextBox20)

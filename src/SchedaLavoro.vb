@@ -80,6 +80,23 @@ Partial Public Class SchedaLavoro
 
     End Sub
 
+    ''' <summary>
+    ''' Once the sheet is on screen, another date in DateTimePicker2 saves the sheet shown under its
+    ''' own date and shows the one saved at the new date, which closing then saves back there.
+    ''' </summary>
+    Private Sub DateTimePicker2_ValueChanged(sender As Object, e As System.EventArgs) Handles DateTimePicker2.ValueChanged
+        If aperta = 1 And DateTimePicker2.Value.Date <> DateTimePicker1.Value.Date Then
+            aperta = 0
+            Dim scelta As Date = DateTimePicker2.Value
+            DateTimePicker2.Value = DateTimePicker1.Value
+            SalvaSituazione()
+            DateTimePicker2.Value = scelta
+            DateTimePicker1.Value = scelta
+            CaricaSituazione()
+            aperta = 1
+        End If
+    End Sub
+
     Private Sub CaricaSchermata()
 
 

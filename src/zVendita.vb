@@ -481,6 +481,15 @@ errorsubmagazzini:
         End If
     End Sub
 
+    Private Sub TextBox2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
+        ' Enter on an internal code looks the article up by that code, as typing it does with
+        ' RadioButton2 checked.
+        If Asc(e.KeyChar) = 13 And TextBox2.Text <> "" Then
+            RadioButton2.Checked = True
+            cercaprodotto()
+        End If
+    End Sub
+
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
         If CheckBox2.Checked Then TextBox1.Focus()
     End Sub

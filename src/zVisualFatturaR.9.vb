@@ -628,4 +628,7 @@ L0:
         End If
     End Sub
 
+    Private Sub PrintPreviewDialog1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.Load
+    End Sub
+
 End Class

@@ -1,0 +1,131 @@
+Imports System.Reflection
+
+''' <summary>
+''' Events of the salon day sheet (SchedaLavoro) and of the server-mode sale (zVendita) that the
+''' first commit left without a handler (issue 25).
+''' </summary>
+Public Class EventiTest
+    Implements IDisposable
+
+    ' The sheets and served customers these jobs leave stay out of the next test.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        NuoviDatabase()
+    End Sub
+
+    Private Shared Function Cliente(cognome As String, nome As String) As Integer
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
+               "VALUES ('','" & cognome & "','" & nome & "','','1980-05-24 00:00:00','','','','','','','','','','','','','','','','','','','','','','','','','2026-01-10 00:00:00','','')")
+        Return CInt(Valore("SELECT MAX(ID) FROM Anagrafica"))
+    End Function
+
+    ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer)
+        g.CurrentCell = g.Rows(riga).Cells(1)
+        f.GetType().GetMethod(g.Name & "_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
+    End Sub
+
+    Private Shared Iterator Function Discendenti(c As Control) As IEnumerable(Of Control)
+        For Each x As Control In c.Controls
+            Yield x
+            For Each y In Discendenti(x)
+                Yield y
+            Next
+        Next
+    End Function
+
+    ' Opens the day sheet as the Salone menu item does (the menu shows only on one machine) and
+    ' answers the day's first cash float that it asks for.
+    Private Shared Sub ApriSchedaLavoro(fondo As String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+        Ui(Sub()
+               AddHandler t.Tick,
+                   Sub()
+                       For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                           If Not d.Visible OrElse d.GetType().Name = "MessageBoxForm" OrElse d.GetType().Assembly Is GetType(Global.Principale.Principale).Assembly Then Continue For
+                           Dim tutti = Discendenti(d).ToList()
+                           Dim ok = tutti.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
+                           If ok Is Nothing Then Continue For
+                           tutti.OfType(Of TextBox)().First().Text = fondo
+                           t.Stop()
+                           ok.PerformClick()
+                           Return
+                       Next
+                   End Sub
+               t.Start()
+           End Sub)
+        Ui(Sub()
+               My.Forms.SchedaLavoro.MdiParent = My.Forms.Principale
+               My.Forms.SchedaLavoro.Show()
+           End Sub)
+        Ui(Sub() t.Dispose())
+    End Sub
+
+    <Fact>
+    Public Sub SchedaLavoro_FondoCassaStampaEGiornoSalvato()
+        Pronto()
+        Dim idc = Cliente("Galli", "Marco")
+        Esegui("INSERT INTO SchedeLavoro (Data,FondoCassa,Incasso,Contanti,Carta,Assegni) VALUES ('2026-11-20 00:00:00',30,0,0,0,0)")
+        Esegui("INSERT INTO ContenutoLavoroAttesa (SchedaLavoro,IDCliente) VALUES (" & Valore("SELECT MAX(ID) FROM SchedeLavoro").ToString() & "," & idc & ")")
+        Messaggi()
+        ApriSchedaLavoro("50,00")
+        Ui(Sub()
+               Dim f = My.Forms.SchedaLavoro
+               Assert.Equal("50", f.TextBox17.Text)
+               ' A further float of the day is added to the first one.
+               Assert.False(f.Button10.Enabled)
+               f.TextBox22.Text = "20,00"
+               f.Button10.PerformClick()
+               Assert.Equal("70,00", f.TextBox17.Text)
+               Assert.Equal("0,00", f.TextBox22.Text)
+           End Sub)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Operazioni WHERE Testo='Inserito fondo cassa di €20,00'"))
+        Ui(Sub() My.Forms.SchedaLavoro.Button11.PerformClick())
+        Assert.Contains("Si desidera stampare 2 copie della fattura appena emessa?", Messaggi())
+        ' Another date: today's sheet is saved with its float, the one of that date is shown.
+        Ui(Sub()
+               Dim f = My.Forms.SchedaLavoro
+               f.DateTimePicker2.Value = New Date(2026, 11, 20)
+               Assert.Equal({"Galli Marco"}, f.DataGridView3.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
+               Assert.Equal("30,00", f.TextBox17.Text)
+               f.Close()
+           End Sub)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM SchedeLavoro WHERE FondoCassa=70"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM SchedeLavoro WHERE FondoCassa=30"))
+    End Sub
+
+    <Fact>
+    Public Sub SchedaLavoro_ContoConCartaEIvaInclusa()
+        Pronto()
+        Esegui("INSERT INTO Servizi (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
+        Esegui("INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
+        Dim idc = Cliente("Galli", "Marco")
+        Messaggi()
+        ApriSchedaLavoro("50,00")
+        Ui(Sub()
+               Dim f = My.Forms.SchedaLavoro
+               Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "Galli Marco").Index)
+               f.Button1.PerformClick()
+               Clic(f, f.DataGridView3, 0)
+               f.ComboBox1.SelectedIndex = 1
+               f.ComboBox3.SelectedIndex = 1
+               f.Button2.PerformClick()
+               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(1)
+               f.Button3.PerformClick()
+               ' Ticking IVA inclusa makes the bill, with the VAT already in the price.
+               f.CheckBox4.Checked = True
+               Assert.Equal("20,00", f.TextBox10.Text)
+               f.Button8.PerformClick()
+               Assert.True(f.CheckBox1.Checked)
+               ' Choosing the card after the bill: a card pays exactly the amount due.
+               f.ComboBox5.SelectedItem = "Carta"
+               Assert.Equal("20,00", f.TextBox15.Text)
+               Assert.False(f.CheckBox1.Checked)
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Contains("Dati salvati.", Messaggi())
+        Assert.Equal("20.0|0.0|Carta", Valore("SELECT Pagato||'|'||Insoluto||'|'||ModPagamento FROM Servito WHERE IDCliente='" & idc & "'"))
+        Assert.Equal(20.0, CDbl(Valore("SELECT Carta FROM SchedeLavoro")))
+    End Sub
+
+End Class
