@@ -128,4 +128,25 @@ Public Class EventiTest
         Assert.Equal(20.0, CDbl(Valore("SELECT Carta FROM SchedeLavoro")))
     End Sub
 
+    <Fact>
+    Public Sub zVendita_CodiceInternoConInvio()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Merce (CODBAR,CODINT,Campo1,Campo2,Campo7,FornitoreNome,FornitoreID,MultiBC) VALUES ('8001234567897','PEN1','Penna blu','1,50','3,00','Non definito',-1,'Penna blu')")
+        Dim id = Server("SELECT ID FROM Merce WHERE CODINT='PEN1'")
+        Server("INSERT INTO Materiale (Nome,CodInterno,PrezzoV,PrezzoA,CodEsterno,Merce,IVAconsigliata) VALUES ('Penna blu','PEN1','3,00','1,50',''," & id & ",'22')")
+        Server("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES (" & id & ",CURDATE(),'CARICO',10,1,1)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem11.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zVendita
+               ' The search is by barcode: typing an internal code finds nothing until Enter.
+               f.TextBox2.Text = "PEN1"
+               Assert.Equal("", f.TextBox3.Text)
+               ' Enter pressed in the box, through the box's own KeyPress event.
+               GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.TextBox2, {New KeyPressEventArgs(ChrW(13))})
+               Assert.Equal({"Penna blu", "10"}, {f.TextBox3.Text, f.TextBox14.Text})
+               Assert.True(f.Button1.Enabled)
+           End Sub)
+    End Sub
+
 End Class
