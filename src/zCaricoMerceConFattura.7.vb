@@ -343,7 +343,7 @@ errore:
     Private Sub InsRigaFattura()
         'controllo se check attivo e nel caso attiva anche le TextBox e carica dati
         If CheckBox2.Checked Then
-            ComboBox7.SelectedIndex = 0
+            If ComboBox7.Items.Count > 0 Then ComboBox7.SelectedIndex = 0
             TextBox31.Text = TextBox13.Text
             ComboBox5.Text = TextBox8.Text
             TextBox30.Text = TextBox3.Text + " " + TextBox7.Text
@@ -538,6 +538,7 @@ errore:
         ' disables Button6 and Button7.
         ComboBox6.Text = ""
         ComboBox5.Text = ""
+        ComboBox7.SelectedIndex = -1
         ComboBox7.Text = ""
         TextBox31.Text = "0"
         TextBox30.Text = ""

@@ -275,6 +275,7 @@ Partial Public Class zContratti
                     DataGridView1.Item(8, x).Value = "N°" & objreader2.Item(1) & " - " & objreader2.Item(2) & "/" & objreader2.Item(3) & "/" & objreader2.Item(4)
                     objreader2.Close()
                 Catch ex As Exception
+                    objreader2.Close()
                     DataGridView1.Item(8, x).Value = "Nessuna"
                 End Try
                 ' Any failure, including a missing quote row, shows "Nessuno".
@@ -287,6 +288,7 @@ Partial Public Class zContratti
                     DataGridView1.Item(9, x).Value = "N°" & objreader2.Item(1) & " - " & objreader2.Item(2) & "/" & objreader2.Item(3) & "/" & objreader2.Item(4)
                     objreader2.Close()
                 Catch ex As Exception
+                    objreader2.Close()
                     DataGridView1.Item(9, x).Value = "Nessuno"
                 End Try
             Next

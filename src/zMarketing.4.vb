@@ -280,16 +280,19 @@ Partial Public Class zMarketing
 
             'Riscrive i numeri di giacenza e di incasso in rosso se negativi e in verde altrimenti
 
-            If DataGridView6.Rows(IndiceDaInserire).Cells(6).Value < 0 Then
-                DataGridView6.Rows(IndiceDaInserire).Cells(6).Style.ForeColor = Color.Red
-            Else
-                DataGridView6.Rows(IndiceDaInserire).Cells(6).Style.ForeColor = Color.Green
-            End If
+            ' Goods whose supplier is -1 are in no row of the grid.
+            If IDCOD <> "-1" Then
+                If DataGridView6.Rows(IndiceDaInserire).Cells(6).Value < 0 Then
+                    DataGridView6.Rows(IndiceDaInserire).Cells(6).Style.ForeColor = Color.Red
+                Else
+                    DataGridView6.Rows(IndiceDaInserire).Cells(6).Style.ForeColor = Color.Green
+                End If
 
-            If DataGridView6.Rows(IndiceDaInserire).Cells(7).Value < 0 Then
-                DataGridView6.Rows(IndiceDaInserire).Cells(7).Style.ForeColor = Color.Red
-            Else
-                DataGridView6.Rows(IndiceDaInserire).Cells(7).Style.ForeColor = Color.Green
+                If DataGridView6.Rows(IndiceDaInserire).Cells(7).Value < 0 Then
+                    DataGridView6.Rows(IndiceDaInserire).Cells(7).Style.ForeColor = Color.Red
+                Else
+                    DataGridView6.Rows(IndiceDaInserire).Cells(7).Style.ForeColor = Color.Green
+                End If
             End If
 
 

@@ -221,9 +221,6 @@ Partial Public Class zNoleggio
         ' Only spaces are trimmed; tabs and other whitespace stay.
         DATAA = TextBox6.Text.TrimStart(" "c).TrimEnd(" "c)
         Testo = TextBox3.Text.TrimStart(" "c).TrimEnd(" "c)
-        ' This builds month/day/year without padding; day 5 of month 11 gives "11/5/" followed by
-        ' the year.
-        sSql2 = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
         minutifine = 0
         RifPros = 0
         If CheckBox3.Checked = True And IsNumeric(ComboBox5.Text) = True Then
@@ -274,7 +271,7 @@ Partial Public Class zNoleggio
         ' Button2_Click accept this rental as an earlier one later.
         sSql = sSql & " VALUES (" & pagato & "," & blocconoleggio & "," & IDN & ","
         sSql = sSql & "" & IDCliente & "," & QTA & "," & punto1 & ",@IntestazioneCarta,"
-        sSql = sSql & "@NumeroCarta," & punto & ",0,'" & My.Forms.Principale.DataMySql(sSql2, "D") & "','" & My.Forms.Principale.DataMySql("01/01/1900", "D") & "',"
+        sSql = sSql & "@NumeroCarta," & punto & ",0,'" & My.Forms.Principale.DataMySql(DateTimePicker1.Value.Date, "D") & "','" & My.Forms.Principale.DataMySql("01/01/1900", "D") & "',"
         ' Costo and Danni are written as text from Doubles, so the decimal separator follows the
         ' current culture; 12.5 may become "12,5".
         sSql = sSql & "" & RifPros & ",0,'" & tipocostoa & "','" & costounit & "',0,@Nota," & orainiz & "," & minutiinizio & "," & orafine & "," & minutifine & ",'" & penale & "','" & tipocartaa & "',@CartaAltro)"

@@ -471,8 +471,8 @@ Partial Public Class zNoleggio
         Dim Carta As String = TextBox3.Text.TrimStart({" "c}).TrimEnd({" "c})
 
 
-        Dim DataPartenza As String = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
-        Dim DataFine As String = DateTimePicker2.Value.Month & "/" & DateTimePicker2.Value.Day & "/" & DateTimePicker2.Value.Year
+        Dim DataPartenza As Date = DateTimePicker1.Value.Date
+        Dim DataFine As Date = DateTimePicker2.Value.Date
 
 
         Dim Valuta As Integer = 0

@@ -232,9 +232,8 @@ Partial Public Class zNoleggio
 
     Private Sub ConclusoNoleggio()
         Dim sSQL As String = ""
-        ' The date is built in month/day/year order and parsed back by CDate before DataMySql
-        ' formats it for the Fine column.
-        Dim data As String = CStr(DateTimePicker2.Value.Month) & "/" & CStr(DateTimePicker2.Value.Day) & "/" & CStr(DateTimePicker2.Value.Year)
+        ' DataMySql formats the picked date for the Fine column.
+        Dim data As Date = DateTimePicker2.Value.Date
         Dim NumeroNoleggio As Integer = CInt(TextBox15.Text)
 
         'APERTURA DBMS

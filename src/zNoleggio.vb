@@ -80,8 +80,8 @@ Partial Public Class zNoleggio
                 ComboBox7.Items.Add(dr2(0))
             Next
             dr2.Close()
-            ComboBox7.SelectedIndex = ComboBox7.SelectionStart
-            ComboBox8.SelectedIndex = ComboBox8.SelectionStart
+            ComboBox7.SelectedIndex = 0
+            ComboBox8.SelectedIndex = 0
         End If
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()

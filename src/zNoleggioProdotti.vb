@@ -65,8 +65,8 @@ Public Class zNoleggioProdotti
             MyData.Close()
             ' Setting ComboBox1's index raises ComboBox1_SelectedIndexChanged, which copies the
             ' matching ID into ComboBox2.
-            ComboBox2.SelectedIndex = (ComboBox2.SelectionStart) ' lo imposto sulla prima posizione
-            ComboBox1.SelectedIndex = (ComboBox1.SelectionStart) ' lo imposto sulla prima posizione
+            ComboBox2.SelectedIndex = 0 ' lo imposto sulla prima posizione
+            ComboBox1.SelectedIndex = 0 ' lo imposto sulla prima posizione
         Else
             ' With no rental points both lists stay empty, so no IDPunto is available for saving a
             ' product.

@@ -125,8 +125,8 @@ Public Class zPrimaNota
             objConnection.Open()
         End If
 
-        ' Amount and rate are stored as typed text with a comma decimal. carica pads and converts
-        ' them when reading.
+        ' The amount is stored as typed text with a comma decimal, which carica pads when reading;
+        ' the rate goes into a number column.
         Dim SqlStringINSERT As String = "INSERT INTO Table07 (Data01,Note1,CampoA2,CampoV1,CampoV2) VALUES (@Data01,@Note1,@CampoA2,@CampoV1,@CampoV2)"
 
         Dim objCommandINSERT As New MySql.Data.MySqlClient.MySqlCommand(SqlStringINSERT, objConnection)

@@ -98,6 +98,12 @@ Partial Public Class zSchedaCliente
         ScriviMail.Show()
     End Sub
 
+    Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
+        zLettere.Close()
+        zLettere.MdiParent = Principale
+        zLettere.Show()
+    End Sub
+
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         InsolutiCliente.Close()
         InsolutiCliente.MdiParent = Principale

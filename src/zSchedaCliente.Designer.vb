@@ -29,6 +29,7 @@ Partial Class zSchedaCliente
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents Button19 As System.Windows.Forms.Button
+    Friend WithEvents Button20 As System.Windows.Forms.Button
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents Button5s As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
@@ -113,6 +114,7 @@ Partial Class zSchedaCliente
         Me.Label11 = New System.Windows.Forms.Label()
         Me.TextBox34 = New System.Windows.Forms.TextBox()
         Me.Button19 = New System.Windows.Forms.Button()
+        Me.Button20 = New System.Windows.Forms.Button()
         Me.CheckBox11 = New System.Windows.Forms.CheckBox()
         Me.Label12 = New System.Windows.Forms.Label()
         Me.TextBox9 = New System.Windows.Forms.TextBox()
@@ -238,6 +240,7 @@ Partial Class zSchedaCliente
         Me.Panel1.Controls.Add(Me.Label12)
         Me.Panel1.Controls.Add(Me.CheckBox11)
         Me.Panel1.Controls.Add(Me.Button19)
+        Me.Panel1.Controls.Add(Me.Button20)
         Me.Panel1.Controls.Add(Me.TextBox34)
         Me.Panel1.Controls.Add(Me.Label11)
         Me.Panel1.Controls.Add(Me.Button41)
@@ -437,6 +440,14 @@ Partial Class zSchedaCliente
         Me.Button19.TabIndex = 21
         Me.Button19.Text = "Invia Mail"
         Me.Button19.UseVisualStyleBackColor = True
+        '
+        'Button20
+        '
+        Me.Button20.Location = New System.Drawing.Point(500, 126)
+        Me.Button20.Name = "Button20"
+        Me.Button20.Size = New System.Drawing.Size(75, 24)
+        Me.Button20.Text = "Lettera"
+        Me.Button20.UseVisualStyleBackColor = True
         '
         'CheckBox11
         '
