@@ -5,7 +5,7 @@ Public Class zInsUtente
     Dim objConnection As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" &
     Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" &
     Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
-    Dim objConnection2 As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
+    Dim objConnection2 As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\Database.mdb" & ";Persist Security Info=False")
 
     Private Sub InsUtente_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
     End Sub
@@ -146,8 +146,9 @@ Err_Renamed:
             objConnection2.Open()
         End If
         sSQL = "SELECT count(*) FROM Utente2 WHERE 1"
-        Dim objcmd22 As New MySqlCommand(sSQL, objConnection2)
-        Dim objDR22 As MySqlDataReader = objcmd22.ExecuteReader()
+        ' Query the source table by using a OleDbCommand.
+        Dim objcmd22 As New System.Data.OleDb.OleDbCommand(sSQL, objConnection2)
+        Dim objDR22 As System.Data.OleDb.OleDbDataReader = objcmd22.ExecuteReader()
         objDR22.Read()
         Dim count2 As Integer = CInt(objDR22.Item(0))
         objDR22.Close()
@@ -185,13 +186,13 @@ Err_Renamed:
             Dim idr As Integer = CInt(objDR41.Item(0))
             objDR41.Close()
             If count2 > 0 Then
-                sSQL = "UPDATE Utente2 SET NOME=@NOME WHERE ID=1"
+                sSQL = "UPDATE Utente2 SET NOME=? WHERE ID=1"
             Else
-                sSQL = "INSERT INTO Utente2 (ID,NOME) VALUES (1 ,@NOME)"
+                sSQL = "INSERT INTO Utente2 (ID,NOME) VALUES (1 ,?)"
             End If
-            Dim objcmd6 As New MySqlCommand(sSQL, objConnection2)
+            Dim objcmd6 As New System.Data.OleDb.OleDbCommand(sSQL, objConnection2)
             objcmd6.Parameters.AddWithValue("@NOME", nomesCrudo)
-            Dim objDR6 As MySqlDataAdapter = objcmd6.ExecuteScalar()
+            Dim objDR6 As System.Data.OleDb.OleDbDataAdapter = objcmd6.ExecuteScalar()
             If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
 
             Principale.TextBox6.Text = nomesCrudo

@@ -35,14 +35,15 @@ Partial Public Class zCarrello
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        sql = "SELECT * FROM Table20 WHERE ID=@ID"
+        sql = "SELECT CODINT FROM Merce WHERE ID=@ID"
 
         objCmdSCRC = New MySqlCommand(sql, Me.objConnection)
-        objCmdSCRC.Parameters.AddWithValue("@ID", DataGridView2.Item(0, DataGridView2.CurrentRow.Index).Value())
+        objCmdSCRC.Parameters.AddWithValue("@ID", A2)
         rdrSCRC = objCmdSCRC.ExecuteReader()
         rdrSCRC.Read()
-        ' Column 3 of the matching Table20 row becomes the CodInt of the cart line.
-        A8 = rdrSCRC(3).ToString()
+        ' The internal code of the goods (column 1 of either product list holds their ID) becomes
+        ' the CodInt of the cart line.
+        A8 = rdrSCRC(0).ToString()
         rdrSCRC.Close()
 
         'Check box
@@ -480,11 +481,12 @@ ERR_SUB_ERR:
         ' CompletaCarrello, whose CaricaCarrello reloads the grid.
         For I = 0 To DataGridView1.RowCount - 1
             Call movimento(I)
-            ' CALCOLASTATICO runs for a row only when controlloDUE_ZERO is 1. The other three
-            ' steps run for every row.
+            ' CALCOLASTATICO runs for a row only when controlloDUE_ZERO is 1. The other steps run
+            ' for every row: the sale goes to the operator and to the customer, as zVendita does.
             If controlloDUE_ZERO = 1 Then
                 Call CALCOLASTATICO(I)
             End If
+            Call assegnaVENDITADip(I)
             Call assegnaVENDITACLI(I)
             Call CaricaTesseraFidelity(I)
         Next

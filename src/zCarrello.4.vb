@@ -50,11 +50,11 @@ Partial Public Class zCarrello
         End If
 
         sqlQuery = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) " & _
-              "VALUES (@merce,@data,'VENDITA',@quantita,@magazzino1,@magazzino2)"
+              "VALUES (@merce,@data,'SCARICO',@quantita,@magazzino1,@magazzino2)"
 
         objCmd = New MySqlCommand(sqlQuery, objConnection)
         objCmd.Parameters.AddWithValue("@merce", CStr(myID))
-        objCmd.Parameters.AddWithValue("@data", CStr(mydate))
+        objCmd.Parameters.AddWithValue("@data", Principale.DataMySql(mydate, "D"))
         objCmd.Parameters.AddWithValue("@quantita", Convert.ToString(DataGridView1.Item(3, ii).Value))
         objCmd.Parameters.AddWithValue("@magazzino1", CStr(myqt))
         ' A sale records the same warehouse in both warehouse fields.

@@ -439,19 +439,32 @@ Gestione_Errori:
                     'disponibilita selezionato controllo
 
 
-                    sSQL = "SELECT * FROM Table20 WHERE CampoN2=@CampoN2"
+                    ' objConnection still has the cart's reader open, so the stock is read on
+                    ' objConnection2.
+                    If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+                    If controlloDUE_ZERO = 1 Then
+                        sSQL = "SELECT * FROM Table20 WHERE CampoN2=@CampoN2"
 
-                    Dim objcmd3 As New MySqlCommand(sSQL, objConnection)
-                    objcmd3.Parameters.AddWithValue("@CampoN2", objDataReader2(13))
-                    Dim objDataReader3 As MySqlDataReader
-                    objDataReader3 = objcmd3.ExecuteReader
-                    objDataReader3.Read()
+                        Dim objcmd3 As New MySqlCommand(sSQL, objConnection2)
+                        objcmd3.Parameters.AddWithValue("@CampoN2", objDataReader2(13))
+                        Dim objDataReader3 As MySqlDataReader
+                        objDataReader3 = objcmd3.ExecuteReader
+                        objDataReader3.Read()
 
-                    DataGridView1.Item(8, i).Value = objDataReader3(25)
+                        DataGridView1.Item(8, i).Value = objDataReader3(25)
 
-                    objDataReader3.Close()
+                        objDataReader3.Close()
+                    Else
+                        ' Without the stock table (Table19 '2.0') the stock is the goods' loads minus
+                        ' unloads in the warehouse, as VECCHIORIEMPI counts it for the product list.
+                        Dim objcmd4 As New MySqlCommand("SELECT COALESCE(SUM(CASE Tipologia WHEN 'CARICO' THEN Quantita WHEN 'SCARICO' THEN -Quantita END),0) FROM Movimenti WHERE Merce=@Merce AND Magazzino2=@Magazzino", objConnection2)
+                        objcmd4.Parameters.AddWithValue("@Merce", objDataReader2(3))
+                        objcmd4.Parameters.AddWithValue("@Magazzino", objDataReader2(13))
+                        DataGridView1.Item(8, i).Value = objcmd4.ExecuteScalar()
+                    End If
+                    If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
 
-                    ' A zero in Table20 column 25 paints the row red. The same column fills column
+                    ' A zero stock paints the row red. In 2.0 mode Table20 column 25 also fills column
                     ' 10 of the product search grid.
                     If DataGridView1.Item(8, i).Value = 0 Then 'verificare disponibilita 
                         DataGridView1.Rows(i).DefaultCellStyle.BackColor = Color.Red

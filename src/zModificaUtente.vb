@@ -178,9 +178,11 @@ Err_riempiruolo:
 
         'AGGIORNO IL NOME UTENTE AMMINISTRATORE SE E' STATO MODIFICATO
 
+        ' The administrator's name is in Database.mdb's Utente2, where zInsUtente writes it.
         sqlModifica2SQL = "SELECT Nome FROM Utente2 WHERE ID=1"
-        Dim cmd2 As New MySqlCommand(sqlModifica2SQL, objConnection)
-        Dim Modifica2SQL As MySqlDataReader
+        If objConnectionLOC.State = ConnectionState.Closed Then objConnectionLOC.Open()
+        Dim cmd2 As New OleDbCommand(sqlModifica2SQL, objConnectionLOC)
+        Dim Modifica2SQL As OleDbDataReader
         Modifica2SQL = cmd2.ExecuteReader()
 
         Modifica2SQL.Read()
@@ -189,13 +191,14 @@ Err_riempiruolo:
 
         If Utente = ComboBox2.Text Then
 
-            sqlModifica2SQL = "UPDATE Utente2 SET Nome=@Nome WHERE ID=1"
-            Dim cmd5 As New MySqlCommand(sqlModifica2SQL, objConnection)
+            sqlModifica2SQL = "UPDATE Utente2 SET Nome=? WHERE ID=1"
+            Dim cmd5 As New OleDbCommand(sqlModifica2SQL, objConnectionLOC)
             cmd5.Parameters.AddWithValue("@Nome", TextBox1.Text)
-            Dim Modifica5 As MySqlDataAdapter
+            Dim Modifica5 As OleDbDataAdapter
             Modifica5 = cmd5.ExecuteScalar()
 
         End If
+        objConnectionLOC.Close()
 
 
         'SE LE PASSWORD INSERITE NON SONO UGUALI EFFETTUO UNA USCITA

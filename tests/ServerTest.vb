@@ -1,0 +1,276 @@
+''' <summary>Goods with invoice, cart, marketing, rentals, contracts, cash book, users and letters in server mode (issue 27).</summary>
+Public Class ServerTest
+
+    ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, Optional evento As String = "CellClick")
+        g.CurrentCell = g.Rows(riga).Cells(1)
+        f.GetType().GetMethod(g.Name & "_" & evento, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
+    End Sub
+
+    ' Server mode on a new server with its administrator, one operator and one customer.
+    Private Shared Sub ModoServer()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Dipendenti (Cognome,Nome) VALUES ('OPERATORE','UNO')")
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,SESSO,DomVia,DomN,DomCAP,DomCitta,DomProvincia,Piva) VALUES ('','Neri','Ugo','','1980-05-04','M','Roma','3','40100','Bologna','BO','')")
+    End Sub
+
+    ' Loads quantita pieces of a new product through Prodotti > Carico Prodotti (zCaricoMerce).
+    Private Shared Sub Carica(codbar As String, codint As String, descrizione As String, quantita As Integer)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerce
+               f.TextBox1.Text = codbar
+               f.TextBox2.Text = codint
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,50"
+               f.TextBox9.Text = "3,00"
+               f.TextBox13.Text = CStr(quantita)
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    ' Loads 3 pieces of a new product in the open zCaricoMerceConFattura; riga adds its invoice line with VAT 22.
+    Private Shared Sub CaricaInFattura(codbar As String, descrizione As String, riga As Boolean)
+        ' No goods type: the form asks whether to load all the same.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.TextBox1.Text = codbar
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,00"
+               f.TextBox9.Text = "2,00"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "3"
+               f.Button1.PerformClick()
+               If riga Then
+                   f.ComboBox6.SelectedItem = "22"
+                   f.Button7.PerformClick()
+               End If
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub zCaricoMerceConFattura_SenzaMisure_PoiDueProdottiInFattura()
+        ModoServer()
+        ' With no unit yet the goods load; once units exist, each product's line takes the first.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        Messaggi()
+        CaricaInFattura("8001234567934", "Compasso", False)
+        Assert.Contains("La merce è stata caricata.", Messaggi())
+        Assert.Equal(3, CInt(Server("SELECT Quantita FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='8001234567934'")))
+        Ui(Sub() My.Forms.Principale.MisureToolStripMenuItem1.PerformClick())
+        For Each n In {"PZ", "KG"}
+            Ui(Sub()
+                   My.Forms.zGestMisura.TextBox2.Text = n
+                   My.Forms.zGestMisura.Button3.PerformClick()
+               End Sub)
+        Next
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        CaricaInFattura("8001234567941", "Goniometro", True)
+        CaricaInFattura("8001234567958", "Gomma", True)
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.TextBox20.Text = "Cartoleria Srl"
+               f.Button8.PerformClick()
+           End Sub)
+        Dim m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura Registrata", m)
+        Assert.Equal("PZ Goniometro|PZ Gomma", Server("SELECT group_concat(concat(Un,' ',trim(Descrizione)) ORDER BY ID SEPARATOR '|') FROM ContenutoFatturaR WHERE Fattura=(SELECT max(ID) FROM FattureR)"))
+    End Sub
+
+    <Fact>
+    Public Sub zCarrello_AggiungiConfermaEVendi()
+        ModoServer()
+        Const SQUADRA As String = "8001234567965"
+        Carica(SQUADRA, "SQ30", "Squadra 30 cm", 10)
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zCarrello
+               Dim riga = f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = SQUADRA).Index
+               Clic(f, f.DataGridView2, riga, "CellDoubleClick")
+               f.TextBox8.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("Prodotto Aggiunto al Carrello!", Messaggi())
+        Assert.Equal(1L, CLng(Server("SELECT count(*) FROM Carrelli WHERE Concluso=0")))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Dim m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Carrello Confermato e Venduto.", m)
+        Assert.Equal(0L, CLng(Server("SELECT count(*) FROM Carrelli WHERE Concluso=0")))
+        Assert.Equal("SCARICO 2 " & Date.Today.ToString("yyyy-MM-dd"), Server("SELECT concat(Tipologia,' ',Quantita,' ',DATE(m.Data)) FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & SQUADRA & "' ORDER BY m.ID DESC LIMIT 1"))
+        Assert.Equal("SQ30", Server("SELECT CodInt FROM Carrelli"))
+        ' The sale goes to the operator and to the customer.
+        Assert.Equal("2 2", Server("SELECT concat((SELECT Qta FROM StatDip),' ',(SELECT Qta FROM StatCli))"))
+        Assert.Equal(8.0, Ui(Function() CDbl(My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = SQUADRA).Cells(10).Value)))
+    End Sub
+
+    <Fact>
+    Public Sub zMarketing_CalcolaConMerceSenzaFornitore()
+        ModoServer()
+        Carica("8001234567972", "RI20", "Righello", 5)
+        Ui(Sub() My.Forms.Principale.StatisticheVenditeToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zMarketing
+               f.DateTimePicker4.Value = Date.Today.AddDays(-3)
+               f.DateTimePicker3.Value = Date.Today
+               f.CheckBox2.Checked = True
+               f.CheckBox3.Checked = True
+               f.Button4.PerformClick()
+           End Sub)
+        ' Goods loaded without a supplier stay out of the totals.
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal("0", Ui(Function() My.Forms.zMarketing.TextBox12.Text))
+    End Sub
+
+    <Fact>
+    Public Sub zNoleggio_ProdottiNoleggioERiconsegna()
+        ModoServer()
+        Server("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Centro','051111','Via Roma 1')")
+        ' Each save reloads the one rental point and selects it again.
+        Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
+        Messaggi()
+        For Each p In {"BICI01", "BICI02"}
+            Ui(Sub()
+                   Dim f = My.Forms.zNoleggioProdotti
+                   f.TextBox2.Text = p
+                   f.TextBox3.Text = "Bicicletta"
+                   f.ComboBox1.SelectedItem = "Punto Centro"
+                   f.Button1.PerformClick()
+               End Sub)
+        Next
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal("BICI01 Punto Centro|BICI02 Punto Centro", Server("SELECT group_concat(concat(p.Identificativo,' ',n.Denominazione) ORDER BY p.ID SEPARATOR '|') FROM NoleggioProdotti p JOIN NoleggioPunti n ON n.ID=p.IDPunto"))
+        Server("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Mare','0541222','Lungomare 5')")
+        ' Days above 12: the rental starts on the 25th of March, then on the 24th, and comes back on the 26th.
+        Dim inizio As New Date(Date.Today.Year, 3, 25)
+        Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
+        Messaggi()
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zNoleggio
+               Clic(f, f.DataGridView1, 0)
+               Clic(f, f.DataGridView2, 0)
+               f.Button8.PerformClick()
+               f.TextBox3.Text = "4111111111111111"
+               f.NumericUpDown2.Value = 10
+               f.DateTimePicker1.Value = inizio
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal(inizio, Server("SELECT Inizio FROM Noleggio WHERE Concluso=0"))
+        ' The start moved a day earlier through Modifica.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zNoleggio
+               Clic(f, f.DataGridView3, 0)
+               f.DateTimePicker1.Value = inizio.AddDays(-1)
+               f.Button6.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal(inizio.AddDays(-1), Server("SELECT Inizio FROM Noleggio WHERE Concluso=0"))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zNoleggio
+               Clic(f, f.DataGridView3, 0)
+               f.DateTimePicker2.Value = inizio.AddDays(1)
+               f.ComboBox8.SelectedItem = "Punto Mare"
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal(inizio.AddDays(1), Server("SELECT Fine FROM Noleggio WHERE Concluso=1"))
+        Assert.Equal("BICI01 Punto Mare", Server("SELECT concat(p.Identificativo,' ',n.Denominazione) FROM NoleggioProdotti p JOIN NoleggioPunti n ON n.ID=p.IDPunto WHERE p.Identificativo='BICI01'"))
+    End Sub
+
+    <Fact>
+    Public Sub zContratti_DueContratti()
+        ModoServer()
+        Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zContratti
+               f.TextBox2.Text = "Assistenza annuale"
+               f.TextBox3.Text = "Contratto di assistenza"
+               f.Button1.PerformClick()
+           End Sub)
+        Messaggi()
+        For Each oggetto In {"Assistenza cassa", "Assistenza bilancia"}
+            Ui(Sub()
+                   Dim f = My.Forms.zContratti
+                   f.ComboBox3.SelectedItem = "Assistenza annuale"
+                   f.TextBox34.Text = oggetto
+                   f.TextBox35.Text = "120,00"
+                   f.Button11.PerformClick()
+               End Sub)
+        Next
+        Dim m = Messaggi()
+        ' The second save lists both contracts.
+        Assert.Equal(2, m.Where(Function(x) x = "Contratto Inserito!").Count())
+        Assert.Equal({"Assistenza cassa", "Assistenza bilancia"}, Ui(Function() My.Forms.zContratti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub zPrimaNota_IvaDiOgniRiga()
+        ModoServer()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem4.PerformClick())
+        Messaggi()
+        For Each r In {({"Entrata", "100,00", "10"}), ({"Uscita", "50,00", "22"})}
+            Ui(Sub()
+                   Dim f = My.Forms.zPrimaNota
+                   f.TextBox2.Text = Date.Today.ToString("dd/MM/yyyy")
+                   f.TextBox3.Text = "Movimento " & r(0)
+                   f.ComboBox1.SelectedItem = r(0)
+                   f.TextBox5.Text = r(1)
+                   f.ComboBox2.SelectedItem = r(2)
+                   f.Button1.PerformClick()
+               End Sub)
+        Next
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        ' Each row keeps its own VAT rate: 10% of 100,00 in, 22% of 50,00 out.
+        Assert.Equal({"10", "22"}, Ui(Function() My.Forms.zPrimaNota.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(5).Value)).ToArray()))
+        Assert.Equal({"10", "11"}, Ui(Function() {My.Forms.zPrimaNota.TextBox6.Text, My.Forms.zPrimaNota.TextBox8.Text}))
+    End Sub
+
+    <Fact>
+    Public Sub zModificaUtente_OperazioneDellAmministratore()
+        ModoServer()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem50.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zModificaUtente
+               f.ComboBox2.Text = "Mario"
+               f.TextBox9.Text = "pass1"
+               f.Button2.PerformClick()
+               f.TextBox7.Text = "3331234567"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("Dati Modificati", Ui(Function() My.Forms.zModificaUtente.TextBox8.Text))
+        ' The change is logged under the administrator's name.
+        Assert.Equal("Mario", Server("SELECT Utente FROM Operazioni WHERE Testo LIKE 'Modificato l''Utente: Mario%'"))
+    End Sub
+
+    <Fact>
+    Public Sub zLettere_DallaSchedaCliente()
+        ModoServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.zAnagraficaClienti
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Neri").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Messaggi()
+        Dim id = Server("SELECT ID FROM Anagrafica WHERE Cognome='Neri'")
+        Ui(Sub() My.Forms.zSchedaCliente.Button20.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.True(Ui(Function() My.Forms.zLettere.Visible))
+        Assert.Equal(CStr(id), Ui(Function() My.Forms.zLettere.TextBox1.Text))
+        Assert.Equal("Neri Ugo" & vbNewLine & "Via Roma N°3 CAP 40100" & vbNewLine & "Bologna (BO)", Ui(Function() My.Forms.zLettere.TextBox4.Text))
+    End Sub
+
+End Class
