@@ -183,9 +183,7 @@ Partial Public Class Contratti
 
         For i = 0 To DataGridView3.RowCount - 1
 
-            ' Keeps the text from the last backslash onward. For example, "C:\doc\a.pdf" gives
-            ' "\a.pdf".
-            filecopiato = DataGridView3(3, i).Value.ToString.Substring(DataGridView3(3, i).Value.ToString.LastIndexOfAny("\"), DataGridView3(3, i).Value.ToString.Length - DataGridView3(3, i).Value.ToString.LastIndexOfAny("\"))
+            filecopiato = IO.Path.GetFileName(DataGridView3(3, i).Value.ToString)
 
             ' The last argument is True, so an existing copy with the same name is overwritten.
             System.IO.File.Copy(DataGridView3(3, i).Value.ToString, Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox1.Text & "_" & TextBox2.Text & "\" & filecopiato, True)

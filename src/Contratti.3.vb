@@ -177,7 +177,7 @@ Partial Public Class Contratti
             Dim NomeAllegato As String = ""
             For NumeroAll = 0 To Numero - 1
                 reader2.Read()
-                NomeAllegato = reader2(4).ToString.Substring(reader2(4).ToString.LastIndexOfAny("\"), reader2(4).ToString.Length - reader2(4).ToString.LastIndexOfAny("\")).Replace("\", "")
+                NomeAllegato = IO.Path.GetFileName(reader2(4).ToString)
                 Try
                     System.IO.File.Copy(reader2(4).ToString, (Percorso & "\" & NomeAllegato).ToString, True)
                 Catch ex As Exception
@@ -428,7 +428,7 @@ Partial Public Class Contratti
         If Not System.IO.Directory.Exists(Cartella) Then System.IO.Directory.CreateDirectory(Cartella)
         For x As Integer = 0 To DataGridView3.RowCount - 1
             Dim Origine As String = DataGridView3(3, x).Value.ToString
-            Dim NomeFile As String = Origine.Substring(Origine.LastIndexOf("\") + 1)
+            Dim NomeFile As String = IO.Path.GetFileName(Origine)
             ' A file already in the type's folder is left where it is; a failed copy is ignored.
             Try
                 System.IO.File.Copy(Origine, Cartella & "\" & NomeFile, True)

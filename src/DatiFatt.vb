@@ -443,8 +443,7 @@ L0:
                 Immagine = OpponFiledialog1.FileName
                 TextBox10.Text = File
 
-                Dim I As Integer = TextBox10.Text.LastIndexOf("\")
-                TextBox10.Text = TextBox10.Text.Remove(0, I + 1)
+                TextBox10.Text = IO.Path.GetFileName(File)
                 Dim Data_N As String
                 ' From here on errors are skipped rather than jumping to L0. Err still keeps the
                 ' last one, so the L0 block below still reports it after PictureBox1.Load has run.
@@ -468,13 +467,13 @@ L0:
                     System.IO.Directory.CreateDirectory(Application.StartupPath & "\LOGO")
                     ' File.Copy without overwrite throws when the target exists, so a taken name
                     ' switches to the time-stamped one.
-                    If Not System.IO.File.Exists(Application.StartupPath & "\LOGO\" & "Logo" & Data_N & ".bmp") Then
-                        Me.LOGO = (Application.StartupPath & "\LOGO\" & "Logo" & Data_N & ".bmp")
+                    If Not System.IO.File.Exists(IO.Path.Combine(Application.StartupPath, "LOGO", "Logo" & Data_N & ".bmp")) Then
+                        Me.LOGO = IO.Path.Combine(Application.StartupPath, "LOGO", "Logo" & Data_N & ".bmp")
                         System.IO.File.Copy(Immagine, Me.LOGO)
                     Else
                         ' A later pick on the same day adds unpadded hour, minute, second and
                         ' millisecond. For example, 9:05:03.042 gives "(95342)".
-                        Me.LOGO = Application.StartupPath & "\LOGO\" & "Logo" & Data_N & "(" & DateTime.Now.Hour.ToString & DateTime.Now.Minute.ToString & DateTime.Now.Second.ToString & DateTime.Now.Millisecond.ToString & ").bmp"
+                        Me.LOGO = IO.Path.Combine(Application.StartupPath, "LOGO", "Logo" & Data_N & "(" & DateTime.Now.Hour.ToString & DateTime.Now.Minute.ToString & DateTime.Now.Second.ToString & DateTime.Now.Millisecond.ToString & ").bmp")
                         System.IO.File.Copy(Immagine, Me.LOGO)
                     End If
                 End If

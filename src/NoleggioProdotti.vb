@@ -355,9 +355,9 @@ flaplist:
                 Directory.CreateDirectory(Principale.PercorsoDati & "\Noleggio\" & manipola)
             End If
 
-            PictureBoxImg.Image.Save(Principale.PercorsoDati & "\Noleggio\" & manipola & "\" & manipola & ".bmp")
+            PictureBoxImg.Image.Save(IO.Path.Combine(Principale.PercorsoDati, "Noleggio", manipola, manipola & ".bmp"))
 
-            sql = "UPDATE NoleggioProdotti SET Immagine='" & (Principale.PercorsoDati & "\Noleggio\" & manipola & "\" & manipola & ".bmp").Replace("'", "''") & "' WHERE ID=" & id
+            sql = "UPDATE NoleggioProdotti SET Immagine='" & IO.Path.Combine(Principale.PercorsoDati, "Noleggio", manipola, manipola & ".bmp").Replace("'", "''") & "' WHERE ID=" & id
             Dim cmdx As New OleDbCommand(sql, objConnection)
             Dim Rx As OleDbDataAdapter = cmdx.ExecuteScalar
 
@@ -529,9 +529,9 @@ flaplist:
                 Directory.CreateDirectory(Principale.PercorsoDati & "\Noleggio\" & manipola)
             End If
 
-            PictureBoxImg.Image.Save(Principale.PercorsoDati & "\Noleggio\" & manipola & "\" & manipola & ".bmp")
+            PictureBoxImg.Image.Save(IO.Path.Combine(Principale.PercorsoDati, "Noleggio", manipola, manipola & ".bmp"))
 
-            sql = "UPDATE NoleggioProdotti SET Immagine='" & (Principale.PercorsoDati & "\Noleggio\" & manipola & "\" & manipola & ".bmp").Replace("'", "''") & "' WHERE ID=" & id
+            sql = "UPDATE NoleggioProdotti SET Immagine='" & IO.Path.Combine(Principale.PercorsoDati, "Noleggio", manipola, manipola & ".bmp").Replace("'", "''") & "' WHERE ID=" & id
             Dim cmdx As New OleDbCommand(sql, objConnection)
             Dim Rx As OleDbDataAdapter = cmdx.ExecuteScalar
 

@@ -211,8 +211,8 @@ Partial Public Class Principale
                 ' Example: CampoA2 = "jpg" loads Sfondo.jpg from the program folder. If the file
                 ' is missing, it falls back to the built-in image, not leaving the background
                 ' empty.
-                If System.IO.File.Exists(Application.StartupPath & "\" & "Sfondo." & codstrprimoE) Then
-                    ArcImg.PictureBox9.Load(Application.StartupPath & "\" & "Sfondo." & codstrprimoE)
+                If System.IO.File.Exists(IO.Path.Combine(Application.StartupPath, "Sfondo." & codstrprimoE)) Then
+                    ArcImg.PictureBox9.Load(IO.Path.Combine(Application.StartupPath, "Sfondo." & codstrprimoE))
                     Me.BackgroundImage = ArcImg.PictureBox9.Image
                 Else
                     Me.BackgroundImage = ArcImg.PictureBox8.Image

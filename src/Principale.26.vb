@@ -459,10 +459,8 @@ AvantiC:
 
         TextBoxStep18.Text = "1"
 
-        ' The data folder is the database path up to its last backslash, so "C:\Dati\Database.mdb"
-        ' gives "C:\Dati". A path with no backslash makes LastIndexOf return -1, Substring then
-        ' throws, and control goes to L0.
-        PercorsoDati = TextBox5.Text.Substring(0, TextBox5.Text.LastIndexOf("\"))
+        ' The data folder is the database's folder, so "C:\Dati\Database.mdb" gives "C:\Dati".
+        PercorsoDati = IO.Path.GetDirectoryName(TextBox5.Text)
 
         Presentazione.Close()
 

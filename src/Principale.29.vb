@@ -522,7 +522,7 @@ Partial Public Class Principale
                         MsgBox("Postazione impostata come CLIENT." & Chr(13) & "Il software sarà riavviato per rendere effettive le modifiche.", MsgBoxStyle.Information)
                         ' The new instance starts before this one closes, so it picks up the
                         ' changed mode when it starts.
-                        Process.Start(Application.StartupPath & "\TORVALIONegozio.exe", "open")
+                        Process.Start(Application.ExecutablePath, "open")
                         Me.Close()
                     Else
                         MsgBox("Operazione annullata!", MsgBoxStyle.Information)
@@ -556,7 +556,7 @@ Partial Public Class Principale
 
                 TextBox5.Text = Application.StartupPath & "\Database.mdb"
                 MsgBox("Postazione impostata come SERVER." & Chr(13) & "Il software sarà riavviato per rendere effettive le modifiche.", MsgBoxStyle.Information)
-                Process.Start(Application.StartupPath & "\TORVALIONegozio.exe", "open")
+                Process.Start(Application.ExecutablePath, "open")
                 Me.Close()
             Else
                 MsgBox("Nessuna modifica apportata.", MsgBoxStyle.Information)

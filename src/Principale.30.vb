@@ -201,7 +201,7 @@ Partial Public Class Principale
         Dim FileName As String = fileSelez.Remove(0, pos + 1)
         pos = fileSelez.LastIndexOf(".")
         estensione = fileSelez.Remove(0, pos + 1)
-        File.Copy(fileSelez, Application.StartupPath & "\Sfondo." & estensione, True)
+        File.Copy(fileSelez, IO.Path.Combine(Application.StartupPath, "Sfondo." & estensione), True)
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -225,7 +225,7 @@ Partial Public Class Principale
             Dim dar As System.Data.OleDb.OleDbDataAdapter
             dar = cmd.ExecuteScalar
         End If
-        ArcImg.PictureBox9.Load(Application.StartupPath & "\Sfondo." & estensione)
+        ArcImg.PictureBox9.Load(IO.Path.Combine(Application.StartupPath, "Sfondo." & estensione))
         Me.BackgroundImage = ArcImg.PictureBox9.Image
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
