@@ -104,7 +104,7 @@ Public Class MonoPercorsiTest
     End Sub
 
     <Fact>
-    Public Sub ServerClient_DaClientAServer_RiavviaIlProgramma()
+    Public Sub ServerClient_RiavviaIlProgramma_ComeServerEComeClient()
         Pronto()
         Esegui("INSERT INTO Table19 (CODICE,note1) VALUES ('NET','')")
         Risposte(MsgBoxResult.Yes)
@@ -119,6 +119,19 @@ Public Class MonoPercorsiTest
         Assert.False(Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.Name = "Principale")))
         Avvia()
         Assert.True(Ui(Function() My.Forms.Principale.ClientiToolStripMenuItem.Enabled))
+
+        ' Started again as a client: the server's database is the path the file dialog gave, and
+        ' its folder holds the data.
+        Dim server = Path.Combine(Cartella, "server")
+        Directory.CreateDirectory(server)
+        Dim db = Path.Combine(server, "Database.mdb")
+        File.Copy(Path.Combine(Cartella, "Database.mdb"), db, True)
+        Esegui("INSERT INTO Table19 (CODICE,note1) VALUES ('NET','" & String.Concat(db.Select(Function(c) ChrW(AscW(c) + 3))).Replace("'", "''") & "')")
+        Avvia()
+        Dim mostrati = Messaggi()
+        Assert.Contains("Client Collegato.", mostrati)
+        Assert.DoesNotContain(mostrati, Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(server, Ui(Function() My.Forms.Principale.PercorsoDati))
     End Sub
 
     <Fact>
