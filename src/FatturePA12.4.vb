@@ -836,7 +836,7 @@ Partial Public Class FatturePA12
 
                     If DataGridView2.Item(1, j).Value = k Then
                         ImportoSconto = 0
-                        ImportoPrincipale = DataGridView2.Item(20, j).Value
+                        ImportoPrincipale = CDbl(DataGridView2.Item(20, j).Value.ToString.Replace(".", ","))
                         ImportoIVA = 0
                         ' Every adjustment row for this line is applied in grid order: "SC"
                         ' subtracts column 5 and any other type adds it. For example, a taxable
@@ -845,7 +845,7 @@ Partial Public Class FatturePA12
                             ' Inside this branch column 1 equals k, so comparing it with
                             ' DataGridView16 column 1 is the same invoice filter.
                             If DataGridView2.Item(1, j).Value = DataGridView16.Item(1, l).Value And DataGridView2.Item(3, j).Value = DataGridView16.Item(2, l).Value Then
-                                ImportoSconto = DataGridView16.Item(5, l).Value
+                                ImportoSconto = CDbl(DataGridView16.Item(5, l).Value.ToString.Replace(".", ","))
                                 If DataGridView16.Item(3, l).Value = "SC" Then
                                     SecondoCaso = 1
                                     ImportoPrincipale = ImportoPrincipale - ImportoSconto
@@ -873,16 +873,17 @@ Partial Public Class FatturePA12
                             DBImponibile = NumeroConDecimali(ImportoPrincipale.ToString.Replace(",", "."))
                             ' Tax is the adjusted amount times the rate in column 12, divided by
                             ' 100. For example, 180.00 at 22 gives 39.60.
-                            ImportoIVA = (ImportoPrincipale / 100) * DataGridView2.Item(12, j).Value
+                            ImportoIVA = (ImportoPrincipale / 100) * CDbl(DataGridView2.Item(12, j).Value.ToString.Replace(".", ","))
                             DBIVA = NumeroConDecimali(ImportoIVA.ToString.Replace(",", "."))
                             ' Column map: 0 ID_Riga, 1 ID_Fattura, 3 NumLinea, 16 IVA, 17 Natura,
                             ' 18 SpeseAccessorie, 19 Arrotondamento, 22 EsigibilitaIVA, 23
                             ' RifNormativa. Text fields double their single quotes for the Access
-                            ' literal. Numeric columns go in unquoted, so they must render as SQL
-                            ' numbers.
-                            Comando = Comando & "(" & DataGridView2.Item(0, j).Value & "," & DataGridView2.Item(1, j).Value & "," & DataGridView2.Item(3, j).Value & "," & DataGridView2.Item(16, j).Value & "," & "'" & DataGridView2.Item(17, j).Value.ToString.Replace("'", "''") & "'," & DataGridView2.Item(18, j).Value & "," & DataGridView2.Item(19, j).Value & "," & "'" & DBImponibile & "'" & "," & "'" & DBIVA & "'" & "," & "'" & DataGridView2.Item(22, j).Value.ToString.Replace("'", "''") & "'" & "," & "'" & DataGridView2.Item(23, j).Value.ToString.Replace("'", "''") & "'" & ")"
+                            ' literal. Numeric columns, the two amounts too, go in unquoted, so they
+                            ' must render as SQL numbers (a quoted '100.00' would be read as the
+                            ' Italian 10000).
+                            Comando = Comando & "(" & DataGridView2.Item(0, j).Value & "," & DataGridView2.Item(1, j).Value & "," & DataGridView2.Item(3, j).Value & "," & DataGridView2.Item(16, j).Value & "," & "'" & DataGridView2.Item(17, j).Value.ToString.Replace("'", "''") & "'," & DataGridView2.Item(18, j).Value & "," & DataGridView2.Item(19, j).Value & "," & DBImponibile & "," & DBIVA & "," & "'" & DataGridView2.Item(22, j).Value.ToString.Replace("'", "''") & "'" & "," & "'" & DataGridView2.Item(23, j).Value.ToString.Replace("'", "''") & "'" & ")"
                         Else
-                            Comando = Comando & "(" & DataGridView2.Item(0, j).Value & "," & DataGridView2.Item(1, j).Value & "," & DataGridView2.Item(3, j).Value & "," & DataGridView2.Item(16, j).Value & "," & "'" & DataGridView2.Item(17, j).Value.ToString.Replace("'", "''") & "'" & "," & DataGridView2.Item(18, j).Value & "," & DataGridView2.Item(19, j).Value & "," & "'" & DataGridView2.Item(20, j).Value & "'" & "," & "'" & DataGridView2.Item(21, j).Value & "'" & "," & "'" & DataGridView2.Item(22, j).Value.ToString.Replace("'", "''") & "'" & "," & "'" & DataGridView2.Item(23, j).Value.ToString.Replace("'", "''") & "'" & ")"
+                            Comando = Comando & "(" & DataGridView2.Item(0, j).Value & "," & DataGridView2.Item(1, j).Value & "," & DataGridView2.Item(3, j).Value & "," & DataGridView2.Item(16, j).Value & "," & "'" & DataGridView2.Item(17, j).Value.ToString.Replace("'", "''") & "'" & "," & DataGridView2.Item(18, j).Value & "," & DataGridView2.Item(19, j).Value & "," & DataGridView2.Item(20, j).Value & "," & DataGridView2.Item(21, j).Value & "," & "'" & DataGridView2.Item(22, j).Value.ToString.Replace("'", "''") & "'" & "," & "'" & DataGridView2.Item(23, j).Value.ToString.Replace("'", "''") & "'" & ")"
 
                         End If
 

@@ -887,7 +887,7 @@ Partial Public Class FatturePA12
                         ' line-level discount or surcharge matched on document key and line
                         ' number. "SC" subtracts and any other type adds. Example: 200 with an SC
                         ' of 20 gives 180.
-                        TempSpese = CDbl(Me.DataGridView2.Item(20, CONTA).Value)
+                        TempSpese = CDbl(Me.DataGridView2.Item(20, CONTA).Value.ToString.Replace(".", ","))
                         Dim ImponibSp As Double
                         ImponibSp = 0
                         ' This loop must match on the same pair as the PrezzoTotale loop above,
@@ -895,7 +895,7 @@ Partial Public Class FatturePA12
                         ' would use different amounts.
                         For VARIndexIDArticoli = 0 To DataGridView16.RowCount - 1
                             If DataGridView2.Item(1, CONTA).Value = DataGridView16.Item(1, VARIndexIDArticoli).Value And Me.DataGridView2.Item(3, CONTA).Value = DataGridView16.Item(2, VARIndexIDArticoli).Value Then
-                                ValoreTmp = DataGridView16.Item(5, VARIndexIDArticoli).Value
+                                ValoreTmp = CDbl(DataGridView16.Item(5, VARIndexIDArticoli).Value.ToString.Replace(".", ","))
                                 If DataGridView16.Item(3, VARIndexIDArticoli).Value = "SC" Then
                                     A = 1
                                     TempSpese = TempSpese - ValoreTmp
@@ -921,19 +921,21 @@ Partial Public Class FatturePA12
                         ' With an adjustment (A not 0), Imponibile is the adjusted TempSpese and
                         ' Imposta is that amount times the rate in column 12 over 100. Example:
                         ' 180 at 22 gives 39.6. With no adjustment, columns 20 and 21 are inserted
-                        ' as they stand. Either way Imponibile and Imposta are written as quoted
-                        ' text.
+                        ' as they stand. Either way Imponibile and Imposta go in as numbers with a
+                        ' dot, unquoted: a quoted '100.00' would be read as an Italian number
+                        ' (10000). The amounts of the cells have a dot too, so they are read back
+                        ' with the dot turned into the comma of the current culture.
                         If A <> 0 Then
                             VARStrSpe = NumeroConDecimali(TempSpese.ToString.Replace(",", "."))
-                            ImponibSp = ((TempSpese / 100) * DataGridView2.Item(12, CONTA).Value)
+                            ImponibSp = ((TempSpese / 100) * CDbl(DataGridView2.Item(12, CONTA).Value.ToString.Replace(".", ",")))
                             VARStrImp = NumeroConDecimali(ImponibSp.ToString.Replace(",", "."))
-                            ' The numeric fields (columns 0, 1, 3, 16, 18 and 19) are concatenated
+                            ' The numeric fields (columns 0, 1, 3, 16, 18, 19 and the two amounts) are concatenated
                             ' without quotes. Their cell text must already be a number the
                             ' database can parse, with a dot as the decimal separator. Only the
                             ' text fields have single quotes doubled.
-                            SQLDel = SQLDel & "(" & DataGridView2.Item(0, CONTA).Value & "," & DataGridView2.Item(1, CONTA).Value & "," & DataGridView2.Item(3, CONTA).Value & "," & DataGridView2.Item(16, CONTA).Value & ",'" & DataGridView2.Item(17, CONTA).Value.ToString.Replace("'", "''") & "'," & DataGridView2.Item(18, CONTA).Value & "," & DataGridView2.Item(19, CONTA).Value & ",'" & VARStrSpe & "','" & VARStrImp & "','" & DataGridView2.Item(22, CONTA).Value.ToString.Replace("'", "''") & "','" & DataGridView2.Item(23, CONTA).Value.ToString.Replace("'", "''") & "')"
+                            SQLDel = SQLDel & "(" & DataGridView2.Item(0, CONTA).Value & "," & DataGridView2.Item(1, CONTA).Value & "," & DataGridView2.Item(3, CONTA).Value & "," & DataGridView2.Item(16, CONTA).Value & ",'" & DataGridView2.Item(17, CONTA).Value.ToString.Replace("'", "''") & "'," & DataGridView2.Item(18, CONTA).Value & "," & DataGridView2.Item(19, CONTA).Value & "," & VARStrSpe & "," & VARStrImp & ",'" & DataGridView2.Item(22, CONTA).Value.ToString.Replace("'", "''") & "','" & DataGridView2.Item(23, CONTA).Value.ToString.Replace("'", "''") & "')"
                         Else
-                            SQLDel = SQLDel & "(" & DataGridView2.Item(0, CONTA).Value & "," & DataGridView2.Item(1, CONTA).Value & "," & DataGridView2.Item(3, CONTA).Value & "," & DataGridView2.Item(16, CONTA).Value & ",'" & DataGridView2.Item(17, CONTA).Value.ToString.Replace("'", "''") & "'," & DataGridView2.Item(18, CONTA).Value & "," & DataGridView2.Item(19, CONTA).Value & ",'" & DataGridView2.Item(20, CONTA).Value & "','" & DataGridView2.Item(21, CONTA).Value & "','" & DataGridView2.Item(22, CONTA).Value.ToString.Replace("'", "''") & "','" & DataGridView2.Item(23, CONTA).Value.ToString.Replace("'", "''") & "')"
+                            SQLDel = SQLDel & "(" & DataGridView2.Item(0, CONTA).Value & "," & DataGridView2.Item(1, CONTA).Value & "," & DataGridView2.Item(3, CONTA).Value & "," & DataGridView2.Item(16, CONTA).Value & ",'" & DataGridView2.Item(17, CONTA).Value.ToString.Replace("'", "''") & "'," & DataGridView2.Item(18, CONTA).Value & "," & DataGridView2.Item(19, CONTA).Value & "," & DataGridView2.Item(20, CONTA).Value & "," & DataGridView2.Item(21, CONTA).Value & ",'" & DataGridView2.Item(22, CONTA).Value.ToString.Replace("'", "''") & "','" & DataGridView2.Item(23, CONTA).Value.ToString.Replace("'", "''") & "')"
                         End If
 
                         SQLLink = New OleDb.OleDbCommand(SQLDel, objConnectionFTPA)

@@ -1,0 +1,113 @@
+Imports System.Reflection
+
+''' <summary>
+''' The FatturaPA v1.2 form: an invoice entered through its panels (header, general data, lines,
+''' payment) and the previews built from it.
+''' </summary>
+Public Class FatturePA12Test
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui(Sub()
+               If Application.OpenForms("FatturePA12") IsNot Nothing Then Application.OpenForms("FatturePA12").Close()
+           End Sub)
+    End Sub
+
+    ' The form as the menu opens it, on the company data of a shop.
+    Private Shared Function Apri() As FatturePA12
+        Pronto()
+        If CLng(Valore("SELECT count(*) FROM DatiFatture")) = 0 Then
+            Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo,Nota,Provincia,Comune,REAUfficio,REANumero,REAStatoLiquidazione,ProgressivoInvio) " &
+                   "VALUES (1,'Rossi Parrucchieri SRL','Via Emilia','12','40100','Bologna','IT','01234567890','01234567890','','','','BO','Bologna','','','LS','')")
+        End If
+        Ui(Sub() My.Forms.Principale.FattureElettronichePAToolStripMenuItem.PerformClick())
+        Messaggi()
+        Return Ui(Function()
+                      Dim f = My.Forms.FatturePA12
+                      f.TextBox57.Text = "1"
+                      f.TextBox147.Text = Date.Today.Year.ToString()
+                      Return f
+                  End Function)
+    End Function
+
+    ' The tab pages that hold a control are brought to the front, as a user does before pressing it.
+    Private Shared Sub Premi(b As Button)
+        Dim c As Control = b
+        While c IsNot Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        End While
+        b.PerformClick()
+    End Sub
+
+    ' A line typed in the line panel with its share of the VAT summary, then added.
+    Private Shared Sub Linea(f As FatturePA12, numero As String, descrizione As String, qta As String, prezzo As String, totale As String, aliquota As String)
+        f.TextBox167.Text = numero
+        f.TextBox156.Text = descrizione
+        f.TextBox157.Text = qta
+        f.TextBox158.Text = "NR"
+        f.TextBox162.Text = prezzo
+        f.TextBox165.Text = totale
+        f.TextBox166.Text = aliquota
+        f.TextBox183.Text = aliquota
+        f.TextBox180.Text = totale
+        f.ComboBox29.SelectedItem = "I"
+        Premi(f.Button12)
+    End Sub
+
+    ' Both previews as the save builds them.
+    Private Shared Function Anteprime(f As FatturePA12) As String()
+        f.GetType().GetMethod("AggiornaVisulizzazioni2", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+        Return {f.TextBox2.Text, f.TextBox172.Text}
+    End Function
+
+    <Fact>
+    Public Sub FatturaPA_LineeConDueAliquotePagamentoEAnteprima()
+        Dim f = Apri()
+        Dim testi = Ui(Function()
+                           ' Header: sender, seller's tax regime, the public administration.
+                           f.ComboBox1.Text = "IT"
+                           f.TextBox3.Text = "01234567890"
+                           f.TextBox5.Text = "FPA12"
+                           f.TextBox6.Text = "UFABCD"
+                           f.RadioButton1.Checked = True
+                           f.ComboBox61.SelectedIndex = 0
+                           f.ComboBox7.Text = "IT"
+                           f.TextBox56.Text = "00221940364"
+                           f.RadioButton5.Checked = True
+                           f.TextBox54.Text = "Comune di Modena"
+                           ' General data of invoice 1.
+                           f.TextBox41.Text = "1"
+                           f.ComboBox11.SelectedItem = "TD01"
+                           f.ComboBox12.Text = "EUR"
+                           f.TextBox74.Text = Date.Today.Year & "-03-05"
+                           f.TextBox87.Text = "219.80"
+                           Premi(f.Button15)
+                           ' Two lines with different VAT rates, a discount of 10.00 on the first.
+                           Linea(f, "1", "Taglio", "2.00", "50.00", "100.00", "22.00")
+                           Linea(f, "2", "Shampoo", "1.00", "100.00", "100.00", "10.00")
+                           f.CheckBox22.Checked = True
+                           f.ComboBox27.SelectedItem = "1"
+                           f.ComboBox21.SelectedItem = "SC"
+                           f.TextBox163.Text = "10.00"
+                           Premi(f.Button10)
+                           ' A payment by bank transfer.
+                           f.ComboBox30.SelectedItem = "TP02"
+                           f.ComboBox31.SelectedItem = "MP05 bonifico"
+                           f.TextBox190.Text = "219.80"
+                           Premi(f.Button21)
+                           Return Anteprime(f)
+                       End Function)
+        Assert.Equal(Enumerable.Repeat("Dati Inseriti.", 5), Messaggi())
+        Dim chiaro = testi(0)
+        Assert.Contains("Nr. Linea: 1" & vbCrLf & "        Descrizione bene/servizio: Taglio", chiaro)
+        Assert.Contains("Nr. Linea: 2" & vbCrLf & "        Descrizione bene/servizio: Shampoo", chiaro)
+        Assert.Contains("Valore totale: 90.00", chiaro)
+        Assert.Contains("Aliquota IVA (%): 22.00" & vbCrLf & "    Totale imponibile/importo: 90.00" & vbCrLf & "    Totale imposta: 19.80", chiaro)
+        Assert.Contains("Aliquota IVA (%): 10.00" & vbCrLf & "    Totale imponibile/importo: 100.00" & vbCrLf & "    Totale imposta: 10.00", chiaro)
+        Assert.Contains("Modalità pagamento:MP05", chiaro)
+        ' Without the "Fatturazione Plus" module the XML preview stays refused.
+        Assert.StartsWith("Funzione possibile solo con", testi(1))
+    End Sub
+
+End Class
