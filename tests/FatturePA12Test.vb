@@ -110,4 +110,32 @@ Public Class FatturePA12Test
         Assert.StartsWith("Funzione possibile solo con", testi(1))
     End Sub
 
+    <Fact>
+    Public Sub FatturaPA_RegoleDeiCampiDelCorpo()
+        Dim f = Apri()
+        Dim stato = Ui(Function()
+                           ' A line without its description is not added.
+                           f.TextBox41.Text = "1"
+                           f.TextBox167.Text = "1"
+                           Premi(f.Button12)
+                           ' Amounts: the "0.00" left by a reset is cleared on entry, two decimals after a dot on leaving.
+                           Dim evento = Function(nome As String, campo As TextBox)
+                                            f.GetType().GetMethod(nome, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {campo, EventArgs.Empty})
+                                            Return campo.Text
+                                        End Function
+                           Dim entrato = evento("Importo_Enter", f.TextBox162)
+                           f.TextBox162.Text = "100,5"
+                           Dim uscito = evento("Importo_Leave", f.TextBox162)
+                           f.TextBox165.Text = "abc"
+                           Dim nonNumero = evento("Importo_Leave", f.TextBox165)
+                           ' A check box opens its panel and closes it again.
+                           f.CheckBox13.Checked = True
+                           Dim aperto = f.Panel25.Enabled
+                           f.CheckBox13.Checked = False
+                           Return {f.DataGridView2.RowCount.ToString(), entrato, uscito, nonNumero, aperto.ToString(), f.Panel25.Enabled.ToString()}
+                       End Function)
+        Assert.Equal({"Dati insufficienti per l'inserimento. (Fattura;Numero linea;Descrizione)"}, Messaggi())
+        Assert.Equal({"0", "", "100.50", "0.00", "True", "False"}, stato)
+    End Sub
+
 End Class
