@@ -2332,7 +2332,7 @@ Partial Class FatturePA12
         '
         'Button24
         '
-        Me.Button24.Location = New System.Drawing.Point(40, 8)
+        Me.Button24.Location = New System.Drawing.Point(93, 8)
         Me.Button24.Name = "Button24"
         Me.Button24.Size = New System.Drawing.Size(150, 23)
         Me.Button24.TabIndex = 1
@@ -2513,10 +2513,10 @@ Partial Class FatturePA12
         '
         'TextBox42
         '
-        Me.TextBox42.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox42.Location = New System.Drawing.Point(1004, 8)
         Me.TextBox42.Name = "TextBox42"
-        Me.TextBox42.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox42.Visible = False
+        Me.TextBox42.ReadOnly = True
+        Me.TextBox42.Size = New System.Drawing.Size(150, 21)
         Me.TextBox42.TabIndex = 10
         '
         'Label208
@@ -3381,10 +3381,10 @@ Partial Class FatturePA12
         '
         'TextBox71
         '
-        Me.TextBox71.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox71.Location = New System.Drawing.Point(1004, 8)
         Me.TextBox71.Name = "TextBox71"
-        Me.TextBox71.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox71.Visible = False
+        Me.TextBox71.ReadOnly = True
+        Me.TextBox71.Size = New System.Drawing.Size(150, 21)
         Me.TextBox71.TabIndex = 9
         '
         'ComboBox10
