@@ -200,9 +200,8 @@ Partial Public Class zContratti
         dbAdp = objCmd.ExecuteScalar()
         Dim nome As String = ""
         For c As Integer = 0 To DataGridView3.RowCount - 1
-            ' Takes everything from the last backslash onward, so the backslash is kept. For
-            ' example, "C:\Docs\a.pdf" gives "\a.pdf".
-            nome = DataGridView3.Item(3, c).Value.ToString.Substring(DataGridView3.Item(3, c).Value.ToString.LastIndexOfAny("\"), DataGridView3.Item(3, c).Value.ToString.Length - DataGridView3.Item(3, c).Value.ToString.LastIndexOfAny("\"))
+            ' The file name: "C:\Docs\a.pdf" gives "a.pdf".
+            nome = IO.Path.GetFileName(DataGridView3.Item(3, c).Value.ToString)
             ' An existing file with the same name in the folder is overwritten.
             System.IO.File.Copy(DataGridView3.Item(3, c).Value.ToString, Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox1.Text & "_" & TextBox2.Text & "\" & nome, True)
             nomeallegato = Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox1.Text & "_" & TextBox2.Text & "\" & nome

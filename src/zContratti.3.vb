@@ -77,9 +77,8 @@ Partial Public Class zContratti
         Catch ex As Exception
         End Try
         For x As Integer = 0 To DataGridView3.RowCount - 1
-            ' This keeps the text after the last backslash of column 3. "C:\doc\a.pdf" gives
-            ' "a.pdf". Column 3 must contain a backslash, or Substring receives -1.
-            FlagNome = DataGridView3.Item(3, x).Value.ToString.Substring(DataGridView3.Item(3, x).Value.ToString.LastIndexOfAny("\"), DataGridView3.Item(3, x).Value.ToString.Length - DataGridView3.Item(3, x).Value.ToString.LastIndexOfAny("\")).Replace("\", "")
+            ' The file name of column 3: "C:\doc\a.pdf" gives "a.pdf".
+            FlagNome = IO.Path.GetFileName(DataGridView3.Item(3, x).Value.ToString)
             ' An existing file is overwritten. A failed copy is ignored, and the row below still
             ' points at the target path.
             Try
@@ -411,7 +410,7 @@ Partial Public Class zContratti
         End While
         rdr.Close()
         For i As Integer = 0 To Allegati.Count - 1
-            Dim NomeFile As String = Allegati(i)(1).Substring(Allegati(i)(1).LastIndexOf("\") + 1)
+            Dim NomeFile As String = IO.Path.GetFileName(Allegati(i)(1))
             Try
                 System.IO.File.Copy(Allegati(i)(1), Percorso & "\" & NomeFile, True)
             Catch ex As Exception

@@ -177,10 +177,8 @@ Partial Public Class zContratti
             ' this query must select the same templates.
             For i As Integer = 0 To NumeroAllegati - 1
                 rdr2.Read()
-                ' The file name is the text after the last backslash, so "C:\Modelli\a.pdf" gives
-                ' "a.pdf". A stored path with no backslash makes the start index -1, and Substring
-                ' then raises.
-                nomefile = (rdr2(4).ToString).Substring((rdr2(4).ToString).LastIndexOfAny("\"), (rdr2(4).ToString).Length - (rdr2(4).ToString).LastIndexOfAny("\")).Replace("\", "")
+                ' The file name: "C:\Modelli\a.pdf" gives "a.pdf".
+                nomefile = IO.Path.GetFileName(rdr2(4).ToString)
                 Try
                     ' Existing copies are overwritten. A failed copy is ignored and its row is
                     ' still inserted with the target path.

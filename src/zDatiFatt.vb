@@ -291,10 +291,8 @@ L0:
             Dim strPathSaveFileNEW As String = openFile1.FileName
             TextBox10.Text = strPathSaveFileOLD
 
-            Dim Nindex As Integer = TextBox10.Text.LastIndexOf("\")
-            ' Only the text after the last backslash is kept. When there is no backslash,
-            ' LastIndexOf returns -1 and Remove(0, 0) leaves the whole text.
-            TextBox10.Text = TextBox10.Text.Remove(0, Nindex + 1)
+            ' Only the file name is kept.
+            TextBox10.Text = IO.Path.GetFileName(strPathSaveFileOLD)
 
             Dim strPathSavedatenow As String
             ' From here, errors resume at the next statement instead of jumping to L0. A failed
@@ -318,14 +316,14 @@ L0:
                 System.IO.Directory.CreateDirectory(Application.StartupPath + "\LOGO")
                 ' The first logo picked on a given day is copied as LogoYYYYMMDD.bmp, with month
                 ' and day zero-padded: month 3, day 5 give "0305".
-                If Not System.IO.File.Exists(Application.StartupPath + "\LOGO\Logo" + strPathSavedatenow + ".bmp") Then
-                    LOGO = Application.StartupPath + "\LOGO\Logo" + strPathSavedatenow + ".bmp"
+                If Not System.IO.File.Exists(IO.Path.Combine(Application.StartupPath, "LOGO", "Logo" + strPathSavedatenow + ".bmp")) Then
+                    LOGO = IO.Path.Combine(Application.StartupPath, "LOGO", "Logo" + strPathSavedatenow + ".bmp")
                     System.IO.File.Copy(strPathSaveFileNEW, LOGO)
                 Else
                     ' Later picks on the same day get a suffix of hour, minute, second and
                     ' millisecond run together without padding. For example, 14:05:09.042 gives
                     ' "(145942)".
-                    LOGO = Application.StartupPath + "\LOGO\Logo" + strPathSavedatenow + "(" + DateTime.Now.Hour.ToString + DateTime.Now.Minute.ToString + DateTime.Now.Second.ToString + DateTime.Now.Millisecond.ToString + ").bmp"
+                    LOGO = IO.Path.Combine(Application.StartupPath, "LOGO", "Logo" + strPathSavedatenow + "(" + DateTime.Now.Hour.ToString + DateTime.Now.Minute.ToString + DateTime.Now.Second.ToString + DateTime.Now.Millisecond.ToString + ").bmp")
                     System.IO.File.Copy(strPathSaveFileNEW, LOGO)
                 End If
             End If

@@ -362,13 +362,13 @@ L1:
             End If
             ' The copy saved is the image currently in PictureBoxImg, and Immagine is then pointed
             ' to that copy rather than to the file originally chosen.
-            PictureBoxImg.Image.Save(Principale.PercorsoDati & "\Noleggio\" & NomeDir & "\" & NomeDir & ".bmp")
+            PictureBoxImg.Image.Save(IO.Path.Combine(Principale.PercorsoDati, "Noleggio", NomeDir, NomeDir & ".bmp"))
 
             'Aggiorno Percorso Immagine
             myQuery = "UPDATE NoleggioProdotti SET Immagine=@Immagine WHERE ID=@ID"
             Dim myCommand2 As MySql.Data.MySqlClient.MySqlCommand
             myCommand2 = New MySql.Data.MySqlClient.MySqlCommand(myQuery, objConnection)
-            myCommand2.Parameters.AddWithValue("@Immagine", Principale.PercorsoDati & "\Noleggio\" & NomeDir & "\" & NomeDir & ".bmp")
+            myCommand2.Parameters.AddWithValue("@Immagine", IO.Path.Combine(Principale.PercorsoDati, "Noleggio", NomeDir, NomeDir & ".bmp"))
             myCommand2.Parameters.AddWithValue("@ID", myInt)
             Dim MyData2 As MySql.Data.MySqlClient.MySqlDataAdapter = myCommand2.ExecuteScalar
 
@@ -549,13 +549,13 @@ L1:
             If System.IO.Directory.Exists(Principale.PercorsoDati & "\Noleggio\" & NomeDir) = False Then
                 System.IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Noleggio\" & NomeDir) ' Se la directory dei dati non esiste viene creata
             End If
-            PictureBoxImg.Image.Save(Principale.PercorsoDati & "\Noleggio\" & NomeDir & "\" & NomeDir & ".bmp")
+            PictureBoxImg.Image.Save(IO.Path.Combine(Principale.PercorsoDati, "Noleggio", NomeDir, NomeDir & ".bmp"))
 
             'Aggiorno Percorso Immagine
             myQuery = "UPDATE NoleggioProdotti SET Immagine=@Immagine WHERE ID=@ID"
             Dim myCommand2 As MySql.Data.MySqlClient.MySqlCommand
             myCommand2 = New MySql.Data.MySqlClient.MySqlCommand(myQuery, objConnection)
-            myCommand2.Parameters.AddWithValue("@Immagine", Principale.PercorsoDati & "\Noleggio\" & NomeDir & "\" & NomeDir & ".bmp")
+            myCommand2.Parameters.AddWithValue("@Immagine", IO.Path.Combine(Principale.PercorsoDati, "Noleggio", NomeDir, NomeDir & ".bmp"))
             myCommand2.Parameters.AddWithValue("@ID", myInt)
             Dim MyData2 As MySql.Data.MySqlClient.MySqlDataAdapter = myCommand2.ExecuteScalar
 

@@ -104,6 +104,26 @@ Public Class MonoPercorsiTest
     End Sub
 
     <Fact>
+    Public Sub zContratti_TipologiaConAllegato_CopiatoNellaCartellaDellaTipologia()
+        Pronto()
+        AvviaServer()
+        Dim allegato = Path.Combine(Cartella, "zpatto.txt")
+        File.WriteAllText(allegato, "patto")
+        Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+        Scegli(allegato)
+        Ui(Sub()
+               Dim f = My.Forms.zContratti
+               f.Button4.PerformClick()
+               f.TextBox2.Text = "Noleggio con patto"
+               f.TextBox3.Text = "Con allegato"
+               f.Button1.PerformClick()
+           End Sub)
+        Dim copia = CStr(Server("SELECT a.percorso FROM ContrattiTipologiaAllegati a JOIN ContrattiTipologia t ON t.ID=a.IDTipologia WHERE t.Nome='Noleggio con patto'"))
+        Assert.Equal("zpatto.txt", Path.GetFileName(copia))
+        Assert.Equal("patto", File.ReadAllText(copia))
+    End Sub
+
+    <Fact>
     Public Sub ServerClient_RiavviaIlProgramma_ComeServerEComeClient()
         Pronto()
         Esegui("INSERT INTO Table19 (CODICE,note1) VALUES ('NET','')")
