@@ -384,7 +384,7 @@ ERR:    MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToSt
 
     Private Sub InsRigaFattura()
         If CheckBox2.Checked = True Then
-            ComboBox7.SelectedIndex = 0
+            If ComboBox7.Items.Count > 0 Then ComboBox7.SelectedIndex = 0
             TextBox31.Text = TextBox13.Text
             ComboBox5.Text = TextBox8.Text
             TextBox30.Text = TextBox3.Text & " " & TextBox7.Text
@@ -594,6 +594,7 @@ ERR:    MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToSt
     Private Sub resetRiga()
         ComboBox6.Text = ""
         ComboBox5.Text = ""
+        ComboBox7.SelectedIndex = -1
         ComboBox7.Text = ""
         TextBox31.Text = "0"
         TextBox30.Text = ""
