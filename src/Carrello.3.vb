@@ -539,7 +539,7 @@ ErrorHandler:
 
     ''' <summary>
     ''' Rows whose column 1 is "-1" are skipped. Each other row runs movimento, then CALCOLASTATICO
-    ''' only when controlloDUE_ZERO is 1, then assegnaVENDITACLI and CaricaTesseraFidelity.
+    ''' only when controlloDUE_ZERO is 1, then assegnaVENDITADip, assegnaVENDITACLI and CaricaTesseraFidelity.
     ''' </summary>
     Private Sub Vendi()
         Dim iindex As Integer
@@ -550,6 +550,7 @@ ErrorHandler:
                     CALCOLASTATICO(iindex)
                 End If
 
+                assegnaVENDITADip(iindex)
                 assegnaVENDITACLI(iindex)
                 CaricaTesseraFidelity(iindex)
             End If

@@ -37,7 +37,7 @@ Partial Public Class Carrello
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        Dim SQLCarrello As String = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & CInt(IDProdotto) & "','" & UltimaModifica & "','" & "VENDITA" & "',?,'" & MagazzinoProd & "','" & MagazzinoProd & "')"
+        Dim SQLCarrello As String = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & CInt(IDProdotto) & "','" & UltimaModifica & "','" & "SCARICO" & "',?,'" & MagazzinoProd & "','" & MagazzinoProd & "')"
         sqlcmd2 = New OleDb.OleDbCommand(SQLCarrello, objConnection)
         sqlcmd2.Parameters.AddWithValue("?", Convert.ToString(DataGridView1.Item(3, ii).Value))
 
@@ -336,7 +336,7 @@ Fine:
         '#############################################################################
 
         'PER DIPENDENTE *************************************************************
-        Dim SQLC = "INSERT INTO StatDip (IDDipendente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeDip) VALUES " & "(?,?,?,?,#" & DateTime.Today.Date & "#,#" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & "#,?,?,?,?,?)"
+        Dim SQLC = "INSERT INTO StatDip (IDDipendente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeDip) VALUES " & "(?,?,?,?,#" & DateTime.Today.Month & "/" & DateTime.Today.Day & "/" & DateTime.Today.Year & "#,#" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & "#,?,?,?,?,?)"
 
         sqlcmd = New OleDb.OleDbCommand(SQLC, objConnection)
         sqlcmd.Parameters.AddWithValue("?", ComboBox6.Text)

@@ -1,6 +1,36 @@
 ''' <summary>Goods with invoice, cart, marketing, rentals, master cards and customers in local mode (issue 27).</summary>
 Public Class MerceLocaleTest
 
+    ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, Optional evento As String = "CellClick")
+        g.CurrentCell = g.Rows(riga).Cells(1)
+        f.GetType().GetMethod(g.Name & "_" & evento, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
+    End Sub
+
+    ' Loads quantita pieces of a new product through Prodotti > Carico Prodotti.
+    Private Shared Sub Carica(codbar As String, descrizione As String, quantita As Integer)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox1.Text = codbar
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,50"
+               f.TextBox9.Text = "3,00"
+               f.TextBox13.Text = CStr(quantita)
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    ' The stock of a product as Carico Prodotti shows it.
+    Private Shared Function Giacenza(codbar As String) As String
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Return Ui(Function()
+                      My.Forms.CaricoMerce.TextBox1.Text = codbar
+                      Return My.Forms.CaricoMerce.TextBox14.Text
+                  End Function)
+    End Function
+
     ' Units entered through Dati Fatture/DDT > Misure (GestMisura).
     Private Shared Sub Misure(ParamArray nomi As String())
         Ui(Sub() My.Forms.Principale.MisureToolStripMenuItem1.PerformClick())
@@ -49,6 +79,31 @@ Public Class MerceLocaleTest
            End Sub)
         Assert.Contains("Fattura Registrata", Messaggi())
         Assert.Equal("PZ Goniometro|PZ Gomma", Valore("SELECT group_concat(Un || ' ' || trim(Descrizione), '|') FROM (SELECT * FROM ContenutoFatturaR WHERE Fattura=(SELECT max(ID) FROM FattureR) ORDER BY ID)"))
+    End Sub
+
+    <Fact>
+    Public Sub Carrello_VenditaScaricaIlMagazzinoEVaAllOperatore()
+        Pronto()
+        Const SQUADRA As String = "8001234567965"
+        ' The cart reads its goods from the 2.0 stock table.
+        If CLng(Valore("SELECT count(*) FROM Table19 WHERE CODICE='2.0'")) = 0 Then Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Carica(SQUADRA, "Squadra 30 cm", 10)
+        Dim dip = CLng(Valore("SELECT count(*) FROM StatDip"))
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.Carrello
+               Dim riga = f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = SQUADRA).Index
+               Clic(f, f.DataGridView2, riga, "CellDoubleClick")
+               f.TextBox8.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Carrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("8", Giacenza(SQUADRA))
+        ' The sale goes to the operator too, on today's date.
+        Assert.Equal(dip + 1, Valore("SELECT count(*) FROM StatDip"))
+        Assert.Equal(Date.Today.ToString("yyyy-MM-dd") & " 00:00:00|2.0", Valore("SELECT Data || '|' || Qta FROM StatDip WHERE CodBar='" & SQUADRA & "'"))
     End Sub
 
 End Class
