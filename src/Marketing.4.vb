@@ -242,9 +242,11 @@ Partial Public Class Marketing
 
             End If
 
-            ' A zero balance is shown green, a negative one red.
-            If DataGridView6.Rows(riga).Cells(6).Value < 0 Then DataGridView6.Rows(riga).Cells(6).Style.ForeColor = Color.Red Else DataGridView6.Rows(riga).Cells(6).Style.ForeColor = Color.Green
-            If DataGridView6.Rows(riga).Cells(7).Value < 0 Then DataGridView6.Rows(riga).Cells(7).Style.ForeColor = Color.Red Else DataGridView6.Rows(riga).Cells(7).Style.ForeColor = Color.Green
+            ' A zero balance is shown green, a negative one red: only goods with a supplier have a row.
+            If IDfornitore <> "-1" Then
+                If DataGridView6.Rows(riga).Cells(6).Value < 0 Then DataGridView6.Rows(riga).Cells(6).Style.ForeColor = Color.Red Else DataGridView6.Rows(riga).Cells(6).Style.ForeColor = Color.Green
+                If DataGridView6.Rows(riga).Cells(7).Value < 0 Then DataGridView6.Rows(riga).Cells(7).Style.ForeColor = Color.Red Else DataGridView6.Rows(riga).Cells(7).Style.ForeColor = Color.Green
+            End If
 
         Next
 

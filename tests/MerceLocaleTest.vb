@@ -106,4 +106,35 @@ Public Class MerceLocaleTest
         Assert.Equal(Date.Today.ToString("yyyy-MM-dd") & " 00:00:00|2.0", Valore("SELECT Data || '|' || Qta FROM StatDip WHERE CodBar='" & SQUADRA & "'"))
     End Sub
 
+    <Fact>
+    Public Sub Marketing_Calcola_MerceSenzaEConFornitore()
+        Pronto()
+        Esegui("DELETE FROM Fornitori")
+        Carica("8001234567972", "Evidenziatore", 4)
+        Ui(Sub() My.Forms.Principale.StatisticheVenditeToolStripMenuItem.PerformClick())
+        ' Goods without a supplier stay out of the supplier totals.
+        Ui(Sub() My.Forms.Marketing.Button4.PerformClick())
+        Assert.Equal({"0", "0"}, Ui(Function() {My.Forms.Marketing.TextBox12.Text, CStr(My.Forms.Marketing.DataGridView6.Rows.Count)}))
+        ' A supplier's goods (no form enters suppliers) are counted in its row at purchase price.
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome) VALUES ('Cartiera Srl','','')")
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox1.Text = "8001234567989"
+               f.TextBox3.Text = "Risma A4"
+               f.TextBox4.Text = "2,50"
+               f.TextBox9.Text = "4,00"
+               f.ComboBox2.SelectedItem = "Cartiera Srl"
+               f.TextBox13.Text = "6"
+               f.Button1.PerformClick()
+           End Sub)
+        Ui(Sub() My.Forms.Marketing.Button4.PerformClick())
+        Assert.Equal({"Cartiera Srl", "6", "15"}, Ui(Function()
+                                                          Dim r = My.Forms.Marketing.DataGridView6.Rows(0)
+                                                          Return {CStr(r.Cells(1).Value), CStr(r.Cells(2).Value), CStr(r.Cells(3).Value)}
+                                                      End Function))
+        Assert.Equal("15", Ui(Function() My.Forms.Marketing.TextBox12.Text))
+    End Sub
+
 End Class
