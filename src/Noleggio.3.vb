@@ -208,7 +208,7 @@ Partial Public Class Noleggio
         Colore = adp(4)
         Immagine = adp(5)
         CampoAggiuntivo = adp(7)
-        IDProdotto = adp(8)
+        IDProdotto = adp(0)
         adp.Close()
         ' Values are concatenated into SQL string literals, so each single quote is doubled.
         ' Otherwise a quote inside a value would end the literal.

@@ -137,4 +137,47 @@ Public Class MerceLocaleTest
         Assert.Equal("15", Ui(Function() My.Forms.Marketing.TextBox12.Text))
     End Sub
 
+    <Fact>
+    Public Sub Noleggio_ConcludiRiportaIlProdottoNoleggiato()
+        Pronto()
+        Esegui("DELETE FROM Noleggio")
+        Esegui("DELETE FROM NoleggioProdotti")
+        Esegui("DELETE FROM NoleggioPunti")
+        ' Rental points have no form of their own; their IDs are apart from the products'.
+        Esegui("INSERT INTO NoleggioPunti (ID,Denominazione,Telefono,Indirizzo) VALUES (901,'Punto Centro','051111','Via Roma 1'),(902,'Punto Mare','0541222','Lungomare 5')")
+        Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.NoleggioProdotti
+               f.TextBox2.Text = "BIKE01"
+               f.TextBox3.Text = "Bicicletta"
+               f.Button1.PerformClick()
+               f.TextBox2.Text = "KAYAK7"
+               f.TextBox3.Text = "Kayak"
+               f.ComboBox1.SelectedItem = "Punto Mare"
+               f.Button1.PerformClick()
+           End Sub)
+        Dim punto = Function(id As String) Valore("SELECT coalesce(n.Denominazione, p.IDPunto) FROM NoleggioProdotti p LEFT JOIN NoleggioPunti n ON n.ID=p.IDPunto WHERE p.Identificativo='" & id & "'")
+        Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Noleggio
+               Clic(f, f.DataGridView1, 0)
+               Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "BIKE01").Index)
+               f.Button8.PerformClick()
+               f.TextBox3.Text = "4111111111111111"
+               f.NumericUpDown2.Value = 10
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Equal(0L, punto("BIKE01"))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Noleggio
+               Clic(f, f.DataGridView3, 0)
+               f.ComboBox8.SelectedItem = "Punto Mare"
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Noleggio WHERE Concluso=1"))
+        Assert.Equal({"Punto Mare", "Punto Mare"}, {punto("BIKE01"), punto("KAYAK7")})
+    End Sub
+
 End Class
