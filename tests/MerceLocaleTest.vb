@@ -31,6 +31,15 @@ Public Class MerceLocaleTest
                   End Function)
     End Function
 
+    ' Closes the named forms if open, so that the next opening reads the rows as they are.
+    Private Shared Sub Chiudi(ParamArray nomi As String())
+        Ui(Sub()
+               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) nomi.Contains(x.Name)).ToList()
+                   f.Close()
+               Next
+           End Sub)
+    End Sub
+
     ' Units entered through Dati Fatture/DDT > Misure (GestMisura).
     Private Shared Sub Misure(ParamArray nomi As String())
         Ui(Sub() My.Forms.Principale.MisureToolStripMenuItem1.PerformClick())
@@ -140,11 +149,13 @@ Public Class MerceLocaleTest
     <Fact>
     Public Sub Noleggio_ConcludiRiportaIlProdottoNoleggiato()
         Pronto()
+        Chiudi("Noleggio", "NoleggioProdotti")
         Esegui("DELETE FROM Noleggio")
         Esegui("DELETE FROM NoleggioProdotti")
         Esegui("DELETE FROM NoleggioPunti")
-        ' Rental points have no form of their own; their IDs are apart from the products'.
-        Esegui("INSERT INTO NoleggioPunti (ID,Denominazione,Telefono,Indirizzo) VALUES (901,'Punto Centro','051111','Via Roma 1'),(902,'Punto Mare','0541222','Lungomare 5')")
+        Esegui("DELETE FROM sqlite_sequence WHERE name='NoleggioProdotti'")
+        ' Rental points have no form of their own; their IDs (3, 4) are not the products' (1, 2).
+        Esegui("INSERT INTO NoleggioPunti (ID,Denominazione,Telefono,Indirizzo) VALUES (3,'Punto Centro','051111','Via Roma 1'),(4,'Punto Mare','0541222','Lungomare 5')")
         Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.NoleggioProdotti
@@ -178,6 +189,8 @@ Public Class MerceLocaleTest
            End Sub)
         Assert.Equal(1L, Valore("SELECT count(*) FROM Noleggio WHERE Concluso=1"))
         Assert.Equal({"Punto Mare", "Punto Mare"}, {punto("BIKE01"), punto("KAYAK7")})
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Chiudi("Noleggio", "NoleggioProdotti")
     End Sub
 
 End Class
