@@ -198,8 +198,8 @@ Partial Public Class TessereMaster
                 DataGridView1.Item(2, DataGridView1.RowCount - 1).Value = rd2(2)
                 DataGridView1.Item(3, DataGridView1.RowCount - 1).Value = Origine
 
-                ' Only 0 shows as "Normale". Every other value shows as "Master".
-                If rd2(18) = 0 Then
+                ' Only 0, or no value, shows as "Normale". Every other value shows as "Master".
+                If Val(rd2(18).ToString) = 0 Then
                     DataGridView1.Item(4, DataGridView1.RowCount - 1).Value = "Normale"
                     DataGridView1.Item(4, DataGridView1.RowCount - 1).Style.BackColor = Green
                 Else

@@ -193,4 +193,36 @@ Public Class MerceLocaleTest
         Chiudi("Noleggio", "NoleggioProdotti")
     End Sub
 
+    ' A customer as the other tests enter one (the program's InsCliente is an empty window); returns its ID.
+    Private Shared Function Cliente(cognome As String, nome As String, Optional tel2 As String = "") As Integer
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
+               "VALUES ('','" & cognome & "','" & nome & "','','1985-06-20 00:00:00','','','','','','','','','','','','','','','','" & tel2 & "','','','','','','','','','2026-01-10 00:00:00','','')")
+        Return CInt(Valore("SELECT MAX(ID) FROM Anagrafica"))
+    End Function
+
+    <Fact>
+    Public Sub TessereMaster_CercaUnaTesseraDellaSchedaCliente()
+        Pronto()
+        Dim idc = Cliente("Galli", "Marta")
+        ' The card made by the customer card form (SchedaCliente's save).
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.Button4.PerformClick()
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Galli").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Ui(Sub()
+               My.Forms.SchedaCliente.Button2.PerformClick()
+               My.Forms.SchedaCliente.Close()
+           End Sub)
+        Dim codice = CStr(Valore("SELECT Codice FROM TessereFidelity WHERE IDCliente='" & idc & "'"))
+        Assert.NotNull(codice)
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.TessereMasterToolStripMenuItem.PerformClick())
+        Ui(Sub() My.Forms.TessereMaster.Button4.PerformClick())
+        Assert.Equal(CStr(Valore("SELECT count(*) FROM TessereFidelity t JOIN Anagrafica a ON a.ID=CAST(t.IDCliente AS INTEGER)")) & " elementi trovati.", Messaggi().Last())
+        Assert.Equal("Normale", Ui(Function() CStr(My.Forms.TessereMaster.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = codice).Cells(4).Value)))
+    End Sub
+
 End Class
