@@ -117,7 +117,7 @@ Public Class AnagraficaClienti
         If RadioButton1.Checked = True Then TestoFINALE = "Tessera" : ricerca_tessera() : Exit Sub
         If RadioButton2.Checked = True Then TestoFINALE = "Cognome"
         If RadioButton3.Checked = True Then TestoFINALE = "Nome"
-        If RadioButton4.Checked = True Then TestoFINALE = "Tel1"
+        If RadioButton4.Checked = True Then TestoFINALE = "Tel2"
         ' In notes mode the text moves into the four Nota conditions and Testo1 is emptied. The
         ' Cognome condition then only requires a non-Null surname, and results are ordered by
         ' Cognome.
@@ -400,7 +400,7 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Lists customers with at least one Servito row where Insoluto &gt; 0, one row per distinct
+    ''' Lists customers with at least one unpaid Servito row (a negative Insoluto), one row per distinct
     ''' IDCliente, in the order the subquery returns them. Neither the search text nor the
     ''' occasional-customer filter applies. Cells get raw field values rather than ToString as in
     ''' riempilista, so a Null field stays DBNull in the grid.
@@ -416,7 +416,7 @@ L0:
 
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         ' Jet SQL has no COUNT(DISTINCT ...), so the count runs over a DISTINCT subquery.
-        sql = "SELECT Count(*) FROM (SELECT distinct(IDCliente) FROM Servito WHERE Insoluto>0)"
+        sql = "SELECT Count(*) FROM (SELECT distinct(IDCliente) FROM Servito WHERE (Insoluto*(-1))>0)"
         mySqlCommand = New OleDbCommand(sql, objConnection)
         mySqlRead = mySqlCommand.ExecuteReader
         mySqlRead.Read()
@@ -438,7 +438,7 @@ L0:
                 Button5.Enabled = False
             End If
             Dim IDcli
-            sql = "SELECT IDCliente FROM (SELECT distinct(IDCliente) FROM Servito WHERE Insoluto>0)"
+            sql = "SELECT IDCliente FROM (SELECT distinct(IDCliente) FROM Servito WHERE (Insoluto*(-1))>0)"
             Dim mySqlCommand1 As OleDbCommand = New OleDbCommand(sql, objConnection)
             Dim mySqlRead1 As OleDbDataReader = mySqlCommand1.ExecuteReader
 
@@ -540,7 +540,7 @@ L0:
             Testo2 = "Nome"
         End If
         If RadioButton4.Checked = True Then
-            Testo2 = "Tel1"
+            Testo2 = "Tel2"
         End If
 
         If TextBox1.Text = "*Mostra Tutti*" Then Testo1 = "" Else Testo1 = TextBox1.Text

@@ -225,4 +225,40 @@ Public Class MerceLocaleTest
         Assert.Equal("Normale", Ui(Function() CStr(My.Forms.TessereMaster.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = codice).Cells(4).Value)))
     End Sub
 
+    <Fact>
+    Public Sub AnagraficaClienti_InsolutiDelSaloneETelefonoDellaScheda()
+        Pronto()
+        Dim idc = Cliente("Ferri", "Sara")
+        Dim pagato = Cliente("Moro", "Ivo")
+        ' The salon's day sheet (SchedaLavoro) stores what is left unpaid as a negative amount.
+        Esegui("INSERT INTO Servito (IDCliente,Pagato,Insoluto,ModPagamento,Data,Checkx) VALUES (" & idc & ",20,-8,'Contanti','2026-01-10 00:00:00','NO'),(" & pagato & ",28,0,'Contanti','2026-01-10 00:00:00','NO')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub() My.Forms.AnagraficaClienti.Button6.PerformClick())
+        Dim cognomi = Function() Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray())
+        Assert.Contains("Ferri", cognomi())
+        Assert.DoesNotContain("Moro", cognomi())
+        ' The phone saved on the customer card is the one the phone search finds.
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.RadioButton2.Checked = True
+               a.TextBox1.Text = "Ferri"
+               a.Button4.PerformClick()
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows(0).Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Ui(Sub()
+               My.Forms.SchedaCliente.TextBox5.Text = "0519876543"
+               My.Forms.SchedaCliente.Button2.PerformClick()
+               My.Forms.SchedaCliente.Close()
+           End Sub)
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.RadioButton4.Checked = True
+               a.TextBox1.Text = "9876543"
+               a.Button4.PerformClick()
+           End Sub)
+        Assert.Equal({"Ferri"}, cognomi())
+        Assert.Equal("0519876543", Ui(Function() CStr(My.Forms.AnagraficaClienti.DataGridView1.Rows(0).Cells(5).Value)))
+    End Sub
+
 End Class
