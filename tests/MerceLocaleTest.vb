@@ -93,9 +93,19 @@ Public Class MerceLocaleTest
     <Fact>
     Public Sub Carrello_VenditaScaricaIlMagazzinoEVaAllOperatore()
         Pronto()
+        ' The cart reads its goods from the 2.0 stock table; the row goes again after, if added here.
+        Dim due = CLng(Valore("SELECT count(*) FROM Table19 WHERE CODICE='2.0'")) = 0
+        If due Then Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Try
+            CarrelloVendi()
+        Finally
+            Chiudi("Carrello")
+            If due Then Esegui("DELETE FROM Table19 WHERE CODICE='2.0'")
+        End Try
+    End Sub
+
+    Private Shared Sub CarrelloVendi()
         Const SQUADRA As String = "8001234567965"
-        ' The cart reads its goods from the 2.0 stock table.
-        If CLng(Valore("SELECT count(*) FROM Table19 WHERE CODICE='2.0'")) = 0 Then Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
         Carica(SQUADRA, "Squadra 30 cm", 10)
         Dim dip = CLng(Valore("SELECT count(*) FROM StatDip"))
         Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
@@ -118,6 +128,8 @@ Public Class MerceLocaleTest
     <Fact>
     Public Sub Marketing_Calcola_MerceSenzaEConFornitore()
         Pronto()
+        ' Customers that the program enters have a birth date and a sex; other tests' rows may not.
+        Esegui("UPDATE Anagrafica SET DataNascita=coalesce(DataNascita,'1980-01-01 00:00:00'), Sesso=coalesce(Sesso,'')")
         Esegui("DELETE FROM Fornitori")
         Carica("8001234567972", "Evidenziatore", 4)
         Ui(Sub() My.Forms.Principale.StatisticheVenditeToolStripMenuItem.PerformClick())
@@ -144,6 +156,7 @@ Public Class MerceLocaleTest
                                                           Return {CStr(r.Cells(1).Value), CStr(r.Cells(2).Value), CStr(r.Cells(3).Value)}
                                                       End Function))
         Assert.Equal("15", Ui(Function() My.Forms.Marketing.TextBox12.Text))
+        Esegui("DELETE FROM Fornitori")
     End Sub
 
     <Fact>
@@ -223,6 +236,7 @@ Public Class MerceLocaleTest
         Ui(Sub() My.Forms.TessereMaster.Button4.PerformClick())
         Assert.Equal(CStr(Valore("SELECT count(*) FROM TessereFidelity t JOIN Anagrafica a ON a.ID=CAST(t.IDCliente AS INTEGER)")) & " elementi trovati.", Messaggi().Last())
         Assert.Equal("Normale", Ui(Function() CStr(My.Forms.TessereMaster.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = codice).Cells(4).Value)))
+        Esegui("DELETE FROM TessereFidelity WHERE IDCliente='" & idc & "'")
     End Sub
 
     <Fact>
@@ -259,6 +273,7 @@ Public Class MerceLocaleTest
            End Sub)
         Assert.Equal({"Ferri"}, cognomi())
         Assert.Equal("0519876543", Ui(Function() CStr(My.Forms.AnagraficaClienti.DataGridView1.Rows(0).Cells(5).Value)))
+        Esegui("DELETE FROM TessereFidelity WHERE IDCliente='" & idc & "'")
     End Sub
 
 End Class
