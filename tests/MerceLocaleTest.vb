@@ -1,0 +1,279 @@
+''' <summary>Goods with invoice, cart, marketing, rentals, master cards and customers in local mode (issue 27).</summary>
+Public Class MerceLocaleTest
+
+    ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, Optional evento As String = "CellClick")
+        g.CurrentCell = g.Rows(riga).Cells(1)
+        f.GetType().GetMethod(g.Name & "_" & evento, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
+    End Sub
+
+    ' Loads quantita pieces of a new product through Prodotti > Carico Prodotti.
+    Private Shared Sub Carica(codbar As String, descrizione As String, quantita As Integer)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox1.Text = codbar
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,50"
+               f.TextBox9.Text = "3,00"
+               f.TextBox13.Text = CStr(quantita)
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    ' The stock of a product as Carico Prodotti shows it.
+    Private Shared Function Giacenza(codbar As String) As String
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Return Ui(Function()
+                      My.Forms.CaricoMerce.TextBox1.Text = codbar
+                      Return My.Forms.CaricoMerce.TextBox14.Text
+                  End Function)
+    End Function
+
+    ' Closes the named forms if open, so that the next opening reads the rows as they are.
+    Private Shared Sub Chiudi(ParamArray nomi As String())
+        Ui(Sub()
+               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) nomi.Contains(x.Name)).ToList()
+                   f.Close()
+               Next
+           End Sub)
+    End Sub
+
+    ' Units entered through Dati Fatture/DDT > Misure (GestMisura).
+    Private Shared Sub Misure(ParamArray nomi As String())
+        Ui(Sub() My.Forms.Principale.MisureToolStripMenuItem1.PerformClick())
+        For Each n In nomi
+            Ui(Sub()
+                   My.Forms.GestMisura.TextBox2.Text = n
+                   My.Forms.GestMisura.Button3.PerformClick()
+               End Sub)
+        Next
+    End Sub
+
+    ' Loads 3 pieces of a new product in the open CaricoMerceConFattura; riga adds its invoice line with VAT 22.
+    Private Shared Sub CaricaInFattura(codbar As String, descrizione As String, riga As Boolean)
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.TextBox1.Text = codbar
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,00"
+               f.TextBox9.Text = "2,00"
+               f.TextBox13.Text = "3"
+               f.Button1.PerformClick()
+               If riga Then
+                   f.ComboBox6.SelectedItem = "22"
+                   f.Button7.PerformClick()
+               End If
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CaricoMerceConFattura_SenzaMisure_PoiDueProdottiInFattura()
+        Pronto()
+        Esegui("DELETE FROM Misura")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        Messaggi()
+        CaricaInFattura("8001234567934", "Compasso", False)
+        Assert.Contains("La merce è stata caricata.", Messaggi())
+        Misure("PZ", "KG")
+        Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        CaricaInFattura("8001234567941", "Goniometro", True)
+        CaricaInFattura("8001234567958", "Gomma", True)
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.TextBox20.Text = "Cartoleria Srl"
+               f.Button8.PerformClick()
+           End Sub)
+        Assert.Contains("Fattura Registrata", Messaggi())
+        Assert.Equal("PZ Goniometro|PZ Gomma", Valore("SELECT group_concat(Un || ' ' || trim(Descrizione), '|') FROM (SELECT * FROM ContenutoFatturaR WHERE Fattura=(SELECT max(ID) FROM FattureR) ORDER BY ID)"))
+    End Sub
+
+    <Fact>
+    Public Sub Carrello_VenditaScaricaIlMagazzinoEVaAllOperatore()
+        Pronto()
+        ' The cart reads its goods from the 2.0 stock table; the row goes again after, if added here.
+        Dim due = CLng(Valore("SELECT count(*) FROM Table19 WHERE CODICE='2.0'")) = 0
+        If due Then Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Try
+            CarrelloVendi()
+        Finally
+            Chiudi("Carrello")
+            If due Then Esegui("DELETE FROM Table19 WHERE CODICE='2.0'")
+        End Try
+    End Sub
+
+    Private Shared Sub CarrelloVendi()
+        Const SQUADRA As String = "8001234567965"
+        Carica(SQUADRA, "Squadra 30 cm", 10)
+        Dim dip = CLng(Valore("SELECT count(*) FROM StatDip"))
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.Carrello
+               Dim riga = f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = SQUADRA).Index
+               Clic(f, f.DataGridView2, riga, "CellDoubleClick")
+               f.TextBox8.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Carrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("8", Giacenza(SQUADRA))
+        ' The sale goes to the operator too, on today's date.
+        Assert.Equal(dip + 1, Valore("SELECT count(*) FROM StatDip"))
+        Assert.Equal(Date.Today.ToString("yyyy-MM-dd") & " 00:00:00|2.0", Valore("SELECT Data || '|' || Qta FROM StatDip WHERE CodBar='" & SQUADRA & "'"))
+    End Sub
+
+    <Fact>
+    Public Sub Marketing_Calcola_MerceSenzaEConFornitore()
+        Pronto()
+        ' Customers that the program enters have a birth date and a sex; other tests' rows may not.
+        Esegui("UPDATE Anagrafica SET DataNascita=coalesce(DataNascita,'1980-01-01 00:00:00'), Sesso=coalesce(Sesso,'')")
+        Esegui("DELETE FROM Fornitori")
+        Carica("8001234567972", "Evidenziatore", 4)
+        Ui(Sub() My.Forms.Principale.StatisticheVenditeToolStripMenuItem.PerformClick())
+        ' Goods without a supplier stay out of the supplier totals.
+        Ui(Sub() My.Forms.Marketing.Button4.PerformClick())
+        Assert.Equal({"0", "0"}, Ui(Function() {My.Forms.Marketing.TextBox12.Text, CStr(My.Forms.Marketing.DataGridView6.Rows.Count)}))
+        ' A supplier's goods (no form enters suppliers) are counted in its row at purchase price.
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome) VALUES ('Cartiera Srl','','')")
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.TextBox1.Text = "8001234567989"
+               f.TextBox3.Text = "Risma A4"
+               f.TextBox4.Text = "2,50"
+               f.TextBox9.Text = "4,00"
+               f.ComboBox2.SelectedItem = "Cartiera Srl"
+               f.TextBox13.Text = "6"
+               f.Button1.PerformClick()
+           End Sub)
+        Ui(Sub() My.Forms.Marketing.Button4.PerformClick())
+        Assert.Equal({"Cartiera Srl", "6", "15"}, Ui(Function()
+                                                          Dim r = My.Forms.Marketing.DataGridView6.Rows(0)
+                                                          Return {CStr(r.Cells(1).Value), CStr(r.Cells(2).Value), CStr(r.Cells(3).Value)}
+                                                      End Function))
+        Assert.Equal("15", Ui(Function() My.Forms.Marketing.TextBox12.Text))
+        Esegui("DELETE FROM Fornitori")
+    End Sub
+
+    <Fact>
+    Public Sub Noleggio_ConcludiRiportaIlProdottoNoleggiato()
+        Pronto()
+        Chiudi("Noleggio", "NoleggioProdotti")
+        Esegui("DELETE FROM Noleggio")
+        Esegui("DELETE FROM NoleggioProdotti")
+        Esegui("DELETE FROM NoleggioPunti")
+        Esegui("DELETE FROM sqlite_sequence WHERE name='NoleggioProdotti'")
+        ' Rental points have no form of their own; their IDs (3, 4) are not the products' (1, 2).
+        Esegui("INSERT INTO NoleggioPunti (ID,Denominazione,Telefono,Indirizzo) VALUES (3,'Punto Centro','051111','Via Roma 1'),(4,'Punto Mare','0541222','Lungomare 5')")
+        Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.NoleggioProdotti
+               f.TextBox2.Text = "BIKE01"
+               f.TextBox3.Text = "Bicicletta"
+               f.Button1.PerformClick()
+               f.TextBox2.Text = "KAYAK7"
+               f.TextBox3.Text = "Kayak"
+               f.ComboBox1.SelectedItem = "Punto Mare"
+               f.Button1.PerformClick()
+           End Sub)
+        Dim punto = Function(id As String) Valore("SELECT coalesce(n.Denominazione, p.IDPunto) FROM NoleggioProdotti p LEFT JOIN NoleggioPunti n ON n.ID=p.IDPunto WHERE p.Identificativo='" & id & "'")
+        Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Noleggio
+               Clic(f, f.DataGridView1, 0)
+               Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "BIKE01").Index)
+               f.Button8.PerformClick()
+               f.TextBox3.Text = "4111111111111111"
+               f.NumericUpDown2.Value = 10
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Equal(0L, punto("BIKE01"))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Noleggio
+               Clic(f, f.DataGridView3, 0)
+               f.ComboBox8.SelectedItem = "Punto Mare"
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Noleggio WHERE Concluso=1"))
+        Assert.Equal({"Punto Mare", "Punto Mare"}, {punto("BIKE01"), punto("KAYAK7")})
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Chiudi("Noleggio", "NoleggioProdotti")
+    End Sub
+
+    ' A customer as the other tests enter one (the program's InsCliente is an empty window); returns its ID.
+    Private Shared Function Cliente(cognome As String, nome As String, Optional tel2 As String = "") As Integer
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
+               "VALUES ('','" & cognome & "','" & nome & "','','1985-06-20 00:00:00','','','','','','','','','','','','','','','','" & tel2 & "','','','','','','','','','2026-01-10 00:00:00','','')")
+        Return CInt(Valore("SELECT MAX(ID) FROM Anagrafica"))
+    End Function
+
+    <Fact>
+    Public Sub TessereMaster_CercaUnaTesseraDellaSchedaCliente()
+        Pronto()
+        Dim idc = Cliente("Galli", "Marta")
+        ' The card made by the customer card form (SchedaCliente's save).
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.Button4.PerformClick()
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Galli").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Ui(Sub()
+               My.Forms.SchedaCliente.Button2.PerformClick()
+               My.Forms.SchedaCliente.Close()
+           End Sub)
+        Dim codice = CStr(Valore("SELECT Codice FROM TessereFidelity WHERE IDCliente='" & idc & "'"))
+        Assert.NotNull(codice)
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.TessereMasterToolStripMenuItem.PerformClick())
+        Ui(Sub() My.Forms.TessereMaster.Button4.PerformClick())
+        Assert.Equal(CStr(Valore("SELECT count(*) FROM TessereFidelity t JOIN Anagrafica a ON a.ID=CAST(t.IDCliente AS INTEGER)")) & " elementi trovati.", Messaggi().Last())
+        Assert.Equal("Normale", Ui(Function() CStr(My.Forms.TessereMaster.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = codice).Cells(4).Value)))
+        Esegui("DELETE FROM TessereFidelity WHERE IDCliente='" & idc & "'")
+    End Sub
+
+    <Fact>
+    Public Sub AnagraficaClienti_InsolutiDelSaloneETelefonoDellaScheda()
+        Pronto()
+        Dim idc = Cliente("Ferri", "Sara")
+        Dim pagato = Cliente("Moro", "Ivo")
+        ' The salon's day sheet (SchedaLavoro) stores what is left unpaid as a negative amount.
+        Esegui("INSERT INTO Servito (IDCliente,Pagato,Insoluto,ModPagamento,Data,Checkx) VALUES (" & idc & ",20,-8,'Contanti','2026-01-10 00:00:00','NO'),(" & pagato & ",28,0,'Contanti','2026-01-10 00:00:00','NO')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub() My.Forms.AnagraficaClienti.Button6.PerformClick())
+        Dim cognomi = Function() Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray())
+        Assert.Contains("Ferri", cognomi())
+        Assert.DoesNotContain("Moro", cognomi())
+        ' The phone saved on the customer card is the one the phone search finds.
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.RadioButton2.Checked = True
+               a.TextBox1.Text = "Ferri"
+               a.Button4.PerformClick()
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows(0).Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Ui(Sub()
+               My.Forms.SchedaCliente.TextBox5.Text = "0519876543"
+               My.Forms.SchedaCliente.Button2.PerformClick()
+               My.Forms.SchedaCliente.Close()
+           End Sub)
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.RadioButton4.Checked = True
+               a.TextBox1.Text = "9876543"
+               a.Button4.PerformClick()
+           End Sub)
+        Assert.Equal({"Ferri"}, cognomi())
+        Assert.Equal("0519876543", Ui(Function() CStr(My.Forms.AnagraficaClienti.DataGridView1.Rows(0).Cells(5).Value)))
+        Esegui("DELETE FROM TessereFidelity WHERE IDCliente='" & idc & "'")
+    End Sub
+
+End Class
