@@ -70,8 +70,8 @@ Public Class NoleggioProdotti
                 ComboBox2.Items.Add(dr1.Item(0))
             Next
             dr1.Close()
-            ComboBox2.SelectedIndex = ComboBox2.SelectionStart
-            ComboBox1.SelectedIndex = ComboBox1.SelectionStart
+            ComboBox2.SelectedIndex = 0
+            ComboBox1.SelectedIndex = 0
 
         Else
             MsgBox("Nessun Punto di Noleggio!" & vbCrLf & "Non potranno essere caricati i prodotti!", vbExclamation)

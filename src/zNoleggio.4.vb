@@ -152,7 +152,7 @@ Partial Public Class zNoleggio
         Dim numserie As String = objData2.Item(4)
         Dim coloree As String = objData2.Item(5)
         Dim immagine33 As String = objData2.Item(7)
-        Dim IDPRO As Integer = objData2.Item(8)
+        Dim IDPRO As Integer = objData2.Item(0)
         objData2.Close()
 
         sSql = "INSERT INTO NoleggioProdottiPerStorico (Identificativo, Targa, Modello, NSerie, Colore, Descrizione, Immagine, IDProdotto)"

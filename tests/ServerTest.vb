@@ -133,7 +133,7 @@ Public Class ServerTest
     <Fact>
     Public Sub zNoleggio_ProdottiNoleggioERiconsegna()
         ModoServer()
-        Server("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Centro','051111','Via Roma 1')")
+        Server("INSERT INTO NoleggioPunti (ID,Denominazione,Telefono,Indirizzo) VALUES (5,'Punto Centro','051111','Via Roma 1')")
         ' Each save reloads the one rental point and selects it again.
         Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
         Messaggi()
@@ -166,6 +166,7 @@ Public Class ServerTest
            End Sub)
         Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
         Assert.Equal(inizio, Server("SELECT Inizio FROM Noleggio WHERE Concluso=0"))
+        Assert.Equal("BICI01", Server("SELECT p.Identificativo FROM NoleggioProdottiPerStorico s JOIN NoleggioProdotti p ON p.ID=s.IDProdotto"))
         ' The start moved a day earlier through Modifica.
         Risposte(MsgBoxResult.Yes)
         Ui(Sub()
