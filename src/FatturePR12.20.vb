@@ -9,10 +9,14 @@ Partial Public Class FatturePR12
     Dim oRead1, oRead2 As System.IO.StreamReader
 
     ''' <summary>
-    ''' The decimal formatting is the one of the quick form (FatturePAFast.NumeroConDecimali).
+    ''' Amounts as the electronic invoice writes them: two decimals after a dot ("22" gives "22.00",
+    ''' "26,4" gives "26.40"), the form the checks against "0.00", the summary SQL and the XML read.
+    ''' Text that is not a number gives "0.00".
     ''' </summary>
     Private Function NumeroConDecimali(ByVal Numero As String) As String
-        Return FatturePAFast.NumeroConDecimali(Numero)
+        Dim Valore As Double
+        If Not Double.TryParse(Numero.Replace(".", ","), Valore) Then Return "0.00"
+        Return Valore.ToString("0.00", Globalization.CultureInfo.InvariantCulture)
     End Function
 
     ''' <summary>
@@ -699,6 +703,323 @@ Partial Public Class FatturePR12
                 DataGridView9.Rows.RemoveAt(DataGridView9.CurrentRow.Index)
             End If
         End If
+    End Sub
+
+    '--- Body of the invoice: each add button puts one row of its panel's fields into its grid, in
+    '--- the column order CaricaDatiDocumento loads (column 0 the row's position, column 1 TextBox41).
+
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        'Aggiunta Dati Generali
+        If TextBox41.Text <> "" And ComboBox11.Text <> "" And TextBox74.Text <> "" And TextBox75.Text <> "" Then
+            DataGridView1.Rows.Add(DataGridView1.RowCount, TextBox41.Text, ComboBox11.Text, ComboBox12.Text, TextBox74.Text, TextBox75.Text, TextBox339.Text,
+                                   ComboBox13.Text, TextBox76.Text, TextBox77.Text, ComboBox14.Text, TextBox79.Text, TextBox87.Text, TextBox90.Text, TextBox91.Text, TextBox92.Text)
+            MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
+        Else
+            MsgBox("Dati insufficienti per l'inserimento.", MsgBoxStyle.Exclamation)
+        End If
+    End Sub
+
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
+        'Aggiunta Cassa Previdenziale
+        If ComboBox16.Text <> "" Then
+            DataGridView5.Rows.Add(DataGridView5.RowCount, TextBox41.Text, VARCombobox16, TextBox83.Text, TextBox82.Text, TextBox81.Text, TextBox84.Text, ComboBox15.Text, TextBox85.Text, TextBox86.Text)
+            MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
+        Else
+            MsgBox("Indicare il Tipo Cassa!", MsgBoxStyle.Exclamation)
+        End If
+    End Sub
+
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        'Aggiunta Sconto/Maggiorazione del documento
+        If ComboBox18.Text <> "" Then
+            DataGridView6.Rows.Add(DataGridView6.RowCount, TextBox41.Text, ComboBox18.Text, TextBox88.Text, TextBox89.Text)
+            MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
+        Else
+            MsgBox("Indicare la Tipologia!", MsgBoxStyle.Critical)
+        End If
+    End Sub
+
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
+        'Aggiunta Linea: column 2 is the key the loader builds (IDFatt-position), columns 16 to 23
+        'the line's share of the VAT summary.
+        If TextBox41.Text <> "" And TextBox167.Text <> "" And TextBox156.Text <> "" Then
+            DataGridView2.Rows.Add(DataGridView2.RowCount, TextBox41.Text, TextBox41.Text & "-" & DataGridView2.RowCount, TextBox167.Text, ComboBox19.Text, TextBox156.Text, TextBox157.Text, TextBox158.Text, TextBox159.Text, TextBox161.Text, TextBox162.Text, TextBox165.Text, TextBox166.Text, ComboBox22.Text, TextBox168.Text, TextBox160.Text, TextBox183.Text, TextBox178.Text, TextBox182.Text, TextBox181.Text, TextBox180.Text, TextBox177.Text, ComboBox29.Text, TextBox179.Text)
+            TabControl9.SelectedTab = TabPage46
+            ' The detail panels offer the new line number.
+            AssegnaNumeroDettaglioLinea()
+            MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
+        Else
+            MsgBox("Dati insufficienti per l'inserimento. (Fattura;Numero linea;Descrizione)", MsgBoxStyle.Exclamation)
+        End If
+    End Sub
+
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
+        'Aggiunta Codice Articolo
+        If ComboBox26.Text <> "" Then
+            AggiungiCodiceArticolo()
+        Else
+            MsgBox("Nessuna Linea Selezionata!", MsgBoxStyle.Exclamation)
+        End If
+    End Sub
+
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        'Aggiunta Dati Ordine Acquisto
+        If ComboBox56.Text <> "" Then
+            DataGridView7.Rows.Add(DataGridView7.RowCount, TextBox41.Text, ComboBox56.Text, TextBox94.Text, TextBox95.Text, TextBox96.Text, TextBox97.Text, TextBox98.Text)
+            TabControl9.SelectedTab = TabPage44
+            MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
+        Else
+            MsgBox("Nessuna Linea Selezionata!", MsgBoxStyle.Exclamation)
+        End If
+    End Sub
+
+    Private Sub Button24_Click(sender As Object, e As EventArgs) Handles Button24.Click
+        ' CaricaDatiIntestazioneCP reads on the open connection and closes it.
+        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        CaricaDatiIntestazioneCP()
+    End Sub
+
+    ''' <summary>
+    ''' The hidden buttons and choices of the form that no code of the program gives a job: they stay
+    ''' hidden and do nothing.
+    ''' </summary>
+    Private Sub PulsantiSenzaFunzione_Click(sender As Object, e As EventArgs) Handles Button16.Click, Button17.Click, Button25.Click, Button26.Click, Button27.Click, Button28.Click, Button91.Click, Button93.Click, Button94.Click, Button95.Click, Button96.Click, Button97.Click, Button98.Click, RadioButton11.CheckedChanged, RadioButton12.CheckedChanged
+
+    End Sub
+
+    Private Sub ComboBox31_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox31.SelectedIndexChanged
+        ' The payment method code (MP01...) of the chosen item is what the payment row stores.
+        Try
+            TextBox125.Text = ComboBox31.Text.Substring(0, 4)
+        Catch ex As Exception
+            TextBox125.Text = ""
+        End Try
+    End Sub
+
+    Private Sub ComboBox14_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox14.SelectedIndexChanged
+        TextBox78.Text = RicavaDescrizioneCausale(ComboBox14.Text)
+    End Sub
+
+    ''' <summary>
+    ''' The description of a payment reason of a withholding (Modello770S), "" for an unknown code.
+    ''' </summary>
+    Public Function RicavaDescrizioneCausale(ByVal codice As String) As String
+        Dim Descrizione As String = ""
+        If objConnectionFTPA.State = ConnectionState.Closed Then objConnectionFTPA.Open()
+        Dim cmd As New OleDbCommand("SELECT DESCRIZIONE FROM Modello770S WHERE CODICE=?", objConnectionFTPA)
+        cmd.Parameters.AddWithValue("@CODICE", codice)
+        Dim dr As OleDbDataReader = cmd.ExecuteReader()
+        If dr.Read() Then Descrizione = dr(0).ToString
+        dr.Close()
+        If objConnectionFTPA.State = ConnectionState.Open Then objConnectionFTPA.Close()
+        Return Descrizione
+    End Function
+
+    '--- Countries of the header parties: the code goes to the previews, its name beside the box ---
+
+    Private Sub ComboBox6_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox6.SelectedIndexChanged
+        VARCombobox6 = ComboBox6.Text
+        TextBox42.Text = RicavaPaese(ComboBox6.Text)
+    End Sub
+
+    Private Sub ComboBox7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox7.SelectedIndexChanged
+        VARCombobox7 = ComboBox7.Text
+        TextBox58.Text = RicavaPaese(ComboBox7.Text)
+    End Sub
+
+    Private Sub ComboBox8_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox8.SelectedIndexChanged
+        VARCombobox8 = ComboBox8.Text
+        ' As for the seller's seat (ComboBox3), the province is asked only in Italy.
+        If ComboBox8.Text <> "IT" Then
+            TextBox59.Enabled = False
+        Else
+            TextBox59.Enabled = True
+        End If
+    End Sub
+
+    Private Sub ComboBox9_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox9.SelectedIndexChanged
+        VARCombobox9 = ComboBox9.Text
+        TextBox71.Text = RicavaPaese(ComboBox9.Text)
+    End Sub
+
+    Private Sub ComboBox34_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox34.SelectedIndexChanged
+        VARCombobox34 = ComboBox34.Text
+        TextBox223.Text = RicavaPaese(ComboBox34.Text)
+    End Sub
+
+    Private Sub ComboBox10_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox10.SelectedIndexChanged
+        VARCombobox10 = ComboBox10.Text
+    End Sub
+
+    Private Sub ComboBoxPaese_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ComboBox6.KeyPress, ComboBox7.KeyPress, ComboBox8.KeyPress, ComboBox9.KeyPress, ComboBox17.KeyPress
+        e.KeyChar = Convert.ToChar(Maius(Asc(e.KeyChar))).ToString
+    End Sub
+
+    Private Sub ComboBoxElenco_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ComboBox10.KeyPress, ComboBox22.KeyPress, ComboBox24.KeyPress, ComboBox25.KeyPress, ComboBox26.KeyPress, ComboBox27.KeyPress, ComboBox28.KeyPress, ComboBox29.KeyPress, ComboBox30.KeyPress, ComboBox56.KeyPress, ComboBox57.KeyPress, ComboBox58.KeyPress, ComboBox59.KeyPress, ComboBox60.KeyPress
+        ' The value comes only from the list, as for ComboBox64.
+        e.Handled = True
+    End Sub
+
+    Private Sub ComboBoxCorpo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox17.SelectedIndexChanged, ComboBox19.SelectedIndexChanged, ComboBox22.SelectedIndexChanged, ComboBox24.SelectedIndexChanged, ComboBox26.SelectedIndexChanged, ComboBox27.SelectedIndexChanged, ComboBox28.SelectedIndexChanged, ComboBox29.SelectedIndexChanged, ComboBox30.SelectedIndexChanged
+
+    End Sub
+
+    '--- Radio buttons: person or company, the fields of the other one are closed ---
+
+    Private Sub RadioButton5_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton5.CheckedChanged
+        If RadioButton5.Checked Then
+            TextBox54.Enabled = True
+            TextBox53.Enabled = False
+            TextBox52.Enabled = False
+        End If
+    End Sub
+
+    Private Sub RadioButton6_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton6.CheckedChanged
+        If RadioButton6.Checked Then
+            TextBox54.Enabled = False
+            TextBox53.Enabled = True
+            TextBox52.Enabled = True
+        End If
+    End Sub
+
+    Private Sub RadioButton7_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton7.CheckedChanged
+        If RadioButton7.Checked Then
+            TextBox68.Enabled = True
+            TextBox67.Enabled = False
+            TextBox66.Enabled = False
+        End If
+    End Sub
+
+    Private Sub RadioButton8_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton8.CheckedChanged
+        If RadioButton8.Checked Then
+            TextBox68.Enabled = False
+            TextBox67.Enabled = True
+            TextBox66.Enabled = True
+        End If
+    End Sub
+
+    Private Sub RadioButton9_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton9.CheckedChanged
+        If RadioButton9.Checked Then
+            TextBox131.Enabled = True
+            TextBox130.Enabled = False
+            TextBox128.Enabled = False
+        End If
+    End Sub
+
+    Private Sub RadioButton10_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton10.CheckedChanged
+        If RadioButton10.Checked Then
+            TextBox131.Enabled = False
+            TextBox130.Enabled = True
+            TextBox128.Enabled = True
+        End If
+    End Sub
+
+    Private Sub RadioButton13_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton13.CheckedChanged
+        If RadioButton13.Checked Then
+            TextBox220.Enabled = True
+            TextBox219.Enabled = False
+            TextBox218.Enabled = False
+        End If
+    End Sub
+
+    Private Sub RadioButton14_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton14.CheckedChanged
+        If RadioButton14.Checked Then
+            TextBox220.Enabled = False
+            TextBox219.Enabled = True
+            TextBox218.Enabled = True
+        End If
+    End Sub
+
+    '--- Check boxes: each one opens its panel ---
+
+    Private Sub CheckBox13_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox13.CheckedChanged
+        Panel25.Enabled = CheckBox13.Checked
+    End Sub
+
+    Private Sub CheckBox14_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox14.CheckedChanged
+        Panel26.Enabled = CheckBox14.Checked
+    End Sub
+
+    Private Sub CheckBox15_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox15.CheckedChanged
+        Panel27.Enabled = CheckBox15.Checked
+    End Sub
+
+    Private Sub CheckBox16_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox16.CheckedChanged
+        Panel28.Enabled = CheckBox16.Checked
+    End Sub
+
+    Private Sub CheckBox17_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox17.CheckedChanged
+        Panel29.Enabled = CheckBox17.Checked
+    End Sub
+
+    Private Sub CheckBox18_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox18.CheckedChanged
+        Panel7.Enabled = CheckBox18.Checked
+    End Sub
+
+    Private Sub CheckBox19_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox19.CheckedChanged
+        Panel18.Enabled = CheckBox19.Checked
+    End Sub
+
+    Private Sub CheckBox20_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox20.CheckedChanged
+        ' The carrier's name (Panel30) and codes (Panel31) go together.
+        Panel30.Enabled = CheckBox20.Checked
+        Panel31.Enabled = CheckBox20.Checked
+    End Sub
+
+    '--- Amounts: the "0.00" a reset leaves is cleared on entry, two decimals on leaving ---
+
+    Private Sub Importo_Enter(sender As Object, e As EventArgs) Handles TextBox76.Enter, TextBox77.Enter, TextBox79.Enter, TextBox81.Enter, TextBox82.Enter, TextBox83.Enter, TextBox84.Enter, TextBox87.Enter, TextBox88.Enter, TextBox89.Enter, TextBox90.Enter, TextBox157.Enter, TextBox162.Enter, TextBox163.Enter, TextBox164.Enter, TextBox166.Enter, TextBox169.Enter, TextBox177.Enter, TextBox180.Enter, TextBox190.Enter, TextBox200.Enter, TextBox202.Enter
+        If sender.Text = "0.00" Then sender.Text = ""
+    End Sub
+
+    Private Sub Importo_Leave(sender As Object, e As EventArgs) Handles TextBox76.Leave, TextBox77.Leave, TextBox79.Leave, TextBox81.Leave, TextBox82.Leave, TextBox83.Leave, TextBox84.Leave, TextBox87.Leave, TextBox88.Leave, TextBox89.Leave, TextBox90.MouseLeave, TextBox157.Leave, TextBox162.Leave, TextBox163.Leave, TextBox164.Leave, TextBox165.Leave, TextBox166.Leave, TextBox169.Leave, TextBox177.Leave, TextBox180.Leave, TextBox181.Leave
+        sender.Text = NumeroConDecimali(sender.Text)
+    End Sub
+
+    Private Sub Campo_TextChanged(sender As Object, e As EventArgs) Handles TextBox76.TextChanged, TextBox77.TextChanged, TextBox79.TextChanged, TextBox81.TextChanged, TextBox82.TextChanged, TextBox83.TextChanged, TextBox84.TextChanged, TextBox87.TextChanged, TextBox88.TextChanged, TextBox89.TextChanged, TextBox90.TextChanged, TextBox157.TextChanged, TextBox162.TextChanged, TextBox163.TextChanged, TextBox164.TextChanged, TextBox165.TextChanged, TextBox166.TextChanged, TextBox168.TextChanged, TextBox169.TextChanged, TextBox177.TextChanged, TextBox178.TextChanged, TextBox179.TextChanged, TextBox180.TextChanged, TextBox181.TextChanged
+        ' As the quick form's amounts (FatturePAFast TextBox76_TextChanged): the previews are built again.
+        AggiornaVisulizzazioni2()
+    End Sub
+
+    Private Sub TextBox168_Leave(sender As Object, e As EventArgs) Handles TextBox168.Leave
+        ' The nature code is written by ComboBox63 only.
+    End Sub
+
+    '--- Dates and codes of the header ---
+
+    Private Sub TextBox4_Enter(sender As Object, e As EventArgs) Handles TextBox4.Enter
+        If TextBox4.Text = "NNNN-AAAA" Then TextBox4.Text = ""
+    End Sub
+
+    Private Sub TextBox4_Leave(sender As Object, e As EventArgs) Handles TextBox4.Leave
+        If TextBox4.Text = "" Then TextBox4.Text = "NNNN-AAAA"
+    End Sub
+
+    Private Sub TextBox6_Enter(sender As Object, e As EventArgs) Handles TextBox6.Enter
+
+    End Sub
+
+    Private Sub TextBox6_Leave(sender As Object, e As EventArgs) Handles TextBox6.Leave
+        TextBox6.Text = TextBox6.Text.ToUpper
+    End Sub
+
+    Private Sub TextBox41_TextChanged(sender As Object, e As EventArgs) Handles TextBox41.TextChanged
+        ' The line and DDT numbers offered by the detail panels are those of this invoice.
+        AssegnaNumeroDettaglioLinea()
+        AssegnaNumeroDDT()
+    End Sub
+
+    Private Sub DataGridView4_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView4.CellClick, DataGridView4.CellContentClick
+
+    End Sub
+
+    Private Sub Panel34_Paint(sender As Object, e As PaintEventArgs) Handles Panel34.Paint
+
+    End Sub
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        ' The interval is the one of NumericUpDown4 (seconds).
+        AggiornaVisulizzazioni2()
     End Sub
 
 End Class

@@ -728,13 +728,13 @@ Partial Public Class FatturePR12
                         ' every matching row of DataGridView16 in turn: SC rows subtract, any
                         ' other type adds. I_IMP stays 0 when the line has no such rows, which
                         ' selects the stored values in the Else branch.
-                        Somma2 = DataGridView2.Item(20, I).Value
+                        Somma2 = CDbl(DataGridView2.Item(20, I).Value.ToString.Replace(".", ","))
                         Somma5 = 0
                         For J = 0 To DataGridView16.RowCount - 1
                             If DataGridView2.Item(1, I).Value = DataGridView16.Item(1, J).Value And DataGridView2.Item(3, I).Value = DataGridView16.Item(2, J).Value Then
                                 ' Holds only the current adjustment row's amount; the running
                                 ' total is kept in Somma2.
-                                Somma23 = DataGridView16.Item(5, J).Value
+                                Somma23 = CDbl(DataGridView16.Item(5, J).Value.ToString.Replace(".", ","))
                                 If DataGridView16.Item(3, J).Value = "SC" Then
                                     I_IMP = 1
                                     Somma2 = Somma2 - Somma23
@@ -763,7 +763,7 @@ Partial Public Class FatturePR12
                             ' Tax is recomputed from the adjusted taxable amount and the line's
                             ' VAT rate in column 12. Example: column 20 at 100, one SC row of 10
                             ' and a rate of 22 give Somma2 90 and Somma5 19.8.
-                            Somma5 = ((Somma2 / 100) * DataGridView2.Item(12, I).Value)
+                            Somma5 = ((Somma2 / 100) * CDbl(DataGridView2.Item(12, I).Value.ToString.Replace(".", ",")))
                             A2 = NumeroConDecimali(Somma5.ToString.Replace(",", "."))
                             ' Numeric columns go into the SQL text unquoted, and text columns go
                             ' in single quotes with any embedded quote doubled, so a Natura or

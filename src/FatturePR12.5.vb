@@ -982,14 +982,14 @@ Partial Public Class FatturePR12
                         ' The line taxable amount starts from column 20. Each matching discount
                         ' row in DataGridView16 subtracts its amount and any other Tipo adds it.
                         ' Example: 200 with an SC of 30 and another row of 10 gives 180.
-                        Dim ValoreRiga As Double = DataGridView2.Item(20, K12).Value
+                        Dim ValoreRiga As Double = CDbl(DataGridView2.Item(20, K12).Value.ToString.Replace(".", ","))
                         Dim NumberImponibile As Double = 0
                         For Cont = 0 To DataGridView16.RowCount - 1
                             ' A discount row belongs to this line only when both the document key
                             ' and the line number match. Matching on the document key alone would
                             ' spread one line's discounts over every line.
                             If DataGridView2.Item(1, K12).Value = DataGridView16.Item(1, Cont).Value And DataGridView2.Item(3, K12).Value = DataGridView16.Item(2, Cont).Value Then
-                                NumberArrotondamento = DataGridView16.Item(5, Cont).Value
+                                NumberArrotondamento = CDbl(DataGridView16.Item(5, Cont).Value.ToString.Replace(".", ","))
                                 If DataGridView16.Item(3, Cont).Value = "SC" Then
                                     rc = 1
                                     ValoreRiga -= NumberArrotondamento
@@ -1018,7 +1018,7 @@ Partial Public Class FatturePR12
                             ' NumberImponibile receives the tax here, not the taxable amount.
                             ' Example: 180 at rate 22 gives 180 / 100 * 22 = 39.6 before
                             ' NumeroConDecimali.
-                            NumberImponibile = ValoreRiga / 100 * DataGridView2.Item(12, K12).Value
+                            NumberImponibile = ValoreRiga / 100 * CDbl(DataGridView2.Item(12, K12).Value.ToString.Replace(".", ","))
                             Dim Impostaai As String = NumeroConDecimali(NumberImponibile.ToString.Replace(",", "."))
                             ' The text columns are quoted and each apostrophe is doubled, so a
                             ' value such as a legal reference with an apostrophe stays inside its

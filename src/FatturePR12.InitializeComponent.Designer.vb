@@ -7,6 +7,29 @@ Partial Class FatturePR12
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.Panel113 = New System.Windows.Forms.Panel()
+        Me.Label468 = New System.Windows.Forms.Label()
+        Me.Label467 = New System.Windows.Forms.Label()
+        Me.Label466 = New System.Windows.Forms.Label()
+        Me.Label465 = New System.Windows.Forms.Label()
+        Me.Label464 = New System.Windows.Forms.Label()
+        Me.Label463 = New System.Windows.Forms.Label()
+        Me.Label462 = New System.Windows.Forms.Label()
+        Me.Label461 = New System.Windows.Forms.Label()
+        Me.Label460 = New System.Windows.Forms.Label()
+        Me.Label459 = New System.Windows.Forms.Label()
+        Me.Label458 = New System.Windows.Forms.Label()
+        Me.Label457 = New System.Windows.Forms.Label()
+        Me.Label456 = New System.Windows.Forms.Label()
+        Me.Label455 = New System.Windows.Forms.Label()
+        Me.Label454 = New System.Windows.Forms.Label()
+        Me.Label453 = New System.Windows.Forms.Label()
+        Me.Label452 = New System.Windows.Forms.Label()
+        Me.Label451 = New System.Windows.Forms.Label()
+        Me.Label450 = New System.Windows.Forms.Label()
+        Me.Label449 = New System.Windows.Forms.Label()
+        Me.Label448 = New System.Windows.Forms.Label()
+        Me.Label447 = New System.Windows.Forms.Label()
+        Me.Label446 = New System.Windows.Forms.Label()
         Me.Label204 = New System.Windows.Forms.Label()
         Me.Label198 = New System.Windows.Forms.Label()
         Me.TextBox57 = New System.Windows.Forms.TextBox()
@@ -2309,12 +2332,11 @@ Partial Class FatturePR12
         '
         'Button24
         '
-        Me.Button24.Location = New System.Drawing.Point(8, 8)
+        Me.Button24.Location = New System.Drawing.Point(40, 8)
         Me.Button24.Name = "Button24"
-        Me.Button24.Size = New System.Drawing.Size(100, 21)
-        Me.Button24.Visible = False
+        Me.Button24.Size = New System.Drawing.Size(150, 23)
         Me.Button24.TabIndex = 1
-        Me.Button24.Text = ""
+        Me.Button24.Text = "Carica dati salvati"
         Me.Button24.UseVisualStyleBackColor = True
         '
         'Button27
@@ -3534,11 +3556,35 @@ Partial Class FatturePR12
         Me.Panel43.Controls.Add(Me.Label438)
         Me.Panel43.Controls.Add(Me.Label432)
         Me.Panel43.Controls.Add(Me.Label424)
+        Me.Panel43.Controls.Add(Me.Label446)
+        Me.Panel43.Controls.Add(Me.Label447)
+        Me.Panel43.Controls.Add(Me.Label448)
         Me.Panel43.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel43.Location = New System.Drawing.Point(8, 8)
         Me.Panel43.Name = "Panel43"
         Me.Panel43.Size = New System.Drawing.Size(1162, 151)
         Me.Panel43.TabIndex = 0
+        '
+        'Label448
+        '
+        Me.Label448.AutoSize = True
+        Me.Label448.Location = New System.Drawing.Point(340, 119)
+        Me.Label448.Name = "Label448"
+        Me.Label448.Text = "Causale"
+        '
+        'Label447
+        '
+        Me.Label447.AutoSize = True
+        Me.Label447.Location = New System.Drawing.Point(672, 65)
+        Me.Label447.Name = "Label447"
+        Me.Label447.Text = "Arrotondamento"
+        '
+        'Label446
+        '
+        Me.Label446.AutoSize = True
+        Me.Label446.Location = New System.Drawing.Point(672, 11)
+        Me.Label446.Name = "Label446"
+        Me.Label446.Text = "Importo totale documento"
         '
         'ComboBox11
         '
@@ -3641,36 +3687,34 @@ Partial Class FatturePR12
         '
         'TextBox87
         '
-        Me.TextBox87.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox87.Location = New System.Drawing.Point(822, 8)
         Me.TextBox87.Name = "TextBox87"
-        Me.TextBox87.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox87.Visible = False
+        Me.TextBox87.Text = "0.00"
+        Me.TextBox87.Size = New System.Drawing.Size(170, 21)
         Me.TextBox87.TabIndex = 13
         '
         'TextBox91
         '
-        Me.TextBox91.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox91.Location = New System.Drawing.Point(490, 116)
         Me.TextBox91.Name = "TextBox91"
-        Me.TextBox91.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox91.Visible = False
+        Me.TextBox91.Size = New System.Drawing.Size(170, 21)
         Me.TextBox91.TabIndex = 14
         '
         'TextBox90
         '
-        Me.TextBox90.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox90.Location = New System.Drawing.Point(822, 62)
         Me.TextBox90.Name = "TextBox90"
-        Me.TextBox90.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox90.Visible = False
+        Me.TextBox90.Text = "0.00"
+        Me.TextBox90.Size = New System.Drawing.Size(170, 21)
         Me.TextBox90.TabIndex = 15
         '
         'Button15
         '
-        Me.Button15.Location = New System.Drawing.Point(8, 8)
+        Me.Button15.Location = New System.Drawing.Point(822, 114)
         Me.Button15.Name = "Button15"
-        Me.Button15.Size = New System.Drawing.Size(100, 21)
-        Me.Button15.Visible = False
+        Me.Button15.Size = New System.Drawing.Size(100, 23)
         Me.Button15.TabIndex = 16
-        Me.Button15.Text = ""
+        Me.Button15.Text = "Aggiungi"
         Me.Button15.UseVisualStyleBackColor = True
         '
         'Label420
@@ -3775,12 +3819,20 @@ Partial Class FatturePR12
         Me.Panel20.Controls.Add(Me.Label96)
         Me.Panel20.Controls.Add(Me.Label95)
         Me.Panel20.Controls.Add(Me.Label109)
+        Me.Panel20.Controls.Add(Me.Label449)
         Me.Panel20.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel20.Location = New System.Drawing.Point(8, 193)
         Me.Panel20.Name = "Panel20"
         Me.Panel20.Size = New System.Drawing.Size(1162, 70)
         Me.Panel20.Enabled = False
         Me.Panel20.TabIndex = 2
+        '
+        'Label449
+        '
+        Me.Label449.AutoSize = True
+        Me.Label449.Location = New System.Drawing.Point(672, 38)
+        Me.Label449.Name = "Label449"
+        Me.Label449.Text = "Descrizione causale"
         '
         'ComboBox13
         '
@@ -3822,10 +3874,10 @@ Partial Class FatturePR12
         '
         'TextBox78
         '
-        Me.TextBox78.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox78.Location = New System.Drawing.Point(822, 35)
         Me.TextBox78.Name = "TextBox78"
-        Me.TextBox78.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox78.Visible = False
+        Me.TextBox78.ReadOnly = True
+        Me.TextBox78.Size = New System.Drawing.Size(330, 21)
         Me.TextBox78.TabIndex = 5
         '
         'Label98
@@ -3901,12 +3953,52 @@ Partial Class FatturePR12
         Me.Panel21.Controls.Add(Me.Label107)
         Me.Panel21.Controls.Add(Me.Label106)
         Me.Panel21.Controls.Add(Me.Label105)
+        Me.Panel21.Controls.Add(Me.Label450)
+        Me.Panel21.Controls.Add(Me.Label451)
+        Me.Panel21.Controls.Add(Me.Label452)
+        Me.Panel21.Controls.Add(Me.Label453)
+        Me.Panel21.Controls.Add(Me.Label454)
         Me.Panel21.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel21.Location = New System.Drawing.Point(8, 327)
         Me.Panel21.Name = "Panel21"
-        Me.Panel21.Size = New System.Drawing.Size(1162, 70)
+        Me.Panel21.Size = New System.Drawing.Size(1162, 92)
         Me.Panel21.Enabled = False
         Me.Panel21.TabIndex = 5
+        '
+        'Label454
+        '
+        Me.Label454.AutoSize = True
+        Me.Label454.Location = New System.Drawing.Point(672, 65)
+        Me.Label454.Name = "Label454"
+        Me.Label454.Text = "Aliquota IVA"
+        '
+        'Label453
+        '
+        Me.Label453.AutoSize = True
+        Me.Label453.Location = New System.Drawing.Point(340, 65)
+        Me.Label453.Name = "Label453"
+        Me.Label453.Text = "Importo contributo"
+        '
+        'Label452
+        '
+        Me.Label452.AutoSize = True
+        Me.Label452.Location = New System.Drawing.Point(8, 65)
+        Me.Label452.Name = "Label452"
+        Me.Label452.Text = "Imponibile cassa"
+        '
+        'Label451
+        '
+        Me.Label451.AutoSize = True
+        Me.Label451.Location = New System.Drawing.Point(672, 38)
+        Me.Label451.Name = "Label451"
+        Me.Label451.Text = "Aliquota cassa (%)"
+        '
+        'Label450
+        '
+        Me.Label450.AutoSize = True
+        Me.Label450.Location = New System.Drawing.Point(340, 38)
+        Me.Label450.Name = "Label450"
+        Me.Label450.Text = "Codice natura"
         '
         'ComboBox16
         '
@@ -3918,34 +4010,30 @@ Partial Class FatturePR12
         '
         'TextBox81
         '
-        Me.TextBox81.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox81.Location = New System.Drawing.Point(158, 62)
         Me.TextBox81.Name = "TextBox81"
-        Me.TextBox81.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox81.Visible = False
+        Me.TextBox81.Size = New System.Drawing.Size(170, 21)
         Me.TextBox81.TabIndex = 1
         '
         'TextBox82
         '
-        Me.TextBox82.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox82.Location = New System.Drawing.Point(822, 35)
         Me.TextBox82.Name = "TextBox82"
-        Me.TextBox82.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox82.Visible = False
+        Me.TextBox82.Size = New System.Drawing.Size(170, 21)
         Me.TextBox82.TabIndex = 2
         '
         'TextBox83
         '
-        Me.TextBox83.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox83.Location = New System.Drawing.Point(490, 62)
         Me.TextBox83.Name = "TextBox83"
-        Me.TextBox83.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox83.Visible = False
+        Me.TextBox83.Size = New System.Drawing.Size(170, 21)
         Me.TextBox83.TabIndex = 3
         '
         'TextBox84
         '
-        Me.TextBox84.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox84.Location = New System.Drawing.Point(822, 62)
         Me.TextBox84.Name = "TextBox84"
-        Me.TextBox84.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox84.Visible = False
+        Me.TextBox84.Size = New System.Drawing.Size(170, 21)
         Me.TextBox84.TabIndex = 4
         '
         'ComboBox15
@@ -3958,9 +4046,10 @@ Partial Class FatturePR12
         '
         'TextBox85
         '
-        Me.TextBox85.Location = New System.Drawing.Point(822, 8)
+        Me.TextBox85.Location = New System.Drawing.Point(490, 35)
         Me.TextBox85.Name = "TextBox85"
-        Me.TextBox85.Size = New System.Drawing.Size(170, 21)
+        Me.TextBox85.ReadOnly = True
+        Me.TextBox85.Size = New System.Drawing.Size(60, 21)
         Me.TextBox85.TabIndex = 6
         '
         'ComboBox62
@@ -3973,20 +4062,18 @@ Partial Class FatturePR12
         '
         'TextBox86
         '
-        Me.TextBox86.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox86.Location = New System.Drawing.Point(822, 8)
         Me.TextBox86.Name = "TextBox86"
-        Me.TextBox86.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox86.Visible = False
+        Me.TextBox86.Size = New System.Drawing.Size(170, 21)
         Me.TextBox86.TabIndex = 8
         '
         'Button14
         '
-        Me.Button14.Location = New System.Drawing.Point(8, 8)
+        Me.Button14.Location = New System.Drawing.Point(1004, 60)
         Me.Button14.Name = "Button14"
-        Me.Button14.Size = New System.Drawing.Size(100, 21)
-        Me.Button14.Visible = False
+        Me.Button14.Size = New System.Drawing.Size(100, 23)
         Me.Button14.TabIndex = 9
-        Me.Button14.Text = ""
+        Me.Button14.Text = "Aggiungi"
         Me.Button14.UseVisualStyleBackColor = True
         '
         'Label108
@@ -4026,7 +4113,7 @@ Partial Class FatturePR12
         Me.Panel45.Controls.Add(Me.CheckBox11)
         Me.Panel45.Controls.Add(Me.Panel22)
         Me.Panel45.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel45.Location = New System.Drawing.Point(8, 405)
+        Me.Panel45.Location = New System.Drawing.Point(8, 427)
         Me.Panel45.Name = "Panel45"
         Me.Panel45.Size = New System.Drawing.Size(1162, 99)
         Me.Panel45.TabIndex = 6
@@ -4068,6 +4155,7 @@ Partial Class FatturePR12
         '
         Me.TextBox88.Location = New System.Drawing.Point(490, 8)
         Me.TextBox88.Name = "TextBox88"
+        Me.TextBox88.Text = "0.00"
         Me.TextBox88.Size = New System.Drawing.Size(170, 21)
         Me.TextBox88.TabIndex = 1
         '
@@ -4075,17 +4163,17 @@ Partial Class FatturePR12
         '
         Me.TextBox89.Location = New System.Drawing.Point(822, 8)
         Me.TextBox89.Name = "TextBox89"
+        Me.TextBox89.Text = "0.00"
         Me.TextBox89.Size = New System.Drawing.Size(170, 21)
         Me.TextBox89.TabIndex = 2
         '
         'Button1
         '
-        Me.Button1.Location = New System.Drawing.Point(8, 8)
+        Me.Button1.Location = New System.Drawing.Point(1004, 6)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(100, 21)
-        Me.Button1.Visible = False
+        Me.Button1.Size = New System.Drawing.Size(100, 23)
         Me.Button1.TabIndex = 3
-        Me.Button1.Text = ""
+        Me.Button1.Text = "Aggiungi"
         Me.Button1.UseVisualStyleBackColor = True
         '
         'Label110
@@ -4120,7 +4208,7 @@ Partial Class FatturePR12
         Me.DataGridView1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn107, Me.DataGridViewTextBoxColumn108, Me.DataGridViewTextBoxColumn109, Me.DataGridViewTextBoxColumn123, Me.DataGridViewTextBoxColumn124, Me.DataGridViewTextBoxColumn125, Me.DataGridViewTextBoxColumn126, Me.DataGridViewTextBoxColumn127, Me.DataGridViewTextBoxColumn128, Me.DataGridViewTextBoxColumn129, Me.DataGridViewTextBoxColumn130, Me.DataGridViewTextBoxColumn131, Me.DataGridViewTextBoxColumn132, Me.DataGridViewTextBoxColumn133, Me.DataGridViewTextBoxColumn134, Me.DataGridViewTextBoxColumn135})
         Me.DataGridView1.ReadOnly = True
         Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.DataGridView1.Location = New System.Drawing.Point(8, 512)
+        Me.DataGridView1.Location = New System.Drawing.Point(8, 534)
         Me.DataGridView1.Name = "DataGridView1"
         Me.DataGridView1.Size = New System.Drawing.Size(1150, 110)
         Me.DataGridView1.TabIndex = 7
@@ -4229,7 +4317,7 @@ Partial Class FatturePR12
         Me.DataGridView5.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn141, Me.DataGridViewTextBoxColumn142, Me.DataGridViewTextBoxColumn143, Me.DataGridViewTextBoxColumn144, Me.DataGridViewTextBoxColumn145, Me.DataGridViewTextBoxColumn146, Me.DataGridViewTextBoxColumn147, Me.DataGridViewTextBoxColumn148, Me.DataGridViewTextBoxColumn149, Me.DataGridViewTextBoxColumn150})
         Me.DataGridView5.ReadOnly = True
         Me.DataGridView5.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.DataGridView5.Location = New System.Drawing.Point(8, 630)
+        Me.DataGridView5.Location = New System.Drawing.Point(8, 652)
         Me.DataGridView5.Name = "DataGridView5"
         Me.DataGridView5.Size = New System.Drawing.Size(1150, 90)
         Me.DataGridView5.TabIndex = 8
@@ -4302,7 +4390,7 @@ Partial Class FatturePR12
         Me.DataGridView6.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn136, Me.DataGridViewTextBoxColumn137, Me.DataGridViewTextBoxColumn138, Me.DataGridViewTextBoxColumn139, Me.DataGridViewTextBoxColumn140})
         Me.DataGridView6.ReadOnly = True
         Me.DataGridView6.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.DataGridView6.Location = New System.Drawing.Point(8, 728)
+        Me.DataGridView6.Location = New System.Drawing.Point(8, 750)
         Me.DataGridView6.Name = "DataGridView6"
         Me.DataGridView6.Size = New System.Drawing.Size(1150, 90)
         Me.DataGridView6.TabIndex = 9
@@ -4420,6 +4508,7 @@ Partial Class FatturePR12
         '
         Me.TextBox163.Location = New System.Drawing.Point(575, 8)
         Me.TextBox163.Name = "TextBox163"
+        Me.TextBox163.Text = "0.00"
         Me.TextBox163.Size = New System.Drawing.Size(170, 21)
         Me.TextBox163.TabIndex = 3
         '
@@ -4435,6 +4524,7 @@ Partial Class FatturePR12
         '
         Me.TextBox164.Location = New System.Drawing.Point(907, 8)
         Me.TextBox164.Name = "TextBox164"
+        Me.TextBox164.Text = "0.00"
         Me.TextBox164.Size = New System.Drawing.Size(170, 21)
         Me.TextBox164.TabIndex = 5
         '
@@ -4545,12 +4635,11 @@ Partial Class FatturePR12
         '
         'Button9
         '
-        Me.Button9.Location = New System.Drawing.Point(8, 8)
+        Me.Button9.Location = New System.Drawing.Point(1004, 6)
         Me.Button9.Name = "Button9"
-        Me.Button9.Size = New System.Drawing.Size(100, 21)
-        Me.Button9.Visible = False
+        Me.Button9.Size = New System.Drawing.Size(100, 23)
         Me.Button9.TabIndex = 6
-        Me.Button9.Text = ""
+        Me.Button9.Text = "Aggiungi"
         Me.Button9.UseVisualStyleBackColor = True
         '
         'Panel35
@@ -4642,6 +4731,7 @@ Partial Class FatturePR12
         '
         Me.TextBox169.Location = New System.Drawing.Point(931, 8)
         Me.TextBox169.Name = "TextBox169"
+        Me.TextBox169.Text = "0.00"
         Me.TextBox169.Size = New System.Drawing.Size(170, 21)
         Me.TextBox169.TabIndex = 6
         '
@@ -4688,8 +4778,6 @@ Partial Class FatturePR12
         '
         Me.Panel34.Controls.Add(Me.TextBox168)
         Me.Panel34.Controls.Add(Me.ComboBox63)
-        Me.Panel34.Controls.Add(Me.DateTimePicker4)
-        Me.Panel34.Controls.Add(Me.DateTimePicker3)
         Me.Panel34.Controls.Add(Me.Label421)
         Me.Panel34.Controls.Add(Me.Label425)
         Me.Panel34.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
@@ -4700,14 +4788,15 @@ Partial Class FatturePR12
         '
         'TextBox168
         '
-        Me.TextBox168.Location = New System.Drawing.Point(158, 8)
+        Me.TextBox168.Location = New System.Drawing.Point(490, 8)
         Me.TextBox168.Name = "TextBox168"
-        Me.TextBox168.Size = New System.Drawing.Size(170, 21)
+        Me.TextBox168.ReadOnly = True
+        Me.TextBox168.Size = New System.Drawing.Size(60, 21)
         Me.TextBox168.TabIndex = 0
         '
         'ComboBox63
         '
-        Me.ComboBox63.Location = New System.Drawing.Point(490, 8)
+        Me.ComboBox63.Location = New System.Drawing.Point(158, 8)
         Me.ComboBox63.Name = "ComboBox63"
         Me.ComboBox63.FormattingEnabled = True
         Me.ComboBox63.Size = New System.Drawing.Size(170, 21)
@@ -4715,14 +4804,14 @@ Partial Class FatturePR12
         '
         'DateTimePicker4
         '
-        Me.DateTimePicker4.Location = New System.Drawing.Point(994, 8)
+        Me.DateTimePicker4.Location = New System.Drawing.Point(662, 62)
         Me.DateTimePicker4.Name = "DateTimePicker4"
         Me.DateTimePicker4.Size = New System.Drawing.Size(20, 20)
         Me.DateTimePicker4.TabIndex = 2
         '
         'DateTimePicker3
         '
-        Me.DateTimePicker3.Location = New System.Drawing.Point(330, 35)
+        Me.DateTimePicker3.Location = New System.Drawing.Point(330, 62)
         Me.DateTimePicker3.Name = "DateTimePicker3"
         Me.DateTimePicker3.Size = New System.Drawing.Size(20, 20)
         Me.DateTimePicker3.TabIndex = 3
@@ -4730,21 +4819,23 @@ Partial Class FatturePR12
         'Label421
         '
         Me.Label421.AutoSize = True
-        Me.Label421.Location = New System.Drawing.Point(8, 11)
+        Me.Label421.Location = New System.Drawing.Point(340, 11)
         Me.Label421.Name = "Label421"
         Me.Label421.TabIndex = 4
-        Me.Label421.Text = "Prezzo totale"
+        Me.Label421.Text = "Codice natura"
         '
         'Label425
         '
         Me.Label425.AutoSize = True
-        Me.Label425.Location = New System.Drawing.Point(340, 11)
+        Me.Label425.Location = New System.Drawing.Point(8, 11)
         Me.Label425.Name = "Label425"
         Me.Label425.TabIndex = 5
         Me.Label425.Text = "Natura"
         '
         'Panel54
         '
+        Me.Panel54.Controls.Add(Me.DateTimePicker3)
+        Me.Panel54.Controls.Add(Me.DateTimePicker4)
         Me.Panel54.Controls.Add(Me.TextBox183)
         Me.Panel54.Controls.Add(Me.Label216)
         Me.Panel54.Controls.Add(Me.Label215)
@@ -4773,18 +4864,130 @@ Partial Class FatturePR12
         Me.Panel54.Controls.Add(Me.TextBox157)
         Me.Panel54.Controls.Add(Me.TextBox156)
         Me.Panel54.Controls.Add(Me.TextBox165)
+        Me.Panel54.Controls.Add(Me.Label455)
+        Me.Panel54.Controls.Add(Me.Label456)
+        Me.Panel54.Controls.Add(Me.Label457)
+        Me.Panel54.Controls.Add(Me.Label458)
+        Me.Panel54.Controls.Add(Me.Label459)
+        Me.Panel54.Controls.Add(Me.Label460)
+        Me.Panel54.Controls.Add(Me.Label461)
+        Me.Panel54.Controls.Add(Me.Label462)
+        Me.Panel54.Controls.Add(Me.Label463)
+        Me.Panel54.Controls.Add(Me.Label464)
+        Me.Panel54.Controls.Add(Me.Label465)
+        Me.Panel54.Controls.Add(Me.Label466)
+        Me.Panel54.Controls.Add(Me.Label467)
+        Me.Panel54.Controls.Add(Me.Label468)
         Me.Panel54.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel54.Location = New System.Drawing.Point(8, 436)
         Me.Panel54.Name = "Panel54"
-        Me.Panel54.Size = New System.Drawing.Size(1162, 70)
+        Me.Panel54.Size = New System.Drawing.Size(1162, 200)
         Me.Panel54.TabIndex = 9
+        '
+        'Label468
+        '
+        Me.Label468.AutoSize = True
+        Me.Label468.Location = New System.Drawing.Point(340, 173)
+        Me.Label468.Name = "Label468"
+        Me.Label468.Text = "Riferimento normativo"
+        '
+        'Label467
+        '
+        Me.Label467.AutoSize = True
+        Me.Label467.Location = New System.Drawing.Point(8, 173)
+        Me.Label467.Name = "Label467"
+        Me.Label467.Text = "Imposta"
+        '
+        'Label466
+        '
+        Me.Label466.AutoSize = True
+        Me.Label466.Location = New System.Drawing.Point(672, 146)
+        Me.Label466.Name = "Label466"
+        Me.Label466.Text = "Imponibile"
+        '
+        'Label465
+        '
+        Me.Label465.AutoSize = True
+        Me.Label465.Location = New System.Drawing.Point(340, 146)
+        Me.Label465.Name = "Label465"
+        Me.Label465.Text = "Arrotondamento"
+        '
+        'Label464
+        '
+        Me.Label464.AutoSize = True
+        Me.Label464.Location = New System.Drawing.Point(8, 146)
+        Me.Label464.Name = "Label464"
+        Me.Label464.Text = "Spese accessorie"
+        '
+        'Label463
+        '
+        Me.Label463.AutoSize = True
+        Me.Label463.Location = New System.Drawing.Point(672, 119)
+        Me.Label463.Name = "Label463"
+        Me.Label463.Text = "Aliquota IVA riepilogo (%)"
+        '
+        'Label462
+        '
+        Me.Label462.AutoSize = True
+        Me.Label462.Location = New System.Drawing.Point(340, 119)
+        Me.Label462.Name = "Label462"
+        Me.Label462.Text = "Natura (riepilogo)"
+        '
+        'Label461
+        '
+        Me.Label461.AutoSize = True
+        Me.Label461.Location = New System.Drawing.Point(8, 119)
+        Me.Label461.Name = "Label461"
+        Me.Label461.Text = "Esigibilità IVA"
+        '
+        'Label460
+        '
+        Me.Label460.AutoSize = True
+        Me.Label460.Location = New System.Drawing.Point(672, 92)
+        Me.Label460.Name = "Label460"
+        Me.Label460.Text = "Riferimento amministrazione"
+        '
+        'Label459
+        '
+        Me.Label459.AutoSize = True
+        Me.Label459.Location = New System.Drawing.Point(340, 92)
+        Me.Label459.Name = "Label459"
+        Me.Label459.Text = "Ritenuta"
+        '
+        'Label458
+        '
+        Me.Label458.AutoSize = True
+        Me.Label458.Location = New System.Drawing.Point(8, 92)
+        Me.Label458.Name = "Label458"
+        Me.Label458.Text = "Aliquota IVA (%)"
+        '
+        'Label457
+        '
+        Me.Label457.AutoSize = True
+        Me.Label457.Location = New System.Drawing.Point(672, 65)
+        Me.Label457.Name = "Label457"
+        Me.Label457.Text = "Prezzo totale"
+        '
+        'Label456
+        '
+        Me.Label456.AutoSize = True
+        Me.Label456.Location = New System.Drawing.Point(340, 65)
+        Me.Label456.Name = "Label456"
+        Me.Label456.Text = "Data fine periodo"
+        '
+        'Label455
+        '
+        Me.Label455.AutoSize = True
+        Me.Label455.Location = New System.Drawing.Point(8, 65)
+        Me.Label455.Name = "Label455"
+        Me.Label455.Text = "Data inizio periodo"
         '
         'TextBox183
         '
-        Me.TextBox183.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox183.Location = New System.Drawing.Point(822, 116)
         Me.TextBox183.Name = "TextBox183"
-        Me.TextBox183.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox183.Visible = False
+        Me.TextBox183.Text = "0.00"
+        Me.TextBox183.Size = New System.Drawing.Size(170, 21)
         Me.TextBox183.TabIndex = 0
         '
         'Label216
@@ -4793,7 +4996,7 @@ Partial Class FatturePR12
         Me.Label216.Location = New System.Drawing.Point(8, 11)
         Me.Label216.Name = "Label216"
         Me.Label216.TabIndex = 1
-        Me.Label216.Text = "Esigibilità IVA"
+        Me.Label216.Text = "Numero linea"
         '
         'Label215
         '
@@ -4801,11 +5004,11 @@ Partial Class FatturePR12
         Me.Label215.Location = New System.Drawing.Point(340, 11)
         Me.Label215.Name = "Label215"
         Me.Label215.TabIndex = 2
-        Me.Label215.Text = "Aliquota IVA"
+        Me.Label215.Text = "Tipo cessione/prestazione"
         '
         'ComboBox29
         '
-        Me.ComboBox29.Location = New System.Drawing.Point(158, 8)
+        Me.ComboBox29.Location = New System.Drawing.Point(158, 116)
         Me.ComboBox29.Name = "ComboBox29"
         Me.ComboBox29.FormattingEnabled = True
         Me.ComboBox29.Size = New System.Drawing.Size(170, 21)
@@ -4813,10 +5016,10 @@ Partial Class FatturePR12
         '
         'TextBox182
         '
-        Me.TextBox182.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox182.Location = New System.Drawing.Point(158, 143)
         Me.TextBox182.Name = "TextBox182"
-        Me.TextBox182.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox182.Visible = False
+        Me.TextBox182.Text = "0.00"
+        Me.TextBox182.Size = New System.Drawing.Size(170, 21)
         Me.TextBox182.TabIndex = 4
         '
         'Label214
@@ -4825,14 +5028,14 @@ Partial Class FatturePR12
         Me.Label214.Location = New System.Drawing.Point(672, 11)
         Me.Label214.Name = "Label214"
         Me.Label214.TabIndex = 5
-        Me.Label214.Text = "Data fine periodo"
+        Me.Label214.Text = "Descrizione"
         '
         'TextBox181
         '
-        Me.TextBox181.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox181.Location = New System.Drawing.Point(490, 143)
         Me.TextBox181.Name = "TextBox181"
-        Me.TextBox181.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox181.Visible = False
+        Me.TextBox181.Text = "0.00"
+        Me.TextBox181.Size = New System.Drawing.Size(170, 21)
         Me.TextBox181.TabIndex = 6
         '
         'Label213
@@ -4841,27 +5044,27 @@ Partial Class FatturePR12
         Me.Label213.Location = New System.Drawing.Point(8, 38)
         Me.Label213.Name = "Label213"
         Me.Label213.TabIndex = 7
-        Me.Label213.Text = "Data inizio periodo"
+        Me.Label213.Text = "Quantità"
         '
         'TextBox180
         '
-        Me.TextBox180.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox180.Location = New System.Drawing.Point(822, 143)
         Me.TextBox180.Name = "TextBox180"
-        Me.TextBox180.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox180.Visible = False
+        Me.TextBox180.Text = "0.00"
+        Me.TextBox180.Size = New System.Drawing.Size(170, 21)
         Me.TextBox180.TabIndex = 8
         '
         'Label212
         '
         Me.Label212.AutoSize = True
-        Me.Label212.Location = New System.Drawing.Point(364, 38)
+        Me.Label212.Location = New System.Drawing.Point(340, 38)
         Me.Label212.Name = "Label212"
         Me.Label212.TabIndex = 9
-        Me.Label212.Text = "Tipo cessione/prestazione"
+        Me.Label212.Text = "Unità di misura"
         '
         'TextBox178
         '
-        Me.TextBox178.Location = New System.Drawing.Point(490, 8)
+        Me.TextBox178.Location = New System.Drawing.Point(490, 116)
         Me.TextBox178.Name = "TextBox178"
         Me.TextBox178.Size = New System.Drawing.Size(170, 21)
         Me.TextBox178.TabIndex = 10
@@ -4869,64 +5072,62 @@ Partial Class FatturePR12
         'Label210
         '
         Me.Label210.AutoSize = True
-        Me.Label210.Location = New System.Drawing.Point(696, 38)
+        Me.Label210.Location = New System.Drawing.Point(672, 38)
         Me.Label210.Name = "Label210"
         Me.Label210.TabIndex = 11
-        Me.Label210.Text = "Ritenuta"
+        Me.Label210.Text = "Prezzo unitario"
         '
         'TextBox179
         '
-        Me.TextBox179.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox179.Location = New System.Drawing.Point(490, 170)
         Me.TextBox179.Name = "TextBox179"
-        Me.TextBox179.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox179.Visible = False
+        Me.TextBox179.Size = New System.Drawing.Size(170, 21)
         Me.TextBox179.TabIndex = 12
         '
         'TextBox177
         '
-        Me.TextBox177.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox177.Location = New System.Drawing.Point(158, 170)
         Me.TextBox177.Name = "TextBox177"
-        Me.TextBox177.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox177.Visible = False
+        Me.TextBox177.Text = "0.00"
+        Me.TextBox177.Size = New System.Drawing.Size(170, 21)
         Me.TextBox177.TabIndex = 13
         '
         'Button12
         '
-        Me.Button12.Location = New System.Drawing.Point(8, 8)
+        Me.Button12.Location = New System.Drawing.Point(822, 170)
         Me.Button12.Name = "Button12"
-        Me.Button12.Size = New System.Drawing.Size(100, 21)
-        Me.Button12.Visible = False
+        Me.Button12.Size = New System.Drawing.Size(120, 23)
         Me.Button12.TabIndex = 14
-        Me.Button12.Text = ""
+        Me.Button12.Text = "Aggiungi linea"
         Me.Button12.UseVisualStyleBackColor = True
         '
         'TextBox167
         '
-        Me.TextBox167.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox167.Location = New System.Drawing.Point(158, 8)
         Me.TextBox167.Name = "TextBox167"
-        Me.TextBox167.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox167.Visible = False
+        Me.TextBox167.Size = New System.Drawing.Size(170, 21)
         Me.TextBox167.TabIndex = 15
         '
         'TextBox160
         '
-        Me.TextBox160.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox160.Location = New System.Drawing.Point(822, 89)
         Me.TextBox160.Name = "TextBox160"
-        Me.TextBox160.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox160.Visible = False
+        Me.TextBox160.Size = New System.Drawing.Size(170, 21)
         Me.TextBox160.TabIndex = 16
         '
         'TextBox161
         '
-        Me.TextBox161.Location = New System.Drawing.Point(822, 8)
+        Me.TextBox161.Location = New System.Drawing.Point(490, 62)
         Me.TextBox161.Name = "TextBox161"
+        Me.TextBox161.Text = "AAAA-MM-GG"
         Me.TextBox161.Size = New System.Drawing.Size(170, 21)
         Me.TextBox161.TabIndex = 17
         '
         'TextBox159
         '
-        Me.TextBox159.Location = New System.Drawing.Point(158, 35)
+        Me.TextBox159.Location = New System.Drawing.Point(158, 62)
         Me.TextBox159.Name = "TextBox159"
+        Me.TextBox159.Text = "AAAA-MM-GG"
         Me.TextBox159.Size = New System.Drawing.Size(170, 21)
         Me.TextBox159.TabIndex = 18
         '
@@ -4940,7 +5141,7 @@ Partial Class FatturePR12
         '
         'ComboBox19
         '
-        Me.ComboBox19.Location = New System.Drawing.Point(514, 35)
+        Me.ComboBox19.Location = New System.Drawing.Point(490, 8)
         Me.ComboBox19.Name = "ComboBox19"
         Me.ComboBox19.FormattingEnabled = True
         Me.ComboBox19.Size = New System.Drawing.Size(170, 21)
@@ -4948,15 +5149,15 @@ Partial Class FatturePR12
         '
         'TextBox162
         '
-        Me.TextBox162.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox162.Location = New System.Drawing.Point(822, 35)
         Me.TextBox162.Name = "TextBox162"
-        Me.TextBox162.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox162.Visible = False
+        Me.TextBox162.Text = "0.00"
+        Me.TextBox162.Size = New System.Drawing.Size(170, 21)
         Me.TextBox162.TabIndex = 21
         '
         'ComboBox22
         '
-        Me.ComboBox22.Location = New System.Drawing.Point(846, 35)
+        Me.ComboBox22.Location = New System.Drawing.Point(490, 89)
         Me.ComboBox22.Name = "ComboBox22"
         Me.ComboBox22.FormattingEnabled = True
         Me.ComboBox22.Size = New System.Drawing.Size(170, 21)
@@ -4964,42 +5165,40 @@ Partial Class FatturePR12
         '
         'TextBox158
         '
-        Me.TextBox158.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox158.Location = New System.Drawing.Point(490, 35)
         Me.TextBox158.Name = "TextBox158"
-        Me.TextBox158.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox158.Visible = False
+        Me.TextBox158.Size = New System.Drawing.Size(170, 21)
         Me.TextBox158.TabIndex = 23
         '
         'TextBox166
         '
-        Me.TextBox166.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox166.Location = New System.Drawing.Point(158, 89)
         Me.TextBox166.Name = "TextBox166"
-        Me.TextBox166.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox166.Visible = False
+        Me.TextBox166.Text = "0.00"
+        Me.TextBox166.Size = New System.Drawing.Size(170, 21)
         Me.TextBox166.TabIndex = 24
         '
         'TextBox157
         '
-        Me.TextBox157.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox157.Location = New System.Drawing.Point(158, 35)
         Me.TextBox157.Name = "TextBox157"
-        Me.TextBox157.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox157.Visible = False
+        Me.TextBox157.Text = "0.00"
+        Me.TextBox157.Size = New System.Drawing.Size(170, 21)
         Me.TextBox157.TabIndex = 25
         '
         'TextBox156
         '
-        Me.TextBox156.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox156.Location = New System.Drawing.Point(822, 8)
         Me.TextBox156.Name = "TextBox156"
-        Me.TextBox156.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox156.Visible = False
+        Me.TextBox156.Size = New System.Drawing.Size(330, 21)
         Me.TextBox156.TabIndex = 26
         '
         'TextBox165
         '
-        Me.TextBox165.Location = New System.Drawing.Point(8, 8)
+        Me.TextBox165.Location = New System.Drawing.Point(822, 62)
         Me.TextBox165.Name = "TextBox165"
-        Me.TextBox165.Size = New System.Drawing.Size(100, 21)
-        Me.TextBox165.Visible = False
+        Me.TextBox165.Text = "0.00"
+        Me.TextBox165.Size = New System.Drawing.Size(170, 21)
         Me.TextBox165.TabIndex = 27
         '
         'TabPage12
@@ -5022,6 +5221,7 @@ Partial Class FatturePR12
         '
         'Panel50
         '
+        Me.Panel50.Controls.Add(Me.CheckBox18)
         Me.Panel50.Controls.Add(Me.Panel7)
         Me.Panel50.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel50.Location = New System.Drawing.Point(8, 8)
@@ -5034,10 +5234,10 @@ Partial Class FatturePR12
         Me.Panel7.Controls.Add(Me.Button7)
         Me.Panel7.Controls.Add(Me.TextBox123)
         Me.Panel7.Controls.Add(Me.Label1)
-        Me.Panel7.Controls.Add(Me.CheckBox18)
         Me.Panel7.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel7.Location = New System.Drawing.Point(8, 8)
         Me.Panel7.Name = "Panel7"
+        Me.Panel7.Enabled = False
         Me.Panel7.Size = New System.Drawing.Size(1146, 47)
         Me.Panel7.TabIndex = 0
         '
@@ -5068,7 +5268,7 @@ Partial Class FatturePR12
         'CheckBox18
         '
         Me.CheckBox18.AutoSize = True
-        Me.CheckBox18.Location = New System.Drawing.Point(425, 8)
+        Me.CheckBox18.Location = New System.Drawing.Point(433, 16)
         Me.CheckBox18.Name = "CheckBox18"
         Me.CheckBox18.Size = New System.Drawing.Size(80, 20)
         Me.CheckBox18.TabIndex = 3
@@ -5076,6 +5276,7 @@ Partial Class FatturePR12
         '
         'Panel24
         '
+        Me.Panel24.Controls.Add(Me.CheckBox17)
         Me.Panel24.Controls.Add(Me.Panel29)
         Me.Panel24.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel24.Location = New System.Drawing.Point(8, 93)
@@ -5099,10 +5300,10 @@ Partial Class FatturePR12
         Me.Panel29.Controls.Add(Me.TextBox121)
         Me.Panel29.Controls.Add(Me.Label143)
         Me.Panel29.Controls.Add(Me.Label144)
-        Me.Panel29.Controls.Add(Me.CheckBox17)
         Me.Panel29.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel29.Location = New System.Drawing.Point(8, 8)
         Me.Panel29.Name = "Panel29"
+        Me.Panel29.Enabled = False
         Me.Panel29.Size = New System.Drawing.Size(1146, 100)
         Me.Panel29.TabIndex = 0
         '
@@ -5216,7 +5417,7 @@ Partial Class FatturePR12
         'CheckBox17
         '
         Me.CheckBox17.AutoSize = True
-        Me.CheckBox17.Location = New System.Drawing.Point(8, 66)
+        Me.CheckBox17.Location = New System.Drawing.Point(16, 74)
         Me.CheckBox17.Name = "CheckBox17"
         Me.CheckBox17.Size = New System.Drawing.Size(168, 20)
         Me.CheckBox17.TabIndex = 14
@@ -5302,6 +5503,7 @@ Partial Class FatturePR12
         '
         'Panel49
         '
+        Me.Panel49.Controls.Add(Me.CheckBox15)
         Me.Panel49.Controls.Add(Me.Panel27)
         Me.Panel49.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel49.Location = New System.Drawing.Point(8, 342)
@@ -5325,10 +5527,10 @@ Partial Class FatturePR12
         Me.Panel27.Controls.Add(Me.TextBox109)
         Me.Panel27.Controls.Add(Me.Label131)
         Me.Panel27.Controls.Add(Me.Label132)
-        Me.Panel27.Controls.Add(Me.CheckBox15)
         Me.Panel27.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel27.Location = New System.Drawing.Point(8, 8)
         Me.Panel27.Name = "Panel27"
+        Me.Panel27.Enabled = False
         Me.Panel27.Size = New System.Drawing.Size(1146, 100)
         Me.Panel27.TabIndex = 0
         '
@@ -5442,7 +5644,7 @@ Partial Class FatturePR12
         'CheckBox15
         '
         Me.CheckBox15.AutoSize = True
-        Me.CheckBox15.Location = New System.Drawing.Point(8, 66)
+        Me.CheckBox15.Location = New System.Drawing.Point(16, 74)
         Me.CheckBox15.Name = "CheckBox15"
         Me.CheckBox15.Size = New System.Drawing.Size(130, 20)
         Me.CheckBox15.TabIndex = 14
@@ -5450,6 +5652,7 @@ Partial Class FatturePR12
         '
         'Panel48
         '
+        Me.Panel48.Controls.Add(Me.CheckBox16)
         Me.Panel48.Controls.Add(Me.Panel28)
         Me.Panel48.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel48.Location = New System.Drawing.Point(8, 480)
@@ -5473,10 +5676,10 @@ Partial Class FatturePR12
         Me.Panel28.Controls.Add(Me.TextBox115)
         Me.Panel28.Controls.Add(Me.Label137)
         Me.Panel28.Controls.Add(Me.Label138)
-        Me.Panel28.Controls.Add(Me.CheckBox16)
         Me.Panel28.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel28.Location = New System.Drawing.Point(8, 8)
         Me.Panel28.Name = "Panel28"
+        Me.Panel28.Enabled = False
         Me.Panel28.Size = New System.Drawing.Size(1146, 100)
         Me.Panel28.TabIndex = 0
         '
@@ -5590,7 +5793,7 @@ Partial Class FatturePR12
         'CheckBox16
         '
         Me.CheckBox16.AutoSize = True
-        Me.CheckBox16.Location = New System.Drawing.Point(8, 66)
+        Me.CheckBox16.Location = New System.Drawing.Point(16, 74)
         Me.CheckBox16.Name = "CheckBox16"
         Me.CheckBox16.Size = New System.Drawing.Size(118, 20)
         Me.CheckBox16.TabIndex = 14
@@ -5598,6 +5801,7 @@ Partial Class FatturePR12
         '
         'Panel47
         '
+        Me.Panel47.Controls.Add(Me.CheckBox14)
         Me.Panel47.Controls.Add(Me.Panel26)
         Me.Panel47.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel47.Location = New System.Drawing.Point(8, 618)
@@ -5621,10 +5825,10 @@ Partial Class FatturePR12
         Me.Panel26.Controls.Add(Me.TextBox103)
         Me.Panel26.Controls.Add(Me.Label125)
         Me.Panel26.Controls.Add(Me.Label126)
-        Me.Panel26.Controls.Add(Me.CheckBox14)
         Me.Panel26.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel26.Location = New System.Drawing.Point(8, 8)
         Me.Panel26.Name = "Panel26"
+        Me.Panel26.Enabled = False
         Me.Panel26.Size = New System.Drawing.Size(1146, 100)
         Me.Panel26.TabIndex = 0
         '
@@ -5738,7 +5942,7 @@ Partial Class FatturePR12
         'CheckBox14
         '
         Me.CheckBox14.AutoSize = True
-        Me.CheckBox14.Location = New System.Drawing.Point(8, 66)
+        Me.CheckBox14.Location = New System.Drawing.Point(16, 74)
         Me.CheckBox14.Name = "CheckBox14"
         Me.CheckBox14.Size = New System.Drawing.Size(118, 20)
         Me.CheckBox14.TabIndex = 14
@@ -5746,6 +5950,7 @@ Partial Class FatturePR12
         '
         'Panel39
         '
+        Me.Panel39.Controls.Add(Me.CheckBox13)
         Me.Panel39.Controls.Add(Me.Panel25)
         Me.Panel39.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel39.Location = New System.Drawing.Point(8, 756)
@@ -5769,10 +5974,10 @@ Partial Class FatturePR12
         Me.Panel25.Controls.Add(Me.TextBox94)
         Me.Panel25.Controls.Add(Me.Label116)
         Me.Panel25.Controls.Add(Me.Label115)
-        Me.Panel25.Controls.Add(Me.CheckBox13)
         Me.Panel25.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel25.Location = New System.Drawing.Point(8, 8)
         Me.Panel25.Name = "Panel25"
+        Me.Panel25.Enabled = False
         Me.Panel25.Size = New System.Drawing.Size(1146, 100)
         Me.Panel25.TabIndex = 0
         '
@@ -5849,6 +6054,7 @@ Partial Class FatturePR12
         '
         Me.TextBox95.Location = New System.Drawing.Point(490, 39)
         Me.TextBox95.Name = "TextBox95"
+        Me.TextBox95.Text = "AAAA-MM-GG"
         Me.TextBox95.Size = New System.Drawing.Size(170, 21)
         Me.TextBox95.TabIndex = 9
         '
@@ -5864,6 +6070,7 @@ Partial Class FatturePR12
         '
         Me.TextBox94.Location = New System.Drawing.Point(846, 39)
         Me.TextBox94.Name = "TextBox94"
+        Me.TextBox94.Text = "AAAA-NN"
         Me.TextBox94.Size = New System.Drawing.Size(170, 21)
         Me.TextBox94.TabIndex = 11
         '
@@ -5886,7 +6093,7 @@ Partial Class FatturePR12
         'CheckBox13
         '
         Me.CheckBox13.AutoSize = True
-        Me.CheckBox13.Location = New System.Drawing.Point(8, 66)
+        Me.CheckBox13.Location = New System.Drawing.Point(16, 74)
         Me.CheckBox13.Name = "CheckBox13"
         Me.CheckBox13.Size = New System.Drawing.Size(174, 20)
         Me.CheckBox13.TabIndex = 14
@@ -5898,6 +6105,7 @@ Partial Class FatturePR12
         Me.TabPage11.Controls.Add(Me.CheckBox21)
         Me.TabPage11.Controls.Add(Me.Panel33)
         Me.TabPage11.Controls.Add(Me.Panel52)
+        Me.TabPage11.Controls.Add(Me.CheckBox20)
         Me.TabPage11.Controls.Add(Me.Panel31)
         Me.TabPage11.Controls.Add(Me.Panel51)
         Me.TabPage11.Controls.Add(Me.Panel1)
@@ -6009,6 +6217,7 @@ Partial Class FatturePR12
         Me.Panel30.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel30.Location = New System.Drawing.Point(8, 8)
         Me.Panel30.Name = "Panel30"
+        Me.Panel30.Enabled = False
         Me.Panel30.Size = New System.Drawing.Size(1146, 70)
         Me.Panel30.TabIndex = 0
         '
@@ -6089,10 +6298,10 @@ Partial Class FatturePR12
         Me.Panel31.Controls.Add(Me.ComboBox17)
         Me.Panel31.Controls.Add(Me.TextBox135)
         Me.Panel31.Controls.Add(Me.TextBox136)
-        Me.Panel31.Controls.Add(Me.CheckBox20)
         Me.Panel31.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel31.Location = New System.Drawing.Point(8, 227)
         Me.Panel31.Name = "Panel31"
+        Me.Panel31.Enabled = False
         Me.Panel31.Size = New System.Drawing.Size(1162, 70)
         Me.Panel31.TabIndex = 4
         '
@@ -6218,7 +6427,7 @@ Partial Class FatturePR12
         'CheckBox20
         '
         Me.CheckBox20.AutoSize = True
-        Me.CheckBox20.Location = New System.Drawing.Point(1004, 35)
+        Me.CheckBox20.Location = New System.Drawing.Point(1012, 262)
         Me.CheckBox20.Name = "CheckBox20"
         Me.CheckBox20.Size = New System.Drawing.Size(105, 20)
         Me.CheckBox20.TabIndex = 15
@@ -6226,6 +6435,7 @@ Partial Class FatturePR12
         '
         'Panel51
         '
+        Me.Panel51.Controls.Add(Me.CheckBox19)
         Me.Panel51.Controls.Add(Me.Panel18)
         Me.Panel51.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel51.Location = New System.Drawing.Point(8, 305)
@@ -6244,10 +6454,10 @@ Partial Class FatturePR12
         Me.Panel18.Controls.Add(Me.Label90)
         Me.Panel18.Controls.Add(Me.Label145)
         Me.Panel18.Controls.Add(Me.TextBox129)
-        Me.Panel18.Controls.Add(Me.CheckBox19)
         Me.Panel18.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel18.Location = New System.Drawing.Point(8, 8)
         Me.Panel18.Name = "Panel18"
+        Me.Panel18.Enabled = False
         Me.Panel18.Size = New System.Drawing.Size(1146, 74)
         Me.Panel18.TabIndex = 0
         '
@@ -6325,7 +6535,7 @@ Partial Class FatturePR12
         'CheckBox19
         '
         Me.CheckBox19.AutoSize = True
-        Me.CheckBox19.Location = New System.Drawing.Point(340, 39)
+        Me.CheckBox19.Location = New System.Drawing.Point(348, 47)
         Me.CheckBox19.Name = "CheckBox19"
         Me.CheckBox19.Size = New System.Drawing.Size(80, 20)
         Me.CheckBox19.TabIndex = 9
@@ -6947,6 +7157,7 @@ Partial Class FatturePR12
         '
         Me.TextBox190.Location = New System.Drawing.Point(490, 89)
         Me.TextBox190.Name = "TextBox190"
+        Me.TextBox190.Text = "0.00"
         Me.TextBox190.Size = New System.Drawing.Size(170, 21)
         Me.TextBox190.TabIndex = 23
         '
@@ -6954,6 +7165,7 @@ Partial Class FatturePR12
         '
         Me.TextBox189.Location = New System.Drawing.Point(822, 89)
         Me.TextBox189.Name = "TextBox189"
+        Me.TextBox189.Text = "AAAA-MM-GG"
         Me.TextBox189.Size = New System.Drawing.Size(170, 21)
         Me.TextBox189.TabIndex = 24
         '
@@ -6984,6 +7196,7 @@ Partial Class FatturePR12
         '
         Me.TextBox186.Location = New System.Drawing.Point(400, 116)
         Me.TextBox186.Name = "TextBox186"
+        Me.TextBox186.Text = "AAAA-MM-GG"
         Me.TextBox186.Size = New System.Drawing.Size(170, 21)
         Me.TextBox186.TabIndex = 28
         '
@@ -7146,6 +7359,7 @@ Partial Class FatturePR12
         '
         Me.TextBox203.Location = New System.Drawing.Point(490, 8)
         Me.TextBox203.Name = "TextBox203"
+        Me.TextBox203.Text = "AAAA-MM-GG"
         Me.TextBox203.Size = New System.Drawing.Size(170, 21)
         Me.TextBox203.TabIndex = 4
         '
@@ -7161,6 +7375,7 @@ Partial Class FatturePR12
         '
         Me.TextBox202.Location = New System.Drawing.Point(846, 8)
         Me.TextBox202.Name = "TextBox202"
+        Me.TextBox202.Text = "0.00"
         Me.TextBox202.Size = New System.Drawing.Size(170, 21)
         Me.TextBox202.TabIndex = 6
         '
@@ -7176,6 +7391,7 @@ Partial Class FatturePR12
         '
         Me.TextBox201.Location = New System.Drawing.Point(158, 35)
         Me.TextBox201.Name = "TextBox201"
+        Me.TextBox201.Text = "AAAA-MM-GG"
         Me.TextBox201.Size = New System.Drawing.Size(170, 21)
         Me.TextBox201.TabIndex = 8
         '
@@ -7191,6 +7407,7 @@ Partial Class FatturePR12
         '
         Me.TextBox200.Location = New System.Drawing.Point(514, 35)
         Me.TextBox200.Name = "TextBox200"
+        Me.TextBox200.Text = "0.00"
         Me.TextBox200.Size = New System.Drawing.Size(170, 21)
         Me.TextBox200.TabIndex = 10
         '
@@ -11249,6 +11466,29 @@ Partial Class FatturePR12
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents Label468 As System.Windows.Forms.Label
+    Friend WithEvents Label467 As System.Windows.Forms.Label
+    Friend WithEvents Label466 As System.Windows.Forms.Label
+    Friend WithEvents Label465 As System.Windows.Forms.Label
+    Friend WithEvents Label464 As System.Windows.Forms.Label
+    Friend WithEvents Label463 As System.Windows.Forms.Label
+    Friend WithEvents Label462 As System.Windows.Forms.Label
+    Friend WithEvents Label461 As System.Windows.Forms.Label
+    Friend WithEvents Label460 As System.Windows.Forms.Label
+    Friend WithEvents Label459 As System.Windows.Forms.Label
+    Friend WithEvents Label458 As System.Windows.Forms.Label
+    Friend WithEvents Label457 As System.Windows.Forms.Label
+    Friend WithEvents Label456 As System.Windows.Forms.Label
+    Friend WithEvents Label455 As System.Windows.Forms.Label
+    Friend WithEvents Label454 As System.Windows.Forms.Label
+    Friend WithEvents Label453 As System.Windows.Forms.Label
+    Friend WithEvents Label452 As System.Windows.Forms.Label
+    Friend WithEvents Label451 As System.Windows.Forms.Label
+    Friend WithEvents Label450 As System.Windows.Forms.Label
+    Friend WithEvents Label449 As System.Windows.Forms.Label
+    Friend WithEvents Label448 As System.Windows.Forms.Label
+    Friend WithEvents Label447 As System.Windows.Forms.Label
+    Friend WithEvents Label446 As System.Windows.Forms.Label
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents ComboBox4 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox

@@ -1,0 +1,129 @@
+Imports System.IO
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' The FatturaPR v1.2 form (invoices between private parties): an invoice entered through its
+''' panels (header, general data, lines, payment) and the previews built from it.
+''' </summary>
+Public Class FatturePR12Test
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui(Sub()
+               If Application.OpenForms("FatturePR12") IsNot Nothing Then Application.OpenForms("FatturePR12").Close()
+           End Sub)
+    End Sub
+
+    ' The form as the menu opens it, on the company data of a shop.
+    Private Shared Function Apri() As FatturePR12
+        Pronto()
+        If CLng(Valore("SELECT count(*) FROM DatiFatture")) = 0 Then
+            Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo,Nota,Provincia,Comune,REAUfficio,REANumero,REAStatoLiquidazione,ProgressivoInvio) " &
+                   "VALUES (1,'Rossi Parrucchieri SRL','Via Emilia','12','40100','Bologna','IT','01234567890','01234567890','','','','BO','Bologna','','','LS','')")
+        End If
+        Ui(Sub() My.Forms.Principale.FattureElettronichePRToolStripMenuItem.PerformClick())
+        Messaggi()
+        Return Ui(Function()
+                      Dim f = My.Forms.FatturePR12
+                      f.TextBox57.Text = "1"
+                      f.TextBox147.Text = Date.Today.Year.ToString()
+                      Return f
+                  End Function)
+    End Function
+
+    ' The tab pages that hold a control are brought to the front, as a user does before pressing it.
+    Private Shared Sub Premi(b As Button)
+        Dim c As Control = b
+        While c IsNot Nothing
+            If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+            c = c.Parent
+        End While
+        b.PerformClick()
+    End Sub
+
+    ' A line typed in the line panel with its share of the VAT summary, then added.
+    Private Shared Sub Linea(f As FatturePR12, numero As String, descrizione As String, prezzo As String, aliquota As String, imposta As String)
+        f.TextBox167.Text = numero
+        f.TextBox156.Text = descrizione
+        f.TextBox157.Text = "1.00"
+        f.TextBox158.Text = "NR"
+        f.TextBox162.Text = prezzo
+        f.TextBox165.Text = prezzo
+        f.TextBox166.Text = aliquota
+        f.TextBox183.Text = aliquota
+        f.TextBox180.Text = prezzo
+        f.TextBox177.Text = imposta
+        f.ComboBox29.SelectedItem = "I"
+        Premi(f.Button12)
+    End Sub
+
+    ' The rate, taxable amount and tax of each summary row the XML preview leaves in FTPADB.mdb.
+    Private Shared Function Riepilogo() As List(Of String)
+        Dim righe As New List(Of String)
+        Using c As New SqliteConnection("Data Source=" & Path.Combine(Cartella, "FTPADB.mdb"))
+            c.Open()
+            Using k As New SqliteCommand("SELECT IVA, Imponibile, Imposta FROM DatiRiepilogoLinee ORDER BY NumLinea", c)
+                Using r = k.ExecuteReader()
+                    While r.Read()
+                        righe.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.00} {1:0.00} {2:0.00}", r(0), r(1), r(2)))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return righe
+    End Function
+
+    <Fact>
+    Public Sub FatturaPR_LineeConDueAliquotePagamentoEAnteprima()
+        Dim f = Apri()
+        Dim testi = Ui(Function()
+                           ' Header: sender, seller's tax regime, the customer.
+                           f.ComboBox1.Text = "IT"
+                           f.TextBox3.Text = "01234567890"
+                           f.TextBox5.Text = "FPR12"
+                           f.TextBox6.Text = "0000000"
+                           f.RadioButton1.Checked = True
+                           f.ComboBox61.SelectedIndex = 0
+                           f.ComboBox7.Text = "IT"
+                           f.TextBox56.Text = "00221940364"
+                           f.RadioButton5.Checked = True
+                           f.TextBox54.Text = "Bianchi Snc"
+                           ' General data of invoice 1.
+                           f.TextBox41.Text = "1"
+                           f.ComboBox11.SelectedItem = "TD01"
+                           f.ComboBox12.Text = "EUR"
+                           f.TextBox74.Text = Date.Today.Year & "-03-05"
+                           f.TextBox87.Text = "219.80"
+                           Premi(f.Button15)
+                           ' Two lines with different VAT rates, a discount of 10.00 on the first.
+                           Linea(f, "1", "Taglio", "100.00", "22.00", "22.00")
+                           Linea(f, "2", "Shampoo", "100.00", "10.00", "10.00")
+                           f.CheckBox22.Checked = True
+                           f.ComboBox27.SelectedItem = "1"
+                           f.ComboBox21.SelectedItem = "SC"
+                           f.TextBox163.Text = "10.00"
+                           Premi(f.Button10)
+                           ' A payment by bank transfer.
+                           f.ComboBox30.SelectedItem = "TP02"
+                           f.ComboBox31.SelectedItem = "MP05 bonifico"
+                           f.TextBox190.Text = "219.80"
+                           Premi(f.Button21)
+                           f.GetType().GetMethod("AggiornaVisulizzazioni2", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+                           Return {f.TextBox2.Text, f.TextBox172.Text}
+                       End Function)
+        Assert.Equal(Enumerable.Repeat("Dati Inseriti.", 5), Messaggi())
+        Dim chiaro = testi(0)
+        Assert.Contains("Descrizione bene/servizio: Taglio", chiaro)
+        Assert.Contains("Descrizione bene/servizio: Shampoo", chiaro)
+        Assert.Contains("Valore totale: 90.00", chiaro)
+        Assert.Contains("Aliquota IVA (%): 22.00" & vbNewLine & "    Totale imponibile/importo: 90.00" & vbNewLine & "    Totale imposta: 19.80", chiaro)
+        Assert.Contains("Aliquota IVA (%): 10.00" & vbNewLine & "    Totale imponibile/importo: 100.00" & vbNewLine & "    Totale imposta: 10.00", chiaro)
+        Assert.Contains("Modalità pagamento:MP05", chiaro)
+        ' The XML preview sums these rows per rate; without the "Fatturazione Plus" module it shows
+        ' the refusal instead of the file.
+        Assert.Equal({"22.00 90.00 19.80", "10.00 100.00 10.00"}, Riepilogo())
+        Assert.StartsWith("Funzione possibile solo con", testi(1))
+    End Sub
+
+End Class
