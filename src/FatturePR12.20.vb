@@ -976,13 +976,13 @@ Partial Public Class FatturePR12
         sender.Text = NumeroConDecimali(sender.Text)
     End Sub
 
-    Private Sub Campo_TextChanged(sender As Object, e As EventArgs) Handles TextBox76.TextChanged, TextBox77.TextChanged, TextBox79.TextChanged, TextBox81.TextChanged, TextBox82.TextChanged, TextBox83.TextChanged, TextBox84.TextChanged, TextBox87.TextChanged, TextBox88.TextChanged, TextBox89.TextChanged, TextBox90.TextChanged, TextBox157.TextChanged, TextBox162.TextChanged, TextBox163.TextChanged, TextBox164.TextChanged, TextBox165.TextChanged, TextBox166.TextChanged, TextBox168.TextChanged, TextBox169.TextChanged, TextBox177.TextChanged, TextBox178.TextChanged, TextBox179.TextChanged, TextBox180.TextChanged, TextBox181.TextChanged
-        ' As the quick form's amounts (FatturePAFast TextBox76_TextChanged): the previews are built again.
-        AggiornaVisulizzazioni2()
-    End Sub
+    ''' <summary>
+    ''' The fields of the body reach the previews through their grids, when added: a change of the
+    ''' text alone changes nothing (VisualizzazioneXML would only warn again at each key while the
+    ''' tax regime is empty). TextBox168 is written by ComboBox63 only.
+    ''' </summary>
+    Private Sub CampoCorpo_Changed(sender As Object, e As EventArgs) Handles TextBox76.TextChanged, TextBox77.TextChanged, TextBox81.TextChanged, TextBox82.TextChanged, TextBox83.TextChanged, TextBox84.TextChanged, TextBox79.TextChanged, TextBox87.TextChanged, TextBox88.TextChanged, TextBox89.TextChanged, TextBox90.TextChanged, TextBox157.TextChanged, TextBox162.TextChanged, TextBox163.TextChanged, TextBox164.TextChanged, TextBox165.TextChanged, TextBox166.TextChanged, TextBox168.TextChanged, TextBox169.TextChanged, TextBox177.TextChanged, TextBox178.TextChanged, TextBox179.TextChanged, TextBox180.TextChanged, TextBox181.TextChanged, TextBox168.Leave
 
-    Private Sub TextBox168_Leave(sender As Object, e As EventArgs) Handles TextBox168.Leave
-        ' The nature code is written by ComboBox63 only.
     End Sub
 
     '--- Dates and codes of the header ---

@@ -4804,14 +4804,14 @@ Partial Class FatturePR12
         '
         'DateTimePicker4
         '
-        Me.DateTimePicker4.Location = New System.Drawing.Point(662, 62)
+        Me.DateTimePicker4.Location = New System.Drawing.Point(642, 62)
         Me.DateTimePicker4.Name = "DateTimePicker4"
         Me.DateTimePicker4.Size = New System.Drawing.Size(20, 20)
         Me.DateTimePicker4.TabIndex = 2
         '
         'DateTimePicker3
         '
-        Me.DateTimePicker3.Location = New System.Drawing.Point(330, 62)
+        Me.DateTimePicker3.Location = New System.Drawing.Point(310, 62)
         Me.DateTimePicker3.Name = "DateTimePicker3"
         Me.DateTimePicker3.Size = New System.Drawing.Size(20, 20)
         Me.DateTimePicker3.TabIndex = 3
@@ -5120,7 +5120,7 @@ Partial Class FatturePR12
         Me.TextBox161.Location = New System.Drawing.Point(490, 62)
         Me.TextBox161.Name = "TextBox161"
         Me.TextBox161.Text = "AAAA-MM-GG"
-        Me.TextBox161.Size = New System.Drawing.Size(170, 21)
+        Me.TextBox161.Size = New System.Drawing.Size(150, 21)
         Me.TextBox161.TabIndex = 17
         '
         'TextBox159
@@ -5128,7 +5128,7 @@ Partial Class FatturePR12
         Me.TextBox159.Location = New System.Drawing.Point(158, 62)
         Me.TextBox159.Name = "TextBox159"
         Me.TextBox159.Text = "AAAA-MM-GG"
-        Me.TextBox159.Size = New System.Drawing.Size(170, 21)
+        Me.TextBox159.Size = New System.Drawing.Size(150, 21)
         Me.TextBox159.TabIndex = 18
         '
         'TextBox110

@@ -32,14 +32,24 @@ Public Class FatturePR12Test
                   End Function)
     End Function
 
-    ' The tab pages that hold a control are brought to the front, as a user does before pressing it.
-    Private Shared Sub Premi(b As Button)
-        Dim c As Control = b
+    ' The tab pages that hold a control are brought to the front, as a user does before using it.
+    Private Shared Sub Mostra(campo As Control)
+        Dim c As Control = campo
         While c IsNot Nothing
             If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
             c = c.Parent
         End While
+    End Sub
+
+    Private Shared Sub Premi(b As Button)
+        Mostra(b)
         b.PerformClick()
+    End Sub
+
+    ' The cursor put into a field, as a click or the Tab key does.
+    Private Shared Sub Entra(campo As Control)
+        Mostra(campo)
+        campo.Focus()
     End Sub
 
     ' A line typed in the line panel with its share of the VAT summary, then added.
@@ -124,6 +134,36 @@ Public Class FatturePR12Test
         ' the refusal instead of the file.
         Assert.Equal({"22.00 90.00 19.80", "10.00 100.00 10.00"}, Riepilogo())
         Assert.StartsWith("Funzione possibile solo con", testi(1))
+    End Sub
+
+
+    <Fact>
+    Public Sub FatturaPR_RegoleDeiCampiDelCorpo()
+        Dim f = Apri()
+        Dim stato = Ui(Function()
+                           ' A line without its description and general data without a date are not added.
+                           f.TextBox41.Text = "1"
+                           f.TextBox167.Text = "1"
+                           Premi(f.Button12)
+                           f.ComboBox11.SelectedItem = "TD01"
+                           f.TextBox74.Text = ""
+                           Premi(f.Button15)
+                           ' Amounts: the "0.00" left by a reset is cleared on entry, two decimals after a dot on leaving.
+                           Entra(f.TextBox162)
+                           Dim entrato = f.TextBox162.Text
+                           f.TextBox162.Text = "100,5"
+                           Entra(f.TextBox165)
+                           Dim uscito = f.TextBox162.Text
+                           f.TextBox165.Text = "abc"
+                           Entra(f.TextBox162)
+                           ' A check box opens its panel and closes it again.
+                           f.CheckBox13.Checked = True
+                           Dim aperto = f.Panel25.Enabled
+                           f.CheckBox13.Checked = False
+                           Return {f.DataGridView2.RowCount.ToString(), f.DataGridView1.RowCount.ToString(), entrato, uscito, f.TextBox165.Text, aperto.ToString(), f.Panel25.Enabled.ToString()}
+                       End Function)
+        Assert.Equal({"Dati insufficienti per l'inserimento. (Fattura;Numero linea;Descrizione)", "Dati insufficienti per l'inserimento."}, Messaggi())
+        Assert.Equal({"0", "0", "", "100.50", "0.00", "True", "False"}, stato)
     End Sub
 
 End Class
