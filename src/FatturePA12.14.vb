@@ -685,7 +685,7 @@ Partial Public Class FatturePA12
 
             ' The name is kept with its leading backslash, so it can be appended directly to the
             ' chosen folder.
-            StringaFile = TextBox357.Text.Substring(TextBox357.Text.LastIndexOf("\"), TextBox357.TextLength - TextBox357.Text.LastIndexOf("\"))
+            StringaFile = "\" & IO.Path.GetFileName(TextBox357.Text)
 
             FolderBrowserDialog1.ShowDialog()
 

@@ -283,10 +283,10 @@ Partial Public Class FatturePA12
             Dim NomeFile As String
 
 
-            ' The substring starts at the last backslash and keeps it, so "C:\Dati\f.zip" gives
+            ' A backslash and the file name, so "C:\Dati\f.zip" gives
             ' "\f.zip". Every later path built from NomeFile relies on that leading backslash and
             ' adds no separator of its own.
-            percorso = TextBox357.Text.Substring(TextBox357.Text.LastIndexOf("\"), TextBox357.TextLength - TextBox357.Text.LastIndexOf("\"))
+            percorso = "\" & IO.Path.GetFileName(TextBox357.Text)
             NomeFile = percorso.ToString
             If System.IO.File.Exists(Principale.PercorsoDati & "\ArchivioFtPA12\File\" & NomeFile & ".hash") Then
 

@@ -588,7 +588,7 @@ Partial Public Class FatturePR12
             Dim NomeFile As String
             ' NomeFile keeps its leading backslash, so appending it to SelectedPath forms the full
             ' target path.
-            NomeFile = TextBox357.Text.Substring(TextBox357.Text.LastIndexOf("\"), TextBox357.TextLength - TextBox357.Text.LastIndexOf("\"))
+            NomeFile = "\" & IO.Path.GetFileName(TextBox357.Text)
             FolderBrowserDialog1.ShowDialog()
             If FolderBrowserDialog1.SelectedPath <> "" Then
                 ' Copy does not overwrite. An existing file with that name in the chosen folder

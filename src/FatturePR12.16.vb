@@ -202,7 +202,7 @@ Partial Public Class FatturePR12
         If FolderBrowserDialog1.SelectedPath <> "" Then
             ' NOMEFILE keeps the leading backslash, so "C:\a\f.xml" gives "\f.xml". That is why it
             ' is joined to folder paths here without adding a separator.
-            Dim NOMEFILE As String = TextBox357.Text.Substring(TextBox357.Text.LastIndexOf("\"), TextBox357.TextLength - TextBox357.Text.LastIndexOf("\"))
+            Dim NOMEFILE As String = "\" & IO.Path.GetFileName(TextBox357.Text)
             ' The old .hash file is deleted before the append so that the file holds a single
             ' digest.
             If System.IO.File.Exists(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & NOMEFILE & ".hash") Then System.IO.File.Delete(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & NOMEFILE & ".hash")
