@@ -84,6 +84,8 @@ Dim objConnection As New System.data.OleDb.OleDbConnection("Provider=Microsoft.J
         riempiartiva()
         riempiGRIGLIAfatture()
         riempicomboclienti()
+        riempiMisura()
+        riempiPagamento()
 
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"  'totale imponibile

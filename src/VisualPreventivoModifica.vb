@@ -283,6 +283,8 @@ ErrorHandler:
             ' from DatiPreventivi, so the two tables cannot share one mapping.
             Prov = objDataReader1.Item(31).ToString
             Stato = objDataReader1.Item(11).ToString
+            Dim RagSoc As String = objDataReader1.Item(1).ToString
+            Dim Cognome As String = objDataReader1.Item(2).ToString
             objDataReader1.Close()
             Dim INT As Object
             INT = ""
@@ -304,6 +306,12 @@ ErrorHandler:
             objCommand13.Parameters.AddWithValue("@Stato", Stato)
             objCommand13.Parameters.AddWithValue("@Prov", Prov)
             objCommand13.Parameters.AddWithValue("@Intestazione", INT)
+            numero2 = objCommand13.ExecuteScalar
+            ' The quote takes the name of the customer picked in the list, so its reload selects that customer.
+            objCommand13 = New OleDbCommand("UPDATE ClientePreventivo SET RagSociale=?,Cognome=? WHERE Fattura=?", objConnection)
+            objCommand13.Parameters.AddWithValue("@RagSociale", RagSoc)
+            objCommand13.Parameters.AddWithValue("@Cognome", Cognome)
+            objCommand13.Parameters.AddWithValue("@Fattura", ID)
             numero2 = objCommand13.ExecuteScalar
         Else
             MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "Il preventivo sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)

@@ -166,6 +166,8 @@ Partial Public Class zVisualPreventivo
             cf = myanagraficaEditore(4).ToString
             prov = myanagraficaEditore(31).ToString
             pstate = myanagraficaEditore(11).ToString
+            Dim ragsociale As String = myanagraficaEditore(1).ToString
+            Dim cognome As String = myanagraficaEditore(2).ToString
 
             myanagraficaEditore.Close()
             Dim cli As Object = ""
@@ -190,6 +192,12 @@ Partial Public Class zVisualPreventivo
             cmdupdateHD.Parameters.AddWithValue("@stato", pstate)
             cmdupdateHD.Parameters.AddWithValue("@prov", prov)
             cmdupdateHD.Parameters.AddWithValue("@intestazione", cli)
+            cmdupdateHD.Parameters.AddWithValue("@fattura", IDPREV)
+            bsdupdateHD = cmdupdateHD.ExecuteScalar
+            ' The quote takes the name of the customer picked in the list, so its reload selects that customer.
+            cmdupdateHD = New MySqlCommand("UPDATE ClientePreventivo SET RagSociale=@ragsociale,Cognome=@cognome WHERE Fattura=@fattura", objConnection)
+            cmdupdateHD.Parameters.AddWithValue("@ragsociale", ragsociale)
+            cmdupdateHD.Parameters.AddWithValue("@cognome", cognome)
             cmdupdateHD.Parameters.AddWithValue("@fattura", IDPREV)
             bsdupdateHD = cmdupdateHD.ExecuteScalar
 

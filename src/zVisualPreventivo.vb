@@ -74,6 +74,8 @@ Partial Public Class zVisualPreventivo
         riempiartiva()
         riempiGRIGLIAfatture()
         riempicomboclienti()
+        riempiMisura()
+        riempiPagamento()
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"
 

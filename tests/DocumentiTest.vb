@@ -1,0 +1,99 @@
+Imports System.Reflection
+
+''' <summary>Documents modified and carried over: quotes, DDTs, receipts and orders, local and server mode.</summary>
+Public Class DocumentiTest
+
+    Private Shared Function Celle(g As DataGridView, colonna As Integer) As String()
+        Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(colonna).Value)).ToArray()
+    End Function
+
+    ' A statement on the server (z forms) or on Database.mdb; a SELECT gives its first value.
+    Private Shared Function Db(server As Boolean, sql As String) As Object
+        If server Then Return Harness.Server(sql)
+        If sql.StartsWith("SELECT") Then Return Valore(sql)
+        Esegui(sql)
+        Return Nothing
+    End Function
+
+    Private Shared Function C(f As Form, nome As String) As Object
+        Return f.Controls.Find(nome, True).Single()
+    End Function
+
+    Private Shared Sub Voce(cb As ComboBox, testo As Object)
+        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
+    End Sub
+
+    ' A user's click on a row of a grid whose form answers with the named handler.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, gestore As String, e As EventArgs)
+        g.CurrentCell = g.Rows(riga).Cells(0)
+        f.GetType().GetMethod(gestore, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {g, e})
+    End Sub
+
+    Private Shared Sub ClicLista(f As Form, g As DataGridView)
+        Clic(f, g, 0, g.Name & "_MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
+    ' A quote of Gialli with one line (10 screws at 0,50 + 22%), its unit and payment on file.
+    Private Shared Function Preventivo(server As Boolean) As Object
+        Dim sql = Function(s As String) Db(server, s)
+        Dim oggi = Date.Today
+        sql("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100')")
+        sql("INSERT INTO Misura (Nome) VALUES ('pz')")
+        sql("INSERT INTO Pagamento (Nome) VALUES ('Bonifico 30 gg')")
+        If CLng(sql("SELECT count(*) FROM DatiPreventivi")) = 0 Then
+            sql("INSERT INTO DatiPreventivi (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (0,'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        End If
+        sql("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id = sql("SELECT max(ID) FROM Preventivi")
+        sql("INSERT INTO IntestazionePreventivi (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & id & ",'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        sql("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        sql("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
+            ",'Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100','','','Italia','AT','R')")
+        sql("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'',0.5)")
+        Return id
+    End Function
+
+    ' Lista Preventivi: the quote opened from the list, a line added with a unit and a payment picked
+    ' from the form's lists, saved, and opened again.
+    Private Shared Sub AggiungiRigaAlPreventivo(f As Form)
+        ClicLista(f, C(f, "DataGridView4"))
+        C(f, "TextBox11").Text = "Trapano"
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = "2"
+        C(f, "TextBox12").Text = "50"
+        Voce(C(f, "ComboBox3"), "10")
+        C(f, "TextBox14").Text = "0"
+        Voce(C(f, "ComboBox4"), "Bonifico 30 gg")
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato")
+        C(f, "Button5").PerformClick()
+        Assert.Equal({"Vite 10mm", "Trapano"}, Celle(C(f, "DataGridView1"), 3))
+    End Sub
+
+    <Fact>
+    Public Sub ListaPreventivi_AggiungiRigaCambiaClienteSalvaERicarica()
+        Pronto()
+        For Each t In {"Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo", "ContenutoPreventivo", "Misura", "Pagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Anagrafica WHERE Cognome IN ('Gialli','Neri')")
+        Dim id = Preventivo(False)
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Neri','Ugo','Asti','Via Roma','2','14100')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               AggiungiRigaAlPreventivo(My.Forms.VisualPreventivo)
+               Voce(My.Forms.VisualPreventivo.ComboBox8, "Neri Ugo")
+               My.Forms.VisualPreventivo.Button6.PerformClick()
+           End Sub)
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("2|50|0.1", Valore("SELECT Quantità||'|'||PrezzoUni||'|'||AliquotaIVA FROM ContenutoPreventivo WHERE Descrizione='Trapano' AND Fattura=" & id))
+        Assert.Equal("|Neri|Ugo", Valore("SELECT RagSociale||'|'||Cognome||'|'||Nome FROM ClientePreventivo WHERE Fattura=" & id))
+        ' Opened again: both lines, and the customer picked, with no error.
+        Ui(Sub() ClicLista(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4))
+        Assert.Empty(Messaggi())
+        Assert.Equal({"Vite 10mm", "Trapano"}, Ui(Function() Celle(My.Forms.VisualPreventivo.DataGridView1, 3)))
+        Assert.Equal("Neri", Ui(Function() My.Forms.VisualPreventivo.TextBox19.Text))
+        Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
+End Class
