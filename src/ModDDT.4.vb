@@ -373,11 +373,13 @@ gestione:
     End Sub
 
     ''' <summary>
-    ''' Adds the newest line to the totals for its VAT rate in DataGridView2 and to the overall
+    ''' Adds the newest line (or the line riga) to the totals for its VAT rate in DataGridView2 and to the overall
     ''' totals in DataGridView3.
     ''' </summary>
-    Private Sub aggiornatotali()
+    Private Sub aggiornatotali(Optional riga As Integer = -1)
         On Error GoTo gestione
+        ' The line added last, or the line given (Modifica Riga passes the changed one).
+        If riga < 0 Then riga = DataGridView1.Rows.Count - 1
 
         Dim C As Integer
         Dim Element As Integer = 0
@@ -399,17 +401,17 @@ gestione:
         End Select
 
 
-        ' This reads the last row of DataGridView1, so it must run after inserisciriga has
-        ' appended the new line. If the order is swapped, the previous line is counted a second
-        ' time.
-        DataGridView2.Rows(Element).Cells(0).Value = (DataGridView2.Rows(Element).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
+        ' With no row given this reads the last row of DataGridView1, so it must run after
+        ' inserisciriga has appended the new line. If the order is swapped, the previous line is
+        ' counted a second time.
+        DataGridView2.Rows(Element).Cells(0).Value = (DataGridView2.Rows(Element).Cells(0).Value + DataGridView1.Rows(riga).Cells(5).Value) * 1
         ' Worked example: a line on rate "10" with cell 7 = 50 and cell 8 = 5 adds 50 and 5 to row
         ' 2, cells 2 and 3. It also adds the same 50 and 5 to the overall row of DataGridView3.
-        DataGridView2.Rows(Element).Cells(2).Value = DataGridView2.Rows(Element).Cells(2).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value) * 1
-        DataGridView2.Rows(Element).Cells(3).Value = (DataGridView2.Rows(Element).Cells(3).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value) * 1
+        DataGridView2.Rows(Element).Cells(2).Value = DataGridView2.Rows(Element).Cells(2).Value + (DataGridView1.Rows(riga).Cells(7).Value) * 1
+        DataGridView2.Rows(Element).Cells(3).Value = (DataGridView2.Rows(Element).Cells(3).Value + DataGridView1.Rows(riga).Cells(8).Value) * 1
 
-        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value) * 1
-        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value) * 1
+        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(riga).Cells(7).Value) * 1
+        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(riga).Cells(8).Value) * 1
 
 
 Exit Sub

@@ -329,7 +329,7 @@ Err_Form_Activate:
         End If
         ' The row is modified before the totals are recomputed, so the totals include the change.
         modificariga()
-        aggiornatotali()
+        aggiornatotali(DataGridView1.CurrentRow.Index)
         Button2.Visible = False
     End Sub
 End Class

@@ -11,6 +11,19 @@ Partial Public Class ModDDT
         ' A conversion error jumps to the handler and leaves the cells already written changed.
         On Error GoTo ERR_Handler
 
+        ' The line's old amounts come off the totals of its old rate before the line changes;
+        ' aggiornatotali then adds the changed line.
+        Dim vecchia As Integer = 0
+        Select Case DataGridView1.CurrentRow.Cells(6).Value.ToString
+            Case "4" : vecchia = 1
+            Case "10" : vecchia = 2
+            Case "20" : vecchia = 3
+        End Select
+        DataGridView2.Rows(vecchia).Cells(0).Value = DataGridView2.Rows(vecchia).Cells(0).Value - DataGridView1.CurrentRow.Cells(5).Value
+        DataGridView2.Rows(vecchia).Cells(2).Value = DataGridView2.Rows(vecchia).Cells(2).Value - DataGridView1.CurrentRow.Cells(7).Value
+        DataGridView2.Rows(vecchia).Cells(3).Value = DataGridView2.Rows(vecchia).Cells(3).Value - DataGridView1.CurrentRow.Cells(8).Value
+        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.CurrentRow.Cells(7).Value
+        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.CurrentRow.Cells(8).Value
         Dim dl As Double
         Dim spst
 

@@ -353,8 +353,10 @@ Err_Routine:
     End Sub
 
 
-    Private Sub aggiornatotali()
+    Private Sub aggiornatotali(Optional riga As Integer = -1)
         On Error GoTo Err_Routine
+        ' The line added last, or the line given (Modifica Riga passes the changed one).
+        If riga < 0 Then riga = DataGridView1.Rows.Count - 1
         Dim flagmodelecredvoce As Integer
         Dim indice As Integer = 0
 
@@ -374,17 +376,17 @@ Err_Routine:
                 indice = 3
                 flagmodelecredvoce = 20
         End Select
-        ' Reads the last row of DataGridView1, so the new line must already be appended. Its cells
-        ' 5, 7 and 8 go into the DataGridView2 row chosen above, and 7 and 8 also into the overall
+        ' With no row given, reads the last row of DataGridView1, so the new line must already be
+        ' appended. Its cells 5, 7 and 8 go into the DataGridView2 row chosen above, and 7 and 8 also into the overall
         ' totals in DataGridView3.
-        DataGridView2.Rows(indice).Cells(0).Value = (DataGridView2.Rows(indice).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
+        DataGridView2.Rows(indice).Cells(0).Value = (DataGridView2.Rows(indice).Cells(0).Value + DataGridView1.Rows(riga).Cells(5).Value) * 1
         ' Multiplying the cell by 1 makes it a number, so + adds instead of joining two strings.
-        DataGridView2.Rows(indice).Cells(2).Value = DataGridView2.Rows(indice).Cells(2).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
+        DataGridView2.Rows(indice).Cells(2).Value = DataGridView2.Rows(indice).Cells(2).Value + (DataGridView1.Rows(riga).Cells(7).Value * 1)
 
-        DataGridView2.Rows(indice).Cells(3).Value = (DataGridView2.Rows(indice).Cells(3).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value) * 1
-        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
+        DataGridView2.Rows(indice).Cells(3).Value = (DataGridView2.Rows(indice).Cells(3).Value + DataGridView1.Rows(riga).Cells(8).Value) * 1
+        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(riga).Cells(7).Value * 1)
 
-        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value * 1)
+        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(riga).Cells(8).Value * 1)
 
 Err_Routine:
         If Err.Number <> 0 Then

@@ -391,7 +391,7 @@ errore:
 
 
         modificariga()
-        aggiornatotali()
+        aggiornatotali(DataGridView1.CurrentRow.Index)
         Button2.Visible = False
 
         ' From here on, a failed conversion such as an empty box does not stop the handler, and

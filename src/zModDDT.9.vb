@@ -13,6 +13,19 @@ Partial Public Class zModDDT
         ' On success execution falls through into ErrorHandler, so the Err.Number check there
         ' keeps the message and log for real errors only.
         On Error GoTo ErrorHandler
+        ' The line's old amounts come off the totals of its old rate before the line changes;
+        ' aggiornatotali then adds the changed line.
+        Dim vecchia As Integer = 0
+        Select Case DataGridView1.CurrentRow.Cells(6).Value.ToString
+            Case "4" : vecchia = 1
+            Case "10" : vecchia = 2
+            Case "20" : vecchia = 3
+        End Select
+        DataGridView2.Rows(vecchia).Cells(0).Value = DataGridView2.Rows(vecchia).Cells(0).Value - DataGridView1.CurrentRow.Cells(5).Value
+        DataGridView2.Rows(vecchia).Cells(2).Value = DataGridView2.Rows(vecchia).Cells(2).Value - DataGridView1.CurrentRow.Cells(7).Value
+        DataGridView2.Rows(vecchia).Cells(3).Value = DataGridView2.Rows(vecchia).Cells(3).Value - DataGridView1.CurrentRow.Cells(8).Value
+        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.CurrentRow.Cells(7).Value
+        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.CurrentRow.Cells(8).Value
         Dim Attenzione As Object, aliqua21 As Integer
         ' Price text with exactly one comma is kept as is; otherwise ",00" is added, so "12" is
         ' stored as "12,00".

@@ -15,6 +15,11 @@ Public Class DocumentiTest
         Return Nothing
     End Function
 
+    ' The amounts of a column, to the cent.
+    Private Shared Function Numeri(g As DataGridView, colonna As Integer) As Double()
+        Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Math.Round(CDbl(r.Cells(colonna).Value), 2)).ToArray()
+    End Function
+
     Private Shared Function C(f As Form, nome As String) As Object
         Return f.Controls.Find(nome, True).Single()
     End Function
@@ -94,6 +99,64 @@ Public Class DocumentiTest
         Assert.Equal({"Vite 10mm", "Trapano"}, Ui(Function() Celle(My.Forms.VisualPreventivo.DataGridView1, 3)))
         Assert.Equal("Neri", Ui(Function() My.Forms.VisualPreventivo.TextBox19.Text))
         Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
+    ' A DDT of this year to Spedito Paolo as InsDDT stores it (local) or zInsDDT (server); lines are
+    ' (qty, description, price, VAT %).
+    Private Shared Function Ddt(server As Boolean, n As Integer, righe As Object()()) As Object
+        Dim sql = Function(s As String) Db(server, s)
+        Dim oggi = Date.Today
+        sql("INSERT INTO DDT (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,nota01) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','Vendita')")
+        Dim id = sql("SELECT max(ID) FROM DDT")
+        sql("INSERT INTO IntestazioneDDT (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+        sql("INSERT INTO ClienteDDT (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'','Spedito','Paolo','Corso Cavour','8','27100','Pavia','CN')")
+        sql("INSERT INTO Table02 (CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,Data01) VALUES ('" & id & "','Vendita','Mittente','Franco','Sede','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
+        For Each r In righe
+            sql("INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & id & ",'" & r(1) & "','PZ'," & r(0) & "," & r(2) & "," & Convert.ToString(r(3) / 100, Globalization.CultureInfo.InvariantCulture) & ",0,'')")
+        Next
+        Return id
+    End Function
+
+    ' Fresh DDT tables with the data the DDT forms read, local or on the server.
+    Private Shared Sub ArchiviDDT(server As Boolean)
+        For Each t In {"DDT", "ContenutoDDT", "ClienteDDT", "IntestazioneDDT", "Table02", "IvaFatture", "Fatture", "ContenutoFattura", "ClienteFattura", "IntestazioneFattura", "Misura"}
+            Db(server, "DELETE FROM " & t)
+        Next
+        Db(server, "INSERT INTO Misura (Nome) VALUES ('PZ')")
+        If CLng(Db(server, "SELECT count(*) FROM Pagamento WHERE Nome='Contanti'")) = 0 Then Db(server, "INSERT INTO Pagamento (Nome) VALUES ('Contanti')")
+        For Each t In {"DatiDDT", "DatiFatture"}
+            Db(server, "DELETE FROM " & t)
+            Db(server, "INSERT INTO " & t & " (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Next
+        If CLng(Db(server, "SELECT count(*) FROM Anagrafica WHERE Cognome='Spedito'")) = 0 Then
+            Db(server, "INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Spedito','Paolo','Pavia','Corso Cavour','8','27100')")
+        End If
+    End Sub
+
+    ' Modifica DDT: a line picked, its quantity changed with "Modifica Riga" (Button2); the totals
+    ' take the changed line in place of the old one.
+    <Fact>
+    Public Sub ModificaDDT_ModificaRigaAggiornaTotale()
+        Pronto()
+        ArchiviDDT(False)
+        Ddt(False, 1, {New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
+        Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.ModDDT
+               Voce(f.ComboBox1, Date.Today.Year)
+               Voce(f.ComboBox9, Date.Today.Month)
+               Assert.Equal({"Toner", "Cartucce"}, Celle(f.DataGridView1, 3))
+               Clic(f, f.DataGridView1, 0, "DataGridView1_CellClick", New DataGridViewCellEventArgs(0, 0))
+               f.TextBox10.Text = "3"
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        ' 3 x 45 + 20% = 162; 30 + 4% = 31,20.
+        Assert.Equal({162.0, 31.2}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView1, 8)))
+        Assert.Equal({0.0, 31.2, 0.0, 162.0}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView2, 3).Take(4).ToArray()))
+        Assert.Equal(193.2, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView3, 1)(0)))
+        Ui(Sub() My.Forms.ModDDT.Close())
     End Sub
 
 End Class
