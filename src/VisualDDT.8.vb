@@ -38,22 +38,23 @@ Partial Class VisualDDT
             Dim conta As Integer = 0
             Dim iva As Integer
             '''' sommo per seconda griglia totali
+            ' The line's own rate picks the row, as riempirighefattura totals it (row 0 for any other).
             Select Case Me.DataGridView1.Rows(i).Cells(6).Value.ToString
-                Case Me.FIVA1
+                Case "Esente"
                     conta = 0
-                    iva = FIVA1
+                    iva = 0
 
-                Case Me.FIVA2
+                Case "4"
                     conta = 1
-                    iva = FIVA2
+                    iva = 4
 
-                Case Me.FIVA3
+                Case "10"
                     conta = 2
-                    iva = FIVA3
+                    iva = 10
 
-                Case Me.FIVA4
+                Case "20"
                     conta = 3
-                    iva = FIVA4
+                    iva = 20
 
             End Select
             ' Multiplying by 1 turns the summed cell values into numbers, so amounts add instead

@@ -435,14 +435,15 @@ ERR_ACTIONPERFORMED:
             zInsFattura.DataGridView1.Rows(i).Cells(9).Value = Me.DataGridView1.Rows(i).Cells(4).Value
 
             Dim conta As Integer = 0
+            ' The line's own rate picks the row, as riempirighefattura totals it (row 0 for any other).
             Select Case Me.DataGridView1.Rows(i).Cells(6).Value.ToString
-                Case Me.FIVA1
+                Case "Esente"
                     conta = 0
-                Case Me.FIVA2
+                Case "4"
                     conta = 1
-                Case Me.FIVA3
+                Case "10"
                     conta = 2
-                Case Me.FIVA4
+                Case "20"
                     conta = 3
             End Select
             zInsFattura.DataGridView2.Rows(conta).Cells(0).Value = (zInsFattura.DataGridView2.Rows(conta).Cells(0).Value + zInsFattura.DataGridView1.Rows(i).Cells(5).Value) * 1

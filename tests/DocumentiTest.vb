@@ -159,4 +159,26 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.ModDDT.Close())
     End Sub
 
+    ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of
+    ' its own rate (the DDT forms write no IvaFatture row of their own).
+    <Fact>
+    Public Sub ListaDDT_DaDDTaFatturaRigheNelleLoroAliquote()
+        Pronto()
+        ArchiviDDT(False)
+        Ddt(False, 1, {New Object() {1, "Manuale", 12, 0}, New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
+        Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
+        Ui(Sub() ClicLista(My.Forms.VisualDDT, My.Forms.VisualDDT.DataGridView4))
+        Messaggi()
+        Ui(Sub() My.Forms.VisualDDT.Button2.PerformClick())
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Dati trasportati da DDT a FATTURA."))
+        Assert.Equal({"Manuale", "Toner", "Cartucce"}, Ui(Function() Celle(My.Forms.InsFattura.DataGridView1, 3)))
+        ' 2 x 45 + 20% = 108 in the fourth row, 30 + 4% = 31,20 in the 4% row, 12 in the exempt row.
+        Assert.Equal({12.0, 31.2, 0.0, 108.0}, Ui(Function() Numeri(My.Forms.InsFattura.DataGridView2, 3)))
+        Assert.Equal(151.2, Ui(Function() Numeri(My.Forms.InsFattura.DataGridView3, 1)(0)))
+        Ui(Sub()
+               My.Forms.InsFattura.Close()
+               My.Forms.VisualDDT.Close()
+           End Sub)
+    End Sub
+
 End Class
