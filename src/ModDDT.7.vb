@@ -100,8 +100,8 @@ ControllaErrore:
         ' "Selezionare" is the placeholder entry, so picking it does not query the database.
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
 

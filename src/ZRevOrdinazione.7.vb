@@ -307,9 +307,8 @@ Err_Form:
         If ComboBox9.Text = "Selezionare" Then Exit Sub
 
         ComboBox7.Enabled = True
-        riempinumeri()
-
         cancellafattura()
+        riempinumeri()
 
     End Sub
     Private Sub ComboBox7_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox7.KeyPress

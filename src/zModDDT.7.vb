@@ -164,8 +164,8 @@ errorHandler:
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
 
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
     ''' <summary>

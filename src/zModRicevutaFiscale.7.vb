@@ -93,8 +93,8 @@ fine:
         If ComboBox9.Text = "Selezionare" Then
         Else
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
 

@@ -20,6 +20,16 @@ Public Class DocumentiTest
         Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Math.Round(CDbl(r.Cells(colonna).Value), 2)).ToArray()
     End Function
 
+    ' The program started, with no document window left open by an earlier test.
+    Private Shared Sub Avviato()
+        Pronto()
+        Ui(Sub()
+               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.IsMdiChild).ToList()
+                   f.Close()
+               Next
+           End Sub)
+    End Sub
+
     Private Shared Function C(f As Form, nome As String) As Object
         Return f.Controls.Find(nome, True).Single()
     End Function
@@ -76,7 +86,7 @@ Public Class DocumentiTest
 
     <Fact>
     Public Sub ListaPreventivi_AggiungiRigaCambiaClienteSalvaERicarica()
-        Pronto()
+        Avviato()
         For Each t In {"Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo", "ContenutoPreventivo", "Misura", "Pagamento"}
             Esegui("DELETE FROM " & t)
         Next
@@ -128,8 +138,8 @@ Public Class DocumentiTest
             Db(server, "DELETE FROM " & t)
             Db(server, "INSERT INTO " & t & " (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
         Next
-        If CLng(Db(server, "SELECT count(*) FROM Anagrafica WHERE Cognome='Spedito'")) = 0 Then
-            Db(server, "INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Spedito','Paolo','Pavia','Corso Cavour','8','27100')")
+        If CLng(Db(server, "SELECT count(*) FROM Fornitori WHERE Cognome='Spedito'")) = 0 Then
+            Db(server, "INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap,Piva) VALUES ('','Spedito','Paolo','Pavia','Corso Cavour','8','27100','')")
         End If
     End Sub
 
@@ -137,7 +147,7 @@ Public Class DocumentiTest
     ' take the changed line in place of the old one.
     <Fact>
     Public Sub ModificaDDT_ModificaRigaAggiornaTotale()
-        Pronto()
+        Avviato()
         ArchiviDDT(False)
         Ddt(False, 1, {New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
         Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
@@ -163,7 +173,7 @@ Public Class DocumentiTest
     ' its own rate (the DDT forms write no IvaFatture row of their own).
     <Fact>
     Public Sub ListaDDT_DaDDTaFatturaRigheNelleLoroAliquote()
-        Pronto()
+        Avviato()
         ArchiviDDT(False)
         Ddt(False, 1, {New Object() {1, "Manuale", 12, 0}, New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
         Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
@@ -179,6 +189,48 @@ Public Class DocumentiTest
                My.Forms.InsFattura.Close()
                My.Forms.VisualDDT.Close()
            End Sub)
+    End Sub
+
+    ' Opens a modify form from its menu and picks this year and month: the number shown and the lines.
+    Private Shared Function Mese(menu As ToolStripMenuItem, nome As String) As String
+        menu.PerformClick()
+        Dim f = Application.OpenForms(nome)
+        Voce(C(f, "ComboBox1"), Date.Today.Year)
+        Voce(C(f, "ComboBox9"), Date.Today.Month)
+        Return CStr(C(f, "ComboBox7").Text) & ":" & String.Join(",", Celle(C(f, "DataGridView1"), 3))
+    End Function
+
+    ' Server mode: the z modify forms of receipts, DDTs and orders. Picking the month opens the
+    ' month's first document with its lines; saving it keeps them on the server.
+    <Fact>
+    Public Sub zModifica_IlMeseApreIlPrimoDocumentoConLeSueRighe()
+        Avviato()
+        AvviaServer()
+        ArchiviDDT(True)
+        Dim oggi = Date.Today
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Verdi','Luca','Roma')")
+        Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+        Dim ric = Server("SELECT max(ID) FROM RicevuteFiscali")
+        Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & ric & ",0,4,10,22)")
+        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & ric & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & ric & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
+        Server("INSERT INTO Ordinazioni (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Validita,Confermato) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','30 giorni','NO')")
+        Dim ord = Server("SELECT max(ID) FROM Ordinazioni")
+        Server("INSERT INTO IvaOrdinazioni (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & ord & ",0,4,10,22)")
+        Server("INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & ord & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoOrdinazione (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & ord & ",'Trapano','PZ',2,50,0.1,0,'',50)")
+        Dim idDdt = Ddt(True, 1, {New Object() {2, "Toner", 45, 20}})
+
+        Dim righe = Ui(Function()
+                           Dim p = My.Forms.Principale
+                           Return {Mese(p.ToolStripMenuItem8, "zModRicevutaFiscale"), Mese(p.ModificaToolStripMenuItem, "zModDDT"),
+                                   Mese(p.ModificaOrdinazioneToolStripMenuItem, "zRevOrdinazione")}
+                       End Function)
+        Assert.Equal({"1:Penna", "1:Toner", "1:Trapano"}, righe)
+        Messaggi()
+        Ui(Sub() My.Forms.zModDDT.Button6.PerformClick())
+        Assert.Contains("DDT modificato", Messaggi())
+        Assert.Equal("Toner", Server("SELECT group_concat(Descrizione) FROM ContenutoDDT WHERE Fattura=" & idDdt))
     End Sub
 
 End Class
