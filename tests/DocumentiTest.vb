@@ -1,0 +1,236 @@
+Imports System.Reflection
+
+''' <summary>Documents modified and carried over: quotes, DDTs, receipts and orders, local and server mode.</summary>
+Public Class DocumentiTest
+
+    Private Shared Function Celle(g As DataGridView, colonna As Integer) As String()
+        Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(colonna).Value)).ToArray()
+    End Function
+
+    ' A statement on the server (z forms) or on Database.mdb; a SELECT gives its first value.
+    Private Shared Function Db(server As Boolean, sql As String) As Object
+        If server Then Return Harness.Server(sql)
+        If sql.StartsWith("SELECT") Then Return Valore(sql)
+        Esegui(sql)
+        Return Nothing
+    End Function
+
+    ' The amounts of a column, to the cent.
+    Private Shared Function Numeri(g As DataGridView, colonna As Integer) As Double()
+        Return g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) Math.Round(CDbl(r.Cells(colonna).Value), 2)).ToArray()
+    End Function
+
+    ' The program started, with no document window left open by an earlier test.
+    Private Shared Sub Avviato()
+        Pronto()
+        Ui(Sub()
+               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.IsMdiChild).ToList()
+                   f.Close()
+               Next
+           End Sub)
+    End Sub
+
+    Private Shared Function C(f As Form, nome As String) As Object
+        Return f.Controls.Find(nome, True).Single()
+    End Function
+
+    Private Shared Sub Voce(cb As ComboBox, testo As Object)
+        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
+    End Sub
+
+    ' A user's click on a row of a grid whose form answers with the named handler.
+    Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, gestore As String, e As EventArgs)
+        g.CurrentCell = g.Rows(riga).Cells(0)
+        f.GetType().GetMethod(gestore, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {g, e})
+    End Sub
+
+    Private Shared Sub ClicLista(f As Form, g As DataGridView)
+        Clic(f, g, 0, g.Name & "_MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+    End Sub
+
+    ' A quote of Gialli with one line (10 screws at 0,50 + 22%), its unit and payment on file.
+    Private Shared Function Preventivo(server As Boolean) As Object
+        Dim sql = Function(s As String) Db(server, s)
+        Dim oggi = Date.Today
+        sql("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100')")
+        sql("INSERT INTO Misura (Nome) VALUES ('pz')")
+        sql("INSERT INTO Pagamento (Nome) VALUES ('Bonifico 30 gg')")
+        If CLng(sql("SELECT count(*) FROM DatiPreventivi")) = 0 Then
+            sql("INSERT INTO DatiPreventivi (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (0,'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        End If
+        sql("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id = sql("SELECT max(ID) FROM Preventivi")
+        sql("INSERT INTO IntestazionePreventivi (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & id & ",'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        sql("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        sql("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
+            ",'Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100','','','Italia','AT','R')")
+        sql("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'',0.5)")
+        Return id
+    End Function
+
+    ' Lista Preventivi: the quote opened from the list, a line added with a unit and a payment picked
+    ' from the form's lists, saved, and opened again.
+    Private Shared Sub AggiungiRigaAlPreventivo(f As Form)
+        ClicLista(f, C(f, "DataGridView4"))
+        C(f, "TextBox11").Text = "Trapano"
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = "2"
+        C(f, "TextBox12").Text = "50"
+        Voce(C(f, "ComboBox3"), "10")
+        C(f, "TextBox14").Text = "0"
+        Voce(C(f, "ComboBox4"), "Bonifico 30 gg")
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato")
+        C(f, "Button5").PerformClick()
+        Assert.Equal({"Vite 10mm", "Trapano"}, Celle(C(f, "DataGridView1"), 3))
+    End Sub
+
+    <Fact>
+    Public Sub ListaPreventivi_AggiungiRigaCambiaClienteSalvaERicarica()
+        Avviato()
+        For Each t In {"Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo", "ContenutoPreventivo", "Misura", "Pagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Anagrafica WHERE Cognome IN ('Gialli','Neri')")
+        Dim id = Preventivo(False)
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Neri','Ugo','Asti','Via Roma','2','14100')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               AggiungiRigaAlPreventivo(My.Forms.VisualPreventivo)
+               Voce(My.Forms.VisualPreventivo.ComboBox8, "Neri Ugo")
+               My.Forms.VisualPreventivo.Button6.PerformClick()
+           End Sub)
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("2|50|0.1", Valore("SELECT Quantità||'|'||PrezzoUni||'|'||AliquotaIVA FROM ContenutoPreventivo WHERE Descrizione='Trapano' AND Fattura=" & id))
+        Assert.Equal("|Neri|Ugo", Valore("SELECT RagSociale||'|'||Cognome||'|'||Nome FROM ClientePreventivo WHERE Fattura=" & id))
+        ' Opened again: both lines, and the customer picked, with no error.
+        Ui(Sub() ClicLista(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4))
+        Assert.Empty(Messaggi())
+        Assert.Equal({"Vite 10mm", "Trapano"}, Ui(Function() Celle(My.Forms.VisualPreventivo.DataGridView1, 3)))
+        Assert.Equal("Neri", Ui(Function() My.Forms.VisualPreventivo.TextBox19.Text))
+        Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
+    ' A DDT of this year to Spedito Paolo as InsDDT stores it (local) or zInsDDT (server); lines are
+    ' (qty, description, price, VAT %).
+    Private Shared Function Ddt(server As Boolean, n As Integer, righe As Object()()) As Object
+        Dim sql = Function(s As String) Db(server, s)
+        Dim oggi = Date.Today
+        sql("INSERT INTO DDT (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,nota01) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','Vendita')")
+        Dim id = sql("SELECT max(ID) FROM DDT")
+        sql("INSERT INTO IntestazioneDDT (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+        sql("INSERT INTO ClienteDDT (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'','Spedito','Paolo','Corso Cavour','8','27100','Pavia','CN')")
+        sql("INSERT INTO Table02 (CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,Data01) VALUES ('" & id & "','Vendita','Mittente','Franco','Sede','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
+        For Each r In righe
+            sql("INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & id & ",'" & r(1) & "','PZ'," & r(0) & "," & r(2) & "," & Convert.ToString(r(3) / 100, Globalization.CultureInfo.InvariantCulture) & ",0,'')")
+        Next
+        Return id
+    End Function
+
+    ' Fresh DDT tables with the data the DDT forms read, local or on the server.
+    Private Shared Sub ArchiviDDT(server As Boolean)
+        For Each t In {"DDT", "ContenutoDDT", "ClienteDDT", "IntestazioneDDT", "Table02", "IvaFatture", "Fatture", "ContenutoFattura", "ClienteFattura", "IntestazioneFattura", "Misura"}
+            Db(server, "DELETE FROM " & t)
+        Next
+        Db(server, "INSERT INTO Misura (Nome) VALUES ('PZ')")
+        If CLng(Db(server, "SELECT count(*) FROM Pagamento WHERE Nome='Contanti'")) = 0 Then Db(server, "INSERT INTO Pagamento (Nome) VALUES ('Contanti')")
+        For Each t In {"DatiDDT", "DatiFatture"}
+            Db(server, "DELETE FROM " & t)
+            Db(server, "INSERT INTO " & t & " (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Next
+        If CLng(Db(server, "SELECT count(*) FROM Fornitori WHERE Cognome='Spedito'")) = 0 Then
+            Db(server, "INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap,Piva) VALUES ('','Spedito','Paolo','Pavia','Corso Cavour','8','27100','')")
+        End If
+    End Sub
+
+    ' Modifica DDT: a line picked, its quantity changed with "Modifica Riga" (Button2); the totals
+    ' take the changed line in place of the old one.
+    <Fact>
+    Public Sub ModificaDDT_ModificaRigaAggiornaTotale()
+        Avviato()
+        ArchiviDDT(False)
+        Ddt(False, 1, {New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
+        Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.ModDDT
+               Voce(f.ComboBox1, Date.Today.Year)
+               Voce(f.ComboBox9, Date.Today.Month)
+               Assert.Equal({"Toner", "Cartucce"}, Celle(f.DataGridView1, 3))
+               Clic(f, f.DataGridView1, 0, "DataGridView1_CellClick", New DataGridViewCellEventArgs(0, 0))
+               f.TextBox10.Text = "3"
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        ' 3 x 45 + 20% = 162; 30 + 4% = 31,20.
+        Assert.Equal({162.0, 31.2}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView1, 8)))
+        Assert.Equal({0.0, 31.2, 0.0, 162.0}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView2, 3).Take(4).ToArray()))
+        Assert.Equal(193.2, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView3, 1)(0)))
+        Ui(Sub() My.Forms.ModDDT.Close())
+    End Sub
+
+    ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of
+    ' its own rate (the DDT forms write no IvaFatture row of their own).
+    <Fact>
+    Public Sub ListaDDT_DaDDTaFatturaRigheNelleLoroAliquote()
+        Avviato()
+        ArchiviDDT(False)
+        Ddt(False, 1, {New Object() {1, "Manuale", 12, 0}, New Object() {2, "Toner", 45, 20}, New Object() {3, "Cartucce", 10, 4}})
+        Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
+        Ui(Sub() ClicLista(My.Forms.VisualDDT, My.Forms.VisualDDT.DataGridView4))
+        Messaggi()
+        Ui(Sub() My.Forms.VisualDDT.Button2.PerformClick())
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Dati trasportati da DDT a FATTURA."))
+        Assert.Equal({"Manuale", "Toner", "Cartucce"}, Ui(Function() Celle(My.Forms.InsFattura.DataGridView1, 3)))
+        ' 2 x 45 + 20% = 108 in the fourth row, 30 + 4% = 31,20 in the 4% row, 12 in the exempt row.
+        Assert.Equal({12.0, 31.2, 0.0, 108.0}, Ui(Function() Numeri(My.Forms.InsFattura.DataGridView2, 3)))
+        Assert.Equal(151.2, Ui(Function() Numeri(My.Forms.InsFattura.DataGridView3, 1)(0)))
+        Ui(Sub()
+               My.Forms.InsFattura.Close()
+               My.Forms.VisualDDT.Close()
+           End Sub)
+    End Sub
+
+    ' Opens a modify form from its menu and picks this year and month: the number shown and the lines.
+    Private Shared Function Mese(menu As ToolStripMenuItem, nome As String) As String
+        menu.PerformClick()
+        Dim f = Application.OpenForms(nome)
+        Voce(C(f, "ComboBox1"), Date.Today.Year)
+        Voce(C(f, "ComboBox9"), Date.Today.Month)
+        Return CStr(C(f, "ComboBox7").Text) & ":" & String.Join(",", Celle(C(f, "DataGridView1"), 3))
+    End Function
+
+    ' Server mode: the z modify forms of receipts, DDTs and orders. Picking the month opens the
+    ' month's first document with its lines; saving it keeps them on the server.
+    <Fact>
+    Public Sub zModifica_IlMeseApreIlPrimoDocumentoConLeSueRighe()
+        Avviato()
+        AvviaServer()
+        ArchiviDDT(True)
+        Dim oggi = Date.Today
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Verdi','Luca','Roma')")
+        Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+        Dim ric = Server("SELECT max(ID) FROM RicevuteFiscali")
+        Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & ric & ",0,4,10,22)")
+        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & ric & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & ric & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
+        Server("INSERT INTO Ordinazioni (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Validita,Confermato) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','30 giorni','NO')")
+        Dim ord = Server("SELECT max(ID) FROM Ordinazioni")
+        Server("INSERT INTO IvaOrdinazioni (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & ord & ",0,4,10,22)")
+        Server("INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & ord & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoOrdinazione (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & ord & ",'Trapano','PZ',2,50,0.1,0,'',50)")
+        Dim idDdt = Ddt(True, 1, {New Object() {2, "Toner", 45, 20}})
+
+        Dim righe = Ui(Function()
+                           Dim p = My.Forms.Principale
+                           Return {Mese(p.ToolStripMenuItem8, "zModRicevutaFiscale"), Mese(p.ModificaToolStripMenuItem, "zModDDT"),
+                                   Mese(p.ModificaOrdinazioneToolStripMenuItem, "zRevOrdinazione")}
+                       End Function)
+        Assert.Equal({"1:Penna", "1:Toner", "1:Trapano"}, righe)
+        Messaggi()
+        Ui(Sub() My.Forms.zModDDT.Button6.PerformClick())
+        Assert.Contains("DDT modificato", Messaggi())
+        Assert.Equal("Toner", Server("SELECT group_concat(Descrizione) FROM ContenutoDDT WHERE Fattura=" & idDdt))
+    End Sub
+
+End Class
