@@ -292,7 +292,7 @@ Public Class RicevuteDDTTest
     Public Sub ModificaECancellaDDT()
         Pronto()
         Archivi()
-        ' Choosing the month opens the first DDT and empties the form again, so the second is chosen.
+        ' Choosing the month opens the first DDT; the second is chosen.
         Ddt(1, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
         Dim id = Ddt(2, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}})
         ' Modifica: the line taken back with three pieces, the carrier changed, then saved.
@@ -356,7 +356,7 @@ Public Class RicevuteDDTTest
             Server("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
         Next
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem8.PerformClick())
-        ' Receipt 2 first: choosing the month opens receipt 1 and empties the form again.
+        ' Receipt 2 first: choosing the month opens receipt 1.
         For Each n In {2, 1}
             Dim numero = n
             Ui(Sub()
