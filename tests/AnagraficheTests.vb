@@ -141,7 +141,7 @@ Public Class AnagraficheTest
         Esegui("INSERT INTO Magazzino (Nome,Citta,Via,N,Cap,Provincia,Stato,Tel,Fax,Cel,Mail,Nota1,Nota2,Nota3,Nota4) VALUES " &
                "('Deposito Nord','Milano','Via Torino','5','20100','MI','Italia','02123','','','','','','','')," &
                "('Deposito Sud','Napoli','Via Toledo','9','80100','NA','Italia','081123','','','','','','','')")
-        Esegui("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2,Peso) VALUES (1,'2024-01-01 00:00:00','CARICO',5,3,3,'')")
+        Esegui("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2,Peso) SELECT 1,'2024-01-01 00:00:00','CARICO',5,ID,ID,'' FROM Magazzino WHERE Nome='Deposito Sud'")
         Ui(Sub() My.Forms.Principale.ModificaMagazzinoToolStripMenuItem.PerformClick())
         Risposte(MsgBoxResult.Yes)
         Ui(Sub()
