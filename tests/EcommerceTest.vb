@@ -6,6 +6,12 @@ Imports System.Reflection
 ''' the database shop of the local MariaDB (issue 29).
 ''' </summary>
 Public Class EcommerceTest
+    Implements IDisposable
+
+    ' The 2.0 stock table and the warehouse 'ecommerce' these jobs add stay out of the next test.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        NuoviDatabase()
+    End Sub
 
     Private Const PENNA As String = "8001234567897"
 
