@@ -30,7 +30,7 @@ Public Class MonoPercorsiTest
                f.Button2.PerformClick()
                f.Button1.PerformClick()
            End Sub)
-        Dim copia = CStr(Valore("SELECT Logo FROM DatiDDT"))
+        Dim copia = CStr(Valore("SELECT Logo FROM DatiDDT WHERE ID=0"))
         Assert.Equal(Path.Combine(Cartella, "LOGO"), Path.GetDirectoryName(copia))
         Assert.Equal("logo.bmp", Ui(Function() My.Forms.DatiFatt.TextBox10.Text))
         Assert.Equal(New Size(40, 20), Ui(Function() My.Forms.DatiFatt.PictureBox1.Image.Size))
