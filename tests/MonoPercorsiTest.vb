@@ -11,6 +11,8 @@ Public Class MonoPercorsiTest
 
     <Fact>
     Public Sub Immagini_SfondoLogoEFotoDelNoleggio()
+        ' New databases: the company data that other tests write by hand (Logo Null) is not the program's.
+        NuoviDatabase()
         Pronto()
         Dim sfondo = Immagine("sfondo.png", 64, 48, ImageFormat.Png)
         Scegli(sfondo)
@@ -66,6 +68,7 @@ Public Class MonoPercorsiTest
 
     <Fact>
     Public Sub Contratti_TipologiaConAllegati_CopiatiNellaCartellaDellaTipologia()
+        NuoviDatabase()
         Pronto()
         Dim allegato = Path.Combine(Cartella, "patto.txt")
         File.WriteAllText(allegato, "patto")
