@@ -215,6 +215,8 @@ Public Class MerceLocaleTest
 
     <Fact>
     Public Sub TessereMaster_CercaUnaTesseraDellaSchedaCliente()
+        ' New databases: the customer lists are not those other tests left open.
+        NuoviDatabase()
         Pronto()
         Dim idc = Cliente("Galli", "Marta")
         ' The card made by the customer card form (SchedaCliente's save).
@@ -241,6 +243,8 @@ Public Class MerceLocaleTest
 
     <Fact>
     Public Sub AnagraficaClienti_InsolutiDelSaloneETelefonoDellaScheda()
+        ' New databases: the customer lists are not those other tests left open.
+        NuoviDatabase()
         Pronto()
         Dim idc = Cliente("Ferri", "Sara")
         Dim pagato = Cliente("Moro", "Ivo")
