@@ -4,22 +4,25 @@ Imports System.Net.Sockets
 ''' <summary>Customers, warehouses, rentals, sales situations, mail, database export and import.</summary>
 Public Class AnagraficheTest
 
-    ' Presses the button captioned testo in the next file or folder dialog that a job opens (the
+    ' Presses the button captioned testo in the file or folder dialog that azione opens (the
     ' harness answers message boxes only); the dialog runs its own modal loop, where this timer ticks.
-    Private Shared Sub NelDialogo(testo As String)
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
-        AddHandler t.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                    If Not f.Visible OrElse f.GetType().Assembly IsNot GetType(Form).Assembly OrElse f.GetType().Name = "MessageBoxForm" Then Continue For
-                    Dim b = Bottoni(f).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), testo, StringComparison.OrdinalIgnoreCase))
-                    If b Is Nothing Then Continue For
-                    t.Enabled = False
-                    b.PerformClick()
-                    Return
-                Next
-            End Sub
-        t.Start()
+    ' The timer ends with azione, so a dialog that did not come is not answered in a later test.
+    Private Shared Sub NelDialogo(testo As String, azione As Action)
+        Using t As New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler t.Tick,
+                Sub()
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        If Not f.Visible OrElse f.GetType().Assembly IsNot GetType(Form).Assembly OrElse f.GetType().Name = "MessageBoxForm" Then Continue For
+                        Dim b = Bottoni(f).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), testo, StringComparison.OrdinalIgnoreCase))
+                        If b Is Nothing Then Continue For
+                        t.Enabled = False
+                        b.PerformClick()
+                        Return
+                    Next
+                End Sub
+            t.Start()
+            azione()
+        End Using
     End Sub
 
     ' A user's click on a row of a grid: the current cell moves there, then the form's CellClick handler runs.
@@ -85,14 +88,15 @@ Public Class AnagraficheTest
 
     <Fact>
     Public Sub AnagraficaClienti_Rubrica_EsportaImporta_ElencoPerSMS()
+        ' New databases: the customer list is not one that another test left open.
+        NuoviDatabase()
         Pronto()
         Clienti()
         Dim d = Cartella2("rubrica")
         Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
         Ui(Sub()
                My.Forms.AnagraficaClienti.FolderBrowserDialog1.SelectedPath = d
-               NelDialogo("OK")
-               My.Forms.AnagraficaClienti.Button19.PerformClick()
+               NelDialogo("OK", AddressOf My.Forms.AnagraficaClienti.Button19.PerformClick)
            End Sub)
         Dim vcf = File.ReadAllText(Path.Combine(d, "Rubrica.vcf"))
         ' Only customers with a mobile number are written.
@@ -108,8 +112,7 @@ Public Class AnagraficheTest
         Risposte(MsgBoxResult.Yes)
         Ui(Sub()
                My.Forms.AnagraficaClienti.OpenFileDialog1.FileName = Path.Combine(d, "imp.vcf")
-               NelDialogo("Open")
-               My.Forms.AnagraficaClienti.Button20.PerformClick()
+               NelDialogo("Open", AddressOf My.Forms.AnagraficaClienti.Button20.PerformClick)
            End Sub)
         Assert.Contains("Importati 1 contatti dalla rubrica.", Messaggi())
         Assert.Equal("3337778888", Valore("SELECT Cell1 FROM Anagrafica WHERE Cognome='Neri' AND Nome='Paolo'"))
@@ -120,8 +123,7 @@ Public Class AnagraficheTest
         Ui(Sub()
                Dim f = My.Forms.AnagraficaClienti
                f.FolderBrowserDialog2.SelectedPath = d
-               NelDialogo("OK")
-               f.GetType().GetMethod("Button22_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f.Button22, EventArgs.Empty})
+               NelDialogo("OK", Sub() f.GetType().GetMethod("Button22_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f.Button22, EventArgs.Empty}))
            End Sub)
         Dim righe = File.ReadAllLines(Directory.GetFiles(d, "Rubrica_*.xls").Single())
         Dim titoli = righe(0).Split(ChrW(9))
@@ -358,8 +360,7 @@ Public Class AnagraficheTest
         Ui(Sub() My.Forms.Principale.EsportaToolStripMenuItem.PerformClick())
         Ui(Sub()
                My.Forms.Backup.FolderBrowserDialog1.SelectedPath = d
-               NelDialogo("OK")
-               My.Forms.Backup.Button1.PerformClick()
+               NelDialogo("OK", AddressOf My.Forms.Backup.Button1.PerformClick)
            End Sub)
         Dim copia = Directory.GetFiles(d, "Database*.mdb").Single()
         Assert.Matches("Database" & Date.Today.Year & Date.Today.Month & Date.Today.Day & "\d+\.mdb$", copia)
@@ -371,8 +372,7 @@ Public Class AnagraficheTest
         Ui(Sub() My.Forms.Principale.ImportaToolStripMenuItem.PerformClick())
         Ui(Sub()
                My.Forms.ImportDB.OpenFileDialog1.FileName = copia
-               NelDialogo("Open")
-               My.Forms.ImportDB.Button1.PerformClick()
+               NelDialogo("Open", AddressOf My.Forms.ImportDB.Button1.PerformClick)
            End Sub)
         Assert.Contains("I dati sono stati importati.", Messaggi())
         Assert.Equal(1L, Valore("SELECT count(*) FROM Anagrafica WHERE Cognome='Verdi'"))
