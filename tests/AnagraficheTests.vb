@@ -4,37 +4,12 @@ Imports System.Net.Sockets
 ''' <summary>Customers, warehouses, rentals, sales situations, mail, database export and import.</summary>
 Public Class AnagraficheTest
 
-    ' Presses the button captioned testo in the file or folder dialog that azione opens (the
-    ' harness answers message boxes only); the dialog runs its own modal loop, where this timer ticks.
-    ' The timer ends with azione, so a dialog that did not come is not answered in a later test.
-    Private Shared Sub NelDialogo(testo As String, azione As Action)
-        Using t As New System.Windows.Forms.Timer With {.Interval = 300}
-            AddHandler t.Tick,
-                Sub()
-                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                        If Not f.Visible OrElse f.GetType().Assembly IsNot GetType(Form).Assembly OrElse f.GetType().Name = "MessageBoxForm" Then Continue For
-                        Dim b = Bottoni(f).FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), testo, StringComparison.OrdinalIgnoreCase))
-                        If b Is Nothing Then Continue For
-                        t.Enabled = False
-                        b.PerformClick()
-                        Return
-                    Next
-                End Sub
-            t.Start()
-            azione()
-        End Using
-    End Sub
-
     ' A user's click on a row of a grid: the current cell moves there, then the form's CellClick handler runs.
     Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer)
         g.CurrentCell = g.Rows(riga).Cells(1)
         f.GetType().GetMethod(g.Name & "_CellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
             Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
     End Sub
-
-    Private Shared Function Bottoni(c As Control) As IEnumerable(Of Button)
-        Return c.Controls.OfType(Of Button)().Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Bottoni(x)))
-    End Function
 
     Private Shared Function Cartella2(nome As String) As String
         Dim d = Path.Combine(Path.GetTempPath(), "anagrafiche-" & nome & "-" & Guid.NewGuid().ToString("N"))
@@ -96,7 +71,7 @@ Public Class AnagraficheTest
         Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
         Ui(Sub()
                My.Forms.AnagraficaClienti.FolderBrowserDialog1.SelectedPath = d
-               NelDialogo("OK", AddressOf My.Forms.AnagraficaClienti.Button19.PerformClick)
+               NelDialogo("OK", Nothing, AddressOf My.Forms.AnagraficaClienti.Button19.PerformClick)
            End Sub)
         Dim vcf = File.ReadAllText(Path.Combine(d, "Rubrica.vcf"))
         ' Only customers with a mobile number are written.
@@ -112,7 +87,7 @@ Public Class AnagraficheTest
         Risposte(MsgBoxResult.Yes)
         Ui(Sub()
                My.Forms.AnagraficaClienti.OpenFileDialog1.FileName = Path.Combine(d, "imp.vcf")
-               NelDialogo("Open", AddressOf My.Forms.AnagraficaClienti.Button20.PerformClick)
+               NelDialogo("Open", Nothing, AddressOf My.Forms.AnagraficaClienti.Button20.PerformClick)
            End Sub)
         Assert.Contains("Importati 1 contatti dalla rubrica.", Messaggi())
         Assert.Equal("3337778888", Valore("SELECT Cell1 FROM Anagrafica WHERE Cognome='Neri' AND Nome='Paolo'"))
@@ -123,7 +98,7 @@ Public Class AnagraficheTest
         Ui(Sub()
                Dim f = My.Forms.AnagraficaClienti
                f.FolderBrowserDialog2.SelectedPath = d
-               NelDialogo("OK", Sub() f.GetType().GetMethod("Button22_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f.Button22, EventArgs.Empty}))
+               NelDialogo("OK", Nothing, Sub() f.GetType().GetMethod("Button22_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f.Button22, EventArgs.Empty}))
            End Sub)
         Dim righe = File.ReadAllLines(Directory.GetFiles(d, "Rubrica_*.xls").Single())
         Dim titoli = righe(0).Split(ChrW(9))
@@ -360,7 +335,7 @@ Public Class AnagraficheTest
         Ui(Sub() My.Forms.Principale.EsportaToolStripMenuItem.PerformClick())
         Ui(Sub()
                My.Forms.Backup.FolderBrowserDialog1.SelectedPath = d
-               NelDialogo("OK", AddressOf My.Forms.Backup.Button1.PerformClick)
+               NelDialogo("OK", Nothing, AddressOf My.Forms.Backup.Button1.PerformClick)
            End Sub)
         Dim copia = Directory.GetFiles(d, "Database*.mdb").Single()
         Assert.Matches("Database" & Date.Today.Year & Date.Today.Month & Date.Today.Day & "\d+\.mdb$", copia)
@@ -372,7 +347,7 @@ Public Class AnagraficheTest
         Ui(Sub() My.Forms.Principale.ImportaToolStripMenuItem.PerformClick())
         Ui(Sub()
                My.Forms.ImportDB.OpenFileDialog1.FileName = copia
-               NelDialogo("Open", AddressOf My.Forms.ImportDB.Button1.PerformClick)
+               NelDialogo("Open", Nothing, AddressOf My.Forms.ImportDB.Button1.PerformClick)
            End Sub)
         Assert.Contains("I dati sono stati importati.", Messaggi())
         Assert.Equal(1L, Valore("SELECT count(*) FROM Anagrafica WHERE Cognome='Verdi'"))

@@ -25,40 +25,13 @@ Public Class EventiTest
             Invoke(f, {g, New DataGridViewCellEventArgs(1, riga)})
     End Sub
 
-    Private Shared Iterator Function Discendenti(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In Discendenti(x)
-                Yield y
-            Next
-        Next
-    End Function
-
     ' Opens the day sheet as the Salone menu item does (the menu shows only on one machine) and
     ' answers the day's first cash float that it asks for.
     Private Shared Sub ApriSchedaLavoro(fondo As String)
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
-        Ui(Sub()
-               AddHandler t.Tick,
-                   Sub()
-                       For Each d As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                           If Not d.Visible OrElse d.GetType().Name = "MessageBoxForm" OrElse d.GetType().Assembly Is GetType(Global.Principale.Principale).Assembly Then Continue For
-                           Dim tutti = Discendenti(d).ToList()
-                           Dim ok = tutti.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
-                           If ok Is Nothing Then Continue For
-                           tutti.OfType(Of TextBox)().First().Text = fondo
-                           t.Stop()
-                           ok.PerformClick()
-                           Return
-                       Next
-                   End Sub
-               t.Start()
-           End Sub)
         Ui(Sub()
                My.Forms.SchedaLavoro.MdiParent = My.Forms.Principale
-               My.Forms.SchedaLavoro.Show()
+               NelDialogo("OK", fondo, AddressOf My.Forms.SchedaLavoro.Show)
            End Sub)
-        Ui(Sub() t.Dispose())
     End Sub
 
     <Fact>

@@ -77,6 +77,36 @@ Public Module Harness
         End SyncLock
     End Function
 
+    ''' <summary>
+    ''' Runs azione, which opens a dialog that is not a message box (file or folder choice, InputBox),
+    ''' and answers it from a timer that ticks in the dialog's own modal loop: types testo in its first
+    ''' text box when given, then presses the button captioned pulsante. The timer ends with azione, so
+    ''' a dialog that did not come is not answered in a later test.
+    ''' </summary>
+    Public Sub NelDialogo(pulsante As String, testo As String, azione As Action)
+        Using t As New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler t.Tick,
+                Sub()
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        If Not f.Visible OrElse f.GetType().Name = "MessageBoxForm" OrElse f.GetType().Assembly Is GetType(Global.Principale.Principale).Assembly Then Continue For
+                        Dim tutti = Discendenti(f).ToList()
+                        Dim b = tutti.OfType(Of Button)().FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), pulsante, StringComparison.OrdinalIgnoreCase))
+                        If b Is Nothing Then Continue For
+                        If testo IsNot Nothing Then tutti.OfType(Of TextBox)().First().Text = testo
+                        t.Stop()
+                        b.PerformClick()
+                        Return
+                    Next
+                End Sub
+            t.Start()
+            azione()
+        End Using
+    End Sub
+
+    Private Function Discendenti(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Discendenti(x)))
+    End Function
+
     ''' <summary>The buttons to press on the next message boxes, one a box.</summary>
     Public Sub Risposte(ParamArray r As MsgBoxResult())
         For Each x In r
