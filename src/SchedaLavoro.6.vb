@@ -416,6 +416,8 @@ Partial Public Class SchedaLavoro
             End If
 
         Else
+            ' A new sheet starts with no takings, as its boxes show, not with those of the day shown before.
+            Incasso = 0 : Contanti = 0 : Carta = 0 : Assegni = 0
             Dim fondo As String = ""
             fondo = InputBox("Inserire il Fondo Cassa odierno")
             ' A point is turned into a comma, so "12.50" and "12,50" both parse to 12.5. A

@@ -68,6 +68,28 @@ Public Class EventiTest
     End Sub
 
     <Fact>
+    Public Sub SchedaLavoro_OgniGiornoConIlSuoIncasso()
+        Pronto()
+        Dim oggi = Date.Today.ToString("yyyy-MM-dd") & " 00:00:00"
+        Esegui("INSERT INTO SchedeLavoro (Data,FondoCassa,Incasso,Contanti,Carta,Assegni) VALUES ('" & oggi & "',50,65,40,25,0)")
+        Messaggi()
+        ApriSchedaLavoro(Nothing)
+        ' Two days without a sheet, one after the other: each asks its float and starts with no takings.
+        Ui(Sub()
+               Dim f = My.Forms.SchedaLavoro
+               Assert.Equal("65,00", f.TextBox18.Text)
+               NelDialogo("OK", "10,00", Sub() f.DateTimePicker2.Value = Date.Today.AddDays(-1))
+               NelDialogo("OK", "20,00", Sub() f.DateTimePicker2.Value = Date.Today.AddDays(-2))
+               Assert.Equal({"20", "0,00", "0,00", "0,00"}, {f.TextBox17.Text, f.TextBox18.Text, f.TextBox19.Text, f.TextBox20.Text})
+               f.Close()
+           End Sub)
+        Dim giorno = Function(d As Date) Valore("SELECT FondoCassa || '|' || Incasso || '|' || Contanti || '|' || Carta || '|' || Assegni FROM SchedeLavoro WHERE Data='" & d.ToString("yyyy-MM-dd") & " 00:00:00'")
+        Assert.Equal("50.0|65.0|40.0|25.0|0.0", giorno(Date.Today))
+        Assert.Equal("10.0|0.0|0.0|0.0|0.0", giorno(Date.Today.AddDays(-1)))
+        Assert.Equal("20.0|0.0|0.0|0.0|0.0", giorno(Date.Today.AddDays(-2)))
+    End Sub
+
+    <Fact>
     Public Sub SchedaLavoro_ContoConCartaEIvaInclusa()
         Pronto()
         Esegui("INSERT INTO Servizi (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
