@@ -21,6 +21,7 @@ Partial Class ModDipendente
     Private Sub InitializeComponent()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TextBox4 = New System.Windows.Forms.TextBox()
+        Me.Button1 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'Label1
@@ -41,11 +42,22 @@ Partial Class ModDipendente
         Me.TextBox4.Size = New System.Drawing.Size(240, 22)
         Me.TextBox4.TabIndex = 1
         '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(388, 14)
+        Me.Button1.Margin = New System.Windows.Forms.Padding(4)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(180, 26)
+        Me.Button1.TabIndex = 2
+        Me.Button1.Text = "Calcola Codice Fiscale"
+        Me.Button1.UseVisualStyleBackColor = True
+        '
         'ModDipendente
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(400, 56)
+        Me.ClientSize = New System.Drawing.Size(584, 56)
+        Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.TextBox4)
         Me.Controls.Add(Me.Label1)
         Me.Margin = New System.Windows.Forms.Padding(4)
@@ -57,4 +69,5 @@ Partial Class ModDipendente
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
 End Class

@@ -435,6 +435,40 @@ Public Class AnagraficheTest
         Assert.Equal(cf, Ui(Function() My.Forms.InsCliente.TextBox4.Text))
     End Sub
 
+    <Fact>
+    Public Sub CaclocaCodFisc_ApertoDaOgniScheda()
+        Pronto()
+        Messaggi()
+        ' Clienti > Nuovo opens InsCliente; no menu opens the other seven windows.
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub() My.Forms.AnagraficaClienti.Button1.PerformClick())
+        Dim schede As Func(Of Form)() = {Function() My.Forms.InsCliente, Function() My.Forms.ModCliente, Function() My.Forms.InsDipendente, Function() My.Forms.ModDipendente,
+                                         Function() My.Forms.InsFornitore, Function() My.Forms.ModFornitore, Function() My.Forms.InsRappresentante, Function() My.Forms.ModRappresentante}
+        For Each scheda In schede
+            Ui(Sub()
+                   Dim f = scheda()
+                   If Not f.Visible Then f.MdiParent = My.Forms.Principale : f.Show()
+                   DirectCast(f.Controls("Button1"), Button).PerformClick()
+                   Dim c = My.Forms.CaclocaCodFisc
+                   Assert.True(c.Visible, f.Name)
+                   c.txtCognome.Text = "Esposito"
+                   c.txtNome.Text = "Gennaro"
+                   c.ComboBox1.SelectedItem = "15"
+                   c.ComboBox2.SelectedItem = "06"
+                   c.ComboBox3.SelectedItem = "75"
+                   c.opzM.Checked = True
+                   c.ComboBox4.SelectedItem = "NAPOLI"
+                   c.cmdCalcolaCF.PerformClick()
+                   Dim cf = c.txtCF.Text
+                   c.Close()
+                   Assert.StartsWith("SPSGNR75H15F839", cf)
+                   Assert.Equal(cf, f.Controls("TextBox4").Text)
+                   f.Close()
+               End Sub)
+        Next
+        Assert.Empty(Messaggi())
+    End Sub
+
 End Class
 
 ''' <summary>A Debian exim4 on 127.0.0.1:25 for one test, delivering every message into one file.</summary>
