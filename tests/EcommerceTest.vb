@@ -242,6 +242,38 @@ Public Class EcommerceTest
         Assert.EndsWith("; 3.0 ecommerce>ecommerce", Movimento(PENNA, "CARICO"))
     End Sub
 
+    <Fact>
+    Public Sub Ecommerce_CaricaImmagine()
+        Collegato()
+        Pubblica(0, 3, 3D)
+        Dim immagine = Path.Combine(Path.GetTempPath(), "penna.png")
+        Using b As New Drawing.Bitmap(8, 8)
+            b.Save(immagine, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim nome = "penna-" & Guid.NewGuid().ToString("N") & ".png"
+        ' The picture goes by FTP to the host of the shop's database, with the shop's account
+        ' (./run db: the local FTP server with the shop stand-in's account).
+        Ui(Sub()
+               Dim f = My.Forms.ecommerce
+               f.DataGridViewOnline.CurrentCell = f.DataGridViewOnline.Rows(0).Cells(1)
+               f.TextBoxUsername.Text = "principale"
+               f.TextBoxPassword.Text = "principale"
+               f.TextBoxPercorsoImmagine.Text = immagine
+               f.TextBoxNomeImmagine.Text = nome
+               f.Button9.PerformClick()
+           End Sub)
+        Using ftp As New Net.WebClient With {.Credentials = New Net.NetworkCredential("principale", "principale")}
+            For Each sotto In {"upload/", "upload/thumbnails/"}
+                Dim url = "ftp://127.0.0.1/images/com_hikashop/" & sotto & nome
+                Assert.Equal(File.ReadAllBytes(immagine), ftp.DownloadData(url))
+                Dim togli = DirectCast(Net.WebRequest.Create(url), Net.FtpWebRequest)
+                togli.Credentials = ftp.Credentials
+                togli.Method = Net.WebRequestMethods.Ftp.DeleteFile
+                togli.GetResponse().Close()
+            Next
+        End Using
+    End Sub
+
     ' The pieces taken back are recorded for the goods taken back, also when the goods' ID and its
     ' stock row's ID differ (a second product published after the first).
     <Fact>
