@@ -53,12 +53,15 @@ Partial Public Class Carrello
 
         'assegno a iva l'iva della merce selezionata
         mysql = "SELECT * FROM Table20 WHERE ID=?"
+        ' Without the stock table (Table19 '2.0') column 0 of the list holds the goods' ID: the
+        ' internal code is read from the goods (Merce), as zCarrello does.
+        If controlloDUE_ZERO = 0 Then mysql = "SELECT CODINT FROM Merce WHERE ID=?"
         myCMD3 = New OleDbCommand(mysql, objConnection)
         myCMD3.Parameters.AddWithValue("?", DataGridView2.Item(0, DataGridView2.CurrentRow.Index).Value)
         myReader3 = myCMD3.ExecuteReader
 
         myReader3.Read()
-        iva = myReader3.Item(3).ToString
+        iva = myReader3.Item(If(controlloDUE_ZERO = 1, 3, 0)).ToString
         myReader3.Close()
         'finefine assegnazione iva****
         Dim ch As String = ""

@@ -316,7 +316,14 @@ Err_:
 
                 ' A value of "-1" in field 13 means there is no Table20 row to look up. Using 1 as
                 ' the fallback keeps such rows from being painted red.
-                If dataReader1(13).ToString <> "-1" Then
+                If dataReader1(13).ToString <> "-1" And controlloDUE_ZERO = 0 Then
+                    ' Without the stock table (Table19 '2.0') the stock is the goods' loads minus
+                    ' unloads in the warehouse, as zCarrello reads it.
+                    Dim command3 As New OleDbCommand("SELECT Sum(IIf(Tipologia='CARICO',Quantita,IIf(Tipologia='SCARICO',-Quantita,0))) FROM Movimenti WHERE Merce=? AND Magazzino2=?", objConnection)
+                    command3.Parameters.AddWithValue("?", dataReader1(3))
+                    command3.Parameters.AddWithValue("?", dataReader1(13))
+                    DataGridView1(8, riga).Value = command3.ExecuteScalar()
+                ElseIf dataReader1(13).ToString <> "-1" Then
                     SQL = "SELECT * FROM Table20 WHERE CampoN2=" & dataReader1(13)
                     Dim command2 As OleDbCommand = New OleDbCommand(SQL, objConnection)
                     Dim dataReader2 As OleDbDataReader = command2.ExecuteReader

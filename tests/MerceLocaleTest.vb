@@ -126,6 +126,52 @@ Public Class MerceLocaleTest
     End Sub
 
     <Fact>
+    Public Sub Carrello_NuovaInstallazione_DueProdottiVenduti()
+        ' A new install: no Table19 '2.0' row, so the cart lists the goods themselves (column 0 their ID).
+        NuoviDatabase()
+        Pronto()
+        For Each p In {({"8001234568016", "FOR1", "Forbici", "4,50", "5"}), ({"8001234568023", "COL2", "Colla stick", "2,20", "8"})}
+            Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+            Ui(Sub()
+                   Dim f = My.Forms.CaricoMerce
+                   f.TextBox1.Text = p(0)
+                   f.TextBox2.Text = p(1)
+                   f.TextBox3.Text = p(2)
+                   f.TextBox4.Text = "1,00"
+                   f.TextBox9.Text = p(3)
+                   f.TextBox13.Text = p(4)
+                   f.Button1.PerformClick()
+               End Sub)
+        Next
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Messaggi()
+        Dim aggiungi = Sub(codbar As String, quantita As String)
+                           Ui(Sub()
+                                  Dim f = My.Forms.Carrello
+                                  Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = codbar).Index, "CellDoubleClick")
+                                  f.TextBox8.Text = quantita
+                                  f.Button1.PerformClick()
+                              End Sub)
+                       End Sub
+        ' More than the 5 in stock is refused.
+        aggiungi("8001234568016", "6")
+        Assert.Contains("La quantità desiderata supera la quantità in giacenze nel magazzino selezionato!" & vbCrLf & "Modificare per proseguire.", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Carrelli"))
+        aggiungi("8001234568016", "2")
+        aggiungi("8001234568023", "3")
+        Assert.Equal({"Prodotto Aggiunto al Carrello!", "Prodotto Aggiunto al Carrello!"}, Messaggi())
+        Assert.Equal("FOR1|2.0|4.5|Forbici (Non definito)|COL2|3.0|2.2|Colla stick (Non definito)",
+                     Valore("SELECT group_concat(CodInt || '|' || Qtà || '|' || PrezzoUn || '|' || Descrizione, '|') FROM (SELECT * FROM Carrelli WHERE Concluso=0 ORDER BY ID)"))
+        Assert.Equal("15,6", Ui(Function() My.Forms.Carrello.TextBox20.Text))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.Carrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal({"3", "5"}, {Giacenza("8001234568016"), Giacenza("8001234568023")})
+        Assert.Equal("8001234568016|4.5|2.0|8001234568023|2.2|3.0", Valore("SELECT group_concat(CodBar || '|' || Prezzo || '|' || Qta, '|') FROM (SELECT * FROM StatCli ORDER BY ID)"))
+        Chiudi("Carrello", "CaricoMerce")
+    End Sub
+
+    <Fact>
     Public Sub Marketing_Calcola_MerceSenzaEConFornitore()
         Pronto()
         ' Customers that the program enters have a birth date and a sex; other tests' rows may not.
