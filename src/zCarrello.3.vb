@@ -151,7 +151,8 @@ Partial Public Class zCarrello
         objCmd.Parameters.AddWithValue("@IDMerce", A2)
         objCmd.Parameters.AddWithValue("@Descrizione", A6.ToString())
         objCmd.Parameters.AddWithValue("@Qta", A7)
-        objCmd.Parameters.AddWithValue("@PrezzoUn", A9)
+        ' The price goes to MySQL with a dot, as in zInsFatturaR: "59,90" becomes "59.90".
+        objCmd.Parameters.AddWithValue("@PrezzoUn", A9.Replace(",", "."))
         objCmd.Parameters.AddWithValue("@CodInt", A8)
         objCmd.Parameters.AddWithValue("@CH", DUE_ZERO)
         objCmd.Parameters.AddWithValue("@Iva", Convert.ToString(CHV))

@@ -421,9 +421,7 @@ ErrorHandler:
         comando3 = New MySqlCommand(sqlQuery3, objConnection)
         comando3.Parameters.AddWithValue("@codbar", ReaderCB)
         comando3.Parameters.AddWithValue("@descrizione", Convert.ToString(DataGridView1.Item(2, ii).Value))
-        ' CStr uses the current culture's decimal separator: 12.5 becomes "12,5" under an Italian
-        ' culture.
-        comando3.Parameters.AddWithValue("@prezzo", CStr(prezzo))
+        comando3.Parameters.AddWithValue("@prezzo", prezzo)
         comando3.Parameters.AddWithValue("@data", Principale.DataMySql(Date.Today.Date, "D"))
         comando3.Parameters.AddWithValue("@ora", Now.Hour & ":" & Now.Minute)
         comando3.Parameters.AddWithValue("@qta", Convert.ToString(DataGridView1.Item(3, ii).Value))

@@ -284,6 +284,50 @@ Public Class MerceTest
         Assert.Contains(PENNA, Ui(Function() My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray()))
     End Sub
 
+    ' Loads quantita pieces of a new product at the selling price prezzo, VAT 22, through Prodotti > Carico Prodotti (zCaricoMerce).
+    Private Shared Sub zCarica(codbar As String, codint As String, descrizione As String, prezzo As String, quantita As Integer)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerce
+               f.TextBox1.Text = codbar
+               f.TextBox2.Text = codint
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,00"
+               f.TextBox9.Text = prezzo
+               f.ComboBox4.SelectedItem = "22"
+               f.TextBox13.Text = CStr(quantita)
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    ' In the open zCarrello: the listed product codbar double-clicked, quantita typed, Aggiungi pressed.
+    Private Shared Sub zAggiungi(codbar As String, quantita As String)
+        Ui(Sub()
+               Dim f = My.Forms.zCarrello
+               Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = codbar).Index, "CellDoubleClick")
+               f.TextBox8.Text = quantita
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub zCarrello_PrezziConIDecimali_NelCarrelloENelVenduto()
+        ModoServer()
+        zCarica("8001234568054", "ZAI1", "Zaino", "59,90", 3)
+        zCarica("8001234568061", "DIA2", "Diario", "12,45", 6)
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Messaggi()
+        zAggiungi("8001234568054", "2")
+        zAggiungi("8001234568061", "1")
+        Assert.Equal({"Prodotto Aggiunto al Carrello!", "Prodotto Aggiunto al Carrello!"}, Messaggi())
+        Assert.Equal("ZAI1 2 59.9|DIA2 1 12.45", Server("SELECT group_concat(concat(CodInt,' ',Qtà,' ',PrezzoUn) ORDER BY ID SEPARATOR '|') FROM Carrelli WHERE Concluso=0"))
+        Assert.Equal("132,25", Ui(Function() My.Forms.zCarrello.TextBox20.Text))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("8001234568054 59.9000 2|8001234568061 12.4500 1", Server("SELECT group_concat(concat(CodBar,' ',Prezzo,' ',Qta) ORDER BY ID SEPARATOR '|') FROM StatCli"))
+    End Sub
+
     <Fact>
     Public Sub zContratti_TipologiaEContratto()
         ModoServer()
