@@ -662,9 +662,10 @@ Gestione_Errori:
                 DataGridView2.Rows(i).Cells(8).Value = "S"
 
                 ' One extra query runs per product, looking up IVAConsigliata by the product's
-                ' field 1.
+                ' field 1, on objConnection2 while the product reader holds objConnection.
                 sSQL = "SELECT IVAConsigliata FROM Materiale WHERE Merce=@Merce"
-                Dim objcmd55 As New MySqlCommand(sSQL, objConnection)
+                If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
+                Dim objcmd55 As New MySqlCommand(sSQL, objConnection2)
                 objcmd55.Parameters.AddWithValue("@Merce", objDataReader4(1))
                 Dim objdatareader55 As MySqlDataReader
                 objdatareader55 = objcmd55.ExecuteReader
@@ -682,6 +683,7 @@ Gestione_Errori:
             Next
 
             objDataReader4.Close()
+            objConnection2.Close()
 
         End If
 

@@ -329,6 +329,29 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub zCarrello_TabellaDue_ElencaConLIvaEVende()
+        ModoServer()
+        ' With the stock table (Table19 '2.0') the cart lists the goods from Table20, each with its VAT.
+        Server("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        zCarica("8001234568030", "TEM1", "Temperino", "1,80", 5)
+        zCarica("8001234568047", "ATL2", "Atlante", "24,00", 4)
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({"8001234568030 22 5", "8001234568047 22 4"}, Ui(Function() My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().
+                                                                          Select(Function(r) r.Cells(2).Value & " " & r.Cells(9).Value & " " & r.Cells(10).Value).OrderBy(Function(x) x).ToArray()))
+        ' More than the 4 in stock is refused.
+        zAggiungi("8001234568047", "5")
+        Assert.Contains("La quantità desiderata supera la quantità in giacenze nel magazzino selezionato!" & vbCrLf & "Modificare per proseguire.", Messaggi())
+        zAggiungi("8001234568030", "2")
+        zAggiungi("8001234568047", "1")
+        Assert.Equal("TEM1 2 1.8 22|ATL2 1 24 22", Server("SELECT group_concat(concat(CodInt,' ',Qtà,' ',PrezzoUn,' ',Iva) ORDER BY ID SEPARATOR '|') FROM Carrelli WHERE Concluso=0"))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("3|3", Server("SELECT group_concat(CampoN1 ORDER BY CampoA1 SEPARATOR '|') FROM Table20"))
+    End Sub
+
+    <Fact>
     Public Sub zContratti_TipologiaEContratto()
         ModoServer()
         Server("DELETE FROM Contratti WHERE Oggetto='Assistenza cassa'")
