@@ -287,12 +287,13 @@ gestioneErrori:
             Dim mycommand1 As New MySqlCommand(Sql, objConnection)
             mycommand1.Parameters.AddWithValue("@Descrizione", If(descrizion, ""))
             mycommand1.Parameters.AddWithValue("@Un", If(un, ""))
-            mycommand1.Parameters.AddWithValue("@Quantita", If(quantita, ""))
-            mycommand1.Parameters.AddWithValue("@PrezzoUni", If(alicon, ""))
-            mycommand1.Parameters.AddWithValue("@AliquotaIVA", CStr(sconto))
-            mycommand1.Parameters.AddWithValue("@Sconto", If(sconto1, ""))
+            ' Numbers go to MySQL with a dot, as in zInsFatturaR: "25,50" becomes "25.50".
+            mycommand1.Parameters.AddWithValue("@Quantita", If(quantita, "").Replace(",", "."))
+            mycommand1.Parameters.AddWithValue("@PrezzoUni", If(alicon, "").Replace(",", "."))
+            mycommand1.Parameters.AddWithValue("@AliquotaIVA", sconto)
+            mycommand1.Parameters.AddWithValue("@Sconto", If(sconto1, "").Replace(",", "."))
             mycommand1.Parameters.AddWithValue("@Codice", If(prouni, ""))
-            mycommand1.Parameters.AddWithValue("@Prez3", If(cod, ""))
+            mycommand1.Parameters.AddWithValue("@Prez3", If(cod, "").Replace(",", "."))
             Dim mydataadapter2 As MySqlDataAdapter = mycommand1.ExecuteScalar
         Next
         'SALVO IN Operazioni

@@ -352,6 +352,58 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub zCaricoMerceConFattura_DueRighe_PrezzoEIvaInFattura()
+        ' A new server without ModoServer's pen: its hand-written Materiale row has the empty external
+        ' code that the program never stores, and the form's code list would pick it up.
+        Pronto()
+        AvviaServer()
+        ' The invoice lines take their unit from Dati Fatture/DDT > Misure.
+        Ui(Sub() My.Forms.Principale.MisureToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               My.Forms.zGestMisura.TextBox2.Text = "PZ"
+               My.Forms.zGestMisura.Button3.PerformClick()
+           End Sub)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        For Each p In {({"8001234568078", "Calcolatrice", "25,50", "3"}), ({"8001234568085", "Cucitrice", "7,25", "2"})}
+            ' No goods type: the form asks whether to load all the same.
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub()
+                   Dim f = My.Forms.zCaricoMerceConFattura
+                   f.TextBox1.Text = p(0)
+                   f.TextBox3.Text = p(1)
+                   f.TextBox4.Text = p(2)
+                   f.TextBox9.Text = "40,00"
+                   f.ComboBox8.SelectedItem = "22"
+                   f.TextBox13.Text = p(3)
+                   f.Button1.PerformClick()
+                   f.ComboBox6.SelectedItem = "22"
+                   f.Button7.PerformClick()
+               End Sub)
+        Next
+        Messaggi()
+        ' Without the supplier the invoice is not registered.
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.Button8.PerformClick())
+        Assert.Contains("Dati insufficienti per registrare la Fattura!!!", Messaggi())
+        Assert.Equal(0L, CLng(Server("SELECT count(*) FROM ContenutoFatturaR")))
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.TextBox20.Text = "Cartoleria Srl"
+               f.Button8.PerformClick()
+           End Sub)
+        Assert.Contains("Fattura Registrata", Messaggi())
+        Assert.Equal("3 25.50 0.2200 25.5000|2 7.25 0.2200 7.2500", Server("SELECT group_concat(concat(Quantità,' ',PrezzoUni,' ',AliquotaIVA,' ',Prez3) ORDER BY ID SEPARATOR '|') FROM ContenutoFatturaR"))
+        ' The received invoice as Modifica Fattura Ricevuta shows it.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem17.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zModFatturaR
+               f.ComboBox1.SelectedItem = f.ComboBox1.Items.Cast(Of Object)().First(Function(x) CStr(x) = CStr(Server("SELECT Anno FROM FattureR")))
+               f.ComboBox9.SelectedItem = f.ComboBox9.Items.Cast(Of Object)().First(Function(x) CInt(x) = CInt(Server("SELECT Mese FROM FattureR")))
+           End Sub)
+        Assert.Equal({"3 25,50 22", "2 7,25 22"}, Ui(Function() My.Forms.zModFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().
+                                                         Select(Function(r) r.Cells(1).Value & " " & r.Cells(4).Value & " " & r.Cells(6).Value).ToArray()))
+    End Sub
+
+    <Fact>
     Public Sub zContratti_TipologiaEContratto()
         ModoServer()
         Server("DELETE FROM Contratti WHERE Oggetto='Assistenza cassa'")
