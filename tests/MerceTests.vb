@@ -284,6 +284,125 @@ Public Class MerceTest
         Assert.Contains(PENNA, Ui(Function() My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray()))
     End Sub
 
+    ' Loads quantita pieces of a new product at the selling price prezzo, VAT 22, through Prodotti > Carico Prodotti (zCaricoMerce).
+    Private Shared Sub zCarica(codbar As String, codint As String, descrizione As String, prezzo As String, quantita As Integer)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerce
+               f.TextBox1.Text = codbar
+               f.TextBox2.Text = codint
+               f.TextBox3.Text = descrizione
+               f.TextBox4.Text = "1,00"
+               f.TextBox9.Text = prezzo
+               f.ComboBox4.SelectedItem = "22"
+               f.TextBox13.Text = CStr(quantita)
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    ' In the open zCarrello: the listed product codbar double-clicked, quantita typed, Aggiungi pressed.
+    Private Shared Sub zAggiungi(codbar As String, quantita As String)
+        Ui(Sub()
+               Dim f = My.Forms.zCarrello
+               Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = codbar).Index, "CellDoubleClick")
+               f.TextBox8.Text = quantita
+               f.Button1.PerformClick()
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub zCarrello_PrezziConIDecimali_NelCarrelloENelVenduto()
+        ModoServer()
+        zCarica("8001234568054", "ZAI1", "Zaino", "59,90", 3)
+        zCarica("8001234568061", "DIA2", "Diario", "12,45", 6)
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Messaggi()
+        zAggiungi("8001234568054", "2")
+        zAggiungi("8001234568061", "1")
+        Assert.Equal({"Prodotto Aggiunto al Carrello!", "Prodotto Aggiunto al Carrello!"}, Messaggi())
+        Assert.Equal("ZAI1 2 59.9|DIA2 1 12.45", Server("SELECT group_concat(concat(CodInt,' ',Qtà,' ',PrezzoUn) ORDER BY ID SEPARATOR '|') FROM Carrelli WHERE Concluso=0"))
+        Assert.Equal("132,25", Ui(Function() My.Forms.zCarrello.TextBox20.Text))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("8001234568054 59.9000 2|8001234568061 12.4500 1", Server("SELECT group_concat(concat(CodBar,' ',Prezzo,' ',Qta) ORDER BY ID SEPARATOR '|') FROM StatCli"))
+    End Sub
+
+    <Fact>
+    Public Sub zCarrello_TabellaDue_ElencaConLIvaEVende()
+        ModoServer()
+        ' With the stock table (Table19 '2.0') the cart lists the goods from Table20, each with its VAT.
+        Server("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        zCarica("8001234568030", "TEM1", "Temperino", "1,80", 5)
+        zCarica("8001234568047", "ATL2", "Atlante", "24,00", 4)
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({"8001234568030 22 5", "8001234568047 22 4"}, Ui(Function() My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().
+                                                                          Select(Function(r) r.Cells(2).Value & " " & r.Cells(9).Value & " " & r.Cells(10).Value).OrderBy(Function(x) x).ToArray()))
+        ' More than the 4 in stock is refused.
+        zAggiungi("8001234568047", "5")
+        Assert.Contains("La quantità desiderata supera la quantità in giacenze nel magazzino selezionato!" & vbCrLf & "Modificare per proseguire.", Messaggi())
+        zAggiungi("8001234568030", "2")
+        zAggiungi("8001234568047", "1")
+        Assert.Equal("TEM1 2 1.8 22|ATL2 1 24 22", Server("SELECT group_concat(concat(CodInt,' ',Qtà,' ',PrezzoUn,' ',Iva) ORDER BY ID SEPARATOR '|') FROM Carrelli WHERE Concluso=0"))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("3|3", Server("SELECT group_concat(CampoN1 ORDER BY CampoA1 SEPARATOR '|') FROM Table20"))
+    End Sub
+
+    <Fact>
+    Public Sub zCaricoMerceConFattura_DueRighe_PrezzoEIvaInFattura()
+        ' A new server without ModoServer's pen: its hand-written Materiale row has the empty external
+        ' code that the program never stores, and the form's code list would pick it up.
+        Pronto()
+        AvviaServer()
+        ' The invoice lines take their unit from Dati Fatture/DDT > Misure.
+        Ui(Sub() My.Forms.Principale.MisureToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               My.Forms.zGestMisura.TextBox2.Text = "PZ"
+               My.Forms.zGestMisura.Button3.PerformClick()
+           End Sub)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        For Each p In {({"8001234568078", "Calcolatrice", "25,50", "3"}), ({"8001234568085", "Cucitrice", "7,25", "2"})}
+            ' No goods type: the form asks whether to load all the same.
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub()
+                   Dim f = My.Forms.zCaricoMerceConFattura
+                   f.TextBox1.Text = p(0)
+                   f.TextBox3.Text = p(1)
+                   f.TextBox4.Text = p(2)
+                   f.TextBox9.Text = "40,00"
+                   f.ComboBox8.SelectedItem = "22"
+                   f.TextBox13.Text = p(3)
+                   f.Button1.PerformClick()
+                   f.ComboBox6.SelectedItem = "22"
+                   f.Button7.PerformClick()
+               End Sub)
+        Next
+        Messaggi()
+        ' Without the supplier the invoice is not registered.
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.Button8.PerformClick())
+        Assert.Contains("Dati insufficienti per registrare la Fattura!!!", Messaggi())
+        Assert.Equal(0L, CLng(Server("SELECT count(*) FROM ContenutoFatturaR")))
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.TextBox20.Text = "Cartoleria Srl"
+               f.Button8.PerformClick()
+           End Sub)
+        Assert.Contains("Fattura Registrata", Messaggi())
+        Assert.Equal("3 25.50 0.2200 25.5000|2 7.25 0.2200 7.2500", Server("SELECT group_concat(concat(Quantità,' ',PrezzoUni,' ',AliquotaIVA,' ',Prez3) ORDER BY ID SEPARATOR '|') FROM ContenutoFatturaR"))
+        ' The received invoice as Modifica Fattura Ricevuta shows it.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem17.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zModFatturaR
+               f.ComboBox1.SelectedItem = f.ComboBox1.Items.Cast(Of Object)().First(Function(x) CStr(x) = CStr(Server("SELECT Anno FROM FattureR")))
+               f.ComboBox9.SelectedItem = f.ComboBox9.Items.Cast(Of Object)().First(Function(x) CInt(x) = CInt(Server("SELECT Mese FROM FattureR")))
+           End Sub)
+        Assert.Equal({"3 25,50 22", "2 7,25 22"}, Ui(Function() My.Forms.zModFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().
+                                                         Select(Function(r) r.Cells(1).Value & " " & r.Cells(4).Value & " " & r.Cells(6).Value).ToArray()))
+    End Sub
+
     <Fact>
     Public Sub zContratti_TipologiaEContratto()
         ModoServer()
