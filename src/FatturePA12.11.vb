@@ -321,8 +321,9 @@ Partial Public Class FatturePA12
             dataReaderCMD = objCommandCMD.ExecuteReader()
             dataReaderCMD.Read()
 
-            ComboBox7.SelectedItem = dataReaderCMD(0).ToString
+            ' ComboBox7 last: its handler (RicavaPaese) closes objConnectionFTPA and this reader.
             ComboBox8.SelectedItem = dataReaderCMD(0).ToString
+            ComboBox7.SelectedItem = dataReaderCMD(0).ToString
             dataReaderCMD.Close()
 
         Catch ex As Exception

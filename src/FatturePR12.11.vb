@@ -223,8 +223,9 @@ Partial Public Class FatturePR12
             Dim comandoFTPA As New OleDbCommand("SELECT codice FROM ISO31661ALPHA2 WHERE stato='" & reader.Item(11).ToString.Replace("'", "''") & "'", objConnectionFTPA)
             Dim readerFTPA As OleDbDataReader = comandoFTPA.ExecuteReader()
             readerFTPA.Read()
-            ComboBox7.SelectedItem = readerFTPA.Item(0).ToString
+            ' ComboBox7 last: its handler (RicavaPaese) closes objConnectionFTPA and this reader.
             ComboBox8.SelectedItem = readerFTPA.Item(0).ToString
+            ComboBox7.SelectedItem = readerFTPA.Item(0).ToString
             readerFTPA.Close()
         Catch ex As Exception
         End Try

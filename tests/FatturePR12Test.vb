@@ -166,4 +166,19 @@ Public Class FatturePR12Test
         Assert.Equal({"0", "0", "", "100.50", "0.00", "True", "False"}, stato)
     End Sub
 
+    <Fact>
+    Public Sub FatturaPR_ClienteDallAnagraficaConLaSuaNazione()
+        Pronto()
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
+               "VALUES ('Moretti Snc','Moretti','Carla','','1980-01-01 00:00:00','','Modena','Via Roma','3','41121','Italia','','','','','','02345678901','','','','','','','','','','','','','2026-01-01 00:00:00','MO','')")
+        Dim f = Apri()
+        Dim campi = Ui(Function()
+                           ' The customer picked from the list fills the recipient block.
+                           f.CheckBox51.Checked = True
+                           f.ComboBox68.SelectedItem = "Moretti Snc (Moretti Carla)"
+                           Return {f.TextBox54.Text, f.TextBox56.Text, f.TextBox60.Text, f.ComboBox7.Text, f.TextBox58.Text, f.ComboBox8.Text}
+                       End Function)
+        Assert.Equal({"Moretti Snc", "02345678901", "Modena", "IT", "ITALIA", "IT"}, campi)
+    End Sub
+
 End Class
