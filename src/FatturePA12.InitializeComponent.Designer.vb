@@ -6564,6 +6564,8 @@ Partial Class FatturePA12
         '
         'DateTimePicker16
         '
+        Me.DateTimePicker16.CustomFormat = "yyyy-MM-dd HH:mm:ss"
+        Me.DateTimePicker16.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.DateTimePicker16.Location = New System.Drawing.Point(136, 8)
         Me.DateTimePicker16.Name = "DateTimePicker16"
         Me.DateTimePicker16.Size = New System.Drawing.Size(130, 20)
@@ -6571,6 +6573,8 @@ Partial Class FatturePA12
         '
         'DateTimePicker15
         '
+        Me.DateTimePicker15.CustomFormat = "yyyy-MM-dd HH:mm:ss"
+        Me.DateTimePicker15.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.DateTimePicker15.Location = New System.Drawing.Point(276, 8)
         Me.DateTimePicker15.Name = "DateTimePicker15"
         Me.DateTimePicker15.Size = New System.Drawing.Size(130, 20)

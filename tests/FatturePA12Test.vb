@@ -30,13 +30,17 @@ Public Class FatturePA12Test
                   End Function)
     End Function
 
-    ' The tab pages that hold a control are brought to the front, as a user does before pressing it.
-    Private Shared Sub Premi(b As Button)
-        Dim c As Control = b
+    ' The tab pages that hold a control are brought to the front, as a user does before using it.
+    Private Shared Sub Mostra(campo As Control)
+        Dim c As Control = campo
         While c IsNot Nothing
             If TypeOf c Is TabPage Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
             c = c.Parent
         End While
+    End Sub
+
+    Private Shared Sub Premi(b As Button)
+        Mostra(b)
         b.PerformClick()
     End Sub
 
@@ -151,6 +155,19 @@ Public Class FatturePA12Test
                            Return {f.TextBox54.Text, f.TextBox56.Text, f.TextBox60.Text, f.ComboBox7.Text, f.TextBox58.Text, f.ComboBox8.Text}
                        End Function)
         Assert.Equal({"Moretti Snc", "02345678901", "Modena", "IT", "ITALIA", "IT"}, campi)
+    End Sub
+
+    <Fact>
+    Public Sub FatturaPA_DateEOreDelTrasporto()
+        Dim f = Apri()
+        Dim testi = Ui(Function()
+                           ' Pick-up and delivery chosen in their pickers, each written in its box.
+                           Mostra(f.DateTimePicker15)
+                           f.DateTimePicker15.Value = New Date(2026, 3, 7, 9, 5, 0)
+                           f.DateTimePicker16.Value = New Date(2026, 11, 24, 16, 30, 15)
+                           Return {f.TextBox143.Text, f.TextBox146.Text}
+                       End Function)
+        Assert.Equal({"2026-03-07T09:05:00", "2026-11-24T16:30:15"}, testi)
     End Sub
 
 End Class

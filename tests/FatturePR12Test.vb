@@ -181,4 +181,17 @@ Public Class FatturePR12Test
         Assert.Equal({"Moretti Snc", "02345678901", "Modena", "IT", "ITALIA", "IT"}, campi)
     End Sub
 
+    <Fact>
+    Public Sub FatturaPR_DateEOreDelTrasporto()
+        Dim f = Apri()
+        Dim testi = Ui(Function()
+                           ' Pick-up and delivery chosen in their pickers, each written in its box.
+                           Mostra(f.DateTimePicker15)
+                           f.DateTimePicker15.Value = New Date(2026, 3, 7, 9, 5, 0)
+                           f.DateTimePicker16.Value = New Date(2026, 11, 24, 16, 30, 15)
+                           Return {f.TextBox143.Text, f.TextBox146.Text}
+                       End Function)
+        Assert.Equal({"2026-03-07T09:05:00", "2026-11-24T16:30:15"}, testi)
+    End Sub
+
 End Class
