@@ -24,7 +24,7 @@ Partial Public Class FatturePAFast
             objXmlDoc.XmlResolver = Nothing
 
             objXmlDoc.Load(FilePath)
-            objXmlDoc.Schemas.Add("", Application.StartupPath & "\" & "FattureElettroniche\schema.xsd")
+            objXmlDoc.Schemas.Add(Nothing, Application.StartupPath & "\" & "FattureElettroniche\schema.xsd")
 
             Dim eventHandler As ValidationEventHandler = AddressOf ValidationEventHandler
 
