@@ -166,4 +166,32 @@ Public Class FatturePR12Test
         Assert.Equal({"0", "0", "", "100.50", "0.00", "True", "False"}, stato)
     End Sub
 
+    <Fact>
+    Public Sub FatturaPR_ClienteDallAnagraficaConLaSuaNazione()
+        Pronto()
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
+               "VALUES ('Moretti Snc','Moretti','Carla','','1980-01-01 00:00:00','','Modena','Via Roma','3','41121','Italia','','','','','','02345678901','','','','','','','','','','','','','2026-01-01 00:00:00','MO','')")
+        Dim f = Apri()
+        Dim campi = Ui(Function()
+                           ' The customer picked from the list fills the recipient block.
+                           f.CheckBox51.Checked = True
+                           f.ComboBox68.SelectedItem = "Moretti Snc (Moretti Carla)"
+                           Return {f.TextBox54.Text, f.TextBox56.Text, f.TextBox60.Text, f.ComboBox7.Text, f.TextBox58.Text, f.ComboBox8.Text}
+                       End Function)
+        Assert.Equal({"Moretti Snc", "02345678901", "Modena", "IT", "ITALIA", "IT"}, campi)
+    End Sub
+
+    <Fact>
+    Public Sub FatturaPR_DateEOreDelTrasporto()
+        Dim f = Apri()
+        Dim testi = Ui(Function()
+                           ' Pick-up and delivery chosen in their pickers, each written in its box.
+                           Mostra(f.DateTimePicker15)
+                           f.DateTimePicker15.Value = New Date(2026, 3, 7, 9, 5, 0)
+                           f.DateTimePicker16.Value = New Date(2026, 11, 24, 16, 30, 15)
+                           Return {f.TextBox143.Text, f.TextBox146.Text}
+                       End Function)
+        Assert.Equal({"2026-03-07T09:05:00", "2026-11-24T16:30:15"}, testi)
+    End Sub
+
 End Class
