@@ -331,21 +331,22 @@ L0:     If Err.Number <> 0 Then
         On Error GoTo L0
         Dim r As Integer
         Dim perce As Integer = 0
-        ' The VAT text picks the DataGridView2 row: Esente→0, 4→1, 10→2, 20→3. Any other text
-        ' leaves r at 0, so the line is counted in the first row.
+        ' The VAT text picks the DataGridView2 row: Esente or FIVA1→0, FIVA2→1, FIVA3→2, FIVA4→3
+        ' (the form's rates, as the load and the print use them). Any other text leaves r at 0,
+        ' so the line is counted in the first row.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 r = 0
-                perce = 0
-            Case "4"
+                perce = FIVA1
+            Case CStr(FIVA2)
                 r = 1
-                perce = 4
-            Case "10"
+                perce = FIVA2
+            Case CStr(FIVA3)
                 r = 2
-                perce = 10
-            Case "20"
+                perce = FIVA3
+            Case CStr(FIVA4)
                 r = 3
-                perce = 20
+                perce = FIVA4
         End Select
         ' Must run after inserisciriga, because it reads the last row of DataGridView1. Cell 5
         ' there is the gross amount, cell 7 the discount and cell 8 the total with VAT, and they
@@ -394,7 +395,7 @@ L0:     If Err.Number <> 0 Then
             ARTIVA = 1
             ComboBox6.Enabled = False
         End If
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+        If ComboBox3.Text = CStr(FIVA1) Or ComboBox3.Text = CStr(FIVA2) Or ComboBox3.Text = CStr(FIVA3) Or ComboBox3.Text = CStr(FIVA4) Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
         If UBound(Split(TextBox14.Text, ",")) = 1 Then

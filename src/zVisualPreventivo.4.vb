@@ -336,22 +336,23 @@ ERR_riempiPagamento:
         On Error GoTo ERR_aggiornatotali
         Dim eee As Integer
         Dim c As Integer = 0
-        ' The VAT text picks the DataGridView2 row: Esente is 0, 4 is 1, 10 is 2, 20 is 3. Any
-        ' other text leaves c at 0, so the line lands in the exempt row. DataGridView2 needs four
-        ' rows and DataGridView3 one, or the index error goes to the log.
+        ' The VAT text picks the DataGridView2 row: Esente or FIVA1 is 0, FIVA2 is 1, FIVA3 is 2,
+        ' FIVA4 is 3 (the form's rates, as the load and the print use them). Any other text leaves
+        ' c at 0, so the line lands in the exempt row. DataGridView2 needs four rows and
+        ' DataGridView3 one, or the index error goes to the log.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 c = 0
-                eee = 0
-            Case "4"
+                eee = FIVA1
+            Case CStr(FIVA2)
                 c = 1
-                eee = 4
-            Case "10"
+                eee = FIVA2
+            Case CStr(FIVA3)
                 c = 2
-                eee = 10
-            Case "20"
+                eee = FIVA3
+            Case CStr(FIVA4)
                 c = 3
-                eee = 20
+                eee = FIVA4
         End Select
         ' The "* 1" converts each cell to a number, so the totals add up instead of joining text.
         ' An empty total cell counts as zero. The last row's cells 5, 7 and 8 go into cells 0, 2

@@ -34,7 +34,7 @@ Partial Public Class zVisualPreventivo
             ComboBox6.Enabled = False
         End If
 
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+        If ComboBox3.Text = CStr(FIVA1) Or ComboBox3.Text = CStr(FIVA2) Or ComboBox3.Text = CStr(FIVA3) Or ComboBox3.Text = CStr(FIVA4) Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
 

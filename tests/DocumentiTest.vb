@@ -111,6 +111,85 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.VisualPreventivo.Close())
     End Sub
 
+    ' A line typed into the quote: description, unit pz, quantity, price, VAT rate picked from the
+    ' form's list, discount; then Inserisci Riga (Button5).
+    Private Shared Sub RigaPreventivo(f As Form, descrizione As String, qta As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
+        C(f, "Button5").PerformClick()
+    End Sub
+
+    ' Lista Preventivi (VisualPreventivo or zVisualPreventivo): the quote of Preventivo (10 screws
+    ' at 0,50 + 22%) opened from the list; a discount above the line's amount is refused; a line at
+    ' 22%, the form's standard rate, and one at 4% are added; the totals and the rates are checked
+    ' and the quote saved.
+    Private Shared Sub RigheAlleAliquoteDelForm(f As Form)
+        ClicLista(f, C(f, "DataGridView4"))
+        Voce(C(f, "ComboBox4"), "Bonifico 30 gg")
+        C(f, "TextBox11").Text = "Cavo HDMI"
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = "2"
+        C(f, "TextBox12").Text = "10"
+        Voce(C(f, "ComboBox3"), "22")
+        C(f, "TextBox14").Text = "25"
+        Assert.False(C(f, "Button5").Enabled, "Inserisci Riga abilitato con uno sconto oltre l'importo")
+        C(f, "TextBox14").Text = "0"
+        C(f, "Button5").PerformClick()
+        RigaPreventivo(f, "Libro", "1", "15", "4", "0")
+        ' 2 x 10 + 22% = 24,40; 15 + 4% = 15,60; the screws 6,10.
+        Assert.Equal({"22", "22", "4"}, Celle(C(f, "DataGridView1"), 6))
+        Assert.Equal({6.1, 24.4, 15.6}, Numeri(C(f, "DataGridView1"), 8))
+        ' Rates 0, 4, 10, 22: taxable amounts and totals with VAT.
+        Assert.Equal({0.0, 15.0, 0.0, 25.0}, Numeri(C(f, "DataGridView2"), 0).Take(4).ToArray())
+        Assert.Equal({0.0, 15.6, 0.0, 30.5}, Numeri(C(f, "DataGridView2"), 3).Take(4).ToArray())
+        Assert.Equal(46.1, Numeri(C(f, "DataGridView3"), 1)(0))
+        C(f, "Button6").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ListaPreventivi_RigheAl22EAl4TotaliESalvataggio()
+        Avviato()
+        For Each t In {"Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo", "ContenutoPreventivo", "Misura", "Pagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
+        Dim id = Preventivo(False)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub() RigheAlleAliquoteDelForm(My.Forms.VisualPreventivo))
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("Vite 10mm|0.22,Cavo HDMI|0.22,Libro|0.04",
+                     Valore("SELECT group_concat(Descrizione||'|'||AliquotaIVA) FROM (SELECT * FROM ContenutoPreventivo WHERE Fattura=" & id & " ORDER BY ID)"))
+        ' Opened again: the same lines and total.
+        Ui(Sub() ClicLista(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4))
+        Assert.Empty(Messaggi())
+        Assert.Equal({6.1, 24.4, 15.6}, Ui(Function() Numeri(My.Forms.VisualPreventivo.DataGridView1, 8)))
+        Assert.Equal(46.1, Ui(Function() Numeri(My.Forms.VisualPreventivo.DataGridView3, 1)(0)))
+        Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
+    <Fact>
+    Public Sub zListaPreventivi_RigheAl22EAl4TotaliESalvataggio()
+        Avviato()
+        AvviaServer()
+        Dim id = Preventivo(True)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub() RigheAlleAliquoteDelForm(My.Forms.zVisualPreventivo))
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("Vite 10mm|0.2200,Cavo HDMI|0.2200,Libro|0.0400",
+                     CStr(Server("SELECT group_concat(Descrizione,'|',AliquotaIVA ORDER BY ID) FROM ContenutoPreventivo WHERE Fattura=" & id)))
+        Ui(Sub() ClicLista(My.Forms.zVisualPreventivo, My.Forms.zVisualPreventivo.DataGridView4))
+        Assert.Empty(Messaggi())
+        Assert.Equal({6.1, 24.4, 15.6}, Ui(Function() Numeri(My.Forms.zVisualPreventivo.DataGridView1, 8)))
+        Ui(Sub() My.Forms.zVisualPreventivo.Close())
+    End Sub
+
     ' A DDT of this year to Spedito Paolo as InsDDT stores it (local) or zInsDDT (server); lines are
     ' (qty, description, price, VAT %).
     Private Shared Function Ddt(server As Boolean, n As Integer, righe As Object()()) As Object
