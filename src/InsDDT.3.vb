@@ -249,6 +249,13 @@ UserError:
         Else
             Button5.Enabled = False
         End If
+        ' As in InsFattura: a discount above 0 and up to 100 enables "Sconto %" again, which its
+        ' click leaves disabled.
+        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+            Button9.Enabled = True
+        Else
+            Button9.Enabled = False
+        End If
 
     End Sub
 
@@ -309,12 +316,14 @@ UserError:
     End Sub
 
     ''' <summary>
-    ''' Adds the newest line into the DataGridView2 row for its VAT rate and into the note total in
-    ''' DataGridView3. DataGridView2 needs at least four rows and DataGridView3 at least one,
-    ''' otherwise the error is shown and logged.
+    ''' Adds the newest line (or the line riga) into the DataGridView2 row for its VAT rate and into
+    ''' the note total in DataGridView3. DataGridView2 needs at least four rows and DataGridView3 at
+    ''' least one, otherwise the error is shown and logged.
     ''' </summary>
-    Private Sub aggiornatotali()
+    Private Sub aggiornatotali(Optional riga As Integer = -1)
         On Error GoTo UserError
+        ' The line added last, or the line given (Modifica Riga passes the changed one).
+        If riga < 0 Then riga = DataGridView1.Rows.Count - 1
         Dim vatcosto As Integer
         Dim row As Integer = 0
         ' "Esente" maps to row 0, "4" to 1, "10" to 2 and "20" to 3. Any other text keeps row 0,
@@ -335,15 +344,15 @@ UserError:
         End Select
         ' Line cell 5 accumulates into cell 0, cell 7 into cell 2 and cell 8 into cell 3 of the
         ' rate row.
-        DataGridView2.Rows(row).Cells(0).Value = (DataGridView2.Rows(row).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
+        DataGridView2.Rows(row).Cells(0).Value = (DataGridView2.Rows(row).Cells(0).Value + DataGridView1.Rows(riga).Cells(5).Value) * 1
         ' Multiplying by 1 turns the cell value into a number before the addition, so the sum is
         ' arithmetic and not string joining.
-        DataGridView2.Rows(row).Cells(2).Value = DataGridView2.Rows(row).Cells(2).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
-        DataGridView2.Rows(row).Cells(3).Value = (DataGridView2.Rows(row).Cells(3).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value) * 1
+        DataGridView2.Rows(row).Cells(2).Value = DataGridView2.Rows(row).Cells(2).Value + (DataGridView1.Rows(riga).Cells(7).Value * 1)
+        DataGridView2.Rows(row).Cells(3).Value = (DataGridView2.Rows(row).Cells(3).Value + DataGridView1.Rows(riga).Cells(8).Value) * 1
         ' The note total takes the same cells 7 and 8 as the rate row, so it stays equal to the
         ' sum of all rate rows.
-        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
-        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value * 1)
+        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(riga).Cells(7).Value * 1)
+        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(riga).Cells(8).Value * 1)
 UserError:
         If Err.Number = 0 Then
             'ok

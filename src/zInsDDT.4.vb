@@ -239,6 +239,13 @@ ErrHandler:
         Else
             Button5.Enabled = False
         End If
+        ' As in InsFattura: a discount above 0 and up to 100 enables "Sconto %" again, which its
+        ' click leaves disabled.
+        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+            Button9.Enabled = True
+        Else
+            Button9.Enabled = False
+        End If
     End Sub
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
@@ -296,8 +303,10 @@ ErrHandler:
         Call aggiornatotali()
     End Sub
 
-    Private Sub aggiornatotali()
+    Private Sub aggiornatotali(Optional riga As Integer = -1)
         On Error GoTo ErrHandler
+        ' The line added last, or the line given (Modifica Riga passes the changed one).
+        If riga < 0 Then riga = DataGridView1.Rows.Count - 1
         Dim NUM As Integer
         Dim j As Integer = 0
         ' Each VAT rate maps to a fixed row of DataGridView2: Esente to row 0, 4 to row 1, 10 to
@@ -318,14 +327,14 @@ ErrHandler:
                 NUM = 20
         End Select
         'metto su righiera inferiore iva
-        DataGridView2.Rows(j).Cells(0).Value = (DataGridView2.Rows(j).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1 'imponibile
+        DataGridView2.Rows(j).Cells(0).Value = (DataGridView2.Rows(j).Cells(0).Value + DataGridView1.Rows(riga).Cells(5).Value) * 1 'imponibile
         ' Cell values are Objects; multiplying by 1 makes the added value numeric. For example, a
         ' row holding 100 plus a line VAT of 10 becomes 110, not the text "10010".
-        DataGridView2.Rows(j).Cells(2).Value = DataGridView2.Rows(j).Cells(2).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1 'iva
-        DataGridView2.Rows(j).Cells(3).Value = (DataGridView2.Rows(j).Cells(3).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value) * 1 'totale
+        DataGridView2.Rows(j).Cells(2).Value = DataGridView2.Rows(j).Cells(2).Value + DataGridView1.Rows(riga).Cells(7).Value * 1 'iva
+        DataGridView2.Rows(j).Cells(3).Value = (DataGridView2.Rows(j).Cells(3).Value + DataGridView1.Rows(riga).Cells(8).Value) * 1 'totale
         'mettoi su datagridview3
-        DataGridView3.Rows(0).Cells(0).Value += DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1 'iva
-        DataGridView3.Rows(0).Cells(1).Value += DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value * 1 'totale
+        DataGridView3.Rows(0).Cells(0).Value += DataGridView1.Rows(riga).Cells(7).Value * 1 'iva
+        DataGridView3.Rows(0).Cells(1).Value += DataGridView1.Rows(riga).Cells(8).Value * 1 'totale
         Exit Sub
 ErrHandler:
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitori del Software per segnalare l'errore.")

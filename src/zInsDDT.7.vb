@@ -34,7 +34,7 @@ Partial Public Class zInsDDT
         modificariga()
 
         ' Called only after modificariga has rewritten the row.
-        aggiornatotali()
+        aggiornatotali(DataGridView1.CurrentRow.Index)
 
         Button10.Visible = False
 
@@ -48,6 +48,19 @@ Partial Public Class zInsDDT
 
         Dim aliquotaIVA As Integer
         On Error GoTo ERR01
+        ' The line's old amounts come off the totals of its old rate before the line changes;
+        ' aggiornatotali then adds the changed line.
+        Dim vecchia As Integer = 0
+        Select Case DataGridView1.CurrentRow.Cells(6).Value.ToString
+            Case "4" : vecchia = 1
+            Case "10" : vecchia = 2
+            Case "20" : vecchia = 3
+        End Select
+        DataGridView2.Rows(vecchia).Cells(0).Value = DataGridView2.Rows(vecchia).Cells(0).Value - DataGridView1.CurrentRow.Cells(5).Value
+        DataGridView2.Rows(vecchia).Cells(2).Value = DataGridView2.Rows(vecchia).Cells(2).Value - DataGridView1.CurrentRow.Cells(7).Value
+        DataGridView2.Rows(vecchia).Cells(3).Value = DataGridView2.Rows(vecchia).Cells(3).Value - DataGridView1.CurrentRow.Cells(8).Value
+        DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.CurrentRow.Cells(7).Value
+        DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.CurrentRow.Cells(8).Value
         Dim virgole As Object
         ' Exactly one comma keeps the price as typed. Any other count appends ",00", so "12"
         ' becomes "12,00".

@@ -248,6 +248,76 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.ModDDT.Close())
     End Sub
 
+    ' A line typed into a DDT: description, unit PZ, quantity, price, VAT rate, discount.
+    Private Shared Sub CampiRigaDdt(f As Form, descrizione As String, qta As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), "PZ")
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+    End Sub
+
+    ' Emetti DDT (InsDDT or zInsDDT) to Spedito Paolo: a line at 20%, two lines with 10% off through
+    ' "Sconto %" (Button9), the second after a discount above its amount that the form refuses; then
+    ' the first line's quantity changed with "Modifica Riga" (Button10), and the DDT issued.
+    Private Shared Sub DdtScontiEModificaRiga(server As Boolean)
+        Ui(Sub() My.Forms.Principale.EmettiToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f As Form = If(server, CType(My.Forms.zInsDDT, Form), My.Forms.InsDDT)
+               Dim sconto As Button = C(f, "Button9")
+               Voce(C(f, "ComboBox1"), "Spedito Paolo")
+               Voce(C(f, "ComboBox4"), "Contanti")
+               CampiRigaDdt(f, "Carta A4", "10", "3,20", "20", "0")
+               C(f, "Button5").PerformClick()
+               CampiRigaDdt(f, "Buste", "100", "0,50", "4", "10")
+               Assert.True(sconto.Enabled)
+               sconto.PerformClick()
+               Assert.Equal(5.0, CDbl(C(f, "TextBox14").Text))
+               C(f, "Button5").PerformClick()
+               CampiRigaDdt(f, "Penne", "20", "1", "20", "30")
+               Assert.False(C(f, "Button5").Enabled, "Inserisci Riga abilitato con uno sconto oltre l'importo")
+               ' A new discount typed: "Sconto %" can be used again.
+               C(f, "TextBox14").Text = "10"
+               Assert.True(sconto.Enabled, "Sconto % non riabilitato")
+               sconto.PerformClick()
+               Assert.Equal(2.0, CDbl(C(f, "TextBox14").Text))
+               C(f, "Button5").PerformClick()
+               Clic(f, C(f, "DataGridView1"), 0, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 0))
+               C(f, "TextBox10").Text = "5"
+               C(f, "Button10").PerformClick()
+               ' 5 x 3,20 + 20% = 19,20; (50 - 5) + 4% = 46,80; (20 - 2) + 20% = 21,60.
+               Assert.Equal({19.2, 46.8, 21.6}, Numeri(C(f, "DataGridView1"), 8))
+               ' Rows Esente, 4, 10, 20: taxable amounts and totals; the DDT's discounts and total.
+               Assert.Equal({0.0, 50.0, 0.0, 36.0}, Numeri(C(f, "DataGridView2"), 0).Take(4).ToArray())
+               Assert.Equal({0.0, 46.8, 0.0, 40.8}, Numeri(C(f, "DataGridView2"), 3).Take(4).ToArray())
+               Assert.Equal({7.0, 87.6}, {Numeri(C(f, "DataGridView3"), 0)(0), Numeri(C(f, "DataGridView3"), 1)(0)})
+               C(f, "Button6").PerformClick()
+           End Sub)
+        Dim m = Messaggi()
+        Assert.Contains("DDT emesso", m)
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Dim id = Db(server, "SELECT ID FROM DDT WHERE Numero=1")
+        Assert.Equal("Carta A4,Buste,Penne", CStr(Db(server, "SELECT group_concat(Descrizione) FROM (SELECT Descrizione FROM ContenutoDDT WHERE Fattura=" & id & " ORDER BY ID) AS r")))
+        Assert.Equal({86.0, 7.0, 0.44}, {"Quantità*PrezzoUni", "Sconto", "AliquotaIVA"}.Select(Function(x) Math.Round(CDbl(Db(server, "SELECT sum(" & x & ") FROM ContenutoDDT WHERE Fattura=" & id)), 2)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub EmettiDDT_ScontoPercentualeDueVolteEModificaRiga()
+        Avviato()
+        ArchiviDDT(False)
+        DdtScontiEModificaRiga(False)
+    End Sub
+
+    <Fact>
+    Public Sub zEmettiDDT_ScontoPercentualeDueVolteEModificaRiga()
+        Avviato()
+        AvviaServer()
+        ArchiviDDT(True)
+        DdtScontiEModificaRiga(True)
+    End Sub
+
     ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of
     ' its own rate (the DDT forms write no IvaFatture row of their own).
     <Fact>
