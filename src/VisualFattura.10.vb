@@ -12,7 +12,7 @@ Partial Public Class VisualFattura
 
         Dim myCmd0, myCmdD1, myCmdD2, myCmdH1, myCmdR1, myCmdC1, myCmdT1, myCmdP1 As OleDb.OleDbCommand
 
-        Dim AR, wRF, EMT, SDA, CC, TI, Pagam, CPR, FtID, i As Integer
+        Dim AR, wRF, EMT, SDA, CC, TI, Pagam, FtID, i As Integer
 
         Dim myData0, myDataD1, myDataD2, myDataH1, myDataR1, myDataC1, myDataT1, myDataP1 As OleDb.OleDbDataAdapter
         Dim myRecord, myRecord1 As OleDb.OleDbDataReader
@@ -22,7 +22,7 @@ Partial Public Class VisualFattura
         Dim MdP As String
         Dim FtIDx As Object
 
-        Dim RF0, RF1, RF2, RF3, CP1, CPF, CPP, SN, SNN, SNS, SNP, PLI As String
+        Dim RF0, RF1, RF2, RF3, CP1, CPF, CPP, SN, SNN, SNS, SNP, PLI, CPR As String
         Dim GS0, GS1, GS2, GS3, GS4, GS5, CS1, CS2, CS3, CS4, SD1, SD2, SD3, ArG As String
         Dim myCmdD21 As OleDb.OleDbCommand
         Dim Stringa2 As String
@@ -46,13 +46,13 @@ Partial Public Class VisualFattura
         FtID = 0
 
         ' The highest DocFtPA ID is stored as FattID, DOC and each line's IDFatt. On an empty
-        ' table max returns DBNull, and assigning that to the Integer throws.
+        ' table max returns DBNull, and FtID stays 0.
         MdP = "SELECT max(ID) FROM DocFtPA" & NFatt
         myCmdD21 = New OleDb.OleDbCommand(MdP, objConnection)
         myRecord1 = myCmdD21.ExecuteReader()
 
         myRecord1.Read()
-        FtID = myRecord1.Item(0)
+        If Not IsDBNull(myRecord1.Item(0)) Then FtID = myRecord1.Item(0)
 
         myRecord1.Close()
 

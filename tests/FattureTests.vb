@@ -208,6 +208,37 @@ Public Class FattureTest
         Assert.Equal(CLng(Date.Today.Month), Valore("SELECT Mese FROM Fatture WHERE ID=" & id))
     End Sub
 
+    ' Lista Fatture > "Fattura Elettronica" (Button2): the invoice shown, two lines at two rates, is
+    ' built as FPR12 XML and saved in the electronic-invoice tables, on an empty DocFtPAPR12.
+    <Fact>
+    Public Sub ListaFatture_FatturaElettronicaSalvata()
+        Pronto()
+        Archivi()
+        Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.VisualFattura
+               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(0)
+               f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+           End Sub)
+        For Each t In {"DocFtPAPR12", "FattureElettronichePR12", "FattureElettronichePR12IntestazioneSalvaDT", "FattureElettronichePR12IntestazioneSalvaCP",
+                       "FattureElettronichePR12CorpoSalvaDatiBeniServiziDL", "FattureElettronichePR12CorpoSalvaDatiPagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Messaggi()
+        Ui(Sub() My.Forms.VisualFattura.Button2.PerformClick())
+        Assert.Empty(Messaggi())
+        Assert.Contains("<Descrizione>Libro</Descrizione>", Ui(Function() My.Forms.VisualFattura.TextBox172.Text))
+        Dim ft = Valore("SELECT ID FROM FattureElettronichePR12")
+        Assert.Equal("1|0|IT_01234567890_00001.xml", Valore("SELECT Numero||'|'||DOC||'|'||NomeFile FROM FattureElettronichePR12 WHERE ID=" & ft))
+        Assert.Equal("00001", Valore("SELECT ProgressivoInvio FROM FattureElettronichePR12IntestazioneSalvaDT WHERE IDFattura=" & ft))
+        Assert.Equal("Negozio Prova Srl|NO", Valore("SELECT DenominazioneCP||'|'||Srl FROM FattureElettronichePR12IntestazioneSalvaCP WHERE IDFattura=" & ft))
+        Assert.Equal("Cavo HDMI|22|36,60,Libro|4|12,84",
+                     Valore("SELECT group_concat(Descrizione||'|'||AliquotaIVA||'|'||PrezzoTotale) FROM (SELECT * FROM FattureElettronichePR12CorpoSalvaDatiBeniServiziDL WHERE IDFattura=" & ft & " ORDER BY ID)"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM FattureElettronichePR12CorpoSalvaDatiPagamento WHERE IDFattura=" & ft))
+    End Sub
+
     ' A received invoice stored as InsFatturaR stores it, with its protocol row.
     Private Shared Function FatturaR(n As Integer, numeroFornitore As String, righe As Object()()) As Long
         Dim oggi = Date.Today
