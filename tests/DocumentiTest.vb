@@ -111,6 +111,85 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.VisualPreventivo.Close())
     End Sub
 
+    ' A line typed into the quote: description, unit pz, quantity, price, VAT rate picked from the
+    ' form's list, discount; then Inserisci Riga (Button5).
+    Private Shared Sub RigaPreventivo(f As Form, descrizione As String, qta As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
+        C(f, "Button5").PerformClick()
+    End Sub
+
+    ' Lista Preventivi (VisualPreventivo or zVisualPreventivo): the quote of Preventivo (10 screws
+    ' at 0,50 + 22%) opened from the list; a discount above the line's amount is refused; a line at
+    ' 22%, the form's standard rate, and one at 4% are added; the totals and the rates are checked
+    ' and the quote saved.
+    Private Shared Sub RigheAlleAliquoteDelForm(f As Form)
+        ClicLista(f, C(f, "DataGridView4"))
+        Voce(C(f, "ComboBox4"), "Bonifico 30 gg")
+        C(f, "TextBox11").Text = "Cavo HDMI"
+        Voce(C(f, "ComboBox2"), "pz")
+        C(f, "TextBox10").Text = "2"
+        C(f, "TextBox12").Text = "10"
+        Voce(C(f, "ComboBox3"), "22")
+        C(f, "TextBox14").Text = "25"
+        Assert.False(C(f, "Button5").Enabled, "Inserisci Riga abilitato con uno sconto oltre l'importo")
+        C(f, "TextBox14").Text = "0"
+        C(f, "Button5").PerformClick()
+        RigaPreventivo(f, "Libro", "1", "15", "4", "0")
+        ' 2 x 10 + 22% = 24,40; 15 + 4% = 15,60; the screws 6,10.
+        Assert.Equal({"22", "22", "4"}, Celle(C(f, "DataGridView1"), 6))
+        Assert.Equal({6.1, 24.4, 15.6}, Numeri(C(f, "DataGridView1"), 8))
+        ' Rates 0, 4, 10, 22: taxable amounts and totals with VAT.
+        Assert.Equal({0.0, 15.0, 0.0, 25.0}, Numeri(C(f, "DataGridView2"), 0).Take(4).ToArray())
+        Assert.Equal({0.0, 15.6, 0.0, 30.5}, Numeri(C(f, "DataGridView2"), 3).Take(4).ToArray())
+        Assert.Equal(46.1, Numeri(C(f, "DataGridView3"), 1)(0))
+        C(f, "Button6").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ListaPreventivi_RigheAl22EAl4TotaliESalvataggio()
+        Avviato()
+        For Each t In {"Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo", "ContenutoPreventivo", "Misura", "Pagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
+        Dim id = Preventivo(False)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub() RigheAlleAliquoteDelForm(My.Forms.VisualPreventivo))
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("Vite 10mm|0.22,Cavo HDMI|0.22,Libro|0.04",
+                     Valore("SELECT group_concat(Descrizione||'|'||AliquotaIVA) FROM (SELECT * FROM ContenutoPreventivo WHERE Fattura=" & id & " ORDER BY ID)"))
+        ' Opened again: the same lines and total.
+        Ui(Sub() ClicLista(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4))
+        Assert.Empty(Messaggi())
+        Assert.Equal({6.1, 24.4, 15.6}, Ui(Function() Numeri(My.Forms.VisualPreventivo.DataGridView1, 8)))
+        Assert.Equal(46.1, Ui(Function() Numeri(My.Forms.VisualPreventivo.DataGridView3, 1)(0)))
+        Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
+    <Fact>
+    Public Sub zListaPreventivi_RigheAl22EAl4TotaliESalvataggio()
+        Avviato()
+        AvviaServer()
+        Dim id = Preventivo(True)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Ui(Sub() RigheAlleAliquoteDelForm(My.Forms.zVisualPreventivo))
+        Assert.Equal({"Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("Vite 10mm|0.2200,Cavo HDMI|0.2200,Libro|0.0400",
+                     CStr(Server("SELECT group_concat(Descrizione,'|',AliquotaIVA ORDER BY ID) FROM ContenutoPreventivo WHERE Fattura=" & id)))
+        Ui(Sub() ClicLista(My.Forms.zVisualPreventivo, My.Forms.zVisualPreventivo.DataGridView4))
+        Assert.Empty(Messaggi())
+        Assert.Equal({6.1, 24.4, 15.6}, Ui(Function() Numeri(My.Forms.zVisualPreventivo.DataGridView1, 8)))
+        Ui(Sub() My.Forms.zVisualPreventivo.Close())
+    End Sub
+
     ' A DDT of this year to Spedito Paolo as InsDDT stores it (local) or zInsDDT (server); lines are
     ' (qty, description, price, VAT %).
     Private Shared Function Ddt(server As Boolean, n As Integer, righe As Object()()) As Object
@@ -167,6 +246,76 @@ Public Class DocumentiTest
         Assert.Equal({0.0, 31.2, 0.0, 162.0}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView2, 3).Take(4).ToArray()))
         Assert.Equal(193.2, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView3, 1)(0)))
         Ui(Sub() My.Forms.ModDDT.Close())
+    End Sub
+
+    ' A line typed into a DDT: description, unit PZ, quantity, price, VAT rate, discount.
+    Private Shared Sub CampiRigaDdt(f As Form, descrizione As String, qta As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), "PZ")
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+    End Sub
+
+    ' Emetti DDT (InsDDT or zInsDDT) to Spedito Paolo: a line at 20%, two lines with 10% off through
+    ' "Sconto %" (Button9), the second after a discount above its amount that the form refuses; then
+    ' the first line's quantity changed with "Modifica Riga" (Button10), and the DDT issued.
+    Private Shared Sub DdtScontiEModificaRiga(server As Boolean)
+        Ui(Sub() My.Forms.Principale.EmettiToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f As Form = If(server, CType(My.Forms.zInsDDT, Form), My.Forms.InsDDT)
+               Dim sconto As Button = C(f, "Button9")
+               Voce(C(f, "ComboBox1"), "Spedito Paolo")
+               Voce(C(f, "ComboBox4"), "Contanti")
+               CampiRigaDdt(f, "Carta A4", "10", "3,20", "20", "0")
+               C(f, "Button5").PerformClick()
+               CampiRigaDdt(f, "Buste", "100", "0,50", "4", "10")
+               Assert.True(sconto.Enabled)
+               sconto.PerformClick()
+               Assert.Equal(5.0, CDbl(C(f, "TextBox14").Text))
+               C(f, "Button5").PerformClick()
+               CampiRigaDdt(f, "Penne", "20", "1", "20", "30")
+               Assert.False(C(f, "Button5").Enabled, "Inserisci Riga abilitato con uno sconto oltre l'importo")
+               ' A new discount typed: "Sconto %" can be used again.
+               C(f, "TextBox14").Text = "10"
+               Assert.True(sconto.Enabled, "Sconto % non riabilitato")
+               sconto.PerformClick()
+               Assert.Equal(2.0, CDbl(C(f, "TextBox14").Text))
+               C(f, "Button5").PerformClick()
+               Clic(f, C(f, "DataGridView1"), 0, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 0))
+               C(f, "TextBox10").Text = "5"
+               C(f, "Button10").PerformClick()
+               ' 5 x 3,20 + 20% = 19,20; (50 - 5) + 4% = 46,80; (20 - 2) + 20% = 21,60.
+               Assert.Equal({19.2, 46.8, 21.6}, Numeri(C(f, "DataGridView1"), 8))
+               ' Rows Esente, 4, 10, 20: taxable amounts and totals; the DDT's discounts and total.
+               Assert.Equal({0.0, 50.0, 0.0, 36.0}, Numeri(C(f, "DataGridView2"), 0).Take(4).ToArray())
+               Assert.Equal({0.0, 46.8, 0.0, 40.8}, Numeri(C(f, "DataGridView2"), 3).Take(4).ToArray())
+               Assert.Equal({7.0, 87.6}, {Numeri(C(f, "DataGridView3"), 0)(0), Numeri(C(f, "DataGridView3"), 1)(0)})
+               C(f, "Button6").PerformClick()
+           End Sub)
+        Dim m = Messaggi()
+        Assert.Contains("DDT emesso", m)
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Dim id = Db(server, "SELECT ID FROM DDT WHERE Numero=1")
+        Assert.Equal("Carta A4,Buste,Penne", CStr(Db(server, "SELECT group_concat(Descrizione) FROM (SELECT Descrizione FROM ContenutoDDT WHERE Fattura=" & id & " ORDER BY ID) AS r")))
+        Assert.Equal({86.0, 7.0, 0.44}, {"Quantità*PrezzoUni", "Sconto", "AliquotaIVA"}.Select(Function(x) Math.Round(CDbl(Db(server, "SELECT sum(" & x & ") FROM ContenutoDDT WHERE Fattura=" & id)), 2)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub EmettiDDT_ScontoPercentualeDueVolteEModificaRiga()
+        Avviato()
+        ArchiviDDT(False)
+        DdtScontiEModificaRiga(False)
+    End Sub
+
+    <Fact>
+    Public Sub zEmettiDDT_ScontoPercentualeDueVolteEModificaRiga()
+        Avviato()
+        AvviaServer()
+        ArchiviDDT(True)
+        DdtScontiEModificaRiga(True)
     End Sub
 
     ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of
