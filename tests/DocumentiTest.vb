@@ -30,14 +30,6 @@ Public Class DocumentiTest
            End Sub)
     End Sub
 
-    Private Shared Function C(f As Form, nome As String) As Object
-        Return f.Controls.Find(nome, True).Single()
-    End Function
-
-    Private Shared Sub Voce(cb As ComboBox, testo As Object)
-        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
-    End Sub
-
     ' A user's click on a row of a grid whose form answers with the named handler.
     Private Shared Sub Clic(f As Form, g As DataGridView, riga As Integer, gestore As String, e As EventArgs)
         g.CurrentCell = g.Rows(riga).Cells(0)
@@ -111,19 +103,6 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.VisualPreventivo.Close())
     End Sub
 
-    ' A line typed into the quote: description, unit pz, quantity, price, VAT rate picked from the
-    ' form's list, discount; then Inserisci Riga (Button5).
-    Private Shared Sub RigaPreventivo(f As Form, descrizione As String, qta As String, prezzo As String, iva As String, sconto As String)
-        C(f, "TextBox11").Text = descrizione
-        Voce(C(f, "ComboBox2"), "pz")
-        C(f, "TextBox10").Text = qta
-        C(f, "TextBox12").Text = prezzo
-        Voce(C(f, "ComboBox3"), iva)
-        C(f, "TextBox14").Text = sconto
-        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
-        C(f, "Button5").PerformClick()
-    End Sub
-
     ' Lista Preventivi (VisualPreventivo or zVisualPreventivo): the quote of Preventivo (10 screws
     ' at 0,50 + 22%) opened from the list; a discount above the line's amount is refused; a line at
     ' 22%, the form's standard rate, and one at 4% are added; the totals and the rates are checked
@@ -140,7 +119,7 @@ Public Class DocumentiTest
         Assert.False(C(f, "Button5").Enabled, "Inserisci Riga abilitato con uno sconto oltre l'importo")
         C(f, "TextBox14").Text = "0"
         C(f, "Button5").PerformClick()
-        RigaPreventivo(f, "Libro", "1", "15", "4", "0")
+        RigaDocumento(f, "pz", "1", "Libro", "15", "4", "0")
         ' 2 x 10 + 22% = 24,40; 15 + 4% = 15,60; the screws 6,10.
         Assert.Equal({"22", "22", "4"}, Celle(C(f, "DataGridView1"), 6))
         Assert.Equal({6.1, 24.4, 15.6}, Numeri(C(f, "DataGridView1"), 8))

@@ -48,28 +48,6 @@ Public Class FattureTest
         Return Convert.ToString(x, CultureInfo.InvariantCulture)
     End Function
 
-    ' A control of an invoice form by its name.
-    Private Shared Function C(f As Form, nome As String) As Object
-        Return f.Controls.Find(nome, True).Single()
-    End Function
-
-    ' A line typed in the entry fields of an invoice form, then "Inserisci Riga" (Button5).
-    Private Shared Sub Riga(f As Form, um As String, qta As String, descrizione As String, prezzo As String, iva As String, sconto As String)
-        C(f, "TextBox11").Text = descrizione
-        Voce(C(f, "ComboBox2"), um)
-        C(f, "TextBox10").Text = qta
-        C(f, "TextBox12").Text = prezzo
-        Voce(C(f, "ComboBox3"), iva)
-        C(f, "TextBox14").Text = sconto
-        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
-        C(f, "Button5").PerformClick()
-    End Sub
-
-    ' Picks the item of a list shown as testo, as a user does (the lists hold texts or numbers).
-    Private Shared Sub Voce(cb As ComboBox, testo As Object)
-        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
-    End Sub
-
     ' Chooses year, month and number in the pickers of a modify/delete form (ComboBox1, 9, 7).
     Private Shared Sub Scegli(f As Form, anno As Integer, mese As Integer, numero As Integer)
         Voce(C(f, "ComboBox1"), anno)
@@ -91,9 +69,9 @@ Public Class FattureTest
                Dim f = My.Forms.InsFattura
                Assert.Equal("1", f.TextBox1.Text)
                Voce(f.ComboBox1, "Fatturato Primo")
-               Riga(f, "PZ", "3", "Cavo HDMI", "10", "22", "0,00")
-               Riga(f, "PZ", "2", "Tastiera", "15,50", "10", "1,00")
-               Riga(f, "KG", "1", "Libro", "12,35", "4", "0,00")
+               RigaDocumento(f, "PZ", "3", "Cavo HDMI", "10", "22", "0,00")
+               RigaDocumento(f, "PZ", "2", "Tastiera", "15,50", "10", "1,00")
+               RigaDocumento(f, "KG", "1", "Libro", "12,35", "4", "0,00")
            End Sub)
         ' 3 x 10 + 22% = 36,60; (31 - 1) + 10% = 33,00; 12,35 + 4% = 12,844 -> 12,84.
         Assert.Equal({36.6, 33.0, 12.84}, Ui(Function() My.Forms.InsFattura.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CDbl(r.Cells(8).Value)).ToArray()))
@@ -154,7 +132,7 @@ Public Class FattureTest
         Assert.Equal("Fatturato Primo", Ui(Function() My.Forms.ModFattura.ComboBox8.SelectedItem))
         Ui(Sub()
                Dim f = My.Forms.ModFattura
-               Riga(f, "PZ", "4", "Mouse", "8", "22", "0,00")
+               RigaDocumento(f, "PZ", "4", "Mouse", "8", "22", "0,00")
                Voce(f.ComboBox8, "Fatturato Secondo")
            End Sub)
         Assert.Equal(88.48, Ui(Function() Totale(My.Forms.ModFattura)))
@@ -265,8 +243,8 @@ Public Class FattureTest
                Assert.Equal("1", f.TextBox1.Text)
                f.TextBox24.Text = "A-123"
                Voce(f.ComboBox1, "Ingrosso Fatture Spa ( )")
-               Riga(f, "PZ", "10", "Risme carta", "4,50", "22", "0,00")
-               Riga(f, "PZ", "1", "Toner", "35", "22", "5")
+               RigaDocumento(f, "PZ", "10", "Risme carta", "4,50", "22", "0,00")
+               RigaDocumento(f, "PZ", "1", "Toner", "35", "22", "5")
            End Sub)
         ' 10 x 4,50 + 22% = 54,90; (35 - 5) + 22% = 36,60.
         Assert.Equal(91.5, Ui(Function() Totale(My.Forms.InsFatturaR)))
@@ -293,7 +271,7 @@ Public Class FattureTest
         Ui(Sub()
                Dim f = My.Forms.ModFatturaR
                f.TextBox24.Text = "778/B"
-               Riga(f, "PZ", "1", "Lampada", "20", "10", "0,00")
+               RigaDocumento(f, "PZ", "1", "Lampada", "20", "10", "0,00")
            End Sub)
         Assert.Equal(168.4, Ui(Function() Totale(My.Forms.ModFatturaR)))
         Messaggi()

@@ -335,4 +335,29 @@ Public Module Harness
         Next
     End Sub
 
+    ''' <summary>A control of a form by its name.</summary>
+    Public Function C(f As Form, nome As String) As Object
+        Return f.Controls.Find(nome, True).Single()
+    End Function
+
+    ''' <summary>Picks the item of a list shown as testo, as a user does (the lists hold texts or numbers).</summary>
+    Public Sub Voce(cb As ComboBox, testo As Object)
+        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
+    End Sub
+
+    ''' <summary>
+    ''' A line typed in the entry fields of a document form (invoice, receipt, DDT, quote), then
+    ''' "Inserisci Riga" (Button5).
+    ''' </summary>
+    Public Sub RigaDocumento(f As Form, um As String, qta As String, descrizione As String, prezzo As String, iva As String, sconto As String)
+        C(f, "TextBox11").Text = descrizione
+        Voce(C(f, "ComboBox2"), um)
+        C(f, "TextBox10").Text = qta
+        C(f, "TextBox12").Text = prezzo
+        Voce(C(f, "ComboBox3"), iva)
+        C(f, "TextBox14").Text = sconto
+        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
+        C(f, "Button5").PerformClick()
+    End Sub
+
 End Module

@@ -60,26 +60,6 @@ Public Class RicevuteDDTTest
         Return Convert.ToString(x, CultureInfo.InvariantCulture)
     End Function
 
-    Private Shared Function C(f As Form, nome As String) As Object
-        Return f.Controls.Find(nome, True).Single()
-    End Function
-
-    ' A line typed in the entry fields, then "Inserisci Riga" (Button5).
-    Private Shared Sub Riga(f As Form, qta As String, descrizione As String, prezzo As String, iva As String, sconto As String)
-        C(f, "TextBox11").Text = descrizione
-        Voce(C(f, "ComboBox2"), "PZ")
-        C(f, "TextBox10").Text = qta
-        C(f, "TextBox12").Text = prezzo
-        Voce(C(f, "ComboBox3"), iva)
-        C(f, "TextBox14").Text = sconto
-        Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato per " & descrizione)
-        C(f, "Button5").PerformClick()
-    End Sub
-
-    Private Shared Sub Voce(cb As ComboBox, testo As Object)
-        cb.SelectedIndex = cb.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(testo))
-    End Sub
-
     ' Year, month and number in the pickers of a modify/delete/list form.
     Private Shared Sub Scegli(f As Form, numero As Integer)
         Voce(C(f, "ComboBox1"), Date.Today.Year)
@@ -115,10 +95,10 @@ Public Class RicevuteDDTTest
                Dim f = My.Forms.InsRicevutaFiscale
                Assert.Equal("1", f.TextBox1.Text)
                Voce(f.ComboBox1, "Ricevuto Primo")
-               Riga(f, "3", "Penna", "2,50", "22", "0,00")
-               Riga(f, "2", "Quaderno", "10", "10", "1")
+               RigaDocumento(f, "PZ", "3", "Penna", "2,50", "22", "0,00")
+               RigaDocumento(f, "PZ", "2", "Quaderno", "10", "10", "1")
                ' A discount typed as "0" (no decimals).
-               Riga(f, "1", "Libro", "15,99", "4", "0")
+               RigaDocumento(f, "PZ", "1", "Libro", "15,99", "4", "0")
            End Sub)
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         ' 3 x 2,50 + 22% = 9,15; (20 - 1) + 10% = 20,90; 15,99 + 4% = 16,63.
@@ -167,7 +147,7 @@ Public Class RicevuteDDTTest
                f.Button9.PerformClick()
                Assert.Equal(2.4, CDbl(f.TextBox14.Text))
                f.Button5.PerformClick()
-               Riga(f, "1", "Penna", "2,50", "22", "0,00")
+               RigaDocumento(f, "PZ", "1", "Penna", "2,50", "22", "0,00")
            End Sub)
         ' (24 - 2,40) + 22% = 26,35; 2,50 + 22% = 3,05.
         Assert.Equal({26.35, 3.05}, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView1", 8)))
@@ -226,8 +206,8 @@ Public Class RicevuteDDTTest
                Assert.Equal("1", f.TextBox1.Text)
                Voce(f.ComboBox1, "Cartiera Prova Spa ( )")
                Voce(f.ComboBox4, "Contanti")
-               Riga(f, "10", "Carta A4", "3,20", "20", "0")
-               Riga(f, "100", "Buste", "0,05", "4", "2")
+               RigaDocumento(f, "PZ", "10", "Carta A4", "3,20", "20", "0")
+               RigaDocumento(f, "PZ", "100", "Buste", "0,05", "4", "2")
                f.TextBox23.Text = "Conto visione"
                f.TextBox26.Text = "Mittente"
                f.TextBox25.Text = "Franco"
@@ -256,7 +236,7 @@ Public Class RicevuteDDTTest
                f.TextBox19.Text = "Bianchi"
                f.TextBox21.Text = "Anna"
                f.TextBox3.Text = "Lodi"
-               Riga(f, "1", "Manuale", "12", "Esente", "0")
+               RigaDocumento(f, "PZ", "1", "Manuale", "12", "Esente", "0")
                Voce(f.ComboBox4, "Contanti")
                Assert.True(f.Button6.Enabled)
                f.Button6.PerformClick()
