@@ -182,6 +182,31 @@ Partial Public Class FatturePAFast
 
     End Sub
 
+    Private Sub Button51_Click(sender As Object, e As EventArgs) Handles Button51.Click
+        If Principale.TextBox7.Text <> "SI" Then
+            MsgBox("Funzione disponibile solo con l'acquisto del modulo ""Fatturazione Plus"".", MsgBoxStyle.Information)
+            Exit Sub
+        End If
+        VisualizzazioneXML()
+        SAVEDOCUMENTO()
+        RiempiElencoFatture()
+    End Sub
+
+    ''' <summary>
+    ''' A loaded document (FatturaCaricata, "MODIFICA DOCUMENTO") is saved again as a change; a new
+    ''' one gets its number/year row first, whose ID SalvaFtPR reads as max(ID).
+    ''' </summary>
+    Private Sub SAVEDOCUMENTO()
+        If FatturaCaricata = 1 Then
+            If MsgBox("Salvare le modifiche del documento N°:" & TextBox57.Text & ", Anno:" & TextBox147.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                MODIFICADOCUMENTO()
+            End If
+        ElseIf MsgBox("Salvare il documento N°:" & TextBox57.Text & ", Anno:" & TextBox147.Text & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            SalvaDOC()
+            SalvaFtPR()
+        End If
+    End Sub
+
     Private Sub MODIFICADOCUMENTO()
         ' CInt throws if the number or year box holds non-numeric text, and then nothing is
         ' deleted or saved.

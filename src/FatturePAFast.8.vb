@@ -59,9 +59,8 @@ Partial Public Class FatturePAFast
         Dim SiStabile As String
         Dim SpA As String
 
-        ' The highest ID in DocFtPA plus TipoTrasmissione is stored in the DOC column of the new
-        ' document. An empty table returns NULL, and assigning that to an Integer throws
-        ' InvalidCastException.
+        ' The highest ID in DocFtPA plus TipoTrasmissione, the row SalvaDOC has just written, is
+        ' stored in the DOC column of the new document.
         Dim StrSQL As Object = "SELECT max(ID) FROM DocFtPA" + TipoTrasmissione
         cmdIDFatt = New OleDb.OleDbCommand(StrSQL, objConnection)
         rdIDFatt = cmdIDFatt.ExecuteReader
