@@ -310,34 +310,10 @@ Partial Public Class FatturePA12
         Dim dataReader As OleDbDataReader
         dataReader = objCommand.ExecuteReader()
         dataReader.Read()
-        If objConnectionFTPA.State = ConnectionState.Closed Then
-            objConnectionFTPA.Open()
-        End If
-        Try
-
-            mySQLCommand = "SELECT codice FROM ISO31661ALPHA2 WHERE stato='" & dataReader.Item(11).ToString.Replace("'", "''") & "'"
-            Dim objCommandCMD As New OleDbCommand(mySQLCommand, objConnectionFTPA)
-            Dim dataReaderCMD As OleDbDataReader
-            dataReaderCMD = objCommandCMD.ExecuteReader()
-            dataReaderCMD.Read()
-
-            ' ComboBox7 last: its handler (RicavaPaese) closes objConnectionFTPA and this reader.
-            ComboBox8.SelectedItem = dataReaderCMD(0).ToString
-            ComboBox7.SelectedItem = dataReaderCMD(0).ToString
-            dataReaderCMD.Close()
-
-        Catch ex As Exception
-
-        End Try
-
-        If objConnectionFTPA.State = ConnectionState.Open Then
-            objConnectionFTPA.Close()
-        End If
-
-        ' Field 1 goes to RagSociale, field 2 to Nome and field 3 to Cognome.
+        ' Field 1 goes to RagSociale, field 2 (Cognome) to TextBox52 and field 3 (Nome) to TextBox53.
         TextBox54.Text = dataReader.Item(1).ToString
-        TextBox53.Text = dataReader.Item(2).ToString
-        TextBox52.Text = dataReader.Item(3).ToString
+        TextBox53.Text = dataReader.Item(3).ToString
+        TextBox52.Text = dataReader.Item(2).ToString
 
         ' Field 4 goes to CF.
         TextBox55.Text = dataReader.Item(4).ToString
@@ -350,6 +326,31 @@ Partial Public Class FatturePA12
         Else
             TextBox56.Text = dataReader.Item(4).ToString
             RadioButton6.Checked = True
+        End If
+
+        If objConnectionFTPA.State = ConnectionState.Closed Then
+            objConnectionFTPA.Open()
+        End If
+        Try
+
+            mySQLCommand = "SELECT codice FROM ISO31661ALPHA2 WHERE stato='" & dataReader.Item(11).ToString.Replace("'", "''") & "'"
+            Dim objCommandCMD As New OleDbCommand(mySQLCommand, objConnectionFTPA)
+            Dim dataReaderCMD As OleDbDataReader
+            dataReaderCMD = objCommandCMD.ExecuteReader()
+            dataReaderCMD.Read()
+
+            ' Set after the CF and VAT boxes, as writing the CF (TextBox55_TextChanged) clears ComboBox7.
+            ' ComboBox7 last: its handler (RicavaPaese) closes objConnectionFTPA and this reader.
+            ComboBox8.SelectedItem = dataReaderCMD(0).ToString
+            ComboBox7.SelectedItem = dataReaderCMD(0).ToString
+            dataReaderCMD.Close()
+
+        Catch ex As Exception
+
+        End Try
+
+        If objConnectionFTPA.State = ConnectionState.Open Then
+            objConnectionFTPA.Close()
         End If
 
         TextBox63.Text = dataReader.Item(8).ToString

@@ -216,24 +216,10 @@ Partial Public Class FatturePR12
         Dim comando As New OleDbCommand("SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox68.SelectedIndex) & "", objConnection)
         Dim reader As OleDbDataReader = comando.ExecuteReader()
         reader.Read()
-        If objConnectionFTPA.State = ConnectionState.Closed Then objConnectionFTPA.Open()
-        Try
-            ' Same country lookup as for the transmitter, but the code is set on both ComboBox7
-            ' and ComboBox8. ComboBox8 is the one later sent as Stato by UpFatturaOnLine.
-            Dim comandoFTPA As New OleDbCommand("SELECT codice FROM ISO31661ALPHA2 WHERE stato='" & reader.Item(11).ToString.Replace("'", "''") & "'", objConnectionFTPA)
-            Dim readerFTPA As OleDbDataReader = comandoFTPA.ExecuteReader()
-            readerFTPA.Read()
-            ' ComboBox7 last: its handler (RicavaPaese) closes objConnectionFTPA and this reader.
-            ComboBox8.SelectedItem = readerFTPA.Item(0).ToString
-            ComboBox7.SelectedItem = readerFTPA.Item(0).ToString
-            readerFTPA.Close()
-        Catch ex As Exception
-        End Try
-        If objConnectionFTPA.State = ConnectionState.Open Then objConnectionFTPA.Close()
-
         TextBox54.Text = reader.Item(1).ToString
-        TextBox53.Text = reader.Item(2).ToString
-        TextBox52.Text = reader.Item(3).ToString
+        ' Column 2 is Cognome (TextBox52), column 3 Nome (TextBox53).
+        TextBox53.Text = reader.Item(3).ToString
+        TextBox52.Text = reader.Item(2).ToString
         TextBox55.Text = reader.Item(4).ToString
 
         ' Column 17 holds the VAT number when present, and RadioButton5 is checked. When it is
@@ -245,6 +231,22 @@ Partial Public Class FatturePR12
             TextBox56.Text = reader.Item(4).ToString
             RadioButton6.Checked = True
         End If
+
+        If objConnectionFTPA.State = ConnectionState.Closed Then objConnectionFTPA.Open()
+        Try
+            ' Same country lookup as for the transmitter, but the code is set on both ComboBox7
+            ' and ComboBox8. ComboBox8 is the one later sent as Stato by UpFatturaOnLine.
+            Dim comandoFTPA As New OleDbCommand("SELECT codice FROM ISO31661ALPHA2 WHERE stato='" & reader.Item(11).ToString.Replace("'", "''") & "'", objConnectionFTPA)
+            Dim readerFTPA As OleDbDataReader = comandoFTPA.ExecuteReader()
+            readerFTPA.Read()
+            ' Set after the CF and VAT boxes, as writing the CF (TextBox55_TextChanged) clears ComboBox7.
+            ' ComboBox7 last: its handler (RicavaPaese) closes objConnectionFTPA and this reader.
+            ComboBox8.SelectedItem = readerFTPA.Item(0).ToString
+            ComboBox7.SelectedItem = readerFTPA.Item(0).ToString
+            readerFTPA.Close()
+        Catch ex As Exception
+        End Try
+        If objConnectionFTPA.State = ConnectionState.Open Then objConnectionFTPA.Close()
 
         TextBox63.Text = reader.Item(8).ToString
         TextBox62.Text = reader.Item(9).ToString

@@ -143,18 +143,28 @@ Public Class FatturePA12Test
     End Sub
 
     <Fact>
-    Public Sub FatturaPA_ClienteDallAnagraficaConLaSuaNazione()
+    Public Sub FatturaPA_ClientiDallAnagraficaConPaeseENomi()
         Pronto()
-        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
-               "VALUES ('Moretti Snc','Moretti','Carla','','1980-01-01 00:00:00','','Modena','Via Roma','3','41121','Italia','','','','','','02345678901','','','','','','','','','','','','','2026-01-01 00:00:00','MO','')")
+        Dim campi = "RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia"
+        Esegui("INSERT INTO Anagrafica (" & campi & ") VALUES ('Ferri Snc','Ferri','Luca','FRRLCU80A01F257X','1980-01-01 00:00:00','M','Modena','Via Roma','3','41121','Italia','','','','','','02345678901','','','','','','','','','','','','','2026-01-01 00:00:00','MO','')")
+        Esegui("INSERT INTO Anagrafica (" & campi & ") VALUES ('','Galli','Marta','GLLMRT85M41F257K','1985-08-01 00:00:00','F','Carpi','Via Po','7','41012','Italia','','','','','','','','','','','','','','','','','','','2026-01-01 00:00:00','MO','')")
         Dim f = Apri()
-        Dim campi = Ui(Function()
-                           ' The customer picked from the list fills the recipient block.
-                           f.CheckBox51.Checked = True
-                           f.ComboBox68.SelectedItem = "Moretti Snc (Moretti Carla)"
-                           Return {f.TextBox54.Text, f.TextBox56.Text, f.TextBox60.Text, f.ComboBox7.Text, f.TextBox58.Text, f.ComboBox8.Text}
-                       End Function)
-        Assert.Equal({"Moretti Snc", "02345678901", "Modena", "IT", "ITALIA", "IT"}, campi)
+        Dim scelto = Function(cliente As String)
+                         ' The customer picked from the list fills the recipient block; the previews follow it.
+                         f.CheckBox51.Checked = True
+                         f.ComboBox68.SelectedItem = cliente
+                         f.GetType().GetMethod("AggiornaVisulizzazioni2", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+                         Return {f.ComboBox7.Text, f.TextBox58.Text, f.ComboBox8.Text, f.TextBox56.Text, f.TextBox53.Text, f.TextBox52.Text, f.TextBox2.Text}
+                     End Function
+        Dim ditta = Ui(Function() scelto("Ferri Snc (Ferri Luca)"))
+        Assert.Equal({"IT", "ITALIA", "IT", "02345678901", "Luca", "Ferri"}, ditta.Take(6))
+        Assert.Contains("Identificativo fiscale ai fini IVA: IT02345678901", ditta(6))
+        Dim persona = Ui(Function() scelto("Galli Marta"))
+        Assert.Equal({"IT", "ITALIA", "IT", "GLLMRT85M41F257K", "Marta", "Galli"}, persona.Take(6))
+        ' The XML (refused here without the module) writes IdPaese, Nome and Cognome from the values of these lines.
+        Assert.Contains("Identificativo fiscale ai fini IVA: ITGLLMRT85M41F257K", persona(6))
+        Assert.Contains("Nome: Marta", persona(6))
+        Assert.Contains("Cognome: Galli", persona(6))
     End Sub
 
     <Fact>
