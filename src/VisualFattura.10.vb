@@ -45,8 +45,13 @@ Partial Public Class VisualFattura
 
         FtID = 0
 
-        ' The highest DocFtPA ID is stored as FattID, DOC and each line's IDFatt. On an empty
-        ' table max returns DBNull, and FtID stays 0.
+        ' The invoice's own number/year row is written first, as FatturePR12's SalvaDOC does, so
+        ' the highest DocFtPA ID is its own; it is stored as FattID, DOC and each line's IDFatt.
+        myCmdD21 = New OleDb.OleDbCommand("INSERT INTO DocFtPA" & NFatt & " (Numero,Anno) VALUES (?,?)", objConnection)
+        myCmdD21.Parameters.AddWithValue("@Numero", CInt(ComboBox7.Text))
+        myCmdD21.Parameters.AddWithValue("@Anno", CInt(ComboBox1.Text))
+        myData0 = CType(myCmdD21.ExecuteScalar(), OleDb.OleDbDataAdapter)
+
         MdP = "SELECT max(ID) FROM DocFtPA" & NFatt
         myCmdD21 = New OleDb.OleDbCommand(MdP, objConnection)
         myRecord1 = myCmdD21.ExecuteReader()
@@ -220,9 +225,9 @@ Partial Public Class VisualFattura
 
         CP1 = CP1 & "(" & FtIDx & ",'IT','" & TextBox8.Text.Replace("'", "''") & "','" & TextBox9.Text.Replace("'", "''") & "','" & CF1 & "',"
 
-        ' The denomination is the two text boxes joined by a space. Each part is also stored on
-        ' its own as NomeCC and CognomeCC.
-        CP1 = CP1 & "'" & TextBox19.Text.Replace("'", "''") & " " & TextBox21.Text.Replace("'", "''") & "','" & TextBox19.Text.Replace("'", "''") & "','" & TextBox21.Text.Replace("'", "''") & "',"
+        ' The denomination is the surname (TextBox19) and the name (TextBox21) joined by a space.
+        ' Each part is also stored on its own, the name as NomeCC and the surname as CognomeCC.
+        CP1 = CP1 & "'" & TextBox19.Text.Replace("'", "''") & " " & TextBox21.Text.Replace("'", "''") & "','" & TextBox21.Text.Replace("'", "''") & "','" & TextBox19.Text.Replace("'", "''") & "',"
 
         CP1 = CP1 & "'','',"
 

@@ -249,14 +249,14 @@ Errori:
         GIORNO = codice7.Item(6).ToString
         Dim PAGATA As String = codice7.Item(7).ToString
         Dim DPS As String = codice7.Item(8).ToString
-        ' Both branches convert DataPag, so it must hold a valid date even for unpaid invoices. If
-        ' it does not, CDate raises an error and loading stops.
+        ' An unpaid invoice may have no DataPag (FatturePR12's save leaves it empty): the picker
+        ' then keeps its date.
         If PAGATA = "SI" Then
             CheckBox4.Checked = True
             DateTimePicker1.Value = CDate(DPS)
         Else
             CheckBox4.Checked = False
-            DateTimePicker1.Value = CDate(DPS)
+            If DPS <> "" Then DateTimePicker1.Value = CDate(DPS)
         End If
         codice7.Close()
         Call RiempicomboIVA(IDF)

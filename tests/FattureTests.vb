@@ -29,14 +29,15 @@ Public Class FattureTest
         Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,Piva) VALUES ('Ingrosso Fatture Spa','','','Bergamo','09876543210')")
     End Sub
 
-    ' An issued invoice of this year stored as InsFattura stores it: number n, customer, lines (qty, description, price, VAT %).
-    Private Shared Function Fattura(n As Integer, cognome As String, nome As String, righe As Object()()) As Long
+    ' An issued invoice of this year stored as InsFattura stores it: number n, customer (with VAT
+    ' number and fiscal code when given), lines (qty, description, price, VAT %).
+    Private Shared Function Fattura(n As Integer, cognome As String, nome As String, righe As Object()(), Optional piva As String = "", Optional cf As String = "") As Long
         Dim oggi = Date.Today
         Esegui("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,Pagata,DataPag) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ','NO','" & oggi.ToString("yyyy-MM-dd") & " 00:00:00')")
         Dim id = CLng(Valore("SELECT max(ID) FROM Fatture"))
         Esegui("INSERT INTO IntestazioneFattura (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
         Esegui("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
-        Esegui("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Intestazione) VALUES (" & id & ",'','" & cognome & "','" & nome & "','Via Milano','5','20100','Milano','CN')")
+        Esegui("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Intestazione) VALUES (" & id & ",'','" & cognome & "','" & nome & "','Via Milano','5','20100','Milano','" & piva & "','" & cf & "','CN')")
         Esegui("INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & id & "','')")
         For Each r In righe
             Esegui("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'" & r(1) & "','PZ'," & Inv(r(0)) & "," & Inv(r(2)) & "," & Inv(r(3) / 100) & ",0,''," & Inv(r(2)) & ")")
@@ -186,35 +187,88 @@ Public Class FattureTest
         Assert.Equal(CLng(Date.Today.Month), Valore("SELECT Mese FROM Fatture WHERE ID=" & id))
     End Sub
 
-    ' Lista Fatture > "Fattura Elettronica" (Button2): the invoice shown, two lines at two rates, is
-    ' built as FPR12 XML and saved in the electronic-invoice tables, on an empty DocFtPAPR12.
+    ' A click on row riga of Lista Fatture's list (DataGridView4), which loads that invoice.
+    Private Shared Sub ScegliNellaLista(f As VisualFattura, riga As Integer)
+        f.DataGridView4.CurrentCell = f.DataGridView4.Rows(riga).Cells(0)
+        f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+    End Sub
+
+    Private Shared Sub SvuotaFattureElettroniche()
+        For Each t In {"DocFtPAPR12", "FattureElettronichePR12", "FattureElettronichePR12IntestazioneSalvaDT", "FattureElettronichePR12IntestazioneSalvaCP", "FattureElettronichePR12IntestazioneSalvaCC",
+                       "FattureElettronichePR12CorpoSalvaDatiBeniServiziDL", "FattureElettronichePR12CorpoSalvaDatiPagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+    End Sub
+
+    ' Lista Fatture > "Fattura Elettronica" (Button2): each invoice shown, two of two customers with a
+    ' fiscal code (the first with a VAT number), is built as FPR12 XML and saved in the
+    ' electronic-invoice tables under a document row of its own (its number and year), which Fatture
+    ' Elettroniche PR lists; the customer's name and surname go to their own columns.
     <Fact>
     Public Sub ListaFatture_FatturaElettronicaSalvata()
         Pronto()
         Archivi()
-        Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
+        SvuotaFattureElettroniche()
+        Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}}, "01234567897", "FTTPRM80A01F205X")
+        Fattura(2, "Fatturato", "Secondo", {New Object() {2, "Mouse", 8, 22}}, "", "FTTSCN81B02L219Y")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
-        Ui(Sub()
-               Dim f = My.Forms.VisualFattura
-               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(0)
-               f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
-                   Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
-           End Sub)
-        For Each t In {"DocFtPAPR12", "FattureElettronichePR12", "FattureElettronichePR12IntestazioneSalvaDT", "FattureElettronichePR12IntestazioneSalvaCP",
-                       "FattureElettronichePR12CorpoSalvaDatiBeniServiziDL", "FattureElettronichePR12CorpoSalvaDatiPagamento"}
-            Esegui("DELETE FROM " & t)
-        Next
         Messaggi()
-        Ui(Sub() My.Forms.VisualFattura.Button2.PerformClick())
-        Assert.Empty(Messaggi())
+        ' The list shows the newest first: invoice 1 is the second row.
+        Ui(Sub()
+               ScegliNellaLista(My.Forms.VisualFattura, 1)
+               My.Forms.VisualFattura.Button2.PerformClick()
+           End Sub)
         Assert.Contains("<Descrizione>Libro</Descrizione>", Ui(Function() My.Forms.VisualFattura.TextBox172.Text))
-        Dim ft = Valore("SELECT ID FROM FattureElettronichePR12")
-        Assert.Equal("1|0|IT_01234567890_00001.xml", Valore("SELECT Numero||'|'||DOC||'|'||NomeFile FROM FattureElettronichePR12 WHERE ID=" & ft))
+        Ui(Sub()
+               ScegliNellaLista(My.Forms.VisualFattura, 0)
+               My.Forms.VisualFattura.Button2.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        Dim anno = Date.Today.Year
+        Assert.Equal("1|" & anno & ",2|" & anno, Valore("SELECT group_concat(Numero||'|'||Anno) FROM (SELECT * FROM DocFtPAPR12 ORDER BY ID)"))
+        Dim ft = Valore("SELECT ID FROM FattureElettronichePR12 WHERE Numero=1")
+        Assert.Equal("1|" & Valore("SELECT ID FROM DocFtPAPR12 WHERE Numero=1") & "|IT_01234567890_00001.xml", Valore("SELECT Numero||'|'||DOC||'|'||NomeFile FROM FattureElettronichePR12 WHERE ID=" & ft))
+        Assert.Equal(Valore("SELECT ID FROM DocFtPAPR12 WHERE Numero=2"), Valore("SELECT DOC FROM FattureElettronichePR12 WHERE Numero=2"))
         Assert.Equal("00001", Valore("SELECT ProgressivoInvio FROM FattureElettronichePR12IntestazioneSalvaDT WHERE IDFattura=" & ft))
         Assert.Equal("Negozio Prova Srl|NO", Valore("SELECT DenominazioneCP||'|'||Srl FROM FattureElettronichePR12IntestazioneSalvaCP WHERE IDFattura=" & ft))
+        Assert.Equal("Fatturato Primo|Primo|Fatturato|01234567897|FTTPRM80A01F205X,Fatturato Secondo|Secondo|Fatturato||FTTSCN81B02L219Y",
+                     Valore("SELECT group_concat(DenominazioneCC||'|'||NomeCC||'|'||CognomeCC||'|'||IDCodiceCC||'|'||CodiceFiscaleCC) FROM (SELECT * FROM FattureElettronichePR12IntestazioneSalvaCC ORDER BY IDFattura)"))
         Assert.Equal("Cavo HDMI|22|36,60,Libro|4|12,84",
                      Valore("SELECT group_concat(Descrizione||'|'||AliquotaIVA||'|'||PrezzoTotale) FROM (SELECT * FROM FattureElettronichePR12CorpoSalvaDatiBeniServiziDL WHERE IDFattura=" & ft & " ORDER BY ID)"))
         Assert.Equal(1L, Valore("SELECT count(*) FROM FattureElettronichePR12CorpoSalvaDatiPagamento WHERE IDFattura=" & ft))
+        ' Fatture Elettroniche PR lists both documents by number and year. The form opens its
+        ' connection when it is made, at a start of the program (TabFtPr12): one made by an earlier
+        ' start in this test run and never shown would still read that start's database, so it goes.
+        Ui(Sub() My.Forms.FatturePR12 = Nothing)
+        Ui(Sub() My.Forms.Principale.FattureElettronichePRToolStripMenuItem.PerformClick())
+        Assert.Equal({"1 " & anno, "2 " & anno}, Ui(Function() My.Forms.FatturePR12.DataGridView20.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value & " " & r.Cells(2).Value).ToArray()))
+        Ui(Sub() My.Forms.FatturePR12.Close())
+    End Sub
+
+    ' An invoice as FatturePR12's save issues it (emettifatturaNORMALE: no payment flag or date, a
+    ' first line naming the electronic invoice) loads in Lista Fatture and is converted with its lines.
+    <Fact>
+    Public Sub ListaFatture_FatturaElettronicaDiUnaFatturaSenzaDataPagamento()
+        Pronto()
+        Archivi()
+        SvuotaFattureElettroniche()
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'',0,0,0,'','')")
+        Dim id = CLng(Valore("SELECT max(ID) FROM Fatture"))
+        Esegui("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Esegui("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','Via Milano','5','20100','Milano','','FTTPRM80A01F205X','IT','MI','CN')")
+        Esegui("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Fattura Elettronica N°1 Anno:" & oggi.Year & "','',0,0,0,0,'',0)," &
+               "(" & id & ",'Taglio','NR',1,100,0.22,0,'',100)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               ScegliNellaLista(My.Forms.VisualFattura, 0)
+               My.Forms.VisualFattura.Button2.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        Assert.Equal("Fattura Elettronica N°1 Anno:" & oggi.Year & ",Taglio",
+                     Valore("SELECT group_concat(Descrizione) FROM (SELECT * FROM FattureElettronichePR12CorpoSalvaDatiBeniServiziDL ORDER BY ID)"))
     End Sub
 
     ' A received invoice stored as InsFatturaR stores it, with its protocol row.
