@@ -346,7 +346,7 @@ Partial Public Class SchedaLavoro
         Dim sql As String
         ' There is one SchedeLavoro row per day. It is updated when it already exists and inserted
         ' otherwise. The stored totals are the full running values, not this sale's amount.
-        sql = "SELECT count(*) FROM SchedeLavoro WHERE Data='" & Date.Today.Month & "/" & Date.Today.Day & "/" & Date.Today.Year & "'"
+        sql = "SELECT count(*) FROM SchedeLavoro WHERE Data='" & dataoggi & "'"
         Dim cercaID As New OleDbCommand(sql, objConnection)
         Dim readCerca As OleDbDataReader
         Dim numId As Integer
@@ -355,7 +355,7 @@ Partial Public Class SchedaLavoro
         numId = readCerca.Item(0)
         readCerca.Close()
         If numId > 0 Then
-            sql = "UPDATE SchedeLavoro SET FondoCassa='" & FondoCassa & "',Incasso='" & Incasso & "',Contanti='" & Contanti & "',Carta='" & Carta & "',Assegni='" & Assegni & "' WHERE Data='" & Date.Today.Month & "/" & Date.Today.Day & "/" & Date.Today.Year & "'"
+            sql = "UPDATE SchedeLavoro SET FondoCassa='" & FondoCassa & "',Incasso='" & Incasso & "',Contanti='" & Contanti & "',Carta='" & Carta & "',Assegni='" & Assegni & "' WHERE Data='" & dataoggi & "'"
             Dim cerca10 As New OleDbCommand(sql, objConnection)
             Dim dr10 As OleDbDataAdapter
             dr10 = cerca10.ExecuteScalar

@@ -124,6 +124,46 @@ Public Class EventiTest
     End Sub
 
     <Fact>
+    Public Sub SchedaLavoro_VenditeDiUnAltroGiornoNellaSuaScheda()
+        Pronto()
+        Esegui("INSERT INTO Servizi (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
+        Esegui("INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
+        Cliente("Galli", "Marco") : Cliente("Neri", "Anna") : Cliente("Bassi", "Luca")
+        Messaggi()
+        ApriSchedaLavoro("50,00")
+        ' A cut of 20,00 paid by card, as in SchedaLavoro_ContoConCartaEIvaInclusa.
+        Dim vendita = Sub(f As SchedaLavoro, nome As String)
+                          Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = nome).Index)
+                          f.Button1.PerformClick()
+                          Clic(f, f.DataGridView3, f.DataGridView3.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = nome).Index)
+                          f.ComboBox1.SelectedIndex = 1
+                          f.ComboBox3.SelectedIndex = 1
+                          f.Button2.PerformClick()
+                          f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(1)
+                          f.Button3.PerformClick()
+                          f.CheckBox4.Checked = True
+                          f.Button8.PerformClick()
+                          f.ComboBox5.SelectedItem = "Carta"
+                          f.Button4.PerformClick()
+                      End Sub
+        ' One sale today, then two on a past day's sheet (12/12 of last year, with its own float).
+        Ui(Sub()
+               Dim f = My.Forms.SchedaLavoro
+               vendita(f, "Galli Marco")
+               NelDialogo("OK", "10,00", Sub() f.DateTimePicker2.Value = New Date(Date.Today.Year - 1, 12, 12))
+               vendita(f, "Neri Anna")
+               vendita(f, "Bassi Luca")
+               Assert.Equal("40,00", f.TextBox18.Text)
+           End Sub)
+        ' Float, takings and card of each sheet, the past day's first.
+        Dim righe = Function() Valore("SELECT group_concat(r, ' ') FROM (SELECT FondoCassa || '|' || Incasso || '|' || Carta AS r FROM SchedeLavoro ORDER BY Data)")
+        Dim attese = "10.0|40.0|40.0 50.0|20.0|20.0"
+        Assert.Equal(attese, righe())
+        Ui(Sub() My.Forms.SchedaLavoro.Close())
+        Assert.Equal(attese, righe())
+    End Sub
+
+    <Fact>
     Public Sub zVendita_CodiceInternoConInvio()
         Pronto()
         AvviaServer()
