@@ -324,8 +324,9 @@ Err_:
                     command3.Parameters.AddWithValue("?", dataReader1(13))
                     DataGridView1(8, riga).Value = command3.ExecuteScalar()
                 ElseIf dataReader1(13).ToString <> "-1" Then
-                    SQL = "SELECT * FROM Table20 WHERE CampoN2=" & dataReader1(13)
+                    SQL = "SELECT * FROM Table20 WHERE CampoN2=" & dataReader1(13) & " AND CODICE=?"
                     Dim command2 As OleDbCommand = New OleDbCommand(SQL, objConnection)
+                    command2.Parameters.AddWithValue("?", dataReader1(3).ToString)
                     Dim dataReader2 As OleDbDataReader = command2.ExecuteReader
                     dataReader2.Read()
                     DataGridView1(8, riga).Value = dataReader2(25)

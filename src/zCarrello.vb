@@ -443,10 +443,11 @@ Gestione_Errori:
                     ' objConnection2.
                     If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
                     If controlloDUE_ZERO = 1 Then
-                        sSQL = "SELECT * FROM Table20 WHERE CampoN2=@CampoN2"
+                        sSQL = "SELECT * FROM Table20 WHERE CampoN2=@CampoN2 AND CODICE=@CODICE"
 
                         Dim objcmd3 As New MySqlCommand(sSQL, objConnection2)
                         objcmd3.Parameters.AddWithValue("@CampoN2", objDataReader2(13))
+                        objcmd3.Parameters.AddWithValue("@CODICE", objDataReader2(3).ToString)
                         Dim objDataReader3 As MySqlDataReader
                         objDataReader3 = objcmd3.ExecuteReader
                         objDataReader3.Read()

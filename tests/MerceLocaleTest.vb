@@ -172,6 +172,50 @@ Public Class MerceLocaleTest
     End Sub
 
     <Fact>
+    Public Sub Carrello_TabellaDue_OgniRigaConLaGiacenzaDelSuoProdotto()
+        ' New databases: the warehouse's first stock row (Table20) is the first good loaded here.
+        NuoviDatabase()
+        Pronto()
+        Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Try
+            Const GOMMA = "8001234568092", MATITA = "8001234568108", ASTUCCIO = "8001234568115"
+            Carica(GOMMA, "Gomma", 3)
+            Carica(MATITA, "Matita", 12)
+            Carica(ASTUCCIO, "Astuccio", 6)
+            Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+            Dim aggiungi = Sub(codbar As String, quantita As String)
+                               Ui(Sub()
+                                      Dim f = My.Forms.Carrello
+                                      Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = codbar).Index, "CellDoubleClick")
+                                      f.TextBox8.Text = quantita
+                                      f.Button1.PerformClick()
+                                  End Sub)
+                           End Sub
+            aggiungi(GOMMA, "1")
+            aggiungi(MATITA, "10")
+            aggiungi(ASTUCCIO, "5")
+            ' Each line shows its own good's stock, and the sale within it goes through.
+            Assert.Equal({"3", "12", "6"}, Ui(Function() My.Forms.Carrello.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(8).Value)).ToArray()))
+            Messaggi()
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub() My.Forms.Carrello.Button2.PerformClick())
+            Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+            Assert.Equal("2.0|2.0|1.0", Valore("SELECT group_concat(CampoN1, '|') FROM (SELECT CampoN1 FROM Table20 ORDER BY ID)"))
+            ' Two lines of the one case left go beyond its stock (not beyond the first good's 2).
+            aggiungi(ASTUCCIO, "1")
+            aggiungi(ASTUCCIO, "1")
+            Messaggi()
+            Ui(Sub() My.Forms.Carrello.Button2.PerformClick())
+            Assert.Equal({"Le giacenze presenti non coprono più le quantità del carrello." & vbCrLf & "Vi sono prodotti presenti in più righe la cui somma supera la giacenza." & vbCrLf & "Modificare per procedere."}, Messaggi())
+            Assert.Equal(2L, Valore("SELECT count(*) FROM Carrelli WHERE Concluso=0"))
+        Finally
+            Chiudi("Carrello", "CaricoMerce")
+            Esegui("DELETE FROM Carrelli WHERE Concluso=0")
+            Esegui("DELETE FROM Table19 WHERE CODICE='2.0'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Marketing_Calcola_MerceSenzaEConFornitore()
         Pronto()
         ' Customers that the program enters have a birth date and a sex; other tests' rows may not.

@@ -352,6 +352,35 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub zCarrello_TabellaDue_OgniRigaConLaGiacenzaDelSuoProdotto()
+        ModoServer()
+        Server("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        ' The warehouse's first stock row (Table20) is the rubber's, with the least stock.
+        Const GOMMA = "8001234568122", MATITA = "8001234568139", ASTUCCIO = "8001234568146"
+        zCarica(GOMMA, "GOM1", "Gomma", "0,80", 3)
+        zCarica(MATITA, "MAT2", "Matita", "0,50", 12)
+        zCarica(ASTUCCIO, "AST3", "Astuccio", "6,00", 6)
+        Ui(Sub() My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick())
+        zAggiungi(GOMMA, "1")
+        zAggiungi(MATITA, "10")
+        zAggiungi(ASTUCCIO, "5")
+        ' Each line shows its own good's stock, and the sale within it goes through.
+        Assert.Equal({"3", "12", "6"}, Ui(Function() My.Forms.zCarrello.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(8).Value)).ToArray()))
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Assert.Contains("Carrello Confermato e Venduto.", Messaggi())
+        Assert.Equal("2|2|1", Server("SELECT group_concat(CampoN1 ORDER BY ID SEPARATOR '|') FROM Table20"))
+        ' Two lines of the one case left go beyond its stock (not beyond the first good's 2).
+        zAggiungi(ASTUCCIO, "1")
+        zAggiungi(ASTUCCIO, "1")
+        Messaggi()
+        Ui(Sub() My.Forms.zCarrello.Button2.PerformClick())
+        Assert.Equal({"Le giacenze presenti non coprono più le quantità del carrello." & vbCrLf & "Vi sono prodotti presenti in più righe la cui somma supera la giacenza." & vbCrLf & "Modificare per procedere."}, Messaggi())
+        Assert.Equal(2L, CLng(Server("SELECT count(*) FROM Carrelli WHERE Concluso=0")))
+    End Sub
+
+    <Fact>
     Public Sub zCaricoMerceConFattura_DueRighe_PrezzoEIvaInFattura()
         ' A new server without ModoServer's pen: its hand-written Materiale row has the empty external
         ' code that the program never stores, and the form's code list would pick it up.
