@@ -237,10 +237,7 @@ Public Class FattureTest
         Assert.Equal("Cavo HDMI|22|36,60,Libro|4|12,84",
                      Valore("SELECT group_concat(Descrizione||'|'||AliquotaIVA||'|'||PrezzoTotale) FROM (SELECT * FROM FattureElettronichePR12CorpoSalvaDatiBeniServiziDL WHERE IDFattura=" & ft & " ORDER BY ID)"))
         Assert.Equal(1L, Valore("SELECT count(*) FROM FattureElettronichePR12CorpoSalvaDatiPagamento WHERE IDFattura=" & ft))
-        ' Fatture Elettroniche PR lists both documents by number and year. The form opens its
-        ' connection when it is made, at a start of the program (TabFtPr12): one made by an earlier
-        ' start in this test run and never shown would still read that start's database, so it goes.
-        Ui(Sub() My.Forms.FatturePR12 = Nothing)
+        ' Fatture Elettroniche PR lists both documents by number and year.
         Ui(Sub() My.Forms.Principale.FattureElettronichePRToolStripMenuItem.PerformClick())
         Assert.Equal({"1 " & anno, "2 " & anno}, Ui(Function() My.Forms.FatturePR12.DataGridView20.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value & " " & r.Cells(2).Value).ToArray()))
         Ui(Sub() My.Forms.FatturePR12.Close())

@@ -275,6 +275,11 @@ Public Module Harness
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next
+        ' Default instances made but never shown (one form makes another at its start) go too, as
+        ' they would with the program's process: they hold connections to the databases of that start.
+        For Each p In My.Forms.GetType().GetProperties().Where(Function(x) GetType(Form).IsAssignableFrom(x.PropertyType))
+            If My.Forms.GetType().GetField("m_" & p.Name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)?.GetValue(My.Forms) IsNot Nothing Then p.SetValue(My.Forms, Nothing)
+        Next
     End Sub
 
     Private Function Avviaui() As Control
