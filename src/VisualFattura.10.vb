@@ -132,8 +132,9 @@ Partial Public Class VisualFattura
 
         End If
 
-        ' These "NO" flags fill the seller record's yes/no columns.
-        RF3 = "NO"
+        ' The seller is stored as a company (PGCP "SI", its Denominazione), as the XML gives it;
+        ' the "NO" flags fill the seller record's other yes/no columns.
+        RF3 = "SI"
         RF0 = "NO"
 
         RF1 = "NO"
@@ -166,7 +167,7 @@ Partial Public Class VisualFattura
         CP1 = CP1 & "SL,TelCP,FaxCP,MailCP,RifAmCP) VALUES "
 
         CP1 = CP1 & "(" & FtIDx & ",'IT','" & MioPiva.Replace("'", "''") & "','" & MioCF.Replace("'", "''") & "','" & RF3 & "','" & MioDenominazione.Replace("'", "''") & "','','','','',"
-        CP1 = CP1 & "'','','','','RF18',"
+        CP1 = CP1 & "'','','','','RF18 Altro',"
         CP1 = CP1 & "'" & MioVia.Replace("'", "''") & "','" & MioNciv.Replace("'", "''") & "','" & MioCAP.Replace("'", "''") & "','" & MioComune.Replace("'", "''") & "','" & MioProvincia.Replace("'", "''") & "','IT',"
         CP1 = CP1 & "'" & RF0 & "','','','',"
 
@@ -275,7 +276,6 @@ Partial Public Class VisualFattura
         CP1 = CP1 & "CausaleRitenuta,Bollo,ImportoTotDocumento,Arrotondamento,"
         CP1 = CP1 & " Causale,Art73) VALUES "
 
-        ' IDFatt is fixed at 1 here, while line and payment rows carry the DocFtPA ID.
         CP1 = CP1 & "(" & FtIDx & ",1,"
         CP1 = CP1 & "'TD02','EUR','" & DataFtPr() & "','" & ComboBox7.Text.Replace("'", "''") & "',"
         CP1 = CP1 & "'" & ComboBox11.Text.Replace("'", "''") & "','NO','','',"
@@ -301,7 +301,7 @@ Partial Public Class VisualFattura
 
             ' LineaID is zero-based and NumLinea is one-based, so the third grid row gives '2' and
             ' '3'.
-            CP1 = CP1 & "(" & FtIDx & "," & FtID & ",'" & i.ToString & "',"
+            CP1 = CP1 & "(" & FtIDx & ",1,'" & i.ToString & "',"
             CP1 = CP1 & "'" & Int(i + 1).ToString & "','','" & DataGridView1.Item(3, i).Value.ToString.Replace("'", "''") & "',"
             CP1 = CP1 & "'" & DataGridView1.Item(1, i).Value.ToString.Replace("'", "''") & "','n','AAAA-MM-GG',"
             CP1 = CP1 & "'AAAA-MM-GG','" & DataGridView1.Item(4, i).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(8, i).Value.ToString.Replace("'", "''") & "',"
@@ -310,10 +310,12 @@ Partial Public Class VisualFattura
             ' Column 6 is written to both AliqIva and AliquotaIVA.
             CP1 = CP1 & "'','" & DataGridView1.Item(6, i).Value.ToString.Replace("'", "''") & "','',"
 
-            CP1 = CP1 & "'0','0','" & DataGridView1.Item(5, i).Value.ToString.Replace("'", "''") & "',"
+            ' Taxable amount and tax are stored with a dot, as Fatture Elettroniche PR puts them
+            ' unquoted into its summary rows.
+            CP1 = CP1 & "'0','0','" & DataGridView1.Item(5, i).Value.ToString.Replace("'", "''").Replace(",", ".") & "',"
             ' The tax is column 8 minus column 5, so 122 - 100 gives 22. The subtraction is done
             ' on the cells' Object values.
-            CP1 = CP1 & "'" & (DataGridView1.Item(8, i).Value - DataGridView1.Item(5, i).Value).ToString.Replace("'", "''") & "','I','')"
+            CP1 = CP1 & "'" & (DataGridView1.Item(8, i).Value - DataGridView1.Item(5, i).Value).ToString.Replace("'", "''").Replace(",", ".") & "','I','')"
 
             myCmdD1 = New OleDb.OleDbCommand(CP1, objConnection)
             myDataD1 = CType(myCmdD1.ExecuteScalar(), OleDb.OleDbDataAdapter)
@@ -330,8 +332,7 @@ Partial Public Class VisualFattura
 
         CP1 = CP1 & " VALUES "
 
-        ' NewAR was set from FtID, so this IDFatt matches the line rows.
-        CP1 = CP1 & "(" & FtIDx & "," & NewAR & ",'',"
+        CP1 = CP1 & "(" & FtIDx & ",1,'',"
         CP1 = CP1 & "'','','',"
         CP1 = CP1 & "'','','',"
         CP1 = CP1 & "'','','',"

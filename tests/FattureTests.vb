@@ -240,6 +240,29 @@ Public Class FattureTest
         ' Fatture Elettroniche PR lists both documents by number and year.
         Ui(Sub() My.Forms.Principale.FattureElettronichePRToolStripMenuItem.PerformClick())
         Assert.Equal({"1 " & anno, "2 " & anno}, Ui(Function() My.Forms.FatturePR12.DataGridView20.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value & " " & r.Cells(2).Value).ToArray()))
+        ' Each loaded there (double click, Yes; Yes again to replace the one shown) has the fiscal
+        ' regime of its list, "RF18 Altro", with no warning, the shop as a company and its lines in
+        ' its body; both XML previews read RF18.
+        Assert.Contains("<RegimeFiscale>RF18</RegimeFiscale>", Ui(Function() My.Forms.VisualFattura.TextBox172.Text))
+        Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
+        Ui(Sub() My.Forms.Principale.TextBox7.Text = "SI")
+        For Each caso In {New Object() {0, "<Descrizione>Libro</Descrizione>"}, New Object() {1, "<Descrizione>Mouse</Descrizione>"}}
+            Dim riga = CInt(caso(0))
+            Risposte(Enumerable.Repeat(MsgBoxResult.Yes, riga + 1).ToArray())
+            Dim caricato = Ui(Function()
+                                  Dim f = My.Forms.FatturePR12
+                                  f.DataGridView20.CurrentCell = f.DataGridView20.Rows(riga).Cells(0)
+                                  f.GetType().GetMethod("DataGridView20_CellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                                      Invoke(f, {f.DataGridView20, New DataGridViewCellEventArgs(0, riga)})
+                                  Return {f.ComboBox61.Text, f.TextBox22.Text, f.TextBox172.Text}
+                              End Function)
+            Assert.Equal({"RF18 Altro", "RF18"}, caricato.Take(2))
+            Assert.Contains("<RegimeFiscale>RF18</RegimeFiscale>", caricato(2))
+            Assert.Contains(CStr(caso(1)), caricato(2))
+            Assert.Contains("<Denominazione>Negozio Prova Srl</Denominazione>", caricato(2))
+            Assert.DoesNotContain("Attenzione! Regime Fiscale non indicato!", Messaggi())
+        Next
+        Ui(Sub() My.Forms.Principale.TextBox7.Text = modulo)
         Ui(Sub() My.Forms.FatturePR12.Close())
     End Sub
 
