@@ -258,14 +258,14 @@ ERRORE:
         StatoPag = rdrM2.Item(7).ToString
         DataPag = rdrM2.Item(8).ToString
 
-        ' Only the exact value "SI" counts as paid. Both branches run CDate, so DataPag must hold
-        ' a valid date even on unpaid invoices, or the load stops at ERRORE.
+        ' Only the exact value "SI" counts as paid. An unpaid invoice may have no DataPag
+        ' (FatturePR12's save leaves it empty): the picker then keeps its date.
         If StatoPag = "SI" Then
             CheckBox4.Checked = True
             DateTimePicker1.Value = CDate(DataPag)
         Else
             CheckBox4.Checked = False
-            DateTimePicker1.Value = CDate(DataPag)
+            If DataPag <> "" Then DateTimePicker1.Value = CDate(DataPag)
         End If
 
 

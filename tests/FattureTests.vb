@@ -126,8 +126,12 @@ Public Class FattureTest
         Pronto()
         Archivi()
         Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
+        ' Unpaid with no payment date, as FatturePR12's save issues it.
+        Esegui("UPDATE Fatture SET Pagata='NO',DataPag=NULL WHERE ID=" & id)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Messaggi()
         Ui(Sub() Scegli(My.Forms.ModFattura, Date.Today.Year, Date.Today.Month, 1))
+        Assert.Empty(Messaggi())
         Assert.Equal(2, Ui(Function() My.Forms.ModFattura.DataGridView1.Rows.Count))
         Assert.Equal(49.44, Ui(Function() Totale(My.Forms.ModFattura)))
         Assert.Equal("Fatturato Primo", Ui(Function() My.Forms.ModFattura.ComboBox8.SelectedItem))
