@@ -225,14 +225,14 @@ err_Renamed:
         GIORNO = objReader8(6).ToString
         Dim pagata As String = objReader8(7).ToString
         Dim datapag As String = objReader8(8).ToString
-        ' Both branches assign the payment date. An empty DataPag cannot convert to a date and
-        ' jumps to the error block.
+        ' An unpaid invoice may have no DataPag (FatturePR12's save leaves it empty): the picker
+        ' then keeps its date.
         If pagata = "SI" Then
             CheckBox4.Checked = True
             DateTimePicker1.Value = datapag
         Else
             CheckBox4.Checked = False
-            DateTimePicker1.Value = datapag
+            If datapag <> "" Then DateTimePicker1.Value = datapag
         End If
         objReader8.Close()
         RiempicomboIVA(ID)
