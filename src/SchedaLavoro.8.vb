@@ -42,8 +42,8 @@ Partial Public Class SchedaLavoro
                 ' are joined in that order.
                 Dim Oggi As String = Date.Today.Month & "/" & Date.Today.Day & "/" & Date.Today.Year
                 ' A subscription counts when a QUANTITA one has USATO below QTA, or when a DURATA
-                ' one has Data2 before today.
-                Stringa = "SELECT Count(*) FROM ABBControlS WHERE IDServizio=? AND IDCliente=" & Me.ClienteServito & " AND (((USATO)<QTA AND TIPO='QUANTITA') OR (Data2<#" & Oggi & "# AND TIPO='DURATA'))"
+                ' one has Data2 after today.
+                Stringa = "SELECT Count(*) FROM ABBControlS WHERE IDServizio=? AND IDCliente=" & Me.ClienteServito & " AND (((USATO)<QTA AND TIPO='QUANTITA') OR (Data2>#" & Oggi & "# AND TIPO='DURATA'))"
 
                 Dim ComX1 As OleDbCommand = New OleDbCommand(Stringa, objConnection)
                 ' OLE DB binds ? placeholders by position, not by name, so the order of
@@ -55,7 +55,7 @@ Partial Public Class SchedaLavoro
                 rdX1.Close()
 
                 If TotABB > 0 Then
-                    Stringa = "SELECT * FROM ABBControlS WHERE IDServizio=? AND IDCliente=" & Me.ClienteServito & " AND (((USATO)<QTA AND TIPO='QUANTITA') OR (Data2<#" & Oggi & "# AND TIPO='DURATA'))"
+                    Stringa = "SELECT * FROM ABBControlS WHERE IDServizio=? AND IDCliente=" & Me.ClienteServito & " AND (((USATO)<QTA AND TIPO='QUANTITA') OR (Data2>#" & Oggi & "# AND TIPO='DURATA'))"
 
                     Dim ComX2 As OleDbCommand = New OleDbCommand(Stringa, objConnection)
                     ComX2.Parameters.AddWithValue("@IDServizio", DataGridView5.Item(0, y).Value)
@@ -174,7 +174,7 @@ Partial Public Class SchedaLavoro
                 If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
                 Dim Oggi As String = Date.Today.Month & "/" & Date.Today.Day & "/" & Date.Today.Year
-                Stringa = "SELECT Count(*) FROM ABBControlP WHERE IDProdotto=? AND IDCliente=" & Me.ClienteServito & " AND ((USATO<QTA AND TIPO='QUANTITA') OR (Data2<#" & Oggi & "# AND TIPO='DURATA'))"
+                Stringa = "SELECT Count(*) FROM ABBControlP WHERE IDProdotto=? AND IDCliente=" & Me.ClienteServito & " AND ((USATO<QTA AND TIPO='QUANTITA') OR (Data2>#" & Oggi & "# AND TIPO='DURATA'))"
 
                 Dim ComX1 As OleDbCommand = New OleDbCommand(Stringa, objConnection)
                 ComX1.Parameters.AddWithValue("@IDProdotto", DataGridView6.Item(0, y).Value)
@@ -184,7 +184,7 @@ Partial Public Class SchedaLavoro
                 rdX1.Close()
 
                 If TotABB > 0 Then
-                    Stringa = "SELECT * FROM ABBControlP WHERE IDProdotto=? AND IDCliente=" & Me.ClienteServito & " AND (((USATO)<QTA AND TIPO='QUANTITA') OR (Data2<#" & Oggi & "# AND TIPO='DURATA'))"
+                    Stringa = "SELECT * FROM ABBControlP WHERE IDProdotto=? AND IDCliente=" & Me.ClienteServito & " AND (((USATO)<QTA AND TIPO='QUANTITA') OR (Data2>#" & Oggi & "# AND TIPO='DURATA'))"
 
                     Dim ComX2 As OleDbCommand = New OleDbCommand(Stringa, objConnection)
                     ComX2.Parameters.AddWithValue("@IDProdotto", DataGridView6.Item(0, y).Value)
