@@ -110,9 +110,10 @@ Partial Public Class FatturePAFast
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        ' Values bind to columns by position, not by variable name. RegimeFiscale lands in PGCP,
-        ' CFTI in SO, and so on, so every literal must stay aligned with its column.
-        RegimeFiscale = "NO"
+        ' Values bind to columns by position, not by variable name. RegimeFiscale lands in PGCP
+        ' ("SI": the seller is a company, as the XML gives it), CFTI in SO, and so on, so every
+        ' literal must stay aligned with its column.
+        RegimeFiscale = "SI"
         CFTI = "NO"
         SoggEm = "NO"
         CFCC = "NO"
@@ -126,7 +127,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "ComuneSO,ProvSO,REA,UfficioREA,NumREA,SpA,SApA,Srl,Capitale,SU,"
         sSQL = sSQL & "SL,TelCP,FaxCP,MailCP,RifAmCP) VALUES "
         sSQL = sSQL & "(" & IDFtNuova & ",'" & ComboBox1.Text.Replace("'", "''") & "','" & TextBox3.Text.Replace("'", "''") & "','','" & RegimeFiscale & "','" & TextBox13.Text.Replace("'", "''") & "','','','','',"
-        sSQL = sSQL & "'','','','','" & TextBox22.Text.Replace("'", "''") & "',"
+        sSQL = sSQL & "'','','','','" & ComboBox61.Text.Replace("'", "''") & "',"
         sSQL = sSQL & "'" & TextBox23.Text.Replace("'", "''") & "','" & TextBox24.Text.Replace("'", "''") & "','" & TextBox25.Text.Replace("'", "''") & "','" & TextBox26.Text.Replace("'", "''") & "','" & TextBox27.Text.Replace("'", "''") & "','" & TextBox7.Text.Replace("'", "''") & "',"
         sSQL = sSQL & "'" & CFTI & "','','','',"
         sSQL = sSQL & "'','','" & SoggEm & "','','','" & CFCC & "','" & progressivo & "','" & Descrizione & "','','',"
@@ -261,11 +262,12 @@ Partial Public Class FatturePAFast
             ' Columns 6 and 10 are written twice, to AliqIva and AliquotaIVA and to Natura and
             ' Natura2.
             sSQL = sSQL & "'','" & DataGridView1.Item(6, r).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(10, r).Value.ToString.Replace("'", "''") & "',"
-            sSQL = sSQL & "'0','0','" & DataGridView1.Item(5, r).Value.ToString.Replace("'", "''") & "',"
+            sSQL = sSQL & "'0','0','" & DataGridView1.Item(5, r).Value.ToString.Replace("'", "''").Replace(",", ".") & "',"
             ' The tax is the line total minus the taxable amount in column 5, computed late-bound
             ' from the cell values. A total of 122 and a taxable amount of 100 give 22.
-            ' EsigibilitaIVA is always 'I'.
-            sSQL = sSQL & "'" & (DataGridView1.Item(8, r).Value - DataGridView1.Item(5, r).Value).ToString.Replace("'", "''") & "','I','')"
+            ' EsigibilitaIVA is always 'I'. Both amounts are stored with a dot, as Fatture
+            ' Elettroniche PA/PR put them unquoted into their summary rows.
+            sSQL = sSQL & "'" & (DataGridView1.Item(8, r).Value - DataGridView1.Item(5, r).Value).ToString.Replace("'", "''").Replace(",", ".") & "','I','')"
             myCommand7 = New OleDb.OleDbCommand(sSQL, objConnection)
             rowRange7 = myCommand7.ExecuteScalar
             numDL = 0

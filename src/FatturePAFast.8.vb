@@ -121,9 +121,9 @@ Partial Public Class FatturePAFast
         End If
 
         ' FT Intestazione CP
-        Estero = "NO"
-        ' Of these flags only SiREA comes from the form. The rest are always "NO", and Estero is
-        ' written into PGCP.
+        ' Estero is written into PGCP: the seller is stored as a company ("SI", its Denominazione),
+        ' as the XML gives it. Of the other flags only SiREA comes from the form; the rest are "NO".
+        Estero = "SI"
         SiStabile = "NO"
         SiREA = "NO"
         If CheckBox3.Checked Then
@@ -142,7 +142,7 @@ Partial Public Class FatturePAFast
         ' Each value line matches the column line above it, 40 columns in all. Adding or dropping
         ' a value shifts every later column.
         StrSQL &= "(" & NumDT & ",'" & ComboBox1.Text.Replace("'", "''") & "','" & TextBox3.Text.Replace("'", "''") & "','','" & Estero & "','" & TextBox13.Text.Replace("'", "''") & "','','','','',"
-        StrSQL &= "'','','','','" + TextBox22.Text.Replace("'", "''") + "',"
+        StrSQL &= "'','','','','" + ComboBox61.Text.Replace("'", "''") + "',"
         StrSQL &= "'" + TextBox23.Text.Replace("'", "''") + "','" + TextBox24.Text.Replace("'", "''") + "','" + TextBox25.Text.Replace("'", "''") + "','" + TextBox26.Text.Replace("'", "''") + "','" + TextBox27.Text.Replace("'", "''") + "','" + TextBox7.Text.Replace("'", "''") + "',"
         StrSQL &= "'" + SiStabile + "','','','',"
         StrSQL &= "'','','" + SiREA + "','" + TextBox11.Text.Replace("'", "''") + "','" + TextBox12.Text.Replace("'", "''") + "','" + SpA + "','" + SApA + "','" + Ssrl + "','','',"
@@ -300,10 +300,10 @@ Partial Public Class FatturePAFast
             StrSQL &= "'AAAA-MM-GG','" + DataGridView1.Item(4, i).Value.ToString.Replace("'", "''") + "','" + DataGridView1.Item(8, i).Value.ToString.Replace("'", "''") + "',"
             StrSQL &= "'" + DataGridView1.Item(6, i).Value.ToString.Replace("'", "''") + "','','" + DataGridView1.Item(10, i).Value.ToString.Replace("'", "''") + "',"
             StrSQL &= "'','" + DataGridView1.Item(6, i).Value.ToString.Replace("'", "''") + "','" + DataGridView1.Item(10, i).Value.ToString.Replace("'", "''") + "',"
-            StrSQL &= "'0','0','" + DataGridView1.Item(5, i).Value.ToString.Replace("'", "''") + "',"
-            ' Imposta is column 8 minus column 5, e.g. 122 - 100 = 22. The result is formatted
-            ' with the current culture, so its decimal separator follows the system settings.
-            StrSQL &= "'" + (DataGridView1.Item(8, i).Value - DataGridView1.Item(5, i).Value).ToString.Replace("'", "''") + "','I','')"
+            StrSQL &= "'0','0','" + DataGridView1.Item(5, i).Value.ToString.Replace("'", "''").Replace(",", ".") + "',"
+            ' Imposta is column 8 minus column 5, e.g. 122 - 100 = 22. Both are stored with a dot,
+            ' as Fatture Elettroniche PA/PR put them unquoted into their summary rows.
+            StrSQL &= "'" + (DataGridView1.Item(8, i).Value - DataGridView1.Item(5, i).Value).ToString.Replace("'", "''").Replace(",", ".") + "','I','')"
             cmdFatturaCorpoDettaglioLinee = New OleDb.OleDbCommand(StrSQL, objConnection)
             daFatturaCorpoDettaglioLinee = CType(cmdFatturaCorpoDettaglioLinee.ExecuteScalar, OleDbDataAdapter)
 

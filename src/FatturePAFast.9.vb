@@ -363,7 +363,9 @@ Partial Public Class FatturePAFast
         ComboBox1.SelectedItem = objREADER4.Item(2)
         TextBox3.Text = objREADER4.Item(3)
         TextBox13.Text = objREADER4.Item(6)
-        TextBox22.Text = objREADER4.Item(15)
+        ' RegFisc holds the list's text ("RF18 Altro"), as Fatture Elettroniche PA/PR read it; the
+        ' XML takes its code.
+        TextBox22.Text = objREADER4.Item(15).ToString.Split(" "c)(0)
 
         For count = 0 To ComboBox61.Items.Count - 1
             ' Selects the first ComboBox61 entry whose text contains the stored value.
