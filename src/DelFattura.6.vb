@@ -114,8 +114,8 @@ err_Renamed:
         ' conversion.
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
 
         End If
     End Sub
