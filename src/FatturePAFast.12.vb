@@ -151,7 +151,7 @@ Partial Public Class FatturePAFast
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        FormTrasm = "NO"
+        FormTrasm = "SI"
         n1 = 0
         n2 = 0
         m = 0
@@ -159,7 +159,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & ",PGCC,DenominazioneCC,NomeCC,CognomeCC,TitoloCC,EoriCC,IndirizzoCC,CivicoCC,CAPCC,ComuneCC,ProvCC,NazioneCC,"
         sSQL = sSQL & "StabOrg,SOindirizzo,SOnumciv,SOCAP,SOComune,SOProvincia,RaprFisc,RFIDPaese,RFIDCodice,FRAnagrafica,RFDenominazione,"
         sSQL = sSQL & "RFNome,RFCognime) VALUES "
-        ' FormTrasm fills PGCC.
+        ' FormTrasm fills PGCC ("SI": the customer is a company, its DenominazioneCC, as the XML gives it).
         sSQL = sSQL & "(" & IDFtNuova & ",'" & ComboBox7.Text.Replace("'", "''") & "','" & TextBox56.Text.Replace("'", "''") & "','','" & FormTrasm & "',"
         sSQL = sSQL & "'" & TextBox54.Text.Replace("'", "''") & "','','',"
         sSQL = sSQL & "'','',"

@@ -174,7 +174,8 @@ Partial Public Class FatturePAFast
 
 
         ' FT Intestazione CC
-        PGCC = "NO"
+        ' The customer is stored as a company (PGCC "SI", its DenominazioneCC), as the XML gives it.
+        PGCC = "SI"
         ' These integers go unquoted into StabOrg, RaprFisc and FRAnagrafica. Every other value
         ' here is a quoted string.
         Dim StabileOrganizzazione As Integer = 0
