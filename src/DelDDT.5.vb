@@ -504,8 +504,8 @@ eccezzioni:
         End If
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
     ''' <summary>

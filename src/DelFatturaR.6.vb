@@ -100,8 +100,8 @@ errorHandler:
         If ComboBox7.Enabled = True Then cancellafattura()
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
 

@@ -87,10 +87,8 @@ Avviso:
         If ComboBox7.Enabled = True Then cancellafattura()
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
-            ' Runs again after riempinumeri, so it follows any load started there by selecting the
-            ' first number.
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
     Private Sub ComboBox7_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox7.KeyPress

@@ -102,8 +102,8 @@ Err_Handler:
         If ComboBox9.Text = "Selezionare" Then
         Else
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
 
     End Sub

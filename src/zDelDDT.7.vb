@@ -96,10 +96,8 @@ Err_Form:
         'Se il campo Mese non è impostato su Selezionare
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            ' riempinumeri may already load a document through ComboBox7's selection event before
-            ' the call below runs.
-            Call riempinumeri()
             Call cancellafattura()
+            Call riempinumeri()
         End If
     End Sub
     ''' <summary>

@@ -97,8 +97,8 @@ Err_Handler:
         ' "Selezionare" is the text that means no month has been chosen yet.
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            Call riempinumeri()
             Call cancellafattura()
+            Call riempinumeri()
         End If
     End Sub
 

@@ -82,8 +82,8 @@ errore:
         ' "Selezionare" is the placeholder, not a month, so no query runs for it.
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
     ''' <summary>

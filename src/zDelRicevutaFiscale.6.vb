@@ -81,8 +81,8 @@ Err_Handler:
 
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
             cancellafattura()
+            riempinumeri()
         End If
     End Sub
     ''' <summary>
