@@ -373,6 +373,10 @@ Public Class FattureTest
         Dim id = FatturaR(1, "F-55", {New Object() {1, "Toner", 35, 22}})
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
         Ui(Sub() Scegli(My.Forms.DelFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        ' The month's first invoice, which choosing the month shows.
+        Assert.Equal({"Toner"}, Ui(Function() My.Forms.DelFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.DelFatturaR.TextBox20.Text))
+        Assert.Equal(42.7, Ui(Function() Totale(My.Forms.DelFatturaR)))
         Messaggi()
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.DelFatturaR.Button6.PerformClick())
