@@ -172,8 +172,8 @@ Public Class RicevuteDDTTest
     Public Sub CancellaEListaRicevute()
         Pronto()
         Archivi()
-        Ricevuta(1, "Ricevuto", "Primo", {New Object() {3, "Penna", 2.5, 22}})
-        Dim id2 = Ricevuta(2, "Ricevuto", "Primo", {New Object() {2, "Quaderno", 10, 10}, New Object() {1, "Libro", 16, 4}})
+        Dim id1 = Ricevuta(1, "Ricevuto", "Primo", {New Object() {3, "Penna", 2.5, 22}})
+        Ricevuta(2, "Ricevuto", "Primo", {New Object() {2, "Quaderno", 10, 10}, New Object() {1, "Libro", 16, 4}})
         ' Lista: both receipts listed, the second opened from the list with its total.
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
         Assert.Equal(2, Ui(Function() My.Forms.VisualRicevutaFiscale.DataGridView4.Rows.Count))
@@ -181,17 +181,20 @@ Public Class RicevuteDDTTest
         Assert.Equal(2, Ui(Function() My.Forms.VisualRicevutaFiscale.DataGridView1.Rows.Count))
         ' 20 + 10% = 22; 16 + 4% = 16,64.
         Assert.Equal(38.64, Ui(Function() Colonna(My.Forms.VisualRicevutaFiscale, "DataGridView3", 1)(0)))
-        ' Cancella: receipt 2 with its lines and Table01 row.
+        ' Cancella: receipt 1, the month's first, shown as the month is chosen, with its lines and Table01 row.
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
         Messaggi()
-        Ui(Sub() Scegli(My.Forms.DelRicevutaFiscale, 2))
+        Ui(Sub() Scegli(My.Forms.DelRicevutaFiscale, 1))
+        Assert.Equal({"Penna"}, Ui(Function() My.Forms.DelRicevutaFiscale.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
         Assert.Equal("Ricevuto", Ui(Function() My.Forms.DelRicevutaFiscale.TextBox19.Text))
+        ' 7,50 + 22% = 9,15.
+        Assert.Equal(9.15, Ui(Function() Colonna(My.Forms.DelRicevutaFiscale, "DataGridView3", 1)(0)))
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.DelRicevutaFiscale.Button6.PerformClick())
         Assert.Contains("Ricevuta Fiscale eliminata", Messaggi())
-        Assert.Equal(0L, Valore("SELECT count(*) FROM RicevuteFiscali WHERE ID=" & id2))
-        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoRicevutaFiscale WHERE Fattura=" & id2))
-        Assert.Equal(0L, Valore("SELECT count(*) FROM Table01 WHERE CampoA7='" & id2 & "'"))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM RicevuteFiscali WHERE ID=" & id1))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoRicevutaFiscale WHERE Fattura=" & id1))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Table01 WHERE CampoA7='" & id1 & "'"))
         Assert.Equal(1L, Valore("SELECT count(*) FROM RicevuteFiscali"))
     End Sub
 
@@ -273,7 +276,7 @@ Public Class RicevuteDDTTest
         Pronto()
         Archivi()
         ' Choosing the month opens the first DDT; the second is chosen.
-        Ddt(1, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
+        Dim id1 = Ddt(1, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
         Dim id = Ddt(2, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}})
         ' Modifica: the line taken back with three pieces, the carrier changed, then saved.
         Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
@@ -290,17 +293,20 @@ Public Class RicevuteDDTTest
         Assert.Contains("DDT modificato", Messaggi())
         Assert.Equal(3.0, CDbl(Valore("SELECT Quantità FROM ContenutoDDT WHERE Fattura=" & id)))
         Assert.Equal("Corriere", Valore("SELECT CampoA3 FROM Table02 WHERE CampoA1='" & id & "'"))
-        ' Cancella: the supplier of the DDT is the one picked in the list.
+        ' Cancella: DDT 1, the month's first, shown as the month is chosen; its supplier is the one picked in the list.
         Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
-        Ui(Sub() Scegli(My.Forms.DelDDT, 2))
+        Ui(Sub() Scegli(My.Forms.DelDDT, 1))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
-        Assert.Equal("Spedito Paolo", Ui(Function() CStr(My.Forms.DelDDT.ComboBox8.SelectedItem)))
+        Assert.Equal({"Risma"}, Ui(Function() My.Forms.DelDDT.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        Assert.Equal("Cartiera Prova Spa", Ui(Function() CStr(My.Forms.DelDDT.ComboBox8.SelectedItem)))
+        ' 4 + 20% = 4,80.
+        Assert.Equal(4.8, Ui(Function() Colonna(My.Forms.DelDDT, "DataGridView3", 1)(0)))
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.DelDDT.Button6.PerformClick())
         Assert.Contains("DDT eliminato", Messaggi())
-        Assert.Equal(0L, Valore("SELECT count(*) FROM DDT WHERE ID=" & id))
-        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoDDT WHERE Fattura=" & id))
-        Assert.Equal(0L, Valore("SELECT count(*) FROM Table02 WHERE CampoA1='" & id & "'"))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM DDT WHERE ID=" & id1))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoDDT WHERE Fattura=" & id1))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Table02 WHERE CampoA1='" & id1 & "'"))
         Assert.Equal(1L, Valore("SELECT count(*) FROM DDT"))
     End Sub
 
