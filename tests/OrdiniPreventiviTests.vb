@@ -175,8 +175,13 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.DelOrdinazione
-               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               ' Choosing the month shows its first document, number 1, before any number is picked.
+               f.ComboBox1.SelectedIndex = f.ComboBox1.FindStringExact(Date.Today.Year.ToString)
+               f.ComboBox9.SelectedIndex = f.ComboBox9.FindStringExact(Date.Today.Month.ToString)
+               Assert.Equal("1", f.ComboBox7.Text)
                Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal("Ferramenta Bianchi srl (Bianchi Luca)", f.ComboBox8.Text)
+               Assert.Equal("160,00", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
            End Sub)
         Messaggi()
         Risposte(MsgBoxResult.Yes)
@@ -253,8 +258,13 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.DelPreventivo
-               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               ' Choosing the month shows its first document, number 1, before any number is picked.
+               f.ComboBox1.SelectedIndex = f.ComboBox1.FindStringExact(Date.Today.Year.ToString)
+               f.ComboBox9.SelectedIndex = f.ComboBox9.FindStringExact(Date.Today.Month.ToString)
+               Assert.Equal("1", f.ComboBox7.Text)
                Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal("Bar Centrale snc (Gialli Marco)", f.ComboBox8.Text)
+               Assert.Equal("99,49", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
            End Sub)
         Messaggi()
         Risposte(MsgBoxResult.Yes)
