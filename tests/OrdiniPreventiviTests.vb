@@ -49,9 +49,8 @@ Public Class OrdiniPreventiviTest
     End Function
 
     ' Chooses year, month and number in the Anno/Mese/Numero combos of the forms that show one
-    ' document (ComboBox1, ComboBox9, ComboBox7); picking the number loads it. A new month
-    ' preselects its first number and clears the form again, so the number is picked anew, as a
-    ' user's click in the list does.
+    ' document (ComboBox1, ComboBox9, ComboBox7); picking the number loads it. A number that the
+    ' month already preselected is picked anew, as a user's click in the list does.
     Private Shared Sub Scegli(f As Form, anno As ComboBox, mese As ComboBox, numero As ComboBox, n As String)
         anno.SelectedIndex = anno.FindStringExact(Date.Today.Year.ToString)
         mese.SelectedIndex = mese.FindStringExact(Date.Today.Month.ToString)
