@@ -127,9 +127,8 @@ errorHandler:
         ' "Selezionare" is the placeholder entry, and choosing it loads no numbers.
         If ComboBox9.Text <> "Selezionare" Then
             ComboBox7.Enabled = True
-            riempinumeri()
-
             cancellafattura()
+            riempinumeri()
         End If
 
     End Sub

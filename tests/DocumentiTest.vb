@@ -328,8 +328,8 @@ Public Class DocumentiTest
         Return CStr(C(f, "ComboBox7").Text) & ":" & String.Join(",", Celle(C(f, "DataGridView1"), 3))
     End Function
 
-    ' Server mode: the z modify forms of receipts, DDTs and orders. Picking the month opens the
-    ' month's first document with its lines; saving it keeps them on the server.
+    ' Server mode: the z modify forms of receipts, DDTs and orders, and Cancella Preventivo. Picking
+    ' the month opens the month's first document with its lines; saving it keeps them on the server.
     <Fact>
     Public Sub zModifica_IlMeseApreIlPrimoDocumentoConLeSueRighe()
         Avviato()
@@ -348,13 +348,18 @@ Public Class DocumentiTest
         Server("INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & ord & ",'','Verdi','Luca','','','','','','','','','CN')")
         Server("INSERT INTO ContenutoOrdinazione (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & ord & ",'Trapano','PZ',2,50,0.1,0,'',50)")
         Dim idDdt = Ddt(True, 1, {New Object() {2, "Toner", 45, 20}})
+        Server("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+        Dim prev = Server("SELECT max(ID) FROM Preventivi")
+        Server("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & prev & ",0,4,10,22)")
+        Server("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & prev & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & prev & ",'Porta blindata','PZ',1,800,0.22,0,'',800)")
 
         Dim righe = Ui(Function()
                            Dim p = My.Forms.Principale
                            Return {Mese(p.ToolStripMenuItem8, "zModRicevutaFiscale"), Mese(p.ModificaToolStripMenuItem, "zModDDT"),
-                                   Mese(p.ModificaOrdinazioneToolStripMenuItem, "zRevOrdinazione")}
+                                   Mese(p.ModificaOrdinazioneToolStripMenuItem, "zRevOrdinazione"), Mese(p.ToolStripMenuItem25, "zDelPreventivo")}
                        End Function)
-        Assert.Equal({"1:Penna", "1:Toner", "1:Trapano"}, righe)
+        Assert.Equal({"1:Penna", "1:Toner", "1:Trapano", "1:Porta blindata"}, righe)
         Messaggi()
         Ui(Sub() My.Forms.zModDDT.Button6.PerformClick())
         Assert.Contains("DDT modificato", Messaggi())
