@@ -123,10 +123,10 @@ Public Class AnagraficaClienti
         ' Cognome.
         If RadioButton5.Checked = True Then
             TestoFINALE = "Cognome"
-            Testo3 = " AND Nota1 LIKE '%" & Testo1.Replace("'", "''") & "%' "
+            Testo3 = " AND (Nota1 LIKE '%" & Testo1.Replace("'", "''") & "%' "
             Testo3 = Testo3 & " OR Nota2 LIKE '%" & Testo1.Replace("'", "''") & "%' "
             Testo3 = Testo3 & " OR Nota3 LIKE '%" & Testo1.Replace("'", "''") & "%' "
-            Testo3 = Testo3 & " OR Nota4 LIKE '%" & Testo1.Replace("'", "''") & "%' "
+            Testo3 = Testo3 & " OR Nota4 LIKE '%" & Testo1.Replace("'", "''") & "%') "
             Testo1 = ""
         End If
         ' Doubling single quotes keeps the text inside the SQL literal: a'b becomes a''b. The Nota
@@ -364,7 +364,7 @@ L0:
 
 
     Private Sub DataGridView1_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridView1.SelectionChanged
-        If DataGridView1.CurrentRow.Index <> DataGridView1.RowCount Then
+        If DataGridView1.CurrentRow IsNot Nothing Then
             Button2.Enabled = True
             Button3.Enabled = True
             Button5.Enabled = True
@@ -406,6 +406,7 @@ L0:
     ''' riempilista, so a Null field stays DBNull in the grid.
     ''' </summary>
     Private Sub riempilista2()
+        On Error GoTo L0
 
         Dim sql As String
         Dim mySqlCommand As OleDbCommand
@@ -467,6 +468,7 @@ L0:
             Next
 
         End If
+L0:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         If Err.Number <> 0 Then
@@ -522,6 +524,7 @@ L0:
 
         Dim Testo2 As String
         Dim Testo1 As String
+        Dim Testo3 As String = ""
         Dim mySqlRead As OleDbDataReader
         Dim Mese, Giorno, Result As Integer
 
@@ -545,8 +548,13 @@ L0:
 
         If TextBox1.Text = "*Mostra Tutti*" Then Testo1 = "" Else Testo1 = TextBox1.Text
         Testo1 = Testo1.Replace("'", "''")
+        If RadioButton5.Checked = True Then
+            Testo2 = "Cognome"
+            Testo3 = " AND (Nota1 LIKE '%" & Testo1 & "%' OR Nota2 LIKE '%" & Testo1 & "%' OR Nota3 LIKE '%" & Testo1 & "%' OR Nota4 LIKE '%" & Testo1 & "%') "
+            Testo1 = ""
+        End If
 
-        sql = "SELECT Count(*) FROM Anagrafica WHERE " & Query2 & Testo2 & " LIKE '%" & Testo1 & "%'" & Query1 & " "
+        sql = "SELECT Count(*) FROM Anagrafica WHERE " & Query2 & Testo2 & " LIKE '%" & Testo1 & "%'" & Query1 & " " & Testo3
         mySqlCommand = New OleDbCommand(sql, objConnection)
         mySqlRead = mySqlCommand.ExecuteReader
         mySqlRead.Read()
@@ -555,7 +563,7 @@ L0:
 
         If Result > 0 Then
 
-            sql = "SELECT * FROM Anagrafica WHERE " & Query2 & Testo2 & " LIKE '%" & Testo1 & "%'" & Query1 & " ORDER BY " & Testo2 & ""
+            sql = "SELECT * FROM Anagrafica WHERE " & Query2 & Testo2 & " LIKE '%" & Testo1 & "%'" & Query1 & " " & Testo3 & " ORDER BY " & Testo2 & ""
             Dim mySqlCommand1 As OleDbCommand = New OleDbCommand(sql, objConnection)
             Dim mySqlRead1 As OleDbDataReader = mySqlCommand1.ExecuteReader
 
@@ -564,9 +572,8 @@ L0:
                 dataD = mySqlRead1.Item(5)
 
                 ' TryParse reads the M/D/YYYY string using the current culture's date order.
-                ' Whether it parses decides which date part is compared with the picker's month
-                ' and which with its day. Date.Today only receives the parsed value, which is
-                ' discarded.
+                ' The comparison below uses the birth date's own month and day either way.
+                ' Date.Today only receives the parsed value, which is discarded.
                 If Date.TryParse(dataD.Month.ToString & "/" & dataD.Day.ToString & "/" & dataD.Year.ToString, Date.Today) Then
                     Mese = dataD.Month
                     Giorno = dataD.Day
@@ -575,7 +582,7 @@ L0:
                     Mese = dataD.Day
                 End If
 
-                If dataP.Month = Giorno And dataP.Day = Mese Then
+                If dataP.Month = dataD.Month And dataP.Day = dataD.Day Then
 
                     DataGridView1.Rows.Add(1)
 
@@ -596,9 +603,9 @@ L0:
             mySqlRead1.Close()
         End If
 
-        If Result > 1 Then
+        If DataGridView1.RowCount > 1 Then
             Label3.Text = DataGridView1.RowCount & " elementi trovati"
-        ElseIf Result = 1 Then
+        ElseIf DataGridView1.RowCount = 1 Then
             Label3.Text = DataGridView1.RowCount & " elemento trovato"
         Else
             Label3.Text = "Nessun elemento trovato"
@@ -967,12 +974,12 @@ L0:
             For I As Integer = 0 To DataGridView1.RowCount - 1
                 Nome = ""
                 Cellulare = ""
-                If DataGridView1.Item(1, I).Value <> "" Then
-                    Nome = DataGridView1.Item(1, I).Value
+                If Convert.ToString(DataGridView1.Item(1, I).Value) <> "" Then
+                    Nome = Convert.ToString(DataGridView1.Item(1, I).Value)
                 Else
-                    Nome = DataGridView1.Item(2, I).Value & " " & DataGridView1.Item(3, I).Value
+                    Nome = Convert.ToString(DataGridView1.Item(2, I).Value) & " " & Convert.ToString(DataGridView1.Item(3, I).Value)
                 End If
-                Cellulare = DataGridView1.Item(6, I).Value
+                Cellulare = Convert.ToString(DataGridView1.Item(6, I).Value)
                 If Cellulare <> "" Then
                     testo = testo & "BEGIN:VCARD" & vbNewLine
                     testo = testo & "VERSION:2.1" & vbNewLine
@@ -1044,6 +1051,7 @@ L0:
             IO.File.AppendAllText(Application.StartupPath & "\VCFTemp.txt", testo)
 
             Dim tr As System.IO.StreamReader = New System.IO.StreamReader(Application.StartupPath & "\VCFTemp.txt")
+            Try
 
             Dim N1, N5 As String
             Dim DataCell, dataHome, dataWork, NomeRubrica, CognomeRubrica As String
@@ -1267,8 +1275,10 @@ L0:
                     End If
                 End If
             Loop While N1 IsNot Nothing
-            tr.Dispose()
-            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            Finally
+                tr.Dispose()
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            End Try
             MsgBox("Importati " & tot & " contatti dalla rubrica.", vbInformation)
             clearlista()
             riempilista()
@@ -1337,10 +1347,10 @@ L0:
             sql = sql & "Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,"
             sql = sql & "Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia)"
             sql = sql & " VALUES ('" & RagCli.Replace("'", "''") & "','" & CognomeCli.Replace("'", "''") & "','" & NomeCli.Replace("'", "''") & "',"
-            sql = sql & "'',#" & Date.Today.Date & "#,'','','','','',"
+            sql = sql & "'',#" & Date.Today.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "#,'','','','','',"
             sql = sql & "'','','','','','','','','',"
             sql = sql & "'" & TelHome & "','" & TelWork & "','','','" & TelCell & "','" & TelCell & "',"
-            sql = sql & "'Contantto importato da rubrica telefonica.','','','',#" & Date.Now.Date & "#,'','')"
+            sql = sql & "'Contantto importato da rubrica telefonica.','','','',#" & Date.Now.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "#,'','')"
 
             mySqlCommand = New OleDbCommand(sql, objConnection)
             Dim mySqlAdapter As OleDbDataAdapter = mySqlCommand.ExecuteScalar()
