@@ -39,8 +39,7 @@ Public Class ArchivioOperazioni
         Dim iDR As Integer
         Dim sData As Date
 
-        ' Open only when closed, because an error jumps to Last past the Close and can leave the
-        ' connection open for the next call.
+        ' Open only when closed; the reader and the connection are closed again at Last.
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
         cmd.Connection = objConnection
@@ -94,6 +93,8 @@ Public Class ArchivioOperazioni
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Last:
+        If Lettore IsNot Nothing AndAlso Not Lettore.IsClosed Then Lettore.Close()
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' AppendAllText creates Error.log if it does not exist yet.
