@@ -255,7 +255,7 @@ Errore:
     End Sub
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        If DataGridView1.CurrentRow.Index <> DataGridView1.RowCount Then
+        If DataGridView1.CurrentRow IsNot Nothing AndAlso Not DataGridView1.CurrentRow.IsNewRow Then
             DataGridView2.Rows.Clear()
             RiempiDettaglio(DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value)
         End If
@@ -438,7 +438,7 @@ Errore:
                     If dr1.Item(6).ToString = "" Then
 
                         'NON c'è il PACCHETTO
-                        R1 = R1 + (dr1.Item(8) * (dr2.Item(1) - ((dr2.Item(1) / 100) * dr1.Item(11)) + (((dr2.Item(1) - ((dr2.Item(1) / 100) * dr1.Item(11))) / 100 * dr1.Item(10)))))
+                        R1 = R1 + (dr1.Item(8) * (dr2.Item(1) - ((dr2.Item(1) / 100) * dr1.Item(11)) + (((dr2.Item(1) / 100) * dr1.Item(11)) / 100 * dr1.Item(10))))
 
                     Else
                         'C'è il PACCHETTO
