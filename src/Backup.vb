@@ -12,12 +12,19 @@ Public Class Backup
         Return ChrW(34) & v & ChrW(34)
     End Function
 
+    Private Shared Sub ScriviLog(ByVal percorso As String, ByVal testo As String)
+        Try
+            IO.File.AppendAllText(percorso, testo)
+        Catch ex As UnauthorizedAccessException
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         ' Successful runs also fall through to Errh, so the Err.Number test there tells errors
         ' apart.
         On Error GoTo Errh
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
             If Principale.TextBoxiSystem.Text = "1" Then
                 If MsgBox("L'esportazione dei dati dal server remoto potrebbe richiedere molto tempo. Proseguire?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                     Dim Percorso, Percorso1 As String
@@ -40,7 +47,12 @@ Public Class Backup
                         ' The "true" argument converts to Wait = True, so this blocks until
                         ' mysqldump exits, with no timeout.
                         Shell(Percorso, AppWinStyle.Hide, "true")
-                        Principale.OneSave = 1
+                        Dim FileSql As New IO.FileInfo(FolderBrowserDialog1.SelectedPath & "\Database" & AYear.ToString & AMonth.ToString & ADay.ToString & AOra.ToString & AMinuti.ToString & ASecondi.ToString & ".sql")
+                        If FileSql.Exists AndAlso FileSql.Length > 0 Then
+                            Principale.OneSave = 1
+                        Else
+                            MsgBox("ATTENZIONE!!!" & Chr(13) & "I dati non sono stati esportati.", MsgBoxStyle.Critical)
+                        End If
                     Else
                         MsgBox("Impossibile trovare il file" & vbCrLf & Application.StartupPath & "\mysqldump.exe" & "!!!", MsgBoxStyle.Critical)
                     End If
@@ -52,7 +64,7 @@ Public Class Backup
                     AOra = DateAndTime.Now.Hour
                     AMinuti = DateAndTime.Now.Minute
                     ASecondi = DateAndTime.Now.Second
-                    Percorso1 = "\Database" & AYear.ToString & AMonth.ToString & ADay.ToString & AOra.ToString & AMinuti.ToString & ASecondi.ToString & ".mdb"
+                    Percorso1 = "\Database" & AYear.ToString & AMonth.ToString("00") & ADay.ToString("00") & AOra.ToString("00") & AMinuti.ToString("00") & ASecondi.ToString("00") & ".mdb"
                     If IO.File.Exists(Principale.TextBox5.Text) Then
                         ' File.Copy does not overwrite; an existing name from the same second
                         ' raises an error and goes to Errh.
@@ -77,7 +89,7 @@ Public Class Backup
                 AOra = DateAndTime.Now.Hour
                 AMinuti = DateAndTime.Now.Minute
                 ASecondi = DateAndTime.Now.Second
-                Percorso = "\Database" & AYear.ToString & AMonth.ToString & ADay.ToString & AOra.ToString & AMinuti.ToString & ASecondi.ToString & ".mdb"
+                Percorso = "\Database" & AYear.ToString & AMonth.ToString("00") & ADay.ToString("00") & AOra.ToString("00") & AMinuti.ToString("00") & ASecondi.ToString("00") & ".mdb"
                 If IO.File.Exists(Principale.TextBox5.Text) Then
                     IO.File.Copy(Principale.TextBox5.Text, FolderBrowserDialog1.SelectedPath & Percorso)
                 Else
@@ -111,7 +123,7 @@ Errh:
             MyPercorso = Application.StartupPath & "\Error.log"
             Percorso = AYear.ToString & "/" & AMonth.ToString & "/" & ADay.ToString & " Ora:" & DateAndTime.Now.Hour & ":" & DateAndTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine
             ' AppendAllText creates Error.log if it is missing.
-            IO.File.AppendAllText(MyPercorso, Percorso)
+            ScriviLog(MyPercorso, Percorso)
         End If
     End Sub
 
