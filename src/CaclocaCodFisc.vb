@@ -24,7 +24,7 @@ Public Class CaclocaCodFisc
         End If
         ' Sex is not checked here, so "non indicato" is passed on as is. A cadastral code must
         ' have exactly 4 characters.
-        If txtCognome.Text <> "" And txtNome.Text <> "" And txtDataNascita.Text <> "" And txtCodCatastale.Text <> "" And Len(txtCodCatastale.Text) = 4 Then
+        If txtCognome.Text <> "" And txtNome.Text <> "" And txtDataNascita.Text <> "" And IsDate(txtDataNascita.Text) And txtCodCatastale.Text <> "" And Len(txtCodCatastale.Text) = 4 Then
             ' calcolaCF takes sex before the cadastral code, the reverse of the constructor's
             ' order.
             CodiceFiscale = New CodiceFiscale(txtCognome.Text, txtNome.Text, DateValue(txtDataNascita.Text), txtCodCatastale.Text, Sesso)
@@ -78,6 +78,7 @@ Public Class CaclocaCodFisc
     End Sub
     Private Sub assegnacodice()
         On Error GoTo L0
+        txtCodCatastale.Text = ""
 
         ' The State check lets a call reuse a connection left open when an error skipped the Close
         ' below.
@@ -95,8 +96,8 @@ Public Class CaclocaCodFisc
         objCommand = New OleDb.OleDbCommand(strSQL, objConnection)
         objDataReader = objCommand.ExecuteReader()
 
-        ' If no row matches, Item(0) raises and the handler at L0 runs, so txtCodCatastale keeps
-        ' its earlier value.
+        ' If no row matches, Item(0) raises and the handler at L0 runs, so txtCodCatastale stays
+        ' empty.
         objDataReader.Read()
 
         'Assegno alla textbox il valore del campo codice corrispondente alla selezione della combobox
@@ -152,15 +153,12 @@ L0:
         objCommand = New OleDb.OleDbCommand(strSQL, objConnection)
         objDataReader = objCommand.ExecuteReader()
 
-        ' The loop count must not exceed the rows in Comuni, because Read is not checked. A
-        ' missing row makes Item(0) raise and jumps to L0, which leaves the day, month and year
-        ' lists unfilled.
-        For i = 1 To 10284
-            objDataReader.Read()
+        ' Reads every row in Comuni, whatever the number of rows.
+        While objDataReader.Read()
 
             'Adds an item to the List portion of the combo box.
             ComboBox4.Items.Add(objDataReader.Item(0))
-        Next i
+        End While
 
         'Selects item 0 in the combobox
         objDataReader.Close() ' Chiudo l'oggetto reader
