@@ -88,7 +88,7 @@ Partial Public Class CaricoMerce
             'String to integer
             For i = 1 To 12
                 ' Positions are 1-based and index 0 of the array is unused.
-                array_upc(i) = Int(TextBox1.Text.Chars(i - 1).ToString)
+                array_upc(i) = Val(TextBox1.Text.Chars(i - 1).ToString)
             Next i
             'UPC Valid Test
             somma_dispari = array_upc(1) + array_upc(3) + array_upc(5) + array_upc(7) + array_upc(9) + array_upc(11)
@@ -126,7 +126,7 @@ Partial Public Class CaricoMerce
             Dim i, somma_pari, somma_dispari, somma_totale, resto_diviso As Integer
             'String to integer
             For i = 1 To 13
-                array_ean(i) = Int(TextBox1.Text.Chars(i - 1).ToString)
+                array_ean(i) = Val(TextBox1.Text.Chars(i - 1).ToString)
             Next i
             'EAN Valid Test
             somma_dispari = array_ean(1) + array_ean(3) + array_ean(5) + array_ean(7) + array_ean(9) + array_ean(11)
@@ -380,8 +380,8 @@ EXT:
             rd1 = cmd1.ExecuteReader()
             rd1.Read()
             ' Assigning a different barcode raises TextBox1.TextChanged again, which reruns the
-            ' lookup.
-            TextBox1.Text = rd1(1).ToString
+            ' lookup, so the barcode is assigned only after rd1 is closed.
+            Dim codbar As String = rd1(1).ToString
             TextBox2.Text = rd1(2).ToString
             TextBox3.Text = rd1(3).ToString
             TextBox4.Text = rd1(4).ToString
@@ -413,14 +413,14 @@ EXT:
             ' Columns 13 to 16 are joined with no separator.
             TextBox26.Text = rd1(13).ToString & rd1(14).ToString & rd1(15).ToString & rd1(16).ToString
             ' Materiale is matched on the article ID without quotes, so the key must be numeric.
-            ' If no row exists, reading rd3(0) raises an error that is handled at EXT.
+            ' If no row exists, the suggested rate is left as it is.
             oledb = "SELECT IVAConsigliata FROM Materiale WHERE Merce=" & rd1(0).ToString
             cmd3 = New OleDbCommand(oledb, objConnection)
             rd3 = cmd3.ExecuteReader()
-            rd3.Read()
-            ComboBox4.Text = rd3(0).ToString
+            If rd3.Read() Then ComboBox4.Text = rd3(0).ToString
             rd3.Close()
             rd1.Close()
+            TextBox1.Text = codbar
             If ComboBox4.Text = "" Then
                 ComboBox4.SelectedIndex = ComboBox4.SelectionStart + 3
             End If
@@ -472,7 +472,7 @@ EXT:
             Dim rd1 As OleDbDataReader
             rd1 = cmd1.ExecuteReader()
             rd1.Read()
-            TextBox1.Text = rd1(1).ToString
+            Dim codbar As String = rd1(1).ToString
             TextBox2.Text = rd1(2).ToString
             TextBox3.Text = rd1(3).ToString
             TextBox4.Text = rd1(4).ToString
@@ -504,10 +504,10 @@ EXT:
             cmd2 = New OleDbCommand(oledb, objConnection)
             Dim rd2 As OleDbDataReader
             rd2 = cmd2.ExecuteReader()
-            rd2.Read()
-            ComboBox4.Text = rd2(0).ToString
+            If rd2.Read() Then ComboBox4.Text = rd2(0).ToString
             rd2.Close()
             rd1.Close()
+            TextBox1.Text = codbar
             If ComboBox4.Text = "" Then
                 ComboBox4.SelectedIndex = ComboBox4.SelectionStart + 3
             End If
