@@ -178,7 +178,7 @@ Exit_Err:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-        ComboBox3.SelectedIndex = ComboBox3.SelectionStart
+        If ComboBox3.Items.Count > 0 Then ComboBox3.SelectedIndex = ComboBox3.SelectionStart
         TextBox12.Text = ComboBox3.Text
         If TextBox12.Text = "" Then
             Exit Sub
@@ -530,14 +530,13 @@ Exit_Err:
     End Sub
 
     Private Sub SaveImg()
+        If TextBoxImg.Text = "" Then Exit Sub
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        If TextBoxImg.Text = "" Then Exit Sub
-        ' The target is PercorsoDati\Item\<barcode>.<last three characters of the source path>.
-        ' Example: "C:\foto\a.jpg" with barcode 8001 gives "...\Item\8001.jpg". A source path
-        ' shorter than three characters makes Substring throw.
-        Dim PercorsoNuovaImg As String = Principale.PercorsoDati + "\Item\" + TextBox1.Text + "." + TextBoxImg.Text.Substring(TextBoxImg.Text.Length - 3, 3)
+        ' The target is PercorsoDati\Item\<barcode><extension of the source path>.
+        ' Example: "C:\foto\a.jpg" with barcode 8001 gives "...\Item\8001.jpg".
+        Dim PercorsoNuovaImg As String = Principale.PercorsoDati + "\Item\" + TextBox1.Text + Path.GetExtension(TextBoxImg.Text)
         ' Copying a file onto itself raises an IOException, so the copy is skipped when the image
         ' is already in place. Overwrite replaces an earlier image for the same barcode.
         If TextBoxImg.Text <> PercorsoNuovaImg Then
