@@ -4,6 +4,7 @@ Partial Public Class CaricoMerce
     Inherits System.Windows.Forms.Form
 
     Private Sub CALCOLASTATICO()
+        On Error GoTo ErrorHandler
 
         '''' VARIABILI RELATIVE ALL' INTERAZIONE CON IL DATABASE SQL
         Dim RigheTrovate As Integer
@@ -27,6 +28,7 @@ Partial Public Class CaricoMerce
         Dim commando As OleDbCommand
         Dim commandoVerific As OleDbCommand
         Dim adapterIn As OleDbDataAdapter
+        Dim NotaOriginale As String = TextBox26.Text
         'eliminiamo gli eventuali apici
         TextBox26.Text = TextBox26.Text.Replace("'", "''")
 
@@ -34,12 +36,12 @@ Partial Public Class CaricoMerce
         Dim N1 As String
         Dim contatore As Integer
         For contatore = 0 To 3
-            If TextBox26.Text.Length - (250 * contatore) > 250 Then
-                N1 = TextBox26.Text.Substring(250 * contatore, 250)
-                TestoAPP(contatore) = N1
+            If NotaOriginale.Length - (250 * contatore) > 250 Then
+                N1 = NotaOriginale.Substring(250 * contatore, 250)
+                TestoAPP(contatore) = N1.Replace("'", "''")
             Else
-                N1 = TextBox26.Text.Substring(250 * contatore, TextBox26.Text.Length - (250 * contatore))
-                TestoAPP(contatore) = N1
+                N1 = NotaOriginale.Substring(250 * contatore, NotaOriginale.Length - (250 * contatore))
+                TestoAPP(contatore) = N1.Replace("'", "''")
                 Exit For
             End If
 
@@ -144,6 +146,7 @@ Partial Public Class CaricoMerce
                 adapterIn = commandoVerific.ExecuteScalar()
             End If
         End If
+ErrorHandler:
         If objConnection.State = 1 Then
             objConnection.Close()
         End If
@@ -193,12 +196,12 @@ Partial Public Class CaricoMerce
 
             For contatore = 0 To 10
                 If ultimoId.Equals(DBNull.Value) Then  'Se la colonna è vuota significa che stiamo inserendo il primo codice interno
-                    NuovoCodiceInt = Me.TextBox2.Text.Replace("'", "''") & "(1)"
+                    NuovoCodiceInt = Me.TextBox2.Text & "(1)"
                 Else
-                    NuovoCodiceInt = Me.TextBox2.Text.Replace("'", "''") & "(" & ultimoId + 1 & ")"
+                    NuovoCodiceInt = Me.TextBox2.Text & "(" & ultimoId + 1 & ")"
                 End If
 
-                comando3 = New OleDbCommand("SELECT count(CODINT) FROM Merce WHERE CODINT='" & NuovoCodiceInt & "'", objConnection)
+                comando3 = New OleDbCommand("SELECT count(CODINT) FROM Merce WHERE CODINT='" & NuovoCodiceInt.Replace("'", "''") & "'", objConnection)
                 adapter3 = comando3.ExecuteReader
                 adapter3.Read()
                 contatoreQuantiCodInt2 = adapter3(0)
@@ -269,12 +272,12 @@ ErrorHandler:
 
             For contatore = 0 To 10
                 If ultimoId.Equals(DBNull.Value) Then  'Se la colonna è vuota significa che stiamo inserendo il primo codice interno
-                    NuovoCodiceInt = Me.TextBox8.Text.Replace("'", "''") & "(1)"
+                    NuovoCodiceInt = Me.TextBox8.Text & "(1)"
                 Else
-                    NuovoCodiceInt = Me.TextBox8.Text.Replace("'", "''") & "(" & ultimoId + 1 & ")"
+                    NuovoCodiceInt = Me.TextBox8.Text & "(" & ultimoId + 1 & ")"
                 End If
 
-                comando3 = New OleDbCommand("SELECT count(Campo6) FROM Merce WHERE Campo6='" & NuovoCodiceInt & "'", objConnection)
+                comando3 = New OleDbCommand("SELECT count(Campo6) FROM Merce WHERE Campo6='" & NuovoCodiceInt.Replace("'", "''") & "'", objConnection)
                 adapter3 = comando3.ExecuteReader
                 adapter3.Read()
                 contatoreQuantiCodInt2 = adapter3(0)
