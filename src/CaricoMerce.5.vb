@@ -44,7 +44,9 @@ Partial Public Class CaricoMerce
         Dim dbr As OleDbDataReader
         dbr = cmd.ExecuteReader()
         dbr.Read()
-        If dbr(0) > 0 Then
+        Dim conta As Integer = dbr(0)
+        dbr.Close()
+        If conta > 0 Then
             SQLcmd = "UPDATE Materiale SET Nome='" & nome_inserito & "',CodInterno='" & codint_inserito & "',PrezzoV='" & pv & "',PrezzoA='" & pa & "',CodEsterno='" & cod_esterno & "',IVAConsigliata='" & se & "' WHERE Merce=" & TextBox15.Text
             Dim objCommand1 As OleDbCommand
             Dim objAdapter As OleDbDataAdapter
@@ -69,6 +71,7 @@ Partial Public Class CaricoMerce
 
 Errore_Handler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim strLogFile As String = Application.StartupPath & "\Error.log"
             Dim strDescription(17) As String
@@ -111,16 +114,15 @@ Errore_Handler:
         'recupero la nota e divido in parti da 250 caratteri.
         Dim caratteri As Integer = 0
         Dim j As Integer
-        TextBox26.Text = TextBox26.Text.Replace("'", "''")
+        Dim formattato As Boolean = False
         For j = 0 To 3
             If TextBox26.Text.Length - 250 * j > 250 Then
-                Note(j) = TextBox26.Text.Substring(250 * j, 250)
+                Note(j) = TextBox26.Text.Substring(250 * j, 250).Replace("'", "''")
             Else
-                Note(j) = TextBox26.Text.Substring(250 * j, TextBox26.Text.Length - 250 * j)
+                Note(j) = TextBox26.Text.Substring(250 * j, TextBox26.Text.Length - 250 * j).Replace("'", "''")
                 Exit For
             End If
         Next
-        TextBox26.Text = TextBox26.Text.Replace("''", "'")
 
         If objConnection.State = 0 Then objConnection.Open()
 
@@ -139,9 +141,10 @@ Errore_Handler:
         TextBox12.Text = TextBox12.Text.Replace("'", "''")
         TextBox13.Text = TextBox13.Text.Replace("'", "''")
         ComboBox2.Text = ComboBox2.Text.Replace("'", "''")
-        If TextBox17.Text = "" Then TextBox17.Text = TextBox3.Text
+        formattato = True
+        If TextBox17.Text = "" Then TextBox17.Text = TextBox3.Text.Replace("''", "'")
 
-        SQLcmd = "SELECT Count(*) FROM Merce WHERE (CODBAR='" & TextBox1.Text & "' AND CODBAR<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "')"
+        SQLcmd = "SELECT Count(*) FROM Merce WHERE (CODBAR='" & TextBox1.Text & "' AND CODBAR<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text & "' AND CODINT<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "')"
         Dim objCommandConta As New OleDbCommand(SQLcmd, objConnection)
         Dim Rs2 As OleDbDataReader
         Rs2 = objCommandConta.ExecuteReader()
@@ -173,7 +176,7 @@ Errore_Handler:
             objAdapter = objCommand.ExecuteScalar
         Else
             'AGGIORNARE il record
-            SQLcmd = "UPDATE Merce SET CODBAR='" & TextBox1.Text & "',CODINT='" & TextBox2.Text & "',Campo1='" & TextBox3.Text & "',Campo2='" & TextBox4.Text & "',Campo3='" & TextBox5.Text & "',Campo4='" & TextBox6.Text & "',Campo5='" & TextBox7.Text & "',Campo6='" & TextBox8.Text & "',Campo7='" & TextBox9.Text & "',Campo8='" & TextBox10.Text & "',Campo9='" & TextBox11.Text & "',Campo10='" & TextBox12.Text & "',Nota1='" & Note(0) & "',Nota2='" & Note(1) & "',Nota3='" & Note(2) & "',Nota4='" & Note(3) & "',FornitoreNome='" & fo & "',FornitoreID=" & fo_ok & " WHERE (CODBAR='" & TextBox1.Text & "' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text & "' AND CODINT<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "')"
+            SQLcmd = "UPDATE Merce SET CODBAR='" & TextBox1.Text & "',CODINT='" & TextBox2.Text & "',Campo1='" & TextBox3.Text & "',Campo2='" & TextBox4.Text & "',Campo3='" & TextBox5.Text & "',Campo4='" & TextBox6.Text & "',Campo5='" & TextBox7.Text & "',Campo6='" & TextBox8.Text & "',Campo7='" & TextBox9.Text & "',Campo8='" & TextBox10.Text & "',Campo9='" & TextBox11.Text & "',Campo10='" & TextBox12.Text & "',Nota1='" & Note(0) & "',Nota2='" & Note(1) & "',Nota3='" & Note(2) & "',Nota4='" & Note(3) & "',FornitoreNome='" & fo & "',FornitoreID=" & fo_ok & " WHERE (CODBAR='" & TextBox1.Text & "' AND CODBAR<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text & "' AND CODINT<>'' AND MultiBC='" & TextBox17.Text.Replace("'", "''") & "')"
             Dim objCommand As New OleDbCommand(SQLcmd, objConnection)
             Dim objAdapter As OleDbDataAdapter
             objAdapter = objCommand.ExecuteScalar
@@ -211,6 +214,7 @@ Errore_Handler:
         TextBox11.Text = TextBox11.Text.Replace("''", "'")
         TextBox12.Text = TextBox12.Text.Replace("''", "'")
         TextBox13.Text = TextBox13.Text.Replace("''", "'")
+        formattato = False
 
         If objConnection.State = 0 Then objConnection.Open()
 
@@ -231,6 +235,7 @@ Errore_Handler:
 
 Errore_Handler:
         If Err.Number <> 0 Then
+            If formattato Then ripristinaTesti()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim strLogFile As String = Application.StartupPath & "\Error.log"
             Dim strDescription(17) As String
@@ -256,6 +261,12 @@ Errore_Handler:
         Else
 
         End If
+    End Sub
+
+    Private Sub ripristinaTesti()
+        For Each c As System.Windows.Forms.Control In New System.Windows.Forms.Control() {ComboBox2, TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12, TextBox13}
+            c.Text = c.Text.Replace("''", "'")
+        Next
     End Sub
 
 End Class
