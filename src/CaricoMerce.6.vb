@@ -16,6 +16,7 @@ Partial Public Class CaricoMerce
     Private Sub movimento()
         On Error GoTo ErrHandler
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim Raddoppiati As Boolean = True
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox2.Text = TextBox2.Text.Replace("'", "''")
         TextBox3.Text = TextBox3.Text.Replace("'", "''")
@@ -82,12 +83,13 @@ Partial Public Class CaricoMerce
         TextBox12.Text = TextBox12.Text.Replace("''", "'")
         TextBox13.Text = TextBox13.Text.Replace("''", "'")
         ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
+        Raddoppiati = False
 
 
         'RETE
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            If Connessione = True Then
 
                 'SICNORIZZO
                 If IDRete <> "" Then
@@ -112,7 +114,7 @@ Partial Public Class CaricoMerce
 
         mySQL = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & CDate(Now).Date & "','" & CDate(Now).Hour & ":" & _
               CDate(Now).Minute & "','Movimento CARICO merce: " & TextBox1.Text & "  Q.tà " & TextBox13.Text & _
-              "  Data " & DateTimePicker1.Value & " Magazzino: " & ComboBox1.Text & "','" & Utente & "')"
+              "  Data " & DateTimePicker1.Value & " Magazzino: " & ComboBox1.Text.Replace("'", "''") & "','" & Utente & "')"
         miocod = New OleDbCommand(mySQL, objConnection)
         myAdapter = miocod.ExecuteScalar
         TextBox1.Text = TextBox1.Text.Replace("''", "'")
@@ -122,6 +124,25 @@ Partial Public Class CaricoMerce
 
 ErrHandler:
         If Err.Number Then
+            If Riscodice2 IsNot Nothing AndAlso Not Riscodice2.IsClosed Then Riscodice2.Close()
+            If riscodice3 IsNot Nothing AndAlso Not riscodice3.IsClosed Then riscodice3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If Raddoppiati Then
+                TextBox1.Text = TextBox1.Text.Replace("''", "'")
+                TextBox2.Text = TextBox2.Text.Replace("''", "'")
+                TextBox3.Text = TextBox3.Text.Replace("''", "'")
+                TextBox4.Text = TextBox4.Text.Replace("''", "'")
+                TextBox5.Text = TextBox5.Text.Replace("''", "'")
+                TextBox6.Text = TextBox6.Text.Replace("''", "'")
+                TextBox7.Text = TextBox7.Text.Replace("''", "'")
+                TextBox8.Text = TextBox8.Text.Replace("''", "'")
+                TextBox9.Text = TextBox9.Text.Replace("''", "'")
+                TextBox10.Text = TextBox10.Text.Replace("''", "'")
+                TextBox11.Text = TextBox11.Text.Replace("''", "'")
+                TextBox12.Text = TextBox12.Text.Replace("''", "'")
+                TextBox13.Text = TextBox13.Text.Replace("''", "'")
+                ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
+            End If
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim PATHFILELOG As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(PATHFILELOG, CStr(Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & CDate(Now).Hour & ":" & _
