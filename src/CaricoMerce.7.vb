@@ -240,8 +240,8 @@ SegueTornio1:
                 Label5.Text = "Dato 01"
                 Label6.Text = "Dato 02"
                 Label7.Text = "Linea"
-                Label10.Text = "Dato 04"
-                Label11.Text = "Dato 05"
+                Label10.Text = "Dato 03"
+                Label11.Text = "Dato 04"
                 Label12.Text = "Tipologia"
             End If
         If objConnection.State = ConnectionState.Open Then
@@ -408,7 +408,7 @@ SegueTornio1:
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         'agiscono in modo dinamico sui prodotti non repertati in merce
-        If DataGridView1.ColumnCount > 0 Then
+        If DataGridView1.ColumnCount > 0 AndAlso DataGridView1.CurrentRow IsNot Nothing Then
             ' TextBox16 is set first and TextBox17 is copied from it, so the two match and no
             ' rename is pending. TextBox17_TextChanged then recalculates instead of zeroing
             ' TextBox14.
@@ -562,6 +562,9 @@ SegueTornio1:
         Label6.Text = datoA2
         Label10.Text = datoA3
         Label11.Text = datoA4
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
 
 
