@@ -35,13 +35,11 @@ Partial Public Class CaricoMerceConFattura
         TextBox29.Text = objReader.Item(4).ToString
         ComboBox5.Text = ""
         Dim j As Integer = 0
-        ' RicIva runs only when column 7 of the material matches an item of ComboBox5. Otherwise
-        ' TextBox12 keeps the unconverted price.
-        For j = 0 To ComboBox5.Items.Count - 1
-            If ComboBox5.Items.Item(j).ToString = objReader.Item(7).ToString Then
-                ComboBox5.SelectedText = objReader.Item(7).ToString
-
-                RicIva()
+        ' ComboBox6 takes the VAT of column 7 when it is one of its rates. The purchase price is
+        ' kept as stored, as InsRigaFattura does.
+        For j = 0 To ComboBox6.Items.Count - 1
+            If ComboBox6.Items.Item(j).ToString = objReader.Item(7).ToString Then
+                ComboBox6.Text = objReader.Item(7).ToString
 
                 Exit For
             End If
@@ -58,6 +56,8 @@ Partial Public Class CaricoMerceConFattura
 ' logged.
 errorhandler:
         If Err.Number Then
+            If objReader IsNot Nothing Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' creazione file di log
             IO.File.AppendAllText(Application.StartupPath & "\" & "Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -142,7 +142,12 @@ errorhandler:
 
             ' Int floors the received quantity, so "3,7" adds 3. Example: a stored Qt of 10 plus 3
             ' received is saved as 13.
-            totqt = totqt + Int(TextBox13.Text)
+            Try
+                totqt = totqt + Int(TextBox13.Text)
+            Catch
+                objConnection3.Close()
+                Throw
+            End Try
 
 
             ' The date is written as year-month-day without zero padding, so single-digit months
@@ -495,7 +500,10 @@ errorhandler:
         OpenFileDialog1.Filter = "File (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
+            OpenFileDialog1.Dispose()
+            Exit Sub
+        End If
 
         Try
             ' Load throws before TextBoxImg is set, so the path is stored only for a file that
