@@ -90,7 +90,7 @@ Partial Public Class CaricoMerceConFattura
         resulta = "UPDATE Merce SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CODBAR='" & Me.TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "') OR (CODINT='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
         objCommand = New OleDbCommand(resulta, Me.objConnection)
         objDataAdapter = objCommand.ExecuteScalar
-        resulta = "UPDATE Table20 SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CampoA1='" & Me.TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & Me.TextBox15.Text.Replace("'", "''") & "') OR (CampoA2='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
+        resulta = "UPDATE Table20 SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CampoA1='" & Me.TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "') OR (CampoA2='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
         objCommand2 = New OleDbCommand(resulta, Me.objConnection)
         objDataAdapter2 = objCommand2.ExecuteScalar
         If Me.objConnection.State = ConnectionState.Open Then
@@ -194,6 +194,11 @@ Partial Public Class CaricoMerceConFattura
         End If
         Exit Sub
 errorhandler:
+        If ObjDataReader3 IsNot Nothing AndAlso Not ObjDataReader3.IsClosed Then ObjDataReader3.Close()
+        If objDataReader2 IsNot Nothing AndAlso Not objDataReader2.IsClosed Then objDataReader2.Close()
+        If Me.objConnection.State = ConnectionState.Open Then
+            Me.objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error " + Str(Err.Number) + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathname As String
