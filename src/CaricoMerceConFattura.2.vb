@@ -333,6 +333,7 @@ errorhandler:
 
             ' When the stored value is not among the items nothing is selected, and the text is
             ' set directly below.
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = ObjReader(17).ToString
             If ComboBox2.Text = "" Then
                 ComboBox2.Text = ObjReader(17).ToString
@@ -342,13 +343,13 @@ errorhandler:
             ' The article ID from column 0 goes in unquoted, as a number. If Materiale has no row
             ' for it, reading the value fails and control passes to the error handler.
             query = "SELECT IVAConsigliata FROM Materiale WHERE Merce=" & ObjReader(0).ToString
+            ObjReader.Close()
             Dim command2 As New OleDbCommand(query, objConnection)
             Dim ObjReader2a As OleDbDataReader
             ObjReader2a = command2.ExecuteReader()
             ObjReader2a.Read()
             ComboBox8.Text = ObjReader2a(0).ToString
             ObjReader2a.Close()
-            ObjReader.Close()
             If ComboBox8.Text = "" Then
                 ' With the caret at 0 this selects index 3, so ComboBox8 needs at least four items
                 ' or the assignment goes to the error handler.
