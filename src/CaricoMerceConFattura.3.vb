@@ -42,8 +42,8 @@ Partial Public Class CaricoMerceConFattura
     End Sub
 
     Private Sub riempicodici()
-        ' On any error control jumps to routineERR, which shows a message and appends to
-        ' Error.log; the Close below is skipped on that path.
+        ' On any error control jumps to routineERR, which closes the connection, shows a message
+        ' and appends to Error.log.
         On Error GoTo routineERR
 
 
@@ -76,6 +76,9 @@ Partial Public Class CaricoMerceConFattura
         End If
         Exit Sub
 routineERR:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str$(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathFile As String = Application.StartupPath + "\Error.log"
@@ -151,6 +154,7 @@ routineERR:
 
     Private Sub riempiCombo()
         On Error GoTo routineERR
+        ComboBox2.Items.Clear()
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -297,7 +301,9 @@ routineERR:
         TextBox26.Text = ""
         riempicombomagazzini()
         riempiCombo()
-        ComboBox1.SelectedIndex = 0
+        If ComboBox1.Items.Count > 0 Then
+            ComboBox1.SelectedIndex = 0
+        End If
         ' Clearing and re-checking forces CheckedChanged, so TextBox1 is re-enabled and focused
         ' and Button4 shown even if RadioButton1 was already checked.
         RadioButton1.Checked = False
@@ -418,6 +424,9 @@ routineERR:
         End If
     End Sub
     Private Sub SaveImg()
+        If TextBoxImg.Text = "" Then
+            Exit Sub
+        End If
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
