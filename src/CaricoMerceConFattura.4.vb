@@ -28,20 +28,18 @@ Partial Public Class CaricoMerceConFattura
         Dim account() As String
         account = New String(4) {}
 
-        TextBox26.Text() = TextBox26.Text().Replace("'", "''")
-
         Dim it As Integer
         For it = 0 To 3
             If TextBox26.Text.Length - (250 * it) > 250 Then
-                account(it) = TextBox26.Text().Substring(250 * it, 250)
+                account(it) = TextBox26.Text().Substring(250 * it, 250).Replace("'", "''")
             Else
-                account(it) = TextBox26.Text().Substring(250 * it, TextBox26.Text.Length - (250 * it))
+                account(it) = TextBox26.Text().Substring(250 * it, TextBox26.Text.Length - (250 * it)).Replace("'", "''")
                 Exit For
             End If
 
         Next
 
-        TextBox26.Text() = TextBox26.Text().Replace("''", "'")
+        Try
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -122,6 +120,11 @@ Partial Public Class CaricoMerceConFattura
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Finally
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objReader2 IsNot Nothing AndAlso Not objReader2.IsClosed Then objReader2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -184,16 +187,16 @@ Partial Public Class CaricoMerceConFattura
 
             For indiceref = 0 To 10
                 If appoggio2b.Equals(DBNull.Value) Then
-                    appoggio2 = TextBox2.Text.Replace("'", "''") & "(1)"
+                    appoggio2 = TextBox2.Text & "(1)"
 
                 Else
 
-                    appoggio2 = TextBox2.Text.Replace("'", "''") & "(" & appoggio2b + 1 & ")"
+                    appoggio2 = TextBox2.Text & "(" & appoggio2b + 1 & ")"
 
                 End If
 
 
-                strSQL = "SELECT count(CODINT) FROM Merce WHERE CODINT='" & appoggio2 & "'"
+                strSQL = "SELECT count(CODINT) FROM Merce WHERE CODINT='" & appoggio2.Replace("'", "''") & "'"
                 objCommand3 = New OleDbCommand(strSQL, objConnection)
                 objDataAdapter3 = objCommand3.ExecuteReader
                 objDataAdapter3.Read()
@@ -285,16 +288,16 @@ GestioneErrori:
 
             For indiceref = 0 To 10
                 If appoggio2b.Equals(DBNull.Value) Then
-                    appoggio2 = TextBox8.Text.Replace("'", "''") & "(1)"
+                    appoggio2 = TextBox8.Text & "(1)"
 
                 Else
 
-                    appoggio2 = TextBox8.Text.Replace("'", "''") & "(" & appoggio2b + 1 & ")"
+                    appoggio2 = TextBox8.Text & "(" & appoggio2b + 1 & ")"
 
                 End If
 
 
-                strSQL = "SELECT count(Campo6) FROM Merce WHERE Campo6='" & appoggio2 & "'"
+                strSQL = "SELECT count(Campo6) FROM Merce WHERE Campo6='" & appoggio2.Replace("'", "''") & "'"
                 objCommand3 = New OleDbCommand(strSQL, objConnection)
                 objDataAdapter3 = objCommand3.ExecuteReader
                 objDataAdapter3.Read()
