@@ -26,6 +26,7 @@ Partial Public Class CaricoMerceConFattura
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim testiOriginali() As String = {TextBox1.Text, TextBox2.Text, TextBox3.Text, TextBox4.Text, TextBox5.Text, TextBox6.Text, TextBox7.Text, TextBox8.Text, TextBox9.Text, TextBox10.Text, TextBox11.Text, TextBox12.Text, TextBox13.Text, ComboBox1.Text}
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox2.Text = TextBox2.Text.Replace("'", "''")
         TextBox3.Text = TextBox3.Text.Replace("'", "''")
@@ -110,7 +111,7 @@ Partial Public Class CaricoMerceConFattura
         Op = Op.Replace("'", "''")
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox13.Text = TextBox13.Text.Replace("'", "''")
-        sqlix = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Movimento CARICO merce: " & TextBox1.Text & "  Q.tà " & TextBox13.Text & "  Data " & DateTimePicker1.Value & " Magazzino: " & ComboBox1.Text & "','" & Op & "')"
+        sqlix = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Movimento CARICO merce: " & TextBox1.Text & "  Q.tà " & TextBox13.Text & "  Data " & DateTimePicker1.Value & " Magazzino: " & ComboBox1.Text.Replace("'", "''") & "','" & Op & "')"
         cmd = New OleDbCommand(sqlix, objConnection)
         RSMOV = cmd.ExecuteScalar
         TextBox1.Text = TextBox1.Text.Replace("''", "'")
@@ -123,6 +124,13 @@ Partial Public Class CaricoMerceConFattura
 L0:
         Dim strPath As String
         If Err.Number Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If testiOriginali IsNot Nothing Then
+                Dim campi() As System.Windows.Forms.Control = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12, TextBox13, ComboBox1}
+                For i As Integer = 0 To campi.Length - 1
+                    campi(i).Text = testiOriginali(i)
+                Next
+            End If
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Name.ToString & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             strPath = System.Windows.Forms.Application.StartupPath & "\Error.log"
             File.AppendAllText(strPath, Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -273,6 +281,7 @@ L0:
 
         Dim strPath As String
         If Err.Number Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             strPath = System.Windows.Forms.Application.StartupPath & "\Error.log"
             File.AppendAllText(strPath, Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
