@@ -297,7 +297,7 @@ Partial Public Class CaricoMerceConFattura
         objReader.Close()
         If objConnection.State = 1 Then objConnection.Close()
 
-        ComboBox3.SelectedIndex = ComboBox3.SelectionStart
+        If ComboBox3.SelectionStart < ComboBox3.Items.Count Then ComboBox3.SelectedIndex = ComboBox3.SelectionStart
         ' Assigning TextBox12.Text raises this handler again only when the text actually changes.
         ' It settles once TextBox12 matches ComboBox3.
         TextBox12.Text = ComboBox3.Text
@@ -322,6 +322,7 @@ Partial Public Class CaricoMerceConFattura
         tip3 = objReader2(4)
         tip4 = objReader2(5)
         objReader2.Close()
+        If objConnection.State = 1 Then objConnection.Close()
 
         ' Only four labels are taken from the chosen type. Label7 and Label12 keep their values
         ' from AssegnaDatiMerce.
@@ -431,6 +432,7 @@ ERR:    MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToSt
         objReader.Read()
         num_camp = objReader(0)
         objReader.Close()
+        If objConnection.State = 1 Then objConnection.Close()
 
         ' Returns the number of Fornitori rows.
         Return (num_camp)
@@ -474,6 +476,8 @@ ERR:    MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToSt
 
         Exit Sub
 ERR:    MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State = 1 Then objConnection.Close()
         Dim writer As StreamWriter = New StreamWriter(Application.StartupPath & "\Error.log", True)
         writer.Write(Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         writer.Close()
