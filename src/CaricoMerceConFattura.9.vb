@@ -15,7 +15,7 @@ Partial Public Class CaricoMerceConFattura
 
 
     ''' <summary>
-    ''' Returns the next number for the current calendar year among FattureR rows whose Numerazione
+    ''' Returns the next number for the year chosen in DateTimePicker2 among FattureR rows whose Numerazione
     ''' is empty. On error it logs, shows a message and returns Nothing, which becomes 0 when
     ''' assigned to an Integer. The connection is left open for the caller.
     ''' </summary>
@@ -24,7 +24,7 @@ Partial Public Class CaricoMerceConFattura
         Dim Anno As Integer
         Dim DataODierna As Date
         DataODierna = Now.Date
-        Anno = DataODierna.Year
+        Anno = DateTimePicker2.Value.Year
         Dim UltimoNumero As Integer
 
         Dim cmd As OleDbCommand
@@ -287,7 +287,7 @@ ErrorHandler:
             cmd5 = New OleDbCommand(dbSQL, objConnection)
             da5 = cmd5.ExecuteScalar()
         Else
-            If IDDelCliente = 0 Then
+            If Immediata = 0 Then
                 MsgBox("I Dati del Fornitore sono stati rimossi dal DataBase!" & Chr(13) & "La fattura sarà registrata con i dati visualizzati.", MsgBoxStyle.Exclamation)
             End If
 
@@ -346,11 +346,11 @@ ErrorHandler:
             Dim FF As String = DataGridView1.Rows(I).Cells(9).Value
             Dim GG As String = DataGridView1.Rows(I).Cells(6).Value
             Dim HH As String = DataGridView1.Rows(I).Cells(7).Value
-            AA = AA.Replace("'", "''")
+            AA = Replace(AA, "'", "''")
             ' Column 6 holds the VAT as a percentage and is stored as a fraction, so 22 becomes
             ' 0.22.
             Dim IVA As Double = DataGridView1.Rows(I).Cells(6).Value / 100
-            BB = BB.Replace("'", "''")
+            BB = Replace(BB, "'", "''")
             CC = Replace(CC, "'", "''")
             DD = Replace(DD, "'", "''")
             EE = Replace(EE, "'", "''")
@@ -388,6 +388,8 @@ AFTER_ERROR:
 ' Any failure stops the save where it stands. Rows already inserted stay in place because no
 ' transaction is used.
 ErrorHandler:
+        If reader10 IsNot Nothing AndAlso Not reader10.IsClosed Then reader10.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & _
             " in Form " & Me.Name.ToString() & vbNewLine & _
