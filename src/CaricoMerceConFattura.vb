@@ -153,6 +153,7 @@ Partial Public Class CaricoMerceConFattura
 
             ' carica codice a barre in vettore e in variabile per controllo
             For iter = 1 To 12
+                If TextBox1.Text(iter - 1) < "0"c Or TextBox1.Text(iter - 1) > "9"c Then Return 0
                 vettoreupc(iter) = Int(TextBox1.Text(iter - 1).ToString)
             Next
 
@@ -211,6 +212,7 @@ Partial Public Class CaricoMerceConFattura
 
             ' carica codice a barre in vettore e in variabile per controllo
             For iter = 1 To 13
+                If TextBox1.Text(iter - 1) < "0"c Or TextBox1.Text(iter - 1) > "9"c Then Return 0
                 vettoreupc(iter) = Int(TextBox1.Text(iter - 1).ToString)
             Next
 
