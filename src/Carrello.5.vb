@@ -32,6 +32,7 @@ Partial Public Class Carrello
         MDB(1) = ""
         MDB(2) = ""
         MDB(3) = ""
+        On Error GoTo ChiudiConnessione
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -93,6 +94,7 @@ Partial Public Class Carrello
         End If
 
 
+ChiudiConnessione:
         If objConnection.State = ConnectionState.Open Then
 
             Me.objConnection.Close()
