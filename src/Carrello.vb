@@ -216,8 +216,9 @@ Partial Public Class Carrello
             If TextBoxIDCli.Text = "" Then
                 ComboBox1.SelectedIndex = ComboBox1.SelectionStart
             Else
-                ComboBox2.SelectedItem = TextBoxIDCli.Text
-                ComboBox2.SelectedIndex = ComboBox2.SelectedItem
+                For i = 0 To ComboBox2.Items.Count - 1
+                    If ComboBox2.Items(i).ToString = TextBoxIDCli.Text Then ComboBox2.SelectedIndex = i
+                Next i
                 ComboBox1.SelectedIndex = ComboBox2.SelectedIndex
             End If
         Else
@@ -234,6 +235,10 @@ Err_:
             MsgBox("Unexpected error" & Str(Err().Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogPath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(LogPath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If dtr IsNot Nothing AndAlso Not dtr.IsClosed Then dtr.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
         Else
         End If
     End Sub
