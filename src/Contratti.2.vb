@@ -167,6 +167,7 @@ Partial Public Class Contratti
 
                 Else
                     TextBox2.Text = TextBox2.Text & "(" & countdif + 1 & ")"
+                    System.IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox1.Text & "_" & TextBox2.Text)
                 End If
 
             End If
@@ -334,8 +335,8 @@ Partial Public Class Contratti
                     ' Rows after the removed one are renumbered down by one in both columns. For
                     ' example, removing number 2 of 4 makes the old 3 and 4 become 2 and 3.
                     For x = i To DataGridView3.RowCount - 1
-                        DataGridView3(0, x).Value = Int(DataGridView3(1, x).Value - 1)
                         DataGridView3(1, x).Value = Int(DataGridView3(1, x).Value - 1)
+                        DataGridView3(0, x).Value = Int(DataGridView3(1, x).Value - 1)
                     Next
 
                     Dim objCommand As OleDbCommand
