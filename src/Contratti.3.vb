@@ -58,7 +58,7 @@ Partial Public Class Contratti
         Dim CF As String = TextBox11.Text.Replace("'", "''")
         Dim Logo As String = TextBox38.Text.Replace("'", "''")
 
-        Dim IDCliente As Object = ComboBox2.Items(ComboBox1.SelectedIndex)
+        Dim IDCliente As Object = If(CheckBox8.Checked, ComboBox2.Items(ComboBox1.SelectedIndex), 0)
         Dim CDStipula As String
         Dim CDScad As String
         CDStipula = DateTimePicker3.Value.Month & "/" & DateTimePicker3.Value.Day & "/" & DateTimePicker3.Value.Year
@@ -107,6 +107,7 @@ Partial Public Class Contratti
         If RadioButton8.Checked = True Then ModPag = "Altro"
 
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Try
 
         Dim ID As Integer = TextBox33.Text
         If Not IO.Directory.Exists(Principale.PercorsoDati + "\Contratti" + "\" & ID) Then
@@ -160,7 +161,9 @@ Partial Public Class Contratti
         If Numero > 0 Then
 
             Try
-                IO.File.Delete((Percorso & "\*.*").ToString)
+                For Each FileAllegato As String In IO.Directory.GetFiles(Percorso)
+                    IO.File.Delete(FileAllegato)
+                Next
             Catch ex As Exception
 
             End Try
@@ -209,7 +212,9 @@ Partial Public Class Contratti
         Dim query4 As OleDbCommand = New OleDbCommand(query6, objConnection)
         Dim dr4 As OleDbDataAdapter = query4.ExecuteScalar()
 
+        Finally
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
 
         MsgBox("Contratto Modificato!", MsgBoxStyle.Information)
 
@@ -273,7 +278,7 @@ Partial Public Class Contratti
         reader5.Close()
 
         Try
-            System.IO.Directory.Delete(Percorso.ToString)
+            System.IO.Directory.Delete(Percorso.ToString, True)
         Catch ex As Exception
 
         End Try
