@@ -223,6 +223,9 @@ Partial Public Class Contratti
 
         ' A single page only. Content that does not fit on it is lost.
         e.HasMorePages = False
+        boldFont.Dispose()
+        regularFont.Dispose()
+        regularFont1.Dispose()
     End Sub
 
     ''' <summary>
@@ -259,6 +262,7 @@ Partial Public Class Contratti
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Try
 
         Dim Cmddettcontr As OleDbCommand
         Dim rdDettcontr As OleDbDataReader
@@ -296,9 +300,11 @@ Partial Public Class Contratti
         End If
 
 
+        Finally
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
 
         ' The header is shown even when the type has no attachments.
         MsgBox(messaggio, MsgBoxStyle.Information)
