@@ -222,7 +222,7 @@ errorHandler:
                 ComboBox1.SelectedIndex = ComboBox1.SelectionStart
             Else
                 ComboBox2.SelectedItem = TextBoxIDCli.Text
-                ComboBox2.SelectedIndex = ComboBox2.SelectedItem
+                ComboBox2.SelectedIndex = ComboBox2.FindStringExact(TextBoxIDCli.Text)
                 ComboBox1.SelectedIndex = ComboBox2.SelectedIndex
             End If
 
@@ -279,7 +279,7 @@ errorHandler:
         ' Logo keep their earlier values.
         TextBox38.Text = ""
         'Logo
-        If adapter.Item(10) <> "" AndAlso IO.File.Exists(adapter.Item(10)) Then
+        If adapter.Item(10).ToString <> "" AndAlso IO.File.Exists(adapter.Item(10)) Then
             TextBox38.Text = adapter.Item(10)
             ' Image.FromFile keeps the file open while the image is in use.
             PictureBox1.Image = Image.FromFile(adapter.Item(10))
