@@ -107,13 +107,15 @@ Public Class DatiMerce
 
             ' Doubling apostrophes keeps them inside the SQL literals, so l'olio is sent as
             ' 'l''olio'.
-            idItem = "UPDATE Table04 SET CampoA1='" & Me.TextBox1.Text.Replace("'", "''") & "',CampoA2='" & Me.TextBox2.Text.Replace("'", "''") & "',CampoA3='" & Me.TextBox3.Text.Replace("'", "''") & "',CampoA4='" & Me.TextBox4.Text.Replace("'", "''") & "',CampoA5='" & Me.TextBox5.Text.Replace("'", "''") & "',CampoA6='" & Me.TextBox6.Text.Replace("'", "''") & "' WHERE ID=1"
-            Dim Cmd2 As OleDbCommand = New OleDbCommand(idItem, objConnection)
-            Dim dtrRes2 As OleDbDataAdapter = Cmd2.ExecuteScalar
-
-            If objConnection.State = ConnectionState.Open Then
-                objConnection.Close()
-            End If
+            Try
+                idItem = "UPDATE Table04 SET CampoA1='" & Me.TextBox1.Text.Replace("'", "''") & "',CampoA2='" & Me.TextBox2.Text.Replace("'", "''") & "',CampoA3='" & Me.TextBox3.Text.Replace("'", "''") & "',CampoA4='" & Me.TextBox4.Text.Replace("'", "''") & "',CampoA5='" & Me.TextBox5.Text.Replace("'", "''") & "',CampoA6='" & Me.TextBox6.Text.Replace("'", "''") & "' WHERE ID=1"
+                Dim Cmd2 As OleDbCommand = New OleDbCommand(idItem, objConnection)
+                Dim dtrRes2 As OleDbDataAdapter = Cmd2.ExecuteScalar
+            Finally
+                If objConnection.State = ConnectionState.Open Then
+                    objConnection.Close()
+                End If
+            End Try
 
         Else
 
