@@ -46,8 +46,8 @@ Partial Public Class DelDDT
         Dim Rigapiccola As New Font("Arial", 16, FontStyle.Bold)
         Dim RigaFontN As New Font("Arial", 7, FontStyle.Bold)
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
-        ' From here on, any error jumps to L0. That skips the rest of the page, the HasMorePages
-        ' setting and the closing of the connection, so printing ends after this page.
+        ' From here on, any error jumps to L0. That skips the rest of the page and the HasMorePages
+        ' setting, so printing ends after this page.
         On Error GoTo L0
         Dim SQL As String = "Select * FROM DatiDDT"
         Dim com As New OleDb.OleDbCommand(SQL, objConnection)
@@ -91,7 +91,9 @@ Partial Public Class DelDDT
         ' With a logo file the header prints in a small font under the image. Without one it
         ' prints larger at the top.
         If System.IO.File.Exists(Logo) Then
-            e.Graphics.DrawImage(Image.FromFile(Logo), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(Logo)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
             Righe = reader(1).ToString
             e.Graphics.DrawString(Righe, RigaFontN, Brushes.Black, 40, 111)
             Righe = reader(2).ToString + "   N° " + reader(3).ToString
@@ -448,10 +450,24 @@ Partial Public Class DelDDT
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' The connection is closed only when the page finishes without error.
+        ' The connection is closed here when the page finishes without error, and below on an error.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 L0:
+        RigaFont.Dispose()
+        RigaFontS.Dispose()
+        Rigagrande.Dispose()
+        TitoloSotto.Dispose()
+        Rigapiccola.Dispose()
+        RigaFontN.Dispose()
         If Err.Number <> 0 Then
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = DataGridView1.Rows.Count
+            NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
+            RIGHEfatte = 0
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The log file sits next to the executable and gets one line per error.
             Dim sPath As String = Application.StartupPath & "\Error.log"
