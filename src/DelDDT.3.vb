@@ -76,6 +76,7 @@ Partial Public Class DelDDT
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 err_handler:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Each error is appended to Error.log in the program folder, so the file keeps
             ' growing. Time parts are not zero-padded: 9:05 is written as 9:5.
@@ -110,6 +111,7 @@ err_handler:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 err_handler:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
             Exit Sub
@@ -205,15 +207,15 @@ err_handler:
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
-        Dim RimanePrezzo As Double = TextBox14.Text
-        Dim RimaneProvv As Double = TextBox12.Text
+        Dim RimanePrezzo As Double = TextBox14.Text * 1
+        Dim RimaneProvv As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And RimanePrezzo <= RimaneProvv Then Button5.Enabled = True Else Button5.Enabled = False
     End Sub
 
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
-        Dim RimanePrezzo As Double = TextBox14.Text
-        Dim RimaneProvv As Double = TextBox12.Text
+        Dim RimanePrezzo As Double = TextBox14.Text * 1
+        Dim RimaneProvv As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And RimanePrezzo <= RimaneProvv Then Button5.Enabled = True Else Button5.Enabled = False
         ' Esente shows the extra fields and exits, so the hiding step below never runs for it.
         If ComboBox3.Text = "Esente" Then ComboBox6.Visible = True : TextBox13.Visible = True : Label17.Visible = True : Label18.Visible = True : Exit Sub
@@ -224,8 +226,9 @@ err_handler:
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         ' Button6 depends on Button3 being enabled and a payment being chosen.
         If Button3.Enabled = True And ComboBox4.Text <> "" Then Button6.Enabled = True Else Button6.Enabled = False
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
 
     ''' <summary>
