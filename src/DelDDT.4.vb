@@ -25,6 +25,7 @@ Partial Public Class DelDDT
         On Error GoTo Gestore
         'Inserimento della riga
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
         Dim decimali
@@ -60,8 +61,8 @@ Partial Public Class DelDDT
             decimali = ",00"
         End If
         ' Multiplying by 1 turns the text into a number before it is formatted, so "05" is stored
-        ' as "5,00". Non-numeric text raises an error and jumps to Gestore after the row has
-        ' already been added.
+        ' as "5,00". Non-numeric text raises an error and jumps to Gestore, which takes the row
+        ' just added out again.
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value = (1 * TextBox14.Text) & decimali
         'Totale = Imponibile + (Imponibile * Perc Iva / 100)
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
@@ -73,6 +74,7 @@ Partial Public Class DelDDT
 
         Exit Sub
 Gestore:
+        If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Errors are appended to Error.log in the startup folder. Erl gives 0 here because the
@@ -112,7 +114,7 @@ Gestore:
                 ' The rate text picks the DataGridView2 summary row: Esente row 0, 4 row 1, 10 row
                 ' 2, 20 row 3. Any other value keeps riga at 0, so it is subtracted from the first
                 ' row.
-                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
                     Case "Esente"
                         riga = 0
                         totale = 0
@@ -126,11 +128,11 @@ Gestore:
                         riga = 3
                         totale = 20
                 End Select
-                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
                 ' With the last row gone, the four summary rows and the totals are set back to
                 ' "0,00" rather than left at whatever the subtractions produced. Button6 is
@@ -268,6 +270,8 @@ Gestore:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 gestore:
+        If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
