@@ -54,6 +54,7 @@ Partial Public Class DelDDT
         Dim cmdlog As OleDbCommand
         Dim r As Integer
         '*****INZIO della ROUTINE*****
+        On Error GoTo eccezzioni
         Dim cerca As OleDbCommand
         Dim read As OleDbDataReader
         '####################################################################################################
@@ -259,7 +260,7 @@ Partial Public Class DelDDT
             codice = DataGridView1.Rows(r).Cells(6).Value
             sconto = DataGridView1.Rows(r).Cells(7).Value
             coddes = DataGridView1.Rows(r).Cells(2).Value
-            lstCodice = lstCodice.Replace("'", "''")
+            lstCodice = Replace(lstCodice, "'", "''")
             ' ivas is declared outside the loop and never reset. A code other than 4, 10, 20 or
             ' Esente keeps the rate of the previous row, or 0 on the first row.
             If codice = "4" Then
@@ -274,7 +275,7 @@ Partial Public Class DelDDT
             If codice = "Esente" Then
                 ivas = 0.0
             End If
-            lstNumero = lstNumero.Replace("'", "''")
+            lstNumero = Replace(lstNumero, "'", "''")
             lstQuantita = Replace(lstQuantita, "'", "''")
             lstPagamento = Replace(lstPagamento, "'", "''")
             sconto = Replace(sconto, "'", "''")
@@ -308,13 +309,18 @@ Partial Public Class DelDDT
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Exit Sub
         '####################################################################################################
 
         '############################    GESTIONE DEGLI ERRORI   ############################################
+eccezzioni:
         If Err.Number <> Nothing Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl.ToString() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
     End Sub
     Private Sub TextBox15_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox15.KeyPress
@@ -325,8 +331,8 @@ Partial Public Class DelDDT
         End If
     End Sub
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -336,8 +342,8 @@ Partial Public Class DelDDT
         End If
     End Sub
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -347,8 +353,8 @@ Partial Public Class DelDDT
         End If
     End Sub
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
@@ -428,6 +434,9 @@ eccezzioni:
             ' it reports 0.
             File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl.ToString() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
     ''' <summary>
     ''' Fills ComboBox7 with the DDT numbers of the chosen year and month. When there are none, it
@@ -490,6 +499,9 @@ eccezzioni:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl.ToString() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
     End Sub
     ''' <summary>
