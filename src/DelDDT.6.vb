@@ -222,7 +222,7 @@ Riordina:
             If DateTime.TryParse(Data01, DataLetta) Then
                 DataLetta = CDate(Data01)
             Else
-                DataLetta = CDate(Date.Today.Day & "/" & Date.Today.Month & "/" & Date.Today.Year)
+                DataLetta = Date.Today
             End If
             DateTimePicker1.Value = DataLetta
             objDataReader8.Close()
@@ -234,9 +234,10 @@ Riordina:
         Exit Sub
 
 ' Each error appends one line to Error.log beside the executable as day/month/year, hour:minute,
-' error number, Erl, form name and description. Later callers reuse an open connection because
-' they check State before Open.
+' error number, Erl, form name and description. The connection is closed here, which also
+' closes any reader left open.
 ErroreDaGestire:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbCrLf)
 
@@ -317,10 +318,9 @@ Ricalcolatutto:
 
                 DataGridView1.Rows(n1).Cells(7).Value = objDataReader2(7)
                 y = CDbl(((objDataReader2(4) * objDataReader2(5)) - objDataReader2(7)) + (((objDataReader2(4) * objDataReader2(5)) - objDataReader2(7)) * objDataReader2(6)))
-                ' Int floors the discount, so a discount between 0 and 1 (e.g. 0.50) takes the
-                ' Else branch, where it is taken off each unit after VAT. Int(-0.5) is -1, so a
-                ' small negative discount stays in this branch.
-                If Int(DataGridView1.Rows(n1).Cells(7).Value) <> 0 Then
+                ' Any nonzero discount, including one between 0 and 1 (e.g. 0.50), takes this
+                ' branch. The Else branch handles lines with no discount.
+                If CDbl(DataGridView1.Rows(n1).Cells(7).Value) <> 0 Then
 
                     Dim prezzo, Sconto1 As Double
                     Dim prezzoScontato, pezziomaggio, Aliquota, prezzoIvato As Double
@@ -360,8 +360,8 @@ Ricalcolatutto:
                             Aliq = 20
                     End Select
 
-                    ' With price 10, rate 10, discount 0.50 and quantity 2: Round(10 + 1 - 0.50) =
-                    ' 10.50, times 2 = 21. With discount 0 the same line gives 22.
+                    ' With price 10, rate 10, discount 0 and quantity 2: Round(10 + 1 - 0) =
+                    ' 11, times 2 = 22.
                     DataGridView1.Rows(n1).Cells(8).Value = Math.Round(DataGridView1.Rows(n1).Cells(4).Value + (DataGridView1.Rows(n1).Cells(4).Value * (Aliq / 100)) - DataGridView1.Rows(n1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(n1).Cells(1).Value
 
                 End If
