@@ -323,6 +323,10 @@ err_riempidaticliente:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If Not Myreader Is Nothing AndAlso Not Myreader.IsClosed Then Myreader.Close()
+            If Not Myreader1 Is Nothing AndAlso Not Myreader1.IsClosed Then Myreader1.Close()
+            If Not Myreader2 Is Nothing AndAlso Not Myreader2.IsClosed Then Myreader2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
 
         End If
