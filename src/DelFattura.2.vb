@@ -112,6 +112,10 @@ errorhandler:     'gestione errori
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             Dim sFile As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(sFile, System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If Not drit Is Nothing AndAlso Not drit.IsClosed Then drit.Close()
+            If Not drid Is Nothing AndAlso Not drid.IsClosed Then drid.Close()
+            If Not drF Is Nothing AndAlso Not drF.IsClosed Then drF.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else : Exit Sub
         End If
     End Sub
