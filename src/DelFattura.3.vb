@@ -71,7 +71,9 @@ Partial Public Class DelFattura
         ' exists, the header prints small under the logo; otherwise it prints large at the top.
         Immagine = readerInt(10)
         If File.Exists(Immagine) = True Then
-            e.Graphics.DrawImage(Image.FromFile(Immagine), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(Immagine)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
 
             Str4 = readerInt(1).ToString
             e.Graphics.DrawString(Str4, PrintFontIndirizzo, Brushes.Black, 40, 111)
@@ -239,9 +241,9 @@ Partial Public Class DelFattura
                 Else
 
                     ' A long description is cut into 35-character pieces, one per line. For 80
-                    ' characters: Int(80 / 36) + 1 = 3 passes, drawing characters 0-34, 35-69 and
+                    ' characters: Int((80 - 1) / 35) + 1 = 3 passes, drawing characters 0-34, 35-69 and
                     ' the last 10.
-                    Dim numeroCicliWhile As Integer = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    Dim numeroCicliWhile As Integer = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / 35) + 1
                     Dim LunghezzaInfinita As Integer = 0
                     Dim contaCicli As Integer
 
@@ -387,7 +389,7 @@ Partial Public Class DelFattura
                     Imp1new = Imp1.ToString.Substring(0, Imp1.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Imp1, ",")) = 1 Then
-                        If Imp1new.LastIndexOf(",") = Imp1new.Length - 2 Then
+                        If Imp1.ToString.LastIndexOf(",") = Imp1.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -416,7 +418,7 @@ Partial Public Class DelFattura
                     Imp2new = Imp3.ToString.Substring(0, Imp3.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Imp3, ",")) = 1 Then
-                        If Imp2new.LastIndexOf(",") = Imp2new.Length - 2 Then
+                        If Imp3.ToString.LastIndexOf(",") = Imp3.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -445,7 +447,7 @@ Partial Public Class DelFattura
                     STRINGA2 = Imp4.ToString.Substring(0, Imp4.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Imp4, ",")) = 1 Then
-                        If STRINGA2.LastIndexOf(",") = STRINGA2.Length - 2 Then
+                        If Imp4.ToString.LastIndexOf(",") = Imp4.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -467,7 +469,7 @@ Partial Public Class DelFattura
                     Imp3new = Imp5.ToString.Substring(0, Imp5.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Imp5, ",")) = 1 Then
-                        If Imp3new.LastIndexOf(",") = Imp3new.Length - 2 Then
+                        If Imp5.ToString.LastIndexOf(",") = Imp5.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -494,7 +496,7 @@ Partial Public Class DelFattura
                     Imp4new = Imp6.ToString.Substring(0, Imp6.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Imp6, ",")) = 1 Then
-                        If Imp4new.LastIndexOf(",") = Imp4new.Length - 2 Then
+                        If Imp6.ToString.LastIndexOf(",") = Imp6.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -516,7 +518,7 @@ Partial Public Class DelFattura
                     STRINGA5 = Imp7.ToString.Substring(0, Imp7.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(STRINGA5, ",")) = 1 Then
-                        If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
+                        If Imp7.ToString.LastIndexOf(",") = Imp7.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -542,7 +544,7 @@ Partial Public Class DelFattura
                     STRINGA6 = Imp8.ToString.Substring(0, Imp8.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Imp8, ",")) = 1 Then
-                        If STRINGA6.LastIndexOf(",") = STRINGA6.Length - 2 Then
+                        If Imp8.ToString.LastIndexOf(",") = Imp8.ToString.Length - 2 Then
                             Campo2 = 10
                             Campo3 = "0"
                         Else
@@ -574,7 +576,7 @@ Partial Public Class DelFattura
             STRINGAUp = SUNTOTALE.ToString.Substring(0, SUNTOTALE.ToString.IndexOf(",") + 2)
 
             If UBound(Split(SUNTOTALE, ",")) = 1 Then
-                If STRINGAUp.LastIndexOf(",") = STRINGAUp.Length - 2 Then
+                If SUNTOTALE.ToString.LastIndexOf(",") = SUNTOTALE.ToString.Length - 2 Then
                     Campo2 = 10
                     Campo3 = "0"
                 Else
@@ -599,7 +601,7 @@ Partial Public Class DelFattura
             STRINGA7 = SuTotLordo.ToString.Substring(0, SuTotLordo.ToString.IndexOf(",") + 2)
 
             If UBound(Split(SuTotLordo, ",")) = 1 Then
-                If STRINGA7.LastIndexOf(",") = STRINGA7.Length - 2 Then
+                If SuTotLordo.ToString.LastIndexOf(",") = SuTotLordo.ToString.Length - 2 Then
                     Campo2 = 10
                     Campo3 = "0"
                 Else
@@ -623,10 +625,10 @@ Partial Public Class DelFattura
             Totintero = SuTotLordo - SUNTOTALE + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1) 'SCONTO - RIVALUTAZIONE
 
 
-            STRINGA8 = Totintero.ToString.Substring(0, STRINGA8.ToString.IndexOf(",") + 2)
+            STRINGA8 = Totintero.ToString.Substring(0, Totintero.ToString.IndexOf(",") + 2)
 
             If UBound(Split(Totintero, ",")) = 1 Then
-                If STRINGA8.LastIndexOf(",") = STRINGA8.Length - 2 Then
+                If Totintero.ToString.LastIndexOf(",") = Totintero.ToString.Length - 2 Then
                     Campo2 = 10
                     Campo3 = "0"
                 Else
@@ -650,7 +652,7 @@ Partial Public Class DelFattura
             STRINGA1 = TotFatt.ToString.Substring(0, TotFatt.ToString.IndexOf(",") + 2)
 
             If UBound(Split(TotFatt, ",")) = 1 Then
-                If STRINGA1.LastIndexOf(",") = STRINGA1.Length - 2 Then
+                If TotFatt.ToString.LastIndexOf(",") = TotFatt.ToString.Length - 2 Then
                     Campo2 = 10
                     Campo3 = "0"
                 Else
@@ -791,6 +793,11 @@ exiting:
             ' Appends one line per error to Error.log in the program folder, so the file grows
             ' across runs.
             System.IO.File.AppendAllText(path, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If readerFatt IsNot Nothing Then readerFatt.Close()
+            If readerInt IsNot Nothing Then readerInt.Close()
+            If (objConnection.State = ConnectionState.Open) Then
+                objConnection.Close()
+            End If
         End If
     End Sub
 
