@@ -278,9 +278,7 @@ errore:
         On Error Resume Next
         Dim totaleimp, preventivoimp As Double
         totaleimp = TextBox14.Text
-        preventivoimp = TextBox12.Text
-        ' Unlike the text box handlers, this check compares the discount with the unit price
-        ' alone, not with quantity times price.
+        preventivoimp = TextBox12.Text * TextBox10.Text
         If Not TextBox10.Text = ("") And Not TextBox11.Text = ("") And Not TextBox12.Text = ("") And Not TextBox14.Text = ("") And Not ComboBox2.Text = ("") And Not ComboBox3.Text = ("") And (totaleimp <= preventivoimp) Then
             Button5.Enabled = True
         Else
@@ -291,8 +289,8 @@ errore:
     Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim totaleimp, preventivoimp As Double
-        totaleimp = TextBox14.Text
-        preventivoimp = TextBox12.Text
+        totaleimp = 1 * TextBox14.Text
+        preventivoimp = 1 * TextBox12.Text * TextBox10.Text
         If Not TextBox10.Text = ("") And Not TextBox11.Text = ("") And Not TextBox12.Text = ("") And Not TextBox14.Text = ("") And Not ComboBox2.Text = ("") And Not ComboBox3.Text = ("") And (totaleimp <= preventivoimp) Then
             Button5.Enabled = True
         Else
@@ -324,8 +322,9 @@ errore:
         End If
         ' The order matters: the totals read the last grid row, so the row must be inserted before
         ' they are updated.
+        Dim righe As Integer = DataGridView1.Rows.Count
         Call inserisciriga()
-        Call aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then Call aggiornatotali()
     End Sub
 
     Private Sub aggiornatotali()
@@ -364,8 +363,9 @@ errore:
         On Error GoTo errore
         Dim decimale As Object
         Dim nuovovalore As Double
+        Dim righe As Integer = DataGridView1.Rows.Count
         ' A row is added before any cell is filled. If a later step fails, the partly filled row
-        ' stays in the grid.
+        ' is removed again.
         DataGridView1.Rows.Add(1)
         ' ",00" is appended to the price only when it has no comma. "12" is stored as "12,00",
         ' while "12,5" is kept as typed.
@@ -409,6 +409,7 @@ errore:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString() + "/" + System.DateTime.Now.Month.ToString() + "/" + System.DateTime.Now.Year.ToString() & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             Exit Sub
         Else
             Exit Sub
