@@ -219,13 +219,13 @@ Gestione:
         command = New OleDbCommand(sql, objConnection)
         data1 = command.ExecuteReader
 
-        ' The result of Read is not checked. With no matching code, Item raises and the handler
-        ' runs, skipping the closes below.
-        data1.Read()
-        ' Columns are taken by position from SELECT *, so they depend on the column order of
-        ' Materiale.
-        TextBox11.Text = data1.Item(1).ToString
-        TextBox12.Text = data1.Item(5).ToString
+        ' With no matching code, the fields are left as they are and the closes below still run.
+        If data1.Read() Then
+            ' Columns are taken by position from SELECT *, so they depend on the column order of
+            ' Materiale.
+            TextBox11.Text = data1.Item(1).ToString
+            TextBox12.Text = data1.Item(5).ToString
+        End If
 
         data1.Close()
 
@@ -424,8 +424,8 @@ Gestione:
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -435,8 +435,8 @@ Gestione:
         End If
     End Sub
     Private Sub TextBox16_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
     Private Sub TextBox17_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
@@ -445,8 +445,8 @@ Gestione:
         End If
     End Sub
     Private Sub TextBox17_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
@@ -464,7 +464,7 @@ Gestione:
             ComboBox7.Enabled = False
             ComboBox7.Text = ""
             cancellafattura()
-        ElseIf ComboBox1.Text = "Nessun fattura emesso" Then
+        ElseIf ComboBox1.Text = "Nessuna fattura emessa" Then
             ComboBox9.Enabled = False
             ComboBox7.Enabled = False
             ComboBox8.Enabled = False
