@@ -304,6 +304,9 @@ detector:
             ' minute are not zero-padded. Erl is 0 because no statement here carries a line
             ' number.
             System.IO.File.AppendAllText(PosizioneLog, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If objreader2 IsNot Nothing AndAlso Not objreader2.IsClosed Then objreader2.Close()
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         Else
 
