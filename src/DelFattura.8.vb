@@ -42,8 +42,8 @@ Partial Public Class DelFattura
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
 
-        ' From here on, any error jumps to Fine. The remaining drawing, the page counters and the
-        ' connection close are then skipped, and the error is reported.
+        ' From here on, any error jumps to Fine. The remaining drawing and the page counters are
+        ' then skipped; Fine closes the readers and the connection and reports the error.
         On Error GoTo Fine
 
         Dim COMMAND As String
@@ -107,7 +107,9 @@ Partial Public Class DelFattura
         ' drawn larger at the top left.
         If File.Exists(FileImg) Then
 
-            e.Graphics.DrawImage(Image.FromFile(FileImg), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(FileImg)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
 
             COMMAND = myReader7(1).ToString
             e.Graphics.DrawString(COMMAND, smallfont, Brushes.Black, 40, 111)
@@ -326,7 +328,7 @@ Partial Public Class DelFattura
 
                         If IVARIT1.LastIndexOf(",") = IVARIT1.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(ALIQ1.ToString.Length = IVARIT1.Length, "0", "")
                         ElseIf IVARIT1.LastIndexOf(",") = IVARIT1.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -356,7 +358,7 @@ Partial Public Class DelFattura
 
                         If IVARIT2.LastIndexOf(",") = IVARIT2.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(ALIQ2.ToString.Length = IVARIT2.Length, "0", "")
                         ElseIf IVARIT2.LastIndexOf(",") = IVARIT2.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -384,7 +386,7 @@ Partial Public Class DelFattura
 
                         If TOTARR.LastIndexOf(",") = TOTARR.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(TOTImp2.ToString.Length = TOTARR.Length, "0", "")
                         ElseIf TOTARR.LastIndexOf(",") = TOTARR.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -405,7 +407,7 @@ Partial Public Class DelFattura
 
                         If IVARIT3.LastIndexOf(",") = IVARIT3.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(ALIQ3.ToString.Length = IVARIT3.Length, "0", "")
                         ElseIf IVARIT3.LastIndexOf(",") = IVARIT3.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -429,7 +431,7 @@ Partial Public Class DelFattura
 
                         If TOTARR2.LastIndexOf(",") = TOTARR2.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(TOTIVA3.ToString.Length = TOTARR2.Length, "0", "")
                         ElseIf TOTARR2.LastIndexOf(",") = TOTARR2.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -450,7 +452,7 @@ Partial Public Class DelFattura
 
                         If IVARIT4.LastIndexOf(",") = IVARIT4.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(ALIQ4.ToString.Length = IVARIT4.Length, "0", "")
                         ElseIf IVARIT4.LastIndexOf(",") = IVARIT4.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -476,7 +478,7 @@ Partial Public Class DelFattura
 
                         If TOTARR3.LastIndexOf(",") = TOTARR3.Length - 2 Then
                             SPAZIO = 10
-                            QI = "0"
+                            QI = If(TOTIVA4.ToString.Length = TOTARR3.Length, "0", "")
                         ElseIf TOTARR3.LastIndexOf(",") = TOTARR3.Length - 1 Then
                             SPAZIO = 20
                             QI = "00"
@@ -506,7 +508,7 @@ Partial Public Class DelFattura
 
                 If IMPARR.LastIndexOf(",") = IMPARR.Length - 2 Then
                     SPAZIO = 10
-                    QI = "0"
+                    QI = If(TOTImp.ToString.Length = IMPARR.Length, "0", "")
                 ElseIf IMPARR.LastIndexOf(",") = IMPARR.Length - 1 Then
                     SPAZIO = 20
                     QI = "00"
@@ -530,7 +532,7 @@ Partial Public Class DelFattura
 
                 If SUBARR.LastIndexOf(",") = SUBARR.Length - 2 Then
                     SPAZIO = 10
-                    QI = "0"
+                    QI = If(SUBTOTALE.ToString.Length = SUBARR.Length, "0", "")
                 ElseIf SUBARR.LastIndexOf(",") = SUBARR.Length - 1 Then
                     SPAZIO = 20
                     QI = "00"
@@ -556,7 +558,7 @@ Partial Public Class DelFattura
 
                 If RIT.LastIndexOf(",") = RIT.Length - 2 Then
                     SPAZIO = 10
-                    QI = "0"
+                    QI = If(RITENUTE.ToString.Length = RIT.Length, "0", "")
                 ElseIf RIT.LastIndexOf(",") = RIT.Length - 1 Then
                     SPAZIO = 20
                     QI = "00"
@@ -580,7 +582,7 @@ Partial Public Class DelFattura
 
                 If RITENVIS.LastIndexOf(",") = RITENVIS.Length - 2 Then
                     SPAZIO = 10
-                    QI = "0"
+                    QI = If(TOTIVA.ToString.Length = RITENVIS.Length, "0", "")
                 ElseIf RITENVIS.LastIndexOf(",") = RITENVIS.Length - 1 Then
                     SPAZIO = 20
                     QI = "00"
@@ -695,6 +697,10 @@ Partial Public Class DelFattura
         End If
 
 Fine:
+
+        If myReader4 IsNot Nothing AndAlso Not myReader4.IsClosed Then myReader4.Close()
+        If myReader7 IsNot Nothing AndAlso Not myReader7.IsClosed Then myReader7.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         ' The error number is shown to the user and appended with its description to Error.log in
         ' the startup folder.
