@@ -79,6 +79,8 @@ Partial Public Class DelFattura
             ' Day, month, hour and minute are written without zero padding, so minute 7 appears as
             ' "7".
             System.IO.File.AppendAllText(MyLogPath, DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        Finally
+            ConnessioneMsql.Close()
         End Try
     End Sub
 
@@ -89,6 +91,7 @@ Partial Public Class DelFattura
         Dim vStato As Integer
         Dim cmd As MySqlCommand
         Dim connmsql As MySqlConnection = New MySqlConnection("Data Source=" & Principale.TextBoxDominioFatture.Text & ";Database=" & Principale.TextBoxDataBaseFatture.Text & ";User=" & Principale.TextBoxUserFatture.Text & ";Password=" & Principale.TextBoxPassFatture.Text & ";Connect Timeout=30;")
+        Try
         If connmsql.State = ConnectionState.Closed Then
             connmsql.Open()
         End If
@@ -135,6 +138,9 @@ Partial Public Class DelFattura
         cmd.Parameters.AddWithValue("@Numerazione", ComboBox10.Text)
         cmd.Parameters.AddWithValue("@Circuito", Principale.TextBoxCircuitoFatture.Text)
         dams = cmd.ExecuteScalar
+        Finally
+            connmsql.Close()
+        End Try
     End Sub
     Private Sub PrintPreviewDialog1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.Load
     End Sub
