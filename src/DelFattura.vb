@@ -177,8 +177,8 @@ Partial Public Class DelFattura
                 NUMEROartiva = Reader(0).ToString
                 ComboBox6.Items.Add(NUMEROartiva)
             Next
-            Reader.Close()
         End If
+        Reader.Close()
 
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub 'riempi combobox ART21IVA
