@@ -39,7 +39,7 @@ Partial Public Class DelFatturaR
     Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
 
     Private Sub riempidaticlienti()
-        ' Any error jumps straight to Fine, past the Close at the end.
+        ' Any error jumps straight to Fine, past the Close at the end; Fine then closes what is still open.
         On Error GoTo Fine
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -122,6 +122,12 @@ Fine:
             ' Appends to Error.log in the startup folder, so entries accumulate.
             My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Str(Err.Number) & " Line:" & Str(Erl) & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf, True)
         Else
+        End If
+        If myReadere IsNot Nothing AndAlso Not myReadere.IsClosed Then myReadere.Close()
+        If myReader2 IsNot Nothing AndAlso Not myReader2.IsClosed Then myReader2.Close()
+        If myReader3 IsNot Nothing AndAlso Not myReader3.IsClosed Then myReader3.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
     End Sub
 
