@@ -256,9 +256,9 @@ Partial Public Class DelFatturaR
 
                 Else
                     ' A is the number of chunks the description is split into. Each full chunk is
-                    ' 35 characters wide. For example, a length of 50 gives Int(1.39)+1 = 2
+                    ' 35 characters wide. For example, a length of 50 gives Int(1.43)+1 = 2
                     ' chunks: 35 characters, then 15.
-                    A = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    A = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
 
 
                     X = 0
@@ -272,7 +272,7 @@ Partial Public Class DelFatturaR
                         Else
                             X = DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - j * 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * j, X), font2, Brushes.Black, 148, 280 + I * 25 - (NumPagParziale - 1) * RigheAssegnatePerPagina * 25)
-
+                            If j < A - 1 Then I = I + 1
                         End If
                     Next
 
@@ -366,7 +366,7 @@ Partial Public Class DelFatturaR
                     ' separator in the current culture. If it prints a dot, every amount takes the
                     ' ",00" branch.
                     If UBound(Split(IMPORTOPRE, ",")) = 1 Then
-                        If STANOVA.LastIndexOf(",") = STANOVA.Length - 2 Then
+                        If IMPORTOPRE.ToString.LastIndexOf(",") = IMPORTOPRE.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf STANOVA.LastIndexOf(",") = STANOVA.Length - 1 Then
@@ -394,7 +394,7 @@ Partial Public Class DelFatturaR
                     STADOPPIO = IMPORTOPREDOPPIO.ToString.Substring(0, IMPORTOPREDOPPIO.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(IMPORTOPREDOPPIO, ",")) = 1 Then
-                        If STADOPPIO.LastIndexOf(",") = STADOPPIO.Length - 2 Then
+                        If IMPORTOPREDOPPIO.ToString.LastIndexOf(",") = IMPORTOPREDOPPIO.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf STADOPPIO.LastIndexOf(",") = STADOPPIO.Length - 1 Then
@@ -421,7 +421,7 @@ Partial Public Class DelFatturaR
 
                     STAIVA2 = STARIVAP2.ToString.Substring(0, STARIVAP2.ToString.IndexOf(",") + 2)
                     If UBound(Split(STARIVAP2, ",")) = 1 Then
-                        If STAIVA2.LastIndexOf(",") = STAIVA2.Length - 2 Then
+                        If STARIVAP2.ToString.LastIndexOf(",") = STARIVAP2.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf STAIVA2.LastIndexOf(",") = STAIVA2.Length - 1 Then
@@ -441,7 +441,7 @@ Partial Public Class DelFatturaR
 
                     Q1 = IMPORTOPREDOPPIOP3.ToString.Substring(0, IMPORTOPREDOPPIOP3.ToString.IndexOf(",") + 2)
                     If UBound(Split(IMPORTOPREDOPPIOP3, ",")) = 1 Then
-                        If Q1.LastIndexOf(",") = Q1.Length - 2 Then
+                        If IMPORTOPREDOPPIOP3.ToString.LastIndexOf(",") = IMPORTOPREDOPPIOP3.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf Q1.LastIndexOf(",") = Q1.Length - 1 Then
@@ -467,7 +467,7 @@ Partial Public Class DelFatturaR
                     STAIVA3 = STARIVAP3.ToString.Substring(0, STARIVAP3.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(STARIVAP3, ",")) = 1 Then
-                        If STAIVA3.LastIndexOf(",") = STAIVA3.Length - 2 Then
+                        If STARIVAP3.ToString.LastIndexOf(",") = STARIVAP3.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf STAIVA3.LastIndexOf(",") = STAIVA3.Length - 1 Then
@@ -486,7 +486,7 @@ Partial Public Class DelFatturaR
 
                     Q2 = IMPORTOPREDOPPIOP4.ToString.Substring(0, IMPORTOPREDOPPIOP4.ToString.IndexOf(",") + 2)
                     If UBound(Split(Q2, ",")) = 1 Then
-                        If Q2.LastIndexOf(",") = Q2.Length - 2 Then
+                        If IMPORTOPREDOPPIOP4.ToString.LastIndexOf(",") = IMPORTOPREDOPPIOP4.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf Q2.LastIndexOf(",") = Q2.Length - 1 Then
@@ -512,7 +512,7 @@ Partial Public Class DelFatturaR
 
                     Q3 = STARIVAP4.ToString.Substring(0, STARIVAP4.ToString.IndexOf(",") + 2)
                     If UBound(Split(STARIVAP4, ",")) = 1 Then
-                        If Q3.LastIndexOf(",") = Q3.Length - 2 Then
+                        If STARIVAP4.ToString.LastIndexOf(",") = STARIVAP4.ToString.Length - 2 Then
                             valore = 10
                             Port = "0"
                         ElseIf Q3.LastIndexOf(",") = Q3.Length - 1 Then
@@ -539,7 +539,7 @@ Partial Public Class DelFatturaR
 
             STAGROSSO = IMPONIBILE.ToString.Substring(0, IMPONIBILE.ToString.IndexOf(",") + 2)
             If UBound(Split(IMPONIBILE, ",")) = 1 Then
-                If STAGROSSO.LastIndexOf(",") = STAGROSSO.Length - 2 Then
+                If IMPONIBILE.ToString.LastIndexOf(",") = IMPONIBILE.ToString.Length - 2 Then
                     valore = 10
                     Port = "0"
                 ElseIf STAGROSSO.LastIndexOf(",") = STAGROSSO.Length - 1 Then
@@ -560,7 +560,7 @@ Partial Public Class DelFatturaR
 
             STAIMPORTI = SOMMAIMPORTI.ToString.Substring(0, SOMMAIMPORTI.ToString.IndexOf(",") + 2)
             If UBound(Split(SOMMAIMPORTI, ",")) = 1 Then
-                If STAIMPORTI.LastIndexOf(",") = STAIMPORTI.Length - 2 Then
+                If SOMMAIMPORTI.ToString.LastIndexOf(",") = SOMMAIMPORTI.ToString.Length - 2 Then
                     valore = 10
                     Port = "0"
                 ElseIf STAIMPORTI.LastIndexOf(",") = STAIMPORTI.Length - 1 Then
@@ -586,7 +586,7 @@ Partial Public Class DelFatturaR
             STATOTALE = STAGROSSOP3.ToString.Substring(0, STAGROSSOP3.ToString.IndexOf(",") + 2)
 
             If UBound(Split(STAGROSSOP3, ",")) = 1 Then
-                If STATOTALE.LastIndexOf(",") = STATOTALE.Length - 2 Then
+                If STAGROSSOP3.ToString.LastIndexOf(",") = STAGROSSOP3.ToString.Length - 2 Then
                     valore = 10
                     Port = "0"
                 ElseIf STATOTALE.LastIndexOf(",") = STATOTALE.Length - 1 Then
@@ -606,7 +606,7 @@ Partial Public Class DelFatturaR
             STAGROSSOP4 = STARIVAP1 + STARIVAP2 + STARIVAP3 + STARIVAP4
             STAIVATOT = STAGROSSOP4.ToString.Substring(0, STAGROSSOP4.ToString.IndexOf(",") + 2)
             If UBound(Split(STAGROSSOP4, ",")) = 1 Then
-                If STAIVATOT.LastIndexOf(",") = STAIVATOT.Length - 2 Then
+                If STAGROSSOP4.ToString.LastIndexOf(",") = STAGROSSOP4.ToString.Length - 2 Then
                     valore = 10
                     Port = "0"
                 ElseIf STAIVATOT.LastIndexOf(",") = STAIVATOT.Length - 1 Then
@@ -736,9 +736,26 @@ L0:     If Err.Number Then
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute &
                    " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If rdr2 IsNot Nothing AndAlso Not rdr2.IsClosed Then
+                rdr2.Close()
+            End If
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
         Else
         End If
 
+        font1.Dispose()
+        font2.Dispose()
+        font3.Dispose()
+        font4.Dispose()
+        font5.Dispose()
+        font6.Dispose()
 
     End Sub
 End Class
