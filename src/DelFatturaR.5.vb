@@ -270,9 +270,12 @@ err_:
             cmd1 = New OleDbCommand(select1, objConnection)
             Dim ds3 As OleDbDataReader
             ds3 = cmd1.ExecuteReader
-            ds3.Read()
-            ' With no register row for this ID, Item(0) raises an error and the handler runs. By
-            ' then the invoice and its lines are already deleted and no Operazioni row is written.
+            ' With no register row for this ID, the register step is skipped and the deletion is
+            ' still recorded in Operazioni.
+            If Not ds3.Read() Then
+                ds3.Close()
+                GoTo logoperazione
+            End If
             Dim numprot1 As Integer = ds3.Item(0)
             ds3.Close()
             select1 = "SELECT max(NumProtocollo) FROM Protocollo"
@@ -297,6 +300,7 @@ err_:
                 dra2 = cmd1.ExecuteScalar
             End If
 
+logoperazione:
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If
@@ -336,7 +340,7 @@ err_:
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then TextBox15.Text = ""
     End Sub
 
     Private Sub TextBox16_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox16.KeyPress
@@ -345,7 +349,7 @@ err_:
         End If
     End Sub
     Private Sub TextBox16_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then TextBox16.Text = ""
     End Sub
     Private Sub TextBox17_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
         If Not IsNumeric(e.KeyChar) And Not Asc(e.KeyChar) = 8 And Not Asc(e.KeyChar) = 44 Then
@@ -353,7 +357,7 @@ err_:
         End If
     End Sub
     Private Sub TextBox17_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then TextBox17.Text = ""
     End Sub
 
     Private Sub ComboBox1_KeyPress1(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox1.KeyPress
