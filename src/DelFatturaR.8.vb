@@ -236,7 +236,7 @@ Partial Public Class DelFatturaR
                     ' comma adds "00", and two or more decimals are left as they are. 12,5 prints
                     ' as "12,50". This depends on the comma being the decimal separator.
                     If UBound(Split(TotaleIva20, ",")) = 1 Then
-                        If IMP20.LastIndexOf(",") = IMP20.Length - 2 Then
+                        If TotaleIva20.ToString.LastIndexOf(",") = TotaleIva20.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf IMP20.LastIndexOf(",") = IMP20.Length - 1 Then
@@ -258,7 +258,7 @@ Partial Public Class DelFatturaR
 
                     IMP21 = TotaleIva21.ToString.Substring(0, TotaleIva21.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotaleIva21, ",")) = 1 Then
-                        If IMP21.LastIndexOf(",") = IMP21.Length - 2 Then
+                        If TotaleIva21.ToString.LastIndexOf(",") = TotaleIva21.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf IMP21.LastIndexOf(",") = IMP21.Length - 1 Then
@@ -280,7 +280,7 @@ Partial Public Class DelFatturaR
 
                     TotaleScontatoS1 = TotaleScontato1.ToString.Substring(0, TotaleScontato1.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotaleScontato1, ",")) = 1 Then
-                        If TotaleScontatoS1.LastIndexOf(",") = TotaleScontatoS1.Length - 2 Then
+                        If TotaleScontato1.ToString.LastIndexOf(",") = TotaleScontato1.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf TotaleScontatoS1.LastIndexOf(",") = TotaleScontatoS1.Length - 1 Then
@@ -296,7 +296,7 @@ Partial Public Class DelFatturaR
 
                     IMP22 = TotaleIva22.ToString.Substring(0, TotaleIva22.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotaleIva22, ",")) = 1 Then
-                        If IMP22.LastIndexOf(",") = IMP22.Length - 2 Then
+                        If TotaleIva22.ToString.LastIndexOf(",") = TotaleIva22.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf IMP22.LastIndexOf(",") = IMP22.Length - 1 Then
@@ -315,7 +315,7 @@ Partial Public Class DelFatturaR
 
                     TotaleScontatoS2 = TotaleScontato2.ToString.Substring(0, TotaleScontato2.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotaleScontato2, ",")) = 1 Then
-                        If TotaleScontatoS2.LastIndexOf(",") = TotaleScontatoS2.Length - 2 Then
+                        If TotaleScontato2.ToString.LastIndexOf(",") = TotaleScontato2.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf TotaleScontatoS2.LastIndexOf(",") = TotaleScontatoS2.Length - 1 Then
@@ -330,7 +330,7 @@ Partial Public Class DelFatturaR
 
                     IMP22I = TotaleImponibile22.ToString.Substring(0, TotaleImponibile22.ToString.IndexOf(",") + 2)
                     If UBound(Split(IMP22I, ",")) = 1 Then
-                        If IMP22I.LastIndexOf(",") = IMP22I.Length - 2 Then
+                        If TotaleImponibile22.ToString.LastIndexOf(",") = TotaleImponibile22.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf IMP22I.LastIndexOf(",") = IMP22I.Length - 1 Then
@@ -349,7 +349,7 @@ Partial Public Class DelFatturaR
 
                     TotaleScontatoS3 = TotaleScontato3.ToString.Substring(0, TotaleScontato3.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotaleScontato3, ",")) = 1 Then
-                        If TotaleScontatoS3.LastIndexOf(",") = TotaleScontatoS3.Length - 2 Then
+                        If TotaleScontato3.ToString.LastIndexOf(",") = TotaleScontato3.ToString.Length - 2 Then
                             Blank = 10
                             Psc2 = "0"
                         ElseIf TotaleScontatoS3.LastIndexOf(",") = TotaleScontatoS3.Length - 1 Then
@@ -372,7 +372,7 @@ Partial Public Class DelFatturaR
             TotaleFatturaNC2 = TotaleFatturaNC1.ToString.Substring(0, TotaleFatturaNC1.ToString.IndexOf(",") + 2)
 
             If UBound(Split(TotaleFatturaNC1, ",")) = 1 Then
-                If TotaleFatturaNC2.LastIndexOf(",") = TotaleFatturaNC2.Length - 2 Then
+                If TotaleFatturaNC1.ToString.LastIndexOf(",") = TotaleFatturaNC1.ToString.Length - 2 Then
                     Blank = 10
                     Psc2 = "0"
                 ElseIf TotaleFatturaNC2.LastIndexOf(",") = TotaleFatturaNC2.Length - 1 Then
@@ -391,7 +391,7 @@ Partial Public Class DelFatturaR
 
             TotaleImpS = Totale.ToString.Substring(0, Totale.ToString.IndexOf(",") + 2)
             If UBound(Split(Totale, ",")) = 1 Then
-                If TotaleImpS.LastIndexOf(",") = TotaleImpS.Length - 2 Then
+                If Totale.ToString.LastIndexOf(",") = Totale.ToString.Length - 2 Then
                     Blank = 10
                     Psc2 = "0"
                 ElseIf TotaleImpS.LastIndexOf(",") = TotaleImpS.Length - 1 Then
@@ -408,9 +408,9 @@ Partial Public Class DelFatturaR
             ' Multiplying by 1 forces the three text fields to numbers. Non-numeric or empty text
             ' raises and goes to the handler.
             TotaleFatturaNC = (Totale - TotaleFatturaNC1) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            TotaleScontatoNC2 = TotaleFatturaNC.ToString.Substring(0, TotaleScontatoNC2.ToString.IndexOf(",") + 2)
+            TotaleScontatoNC2 = TotaleFatturaNC.ToString.Substring(0, TotaleFatturaNC.ToString.IndexOf(",") + 2)
             If UBound(Split(TotaleFatturaNC, ",")) = 1 Then
-                If TotaleScontatoNC2.LastIndexOf(",") = TotaleScontatoNC2.Length - 2 Then
+                If TotaleFatturaNC.ToString.LastIndexOf(",") = TotaleFatturaNC.ToString.Length - 2 Then
                     Blank = 10
                     Psc2 = "0"
                 ElseIf TotaleScontatoNC2.LastIndexOf(",") = TotaleScontatoNC2.Length - 1 Then
@@ -426,7 +426,7 @@ Partial Public Class DelFatturaR
             TotaleScontatoNC1 = TotaleNC + TotaleScontato1 + TotaleScontato2 + TotaleScontato3
             TotaleScontatoNC = TotaleScontatoNC1.ToString.Substring(0, TotaleScontatoNC1.ToString.IndexOf(",") + 2)
             If UBound(Split(TotaleScontatoNC1, ",")) = 1 Then
-                If TotaleScontatoNC.LastIndexOf(",") = TotaleScontatoNC.Length - 2 Then
+                If TotaleScontatoNC1.ToString.LastIndexOf(",") = TotaleScontatoNC1.ToString.Length - 2 Then
                     Blank = 10
                     Psc2 = "0"
                 ElseIf TotaleScontatoNC.LastIndexOf(",") = TotaleScontatoNC.Length - 1 Then
@@ -530,6 +530,15 @@ ERR_Renamed:
             'FINE Gestione ERR.Log
         Else
         End If
+        If DRTesta1 IsNot Nothing AndAlso Not DRTesta1.IsClosed Then DRTesta1.Close()
+        If DRTesta IsNot Nothing AndAlso Not DRTesta.IsClosed Then DRTesta.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        font.Dispose()
+        font10.Dispose()
+        font11Grass.Dispose()
+        font10Grass.Dispose()
+        FontTitolo.Dispose()
+        font7grass.Dispose()
     End Sub
 
 End Class
