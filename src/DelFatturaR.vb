@@ -179,6 +179,7 @@ Partial Public Class DelFatturaR
     Private Sub riempianni()
         On Error GoTo Errore
         Dim objReader As OleDb.OleDbDataReader
+        Dim objReader1 As OleDb.OleDbDataReader
         Dim objCommand As OleDb.OleDbCommand
         Dim NumFatture As Integer
         Dim objCmd As New OleDb.OleDbCommand()
@@ -205,7 +206,7 @@ Partial Public Class DelFatturaR
 
             sql = "SELECT Anno FROM (SELECT DISTINCT Anno FROM FattureR WHERE Numerazione='')"
             Dim objCommand1 As New OleDb.OleDbCommand(sql, objConnection)
-            Dim objReader1 As OleDb.OleDbDataReader = objCommand1.ExecuteReader
+            objReader1 = objCommand1.ExecuteReader
 
             For i = 0 To NumFatture - 1
                 objReader1.Read()
@@ -231,6 +232,9 @@ Partial Public Class DelFatturaR
 ' Shows the error number, then appends a line to Error.log in the program folder. Date and time
 ' parts are not zero-padded, so 9:07 is written "9:7".
 Errore:
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
     End Sub
