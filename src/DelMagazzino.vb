@@ -334,7 +334,7 @@ errore:
         End If
 
 
-        queryString = "SELECT count(*) FROM Movimenti WHERE Tipologia='SPOSTAMENTO' and Magazzino2=" & MAGAZZINO(ComboBox1.SelectedIndex)
+        queryString = "SELECT count(*) FROM Movimenti WHERE Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex) & " and Magazzino2<>" & MAGAZZINO(ComboBox1.SelectedIndex)
         Dim objCommand5 As New OleDbCommand(queryString, objConnection)
         Dim objDataReader5 As OleDbDataReader = objCommand5.ExecuteReader()
 
@@ -342,11 +342,11 @@ errore:
         NumProd = objDataReader5.Item(0)
         objDataReader5.Close()
 
-        Dim TOT_SPOSTAMENTO_1 As Integer = 0
+        Dim TOT_SPOSTAMENTO_1 As Double = 0
         If NumProd > 0 Then
-            ' The count above filters on Magazzino2, but this sum filters on Magazzino1 and
-            ' excludes moves to itself. The sum can therefore be NULL even when the count is
-            ' positive, hence the IsDBNull check.
+            ' The count above and this sum both filter on Magazzino1 and exclude moves to
+            ' itself. The sum can still be NULL if every quantity is NULL, hence the IsDBNull
+            ' check.
             queryString = "SELECT sum(Quantita) FROM Movimenti WHERE Tipologia='SPOSTAMENTO' and Magazzino1=" & MAGAZZINO(ComboBox1.SelectedIndex) & " and Magazzino2<>" & MAGAZZINO(ComboBox1.SelectedIndex)
             Dim objCommand6 As New OleDbCommand(queryString, objConnection)
             Dim objDataReader6 As OleDbDataReader = objCommand6.ExecuteReader()
