@@ -27,6 +27,7 @@ Partial Public Class DelOrdinazione
         End If
 
         PrintPreviewDialog1.ShowDialog()
+        PrintPreviewDialog1.Dispose()
     End Sub
 
 End Class
