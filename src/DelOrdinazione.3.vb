@@ -72,7 +72,9 @@ Partial Public Class DelOrdinazione
         ' With a logo file, the company lines are drawn small under the image at 10 px spacing.
         ' Without one, they take the logo's place in bold at 25 px spacing.
         If File.Exists(Loghino) Then
-            e.Graphics.DrawImage(Image.FromFile(Loghino), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(Loghino)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
             Vuoto = drIntest(1).ToString()
             e.Graphics.DrawString(Vuoto, myfontScta, System.Drawing.Brushes.Black, 40, 111)
             Vuoto = drIntest(2).ToString() & "   N° " & drIntest(3).ToString()
@@ -419,7 +421,7 @@ Partial Public Class DelOrdinazione
             ' An empty or non-numeric box raises an error and jumps to L0, so nothing below it
             ' prints.
             TotParz = Imponibile - TotTot + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            Test3 = CStr(TotParz.ToString.Substring(0, Test3.ToString.IndexOf(",") + 2))
+            Test3 = CStr(TotParz.ToString.Substring(0, TotParz.ToString.IndexOf(",") + 2))
             If UBound(Split(TotParz, ",")) = 1 Then
                 If Test3.LastIndexOf(",") = Test3.Length - 2 Then
                     Scta = 10
@@ -542,6 +544,10 @@ L0:
         ' real error reaches the message box and the log.
         If Err.Number = 0 Then
             Exit Sub
+        End If
+        If drIntest IsNot Nothing AndAlso Not drIntest.IsClosed Then drIntest.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         Dim fs As String = Application.StartupPath & "\Error.log"
