@@ -331,9 +331,8 @@ ErrorHandler:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
 
-        ' Here the discount is compared with the unit price alone, not multiplied by the quantity.
         Dim PREZZO_UNITARIO As Double = CDbl(TextBox14.Text)
-        Dim PREZZO_EURO As Double = CDbl(TextBox12.Text)
+        Dim PREZZO_EURO As Double = CDbl(TextBox12.Text) * 1.0 * CDbl(TextBox10.Text)
 
         If TextBox10.Text <> "" And _
            TextBox11.Text <> "" And _
@@ -353,7 +352,7 @@ ErrorHandler:
         On Error Resume Next
 
         Dim PREZZO_UNITARIO As Double = CDbl(TextBox14.Text)
-        Dim PREZZO_EURO As Double = CDbl(TextBox12.Text)
+        Dim PREZZO_EURO As Double = CDbl(TextBox12.Text) * 1.0 * CDbl(TextBox10.Text)
 
         If TextBox10.Text <> "" And _
            TextBox11.Text <> "" And _
@@ -396,8 +395,9 @@ ErrorHandler:
             Button6.Enabled = False
         End If
 
+        Dim righePrima As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righePrima Then aggiornatotali()
     End Sub
     ''' <summary>
     ''' Adds the last grid row to the totals for its VAT rate and to the grand totals. It must run
@@ -441,6 +441,7 @@ ErrorHandler:
     Private Sub inserisciriga()
         On Error GoTo ErrorHandler
         Dim VALORE As Object
+        Dim nRighe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
         ' Whole numbers get ",00" appended for display, so "5" becomes "5,00" while "5,5" stays
@@ -486,6 +487,7 @@ ErrorHandler:
 
 ErrorHandler:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > nRighe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf _
                 & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim fileLog As String = Application.StartupPath & "\" & "Error.log"
