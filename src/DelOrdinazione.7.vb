@@ -225,6 +225,9 @@ MessaggiodiErrore:
         ' The label is also reached on success, where Err.Number is 0 and nothing is shown or
         ' logged.
         If Err.Number <> 0 Then
+            If Not objReader2 Is Nothing AndAlso Not objReader2.IsClosed Then objReader2.Close()
+            If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & _
             Me.Name.ToString & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -324,7 +327,7 @@ MessaggiodiErrore:
             cancellafattura()
 
         Else
-            If ComboBox1.Text = "Nessun ordinazione emesso" Then
+            If ComboBox1.Text = "Nessuna ordinazione emessa" Then
                 ComboBox9.Enabled = False
                 ComboBox7.Enabled = False
                 ComboBox8.Enabled = False
