@@ -60,7 +60,9 @@ Partial Public Class DelPreventivo
         ' Without one, it is drawn large at the top, 25 px apart.
         If System.IO.File.Exists(Logo) Then
 
-            e.Graphics.DrawImage(Image.FromFile(Logo), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(Logo)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
 
 
             'in questo caso stampo i dati sotto il logo
@@ -457,7 +459,7 @@ Partial Public Class DelPreventivo
             Netto = Totale - TotDocumento + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
 
 
-            Dim aa9 = Netto.ToString.Substring(0, Netto2.ToString.IndexOf(",") + 2)
+            Dim aa9 = Netto.ToString.Substring(0, Netto.ToString.IndexOf(",") + 2)
             If UBound(Split(Netto, ",")) = 1 Then
                 If aa9.LastIndexOf(",") = aa9.Length - 2 Then
                     n = 10
@@ -600,6 +602,14 @@ Errore:
                                 & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
         End If
+        If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        f1.Dispose()
+        f2.Dispose()
+        f2b.Dispose()
+        f3.Dispose()
+        f4.Dispose()
+        f5.Dispose()
 
 
     End Sub
