@@ -97,6 +97,8 @@ Partial Public Class DelPreventivo
 ' Reached on success too; Err.Number is 0 then and nothing is shown or logged.
 errhand:
         If Err.Number <> 0 Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Errorfile As String
             Errorfile = Application.StartupPath & "\Error.log"
@@ -146,6 +148,8 @@ errhand:
         End If
 errhand:
         If Err.Number <> 0 Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Errorfile As String
             Errorfile = Application.StartupPath & "\Error.log"
@@ -284,9 +288,7 @@ errhand:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim prezzoingresso As Double = TextBox14.Text
-        Dim prezzodigresso As Double = TextBox12.Text
-        ' These combo handlers compare the final price with the unit price alone, without the
-        ' quantity.
+        Dim prezzodigresso As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And prezzoingresso <= prezzodigresso Then
             Button5.Enabled = True
         Else
@@ -297,7 +299,7 @@ errhand:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim prezzoingresso As Double = TextBox14.Text
-        Dim prezzodigresso As Double = TextBox12.Text
+        Dim prezzodigresso As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And prezzoingresso <= prezzodigresso Then
             Button5.Enabled = True
         Else
