@@ -203,8 +203,7 @@ L0:
     Private Sub ComboBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox5.SelectedIndexChanged
         ''carico il codice descrizione e prezzo
         On Error GoTo L0
-        ' The connection is opened only when closed, because an error jump to L0 skips the Close
-        ' below and can leave it open.
+        ' The connection is opened only when closed.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -233,6 +232,8 @@ L0:
 
 L0:
         If Err.Number <> 0 Then
+            If Not DrObj Is Nothing Then DrObj.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ''creo la stringa
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -380,6 +381,9 @@ L0:
 
 L0:
         If Err.Number <> 0 Then
+            If Not DrObj Is Nothing Then DrObj.Close()
+            If Not DrPKube Is Nothing Then DrPKube.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ''creo la stringa
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
