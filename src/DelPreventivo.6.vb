@@ -42,7 +42,7 @@ Partial Public Class DelPreventivo
         Dim countrighe As Integer = CInt(objReader1(0))
         ' The row count is taken first so the grid can be sized in one call. The loop below then
         ' reads exactly this many rows from the second query.
-        DataGridView1.Rows.Add(countrighe)
+        If countrighe > 0 Then DataGridView1.Rows.Add(countrighe)
         ' There is one totals row per FIVA rate: index 0 to 3 maps to FIVA1 to FIVA4.
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
@@ -84,8 +84,8 @@ Partial Public Class DelPreventivo
 
             Me.DataGridView1.Rows(riga).Cells(7).Value = objReader3(7)
             prezzo = CDbl(objReader3(4) * objReader3(5) - objReader3(7) + (objReader3(4) * objReader3(5) - objReader3(7)) * objReader3(6))
-            ' Int truncates, so a column 7 value such as 0.5 takes the Else branch.
-            If Int(DataGridView1.Rows(riga).Cells(7).Value) <> 0 Then
+            ' Any nonzero column 7 value, including a fraction such as 0.5, takes this branch.
+            If CDbl(DataGridView1.Rows(riga).Cells(7).Value) <> 0 Then
                 Dim prezzounitario As Double = quanti
                 Dim totgriglia As Double = CDbl(DataGridView1.Rows(riga).Cells(7).Value)
                 Dim quantita As Double = CDbl(DataGridView1.Rows(riga).Cells(1).Value)
@@ -149,6 +149,10 @@ Partial Public Class DelPreventivo
 MyErrorHandler:
         If Err.Number = 0 Then
         Else
+            If objReader2 IsNot Nothing AndAlso Not objReader2.IsClosed Then objReader2.Close()
+            If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+            If objReader3 IsNot Nothing AndAlso Not objReader3.IsClosed Then objReader3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) + " in Form " + Me.Name.ToString + vbCrLf + _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(System.Windows.Forms.Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -348,6 +352,9 @@ MyErrorHandler:
 MyErrorHandler:
         If Err.Number = 0 Then
         Else
+            If objReader2 IsNot Nothing AndAlso Not objReader2.IsClosed Then objReader2.Close()
+            If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) + " in Form " + Me.Name.ToString + vbCrLf + _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(System.Windows.Forms.Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbCrLf)
