@@ -46,7 +46,9 @@ Partial Public Class DelRicevutaFiscale
         If File.Exists(DOVESONO) Then
 
             'Carica Logo-----------------------------------------------------
-            e.Graphics.DrawImage(Image.FromFile(DOVESONO), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(DOVESONO)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
 
             'Testata Nome e cognome------------------------------------------
             Riga1 = drpervedere(1).ToString
@@ -187,8 +189,8 @@ Partial Public Class DelRicevutaFiscale
                 Else
 
                     ' The description is cut into chunks of 35 characters. For a length of 80,
-                    ' Int(80/36)+1 = 3 chunks: 0-34, 35-69 and 70-79.
-                    Dim Divisione As Integer = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    ' Int(79/35)+1 = 3 chunks: 0-34, 35-69 and 70-79.
+                    Dim Divisione As Integer = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / 35) + 1
                     Dim Starto As Integer = 0
                     For I2 As Integer = 0 To Divisione - 1
                         If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > (I2 + 1) * 35 Then
@@ -287,7 +289,7 @@ Partial Public Class DelRicevutaFiscale
                     ' character.
                     PuntoElim = PAssoCodice1.ToString.Substring(0, PAssoCodice1.ToString.IndexOf(",") + 2)
                     If Split(PAssoCodice1, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElim.LastIndexOf(",") = PuntoElim.Length - 2 Then 'verifica presenza 1 decimale
+                        If PAssoCodice1.ToString.LastIndexOf(",") = PAssoCodice1.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElim.LastIndexOf(",") = PuntoElim.Length - 1 Then 'verifica presenza 0 decimali
@@ -313,7 +315,7 @@ Partial Public Class DelRicevutaFiscale
 
                     PuntoElimB = PAssoCodice2.ToString.Substring(0, PAssoCodice2.ToString.IndexOf(",") + 2)
                     If Split(PAssoCodice2, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElimB.LastIndexOf(",") = PuntoElimB.Length - 2 Then 'verifica presenza 1 decimale
+                        If PAssoCodice2.ToString.LastIndexOf(",") = PAssoCodice2.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElimB.LastIndexOf(",") = PuntoElimB.Length - 1 Then 'verifica presenza 0 decimali
@@ -338,7 +340,7 @@ Partial Public Class DelRicevutaFiscale
 
                     Dim PuntoElimC As String = IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2)
                     If Split(IVA2, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElimC.LastIndexOf(",") = PuntoElimC.Length - 2 Then 'verifica presenza 1 decimale
+                        If IVA2.ToString.LastIndexOf(",") = IVA2.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElimC.LastIndexOf(",") = PuntoElimC.Length - 1 Then 'verifica presenza 0 decimali
@@ -356,7 +358,7 @@ Partial Public Class DelRicevutaFiscale
 
                     Dim PuntoElimD As String = PAssoCodice3.ToString.Substring(0, PAssoCodice3.ToString.IndexOf(",") + 2)
                     If Split(PAssoCodice3, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElimD.LastIndexOf(",") = PuntoElimD.Length - 2 Then 'verifica presenza 1 decimale
+                        If PAssoCodice3.ToString.LastIndexOf(",") = PAssoCodice3.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElimD.LastIndexOf(",") = PuntoElimD.Length - 1 Then 'verifica presenza 0 decimali
@@ -377,7 +379,7 @@ Partial Public Class DelRicevutaFiscale
 
                     Dim PuntoElimE As String = IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2)
                     If Split(IVA3, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElimE.LastIndexOf(",") = PuntoElimE.Length - 2 Then 'verifica presenza 1 decimale
+                        If IVA3.ToString.LastIndexOf(",") = IVA3.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElimE.LastIndexOf(",") = PuntoElimE.Length - 1 Then 'verifica presenza 0 decimali
@@ -394,7 +396,7 @@ Partial Public Class DelRicevutaFiscale
 
                     Dim PuntoElimF As String = PAssoCodice4.ToString.Substring(0, PAssoCodice4.ToString.IndexOf(",") + 2)
                     If Split(PuntoElimF, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElimF.LastIndexOf(",") = PuntoElimF.Length - 2 Then 'verifica presenza 1 decimale
+                        If PAssoCodice4.ToString.LastIndexOf(",") = PAssoCodice4.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElimF.LastIndexOf(",") = PuntoElimF.Length - 1 Then 'verifica presenza 0 decimali
@@ -415,7 +417,7 @@ Partial Public Class DelRicevutaFiscale
 
                     Dim PuntoElimG As String = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
                     If Split(IVA4, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                        If PuntoElimG.LastIndexOf(",") = PuntoElimG.Length - 2 Then 'verifica presenza 1 decimale
+                        If IVA4.ToString.LastIndexOf(",") = IVA4.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
                             PuntElim = "0"
                         ElseIf PuntoElimG.LastIndexOf(",") = PuntoElimG.Length - 1 Then 'verifica presenza 0 decimali
@@ -436,7 +438,7 @@ Partial Public Class DelRicevutaFiscale
             TOTIVA = IVARighe1 + IVARighe2 + IVARighe3 + IVARighe4
             Dim PuntoElimH As String = TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2)
             If Split(TOTIVA, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                If PuntoElimH.LastIndexOf(",") = PuntoElimH.Length - 2 Then 'verifica presenza 1 decimale
+                If TOTIVA.ToString.LastIndexOf(",") = TOTIVA.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
                     PuntElim = "0"
                 ElseIf PuntoElimH.LastIndexOf(",") = PuntoElimH.Length - 1 Then 'verifica presenza 0 decimali
@@ -456,7 +458,7 @@ Partial Public Class DelRicevutaFiscale
             Dim TOTDOC As Object = PAssoCodice1 + PAssoCodice2 + PAssoCodice3 + PAssoCodice4
             PuntoElimI = TOTDOC.ToString.Substring(0, TOTDOC.ToString.IndexOf(",") + 2)
             If Split(TOTDOC, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                If PuntoElimI.LastIndexOf(",") = PuntoElimI.Length - 2 Then 'verifica presenza 1 decimale
+                If TOTDOC.ToString.LastIndexOf(",") = TOTDOC.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
                     PuntElim = "0"
                 ElseIf PuntoElimI.LastIndexOf(",") = PuntoElimI.Length - 1 Then 'verifica presenza 0 decimali
@@ -474,9 +476,9 @@ Partial Public Class DelRicevutaFiscale
             ' The "* 1" turns each box's text into a number. An empty or non-numeric box raises an
             ' error, which jumps to label11 and stops the last page at this point.
             Dim RESTO As Double = (TOTDOC - TOTIVA) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            PuntoElimL = RESTO.ToString.Substring(0, PuntoElimL.ToString.IndexOf(",") + 2)
+            PuntoElimL = RESTO.ToString.Substring(0, RESTO.ToString.IndexOf(",") + 2)
             If Split(RESTO, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                If PuntoElimL.LastIndexOf(",") = PuntoElimL.Length - 2 Then 'verifica presenza 1 decimale
+                If RESTO.ToString.LastIndexOf(",") = RESTO.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
                     PuntElim = "0"
                 ElseIf PuntoElimL.LastIndexOf(",") = PuntoElimL.Length - 1 Then 'verifica presenza 0 decimali
@@ -494,7 +496,7 @@ Partial Public Class DelRicevutaFiscale
             TOTPC = IVA1 + IVA2 + IVA3 + IVA4
             Dim PuntoElimM As String = TOTPC.ToString.Substring(0, TOTPC.ToString.IndexOf(",") + 2)
             If Split(TOTPC, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
-                If PuntoElimM.LastIndexOf(",") = PuntoElimM.Length - 2 Then 'verifica presenza 1 decimale
+                If TOTPC.ToString.LastIndexOf(",") = TOTPC.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
                     PuntElim = "0"
                 ElseIf PuntoElimM.LastIndexOf(",") = PuntoElimM.Length - 1 Then 'verifica presenza 0 decimali
@@ -606,6 +608,8 @@ label11:
         If Err.Number = 0 Then
 
         Else
+            If drpervedere IsNot Nothing AndAlso Not drpervedere.IsClosed Then drpervedere.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Erl reports 0 unless statements carry numeric line labels. The date and time are
             ' written without zero padding, for example 5/3/2024 Ora:9:7.
