@@ -99,6 +99,8 @@ Partial Public Class DelRicevutaFiscale
 ' The normal path also falls into L0, but Err.Number is 0 then, so nothing is shown or logged.
 L0:
         If Err.Number Then
+            If Not dr Is Nothing Then dr.Close()
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) + " in Form " & Me.Name.ToString() & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -145,6 +147,8 @@ L0:
 
 L0:
         If Err.Number Then
+            If Not dr Is Nothing Then dr.Close()
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) + " in Form " & Me.Name.ToString() & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim logFilePath As String = Application.StartupPath & "\Error.log"
@@ -293,7 +297,7 @@ L0:
         On Error Resume Next
 
         Dim aa As Double = TextBox14.Text
-        Dim bb As Double = TextBox12.Text
+        Dim bb As Double = TextBox12.Text * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And _
         TextBox12.Text <> "" And TextBox14.Text <> "" And _
@@ -306,10 +310,9 @@ L0:
         On Error Resume Next
 
 
-        ' Here the discount is bounded by the unit price alone, not by price times quantity as in
-        ' the text box handlers.
+        ' Here, as in the text box handlers, the discount is bounded by price times quantity.
         Dim aa As Double = TextBox14.Text
-        Dim bb As Double = TextBox12.Text
+        Dim bb As Double = TextBox12.Text * 1 * TextBox10.Text
 
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And _
@@ -342,8 +345,9 @@ L0:
         If Button3.Enabled = True And ComboBox4.Text <> "" Then Button6.Enabled = True Else Button6.Enabled = False
         ' inserisciriga must run first, because aggiornatotali reads the last row of DataGridView1
         ' and needs ComboBox3 to still hold the rate used for that row.
+        Dim nr As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > nr Then aggiornatotali()
     End Sub
     Private Sub aggiornatotali()
         Dim j As Integer
@@ -387,6 +391,7 @@ L0:
     Private Sub inserisciriga()
         On Error GoTo L0
 
+        Dim nr As Integer = DataGridView1.Rows.Count
         ' Every following write targets the last row, taken to be the one just added.
         DataGridView1.Rows.Add(1)
         Dim sval As Object
@@ -438,6 +443,7 @@ L0:
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = k + k * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)
 L0:
         If Err.Number Then
+            If DataGridView1.Rows.Count > nr Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Str(Err.Number) + " in Form " & Me.Name.ToString() & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim logFilePath As String = Application.StartupPath & "\Error.log"
