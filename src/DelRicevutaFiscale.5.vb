@@ -229,6 +229,8 @@ ErrorHandler:  'Error-handling routine.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 ErrorHandler:  'Error-handling routine.
         If Err.Number <> 0 Then
+            If objDataReader1 IsNot Nothing AndAlso Not objDataReader1.IsClosed Then objDataReader1.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sPathError As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(sPathError, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -346,6 +348,9 @@ ErrorHandler:  'Error-handling routine.
         End If
 ErrorHandler:  'Error-handling routine.
         If Err.Number <> 0 Then
+            If objDataReader1 IsNot Nothing AndAlso Not objDataReader1.IsClosed Then objDataReader1.Close()
+            If objDataReader4 IsNot Nothing AndAlso Not objDataReader4.IsClosed Then objDataReader4.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sPathError As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(sPathError, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
