@@ -204,6 +204,12 @@ errore:
             ' The date is written as day/month/year and the time as hour:minute, without zero
             ' padding, for example 5/3 Ora:9:7.
             System.IO.File.AppendAllText(logfile, Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+
+            If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+            If objReadersel IsNot Nothing AndAlso Not objReadersel.IsClosed Then objReadersel.Close()
+            If objConnection.State = Data.ConnectionState.Open Then
+                objConnection.Close()
+            End If
         End If
 
     End Sub 'inserimento dati nell'intestazione
