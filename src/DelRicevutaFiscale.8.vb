@@ -33,7 +33,7 @@ Partial Public Class DelRicevutaFiscale
         On Error GoTo L0
         Dim SQL As String = "Select * FROM DatiFatture"
         Dim cmd As New OleDbCommand(SQL, objConnection)
-        Dim RDR As OleDbDataReader
+        Dim RDR As OleDbDataReader = Nothing
         RDR = cmd.ExecuteReader()
         ' Only the first row of DatiFatture is used. Fields are read by position (1 to 10), so the
         ' table's column order must match.
@@ -44,7 +44,9 @@ Partial Public Class DelRicevutaFiscale
         ' With a logo, the company details go below it in 7 pt at a 10 px pitch. Without one, they
         ' start at the top in 11 pt bold at a 25 px pitch.
         If File.Exists(PercorsoLogo) = True Then
-            e.Graphics.DrawImage(Image.FromFile(PercorsoLogo), 40, 10, 200, 100)
+            Dim Logo As Image = Image.FromFile(PercorsoLogo)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100)
+            Logo.Dispose()
 
             Dim Testo As String = RDR(1).ToString   'ditta
             e.Graphics.DrawString(Testo, PrintDitta, Brushes.Black, 40, 111)
@@ -225,7 +227,7 @@ Partial Public Class DelRicevutaFiscale
                 ' this is the final row.
                 If x = ENDC - 1 Then
                     'Iva Totale 1 
-                    Ivapag = TotImponibili1.ToString().Substring(0, TotImponibili1.ToString().IndexOf(",") + 2)
+                    Ivapag = TagliaDecimali(TotImponibili1.ToString())
                     ' Padding rule: no comma appends ",00". A comma followed by one character
                     ' appends "0" and shifts 10 px. A trailing comma appends "00" and shifts 20
                     ' px.
@@ -249,7 +251,7 @@ Partial Public Class DelRicevutaFiscale
                     Merci1 = "0,00"
                     e.Graphics.DrawString(Merci1 & ",00", PrintDestinatario, Brushes.Black, (300 - (Int(Merci1.ToString.Length * 5)) + Scarto), 873)
                     'Iva totale 2
-                    Ivapag2 = TotImponibili2.ToString().Substring(0, TotImponibili2.ToString().IndexOf(",") + 2)
+                    Ivapag2 = TagliaDecimali(TotImponibili2.ToString())
                     If UBound(Split(TotImponibili2, ",")) = 1 Then
                         If Ivapag2.LastIndexOf(",") = Ivapag2.Length - 2 Then
                             Scarto = 10
@@ -272,7 +274,7 @@ Partial Public Class DelRicevutaFiscale
                     ' Midpoints round away from zero, so 0,125 becomes 0,13 rather than the 0,12
                     ' given by the default to-even rounding.
                     Merci2 = Math.Round(Merci2, 2, MidpointRounding.AwayFromZero)
-                    Imponibilipag2 = Merci2.ToString.Substring(0, Merci2.ToString.IndexOf(",") + 2)
+                    Imponibilipag2 = TagliaDecimali(Merci2.ToString)
                     If UBound(Split(Merci2, ",")) = 1 Then
                         If Imponibilipag2.LastIndexOf(",") = Imponibilipag2.Length - 2 Then
                             Scarto = 10
@@ -290,7 +292,7 @@ Partial Public Class DelRicevutaFiscale
                     e.Graphics.DrawString(Merci2 & Zeri, PrintDestinatario, Brushes.Black, (300 - (Int(Imponibilipag2.ToString.Length * 5)) + Scarto), 895)
 
                     'IVA totale 3
-                    Ivapag3 = TotImponibili3.ToString().Substring(0, TotImponibili3.ToString().IndexOf(",") + 2)
+                    Ivapag3 = TagliaDecimali(TotImponibili3.ToString())
                     If UBound(Split(TotImponibili3, ",")) = 1 Then
                         If Ivapag3.LastIndexOf(",") = Ivapag3.Length - 2 Then
                             Scarto = 10
@@ -309,7 +311,7 @@ Partial Public Class DelRicevutaFiscale
                     e.Graphics.DrawString(TotImponibili3 & Zeri, PrintDestinatario, Brushes.Black, (210 - (Int(Ivapag3.ToString.Length * 5)) + Scarto), 917)
                     Merci3 = (TotImponibili3 - TotIva3) / 100 * FIVA3
                     Merci3 = Math.Round(Merci3, 2, MidpointRounding.AwayFromZero)
-                    Imponibilipag3 = Merci3.ToString.Substring(0, Merci3.ToString.IndexOf(",") + 2)
+                    Imponibilipag3 = TagliaDecimali(Merci3.ToString)
                     If UBound(Split(Merci3, ",")) = 1 Then
                         If Imponibilipag3.LastIndexOf(",") = Imponibilipag3.Length - 2 Then
                             Scarto = 10
@@ -326,7 +328,7 @@ Partial Public Class DelRicevutaFiscale
                     End If
                     e.Graphics.DrawString(Merci3 & Zeri, PrintDestinatario, Brushes.Black, (300 - (Int(Imponibilipag3.ToString.Length * 5)) + Scarto), 917)
                     'iva 4
-                    Ivapag4 = TotImponibili4.ToString().Substring(0, TotImponibili4.ToString().IndexOf(",") + 2)
+                    Ivapag4 = TagliaDecimali(TotImponibili4.ToString())
                     If UBound(Split(Ivapag4, ",")) = 1 Then
                         If Ivapag4.LastIndexOf(",") = Ivapag4.Length - 2 Then
                             Scarto = 10
@@ -345,7 +347,7 @@ Partial Public Class DelRicevutaFiscale
                     e.Graphics.DrawString(TotImponibili4 & Zeri, PrintDestinatario, Brushes.Black, (210 - (Int(Ivapag4.ToString.Length * 5)) + Scarto), 939)
                     Merci4 = (TotImponibili4 - TotIva4) / 100 * FIVA4
                     Merci4 = Math.Round(Merci4, 2, MidpointRounding.AwayFromZero)
-                    Imponibilipag4 = Merci4.ToString.Substring(0, Merci4.ToString.IndexOf(",") + 2)
+                    Imponibilipag4 = TagliaDecimali(Merci4.ToString)
                     If UBound(Split(Merci4, ",")) = 1 Then
                         If Imponibilipag4.LastIndexOf(",") = Imponibilipag4.Length - 2 Then
                             Scarto = 10
@@ -366,7 +368,7 @@ Partial Public Class DelRicevutaFiscale
 
             ' The VAT total printed at y 807 is the sum of the four rate buckets.
             TotIva = TotIva1 + TotIva2 + TotIva3 + TotIva4
-            Imponibilipag = TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2)
+            Imponibilipag = TagliaDecimali(TotIva.ToString)
             If UBound(Split(TotIva, ",")) = 1 Then
                 If Imponibilipag.LastIndexOf(",") = Imponibilipag.Length - 2 Then
                     Scarto = 10
@@ -383,7 +385,7 @@ Partial Public Class DelRicevutaFiscale
             End If
             e.Graphics.DrawString(TotIva & Zeri, PrintDestinatario, Brushes.Black, (250 - (Int(Imponibilipag.ToString.Length * 5)) + Scarto), 807)
             TotImponibili = TotImponibili1 + TotImponibili2 + TotImponibili3 + TotImponibili4 'TOTALE IMPONIBILI
-            Importo1 = TotImponibili.ToString.Substring(0, TotImponibili.ToString.IndexOf(",") + 2)
+            Importo1 = TagliaDecimali(TotImponibili.ToString)
             If UBound(Split(TotImponibili, ",")) = 1 Then
                 If Importo1.LastIndexOf(",") = Importo1.Length - 2 Then
                     Scarto = 10
@@ -402,7 +404,7 @@ Partial Public Class DelRicevutaFiscale
             ' Multiplying by 1 converts the text boxes to numbers. Empty or non-numeric text
             ' raises an error and jumps to L0. Example: 122 - 22 + 5 + 0 + 0 = 105.
             ImponibiliMerci = TotImponibili - TotIva + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            Importo2 = ImponibiliMerci.ToString.Substring(0, Importo2.ToString.IndexOf(",") + 2)
+            Importo2 = TagliaDecimali(ImponibiliMerci.ToString)
             If UBound(Split(ImponibiliMerci, ",")) = 1 Then
                 If Importo2.LastIndexOf(",") = Importo2.Length - 2 Then
                     Scarto = 10
@@ -419,7 +421,7 @@ Partial Public Class DelRicevutaFiscale
             End If
             e.Graphics.DrawString(ImponibiliMerci & Zeri, PrintDestinatario, Brushes.Black, (700 - (Int(ImponibiliMerci.ToString.Length * 5)) + Scarto), 807)
             TotMerci = Merci1 + Merci2 + Merci3 + Merci4
-            ImponibiliMerci2 = TotMerci.ToString.Substring(0, TotMerci.ToString.IndexOf(",") + 2)
+            ImponibiliMerci2 = TagliaDecimali(TotMerci.ToString)
             If UBound(Split(TotMerci, ",")) = 1 Then
                 If ImponibiliMerci2.LastIndexOf(",") = ImponibiliMerci2.Length - 2 Then
                     Scarto = 10
@@ -519,6 +521,14 @@ Partial Public Class DelRicevutaFiscale
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 L0:
+        If RDR IsNot Nothing AndAlso Not RDR.IsClosed Then RDR.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        print.Dispose()
+        PrintRic.Dispose()
+        PrintCliente.Dispose()
+        PrintDestinatario.Dispose()
+        PrintTotali.Dispose()
+        PrintDitta.Dispose()
 
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
@@ -528,4 +538,10 @@ L0:
             File.AppendAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
     End Sub
+
+    Private Function TagliaDecimali(ByVal Valore As String) As String
+        Dim Virgola As Integer = Valore.IndexOf(",")
+        If Virgola < 0 Then Return Valore.Substring(0, 1)
+        Return Valore.Substring(0, Math.Min(Valore.Length, Virgola + 3))
+    End Function
 End Class
