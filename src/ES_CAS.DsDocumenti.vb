@@ -68,7 +68,7 @@ Partial Public Class zDelFatturaR
         strSQL = "SELECT count(*) FROM Misura "
 
         Dim objCommand As New MySqlCommand(strSQL, objConnection)
-        Dim objReader As MySqlDataReader
+        Dim objReader As MySqlDataReader = Nothing
         objReader = objCommand.ExecuteReader()
 
         ' COUNT(*) always returns one row, so a single Read is enough.
@@ -103,6 +103,8 @@ Partial Public Class zDelFatturaR
 ' A normal run also reaches this label. Err.Number is then 0 and nothing is shown or logged.
 ERR_gest_errori:
         If Err.Number <> 0 Then
+            If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             'Scrive in un file di testo la descrizione dell'errore
@@ -130,7 +132,7 @@ ERR_gest_errori:
         strSQL = "SELECT count(*) FROM Pagamento "
 
         Dim objCommand As New MySqlCommand(strSQL, objConnection)
-        Dim objReader As MySqlDataReader
+        Dim objReader As MySqlDataReader = Nothing
         objReader = objCommand.ExecuteReader()
 
         objReader.Read()
@@ -162,6 +164,8 @@ ERR_gest_errori:
 
 ERR_gest_errori:
         If Err.Number <> 0 Then
+            If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             'Scrive in un file di testo la descrizione dell'errore
@@ -351,11 +355,10 @@ ERR_gest_errori:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim impostaIva As Double
-        ' Here the tax is compared with the unit price alone, while the TextBox handlers compare
-        ' it with price times quantity.
+        ' As in the TextBox handlers, the tax is compared with price times quantity.
         impostaIva = CDbl((TextBox14.Text))
         Dim Totale_non_iva As Double
-        Totale_non_iva = CDbl((TextBox12.Text))
+        Totale_non_iva = CDbl((TextBox12.Text)) * 1 * CDbl((TextBox10.Text))
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" _
             And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And impostaIva <= Totale_non_iva Then
@@ -373,7 +376,7 @@ ERR_gest_errori:
         Dim impostaIva As Double
         impostaIva = CDbl((TextBox14.Text))
         Dim Totale_non_iva As Double
-        Totale_non_iva = CDbl((TextBox12.Text))
+        Totale_non_iva = CDbl((TextBox12.Text)) * 1 * CDbl((TextBox10.Text))
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" _
             And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And impostaIva <= Totale_non_iva Then
@@ -390,7 +393,7 @@ ERR_gest_errori:
             Label18.Visible = True
         Else
             ' ARTIVA starts as Nothing, which equals 0 here, so the exempt fields hide until a "0"
-            ' rate line has been inserted.
+            ' or "Esente" rate line has been inserted.
             If ARTIVA = 0 Then
                 ComboBox6.Visible = False
                 TextBox13.Visible = False
@@ -413,8 +416,9 @@ ERR_gest_errori:
             Button6.Enabled = False
         End If
         ' Insert first, then totals, because aggiornatotali reads the row just added.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
     ''' <summary>
@@ -464,6 +468,7 @@ ERR_gest_errori:
     ''' </summary>
     Private Sub inserisciriga()
         On Error GoTo ERR_gest_errori
+        Dim righePrima As Integer = DataGridView1.Rows.Count
 
         'Prepara le Colonne nella Grid Principale
         DataGridView1.Rows.Add(1)
@@ -485,9 +490,9 @@ ERR_gest_errori:
 
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(3).Value = TextBox11.Text
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value = TextBox12.Text & ex
-        ' A rate of "0" stores 0 and sets ARTIVA to 1. After that, choosing a rate other than
+        ' A rate of "0" or "Esente" stores 0 and sets ARTIVA to 1. After that, choosing a rate other than
         ' "Esente" no longer hides the exempt fields.
-        If ComboBox3.Text = "0" Then
+        If ComboBox3.Text = "0" Or ComboBox3.Text = "Esente" Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = 0
             ARTIVA = 1
             ComboBox6.Enabled = False
@@ -514,6 +519,7 @@ ERR_gest_errori:
 
 ERR_gest_errori:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righePrima Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             'Scrive in un file di testo la descrizione dell'errore
