@@ -25,7 +25,11 @@ Partial Public Class FatturePA12
         End If
         Dim num, anno As Integer
         Dim num1 As String
+        Try
         For i As Integer = 0 To DataGridView1.RowCount - 1
+            If objConnection.State = ConnectionState.Closed Then
+                objConnection.Open()
+            End If
             num = DataGridView1.Item(5, i).Value
             num1 = DataGridView1.Item(1, i).Value
             ' The date cell is read by fixed positions as yyyy-MM-dd: year 0-3, month 5-6, day
@@ -97,7 +101,7 @@ Partial Public Class FatturePA12
             'CONTENUTO FATTURA
             Dim sconto As Double = 0
             ' A heading line with zero quantity and prices goes ahead of the items.
-            Dim descrizione As String = "Fattura Elettronica N°" & num & numerazione & " Anno:" & anno & ""
+            Dim descrizione As String = "Fattura Elettronica N°" & num & numerazione.Replace("'", "''") & " Anno:" & anno & ""
             Dim un As String = ""
             Dim quantita As String = "0"
             Dim codice As String = ""
@@ -157,10 +161,9 @@ Partial Public Class FatturePA12
             Next
             'SPESE
             Dim c As Integer = 0
-            ' prez22 restarts at zero for each row. When several rows match, the last one alone
-            ' sets prez1.
+            ' prez22 adds up all matching rows, and prez1 holds their rounded total.
+            Dim prez22 As Double = 0
             For g9 As Integer = 0 To DataGridView6.RowCount - 1
-                Dim prez22 As Double = 0
                 If DataGridView6.Item(1, g9).Value = num1 Then
                     Select Case DataGridView6.Item(2, g9).Value
                         Case "SC"
@@ -229,10 +232,12 @@ Partial Public Class FatturePA12
                 objConnection.Close()
             End If
         Next
+        Finally
         ' This close also covers the case where the grid has no rows and the loop never runs.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
     End Sub
 
 End Class
