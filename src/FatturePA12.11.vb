@@ -32,7 +32,7 @@ Partial Public Class FatturePA12
         Dim objAdapter77 As MySqlDataAdapter
         Dim objAdapter8 As MySqlDataAdapter
         Dim num As Integer
-        Dim dataReader As MySqlDataReader
+        Dim dataReader As MySqlDataReader = Nothing
         Dim chiaveprimaria As Integer
         Dim riga As Integer
         Dim ID_Temporaneo As Integer
@@ -45,6 +45,7 @@ Partial Public Class FatturePA12
         Dim objConnection As MySqlConnection
         Dim mySQLCommand As String
         objConnection = New MySqlConnection("Data Source=" + My.Forms.Principale.TextBoxDominioFatture.Text + ";Database=" + My.Forms.Principale.TextBoxDataBaseFatture.Text + ";User=" + My.Forms.Principale.TextBoxUserFatture.Text + ";Password=" + My.Forms.Principale.TextBoxPassFatture.Text + ";Connect Timeout=30;")
+        Try
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -166,9 +167,12 @@ Partial Public Class FatturePA12
 
 
         Next
+        Finally
+        If dataReader IsNot Nothing AndAlso Not dataReader.IsClosed Then dataReader.Close()
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
     End Sub
 #End Region
     '-----------------------------------------------------------------------------------
@@ -214,6 +218,10 @@ Partial Public Class FatturePA12
             ' without zero padding.
             Dim PercorsoLog As String = Application.StartupPath + "\Error.log"
             IO.File.AppendAllText(PercorsoLog, (DateTime.Now.Day.ToString) & "/" & (DateTime.Now.Month.ToString) & "/" & (DateTime.Now.Year.ToString) & " Ora:" & Date.Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
+        Finally
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
         End Try
     End Sub
 
