@@ -60,9 +60,8 @@ Partial Public Class FatturePA12
 
                 rs2.Read()
 
-                ' The two header boxes are filled only when the document has exactly one saved
-                ' record. With two or more records they keep whatever text they already held.
-                If k = 1 Then
+                ' The two header boxes are filled from the first saved record of the document.
+                If ciclo = 0 Then
                     ' Ordinals 12 and 13 come from SELECT *, so they follow the physical column
                     ' order of FattureElettronichePA12. Adding or reordering columns in that table
                     ' changes which values land here.
@@ -329,7 +328,7 @@ Partial Public Class FatturePA12
                     Else
                         CheckBox30.Checked = False
 
-                        ComboBox34.SelectedItem = ""
+                        ComboBox34.SelectedIndex = -1
                         TextBox222.Text = ""
                         RadioButton13.Checked = True
 
