@@ -54,7 +54,7 @@ Partial Public Class FatturePA12
             objReader2.Close()
 
             Try
-                ComboBox70.SelectedIndex = ComboBox70.SelectionStart
+                ComboBox70.SelectedIndex = 0
 
             Catch ex As Exception
 
@@ -133,7 +133,7 @@ Partial Public Class FatturePA12
 
         stringa_sql = stringa_sql & " AND " & Condizione_COGNOMECC & " AND " & Condizione_NOMECC & " AND " & Condizione_DenominazioneCC & " AND " & Condizione_CFCC & " AND " & Condizione_IDCC & " AND " & Condizione_DataCreazione & " AND " & Condizione_Archiviate & " "
 
-        stringa_sql2 = "SELECT Count(*) FROM (FattureElettronichePA12 INNER JOIN FattureElettronichePA12IntestazioneSalvaCC ON FattureElettronichePA12.ID=FattureElettronichePA12IntestazioneSalvaCC.ID) " & stringa_sql
+        stringa_sql2 = "SELECT Count(*) FROM (FattureElettronichePA12 INNER JOIN FattureElettronichePA12IntestazioneSalvaCC ON FattureElettronichePA12.ID=FattureElettronichePA12IntestazioneSalvaCC.IDFattura) " & stringa_sql
         Dim objCommand As New OleDb.OleDbCommand(stringa_sql2, objConnection)
         If CheckBox53.Checked = True Then objCommand.Parameters.AddWithValue("@Numerazione", Convert.ToString(ComboBox69.SelectedItem))
         Dim objReader As OleDb.OleDbDataReader = objCommand.ExecuteReader
@@ -144,7 +144,7 @@ Partial Public Class FatturePA12
 
         If Conta > 0 Then
 
-            stringa_sql2 = "SELECT * FROM (FattureElettronichePA12 INNER JOIN FattureElettronichePA12IntestazioneSalvaCC ON FattureElettronichePA12.ID=FattureElettronichePA12IntestazioneSalvaCC.ID)" & stringa_sql
+            stringa_sql2 = "SELECT * FROM (FattureElettronichePA12 INNER JOIN FattureElettronichePA12IntestazioneSalvaCC ON FattureElettronichePA12.ID=FattureElettronichePA12IntestazioneSalvaCC.IDFattura)" & stringa_sql
             Dim objCommand2 As New OleDb.OleDbCommand(stringa_sql2, objConnection)
             If CheckBox53.Checked = True Then objCommand2.Parameters.AddWithValue("@Numerazione", Convert.ToString(ComboBox69.SelectedItem))
             Dim objReader2 As OleDb.OleDbDataReader = objCommand2.ExecuteReader
@@ -235,11 +235,12 @@ Partial Public Class FatturePA12
                 objReader4.Close()
                 '-------------------------------------------------------
 
+                Dim objReader5 As OleDb.OleDbDataReader = Nothing
                 Try
                     '------------------------ID CODICE CC-----------------------
                     stringa_sql2 = "SELECT IDCodiceCC,PGCC,DenominazioneCC,NomeCC,CognomeCC FROM FattureElettronichePA12IntestazioneSalvaCC WHERE IDFattura=" & objReader2.Item(0)
                     Dim objCommand5 As New OleDb.OleDbCommand(stringa_sql2, objConnection)
-                    Dim objReader5 As OleDb.OleDbDataReader = objCommand5.ExecuteReader
+                    objReader5 = objCommand5.ExecuteReader
                     objReader5.Read()
 
                     ' When PGCC is "SI", the cell shows the ID code with the company name.
@@ -255,6 +256,7 @@ Partial Public Class FatturePA12
                     objReader5.Close()
                     '------------------------------------------------------------
                 Catch ex As Exception
+                    If objReader5 IsNot Nothing Then objReader5.Close()
                     ' Any failure in the lookup above, including a missing row, marks the cell as
                     ' missing data in red.
                     DataGridView23.Item(5, b).Value = "Dato Mancante!"
@@ -379,7 +381,7 @@ Partial Public Class FatturePA12
 
         ' The recipient only needs to be non-empty and contain "@". Button69 applies the same test
         ' before saving.
-        If TextBox342.Text <> "" And TextBox343.Text <> "" And TextBox341.Text <> "" And TextBox341.Text.Contains("@") = True Then
+        If TextBox342.Text <> "" And TextBox342.Text <> "tuo indirizzo pec" And TextBox343.Text <> "" And TextBox343.Text <> "tua password pec" And TextBox341.Text <> "" And TextBox341.Text.Contains("@") = True Then
 
             ' Column 15 holds the signed file name that gets attached, and an empty name stops the
             ' send.
@@ -387,7 +389,7 @@ Partial Public Class FatturePA12
                 If MsgBox("Spedire la Fattura ID:" & TextBox344.Text & " N°" & TextBox345.Text & " Data:" & TextBox346.Text & " All'indirizzo di PEC " & TextBox341.Text & " ?", MsgBoxStyle.YesNo) = vbYes Then
 
                     ' The invoice is marked as transmitted only when the send returns True.
-                    If SendEmailPEC(TextBox342.Text, TextBox343.Text, TextBox341.Text, "Fatturazione Elettronica XML", "", MailFormat.Text, DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value) = True Then
+                    If SendEmailPEC(TextBox342.Text, TextBox343.Text, TextBox341.Text, "Fatturazione Elettronica XML", "", MailFormat.Text, Principale.PercorsoDati & "\ArchivioFtPA12\File\" & DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value) = True Then
                         'Spedito: Set a true, la fattura trasmessa
                         ImpostaTrasmessa("SI")
                         MsgBox("PEC Inviata Correttamente.", MsgBoxStyle.Information)
@@ -463,7 +465,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub Button69_Click(sender As System.Object, e As System.EventArgs) Handles Button69.Click
-        If TextBox342.Text <> "" And TextBox343.Text <> "" And TextBox341.Text <> "" And TextBox341.Text.Contains("@") = True Then
+        If TextBox342.Text <> "" And TextBox342.Text <> "tuo indirizzo pec" And TextBox343.Text <> "" And TextBox343.Text <> "tua password pec" And TextBox341.Text <> "" And TextBox341.Text.Contains("@") = True Then
             SaveCredenzialiPEC()
 
         Else
