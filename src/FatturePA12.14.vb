@@ -37,10 +37,12 @@ Partial Public Class FatturePA12
                     objDataAdapter2 = objCmd2.ExecuteScalar()
                 Else
                     MsgBox("File Inesistente! Operazione Annullata!", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
+                    objConnection.Close()
                     Exit Sub
                 End If
             Else
                 MsgBox("Operazione Annullata!", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
+                objConnection.Close()
                 Exit Sub
             End If
         Else
@@ -287,6 +289,9 @@ Partial Public Class FatturePA12
             End If
         Next
 
+        font.Dispose()
+        font2.Dispose()
+
         ' After the last page the counters go back to page 1 and the page count is recomputed, so
         ' another pass over the same document (the preview, then the print from it) starts from
         ' the first line again.
@@ -361,6 +366,9 @@ Partial Public Class FatturePA12
                 RIGHEfatte = i + 1
             End If
         Next
+
+        font.Dispose()
+        font2.Dispose()
 
         If NumPagParziale = NumPagine Then
             e.HasMorePages = False
@@ -576,7 +584,12 @@ Partial Public Class FatturePA12
     Function LegibFILE(file1 As String, file2 As String) As Boolean
 
         oRead1 = IO.File.OpenText(file1)
-        oRead2 = IO.File.OpenText(file2)
+        Try
+            oRead2 = IO.File.OpenText(file2)
+        Catch ex As Exception
+            oRead1.Close()
+            Throw
+        End Try
 
         Try
             Dim File_1 As String = oRead1.ToString
@@ -687,9 +700,7 @@ Partial Public Class FatturePA12
             ' chosen folder.
             StringaFile = "\" & IO.Path.GetFileName(TextBox357.Text)
 
-            FolderBrowserDialog1.ShowDialog()
-
-            If FolderBrowserDialog1.SelectedPath <> "" Then
+            If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
                 ' Copy does not overwrite. If the target already exists, the copy ends in "Copia
                 ' fallita".
                 System.IO.File.Copy(TextBox357.Text, FolderBrowserDialog1.SelectedPath & StringaFile)
