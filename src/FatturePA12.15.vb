@@ -35,10 +35,10 @@ Partial Public Class FatturePA12
                     ' 'a''b.p7m'.
                     DataGridView23(15, DataGridView23.CurrentRow.Index).Value = OpenFileDialog1.SafeFileName
                     Dim var As Object = "UPDATE FattureElettronichePA12 SET FileFirmato='" & DataGridView23(15, DataGridView23.CurrentRow.Index).Value.ToString.Replace("'", "''") & "' WHERE ID=" & idFattura
+                    If objConnection.State = ConnectionState.Closed Then objConnection.Open()
                     Dim objCmd As New OleDb.OleDbCommand(var, objConnection)
-                    ' This handler never opens objConnection, so the connection must already be
-                    ' open when the click arrives. The UPDATE returns no result set, so nothing
-                    ' useful is assigned.
+                    ' The connection is opened above if another handler has closed it. The UPDATE
+                    ' returns no result set, so nothing useful is assigned.
                     Dim objAdapter As OleDb.OleDbDataAdapter = objCmd.ExecuteScalar()
                     riempiGRIGLIAfatture()
                 Else
@@ -80,6 +80,9 @@ Partial Public Class FatturePA12
         ' missing from the package folder.
         AggiornaListaFilePdA()
         If MsgBox("Inserire il file " & TextBox365.Text & " nell'archivio ID:" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            ' The copy runs without overwrite, so it throws if the package folder already holds a
+            ' file of that name. It runs before the connection is opened and before the INSERT.
+            File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPA12\Pda\" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
             ' IDiPDAPA12 and Impronta are stored empty here, and FileImpronta is always the
             ' literal 'SHA-256'.
@@ -91,10 +94,6 @@ Partial Public Class FatturePA12
             objCmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView24(1, DataGridView24.CurrentRow.Index).Value))
             objCmd.Parameters.AddWithValue("?", TextBox365.Text)
             Dim objAdapter As OleDb.OleDbDataAdapter = objCmd.ExecuteScalar()
-            ' The copy runs without overwrite, so it throws if the package folder already holds a
-            ' file of that name. By then the INSERT has already run and the connection is still
-            ' open.
-            File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPA12\Pda\" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
     End Sub
@@ -238,7 +237,7 @@ Partial Public Class FatturePA12
     End Sub
     Private Sub Button85_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button85.Click
         ' Editing is refused once an iPDAPA12 row references this package. The row updated is the
-        ' one whose ID is in TextBox367, not necessarily the current grid row.
+        ' current grid row.
         If MsgBox("Modificare i dati del PdAPA12 ID:" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
             Dim var As Object = "SELECT Count(*) FROM iPDAPA12 WHERE IDPdA='" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value.ToString.Replace("'", "''") & "'"
@@ -255,9 +254,8 @@ Partial Public Class FatturePA12
             var = "UPDATE PdAPA12 SET Descrizione=? WHERE ID=?"
             Dim objCmd3 As New OleDb.OleDbCommand(var, objConnection)
             objCmd3.Parameters.AddWithValue("?", TextBox361.Text)
-            ' TextBox367 is filled by a click or double click on the package grid. CInt throws if
-            ' it is empty or not numeric.
-            objCmd3.Parameters.AddWithValue("?", CInt(TextBox367.Text))
+            ' The numeric ID is taken from column 0 of the current grid row.
+            objCmd3.Parameters.AddWithValue("?", CInt(DataGridView24(0, DataGridView24.CurrentRow.Index).Value))
             Dim objAdapter As OleDb.OleDbDataAdapter = objCmd3.ExecuteScalar
         End If
         ' The list is reloaded even when the answer is No.
@@ -304,9 +302,8 @@ Partial Public Class FatturePA12
             objReader.Close()
             var = "DELETE FROM PdAPA12 WHERE ID=?"
             Dim objCmd3 As New OleDb.OleDbCommand(var, objConnection)
-            ' The row deleted is chosen by TextBox367, which is set by the last grid click, not by
-            ' the row named in the prompt.
-            objCmd3.Parameters.AddWithValue("?", CInt(TextBox367.Text))
+            ' The row deleted is the current grid row, the one named in the prompt.
+            objCmd3.Parameters.AddWithValue("?", CInt(DataGridView24(0, DataGridView24.CurrentRow.Index).Value))
             Dim objAdapter As OleDb.OleDbDataAdapter = objCmd3.ExecuteScalar
         End If
         AggiornaListaPdA()
