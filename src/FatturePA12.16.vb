@@ -271,11 +271,11 @@ Partial Public Class FatturePA12
             Exit Sub
         End If
 
-        FolderBrowserDialog1.ShowDialog()
+        Dim esitoDialogo As DialogResult = FolderBrowserDialog1.ShowDialog()
 
 
-        ' An empty SelectedPath means the dialog was cancelled, and nothing is written.
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        ' If the dialog was cancelled or no folder was chosen, nothing is written.
+        If esitoDialogo = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
 
             ''''''''''''''''''''''''''salvataggio hash file
 
@@ -299,7 +299,7 @@ Partial Public Class FatturePA12
 
 
             'copio il file hash nella cartella uguale a quella dell'XML&ZIP
-            System.IO.File.Copy(FolderBrowserDialog1.SelectedPath & NomeFile & ".hash", FolderBrowserDialog3.SelectedPath & "\iPDAPA12_" & TextBox371.Text & ".hash")
+            System.IO.File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\File\" & NomeFile & ".hash", FolderBrowserDialog1.SelectedPath & "\iPDAPA12_" & TextBox371.Text & ".hash")
 
 
             '''''''''''''''''Registrazione su Data Base
@@ -360,10 +360,11 @@ Partial Public Class FatturePA12
     ''' always 44 characters.
     ''' </summary>
     Function FileHASHSHA1(ByVal NomeFILE As String) As String
-        Dim FS As FileStream = File.OpenRead(NomeFILE)
         Dim hash() As Byte
         Dim sha As SHA256 = System.Security.Cryptography.SHA256.Create()
-        hash = sha.ComputeHash(FS)
+        Using FS As FileStream = File.OpenRead(NomeFILE)
+            hash = sha.ComputeHash(FS)
+        End Using
         Return Convert.ToBase64String(hash)
     End Function
 
