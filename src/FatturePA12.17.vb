@@ -138,11 +138,15 @@ Partial Public Class FatturePA12
         ' NomeFileFirmato.
         sql = "SELECT NomeFileFirmato FROM iPDAPA12 WHERE ID=?"
         cmd1 = New System.Data.OleDb.OleDbCommand(sql, objConnection)
-        cmd1.Parameters.AddWithValue("@ID", TextBox367.Text)
+        cmd1.Parameters.AddWithValue("@ID", TextBox373.Text)
         dr = cmd1.ExecuteReader()
-        ' The result of Read is not checked. If no row matches, reading Item(0) raises an
-        ' exception and nothing is deleted or updated.
-        dr.Read()
+        ' If no row matches, the reader and connection are closed and nothing is deleted or
+        ' updated.
+        If Not dr.Read() Then
+            dr.Close()
+            objConnection.Close()
+            Exit Sub
+        End If
 
         str = dr.Item(0).ToString
         dr.Close()
@@ -154,7 +158,7 @@ Partial Public Class FatturePA12
         End If
         sql = "UPDATE iPDAPA12 SET Firmato='NO',FileFirmato='',NomeFileFirmato='' WHERE ID=?"
         cmd = New System.Data.OleDb.OleDbCommand(sql, objConnection)
-        cmd.Parameters.AddWithValue("@ID", TextBox371.Text)
+        cmd.Parameters.AddWithValue("@ID", TextBox373.Text)
         da = cmd.ExecuteScalar()
 
         If objConnection.State = ConnectionState.Open Then
