@@ -33,7 +33,9 @@ Partial Public Class FatturePA12
         ' The .zip file is opened as a Shell folder, so it must already exist, which is why it is
         ' written above first.
         Dim objFolderToZip As Object = objShell.NameSpace(Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & Me.TextBox371.Text & "\ZIP\" & Me.TextBox371.Text & ".zip")
-        objFolderToZip.CopyHere(objFolderItems.Items, 4)
+        For Each objItem As Object In objFolderItems.Items
+            If Not String.Equals(objItem.Name, "ZIP", StringComparison.OrdinalIgnoreCase) Then objFolderToZip.CopyHere(objItem, 4)
+        Next
 
         Dim comando As OleDb.OleDbCommand
         Dim stringa As Object
@@ -89,10 +91,11 @@ Partial Public Class FatturePA12
             End If
             File.AppendAllText(Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & TextBox371.Text & "\iPDAPA12_" & Me.TextBox371.Text & ".hash", FileHASHSHA1(namefile))
 
-            FolderBrowserDialog3.ShowDialog()
-            ' File.Copy without an overwrite flag throws if a file with this name already exists
-            ' in the chosen folder.
-            File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & TextBox371.Text & "\iPDAPA12_" & Me.TextBox371.Text & ".hash", Path.Combine(FolderBrowserDialog3.SelectedPath, "iPDAPA12_" & Me.TextBox371.Text & ".hash"))
+            ' The hash is copied only when a folder is chosen, replacing any file with this name
+            ' already in that folder.
+            If FolderBrowserDialog3.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & TextBox371.Text & "\iPDAPA12_" & Me.TextBox371.Text & ".hash", Path.Combine(FolderBrowserDialog3.SelectedPath, "iPDAPA12_" & Me.TextBox371.Text & ".hash"), True)
+            End If
 
             Dim comando As OleDb.OleDbCommand
             Dim stringa As Object
