@@ -13,7 +13,7 @@ Partial Public Class FatturePA12
         ' The Jet 4.0 OLE DB provider runs only in a 32-bit process. The path is pasted into the
         ' connection string as typed, so a path containing a semicolon changes the string's
         ' meaning.
-        Dim Mycon As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+        Using Mycon As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
         Dim SQl As String
         ' Every block follows the same pattern. A probe SELECT either succeeds, meaning the table
         ' or column exists, or it throws and the Catch creates it. Any exception counts as
@@ -980,6 +980,7 @@ Partial Public Class FatturePA12
 
         End Try
 
+        End Using
     End Sub
 
 
