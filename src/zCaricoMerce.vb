@@ -64,7 +64,7 @@ Partial Public Class zCaricoMerce
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         ' As in CaricoMerce: the chosen row gives the identifier (MultiBC) and the Merce ID.
-        If DataGridView1.ColumnCount > 0 Then
+        If DataGridView1.ColumnCount > 0 AndAlso DataGridView1.CurrentRow IsNot Nothing Then
             TextBox16.Text = DataGridView1.Item(2, DataGridView1.CurrentRow.Index).Value
             TextBox17.Text = TextBox16.Text
             TextBox15.Text = DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value
@@ -90,10 +90,9 @@ Partial Public Class zCaricoMerce
 
         If TextBox1.Text.Length = 12 Then
 
-            ' A non-digit character makes the conversion fail. This function has no error handler,
-            ' so the error goes to the caller.
+            ' A non-digit character, such as a sign or a decimal point, counts as 0.
             For i = 1 To 12
-                dispari(i) = Int(TextBox1.Text(i - 1).ToString)
+                dispari(i) = Val(TextBox1.Text(i - 1).ToString)
             Next
 
             totDispari = dispari(1) + dispari(3) + dispari(5) + dispari(7) + dispari(9) + dispari(11)
@@ -445,8 +444,9 @@ err:
             objReaderAS.Read()
 
             ' The stored CODBAR and CODINT overwrite what was typed, so both boxes end up
-            ' consistent with the row shown.
-            TextBox1.Text = objReaderAS(1).ToString()                              'CODBAR
+            ' consistent with the row shown. A different barcode reruns the lookup through
+            ' TextBox1.TextChanged, so it is assigned only after the readers are closed.
+            Dim codbar As String = objReaderAS(1).ToString()                              'CODBAR
             TextBox2.Text = objReaderAS(2).ToString()                               'CODINT
             TextBox3.Text = objReaderAS(3).ToString()                               'MARCA
             TextBox4.Text = objReaderAS(4).ToString()                               'MATERIA PLASTICA
@@ -489,15 +489,14 @@ err:
             ' reader per connection, and the next query uses the same connection.
             objReaderAS.Close()
 
-            ' If a product has no Materiale row, Read finds nothing and reading column 0 ends in
-            ' the error handler.
+            ' If a product has no Materiale row, the VAT shown is left as it is.
             sqlstringa = "SELECT IVAConsigliata FROM Materiale WHERE Merce=" & idMerce
             Dim objcmd1 As New MySqlCommand(sqlstringa, objConnection)
             Dim objReaderAS1 As MySqlDataReader
             objReaderAS1 = objcmd1.ExecuteReader()
-            objReaderAS1.Read()
-            ComboBox4.Text = objReaderAS1(0).ToString()
+            If objReaderAS1.Read() Then ComboBox4.Text = objReaderAS1(0).ToString()
             objReaderAS1.Close()
+            TextBox1.Text = codbar
 
         Else
             canc2()
@@ -554,7 +553,7 @@ err:
             objReaderAS = objcmd.ExecuteReader()
             objReaderAS.Read()
 
-            TextBox1.Text = objReaderAS(1).ToString()                              'CODBAR
+            Dim codbar As String = objReaderAS(1).ToString()                              'CODBAR
             TextBox2.Text = objReaderAS(2).ToString()                               'CODINT
             TextBox3.Text = objReaderAS(3).ToString()                               'MARCA
             TextBox4.Text = objReaderAS(4).ToString()                               'MATERIA PLASTICA
@@ -595,9 +594,9 @@ err:
             Dim objcmd1 As New MySqlCommand(sqlstringa, objConnection)
             Dim objReaderAS1 As MySqlDataReader
             objReaderAS1 = objcmd1.ExecuteReader()
-            objReaderAS1.Read()
-            ComboBox4.Text = objReaderAS1(0).ToString()
+            If objReaderAS1.Read() Then ComboBox4.Text = objReaderAS1(0).ToString()
             objReaderAS1.Close()
+            TextBox1.Text = codbar
 
         Else
             canc2()
