@@ -492,11 +492,10 @@ Err_riempiCombo:
     End Sub
 
     Private Sub SaveImg()
+        If TextBoxImg.Text = "" Then Exit Sub
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-
-        If TextBoxImg.Text = "" Then Exit Sub
 
         Dim objCommand As MySqlCommand
         Dim objReader As MySqlDataAdapter
@@ -504,7 +503,7 @@ Err_riempiCombo:
         Dim str As String
 
 
-        str = Principale.PercorsoDati & "\Item\" & TextBox1.Text & "." & TextBoxImg.Text.Substring(TextBoxImg.Text.Length - 3, 3)
+        str = Principale.PercorsoDati & "\Item\" & TextBox1.Text & Path.GetExtension(TextBoxImg.Text)
         If Not TextBoxImg.Text = str Then
             File.Copy(TextBoxImg.Text, str, True) '   aggiunta da caricoinventario lasciare attiva .7 copia img nella cartella Item
         End If
