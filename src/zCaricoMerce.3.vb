@@ -7,6 +7,7 @@ Partial Public Class zCaricoMerce
 
 #Region "Calcola Statico"
     Private Sub CALCOLASTATICO()
+        On Error GoTo errore
 
         ' Splits the notes into 250-character chunks for Note1..Note4, e.g. 600 chars gives 250,
         ' 250 and 100. Past 1000 chars only the first four chunks are kept. Note(4) is never
@@ -138,6 +139,7 @@ Partial Public Class zCaricoMerce
                 Myda5 = objCommand5.ExecuteScalar()
             End If
         End If
+errore:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         If Err.Number <> 0 Then
