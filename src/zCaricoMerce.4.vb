@@ -102,6 +102,7 @@ Partial Public Class zCaricoMerce
 ' from being reported. The log date and time are written unpadded as day/month/year hour:minute.
 errHand:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
@@ -222,7 +223,7 @@ errHand:
             adaptnsql3 = cmdnsql3.ExecuteScalar()
 
         Else 'update
-            sql = "UPDATE Merce SET CODBAR=@CODBAR,CODINT=@CODINT,Campo1=@Campo1,Campo2=@Campo2,Campo3=@Campo3,Campo4=@Campo4,Campo5=@Campo5,Campo6=@Campo6,Campo7=@Campo7,Campo8=@Campo8,Campo9=@Campo9,Campo10=@Campo10,Nota1=@Nota1,Nota2=@Nota2,Nota3=@Nota3,Nota4=@Nota4,FornitoreNome=@FornitoreNome,FornitoreID=@FornitoreID WHERE (CODBAR=@CODBAR AND MultiBC=@MultiBC) OR (CODINT=@CODINT AND CODINT<>'' AND MultiBC=@MultiBC)"
+            sql = "UPDATE Merce SET CODBAR=@CODBAR,CODINT=@CODINT,Campo1=@Campo1,Campo2=@Campo2,Campo3=@Campo3,Campo4=@Campo4,Campo5=@Campo5,Campo6=@Campo6,Campo7=@Campo7,Campo8=@Campo8,Campo9=@Campo9,Campo10=@Campo10,Nota1=@Nota1,Nota2=@Nota2,Nota3=@Nota3,Nota4=@Nota4,FornitoreNome=@FornitoreNome,FornitoreID=@FornitoreID WHERE (CODBAR=@CODBAR AND CODBAR<>'' AND MultiBC=@MultiBC) OR (CODINT=@CODINT AND CODINT<>'' AND MultiBC=@MultiBC)"
 
             cmdnsql3 = New MySqlCommand(sql, objConnection)
             cmdnsql3.Parameters.AddWithValue("@CODBAR", TextBox1.Text)
