@@ -21,6 +21,7 @@ Partial Public Class zCaricoMerce
         ' Quotes are doubled in every field here and undone at the end of the Sub. Each parameter
         ' below reverses the doubling, so the database receives the text as typed. Any new field
         ' needs both halves, or it is left doubled on screen.
+        Dim Raddoppiati As Boolean = True
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox2.Text = TextBox2.Text.Replace("'", "''")
         TextBox3.Text = TextBox3.Text.Replace("'", "''")
@@ -87,8 +88,7 @@ Partial Public Class zCaricoMerce
         End If
 
 
-        ' Restores what the user typed. An error jumps to errore and skips this, leaving the
-        ' fields doubled.
+        ' Restores what the user typed. After an error, errore restores them.
         TextBox1.Text = TextBox1.Text.Replace("''", "'")
         TextBox2.Text = TextBox2.Text.Replace("''", "'")
         TextBox3.Text = TextBox3.Text.Replace("''", "'")
@@ -103,13 +103,14 @@ Partial Public Class zCaricoMerce
         TextBox12.Text = TextBox12.Text.Replace("''", "'")
         TextBox13.Text = TextBox13.Text.Replace("''", "'")
         ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
+        Raddoppiati = False
 
-        ' Sync runs only when ModuloROL is 1, the connection check succeeds with one of the listed
-        ' states, and IDRete is not empty. When the check fails, the movement has already been
-        ' committed locally above, and the form closes.
+        ' Sync runs only when ModuloROL is 1, the connection check succeeds, and IDRete is not
+        ' empty. When the check fails, the movement has already been committed locally above,
+        ' and the form closes.
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            If Connessione = True Then
                 If IDRete <> "" Then
                     sincronizza()
                 End If
@@ -151,7 +152,23 @@ Partial Public Class zCaricoMerce
 ' exits without a message.
 errore:
         If Err.Number <> 0 Then
-
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If Raddoppiati Then
+                TextBox1.Text = TextBox1.Text.Replace("''", "'")
+                TextBox2.Text = TextBox2.Text.Replace("''", "'")
+                TextBox3.Text = TextBox3.Text.Replace("''", "'")
+                TextBox4.Text = TextBox4.Text.Replace("''", "'")
+                TextBox5.Text = TextBox5.Text.Replace("''", "'")
+                TextBox6.Text = TextBox6.Text.Replace("''", "'")
+                TextBox7.Text = TextBox7.Text.Replace("''", "'")
+                TextBox8.Text = TextBox8.Text.Replace("''", "'")
+                TextBox9.Text = TextBox9.Text.Replace("''", "'")
+                TextBox10.Text = TextBox10.Text.Replace("''", "'")
+                TextBox11.Text = TextBox11.Text.Replace("''", "'")
+                TextBox12.Text = TextBox12.Text.Replace("''", "'")
+                TextBox13.Text = TextBox13.Text.Replace("''", "'")
+                ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
+            End If
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Appends to Error.log in the program folder with a day/month/year timestamp, then
             ' ends the Sub.
