@@ -126,14 +126,15 @@ Partial Public Class zCaricoMerceConFattura
 
     End Sub
     Function controllaseUPC()
-        ' The array is used from index 1, and index 0 stays unused. Every one of the 12 characters
-        ' must be a digit for Int to convert it.
+        ' The array is used from index 1, and index 0 stays unused. A character that is not a
+        ' digit makes the code not valid.
         Dim CodCliUPC(12) As Integer
         If TextBox1.Text.Length = 12 Then
             Dim temp, disp, checkpari, checkdispari As Integer
 
 
             For i = 1 To 12
+                If TextBox1.Text.Chars(i - 1) < "0"c Or TextBox1.Text.Chars(i - 1) > "9"c Then Return 0
                 CodCliUPC(i) = Int(TextBox1.Text.Chars(i - 1).ToString)
             Next
             checkdispari = CodCliUPC(1) + CodCliUPC(3) + CodCliUPC(5) + CodCliUPC(7) + CodCliUPC(9) + CodCliUPC(11)
@@ -169,6 +170,7 @@ Partial Public Class zCaricoMerceConFattura
 
 
             For i = 1 To 13
+                If TextBox1.Text.Chars(i - 1) < "0"c Or TextBox1.Text.Chars(i - 1) > "9"c Then Return 0
                 CodCliEan13(i) = Int(TextBox1.Text.Chars(i - 1).ToString)
             Next
             checkdispari = CodCliEan13(1) + CodCliEan13(3) + CodCliEan13(5) + CodCliEan13(7) + CodCliEan13(9) + CodCliEan13(11)
