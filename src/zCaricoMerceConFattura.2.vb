@@ -196,6 +196,7 @@ DbError2:
             Else
                 PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
             End If
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = dbRead2.Item(17).ToString
             ' SelectedItem leaves the text empty when the unit is not in the list, so the raw
             ' value is written instead.
