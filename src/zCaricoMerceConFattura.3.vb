@@ -74,8 +74,9 @@ Partial Public Class zCaricoMerceConFattura
         End If
 Exit Sub
 AhiAhi:
-' Any error shows a message and appends a line to Error.log in the startup folder, giving the
-' date, error number, line and description.
+' Any error closes the connection, shows a message and appends a line to Error.log in the
+' startup folder, giving the date, error number, line and description.
+If objConnection.State = ConnectionState.Open Then objConnection.Close()
 If Err.Number <> 0 Then
 MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & _
 Me.Name.ToString() & vbCrLf & vbCrLf & _
@@ -249,7 +250,7 @@ End If
         ' its IDs.
         riempicombomagazzini()
         riempiCombo()
-        ComboBox1.SelectedIndex = 0
+        If ComboBox1.Items.Count > 0 Then ComboBox1.SelectedIndex = 0
         ' Setting False and then True makes CheckedChanged fire even when RadioButton1 was already
         ' checked, so TextBox1 is re-enabled and focused and Button4 is shown again.
         RadioButton1.Checked = False
@@ -358,11 +359,11 @@ End If
     End Sub
 
     Private Sub SaveImg()
+        If TextBoxImg.Text = "" Then Exit Sub
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
 
-        If TextBoxImg.Text = "" Then Exit Sub
         ' The file is named after TextBox1, and the extension is taken from the last three
         ' characters of the picked file. For example, "C:\foto\a.jpg" gives
         ' PercorsoDati\Item\<code>.jpg, while a ".jpeg" file gives ".peg".
