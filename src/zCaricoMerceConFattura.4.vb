@@ -22,6 +22,7 @@ Partial Public Class zCaricoMerceConFattura
             End If
         Next
 
+        Try
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
         Dim CODICE As Integer
@@ -160,7 +161,10 @@ Partial Public Class zCaricoMerceConFattura
             End If
         End If
 
+        Finally
+        ' Also on an error, so that no reader stays open on the shared connection.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
 
 
         If Err().Number <> 0 Then
