@@ -12,6 +12,7 @@ Partial Public Class zCaricoMerceConFattura
     Private Sub movimento()
         On Error GoTo pippo
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim testiOriginali() As String = {TextBox1.Text, TextBox2.Text, TextBox3.Text, TextBox4.Text, TextBox5.Text, TextBox6.Text, TextBox7.Text, TextBox8.Text, TextBox9.Text, TextBox10.Text, TextBox11.Text, TextBox12.Text, TextBox13.Text, ComboBox1.Text}
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox2.Text = TextBox2.Text.Replace("'", "''")
         TextBox3.Text = TextBox3.Text.Replace("'", "''")
@@ -79,7 +80,7 @@ Partial Public Class zCaricoMerceConFattura
         Utente = Utente.Replace("'", "''")
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox13.Text = TextBox13.Text.Replace("'", "''")
-        sql = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" + Principale.DataMySql(Now.Date, "D") + "','" + Principale.DataMySql(CType(Now.Hour & ":" & Now.Minute, Date), "") + "','Movimento CARICO merce: " + TextBox1.Text + "  Q.tà " + TextBox13.Text + "  Data " + DateTimePicker1.Value.ToString + " Magazzino: " + ComboBox1.Text + "','" + Utente + "')"
+        sql = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" + Principale.DataMySql(Now.Date, "D") + "','" + Principale.DataMySql(CType(Now.Hour & ":" & Now.Minute, Date), "") + "','Movimento CARICO merce: " + TextBox1.Text + "  Q.tà " + TextBox13.Text + "  Data " + DateTimePicker1.Value.ToString + " Magazzino: " + ComboBox1.Text.Replace("'", "''") + "','" + Utente + "')"
         Dim comm2 As New MySqlCommand(sql, objConnection)
         Dim dr2 As MySqlDataAdapter = comm2.ExecuteScalar()
         TextBox1.Text = TextBox1.Text.Replace("''", "'")
@@ -88,6 +89,13 @@ Partial Public Class zCaricoMerceConFattura
         Exit Sub
 pippo:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If testiOriginali IsNot Nothing Then
+                Dim campi() As System.Windows.Forms.Control = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12, TextBox13, ComboBox1}
+                For i As Integer = 0 To campi.Length - 1
+                    campi(i).Text = testiOriginali(i)
+                Next
+            End If
             MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString + vbCr _
                    + vbLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " " & "Ora:" & Now.Hour & ":" & Now.Minute & " - " + "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - " + "Descrizione Tecnica: " + Err.Description + vbCrLf)
@@ -225,6 +233,7 @@ pippo:
         Exit Sub
 pippo:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString + vbCr _
                    + vbLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " " & "Ora:" & Now.Hour & ":" & Now.Minute & " - " + "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - " + "Descrizione Tecnica: " + Err.Description + vbCrLf)
