@@ -387,6 +387,7 @@ errore:
         reader.Read()
         numeroCL = reader.Item(0)
         reader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Return (numeroCL)
     End Function
 
@@ -425,6 +426,7 @@ errore:
         Exit Sub
 errore:
         If Err.Number Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filePath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(filePath, Date.Now.Day & "/" & Date.Now.Month & "/" & Date.Now.Year & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
