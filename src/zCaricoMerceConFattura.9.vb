@@ -12,9 +12,9 @@ Partial Public Class zCaricoMerceConFattura
     Friend WithEvents Button7 As System.Windows.Forms.Button
 
     ''' <summary>
-    ''' Returns the next invoice number for the current calendar year, counting only FattureR rows
+    ''' Returns the next invoice number for the year chosen in DateTimePicker2, counting only FattureR rows
     ''' whose Numerazione is empty. For example, if the highest such number is 17, it returns 18;
-    ''' with no rows it returns 1. The year comes from the system clock, not from DateTimePicker2.
+    ''' with no rows it returns 1.
     ''' On error it logs and returns Nothing.
     ''' </summary>
     Public Function numerofattura()
@@ -23,7 +23,7 @@ Partial Public Class zCaricoMerceConFattura
         Dim Mydatareader As MySqlDataReader
         Dim ThisDate As DateTime
         ThisDate = DateTime.Now.Date
-        Dim MioAnno As Integer = ThisDate.Year
+        Dim MioAnno As Integer = DateTimePicker2.Value.Year
         Dim MyCommand As New MySqlCommand
         Dim mynumero As Integer
         If objConnection.State = ConnectionState.Closed Then
@@ -238,9 +238,8 @@ gestioneErrori:
             mycommand7.Parameters.AddWithValue("@Intestazione", ARTIVAS)
             Dim mydataadapter3 As MySqlDataAdapter = mycommand7.ExecuteScalar
         Else
-            ' The warning appears only when the ID is 0, which is always the case when Immediata
-            ' is not 0.
-            If Cliente1 = 0 Then
+            ' The warning appears only when a supplier chosen from the list is no longer stored.
+            If Immediata = 0 Then
                 MsgBox("I Dati del Fornitore sono stati rimossi dal DataBase!" & Chr(13) & "La fattura sarà registrata con i dati visualizzati.", MsgBoxStyle.Exclamation)
             End If
             Dim ARTIVAS As String = ""
@@ -319,6 +318,7 @@ gestioneErrori:
         Immediata = 0
         Exit Sub
 gestioneErrori:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathname As String = Application.StartupPath & "\Error.log"
