@@ -26,8 +26,7 @@ INI:
         dbCmd.Parameters.AddWithValue("@CodEsterno", mcodEsterno)
         dbReader = dbCmd.ExecuteReader
         ' The result of Read is not checked. If no row has this supplier code, Item raises an
-        ' error and control goes to GestErr. In that case the reader and the connection are left
-        ' open.
+        ' error and control goes to GestErr, which closes the connection.
         dbReader.Read()
         ' Columns are read by position from SELECT *, so changing the column order of Materiale
         ' changes which fields land in these boxes.
@@ -37,12 +36,11 @@ INI:
         TextBox29.Text = dbReader.Item(4).ToString
         ComboBox5.Text = ""
 
-        ' RicIva runs only when column 7 of the item matches an entry in the list. Otherwise the
-        ' net price in TextBox12 is not recomputed.
-        For i = 0 To ComboBox5.Items.Count - 1
-            If ComboBox5.Items(i).ToString = dbReader.Item(7).ToString Then
-                ComboBox5.SelectedText = dbReader.Item(7).ToString
-                RicIva()
+        ' ComboBox6 takes the VAT of column 7 when it is one of its rates. The purchase price is
+        ' kept as stored, as InsRigaFattura does.
+        For i = 0 To ComboBox6.Items.Count - 1
+            If ComboBox6.Items(i).ToString = dbReader.Item(7).ToString Then
+                ComboBox6.Text = dbReader.Item(7).ToString
                 Exit For
             End If
         Next
@@ -56,6 +54,7 @@ INI:
         Exit Sub
 GestErr:
         If Err.Number Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
@@ -133,7 +132,12 @@ GestErr:
             dbReader1.Close()
             ' Int drops any fraction, so the received quantity is added to the stored one as a
             ' whole number.
-            qtx = qtattuale + Int(TextBox13.Text)
+            Try
+                qtx = qtattuale + Int(TextBox13.Text)
+            Catch
+                objConnection3.Close()
+                Throw
+            End Try
 
             ' The date is written as year-month-day without zero padding, which MySQL accepts for
             ' a DATE column.
@@ -481,9 +485,10 @@ GestErr:
         OpenFileDialog1.Filter = "File (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        ' The dialog result is not checked. After a cancel, Load fails on the empty or previous
-        ' name, and the placeholder image is shown.
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
+            OpenFileDialog1.Dispose()
+            Exit Sub
+        End If
         Try
             PictureBoxImg.Load(OpenFileDialog1.FileName)
             ' The path is stored only after the picture has loaded successfully.
