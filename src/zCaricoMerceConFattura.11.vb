@@ -106,11 +106,10 @@ Partial Public Class zCaricoMerceConFattura
         cmd.Parameters.AddWithValue("@vecchio", Me.TextBox35.Text)
         cmd.Parameters.AddWithValue("@codint", Me.TextBox2.Text)
         Modificato = cmd.ExecuteScalar
-        sqlstring = "UPDATE Table20 SET MultiBC=@nuovo WHERE (CampoA1=@codbar AND MultiBC=@multibc) OR (CampoA2=@codint AND CODINT<>'' AND MultiBC=@vecchio)"
+        sqlstring = "UPDATE Table20 SET MultiBC=@nuovo WHERE (CampoA1=@codbar AND MultiBC=@vecchio) OR (CampoA2=@codint AND CODINT<>'' AND MultiBC=@vecchio)"
         cmd2 = New MySqlCommand(sqlstring, objConnection)
         cmd2.Parameters.AddWithValue("@nuovo", Me.TextBox33.Text)
         cmd2.Parameters.AddWithValue("@codbar", Me.TextBox1.Text)
-        cmd2.Parameters.AddWithValue("@multibc", Me.TextBox15.Text)
         cmd2.Parameters.AddWithValue("@codint", Me.TextBox2.Text)
         cmd2.Parameters.AddWithValue("@vecchio", Me.TextBox35.Text)
         Modificato2 = cmd2.ExecuteScalar
@@ -217,6 +216,7 @@ Partial Public Class zCaricoMerceConFattura
         End If
 Err_:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & _
                       "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts are not zero-padded, so minute 5 is written as "5", not "05".
