@@ -104,6 +104,7 @@ Partial Public Class zDelDDT
         Exit Sub
 err_:
         If (Err.Number <> 0) Then
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
             MsgBox("Unexpected error" + ( _
                    Err.Number.ToString + " in Form " + Me.Name.ToString + _
                    ControlChars.CrLf + "Contattare il Fornitore del Software per segnalare l'errore."))
