@@ -52,7 +52,9 @@ Partial Public Class zDelDDT
         ' printed small under it. Otherwise the header is printed large with no logo.
         PATHLOGO = myReaderDDT(10)
         If System.IO.File.Exists(PATHLOGO) = True Then
-            e.Graphics.DrawImage(Image.FromFile(PATHLOGO), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(PATHLOGO)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
 
             app2 = myReaderDDT(1).ToString
 
@@ -443,7 +445,21 @@ Partial Public Class zDelDDT
 ' L0 is reached both after an error and after a normal finish, and Err.Number tells the two apart.
 ' Errors are appended to Error.log in the startup folder.
 L0:
+        minifont8.Dispose()
+        minifont10.Dispose()
+        font10.Dispose()
+        font12.Dispose()
+        font15.Dispose()
+        font5.Dispose()
         If Err.Number <> 0 Then
+            If myReaderDDT IsNot Nothing AndAlso Not myReaderDDT.IsClosed Then myReaderDDT.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = (DataGridView1.Rows.Count)
+            NumPagine = (Int(1 + (((DataGridView1.Rows.Count) / 20) - 0.01)))
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Path As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(Path, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
