@@ -103,6 +103,7 @@ Exit Sub
 
 errhandler:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", _
@@ -163,6 +164,7 @@ errhandler:
 
 errhandler:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", _
@@ -362,14 +364,13 @@ errhandler:
     End Sub
 
     ''' <summary>
-    ''' Here the bound is TextBox12 alone, not multiplied by TextBox10 as in the TextChanged
-    ''' handlers.
+    ''' The bound is TextBox12 times the quantity, as in the TextChanged handlers.
     ''' </summary>
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim prezza, imponib As Double
-        prezza = Me.TextBox14.Text
-        imponib = Me.TextBox12.Text
+        prezza = Me.TextBox14.Text * 1
+        imponib = Me.TextBox12.Text * 1 * Me.TextBox10.Text
         If Me.TextBox10.Text <> "" And Me.TextBox11.Text <> "" And Me.TextBox12.Text <> "" And Me.TextBox14.Text <> "" And Me.ComboBox2.Text <> "" And Me.ComboBox3.Text <> "" _
         And prezza <= imponib Then
             Me.Button5.Enabled = True
@@ -380,15 +381,14 @@ errhandler:
     End Sub
 
     ''' <summary>
-    ''' Here the bound is TextBox12 alone, not multiplied by TextBox10 as in the TextChanged
-    ''' handlers.
+    ''' The bound is TextBox12 times the quantity, as in the TextChanged handlers.
     ''' </summary>
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs
                                                ) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim prezza, imponib As Double
-        prezza = Me.TextBox14.Text
-        imponib = Me.TextBox12.Text
+        prezza = Me.TextBox14.Text * 1
+        imponib = Me.TextBox12.Text * 1 * Me.TextBox10.Text
         If Me.TextBox10.Text <> "" And Me.TextBox11.Text <> "" And Me.TextBox12.Text <> "" And Me.TextBox14.Text <> "" And Me.ComboBox2.Text <> "" And Me.ComboBox3.Text <> "" _
         And prezza <= imponib Then
             Me.Button5.Enabled = True
@@ -422,10 +422,11 @@ errhandler:
             Button6.Enabled = False
         End If
         ' aggiornatotali reads the last row of DataGridView1, so it must run after inserisciriga
-        ' adds that row.
+        ' adds that row, and only when it did.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
 
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
 
