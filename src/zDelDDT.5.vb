@@ -11,8 +11,9 @@ Partial Public Class zDelDDT
 
     Private Sub inserisciriga()
         On Error GoTo errore
-        ' The row is added before any cell is filled, so an error in a later step leaves it in the
-        ' grid holding only the cells set so far.
+        ' The row is added before any cell is filled, so an error in a later step takes it out
+        ' again at errore.
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         Dim virgolaDesc As Object
         ' Exactly one comma leaves the text unchanged; no comma, or more than one, gets ",00"
@@ -49,6 +50,7 @@ Partial Public Class zDelDDT
 ' failure.
 errore:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim azione As String = Application.StartupPath & "\Error.log"
             ' Each failure appends one line to Error.log in the startup folder, with the date, the
@@ -76,7 +78,7 @@ errore:
                 Dim aliq As Integer
                 ' Each rate maps to its row in DataGridView2: Esente to 0, 4 to 1, 10 to 2 and 20
                 ' to 3. Any other text leaves ps at 0.
-                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
                     Case "Esente"
                         ps = 0 : aliq = 0
                     Case "4"
@@ -89,11 +91,11 @@ errore:
                 ' The per-rate totals and the grand totals in DataGridView3 are reduced using the
                 ' current row's values. This must happen before RemoveAt, which drops the row
                 ' these values are read from.
-                DataGridView2.Rows(ps).Cells(0).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(ps).Cells(2).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(ps).Cells(3).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(ps).Cells(0).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(ps).Cells(2).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(ps).Cells(3).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value -= DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
                 ' Once the last line is gone, all totals are reset to the text "0,00" rather than
                 ' kept as the subtracted remainders, and deleting is disabled.
@@ -224,6 +226,7 @@ errore:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 errore:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim azione As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(azione, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
