@@ -22,8 +22,7 @@ Partial Public Class zDelDDT
         Dim datasddt As MySqlDataReader
         Dim contaddt As Integer
 
-        ' The connection is opened here and closed at the end on the success path only. The error
-        ' path leaves it as it is.
+        ' The connection is opened here and closed at the end, or at Err_Form on an error.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -77,6 +76,7 @@ Err_Form:
     If Err.Number = 0 Then
         Exit Sub
     Else
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err().Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
         File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & " Ora:" & Hour(Date.Now) & ":" & Minute(Date.Now) & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
@@ -360,7 +360,7 @@ Err_Form:
             If DateTime.TryParse(variabile, datavariabile) Then
                 datavariabile = CDate(variabile)
             Else
-                da = Today.Day & "/" & Today.Month & "/" & Today.Year
+                da = Today
                 datavariabile = da
             End If
             DateTimePicker1.Value = datavariabile
@@ -375,6 +375,7 @@ Err_Form:
     If Err.Number = 0 Then
         Exit Sub
     Else
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err().Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
         File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Date.Now).ToString & "/" & Month(Date.Now).ToString & "/" & Year(Date.Now).ToString & " Ora:" & Hour(Date.Now) & ":" & Minute(Date.Now) & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
