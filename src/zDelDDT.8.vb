@@ -78,8 +78,8 @@ Partial Public Class zDelDDT
                 End If
                 DataGridView1.Rows(i).Cells(7).Value = objReader2.Item(7) ' sconto applicato
                 TotaleRiga = ((objReader2.Item(4) * objReader2.Item(5)) - objReader2.Item(7)) + ((objReader2.Item(4) * objReader2.Item(5)) - objReader2.Item(7)) * objReader2.Item(6)
-                ' Int truncates, so a discount below 1, such as 0.5, takes the Else branch.
-                If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+                ' Any discount other than 0, also one below 1 such as 0.5, takes this branch.
+                If CDbl(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
                     Dim Quantita, Prezzo, TotIva, ScontoReale, Sconto As Double
                     ' These hold unit price (cell 4), discount (cell 7) and quantity (cell 1),
                     ' whatever their names say.
@@ -116,8 +116,7 @@ Partial Public Class zDelDDT
                         Case "20"
                             x = 20
                     End Select
-                    ' The discount here is taken per unit and rounded before multiplying by
-                    ' quantity. Price 10, rate 10, discount 0.5, quantity 2: (11 − 0.5) × 2 = 21.
+                    ' A line with no discount: price 10, rate 10, quantity 2 gives 11 × 2 = 22.
                     DataGridView1.Rows(i).Cells(8).Value = Math.Round(((DataGridView1.Rows(i).Cells(4).Value + (DataGridView1.Rows(i).Cells(4).Value * (x / 100))) - DataGridView1.Rows(i).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(i).Cells(1).Value
                 End If
                 Dim RigaRiepilogoIVA As Integer
