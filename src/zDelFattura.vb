@@ -176,8 +176,8 @@ Partial Public Class zDelFattura
                 ' ComboBox6 is not cleared here, so every call appends to the existing items.
                 ComboBox6.Items.Add(iva)
             Next
-            reader.Close()
         End If
+        reader.Close()
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
