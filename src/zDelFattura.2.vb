@@ -131,6 +131,10 @@ LReportError:
             fs = Application.StartupPath & "\Error.log"
             'crea il file di testo se non esiste o appende testo se già esiste...
             System.IO.File.AppendAllText(fs, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & Chr(13) & Chr(10))
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objReader2 IsNot Nothing AndAlso Not objReader2.IsClosed Then objReader2.Close()
+            If objReader3 IsNot Nothing AndAlso Not objReader3.IsClosed Then objReader3.Close()
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         Else
             'Fine Modifica Ver. 4.36.7
         End If
