@@ -110,7 +110,9 @@ Partial Public Class zDelFattura
         '**********INTESTAZIONE
 
         If File.Exists(percorso) Then
-            e.Graphics.DrawImage(Image.FromFile(percorso), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(percorso)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
 
             ind = Result3.Item(1).ToString
             e.Graphics.DrawString(ind, font5, Brushes.Black, 40, 111)
@@ -321,9 +323,9 @@ Partial Public Class zDelFattura
 
                 Else
                     ' A long description is cut into 35-character pieces, one slot each. With
-                    ' length 50, SpanColumn = Int(50/36) + 1 = 2: characters 0 to 34 go on the
+                    ' length 50, SpanColumn = Int((50 - 1) / 35) + 1 = 2: characters 0 to 34 go on the
                     ' first slot, and the remaining 15 go on the next.
-                    SpanColumn = Int(Me.DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    SpanColumn = Int((Me.DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / 35) + 1
 
                     aas = 0
 
@@ -439,7 +441,7 @@ Partial Public Class zDelFattura
                     alfa = DID_ALIQ1.ToString.Substring(0, DID_ALIQ1.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(DID_ALIQ1, ",")) = 1 Then
-                        If alfa.LastIndexOf(",") = alfa.Length - 2 Then
+                        If DID_ALIQ1.ToString.LastIndexOf(",") = DID_ALIQ1.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf alfa.LastIndexOf(",") = alfa.Length - 1 Then
@@ -466,7 +468,7 @@ Partial Public Class zDelFattura
                     b_ALIQ2 = DID_ALIQ2.ToString.Substring(0, DID_ALIQ2.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(DID_ALIQ2, ",")) = 1 Then
-                        If b_ALIQ2.LastIndexOf(",") = b_ALIQ2.Length - 2 Then
+                        If DID_ALIQ2.ToString.LastIndexOf(",") = DID_ALIQ2.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf b_ALIQ2.LastIndexOf(",") = b_ALIQ2.Length - 1 Then
@@ -492,7 +494,7 @@ Partial Public Class zDelFattura
                     Ita2 = Math.Round(Ita2, 2, MidpointRounding.AwayFromZero)
                     appString = Ita2.ToString.Substring(0, Ita2.ToString.IndexOf(",") + 2)
                     If UBound(Split(Ita2, ",")) = 1 Then
-                        If appString.LastIndexOf(",") = appString.Length - 2 Then
+                        If Ita2.ToString.LastIndexOf(",") = Ita2.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf appString.LastIndexOf(",") = appString.Length - 1 Then
@@ -513,7 +515,7 @@ Partial Public Class zDelFattura
                     b_ALIQ3 = DID_ALIQ3.ToString.Substring(0, DID_ALIQ3.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(DID_ALIQ3, ",")) = 1 Then
-                        If b_ALIQ3.LastIndexOf(",") = b_ALIQ3.Length - 2 Then
+                        If DID_ALIQ3.ToString.LastIndexOf(",") = DID_ALIQ3.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf b_ALIQ3.LastIndexOf(",") = b_ALIQ3.Length - 1 Then
@@ -536,7 +538,7 @@ Partial Public Class zDelFattura
                     App2 = Osa1.ToString.Substring(0, Osa1.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Osa1, ",")) = 1 Then
-                        If App2.LastIndexOf(",") = App2.Length - 2 Then
+                        If Osa1.ToString.LastIndexOf(",") = Osa1.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf App2.LastIndexOf(",") = App2.Length - 1 Then
@@ -556,7 +558,7 @@ Partial Public Class zDelFattura
                     '************Stampo Aliquota 4 *********************
                     b_ALIQ4 = DID_ALIQ4.ToString.Substring(0, DID_ALIQ4.ToString.IndexOf(",") + 2)
                     If UBound(Split(b_ALIQ4, ",")) = 1 Then
-                        If b_ALIQ4.LastIndexOf(",") = b_ALIQ4.Length - 2 Then
+                        If DID_ALIQ4.ToString.LastIndexOf(",") = DID_ALIQ4.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf b_ALIQ4.LastIndexOf(",") = b_ALIQ4.Length - 1 Then
@@ -578,7 +580,7 @@ Partial Public Class zDelFattura
                     appString2 = Osa2.ToString.Substring(0, Osa2.ToString.IndexOf(",") + 2)
 
                     If UBound(Split(Osa2, ",")) = 1 Then
-                        If appString2.LastIndexOf(",") = appString2.Length - 2 Then
+                        If Osa2.ToString.LastIndexOf(",") = Osa2.ToString.Length - 2 Then
                             da = 10
                             d_App = "0"
                         ElseIf appString2.LastIndexOf(",") = appString2.Length - 1 Then
@@ -599,7 +601,7 @@ Partial Public Class zDelFattura
             Arrot2 = TOT_INPONIB.ToString.Substring(0, TOT_INPONIB.ToString.IndexOf(",") + 2)
 
             If UBound(Split(TOT_INPONIB, ",")) = 1 Then
-                If Arrot2.LastIndexOf(",") = Arrot2.Length - 2 Then
+                If TOT_INPONIB.ToString.LastIndexOf(",") = TOT_INPONIB.ToString.Length - 2 Then
                     da = 10
                     d_App = "0"
                 ElseIf Arrot2.LastIndexOf(",") = Arrot2.Length - 1 Then
@@ -622,7 +624,7 @@ Partial Public Class zDelFattura
             Arrot3 = appInp1.ToString.Substring(0, appInp1.ToString.IndexOf(",") + 2)
 
             If UBound(Split(appInp1, ",")) = 1 Then
-                If Arrot3.LastIndexOf(",") = Arrot3.Length - 2 Then
+                If appInp1.ToString.LastIndexOf(",") = appInp1.ToString.Length - 2 Then
                     da = 10
                     d_App = "0"
                 ElseIf Arrot3.LastIndexOf(",") = Arrot3.Length - 1 Then
@@ -642,11 +644,11 @@ Partial Public Class zDelFattura
             ' non-numeric box raises an error and jumps to Errore, so nothing below it is drawn.
             TOT_ESE = (appInp1 - TOT_INPONIB) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            Arrot4 = TOT_ESE.ToString.Substring(0, Arrot4.ToString.IndexOf(",") + 2)
+            Arrot4 = TOT_ESE.ToString.Substring(0, TOT_ESE.ToString.IndexOf(",") + 2)
 
 
             If UBound(Split(TOT_ESE, ",")) = 1 Then
-                If Arrot4.LastIndexOf(",") = Arrot4.Length - 2 Then
+                If TOT_ESE.ToString.LastIndexOf(",") = TOT_ESE.ToString.Length - 2 Then
                     da = 10
                     d_App = "0"
                 ElseIf Arrot4.LastIndexOf(",") = Arrot4.Length - 1 Then
@@ -667,7 +669,7 @@ Partial Public Class zDelFattura
             Arrot5 = TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2)
 
             If UBound(Split(TotIva, ",")) = 1 Then
-                If Arrot5.LastIndexOf(",") = Arrot5.Length - 2 Then
+                If TotIva.ToString.LastIndexOf(",") = TotIva.ToString.Length - 2 Then
                     da = 10
                     d_App = "0"
                 ElseIf Arrot5.LastIndexOf(",") = Arrot5.Length - 1 Then
@@ -791,6 +793,9 @@ Errore:
             File.AppendAllText(path, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & _
                                             " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & _
                                             " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If Result4 IsNot Nothing AndAlso Not Result4.IsClosed Then Result4.Close()
+            If Result3 IsNot Nothing AndAlso Not Result3.IsClosed Then Result3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
 
         End If
