@@ -262,9 +262,8 @@ ErrorHandler:
         On Error Resume Next
 
         Dim Totale = CDbl(TextBox14.Text)
-        Dim SubTot = CDbl(TextBox12.Text)
+        Dim SubTot = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
 
-        ' Here the discount is compared with the unit price alone, not with quantity times price.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And combobox3.text <> "" And Totale <= SubTot Then Button5.Enabled = True Else Button5.Enabled = False
 
 
@@ -274,7 +273,7 @@ ErrorHandler:
         On Error Resume Next
 
         Dim Totale = CDbl(TextBox14.Text)
-        Dim SubTot = CDbl(TextBox12.Text)
+        Dim SubTot = TextBox12.Text * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And combobox3.text <> "" And Totale <= SubTot Then Button5.Enabled = True Else Button5.Enabled = False
 
@@ -307,8 +306,9 @@ ErrorHandler:
 
         ' The order matters: aggiornatotali adds the values of the row that inserisciriga has just
         ' appended.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
 
@@ -348,7 +348,9 @@ ErrorHandler:
     Private Sub inserisciriga()
         On Error GoTo ErrorHandler
 
-        ' The new row is added first. Every cell below addresses it as the last row.
+        Dim righe As Integer = DataGridView1.Rows.Count
+        ' The new row is added first. Every cell below addresses it as the last row. If a later
+        ' step fails, the partly filled row is removed again.
         DataGridView1.Rows.Add(1)
         Dim pad
         Dim Available As String() = Split(TextBox12.Text, ",")
@@ -406,6 +408,7 @@ ErrorHandler:
             MsgBox(ErrorMessage)
             Dim path = Application.StartupPath & "\Error.log"
             File.AppendAllText(path, DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
         Else
 
         End If
