@@ -221,13 +221,13 @@ ErrHandl:
 
         objReader = objCommand.ExecuteReader()
 
-        objReader.Read()
-
         ' Columns are read by position from SELECT *, so indices 1 and 5 depend on the column
-        ' order of Materiale. If no row matches, reading the column raises and the handler logs
-        ' it.
-        TextBox11.Text = (objReader(1)).ToString 'Descrizione
-        TextBox12.Text = (objReader(5)).ToString 'PrezzoListino
+        ' order of Materiale. If no row matches, the fields are left as they are and the closes
+        ' below still run.
+        If objReader.Read() Then
+            TextBox11.Text = (objReader(1)).ToString 'Descrizione
+            TextBox12.Text = (objReader(5)).ToString 'PrezzoListino
+        End If
         objReader.Close()
 
         If objConnection.State = ConnectionState.Open Then
@@ -423,9 +423,8 @@ ErrHandl:
     End Sub
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
 
-        ' It is TextBox12, not the clicked box, that is emptied when it holds "0,00".
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
 
     End Sub
@@ -438,8 +437,8 @@ ErrHandl:
     End Sub
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
 
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
 
     End Sub
@@ -452,8 +451,8 @@ ErrHandl:
     End Sub
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
 
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
 
     End Sub
