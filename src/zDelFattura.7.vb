@@ -316,6 +316,9 @@ Err_:
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim comments As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(comments, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If objReader9 IsNot Nothing AndAlso Not objReader9.IsClosed Then objReader9.Close()
+            If objReader10 IsNot Nothing AndAlso Not objReader10.IsClosed Then objReader10.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
 
         End If
