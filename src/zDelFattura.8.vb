@@ -33,8 +33,8 @@ Partial Public Class zDelFattura
         ' The form background is drawn first over the whole 800x1200 page so all later text
         ' overlays it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
-        ' From here any error jumps to ErroreImmagine. The rest of the page, the page counters,
-        ' HasMorePages and the connection close are then skipped.
+        ' From here any error jumps to ErroreImmagine. The rest of the page, the page counters
+        ' and HasMorePages are then skipped; ErroreImmagine closes the readers and the connection.
         On Error GoTo ErroreImmagine
         sqlSelect = "SELECT ID FROM Fatture WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione =@Numerazione)"
 
@@ -65,7 +65,9 @@ Partial Public Class zDelFattura
         ' With a logo, it fills the top-left 200x100 area and the header moves below it in the
         ' small font. Without one, the header takes that space in the medium font.
         If System.IO.File.Exists(strLogo) Then
-            e.Graphics.DrawImage(Image.FromFile(strLogo), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(strLogo)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
             X = MyDataReader.Item(1).ToString
             e.Graphics.DrawString(X, SmallFont, Brushes.Black, 40, 111)
             X = MyDataReader.Item(2).ToString + "   N° " + MyDataReader.Item(3).ToString
@@ -305,7 +307,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(TIVA1, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(TIVA1.ToString.Length = X.Length, "0", "")
                         ElseIf X.LastIndexOf(",") = X.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -332,7 +334,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(TIVA2, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(TIVA2.ToString.Length = X.Length, "0", "")
                         ElseIf X.LastIndexOf(",") = X.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -359,7 +361,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(ValIva2, ",")) = 1 Then
                         If ValTrova2.LastIndexOf(",") = ValTrova2.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(ValIva2.ToString.Length = ValTrova2.Length, "0", "")
                         ElseIf ValTrova2.LastIndexOf(",") = ValTrova2.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -377,7 +379,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(TIVA3, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(TIVA3.ToString.Length = X.Length, "0", "")
                         ElseIf X.LastIndexOf(",") = X.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -400,7 +402,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(ValIva3, ",")) = 1 Then
                         If ValTrova1.LastIndexOf(",") = ValTrova1.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(ValIva3.ToString.Length = ValTrova1.Length, "0", "")
                         ElseIf ValTrova1.LastIndexOf(",") = ValTrova1.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -418,7 +420,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(X, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(TIVA4.ToString.Length = X.Length, "0", "")
                         ElseIf X.LastIndexOf(",") = X.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -441,7 +443,7 @@ Partial Public Class zDelFattura
                     If UBound(Split(ValIva4, ",")) = 1 Then
                         If ValTrova2.LastIndexOf(",") = ValTrova2.Length - 2 Then
                             YY = 10
-                            S = "0"
+                            S = If(ValIva4.ToString.Length = ValTrova2.Length, "0", "")
                         ElseIf ValTrova2.LastIndexOf(",") = ValTrova2.Length - 1 Then
                             YY = 20
                             S = "00"
@@ -464,7 +466,7 @@ Partial Public Class zDelFattura
             If UBound(Split(VTrasp, ",")) = 1 Then
                 If VTraspS.LastIndexOf(",") = VTraspS.Length - 2 Then
                     YY = 10
-                    S = "0"
+                    S = If(VTrasp.ToString.Length = VTraspS.Length, "0", "")
                 ElseIf VTraspS.LastIndexOf(",") = VTraspS.Length - 1 Then
                     YY = 20
                     S = "00"
@@ -488,7 +490,7 @@ Partial Public Class zDelFattura
             If UBound(Split(SOMMA, ",")) = 1 Then
                 If SOMMAS.LastIndexOf(",") = SOMMAS.Length - 2 Then
                     YY = 10
-                    S = "0"
+                    S = If(SOMMA.ToString.Length = SOMMAS.Length, "0", "")
                 ElseIf SOMMAS.LastIndexOf(",") = SOMMAS.Length - 1 Then
                     YY = 20
                     S = "00"
@@ -514,7 +516,7 @@ Partial Public Class zDelFattura
             If UBound(Split(TOTALEFATTURA, ",")) = 1 Then
                 If TOTALEFATTURAS.LastIndexOf(",") = TOTALEFATTURAS.Length - 2 Then
                     YY = 10
-                    S = "0"
+                    S = If(TOTALEFATTURA.ToString.Length = TOTALEFATTURAS.Length, "0", "")
                 ElseIf TOTALEFATTURAS.LastIndexOf(",") = TOTALEFATTURAS.Length - 1 Then
                     YY = 20
                     S = "00"
@@ -538,7 +540,7 @@ Partial Public Class zDelFattura
             If UBound(Split(TOTALETRASP, ",")) = 1 Then
                 If X.LastIndexOf(",") = X.Length - 2 Then
                     YY = 10
-                    S = "0"
+                    S = If(TOTALETRASP.ToString.Length = X.Length, "0", "")
                 ElseIf X.LastIndexOf(",") = X.Length - 1 Then
                     YY = 20
                     S = "00"
@@ -641,7 +643,8 @@ Partial Public Class zDelFattura
             e.HasMorePages = True
             NumPagParziale = NumPagParziale + 1
         End If
-        ' The connection is closed only when the page finishes without error.
+        ' The connection is closed here when the page finishes without error; after an error,
+        ' ErroreImmagine closes it.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 ErroreImmagine:
@@ -650,6 +653,9 @@ ErroreImmagine:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If MyDataReader12 IsNot Nothing AndAlso Not MyDataReader12.IsClosed Then MyDataReader12.Close()
+            If MyDataReader IsNot Nothing AndAlso Not MyDataReader.IsClosed Then MyDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
 
     End Sub
