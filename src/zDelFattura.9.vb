@@ -16,6 +16,7 @@ Partial Public Class zDelFattura
     Private Sub UpFatturaOnLine()
 
         Dim connectionStringFatture As MySqlConnection = New MySqlConnection("Data Source=" + Principale.TextBoxDominioFatture.Text + ";Database=" + Principale.TextBoxDataBaseFatture.Text + ";User=" + Principale.TextBoxUserFatture.Text + ";Password=" + Principale.TextBoxPassFatture.Text + ";Connect Timeout=30;")
+        Try
         If (connectionStringFatture.State = ConnectionState.Closed) Then
             connectionStringFatture.Open()
         End If
@@ -55,6 +56,9 @@ Partial Public Class zDelFattura
         command.Parameters.AddWithValue("@Numerazione", ComboBox10.Text)
         command.Parameters.AddWithValue("@Circuito", Principale.TextBoxCircuitoFatture.Text)
         Dim adapter As MySql.Data.MySqlClient.MySqlDataAdapter = command.ExecuteScalar
+        Finally
+            connectionStringFatture.Close()
+        End Try
 
     End Sub
 
@@ -107,6 +111,8 @@ Partial Public Class zDelFattura
             'Mi permette di aggiungere alla fine del file il log degli errori che esce fuori
             'dal try catch delle mie procedure et funzioni.
             IO.File.AppendAllText(text, row)
+        Finally
+            connectionString.Close()
         End Try
 
     End Sub
