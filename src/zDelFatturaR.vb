@@ -208,6 +208,7 @@ Partial Public Class zDelFatturaR
         Dim comando As New MySqlCommand
         Dim comando1 As MySqlCommand
         Dim reader1 As MySqlDataReader
+        Dim reader2 As MySqlDataReader
 
         Dim riga As Integer
         Dim indice As Integer
@@ -237,7 +238,7 @@ Partial Public Class zDelFatturaR
 
             stringasql = "SELECT Anno FROM (SELECT DISTINCT Anno FROM FattureR WHERE Numerazione='') as T1"
             Dim comando2 As New MySqlCommand(stringasql, objConnection)
-            Dim reader2 As MySqlDataReader = comando2.ExecuteReader
+            reader2 = comando2.ExecuteReader
 
 
             For indice = 0 To riga - 1 Step 1
@@ -258,6 +259,9 @@ Partial Public Class zDelFatturaR
 ' logged.
 ErrorHandler:
         If Err.Number <> 0 Then
+            If reader1 IsNot Nothing AndAlso Not reader1.IsClosed Then reader1.Close()
+            If reader2 IsNot Nothing AndAlso Not reader2.IsClosed Then reader2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts are written without zero padding, so 9:07 is logged as
             ' "Ora:9:7".
