@@ -129,6 +129,10 @@ L0:
         ' Err.Number is nonzero only after an error. The entry is appended to Error.log in the
         ' startup folder.
         If Err.Number Then
+            If Rserver1 IsNot Nothing AndAlso Not Rserver1.IsClosed Then Rserver1.Close()
+            If Rserver2 IsNot Nothing AndAlso Not Rserver2.IsClosed Then Rserver2.Close()
+            If Rserver3 IsNot Nothing AndAlso Not Rserver3.IsClosed Then Rserver3.Close()
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String
             path = Application.StartupPath & "\Error.log"
