@@ -38,7 +38,7 @@ Partial Public Class zDelFatturaR
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
         ' From here any error jumps straight to PrintError. The rest of the page is not drawn and
-        ' the connection close below is not reached.
+        ' PrintError closes what is still open.
         On Error GoTo PrintError
 
         'Seleziono la Fattura corretto
@@ -178,9 +178,9 @@ Partial Public Class zDelFatturaR
                 Else
                     Dim RI As Integer
                     Dim RigaDe As Integer
-                    ' Number of wrapped lines. For a 50-character description: Int(50/36)+1 = 2
+                    ' Number of wrapped lines. For a 50-character description: Int(50/35)+1 = 2
                     ' lines, 35 characters then 15.
-                    RI = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    RI = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
                     RigaDe = 0
                     For J As Integer = 0 To RI - 1
 
@@ -197,6 +197,7 @@ Partial Public Class zDelFatturaR
                         Else
                             RigaDe = DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - (J * 35)
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * J, RigaDe), FontMedium, Brushes.Black, 148, 280 + i * 25 - ((NumPagParziale - 1) * RigheAssegnatePerPagina) * 25)
+                            If J < RI - 1 Then i = i + 1
                         End If
                     Next
                     ' RIGHEfatte counts printed lines, wrapped ones included.
@@ -293,7 +294,7 @@ Partial Public Class zDelFatturaR
                     ' One comma means the number has decimals. With none, ",00" is added, so 120
                     ' prints as 120,00 and 120,5 as 120,50.
                     If UBound(Split(TotImpon1, ",")) = 1 Then
-                        If Sgn1.LastIndexOf(",") = Sgn1.Length - 2 Then
+                        If TotImpon1.ToString.LastIndexOf(",") = TotImpon1.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -321,7 +322,7 @@ Partial Public Class zDelFatturaR
                     'Stampo Imponibile 2
                     Sgn1 = TotImpon2.ToString.Substring(0, TotImpon2.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpon2, ",")) = 1 Then
-                        If Sgn1.LastIndexOf(",") = Sgn1.Length - 2 Then
+                        If TotImpon2.ToString.LastIndexOf(",") = TotImpon2.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -346,7 +347,7 @@ Partial Public Class zDelFatturaR
                     TotImpos2 = Math.Round(TotImpos2, 2, MidpointRounding.AwayFromZero)
                     Sgn2 = TotImpos2.ToString.Substring(0, TotImpos2.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpos2, ",")) = 1 Then
-                        If Sgn2.LastIndexOf(",") = Sgn2.Length - 2 Then
+                        If TotImpos2.ToString.LastIndexOf(",") = TotImpos2.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -365,7 +366,7 @@ Partial Public Class zDelFatturaR
                     'Stampo Imponibile 3
                     Sgn1 = TotImpon3.ToString.Substring(0, TotImpon3.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpon3, ",")) = 1 Then
-                        If Sgn1.LastIndexOf(",") = Sgn1.Length - 2 Then
+                        If TotImpon3.ToString.LastIndexOf(",") = TotImpon3.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -387,7 +388,7 @@ Partial Public Class zDelFatturaR
                     TotImpos3 = Math.Round(TotImpos3, 2, MidpointRounding.AwayFromZero)
                     Sgn2 = TotImpos3.ToString.Substring(0, TotImpos3.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpos3, ",")) = 1 Then
-                        If Sgn2.LastIndexOf(",") = Sgn2.Length - 2 Then
+                        If TotImpos3.ToString.LastIndexOf(",") = TotImpos3.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -406,7 +407,7 @@ Partial Public Class zDelFatturaR
                     'Stampo Imponibile 4
                     Sgn1 = TotImpon4.ToString.Substring(0, TotImpon4.ToString.IndexOf(",") + 2)
                     If UBound(Split(Sgn1, ",")) = 1 Then
-                        If Sgn1.LastIndexOf(",") = Sgn1.Length - 2 Then
+                        If TotImpon4.ToString.LastIndexOf(",") = TotImpon4.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -429,7 +430,7 @@ Partial Public Class zDelFatturaR
 
                     Sgn2 = TotImpos4.ToString.Substring(0, TotImpos4.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpos4, ",")) = 1 Then
-                        If Sgn2.LastIndexOf(",") = Sgn2.Length - 2 Then
+                        If TotImpos4.ToString.LastIndexOf(",") = TotImpos4.ToString.Length - 2 Then
                             test = 10
                             scale = "0"
                         Else
@@ -453,7 +454,7 @@ Partial Public Class zDelFatturaR
             ' Total VAT uses the column 7 sums of the four rate groups and prints at y 807.
             Sgn1 = TotImposta.ToString.Substring(0, TotImposta.ToString.IndexOf(",") + 2)
             If UBound(Split(TotImposta, ",")) = 1 Then
-                If Sgn1.LastIndexOf(",") = Sgn1.Length - 2 Then
+                If TotImposta.ToString.LastIndexOf(",") = TotImposta.ToString.Length - 2 Then
                     test = 10
                     scale = "0"
                 Else
@@ -474,7 +475,7 @@ Partial Public Class zDelFatturaR
             TTimpono = TotImpon1 + TotImpon2 + TotImpon3 + TotImpon4
             Sgn2 = TTimpono.ToString.Substring(0, TTimpono.ToString.IndexOf(",") + 2)
             If UBound(Split(TTimpono, ",")) = 1 Then
-                If Sgn2.LastIndexOf(",") = Sgn2.Length - 2 Then
+                If TTimpono.ToString.LastIndexOf(",") = TTimpono.ToString.Length - 2 Then
                     test = 10
                     scale = "0"
                 Else
@@ -499,9 +500,9 @@ Partial Public Class zDelFatturaR
             ' insurance. For example 122 - 22 + 10 + 0 + 0 = 110. CDbl raises on an empty or
             ' non-numeric box, which ends at PrintError.
             Sgn2 = ""
-            Sgn2 = TTimpbil.ToString.Substring(0, Sgn2.ToString.IndexOf(",") + 2)
+            Sgn2 = TTimpbil.ToString.Substring(0, TTimpbil.ToString.IndexOf(",") + 2)
             If UBound(Split(TTimpbil, ",")) = 1 Then
-                If Sgn2.LastIndexOf(",") = Sgn2.Length - 2 Then
+                If TTimpbil.ToString.LastIndexOf(",") = TTimpbil.ToString.Length - 2 Then
                     test = 10
                     scale = "0"
                 Else
@@ -524,7 +525,7 @@ Partial Public Class zDelFatturaR
             ' This total sums only the tax worked out per rate, and the first rate always adds 0.
             Sgn2 = TotImpostaNorm.ToString.Substring(0, TotImpostaNorm.ToString.IndexOf(",") + 2)
             If UBound(Split(TotImpostaNorm, ",")) = 1 Then
-                If Sgn2.LastIndexOf(",") = Sgn2.Length - 2 Then
+                If TotImpostaNorm.ToString.LastIndexOf(",") = TotImpostaNorm.ToString.Length - 2 Then
                     test = 10
                     scale = "0"
                 Else
@@ -664,10 +665,24 @@ PrintError:
             Now.Day.ToString() & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - " & _
             "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & _
             Err.Description & vbCrLf)
+            If rdrfattura IsNot Nothing AndAlso Not rdrfattura.IsClosed Then rdrfattura.Close()
+            If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then rdr.Close()
+            If objConnection.State = System.Data.ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
         Else
 
         End If
 
+        FontSmall.Dispose()
+        FontMedium.Dispose()
+        FontMediumBold.Dispose()
+        FontSubTotali.Dispose()
+        FontTitle.Dispose()
+        FontScritta.Dispose()
 
     End Sub
 
