@@ -188,6 +188,9 @@ Partial Public Class zDelFatturaR
 ERR:
         ' Any nonzero error number counts as True here.
         If Err.Number Then
+            If objDataReader2 IsNot Nothing AndAlso Not objDataReader2.IsClosed Then objDataReader2.Close()
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             Dim percorsoLog As String = Application.StartupPath & "\Error.log"
