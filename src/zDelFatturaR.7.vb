@@ -37,8 +37,8 @@ Partial Public Class zDelFatturaR
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
         ' From here any runtime error jumps to CheckIntestazione and skips the rest of the
-        ' drawing, the page bookkeeping and the connection close. HasMorePages then keeps whatever
-        ' value it already had.
+        ' drawing and the page bookkeeping; CheckIntestazione closes what is still open.
+        ' HasMorePages then keeps whatever value it already had.
         On Error GoTo CheckIntestazione
         Dim sSQL As String
         Dim PrimaRiga As String
@@ -232,7 +232,7 @@ Partial Public Class zDelFatturaR
                     '''''''''''
                     Rettangolo = TotImp1.ToString.Substring(0, TotImp1.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImp1, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotImp1.ToString.LastIndexOf(",") = TotImp1.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -258,7 +258,7 @@ Partial Public Class zDelFatturaR
                     '''''''''''
                     Rettangolo = TotImp2.ToString.Substring(0, TotImp2.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImp2, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotImp2.ToString.LastIndexOf(",") = TotImp2.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -280,7 +280,7 @@ Partial Public Class zDelFatturaR
                     TotIva2 = Math.Round(TotIva2, 2, MidpointRounding.AwayFromZero)
                     Rettangolo = TotIva2.ToString.Substring(0, TotIva2.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotIva2, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotIva2.ToString.LastIndexOf(",") = TotIva2.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -299,7 +299,7 @@ Partial Public Class zDelFatturaR
                     '''''''''''
                     Rettangolo = TotImp3.ToString.Substring(0, TotImp3.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImp3, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotImp3.ToString.LastIndexOf(",") = TotImp3.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -318,7 +318,7 @@ Partial Public Class zDelFatturaR
                     TotIva3 = Math.Round(TotIva3, 2, MidpointRounding.AwayFromZero)
                     Rettangolo = TotIva3.ToString.Substring(0, TotIva3.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotIva3, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotIva3.ToString.LastIndexOf(",") = TotIva3.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -337,7 +337,7 @@ Partial Public Class zDelFatturaR
                     '''''''''''
                     Rettangolo = TotImp4.ToString.Substring(0, TotImp4.ToString.IndexOf(",") + 2)
                     If UBound(Split(Rettangolo, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotImp4.ToString.LastIndexOf(",") = TotImp4.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -356,7 +356,7 @@ Partial Public Class zDelFatturaR
                     TotIva4 = Math.Round(TotIva4, 2, MidpointRounding.AwayFromZero)
                     Rettangolo = TotIva4.ToString.Substring(0, TotIva4.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotIva4, ","), 1) = 1 Then
-                        If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                        If TotIva4.ToString.LastIndexOf(",") = TotIva4.ToString.Length - 2 Then
                             decimalqta = 10
                             Decim = "0"
                         ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -379,7 +379,7 @@ Partial Public Class zDelFatturaR
             'Utile per visualizzare lo 0 finale nei totalizzatori
             Rettangolo = OMAGTOT.ToString.Substring(0, OMAGTOT.ToString.IndexOf(",") + 2)
             If UBound(Split(OMAGTOT, ","), 1) = 1 Then
-                If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                If OMAGTOT.ToString.LastIndexOf(",") = OMAGTOT.ToString.Length - 2 Then
                     decimalqta = 10
                     Decim = "0"
                 ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -401,7 +401,7 @@ Partial Public Class zDelFatturaR
             'Utile per visualizzare lo 0 finale nei totalizzatori
             DecimResto = TotImpo.ToString.Substring(0, TotImpo.ToString.IndexOf(",") + 2)
             If UBound(Split(TotImpo, ","), 1) = 1 Then
-                If DecimResto.LastIndexOf(",") = DecimResto.Length - 2 Then
+                If TotImpo.ToString.LastIndexOf(",") = TotImpo.ToString.Length - 2 Then
                     decimalqta = 10
                     Decim = "0"
                 ElseIf DecimResto.LastIndexOf(",") = DecimResto.Length - 1 Then
@@ -419,9 +419,9 @@ Partial Public Class zDelFatturaR
 
             'Totale documento
             TotaleDocumento = TotImpo - OMAGTOT + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            DecimResto3 = TotaleDocumento.ToString.Substring(0, DecimResto3.ToString.IndexOf(",") + 2)
+            DecimResto3 = TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2)
             If UBound(Split(TotaleDocumento, ","), 1) = 1 Then
-                If DecimResto3.LastIndexOf(",") = DecimResto3.Length - 2 Then
+                If TotaleDocumento.ToString.LastIndexOf(",") = TotaleDocumento.ToString.Length - 2 Then
                     decimalqta = 10
                     Decim = "0"
                 ElseIf DecimResto3.LastIndexOf(",") = DecimResto3.Length - 1 Then
@@ -443,7 +443,7 @@ Partial Public Class zDelFatturaR
             'Utile per visualizzare lo 0 finale nei totalizzatori
             Rettangolo = TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2)
             If UBound(Split(TotaleIva, ","), 1) = 1 Then
-                If Rettangolo.LastIndexOf(",") = Rettangolo.Length - 2 Then
+                If TotaleIva.ToString.LastIndexOf(",") = TotaleIva.ToString.Length - 2 Then
                     decimalqta = 10
                     Decim = "0"
                 ElseIf Rettangolo.LastIndexOf(",") = Rettangolo.Length - 1 Then
@@ -543,7 +543,7 @@ Partial Public Class zDelFatturaR
         End If
 
         ' This is reached only when no error occurred. After a jump to CheckIntestazione the
-        ' connection stays in whatever state it was.
+        ' connection is closed there.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 CheckIntestazione:
@@ -558,5 +558,14 @@ CheckIntestazione:
             File.AppendAllText(percorso, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
         End If
+        If ReaderIDFatt IsNot Nothing AndAlso Not ReaderIDFatt.IsClosed Then ReaderIDFatt.Close()
+        If ReaderIntes IsNot Nothing AndAlso Not ReaderIntes.IsClosed Then ReaderIntes.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        Fontbasso.Dispose()
+        FontBackRigaFatt.Dispose()
+        FontIntestazione.Dispose()
+        FontNoBold.Dispose()
+        FontTitolo.Dispose()
+        FontPiccoloB.Dispose()
     End Sub
 End Class
