@@ -28,6 +28,7 @@ Partial Public Class zDelOrdinazione
             PrintPreviewDialog1.Document.PrinterSettings.PrinterName = My.Forms.Principale.TextBox8.Text
         End If
         PrintPreviewDialog1.ShowDialog()
+        PrintPreviewDialog1.Dispose()
     End Sub
 
 #End Region
