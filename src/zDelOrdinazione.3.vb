@@ -29,8 +29,8 @@ Partial Class zDelOrdinazione
         ' dimensione della pagina
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
-        ' From here any error jumps to uscita. The rest of the page is not drawn, and the close at
-        ' the end of the success path is not reached.
+        ' From here any error jumps to uscita. The rest of the page is not drawn, and uscita closes
+        ' what is still open.
         On Error GoTo uscita
 
         ' disegna il logo del foglio carta intestata 
@@ -48,7 +48,9 @@ Partial Class zDelOrdinazione
         ' With a logo, the letterhead text goes under the image in 7 pt. Without one, it takes the
         ' top of the page in 11 pt bold.
         If System.IO.File.Exists(LOGO_PATH) Then
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(LOGO_PATH), 40, 10, 200, 100)
+            Dim imgLogo As System.Drawing.Image = System.Drawing.Image.FromFile(LOGO_PATH)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
             Nriga = Dbread4(1).ToString
             e.Graphics.DrawString(Nriga, titleFont8, Brushes.Black, 40, 111)
             Nriga = Dbread4(2).ToString + "   N° " + Dbread4(3).ToString
@@ -519,6 +521,8 @@ Partial Class zDelOrdinazione
 
 uscita:
         If Err.Number <> 0 Then
+            If Dbread4 IsNot Nothing AndAlso Not Dbread4.IsClosed Then Dbread4.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim file_err = Application.StartupPath + "\Error.log"
             ' The date and time are built from unpadded parts, so 9:07 is logged as "9:7".
