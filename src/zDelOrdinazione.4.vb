@@ -314,15 +314,12 @@ errore:
         End If
     End Sub
 
-    ''' <summary>
-    ''' Here the discount limit is the unit price alone, without the quantity.
-    ''' </summary>
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         Dim PrezzoRif As Double
         Dim PrezzoInserito As Double
         On Error Resume Next
         PrezzoInserito = CDbl(TextBox14.Text)
-        PrezzoRif = CDbl(TextBox12.Text)
+        PrezzoRif = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And PrezzoInserito <= PrezzoRif Then
             Button5.Enabled = True
             Exit Sub
@@ -339,7 +336,7 @@ errore:
         Dim PrezzoInserito As Double
         On Error Resume Next
         PrezzoInserito = CDbl(TextBox14.Text)
-        PrezzoRif = CDbl(TextBox12.Text)
+        PrezzoRif = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And PrezzoInserito <= PrezzoRif Then
             Button5.Enabled = True
         Else
@@ -373,8 +370,9 @@ errore:
             Button6.Enabled = False
         End If
         ' inserisciriga must come first, because aggiornatotali reads the row it adds.
+        Dim righePrima As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righePrima Then aggiornatotali()
 
     End Sub
 
@@ -420,6 +418,7 @@ errore:
 
     Private Sub inserisciriga()
         On Error GoTo errore
+        Dim nRighe As Integer = DataGridView1.Rows.Count
 
         ' The new row is taken to be Rows.Count - 1. That holds only while the grid shows no
         ' new-row placeholder.
@@ -463,6 +462,7 @@ errore:
 
 errore:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > nRighe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sFilePath As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(sFilePath, DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" + CStr(DateTime.Now.Hour) + ":" + CStr(DateTime.Now.Minute) + " - Error Number: " + CStr(Err.Number) + " Line:" + CStr(Err.Erl) + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
