@@ -252,6 +252,9 @@ Partial Public Class zDelOrdinazione
 ' logged.
 err1:
         If Err.Number <> 0 Then
+            If dbRead IsNot Nothing AndAlso Not dbRead.IsClosed Then dbRead.Close()
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             Dim percorsoLog As String = Application.StartupPath & "\Error.log"
             ' Date and time parts are not zero-padded, e.g. 14:07 is written as "14:7".
@@ -315,7 +318,7 @@ err1:
 
             ComboBox7.Text = ""
             cancellafattura()
-        ElseIf ComboBox1.Text = "Nessun ordinazione emesso" Then
+        ElseIf ComboBox1.Text = "Nessuna ordinazione emessa" Then
             ComboBox9.Enabled = False
             ComboBox7.Enabled = False
             ComboBox8.Enabled = False
