@@ -51,7 +51,9 @@ Partial Public Class zDelPreventivo
         ' Without one, the letterhead takes the logo's place in 11-point bold at y 20–120, 25
         ' apart.
         If File.Exists(percorso) Then
-            e.Graphics.DrawImage(Image.FromFile(percorso), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(percorso)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
             strsql = objRead.Item(1).ToString                          'rag soc
             e.Graphics.DrawString(strsql, Fonttesto6, Brushes.Black, 40, 111)
             strsql = objRead.Item(2).ToString + "   N° " + objRead.Item(3).ToString    'sede legale
@@ -555,5 +557,13 @@ Errore:
 
         Else
         End If
+        If objRead IsNot Nothing AndAlso Not objRead.IsClosed Then objRead.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        FontTesto.Dispose()
+        Fonttesto1.Dispose()
+        Fonttestogr.Dispose()
+        Fonttesto2.Dispose()
+        Fonttesto5gr.Dispose()
+        Fonttesto6.Dispose()
     End Sub
 End Class
