@@ -119,6 +119,8 @@ Partial Public Class zDelPreventivo
 
 
 MsgErr:
+        If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -208,6 +210,8 @@ MsgErr:
 
 
 MsgErr:
+        If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -382,7 +386,7 @@ MsgErr:
         Dim prezzo2 As Double
 
         prezzo = (TextBox14.Text)
-        prezzo2 = (TextBox12.Text)
+        prezzo2 = (TextBox12.Text) * 1.0 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And prezzo <= prezzo2 Then
             Button5.Enabled = True
@@ -397,7 +401,7 @@ MsgErr:
         Dim prezzo2 As Double
 
         prezzo = (TextBox14.Text)
-        prezzo2 = (TextBox12.Text)
+        prezzo2 = (TextBox12.Text) * 1.0 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And prezzo <= prezzo2 Then
             Button5.Enabled = True
