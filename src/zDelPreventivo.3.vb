@@ -218,6 +218,8 @@ errore:
 
 errore:
         If Err.Number <> 0 Then
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             'gestione messaggio di errore
             MsgBox("Unexpected error" & Str(Err.Number) & _
             " in Form " & _
@@ -353,6 +355,8 @@ errore:
 
 errore:
         If Err.Number <> 0 Then
+            If drd IsNot Nothing AndAlso Not drd.IsClosed Then drd.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             'gestione messaggio di errore
             MsgBox("Unexpected error" & Str(Err.Number) & _
             " in Form " & _
