@@ -76,7 +76,7 @@ Partial Public Class zDelPreventivo
         ' ROWCOUNT records, and if fewer come back Read fails and the error handler runs.
         ' DataGridView2 gets one row per FIVA rate and DataGridView3 one row for the overall
         ' totals.
-        DataGridView1.Rows.Add(ROWCOUNT)
+        If ROWCOUNT > 0 Then DataGridView1.Rows.Add(ROWCOUNT)
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
         AVD.Close()
@@ -110,9 +110,8 @@ Partial Public Class zDelPreventivo
             DataGridView1.Rows(x).Cells(7).Value = CMD3(7)
             amount = ((CMD3(4) * CMD3(5)) - CMD3(7)) + (((CMD3(4) * CMD3(5)) - CMD3(7)) * CMD3(6))
 
-            ' Int truncates, so a discount below 1 (for example 0,50) counts as zero and takes the
-            ' Else branch.
-            If Int(DataGridView1.Rows(x).Cells(7).Value) <> 0 Then
+            ' Any nonzero discount, including one below 1 (for example 0,50), takes this branch.
+            If CDbl(DataGridView1.Rows(x).Cells(7).Value) <> 0 Then
 
 
                 amount1 = PREZZOACQUISTO
@@ -190,6 +189,10 @@ eTag:
         ' The normal path also falls through to this label. Err.Number is 0 then, so nothing is
         ' shown or logged.
         If Not Err.Number = Nothing Then
+            If IDinsert IsNot Nothing AndAlso Not IDinsert.IsClosed Then IDinsert.Close()
+            If AVD IsNot Nothing AndAlso Not AVD.IsClosed Then AVD.Close()
+            If CMD3 IsNot Nothing AndAlso Not CMD3.IsClosed Then CMD3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Errorlog As String
             ' Appends to Error.log next to the executable. Day, month, hour and minute are written
@@ -399,6 +402,9 @@ eTag:
         '-------------------------- GESTIONE ERRORI -----------------------
 eTag:
         If Not Err.Number = Nothing Then
+            If IDselect IsNot Nothing AndAlso Not IDselect.IsClosed Then IDselect.Close()
+            If AVD IsNot Nothing AndAlso Not AVD.IsClosed Then AVD.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Errorlog As String
             Errorlog = Application.StartupPath & "\Error.log"
