@@ -44,7 +44,9 @@ Partial Public Class zDelRicevutaFiscale
         ' With a logo, the header uses 7pt bold under the image, starting at y=111 in 10-unit
         ' steps. Without one it uses 11pt bold from y=20 in 25-unit steps.
         If IO.File.Exists(selelogo) Then
-            e.Graphics.DrawImage(Image.FromFile(selelogo), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(selelogo)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             Scontrino = item_Row(1).ToString
             e.Graphics.DrawString(Scontrino, Carattere4, Brushes.Black, 40, 111)
             Scontrino = item_Row(2).ToString + "   N° " + item_Row(3).ToString
@@ -152,8 +154,8 @@ Partial Public Class zDelRicevutaFiscale
                 Else
                     Dim ContTemp5 As Integer
                     ' The description is cut into 35-character chunks. Example: 80 characters give
-                    ' Int(80/36)+1 = 3 chunks, covering 0-35, 35-70 and 70-80.
-                    contTemp3 = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    ' Int(79/35)+1 = 3 chunks, covering 0-35, 35-70 and 70-80.
+                    contTemp3 = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / 35) + 1
                     contTemp2 = 0
                     For ContTemp5 = 0 To contTemp3 - 1
                         If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > (ContTemp5 + 1) * 35 Then
@@ -244,9 +246,9 @@ Partial Public Class zDelRicevutaFiscale
                     ' width. With no comma, IndexOf is -1 and only the first character is kept.
                     ETotale = TOT1.ToString.Substring(0, (TOT1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOT1, ",")) = 1 Then
-                        ' The cut string ends in ",d", so one zero is added and the text moves 10
-                        ' units. Example: 12,5 prints "12,50" at 210 - 20 + 10 = 200.
-                        If ETotale.LastIndexOf(",") = ETotale.Length - 2 Then
+                        ' One digit after the comma gets one zero and moves the text 10 units.
+                        ' Example: 12,5 prints "12,50" at 210 - 20 + 10 = 200.
+                        If TOT1.ToString.LastIndexOf(",") = TOT1.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale.LastIndexOf(",") = ETotale.Length - 1 Then
@@ -270,7 +272,7 @@ Partial Public Class zDelRicevutaFiscale
                     Dim ETotale1 As String
                     ETotale1 = TOT2.ToString.Substring(0, (TOT2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOT2, ",")) = 1 Then
-                        If ETotale1.LastIndexOf(",") = ETotale1.Length - 2 Then
+                        If TOT2.ToString.LastIndexOf(",") = TOT2.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale1.LastIndexOf(",") = ETotale1.Length - 1 Then
@@ -292,7 +294,7 @@ Partial Public Class zDelRicevutaFiscale
                     Dim ETotale0 As String
                     ETotale0 = TOT8.ToString.Substring(0, (TOT8.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOT8, ",")) = 1 Then
-                        If ETotale0.LastIndexOf(",") = ETotale0.Length - 2 Then
+                        If TOT8.ToString.LastIndexOf(",") = TOT8.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale0.LastIndexOf(",") = ETotale0.Length - 1 Then
@@ -311,7 +313,7 @@ Partial Public Class zDelRicevutaFiscale
                     Dim ETotale2 As String
                     ETotale2 = TOT3.ToString.Substring(0, (TOT3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOT3, ",")) = 1 Then
-                        If ETotale2.LastIndexOf(",") = ETotale2.Length - 2 Then
+                        If TOT3.ToString.LastIndexOf(",") = TOT3.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale2.LastIndexOf(",") = ETotale2.Length - 1 Then
@@ -331,7 +333,7 @@ Partial Public Class zDelRicevutaFiscale
                     Dim ETotale3 As String
                     ETotale3 = TOT9.ToString.Substring(0, (TOT9.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOT9, ",")) = 1 Then
-                        If ETotale3.LastIndexOf(",") = ETotale3.Length - 2 Then
+                        If TOT9.ToString.LastIndexOf(",") = TOT9.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale3.LastIndexOf(",") = ETotale3.Length - 1 Then
@@ -349,7 +351,7 @@ Partial Public Class zDelRicevutaFiscale
                     Dim ETotale4 As String
                     ETotale4 = TOT4.ToString.Substring(0, (TOT4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ETotale4, ",")) = 1 Then
-                        If ETotale4.LastIndexOf(",") = ETotale4.Length - 2 Then
+                        If TOT4.ToString.LastIndexOf(",") = TOT4.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale4.LastIndexOf(",") = ETotale4.Length - 1 Then
@@ -369,7 +371,7 @@ Partial Public Class zDelRicevutaFiscale
                     Dim ETotale5 As String
                     ETotale5 = TOT11.ToString.Substring(0, (TOT11.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOT11, ",")) = 1 Then
-                        If ETotale5.LastIndexOf(",") = ETotale5.Length - 2 Then
+                        If TOT11.ToString.LastIndexOf(",") = TOT11.ToString.Length - 2 Then
                             BOLLO = 10
                             StrSql1 = "0"
                         ElseIf ETotale5.LastIndexOf(",") = ETotale5.Length - 1 Then
@@ -390,7 +392,7 @@ Partial Public Class zDelRicevutaFiscale
             TOT5 = TOT10 + TOT14 + TOT13 + TOT12
             Totali2 = TOT5.ToString.Substring(0, (TOT5.ToString.IndexOf(",") + 2))
             If UBound(Split(TOT5, ",")) = 1 Then
-                If Totali2.LastIndexOf(",") = Totali2.Length - 2 Then
+                If TOT5.ToString.LastIndexOf(",") = TOT5.ToString.Length - 2 Then
                     BOLLO = 10
                     StrSql1 = "0"
                 ElseIf Totali2.LastIndexOf(",") = Totali2.Length - 1 Then
@@ -409,7 +411,7 @@ Partial Public Class zDelRicevutaFiscale
             Totali = TOT1 + TOT2 + TOT3 + TOT4
             Totali3 = Totali.ToString.Substring(0, (Totali.ToString.IndexOf(",") + 2))
             If UBound(Split(Totali, ",")) = 1 Then
-                If Totali3.LastIndexOf(",") = Totali3.Length - 2 Then
+                If Totali.ToString.LastIndexOf(",") = Totali.ToString.Length - 2 Then
                     BOLLO = 10
                     StrSql1 = "0"
                 ElseIf Totali3.LastIndexOf(",") = Totali3.Length - 1 Then
@@ -429,10 +431,10 @@ Partial Public Class zDelRicevutaFiscale
             ' non-numeric box raises an error and jumps to the handler. Example: 150 - 50 + 5 + 0
             ' + 2 = 107.
             TOT6 = Totali - TOT5 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            Totali5 = TOT6.ToString.Substring(0, (Totali5.ToString.IndexOf(",") + 2))
+            Totali5 = TOT6.ToString.Substring(0, (TOT6.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOT6, ",")) = 1 Then
-                If Totali5.LastIndexOf(",") = Totali5.Length - 2 Then
+                If TOT6.ToString.LastIndexOf(",") = TOT6.ToString.Length - 2 Then
                     BOLLO = 10
                     StrSql1 = "0"
                 ElseIf Totali5.LastIndexOf(",") = Totali5.Length - 1 Then
@@ -453,7 +455,7 @@ Partial Public Class zDelRicevutaFiscale
             TOT15 = TOT7 + TOT8 + TOT9 + TOT11
             TOT16 = TOT15.ToString.Substring(0, (TOT15.ToString.IndexOf(",") + 2))
             If UBound(Split(TOT15, ",")) = 1 Then
-                If TOT16.LastIndexOf(",") = TOT16.Length - 2 Then
+                If TOT15.ToString.LastIndexOf(",") = TOT15.ToString.Length - 2 Then
                     BOLLO = 10
                     StrSql1 = "0"
                 ElseIf TOT16.LastIndexOf(",") = TOT16.Length - 1 Then
@@ -553,6 +555,8 @@ Partial Public Class zDelRicevutaFiscale
 ' The normal path also reaches this label. Err.Number is then 0, so nothing is shown or logged.
 lblError:
         If Err.Number <> 0 Then
+            If item_Row IsNot Nothing AndAlso Not item_Row.IsClosed Then item_Row.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The log is appended in the application folder, one line per error with its number,
             ' Erl and description.
