@@ -99,6 +99,8 @@ Partial Public Class zDelRicevutaFiscale
 ' when a statement above raised an error.
 errore:
         If Err.Number <> 0 Then
+            If rigiga5 IsNot Nothing AndAlso Not rigiga5.IsClosed Then rigiga5.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             ' Str puts a leading space before a positive number, so the message reads "error 5"
             ' and not "error5".
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -170,6 +172,8 @@ errore:
 ' when a statement above raised an error.
 errore:
         If Err.Number <> 0 Then
+            If rigiga5 IsNot Nothing AndAlso Not rigiga5.IsClosed Then rigiga5.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim fileLog As String = Application.StartupPath & "\Error.log"
@@ -347,7 +351,7 @@ errore:
         Dim impp As Double = 0
 
         imp = TextBox14.Text * 1
-        impp = TextBox12.Text * 1
+        impp = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And imp <= impp Then
             Button5.Enabled = True
         Else
@@ -361,7 +365,7 @@ errore:
         Dim impp As Double = 0
 
         imp = TextBox14.Text * 1
-        impp = TextBox12.Text * 1
+        impp = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And imp <= impp Then
             Button5.Enabled = True
         Else
@@ -395,8 +399,9 @@ errore:
         End If
 
         ' The order matters: aggiornatotali reads the row that inserisciriga has just added.
+        Dim nr As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > nr Then aggiornatotali()
     End Sub
     Private Sub aggiornatotali()
         Dim riga As Integer
@@ -434,6 +439,7 @@ errore:
     End Sub
     Private Sub inserisciriga()
         On Error GoTo errore
+        Dim nr As Integer = DataGridView1.Rows.Count
         ' All writes below target the last row, which is the one added here.
         DataGridView1.Rows.Add(1)
 
@@ -489,6 +495,7 @@ errore:
 ' when a statement above raised an error.
 errore:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > nr Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim fileLog As String = Application.StartupPath & "\Error.log"
