@@ -180,7 +180,7 @@ PROC_ERR:
         idriga.Parameters.AddWithValue("@CodInterno", codice)
         objReader = idriga.ExecuteReader()
         ' If no material has this code, Read returns False and reading column 1 raises an error
-        ' handled at PROC_ERR, which skips closing the reader and the connection.
+        ' handled at PROC_ERR.
         objReader.Read()
         TextBox11.Text = objReader(1).ToString
         TextBox12.Text = objReader(5).ToString
@@ -190,6 +190,8 @@ PROC_ERR:
 
 PROC_ERR:
         If Err.Number <> 0 Then
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sFile As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(sFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -314,6 +316,8 @@ PROC_ERR:
 
 PROC_ERR:
         If Err.Number <> 0 Then
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sFile As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(sFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
