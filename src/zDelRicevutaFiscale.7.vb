@@ -247,6 +247,9 @@ ExitSub:
         ' message and appends one line to Error.log in the startup folder. Time parts are not
         ' zero-padded, so 09:05 is written as 9:5.
         If Err.Number <> 0 Then
+            If objReaderText IsNot Nothing AndAlso Not objReaderText.IsClosed Then objReaderText.Close()
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sPath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(sPath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
