@@ -55,7 +55,9 @@ Partial Public Class zDelRicevutaFiscale
         ' With a logo, the company lines go under it in 7pt at 10-point spacing from y 111.
         ' Without one, they go at the top in 11pt bold at 25-point spacing.
         If File.Exists(LOGO) Then
-            e.Graphics.DrawImage(Image.FromFile(LOGO), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(LOGO)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
 
             Dim Stringa = SQLReader.Item(1).ToString
             e.Graphics.DrawString(Stringa, font3, Brushes.Black, 40, 111)
@@ -256,9 +258,9 @@ Partial Public Class zDelRicevutaFiscale
                 If II = ENDC - 1 Then
                     'SOLO PER OGNI PAGINA
 
-                    Stringa5 = ALIQ1.ToString.Substring(0, ALIQ1.ToString.IndexOf(",") + 2)
-                    ' Stringa5 keeps the value cut one digit past the comma, so 12,35 gives
-                    ' "12,3". Its length sets the x shift at about 5 points per character. Values
+                    Stringa5 = TagliaDecimali(ALIQ1.ToString)
+                    ' Stringa5 keeps the value cut two digits past the comma, so 12,357 gives
+                    ' "12,35". Its length sets the x shift at about 5 points per character. Values
                     ' with no comma get ",00" appended.
                     If UBound(Split(ALIQ1, ",")) = 1 Then
                         If Stringa5.LastIndexOf(",") = Stringa5.Length - 2 Then
@@ -287,7 +289,7 @@ Partial Public Class zDelRicevutaFiscale
                     e.Graphics.DrawString(T1 & ",00", font, Brushes.Black, 300 - Int(T1.ToString.Length) * 5 + Decimali, 873)
 
                     'SOLO PER OGNI PAGINA
-                    Stringa5 = ALIQ2.ToString.Substring(0, ALIQ2.ToString.IndexOf(",") + 2)
+                    Stringa5 = TagliaDecimali(ALIQ2.ToString)
                     If UBound(Split(ALIQ2, ",")) = 1 Then
                         If Stringa5.LastIndexOf(",") = Stringa5.Length - 2 Then
                             Decimali = 10
@@ -314,7 +316,7 @@ Partial Public Class zDelRicevutaFiscale
                     ' 0,13.
                     T2 = Math.Round(T2, 2, MidpointRounding.AwayFromZero) 'PER ARROT  2 DECIMALI
 
-                    STRINGA5 = T2.ToString.Substring(0, T2.ToString.IndexOf(",") + 2)
+                    STRINGA5 = TagliaDecimali(T2.ToString)
                     If UBound(Split(T2, ",")) = 1 Then
                         If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
                             Decimali = 10
@@ -336,7 +338,7 @@ Partial Public Class zDelRicevutaFiscale
                     '--------------------------------------------------------------
 
                     'SOLO PER OGNI PAGINA
-                    Stringa5 = ALIQ3.ToString.Substring(0, ALIQ3.ToString.IndexOf(",") + 2)
+                    Stringa5 = TagliaDecimali(ALIQ3.ToString)
                     If UBound(Split(ALIQ3, ",")) = 1 Then
                         If Stringa5.LastIndexOf(",") = Stringa5.Length - 2 Then
                             Decimali = 10
@@ -359,7 +361,7 @@ Partial Public Class zDelRicevutaFiscale
                     T3 = ((ALIQ3 - TF3) / 100) * FIVA3
                     T3 = Math.Round(T3, 2, MidpointRounding.AwayFromZero) 'PER ARROT  2 DECIMALI
 
-                    STRINGA5 = T3.ToString.Substring(0, T3.ToString.IndexOf(",") + 2)
+                    STRINGA5 = TagliaDecimali(T3.ToString)
                     If UBound(Split(T3, ",")) = 1 Then
                         If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
                             Decimali = 10
@@ -378,7 +380,7 @@ Partial Public Class zDelRicevutaFiscale
                     End If
                     e.Graphics.DrawString(T3 & Vir, font, Brushes.Black, 300 - Int(STRINGA5.ToString.Length) * 5 + Decimali, 917)
                     '--------------------------------------------------------------
-                    STRINGA5 = iva0.ToString.Substring(0, iva0.ToString.IndexOf(",") + 2)
+                    STRINGA5 = TagliaDecimali(iva0.ToString)
                     If UBound(Split(STRINGA5, ",")) = 1 Then
                         If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
                             Decimali = 10
@@ -401,7 +403,7 @@ Partial Public Class zDelRicevutaFiscale
                     T4 = ((iva0 - TF4) / 100) * FIVA4
                     T4 = Math.Round(T4, 2, MidpointRounding.AwayFromZero) 'PER ARROT  2 DECIMALI
 
-                    STRINGA5 = T4.ToString.Substring(0, T4.ToString.IndexOf(",") + 2)
+                    STRINGA5 = TagliaDecimali(T4.ToString)
                     If UBound(Split(T4, ",")) = 1 Then
                         If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
                             Decimali = 10
@@ -429,7 +431,7 @@ Partial Public Class zDelRicevutaFiscale
             TimpMerce = TF1 + TF2 + TF3 + TF4
 
             'TIMPMERCE---------------------------------------------
-            STRINGA5 = TimpMerce.ToString.Substring(0, TimpMerce.ToString.IndexOf(",") + 2)
+            STRINGA5 = TagliaDecimali(TimpMerce.ToString)
             If UBound(Split(TimpMerce, ",")) = 1 Then
                 If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
                     Decimali = 10
@@ -453,7 +455,7 @@ Partial Public Class zDelRicevutaFiscale
             Dim STRINGA2 As Object
             ' Sum of column 5 amounts over the four rates, drawn at x 90.
             STRINGA2 = ALIQ1 + ALIQ2 + ALIQ3 + iva0
-            STRINGA5 = (STRINGA2.ToString.Substring(0, STRINGA2.ToString.IndexOf(",") + 2))
+            STRINGA5 = TagliaDecimali(STRINGA2.ToString)
             'Controllodecimali
             If UBound(Split((STRINGA2), ",")) = 1 Then
                 If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
@@ -478,7 +480,7 @@ Partial Public Class zDelRicevutaFiscale
             ' drawn.
             TOTNETTO = STRINGA2 - TimpMerce + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
 
-            STRINGA4 = TOTNETTO.ToString.Substring(0, STRINGA4.ToString.IndexOf(",") + 2)
+            STRINGA4 = TagliaDecimali(TOTNETTO.ToString)
             If UBound(Split(TOTNETTO, ",")) = 1 Then
                 If STRINGA4.LastIndexOf(",") = STRINGA4.Length - 2 Then
                     Decimali = 10
@@ -500,7 +502,7 @@ Partial Public Class zDelRicevutaFiscale
             ' T1 is zero, so the total VAT is T2 + T3 + T4.
             IVATOT = T1 + T2 + T3 + T4
 
-            STRINGA5 = (IVATOT.ToString.Substring(0, IVATOT.ToString.IndexOf(",") + 2))
+            STRINGA5 = TagliaDecimali(IVATOT.ToString)
             'Controllodecimali
             If UBound(Split(IVATOT, ",")) = 1 Then
                 If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
@@ -616,6 +618,14 @@ Partial Public Class zDelRicevutaFiscale
 L0:
         ' L0 is also reached by falling through after a clean page. Only a nonzero error number
         ' shows the message and appends a line to Error.log next to the executable.
+        If SQLReader IsNot Nothing AndAlso Not SQLReader.IsClosed Then SQLReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        fontR.Dispose()
+        font.Dispose()
+        font11.Dispose()
+        font1.Dispose()
+        font2.Dispose()
+        font3.Dispose()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -624,4 +634,10 @@ L0:
             Exit Sub
         End If
     End Sub
+
+    Private Function TagliaDecimali(ByVal Valore As String) As String
+        Dim Virgola As Integer = Valore.IndexOf(",")
+        If Virgola < 0 Then Return Valore.Substring(0, 1)
+        Return Valore.Substring(0, Math.Min(Valore.Length, Virgola + 3))
+    End Function
 End Class
