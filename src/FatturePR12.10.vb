@@ -25,8 +25,9 @@ Partial Public Class FatturePR12
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         Dim i As Integer = 0
 
-
+        Try
         For i = 0 To DataGridView1.RowCount - 1
+            If objConnection.State = ConnectionState.Closed Then objConnection.Open()
             Dim N_DOC As Integer
             Dim ID_DOC As String
             Dim GiornoDoc As Integer
@@ -175,21 +176,21 @@ Partial Public Class FatturePR12
             Next
 
             Dim sconto As Integer = 0
+            Dim scontoDOC As Double = 0
 
             For kj = 0 To DataGridView6.RowCount - 1
-                Dim scontoTOT As Double = 0
                 If DataGridView6.Item(1, kj).Value = ID_DOC Then
                     Select Case DataGridView6.Item(2, kj).Value
                         Case "SC"
-                            scontoTOT = scontoTOT - CDbl(DataGridView6.Item(4, kj).Value.ToString.Replace(".", ","))
+                            scontoDOC = scontoDOC - CDbl(DataGridView6.Item(4, kj).Value.ToString.Replace(".", ","))
 
                         Case "MG"
-                            scontoTOT = scontoTOT + CDbl(DataGridView6.Item(4, kj).Value.ToString.Replace(".", ","))
+                            scontoDOC = scontoDOC + CDbl(DataGridView6.Item(4, kj).Value.ToString.Replace(".", ","))
 
                     End Select
                     sconto = 1
                 End If
-                prezzoUNI = Math.Round(scontoTOT, 2, MidpointRounding.AwayFromZero).ToString.Replace(".", ",")
+                prezzoUNI = Math.Round(scontoDOC, 2, MidpointRounding.AwayFromZero).ToString.Replace(".", ",")
             Next
 
             If sconto = 1 Then
@@ -251,8 +252,9 @@ Partial Public Class FatturePR12
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         Next
-
+        Finally
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
     End Sub
 
 End Class
