@@ -20,8 +20,9 @@ Partial Public Class FatturePR12
         Dim Anno As Integer
         Dim NumeroDocumento As Integer
         ' Each grid row produces four inserts: the header, the customer, a placeholder line and
-        ' the Table01 text. All of them share the connection opened above, which is closed only
-        ' after the last row.
+        ' the Table01 text. All of them share the connection opened above, which is closed after
+        ' the last row or when a statement throws.
+        Try
         For i = 0 To DataGridView1.RowCount - 1
             NumeroDocumento = DataGridView1.Item(4, i).Value
             ' The date cell's text must have the year at offset 0, the month at 5 and the day at
@@ -118,7 +119,9 @@ Partial Public Class FatturePR12
             comando2.Parameters.AddWithValue("@Circuito", Principale.TextBoxCircuitoFatture.Text)
             Dim miRs3 As MySqlDataAdapter = comando2.ExecuteScalar
         Next
+        Finally
         If c.State = ConnectionState.Open Then c.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Clears the online lock for the current Circuito. Any failure shows a message and appends one
@@ -152,6 +155,8 @@ Partial Public Class FatturePR12
             ' The log line holds day/month/year, hour:minute, the error number, the line from Erl,
             ' the form name and the description.
             File.AppendAllText(fs, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        Finally
+            If connessione.State = ConnectionState.Open Then connessione.Close()
         End Try
     End Sub
     ''' <summary>
