@@ -38,9 +38,8 @@ Partial Public Class FatturePR12
             ' General data and every body grid gain rows from each record in turn.
             For Contatore As Integer = 0 To NumeroRecord - 1
                 objDataReader2.Read()
-                ' The two boxes are filled only when exactly one record matches. With several
-                ' matching records they keep whatever they held before.
-                If NumeroRecord = 1 Then
+                ' The two boxes are filled from the first matching record.
+                If Contatore = 0 Then
                     TextBox2.Text = objDataReader2.Item(12).ToString
                     TextBox172.Text = objDataReader2.Item(13).ToString
                 End If
@@ -267,7 +266,7 @@ Partial Public Class FatturePR12
                         TextBox218.Text = objDataReaderD.Item(29).ToString
                     Else
                         CheckBox30.Checked = False
-                        ComboBox34.SelectedItem = ""
+                        ComboBox34.SelectedIndex = -1
                         TextBox222.Text = ""
                         ' With no representative, RadioButton13 is the default choice.
                         RadioButton13.Checked = True
