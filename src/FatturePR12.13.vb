@@ -59,7 +59,7 @@ Partial Public Class FatturePR12
 
             Try
                 ' Any exception from this selection is ignored and the list is left as filled.
-                ComboBox70.SelectedIndex = ComboBox70.SelectionStart()
+                ComboBox70.SelectedIndex = 0
             Catch ex As Exception
 
             End Try
@@ -139,7 +139,7 @@ Partial Public Class FatturePR12
 
         where = where & " AND " & cognomeintestazione & " AND " & nomeintestazione & " AND " & denominazioneintestazione & " AND " & CodiceFiscaleintestazione & " AND " & IDCodiceintestazione & " AND " & data & " AND " & archiviata & " "
 
-        Dim query = "SELECT Count(*) FROM (FattureElettronichePR12 INNER JOIN FattureElettronichePR12IntestazioneSalvaCC ON FattureElettronichePR12.ID=FattureElettronichePR12IntestazioneSalvaCC.ID) " & where
+        Dim query = "SELECT Count(*) FROM (FattureElettronichePR12 INNER JOIN FattureElettronichePR12IntestazioneSalvaCC ON FattureElettronichePR12.ID=FattureElettronichePR12IntestazioneSalvaCC.IDFattura) " & where
 
         Dim objCmd As New OleDbCommand(query, objConnection)
         Dim objRead As OleDb.OleDbDataReader
@@ -149,7 +149,7 @@ Partial Public Class FatturePR12
         objRead.Close()
 
         If conta > 0 Then
-            query = "SELECT * FROM (FattureElettronichePR12 INNER JOIN FattureElettronichePR12IntestazioneSalvaCC ON FattureElettronichePR12.ID=FattureElettronichePR12IntestazioneSalvaCC.ID)" & where
+            query = "SELECT * FROM (FattureElettronichePR12 INNER JOIN FattureElettronichePR12IntestazioneSalvaCC ON FattureElettronichePR12.ID=FattureElettronichePR12IntestazioneSalvaCC.IDFattura)" & where
             Dim objCmd2 As New OleDbCommand(query, objConnection)
             Dim objRead2 As OleDb.OleDbDataReader
             objRead2 = objCmd2.ExecuteReader
@@ -220,10 +220,10 @@ Partial Public Class FatturePR12
 
                 ' A missing row or field anywhere in this block lands in the Catch below. The
                 ' customer cell then shows "Dato Mancante!" in red.
+                Dim objReadCC As OleDb.OleDbDataReader = Nothing
                 Try
                     query = "SELECT IDCodiceCC,PGCC,DenominazioneCC,NomeCC,CognomeCC FROM FattureElettronichePR12IntestazioneSalvaCC WHERE IDFattura=" & objRead2.Item(0)
                     Dim objCmdCC As New OleDbCommand(query, objConnection)
-                    Dim objReadCC As OleDb.OleDbDataReader
                     objReadCC = objCmdCC.ExecuteReader
                     objReadCC.Read()
                     ' When PGCC is "SI" the code and denomination are shown. Otherwise the code,
@@ -238,6 +238,7 @@ Partial Public Class FatturePR12
                     DataGridView23.Item(5, i).Style.ForeColor = Control.DefaultForeColor
                     objReadCC.Close()
                 Catch ex As Exception
+                    If objReadCC IsNot Nothing Then objReadCC.Close()
                     DataGridView23.Item(5, i).Value = "Dato Mancante!"
                     DataGridView23.Item(5, i).Style.BackColor = Color.Red
                     DataGridView23.Item(5, i).Style.ForeColor = Color.White
@@ -362,13 +363,13 @@ Partial Public Class FatturePR12
             Exit Sub
         End If
 
-        ' Sender, password and recipient must be filled in, and the recipient must contain "@".
-        ' The same test guards saving the credentials.
-        If (TextBox342.Text <> "") And (TextBox343.Text <> "") And (TextBox341.Text <> "") And (TextBox341.Text.Contains("@")) Then
-            ' Column 15 holds the file name that is passed on as the attachment.
+        ' Sender and password must be filled in and not the hint texts, the recipient must contain
+        ' "@". The same test guards saving the credentials.
+        If (TextBox342.Text <> "") And (TextBox342.Text <> "tuo indirizzo pec") And (TextBox343.Text <> "") And (TextBox343.Text <> "tua password pec") And (TextBox341.Text <> "") And (TextBox341.Text.Contains("@")) Then
+            ' Column 15 holds the name of the file in the File folder that is attached.
             If DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value <> "" Then 'CONTROLLO se c'è un file I cui problemi e rispedisco.
                 If MsgBox("Spedire la Fattura ID:" & TextBox344.Text & " N°" & TextBox345.Text & " Data:" & TextBox346.Text & " All'indirizzo di PEC " & TextBox341.Text & " ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    If SendEmailPEC(TextBox342.Text, TextBox343.Text, TextBox341.Text, "Fatturazione Elettronica XML", "", MailFormat.Text, DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value) = True Then
+                    If SendEmailPEC(TextBox342.Text, TextBox343.Text, TextBox341.Text, "Fatturazione Elettronica XML", "", MailFormat.Text, Principale.PercorsoDati & "\ArchivioFtPR12\File\" & DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value) = True Then
                         ' The invoice is marked as transmitted only after the send returns True.
                         ImpostaTrasmessa("SI")
                         MsgBox("PEC Inviata Correttamente.", MsgBoxStyle.Information)
@@ -443,7 +444,7 @@ Partial Public Class FatturePR12
     End Sub
 
     Private Sub Button69_Click(sender As Object, e As EventArgs) Handles Button69.Click
-        If (TextBox342.Text <> "") And (TextBox343.Text <> "") And (TextBox341.Text <> "") And (TextBox341.Text.Contains("@")) Then
+        If (TextBox342.Text <> "") And (TextBox342.Text <> "tuo indirizzo pec") And (TextBox343.Text <> "") And (TextBox343.Text <> "tua password pec") And (TextBox341.Text <> "") And (TextBox341.Text.Contains("@")) Then
             SaveCredenzialiPEC()
         Else
             MsgBox("Le Credenziali indicate non sono valide! Controllare le credenziali e riprovare.", MsgBoxStyle.Exclamation)
