@@ -32,10 +32,12 @@ Partial Public Class FatturePR12
                     comando = comInsert2.ExecuteScalar()
                 Else
                     MsgBox("File Inesistente! Operazione Annullata!", MsgBoxStyle.Exclamation)
+                    objConnection.Close()
                     Exit Sub
                 End If
             Else
                 MsgBox("Operazione Annullata!", MsgBoxStyle.Exclamation)
+                objConnection.Close()
                 Exit Sub
             End If
         Else
@@ -246,6 +248,8 @@ Partial Public Class FatturePR12
                 RIGHEfatte = i + 1
             End If
         Next
+        Font1.Dispose()
+        Font2.Dispose()
         If NumPagParziale = NumPagine Then
             e.HasMorePages = False
             STARTC = 0
@@ -317,6 +321,8 @@ Partial Public Class FatturePR12
                 RIGHEfatte = i + 1
             End If
         Next
+        Font1.Dispose()
+        Font2.Dispose()
         If NumPagParziale = NumPagine Then
             e.HasMorePages = False
             STARTC = 0
@@ -497,7 +503,12 @@ Partial Public Class FatturePR12
     ''' </summary>
     Function LegibFILE(file1 As String, file2 As String) As Boolean
         oRead1 = System.IO.File.OpenText(file1)
-        oRead2 = System.IO.File.OpenText(file2)
+        Try
+            oRead2 = System.IO.File.OpenText(file2)
+        Catch ex As Exception
+            oRead1.Close()
+            Throw
+        End Try
         Try
             Dim rr, ww As String
             rr = (oRead1.ToString)
@@ -589,8 +600,7 @@ Partial Public Class FatturePR12
             ' NomeFile keeps its leading backslash, so appending it to SelectedPath forms the full
             ' target path.
             NomeFile = "\" & IO.Path.GetFileName(TextBox357.Text)
-            FolderBrowserDialog1.ShowDialog()
-            If FolderBrowserDialog1.SelectedPath <> "" Then
+            If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
                 ' Copy does not overwrite. An existing file with that name in the chosen folder
                 ' raises an exception and shows the failure message.
                 System.IO.File.Copy(TextBox357.Text, FolderBrowserDialog1.SelectedPath & NomeFile)
