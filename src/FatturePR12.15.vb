@@ -42,6 +42,7 @@ Partial Public Class FatturePR12
                     DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value = OpenFileDialog1.SafeFileName
 
                     strSQL = "UPDATE FattureElettronichePR12 SET FileFirmato='" & DataGridView23.Item(15, DataGridView23.CurrentRow.Index).Value.ToString.Replace("'", "''") & "' WHERE ID=" & IDricevutoSelezionato
+                    If objConnection.State = ConnectionState.Closed Then objConnection.Open()
                     command = New OleDbCommand(strSQL, objConnection)
                     dataset = command.ExecuteScalar
 
@@ -99,6 +100,10 @@ Partial Public Class FatturePR12
                 objConnection.Open()
             End If
             Try
+                ' The copy runs before the INSERT. It does not overwrite, so if the file is already
+                ' in the package folder the exception lands in the empty Catch and no row is
+                ' inserted.
+                File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPR12\Pda\" & DataGridView24.Item(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
                 ' FileID is the file name with ".xml" and ".p7m" removed wherever they occur, so
                 ' "IT01_abc.xml.p7m" becomes "IT01_abc". FileImpronta holds the algorithm name,
                 ' and Impronta is left empty.
@@ -108,10 +113,6 @@ Partial Public Class FatturePR12
                 ' AggiornaListaFilePdA filters on this same code.
                 command.Parameters.AddWithValue("?", DataGridView24.Item(1, DataGridView24.CurrentRow.Index).Value)
                 dataset = command.ExecuteScalar
-                ' The copy runs only after the INSERT succeeds. It does not overwrite, so if the
-                ' file is already in the package folder the exception lands in the empty Catch
-                ' with the row already inserted.
-                File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPR12\Pda\" & DataGridView24.Item(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
 
             Catch ex As Exception
             End Try
@@ -366,9 +367,8 @@ Partial Public Class FatturePR12
             ' Only the description is updated. The code, and so the folder name, stays the same.
             strSQL = "UPDATE PdAPR12 SET Descrizione='" & TextBox361.Text.Replace("'", "''") & "' WHERE ID=?"
             command = New OleDbCommand(strSQL, objConnection)
-            ' TextBox367 is filled by a click on the grid. CInt throws if it is empty or not a
-            ' number.
-            command.Parameters.AddWithValue("?", CInt(TextBox367.Text))
+            ' The numeric ID is taken from column 0 of the current grid row.
+            command.Parameters.AddWithValue("?", CInt(DataGridView24.Item(0, DataGridView24.CurrentRow.Index).Value))
             dataset = command.ExecuteScalar
 
         End If
@@ -448,9 +448,8 @@ Partial Public Class FatturePR12
             ' as they are.
             strSQL = "DELETE FROM PdAPR12 WHERE ID=?"
             command = New OleDbCommand(strSQL, objConnection)
-            ' The row is chosen by TextBox367, which comes from the last clicked row and not from
-            ' the row named in the question.
-            command.Parameters.AddWithValue("?", CInt(TextBox367.Text))
+            ' The row deleted is the current grid row, the one named in the question.
+            command.Parameters.AddWithValue("?", CInt(DataGridView24.Item(0, DataGridView24.CurrentRow.Index).Value))
             dataset = command.ExecuteScalar
 
         End If
