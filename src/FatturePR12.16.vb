@@ -198,8 +198,7 @@ Partial Public Class FatturePR12
             MsgBox("Funzione disponibile solo con l'acquisto del modulo ""Fatturazione Plus"".", MsgBoxStyle.Information)
             Exit Sub
         End If
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
             ' NOMEFILE keeps the leading backslash, so "C:\a\f.xml" gives "\f.xml". That is why it
             ' is joined to folder paths here without adding a separator.
             Dim NOMEFILE As String = "\" & IO.Path.GetFileName(TextBox357.Text)
@@ -207,7 +206,7 @@ Partial Public Class FatturePR12
             ' digest.
             If System.IO.File.Exists(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & NOMEFILE & ".hash") Then System.IO.File.Delete(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & NOMEFILE & ".hash")
             System.IO.File.AppendAllText(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & NOMEFILE & ".hash", FileHASHSHA1(TextBox357.Text))
-            System.IO.File.Copy(FolderBrowserDialog1.SelectedPath & NOMEFILE & ".hash", FolderBrowserDialog3.SelectedPath & "\" & "iPDAPR12_" & TextBox371.Text & ".hash")
+            System.IO.File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & NOMEFILE & ".hash", FolderBrowserDialog1.SelectedPath & "\" & "iPDAPR12_" & TextBox371.Text & ".hash")
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
             Dim strSQL As String
             Dim cmdPdA2, cmdPdA3, cmdPdA4 As OleDbCommand
