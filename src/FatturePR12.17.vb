@@ -113,13 +113,17 @@ Partial Public Class FatturePR12
         Dim dtrDB2 As OleDbDataReader
         Dim NomeFileFirmato As String
         ' The stored file name is read before the UPDATE below blanks it. Without it, the file on
-        ' disk could not be found. A row with this ID must exist, because Read's result is not
-        ' checked before Item(0).
+        ' disk could not be found. If no row has this ID, the reader and connection are closed and
+        ' nothing is deleted or updated.
         sSQL = "SELECT NomeFileFirmato FROM iPDAPR12 WHERE ID=?"
         cmdDB2 = New OleDbCommand(sSQL, objConnection)
-        cmdDB2.Parameters.AddWithValue("ID", TextBox371.Text)
+        cmdDB2.Parameters.AddWithValue("ID", TextBox373.Text)
         dtrDB2 = cmdDB2.ExecuteReader
-        dtrDB2.Read()
+        If Not dtrDB2.Read() Then
+            dtrDB2.Close()
+            objConnection.Close()
+            Exit Sub
+        End If
         NomeFileFirmato = dtrDB2.Item(0).ToString
         dtrDB2.Close()
         ' If the stored name is empty, the path ends at the package folder. File.Exists returns
@@ -129,7 +133,7 @@ Partial Public Class FatturePR12
         End If
         sSQL = "UPDATE iPDAPR12 SET Firmato='NO',FileFirmato='',NomeFileFirmato='' WHERE ID=?"
         cmdDB = New OleDbCommand(sSQL, objConnection)
-        cmdDB.Parameters.AddWithValue("ID", TextBox371.Text)
+        cmdDB.Parameters.AddWithValue("ID", TextBox373.Text)
         dtaDB = cmdDB.ExecuteScalar
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
