@@ -22,7 +22,9 @@ Partial Public Class FatturePR12
         VB.FileIO.FileSystem.WriteAllBytes(Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & Me.TextBox371.Text & "\ZIP\" & Me.TextBox371.Text & ".zip", ZipHeader, False)
         objFolder = objShell.NameSpace(Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & Me.TextBox371.Text & "\") 'apre la cartella creata per recuperare tutti i file
         objFile = objShell.NameSpace(Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & Me.TextBox371.Text & "\ZIP\" & Me.TextBox371.Text & ".zip")
-        objFile.CopyHere(objFolder.Items, 4) ' "4" non mostra la finestra di avanzamento
+        For Each objItem As Object In objFolder.Items
+            If Not String.Equals(objItem.Name, "ZIP", StringComparison.OrdinalIgnoreCase) Then objFile.CopyHere(objItem, 4) ' "4" non mostra la finestra di avanzamento
+        Next
         If objConnection.State = ConnectionState.Closed Then objConnection.Open() 'apre la connessione
         Dim sql As Object = "UPDATE iPDAPR12 SET Zippato=? WHERE ID=?" 'imposta la query di aggiornamento
         Dim objCommand As New OleDbCommand(sql, Me.objConnection)
@@ -64,10 +66,11 @@ Partial Public Class FatturePR12
             End If
 
             File.AppendAllText(Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & Me.TextBox371.Text & "\iPDAPR12_" & Me.TextBox371.Text & ".hash", FileHASHSHA1(percorso))
-            FolderBrowserDialog3.ShowDialog() 'SELEZIONA DOVE SALVARLO
-            ' File.Copy does not overwrite here, so it throws if the chosen folder already holds a
-            ' hash file with this name.
-            File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & Me.TextBox371.Text & "\iPDAPR12_" & Me.TextBox371.Text & ".hash", Path.Combine(FolderBrowserDialog3.SelectedPath, "iPDAPR12_" & Me.TextBox371.Text & ".hash"))
+            ' The hash is copied only when a folder is chosen, replacing any file with this name
+            ' already in that folder.
+            If FolderBrowserDialog3.ShowDialog() = DialogResult.OK Then 'SELEZIONA DOVE SALVARLO
+                File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & Me.TextBox371.Text & "\iPDAPR12_" & Me.TextBox371.Text & ".hash", Path.Combine(FolderBrowserDialog3.SelectedPath, "iPDAPR12_" & Me.TextBox371.Text & ".hash"), True)
+            End If
 
             'AGGIORNAMENTO IMPRONTA nome e percorso file indicato
             If objConnection.State = ConnectionState.Closed Then objConnection.Open() 'apre la connessione
