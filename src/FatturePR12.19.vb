@@ -16,7 +16,7 @@ Partial Public Class FatturePR12
         '-------------------------------------''
         'tabella contenente valori PA''
         '-------------------------------------''
-        Dim MyConnectionFtPr12 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
+        Using MyConnectionFtPr12 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
 
         ' One string is reused for every statement. Most blocks assign it whole. The long CREATE
         ' and ALTER statements are built with = on their first line and &= after that.
@@ -1069,6 +1069,7 @@ Partial Public Class FatturePR12
                 MyConnectionFtPr12.Close()
             End If
         End Try
+        End Using
     End Sub
 
 End Class
