@@ -128,13 +128,13 @@ Public Class zAnagraficaClienti
         End If
         If RadioButton5.Checked = True Then
             criterio = "Cognome"
-            ' AND binds tighter than OR in MySQL, so the full condition reads (name filter AND
-            ' Nota1 LIKE) OR Nota2 LIKE OR Nota3 LIKE OR Nota4 LIKE. Regrouping it changes which
-            ' rows match.
-            query = " AND Nota1 LIKE @nota "
+            ' AND binds tighter than OR in MySQL, so the four notes conditions are grouped: the
+            ' full condition reads (name filter) AND (Nota1 LIKE OR Nota2 LIKE OR Nota3 LIKE OR
+            ' Nota4 LIKE).
+            query = " AND (Nota1 LIKE @nota "
             query = query & " OR Nota2 LIKE @nota "
             query = query & " OR Nota3 LIKE @nota "
-            query = query & " OR Nota4 LIKE @nota "
+            query = query & " OR Nota4 LIKE @nota) "
             ' testo is emptied so the surname test becomes LIKE '%%', which matches every non-NULL
             ' Cognome. The typed text is searched in the notes only.
             nota = "%" & testo & "%"
@@ -325,7 +325,7 @@ L0:
 
     Private Sub DataGridView1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.SelectionChanged
 
-        If DataGridView1.CurrentRow.Index <> (DataGridView1.RowCount) Then
+        If DataGridView1.CurrentRow IsNot Nothing Then
             Button2.Enabled = True
             Button3.Enabled = True
             Button5.Enabled = True
@@ -357,6 +357,7 @@ L0:
     ''' distinct IDCliente. The search text, the radio buttons and CheckBox1 play no part.
     ''' </summary>
     Private Sub riempilista2()
+        On Error GoTo L0
 
         Dim query As String
         Dim objCommand As MySqlCommand
@@ -415,7 +416,7 @@ L0:
                 objDataset = objCommand.ExecuteReader()
 
                 ' If an IDCliente has no Anagrafica row, Read returns False and reading
-                ' objDataset(0) throws. This method sets no On Error, so the exception leaves it.
+                ' objDataset(0) throws, and the handler at L0 shows and logs the error.
                 objDataset.Read()
 
                 ' Values go in without ToString, so a NULL column puts DBNull.Value in the cell.
@@ -434,6 +435,7 @@ L0:
 
             Next
         End If
+L0:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -480,6 +482,8 @@ L0:
         Cliente_Occasionale1 = ""
         Dim criterio As String
         Dim testo As String
+        Dim query As String = ""
+        Dim nota As String = ""
 
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -507,18 +511,26 @@ L0:
         Else
             testo = TextBox1.Text
         End If
+        If RadioButton5.Checked = True Then
+            criterio = "Cognome"
+            query = " AND (Nota1 LIKE @nota OR Nota2 LIKE @nota OR Nota3 LIKE @nota OR Nota4 LIKE @nota) "
+            nota = "%" & testo & "%"
+            testo = ""
+        End If
 
-        queryString = "SELECT Count(*) FROM Anagrafica WHERE " & Cliente_Occasionale1 & criterio & " LIKE @testo" & Cliente_Occasionale & " "
+        queryString = "SELECT Count(*) FROM Anagrafica WHERE " & Cliente_Occasionale1 & criterio & " LIKE @testo" & Cliente_Occasionale & " " & query
         objCommand = New MySqlCommand(queryString, objConnection)
         objCommand.Parameters.AddWithValue("@testo", "%" & testo & "%")
+        objCommand.Parameters.AddWithValue("@nota", nota)
         objDataset = objCommand.ExecuteReader()
         objDataset.Read()
         MyConta = objDataset(0)
         objDataset.Close()
         If MyConta > 0 Then
-            queryString = "SELECT * FROM Anagrafica WHERE " & Cliente_Occasionale1 & criterio & " LIKE @testo" & Cliente_Occasionale & " ORDER BY " & criterio & ""
+            queryString = "SELECT * FROM Anagrafica WHERE " & Cliente_Occasionale1 & criterio & " LIKE @testo" & Cliente_Occasionale & " " & query & " ORDER BY " & criterio & ""
             objCommand = New MySqlCommand(queryString, objConnection)
             objCommand.Parameters.AddWithValue("@testo", "%" & testo & "%")
+            objCommand.Parameters.AddWithValue("@nota", nota)
             objDataset = objCommand.ExecuteReader()
             Dim i As Integer
             For i = 0 To MyConta - 1 Step 1
@@ -527,9 +539,7 @@ L0:
                 ' this method.
                 DataCliente = objDataset(5)
                 ' Which branch runs depends on the thread culture's date order, not on the stored
-                ' value. Under a day-first culture, 12/25/1980 fails to parse because 25 is not a
-                ' month, so GiornoCliente = 12 and MeseCliente = 25, and the customer is listed
-                ' when the picker shows 25 December.
+                ' value; the comparison below uses the date's own month and day either way.
                 If Date.TryParse(DataCliente.Month.ToString() & "/" & DataCliente.Day.ToString() & "/" & DataCliente.Year.ToString(), DataVerifica) Then
                     MeseCliente = DataCliente.Month
                     GiornoCliente = DataCliente.Day
@@ -538,9 +548,8 @@ L0:
                     GiornoCliente = DataCliente.Month
                     MeseCliente = DataCliente.Day
                 End If
-                ' The picker's month is compared with GiornoCliente and its day with MeseCliente.
-                ' Changing the assignments above changes which dates match.
-                If DataPicker.Month = GiornoCliente And DataPicker.Day = MeseCliente Then
+                ' The picker's month is compared with the customer's month and its day with the day.
+                If DataPicker.Month = DataCliente.Month And DataPicker.Day = DataCliente.Day Then
                     ' Rows are appended one per match, because MyConta counts candidates, not
                     ' birthdays.
                     DataGridView1.Rows.Add(1)
@@ -560,13 +569,11 @@ L0:
             Next
             objDataset.Close()
         End If
-        ' Singular or plural follows MyConta, the candidate count, while the number shown is the
-        ' count of rows actually added. For example, 40 candidates with no birthday on the date
-        ' show "0 elementi trovati" and leave the buttons as they were.
-        If MyConta > 1 Then
+        ' The label and the buttons follow the rows actually added, not the candidates.
+        If DataGridView1.RowCount > 1 Then
             Label3.Text = DataGridView1.RowCount & " elementi trovati"
         Else
-            If MyConta = 1 Then
+            If DataGridView1.RowCount = 1 Then
                 Label3.Text = DataGridView1.RowCount & " elemento trovato"
             Else
                 Label3.Text = "Nessun elemento trovato"
