@@ -153,7 +153,8 @@ Public Class zArchivioOperazioni
 ' Shows a message and appends one line with the error number and description to Error.log in the
 ' program folder.
 ErrorRoutine:
-        ' Error-handling routine.
+        ' Error-handling routine. Closing the connection also closes a reader left open on it.
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
 
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", vbOKOnly)
 
