@@ -313,8 +313,9 @@ Partial Public Class zCarrello
                 ComboBox1.SelectedIndex = ComboBox1.SelectionStart
 
             Else
-                ComboBox2.SelectedItem = TextBoxIDCli.Text
-                ComboBox2.SelectedIndex = ComboBox2.SelectedItem
+                For i = 0 To ComboBox2.Items.Count - 1
+                    If ComboBox2.Items(i).ToString = TextBoxIDCli.Text Then ComboBox2.SelectedIndex = i
+                Next i
                 ' Setting SelectedIndex fires ComboBox1_SelectedIndexChanged, which loads the cart
                 ' unless Apertura is 1.
                 ComboBox1.SelectedIndex = ComboBox2.SelectedIndex
@@ -344,6 +345,10 @@ Gestione_Errori:
             ' Appends one line per error to Error.log beside the executable. Day, month, hour and
             ' minute are written without zero padding.
             File.AppendAllText(Appoggio, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            ' Closing the connection also closes a reader left open on it.
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
 
         Else
 
