@@ -32,6 +32,7 @@ Partial Public Class zCarrello
         Dim Tot_Record As Integer
         Dim Tot_Record1 As Integer
         ' The connection is opened only when closed, and it is closed again at the end.
+        On Error GoTo ChiudiConnessione
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -93,6 +94,7 @@ Partial Public Class zCarrello
             End If
         End If
         'Var Qta
+ChiudiConnessione:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
