@@ -185,6 +185,7 @@ Partial Public Class zContratti
 
                 Else
                     TextBox2.Text = TextBox2.Text & "(" & c + 1 & ")"
+                    System.IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Contratti\Allegati\" & TextBox1.Text & "_" & TextBox2.Text)
                 End If
 
             End If
@@ -317,8 +318,8 @@ Partial Public Class zContratti
                     ' Moves the rows after the removed one up by one number so column 1 stays
                     ' gapless. Removing 2 of 4 turns 3 and 4 into 2 and 3.
                     For j As Integer = i To DataGridView3.RowCount - 1
-                        DataGridView3.Item(0, j).Value = Int(DataGridView3.Item(1, j).Value - 1)
                         DataGridView3.Item(1, j).Value = Int(DataGridView3.Item(1, j).Value - 1)
+                        DataGridView3.Item(0, j).Value = Int(DataGridView3.Item(1, j).Value - 1)
                     Next
                     Dim IDTipologia As Integer
                     If TextBox4.Text = "0" Then
