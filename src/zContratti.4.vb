@@ -52,9 +52,9 @@ Partial Public Class zContratti
         Dim CF As String = TextBox11.Text
         Dim Logo As String = TextBox38.Text
         ' ComboBox2 holds the client IDs at the same positions as the entries shown in ComboBox1,
-        ' so the two lists must stay aligned. With nothing selected the index is -1 and this line
-        ' raises.
-        Dim IDCliente As Object = ComboBox2.Items(ComboBox1.SelectedIndex)
+        ' so the two lists must stay aligned. Without a linked client (CheckBox8 unchecked) the
+        ' lists are not read.
+        Dim IDCliente As Object = If(CheckBox8.Checked, ComboBox2.Items(ComboBox1.SelectedIndex), 0)
         Dim datascacheck As Integer = 0
         Dim firmato As Integer = 0
         Dim saldato As Integer = 0
@@ -89,6 +89,7 @@ Partial Public Class zContratti
         If RadioButton8.Checked Then ModalitàPagamento = "Altro"
         Dim IDContratto As Integer
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Try
         ' TextBox33 holds the ID of the loaded contract. Empty text raises on conversion.
         IDContratto = TextBox33.Text
         ' Each contract has its own folder under PercorsoDati\Contratti\<ID>. It is created before
@@ -160,7 +161,9 @@ Partial Public Class zContratti
         rdr.Close()
         If NumeroAllegati > 0 Then
             Try
-                System.IO.File.Delete((Percorso & "\*.*").ToString)
+                For Each FileAllegato As String In IO.Directory.GetFiles(Percorso)
+                    IO.File.Delete(FileAllegato)
+                Next
             Catch ex As Exception
             End Try
             ' When the type has templates, the contract's attachment rows are replaced as a whole.
@@ -206,7 +209,10 @@ Partial Public Class zContratti
         cmd4.Parameters.AddWithValue("@Testo", "Modificato il Contratto ID:" & TextBox33.Text & " - " & TextBox20.Text & " " & TextBox19.Text & " " & TextBox21.Text & " (" & TextBox34.Text & " - " & TextBox35.Text & ")")
         cmd4.Parameters.AddWithValue("@Utente", utentedb)
         Dim da4 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd4.ExecuteScalar()
+        Finally
+        If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
         MsgBox("Contratto Modificato!", MsgBoxStyle.Information)
     End Sub
 
@@ -252,9 +258,9 @@ Partial Public Class zContratti
         Dim NomCliente As String = rdrecho2(3).ToString
         rdrecho2.Close()
         Try
-            ' Without the recursive flag this removes only an empty folder. Any error is ignored
-            ' and the database deletes still run.
-            System.IO.Directory.Delete(Percorso.ToString)
+            ' The folder goes with the attachment copies in it. Any error is ignored and the
+            ' database deletes still run.
+            System.IO.Directory.Delete(Percorso.ToString, True)
         Catch ex As Exception
         End Try
         sqlelimina = "DELETE FROM " & "Contratti" & " WHERE ID=" & IDContratto
