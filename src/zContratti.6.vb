@@ -219,6 +219,9 @@ Partial Public Class zContratti
 
         ' The contract is always a single page.
         e.HasMorePages = False
+        Titolone.Dispose()
+        Campi.Dispose()
+        Pic.Dispose()
 
     End Sub
 
@@ -265,6 +268,7 @@ Partial Public Class zContratti
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Try
 
         'leggo ID e Descrizione
         SSQL = "SELECT count(*) FROM ContrattiTipologiaAllegati WHERE IDTipologia=@IDTipologia"
@@ -300,9 +304,11 @@ Partial Public Class zContratti
             myreader1.Close()
         End If
 
+        Finally
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
 
         MsgBox(stampavideoallegatitipologiacontratto, MsgBoxStyle.Information)
 
