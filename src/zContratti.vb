@@ -242,7 +242,7 @@ VENERE:
                 ComboBox1.SelectedIndex = ComboBox1.SelectionStart
             Else
                 ComboBox2.SelectedItem = TextBoxIDCli.Text
-                ComboBox2.SelectedIndex = ComboBox2.SelectedItem
+                ComboBox2.SelectedIndex = ComboBox2.FindStringExact(TextBoxIDCli.Text)
                 ComboBox1.SelectedIndex = ComboBox2.SelectedIndex
             End If
         Else
@@ -298,7 +298,7 @@ VENERE:
         ' Cleared first so that a missing or blank logo path leaves no earlier path in the box.
         TextBox38.Text = "" 'logo
 
-        If objReader.Item(10) <> "" Then
+        If objReader.Item(10).ToString <> "" Then
             ' The logo is applied only if the stored path points to an existing file.
             ' Image.FromFile keeps that file open while the image is in use.
             If IO.File.Exists(objReader.Item(10)) Then
