@@ -100,10 +100,13 @@ Public Class zDatiMerce
             DbCommand.Parameters.AddWithValue("@CampoA5", TextBox5.Text)
             DbCommand.Parameters.AddWithValue("@CampoA6", TextBox6.Text)
             Dim objDataAdapter As MySqlDataAdapter
-            objDataAdapter = DbCommand.ExecuteScalar
-            If objConnection.State = ConnectionState.Open Then
-                objConnection.Close()
-            End If
+            Try
+                objDataAdapter = DbCommand.ExecuteScalar
+            Finally
+                If objConnection.State = ConnectionState.Open Then
+                    objConnection.Close()
+                End If
+            End Try
         Else
             If objConnection.State = ConnectionState.Closed Then
                 objConnection.Open()
