@@ -62,6 +62,62 @@ Public Class AnagraficheTest
     End Sub
 
     <Fact>
+    Public Sub AnagraficaClienti_Compleanni_E_NoteSenzaOccasionali()
+        Pronto()
+        Esegui("DELETE FROM Anagrafica WHERE Cognome LIKE 'Compleanno%'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita,Nota1,Nota2) VALUES " &
+               "('','CompleannoA','Ada','1980-03-05 00:00:00','nota festa',''),('','CompleannoB','Bea','1980-05-03 00:00:00','','')," &
+               "('Cliente Occasionale','CompleannoOcc','','1970-01-01 00:00:00','','nota festa')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Dim cognomi = Function() Ui(Function() My.Forms.AnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray())
+        ' Born on 5 March: listed on 5 March, not on 3 May.
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.RadioButton2.Checked = True
+               f.TextBox1.Text = "Compleanno"
+               f.DateTimePicker1.Value = New Date(2026, 3, 5)
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"CompleannoA"}, cognomi())
+        Assert.Equal("1 elemento trovato", Ui(Function() My.Forms.AnagraficaClienti.Label3.Text))
+        ' Birthday search with the notes option.
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.RadioButton5.Checked = True
+               f.TextBox1.Text = "nota festa"
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"CompleannoA"}, cognomi())
+        ' The notes search leaves the occasional customer out.
+        Ui(Sub() My.Forms.AnagraficaClienti.Button4.PerformClick())
+        Assert.Equal({"CompleannoA"}, cognomi())
+    End Sub
+
+    <Fact>
+    Public Sub AnagraficaClienti_Insoluti_EsportaRubrica()
+        ' New databases: no unpaid sale left by another test.
+        NuoviDatabase()
+        Pronto()
+        Esegui("INSERT INTO Anagrafica (Cognome,Nome,Cell1) VALUES ('Moroso','Max','3330001111')")
+        Esegui("INSERT INTO Servito (IDCliente,Pagato,Insoluto,ModPagamento,Data,Checkx) VALUES ((SELECT ID FROM Anagrafica WHERE Cognome='Moroso'),0,-10,'Contanti','2026-01-01 00:00:00','NO')")
+        Dim d = Cartella2("insoluti")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        ' The unpaid list leaves an empty company name as it is stored; the export still names the customer.
+        Ui(Sub()
+               Dim f = My.Forms.AnagraficaClienti
+               f.Button6.PerformClick()
+               f.FolderBrowserDialog1.SelectedPath = d
+               NelDialogo("OK", Nothing, AddressOf f.Button19.PerformClick)
+           End Sub)
+        Assert.Contains("N:Moroso Max;;;;", IO.File.ReadAllText(IO.Path.Combine(d, "Rubrica.vcf")))
+        ' An unpaid sale of a customer no longer on file is reported, not let out.
+        Esegui("INSERT INTO Servito (IDCliente,Pagato,Insoluto,ModPagamento,Data,Checkx) VALUES (999999,0,-5,'Contanti','2026-01-01 00:00:00','NO')")
+        Messaggi()
+        Ui(Sub() My.Forms.AnagraficaClienti.Button6.PerformClick())
+        Assert.Contains(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+    End Sub
+
+    <Fact>
     Public Sub AnagraficaClienti_Rubrica_EsportaImporta_ElencoPerSMS()
         ' New databases: the customer list is not one that another test left open.
         NuoviDatabase()
@@ -282,6 +338,34 @@ Public Class AnagraficheTest
     End Sub
 
     <Fact>
+    Public Sub ArchivioSituazioni_RigaConScontoERicarico()
+        Pronto()
+        Dim oggi = Date.Today.ToString("yyyy-MM-dd") & " 00:00:00"
+        Esegui("DELETE FROM Servito WHERE Data='" & oggi & "'")
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Scontato'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome) VALUES ('','Scontato','Ugo')")
+        Esegui("INSERT INTO Servito (IDCliente,Pagato,Insoluto,ModPagamento,Data,Note1,Note2,Note3,Note4,Checkx) VALUES " &
+               "((SELECT ID FROM Anagrafica WHERE Cognome='Scontato'),10,0,'Contanti','" & oggi & "','','','','','NO')")
+        Esegui("INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES ('S1','Colore',10)")
+        ' Price 10, Sconto 20 and IVA 10 on one line: 10 - 2 + 10% of 2 = 8,20, as the detail grid shows.
+        Esegui("INSERT INTO StatisticheClienti (IDServito,IDCliente,IDServizio,IDProdotto,IDOperatore,IDPacchetto,Data,QTA,Checkx,IVA,Sconto) " &
+               "SELECT s.ID,s.IDCliente,(SELECT max(ID) FROM ServiziOLD WHERE Codice='S1'),'','1','','" & oggi & "',1,'NO',10,20 FROM Servito s " &
+               "WHERE s.IDCliente=(SELECT ID FROM Anagrafica WHERE Cognome='Scontato')")
+        Try
+            Ui(Sub()
+                   My.Forms.ArchivioSituazioni.MdiParent = My.Forms.Principale
+                   My.Forms.ArchivioSituazioni.Show()
+                   My.Forms.ArchivioSituazioni.Button4.PerformClick()
+               End Sub)
+            Assert.Equal("8,20", Ui(Function() My.Forms.ArchivioSituazioni.TextBox1.Text))
+            Ui(Sub() Clic(My.Forms.ArchivioSituazioni, My.Forms.ArchivioSituazioni.DataGridView1, 0))
+            Assert.Equal(8.2, CDbl(Ui(Function() My.Forms.ArchivioSituazioni.DataGridView2.Item(4, 0).Value)), 6)
+        Finally
+            Esegui("DELETE FROM Servito WHERE IDCliente=(SELECT ID FROM Anagrafica WHERE Cognome='Scontato')")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScriviMailM_MailAiClientiTramiteSMTP()
         Pronto()
         Clienti()
@@ -333,12 +417,21 @@ Public Class AnagraficheTest
         Clienti()
         Dim d = Cartella2("backup")
         Ui(Sub() My.Forms.Principale.EsportaToolStripMenuItem.PerformClick())
+        ' A cancelled folder choice copies nothing, not even into the folder chosen before.
+        Messaggi()
+        Ui(Sub()
+               My.Forms.Backup.FolderBrowserDialog1.SelectedPath = d
+               NelDialogo("Cancel", Nothing, AddressOf My.Forms.Backup.Button1.PerformClick)
+           End Sub)
+        Assert.Empty(Directory.GetFiles(d))
+        Assert.Contains("Operazione Annullata!" & Chr(13) & "I dati non sono stati copiati.", Messaggi())
         Ui(Sub()
                My.Forms.Backup.FolderBrowserDialog1.SelectedPath = d
                NelDialogo("OK", Nothing, AddressOf My.Forms.Backup.Button1.PerformClick)
            End Sub)
         Dim copia = Directory.GetFiles(d, "Database*.mdb").Single()
-        Assert.Matches("Database" & Date.Today.Year & Date.Today.Month & Date.Today.Day & "\d+\.mdb$", copia)
+        ' Month, day, hour, minute and second have two digits each.
+        Assert.Matches("Database" & Date.Today.ToString("yyyyMMdd") & "\d{6}\.mdb$", copia)
         Assert.Contains("I Dati sono stati copiati nella directory : " & d, Messaggi())
 
         Esegui("DELETE FROM Anagrafica WHERE Cognome='Verdi'")
@@ -393,7 +486,7 @@ Public Class AnagraficheTest
     <Fact>
     Public Sub CaclocaCodFisc_CalcolaEScriveNellaScheda()
         Pronto()
-        ' The form lists the first 10284 towns of the Comuni table the build fills.
+        ' The form lists the towns of the Comuni table the build fills.
         Messaggi()
         Ui(Sub()
                Dim f = My.Forms.CaclocaCodFisc
@@ -413,8 +506,8 @@ Public Class AnagraficheTest
                My.Forms.CaclocaCodFisc.cmdCalcolaCF.PerformClick()
            End Sub)
         Assert.Equal("RSSMRA80A01H501U", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text))
-        ' A woman: day plus 40; a name with four consonants takes the 1st, 3rd and 4th. Venezia
-        ' lies past the first 10284 towns: the initials typed in TextBox1 list it.
+        ' A woman: day plus 40; a name with four consonants takes the 1st, 3rd and 4th. The
+        ' initials typed in TextBox1 narrow the list.
         Ui(Sub()
                Dim f = My.Forms.CaclocaCodFisc
                f.TextBox1.Text = "VENEZ"
@@ -433,6 +526,32 @@ Public Class AnagraficheTest
         Dim cf = Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text)
         Ui(Sub() My.Forms.CaclocaCodFisc.Close())
         Assert.Equal(cf, Ui(Function() My.Forms.InsCliente.TextBox4.Text))
+        ' Every town is listed. A day the month lacks, or a filter that lists no town, gives no code.
+        Ui(Sub()
+               Dim f = My.Forms.CaclocaCodFisc
+               f.MdiParent = My.Forms.Principale
+               f.Show()
+           End Sub)
+        Assert.Contains("VENEZIA", Ui(Function() My.Forms.CaclocaCodFisc.ComboBox4.Items.Cast(Of Object)().Select(Function(x) CStr(x)).ToArray()))
+        Ui(Sub()
+               Dim f = My.Forms.CaclocaCodFisc
+               f.ComboBox4.SelectedItem = "ROMA"
+               f.txtCognome.Text = "Rossi"
+               f.txtNome.Text = "Mario"
+               f.ComboBox1.SelectedItem = "30"
+               f.ComboBox2.SelectedItem = "02"
+               f.ComboBox3.SelectedItem = "80"
+               f.cmdCalcolaCF.PerformClick()
+           End Sub)
+        Assert.Equal("Dati mancanti", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text))
+        Ui(Sub()
+               Dim f = My.Forms.CaclocaCodFisc
+               f.ComboBox1.SelectedItem = "01"
+               f.TextBox1.Text = "ZZZZ"
+               f.cmdCalcolaCF.PerformClick()
+           End Sub)
+        Assert.Equal("Dati mancanti", Ui(Function() My.Forms.CaclocaCodFisc.txtCF.Text))
+        Ui(Sub() My.Forms.CaclocaCodFisc.Close())
     End Sub
 
     <Fact>

@@ -227,6 +227,71 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.ModDDT.Close())
     End Sub
 
+    ' Cancella DDT (DelDDT or zDelDDT) on a DDT of 2 x 45 + 20% and 2 x 10 + 10% with 0,50 off: the
+    ' line totals, a line removed with a right click, a line typed with its rate chosen last, one
+    ' whose discount is no number, and the transport boxes showing 0,00.
+    Private Shared Sub CancellaDDTRigheETotali(server As Boolean)
+        ArchiviDDT(server)
+        Ddt(server, 1, {New Object() {2, "Toner", 45, 20}, New Object() {2, "Cartucce", 10, 10}})
+        Db(server, "UPDATE ContenutoDDT SET Sconto=0.5 WHERE Descrizione='Cartucce'")
+        Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
+        Messaggi()
+        Dim f As Form = Ui(Function() If(server, CType(My.Forms.zDelDDT, Form), My.Forms.DelDDT))
+        Ui(Sub()
+               Voce(C(f, "ComboBox1"), Date.Today.Year)
+               Voce(C(f, "ComboBox9"), Date.Today.Month)
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        ' 90 + 20% = 108; the 0,50 off the whole line: (20 - 0,50) + 10% = 21,45.
+        Assert.Equal({108.0, 21.45}, Ui(Function() Numeri(C(f, "DataGridView1"), 8)))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() Clic(f, C(f, "DataGridView1"), 0, "DataGridView1_MouseDown", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+        ' Rows Esente, 4, 10, 20: the 20% row loses the Toner line, the others keep theirs.
+        Assert.Equal({0.0, 0.0, 20.0, 0.0}, Ui(Function() Numeri(C(f, "DataGridView2"), 0).Take(4).ToArray()))
+        Assert.Equal({0.0, 0.0, 21.45, 0.0}, Ui(Function() Numeri(C(f, "DataGridView2"), 3).Take(4).ToArray()))
+        Assert.Equal({0.5, 21.45}, Ui(Function() {Numeri(C(f, "DataGridView3"), 0)(0), Numeri(C(f, "DataGridView3"), 1)(0)}))
+        Ui(Sub()
+               ' 15 off 3 x 10, the rate picked last.
+               C(f, "TextBox11").Text = "Penne"
+               Voce(C(f, "ComboBox2"), "PZ")
+               C(f, "TextBox10").Text = "3"
+               C(f, "TextBox12").Text = "10"
+               C(f, "TextBox14").Text = "15"
+               Voce(C(f, "ComboBox3"), "10")
+               Assert.True(C(f, "Button5").Enabled, "Inserisci Riga non abilitato con 15 di sconto su 3 x 10")
+               C(f, "TextBox14").Text = ","
+               C(f, "Button5").PerformClick()
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({21.45}, Ui(Function() Numeri(C(f, "DataGridView1"), 8)))
+        Assert.Equal(21.45, Ui(Function() Numeri(C(f, "DataGridView3"), 1)(0)))
+        Dim caselle = {"TextBox15", "TextBox16", "TextBox17", "TextBox12"}
+        Dim testi = Ui(Function()
+                           For Each n In caselle
+                               C(f, n).Text = "0,00"
+                           Next
+                           For Each n In caselle.Take(3)
+                               f.GetType().GetMethod(n & "_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {C(f, n), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+                           Next
+                           Return caselle.Select(Function(n) CStr(C(f, n).Text)).ToArray()
+                       End Function)
+        Assert.Equal({"", "", "", "0,00"}, testi)
+        Ui(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub CancellaDDT_RigheTotaliESegnaposto()
+        Avviato()
+        CancellaDDTRigheETotali(False)
+    End Sub
+
+    <Fact>
+    Public Sub zCancellaDDT_RigheTotaliESegnaposto()
+        Avviato()
+        AvviaServer()
+        CancellaDDTRigheETotali(True)
+    End Sub
+
     ' A line typed into a DDT: description, unit PZ, quantity, price, VAT rate, discount.
     Private Shared Sub CampiRigaDdt(f As Form, descrizione As String, qta As String, prezzo As String, iva As String, sconto As String)
         C(f, "TextBox11").Text = descrizione

@@ -114,6 +114,48 @@ Public Class FatturePA12Test
         Assert.StartsWith("Funzione possibile solo con", testi(1))
     End Sub
 
+    ' Two invoices saved as one document, with the module: each becomes an invoice of Fatture, the
+    ' numbering with an apostrophe in its heading line and the two document discounts summed.
+    <Fact>
+    Public Sub FatturaPA_SalvaDueFattureConDueScontiDelDocumento()
+        Dim f = Apri()
+        Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
+        Try
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = "SI")
+            Ui(Sub()
+                   f.ComboBox61.SelectedIndex = 0
+                   f.ComboBox7.Text = "IT"
+                   f.TextBox56.Text = "00221940364"
+                   f.TextBox54.Text = "Comune di Modena"
+                   For Each n In {"1", "2"}
+                       f.TextBox41.Text = n
+                       f.ComboBox11.SelectedItem = "TD01"
+                       f.TextBox74.Text = Date.Today.Year & "-03-0" & n
+                       f.TextBox75.Text = n
+                       f.TextBox339.Text = If(n = "1", "PA", "L'A")
+                       Premi(f.Button15)
+                       Linea(f, "1", "Taglio " & n, "1.00", "100.00", "100.00", "22.00")
+                   Next
+                   f.TextBox41.Text = "1"
+                   f.CheckBox11.Checked = True
+                   For Each importo In {"5.00", "3.00"}
+                       f.ComboBox18.SelectedItem = "SC"
+                       f.TextBox89.Text = importo
+                       Premi(f.Button1)
+                   Next
+               End Sub)
+            Messaggi()
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub() Premi(f.Button51))
+        Finally
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = modulo)
+        End Try
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("1/PA,2/L'A", Valore("SELECT group_concat(Numero||'/'||Numerazione) FROM (SELECT * FROM Fatture ORDER BY Numero)"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM ContenutoFattura WHERE Descrizione='Fattura Elettronica N°2/L''A Anno:" & Date.Today.Year & "'"))
+        Assert.Equal(-8.0, CDbl(Valore("SELECT PrezzoUni FROM ContenutoFattura WHERE Descrizione='Sconto/Maggiorazione Totale'")))
+    End Sub
+
     <Fact>
     Public Sub FatturaPA_RegoleDeiCampiDelCorpo()
         Dim f = Apri()

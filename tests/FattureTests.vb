@@ -176,6 +176,64 @@ Public Class FattureTest
     End Sub
 
     <Fact>
+    Public Sub CancellaFattura_CampiDellaRigaEDegliSconti()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.DelFattura
+               ' A click on a discount box empties its own "0,00", not the price's.
+               f.GetType().GetMethod("TextBox15_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.TextBox15, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+               Assert.Equal("", f.TextBox15.Text)
+               Assert.Equal("0,00", f.TextBox12.Text)
+               ' 3 x 10 less 15, the rate chosen last: the line can be added.
+               f.TextBox11.Text = "Cavo"
+               Voce(f.ComboBox2, "PZ")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "10"
+               f.TextBox14.Text = "15"
+               Voce(f.ComboBox3, f.ComboBox3.Items(2))
+               Assert.True(f.Button5.Enabled)
+               ' A quantity that is only a comma leaves no half-filled line behind.
+               f.TextBox14.Text = "0"
+               f.TextBox10.Text = ","
+               f.Button5.PerformClick()
+               Assert.Equal(0, f.DataGridView1.Rows.Count)
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.Contains("Unexpected error"))
+    End Sub
+
+    <Fact>
+    Public Sub zCancellaFattura_CampiDellaRigaEDegliSconti()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zDelFattura
+               f.GetType().GetMethod("TextBox15_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.TextBox15, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+               Assert.Equal("", f.TextBox15.Text)
+               Assert.Equal("0,00", f.TextBox12.Text)
+               f.TextBox11.Text = "Cavo"
+               Voce(f.ComboBox2, "PZ")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "10"
+               f.TextBox14.Text = "15"
+               Voce(f.ComboBox3, f.ComboBox3.Items(2))
+               Assert.True(f.Button5.Enabled)
+               f.TextBox14.Text = "0"
+               f.TextBox10.Text = ","
+               f.Button5.PerformClick()
+               Assert.Equal(0, f.DataGridView1.Rows.Count)
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.Contains("Unexpected error"))
+    End Sub
+
+    <Fact>
     Public Sub ListaFatture_MostraLaFatturaELaSalvaNelSuoAnno()
         Pronto()
         Archivi()
@@ -383,6 +441,36 @@ Public Class FattureTest
         Assert.Equal(0L, Valore("SELECT count(*) FROM FattureR WHERE ID=" & id))
         Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & id))
         Assert.Equal(0L, Valore("SELECT count(*) FROM Protocollo WHERE Provenienza='FattureRicevute' AND IDProvenienza=" & id))
+    End Sub
+
+    ' An invoice with no register row is still deleted and the deletion logged; a click on an
+    ' extra-charge box holding "0,00" empties that box, not the price box.
+    <Fact>
+    Public Sub CancellaFatturaRicevuta_SenzaProtocollo_OperazioneEBoxCliccato()
+        Pronto()
+        Archivi()
+        Dim id = FatturaR(1, "F-56", {New Object() {1, "Toner", 35, 22}})
+        Esegui("DELETE FROM Protocollo WHERE Provenienza='FattureRicevute' AND IDProvenienza=" & id)
+        Esegui("DELETE FROM Operazioni WHERE Testo LIKE 'Eliminata la Fattura(R)%'")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
+        Ui(Sub() Scegli(My.Forms.DelFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        Ui(Sub()
+               Dim f = My.Forms.DelFatturaR
+               For Each nome In {"TextBox15", "TextBox16", "TextBox17"}
+                   f.TextBox12.Text = "0,00"
+                   C(f, nome).Text = "0,00"
+                   f.GetType().GetMethod(nome & "_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                       Invoke(f, {C(f, nome), New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                   Assert.Equal("", C(f, nome).Text)
+                   Assert.Equal("0,00", f.TextBox12.Text)
+               Next
+           End Sub)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.DelFatturaR.Button6.PerformClick())
+        Assert.Contains("Fattura eliminata", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM FattureR WHERE ID=" & id))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Operazioni WHERE Testo='Eliminata la Fattura(R) N°1 del " & Date.Today.Year & "'"))
     End Sub
 
     <Fact>

@@ -74,6 +74,94 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub CaricoMerce_ApostrofiENotaLunga_SalvatiComeScritti()
+        ' Closed first, so that the loads of Magazzino see its '2.0' row.
+        Pronto()
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+        Magazzino()
+        ' 249 letters, then an apostrophe: escaped, it would straddle the 250-character split.
+        Dim nota = New String("a"c, 249) & "'b"
+        Esegui("INSERT INTO Magazzino (Nome) VALUES ('Negozio dell''Angolo')")
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.Button2.PerformClick()
+               f.ComboBox1.SelectedItem = "Negozio dell'Angolo"
+               f.TextBox1.Text = "8001234567941"
+               f.TextBox3.Text = "L'astuccio"
+               f.TextBox4.Text = "2,00"
+               f.TextBox9.Text = "4,00"
+               f.TextBox26.Text = nota
+               f.TextBox13.Text = "3"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Dim id = Valore("SELECT ID FROM Merce WHERE CODBAR='8001234567941'")
+        Assert.Equal("L'astuccio", Valore("SELECT Campo1 FROM Merce WHERE ID=" & id))
+        ' An empty identifier takes the model name as typed.
+        Assert.Equal("L'astuccio", Valore("SELECT MultiBC FROM Merce WHERE ID=" & id))
+        Assert.Equal(nota, Valore("SELECT Nota1 || Nota2 FROM Merce WHERE ID=" & id))
+        Assert.Equal(nota, Valore("SELECT Note1 || Note2 FROM Table20 WHERE CampoA1='8001234567941'"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Operazioni WHERE Testo LIKE 'Movimento CARICO merce: 8001234567941 %Magazzino: Negozio dell''Angolo'"))
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+        Esegui("DELETE FROM Magazzino WHERE Nome='Negozio dell''Angolo'")
+    End Sub
+
+    <Fact>
+    Public Sub CaricoMerce_RicercheSenzaErrori()
+        Pronto()
+        ' With no goods type left, the form still opens.
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+        Esegui("DELETE FROM TipologieMerce")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Esegui("INSERT INTO TipologieMerce (Tipologia,Dato01,Dato02,Dato03,Dato04) VALUES ('Categoria','Dato1','Dato2','Dato3','Dato4')")
+        Assert.True(Ui(Function() My.Forms.CaricoMerce.Visible))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.Button2.PerformClick()
+               f.TextBox1.Text = "8001234567958"
+               f.TextBox2.Text = "COMPASSO1"
+               f.TextBox3.Text = "Compasso"
+               f.TextBox4.Text = "1,00"
+               f.TextBox9.Text = "2,50"
+               f.TextBox13.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Messaggi()
+        ' By internal code, with other text typed in the barcode box: the stored barcode replaces it.
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.RadioButton2.Checked = True
+               f.TextBox2.Text = "COMPASSO1"
+               f.TextBox1.Text = "9"
+           End Sub)
+        Assert.Equal({"8001234567958", "Compasso", "2,50"}, Ui(Function() {My.Forms.CaricoMerce.TextBox1.Text, My.Forms.CaricoMerce.TextBox3.Text, My.Forms.CaricoMerce.TextBox9.Text}))
+        Assert.Empty(Messaggi())
+        ' An article with no Materiale row is still shown, and the rate shown stays.
+        Esegui("DELETE FROM Materiale WHERE Merce=" & Valore("SELECT ID FROM Merce WHERE CODBAR='8001234567958'"))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.Button2.PerformClick()
+               f.TextBox1.Text = "8001234567958"
+           End Sub)
+        Assert.Equal({"Compasso", "22"}, Ui(Function() {My.Forms.CaricoMerce.TextBox3.Text, My.Forms.CaricoMerce.ComboBox4.Text}))
+        Assert.Empty(Messaggi())
+        ' Twelve characters that read as a number but hold a sign are no UPC code.
+        Ui(Sub() My.Forms.CaricoMerce.TextBox1.Text = "+12345678901")
+        Assert.Equal("No Cod Bar", Ui(Function() My.Forms.CaricoMerce.Button3.Text))
+        ' A click on the header of the empty identifier grid does nothing.
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerce
+               f.Button2.PerformClick()
+               f.GetType().GetMethod("DataGridView1_CellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(1, -1)})
+           End Sub)
+        Assert.Equal("", Ui(Function() My.Forms.CaricoMerce.TextBox16.Text))
+        Ui(Sub() My.Forms.CaricoMerce.Close())
+    End Sub
+
+    <Fact>
     Public Sub CaricoMerceConFattura_SenzaImmagine_RigaInFattura()
         Pronto()
         Esegui("DELETE FROM Misura")
@@ -106,6 +194,62 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub CaricoMerceConFattura_CodiciStrani_NessunBloccoECodiceInternoIntatto()
+        Pronto()
+        Esegui("INSERT INTO Merce (CODBAR,CODINT,MultiBC) VALUES ('8001234560010','AB''C','')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        ' Twelve characters that read as a number but hold a comma: no barcode, and no crash.
+        Ui(Sub() My.Forms.CaricoMerceConFattura.TextBox1.Text = "1234567890,5")
+        Assert.Equal("No Cod Bar", Ui(Function() My.Forms.CaricoMerceConFattura.Button3.Text))
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.TextBox1.Text = "8001234569013"
+               f.TextBox2.Text = "AB'C"
+               f.TextBox3.Text = "Righello"
+               f.TextBox4.Text = "0,50"
+               f.TextBox9.Text = "1,50"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "2"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("La merce è stata caricata.", Messaggi())
+        ' The internal code in use gets a number after it; its apostrophe stays single.
+        Assert.StartsWith("AB'C(", CStr(Valore("SELECT CODINT FROM Merce WHERE CODBAR='8001234569013'")))
+        Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+    End Sub
+
+    <Fact>
+    Public Sub CaricoMerceConFattura_FatturaDellAnnoPrima_NumeroDiQuellAnno()
+        Pronto()
+        Dim anno = Date.Today.Year - 1
+        Esegui("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Numerazione) VALUES (7,1,12," & anno & ",'')")
+        ' An invoice line needs a unit, which the form reads when it opens.
+        If CLng(Valore("SELECT count(*) FROM Misura")) = 0 Then Esegui("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.DateTimePicker2.Value = New Date(anno, 12, 15)
+               f.TextBox1.Text = "8001234569020"
+               f.TextBox3.Text = "Temperino"
+               f.TextBox4.Text = "0,40"
+               f.TextBox9.Text = "1,20"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "5"
+               f.Button1.PerformClick()
+               f.ComboBox6.SelectedItem = "22"
+               f.Button7.PerformClick()
+               f.TextBox20.Text = "Cartoleria Srl"
+               f.Button8.PerformClick()
+           End Sub)
+        Assert.Contains("Fattura Registrata", Messaggi())
+        ' Numbered after the last invoice of its own year, and its line goes to it.
+        Assert.Equal(anno & "|8|1", Valore("SELECT Anno || '|' || Numero || '|' || (SELECT count(*) FROM ContenutoFatturaR c WHERE c.Fattura=f.ID) FROM FattureR f WHERE ID=(SELECT max(ID) FROM FattureR)"))
+        Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+    End Sub
+
+    <Fact>
     Public Sub ModMerce_CaricoAllaDataScelta()
         Magazzino()
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem29.PerformClick())
@@ -127,6 +271,34 @@ Public Class MerceTest
         Assert.Contains("Le modifiche sono state salvate.", Messaggi())
         Assert.Equal("3,20", Valore("SELECT Campo7 FROM Merce WHERE CODBAR='" & PENNA & "'"))
         Assert.Equal(giorno, Valore("SELECT m.Data FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & PENNA & "' ORDER BY m.ID DESC LIMIT 1"))
+    End Sub
+
+    ' Magazzino > Cancella: a warehouse whose 2,5 pieces were all moved out to the main one (and
+    ' which never received a move) is empty, so it is deleted.
+    <Fact>
+    Public Sub DelMagazzino_SvuotatoConSpostamenti_SiElimina()
+        Pronto()
+        Ui(Sub()
+               For Each f In Application.OpenForms.OfType(Of DelMagazzino)().ToList()
+                   f.Close()
+               Next
+           End Sub)
+        Esegui("DELETE FROM Magazzino WHERE Nome='Deposito Spostato'")
+        Esegui("INSERT INTO Magazzino (Nome,Citta,Via,N,Cap,Provincia,Stato,Tel,Fax,Cel,Mail,Nota1,Nota2,Nota3,Nota4) VALUES ('Deposito Spostato','Lodi','Via Po','1','26900','LO','Italia','','','','','','','','')")
+        Dim w = Valore("SELECT ID FROM Magazzino WHERE Nome='Deposito Spostato'")
+        Esegui("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2,Peso) VALUES " &
+               "(0,'2024-01-01 00:00:00','CARICO',2.5," & w & "," & w & ",''),(0,'2024-01-02 00:00:00','SPOSTAMENTO',2.5," & w & ",1,'')")
+        Ui(Sub() My.Forms.Principale.CancellaMagazzinoToolStripMenuItem.PerformClick())
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               My.Forms.DelMagazzino.ComboBox1.SelectedItem = "Deposito Spostato"
+               My.Forms.DelMagazzino.Button1.PerformClick()
+               My.Forms.DelMagazzino.Close()
+           End Sub)
+        Esegui("DELETE FROM Movimenti WHERE Merce=0 AND Magazzino1=" & w)
+        Assert.Contains("Il magazzino è stato eliminato!", Messaggi())
+        Assert.Equal(0L, Valore("SELECT count(*) FROM Magazzino WHERE Nome='Deposito Spostato'"))
     End Sub
 
     <Fact>
@@ -179,6 +351,29 @@ Public Class MerceTest
         Assert.Equal(cli + 1, Valore("SELECT count(*) FROM StatCli"))
         ' The list price of the sale is the selling price of the article.
         Assert.Equal(CDbl(Valore("SELECT Campo7 FROM Merce WHERE CODBAR='" & PENNA & "'")), Valore("SELECT PrezzoListino FROM StatCli ORDER BY ID DESC LIMIT 1"))
+    End Sub
+
+    <Fact>
+    Public Sub Carrello_ApertoDallaSchedaDiUnCliente()
+        Pronto()
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Zeta'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome) VALUES ('','Zeta','Zoe')")
+        Dim id = CStr(Valore("SELECT ID FROM Anagrafica WHERE Cognome='Zeta'"))
+        ' As the customer card's cart button does: the ID goes in after Show, before Shown runs
+        ' (Windows raises Shown later, from the message loop; here it is raised again by hand).
+        Ui(Sub()
+               My.Forms.Principale.CarrelloToolStripMenuItem.PerformClick()
+               Dim f = My.Forms.Carrello
+               f.TextBoxIDCli.Text = id
+               f.GetType().GetMethod("Carrello_Shown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {f, EventArgs.Empty})
+           End Sub)
+        Assert.Equal(id, Ui(Function() CStr(My.Forms.Carrello.ComboBox2.SelectedItem)))
+        Assert.Equal("Zeta Zoe", Ui(Function() My.Forms.Carrello.ComboBox1.Text))
+        ' Closed without going back to a customer card.
+        Ui(Sub()
+               My.Forms.Carrello.TextBoxIDCli.Text = ""
+               My.Forms.Carrello.Close()
+           End Sub)
     End Sub
 
     <Fact>
@@ -251,6 +446,78 @@ Public Class MerceTest
            End Sub)
         Assert.Contains("Tipologia di Contratto Inserita!", Messaggi())
         Assert.Equal("Contratto tipo", Valore("SELECT Descrizione FROM ContrattiTipologia WHERE Nome='Noleggio attrezzatura'"))
+        ' The same name again, renamed, with an attachment: the file goes into the renamed type's folder.
+        Dim modello = IO.Path.Combine(IO.Path.GetTempPath(), "tipologia-" & Guid.NewGuid().ToString("N") & ".txt")
+        IO.File.WriteAllText(modello, "modello")
+        Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.Contratti
+               f.TextBox2.Text = "Noleggio attrezzatura"
+               f.TextBox3.Text = "Contratto tipo"
+               f.DataGridView3.Rows.Add(0, 1, IO.Path.GetFileName(modello), modello)
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("Tipologia di Contratto Inserita!", Messaggi())
+        Assert.True(IO.File.Exists(CStr(Valore("SELECT percorso FROM ContrattiTipologiaAllegati WHERE Descrizione='" & IO.Path.GetFileName(modello) & "'"))))
+    End Sub
+
+    <Fact>
+    Public Sub Contratti_ModificaSenzaCliente_RinnovaGliAllegati_Elimina()
+        Pronto()
+        Dim modello = IO.Path.Combine(IO.Path.GetTempPath(), "contratti-" & Guid.NewGuid().ToString("N") & ".txt")
+        IO.File.WriteAllText(modello, "modello")
+        Esegui("INSERT INTO ContrattiTipologia (Nome,Descrizione,DataCreazione,Eliminato) VALUES ('Tipo con allegato','Tipo','2026-01-01 00:00:00',0)")
+        Dim tipo = CStr(Valore("SELECT max(ID) FROM ContrattiTipologia"))
+        Esegui("INSERT INTO ContrattiTipologiaAllegati (IDTipologia,Numero,Descrizione,percorso) VALUES (" & tipo & ",1,'Modello','" & modello & "')")
+        Esegui("INSERT INTO Contratti (IDTipologia,IDCliente,IDIntestaztione,DataStipula,DataScadenzaCheck,DataScadenza,Firmato,Saldato,Cifra,Modalitàcifra,IDFattura,IDPreventivo,Oggetto,percorso,ModalitàPagamento,CoordinatePagamento) " &
+               "VALUES (" & tipo & ",0,0,'2026-01-01 00:00:00',0,'2026-12-31 00:00:00',0,0,100,'Totale',0,0,'Noleggio furgone','','Bonifico Bancario','')")
+        Dim id = CStr(Valore("SELECT max(ID) FROM Contratti"))
+        Esegui("INSERT INTO ContrattiIntestazione (IDContratto,Nome) VALUES (" & id & ",'Negozio')")
+        Esegui("INSERT INTO ContrattiCliente (IDContratto,RagSociale,Cognome,Nome) VALUES (" & id & ",'','Neri','Ugo')")
+        Dim cartella = IO.Path.Combine(Ui(Function() My.Forms.Principale.PercorsoDati), "Contratti", id)
+        IO.Directory.CreateDirectory(cartella)
+        IO.File.WriteAllText(IO.Path.Combine(cartella, "vecchio.txt"), "vecchio")
+        ' No customer on file, so none is selected; the next test starts on new databases.
+        Esegui("DELETE FROM Anagrafica")
+        Try
+            Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+            ' Saved without a customer: the old copies go, the type's attachment is copied anew.
+            Messaggi()
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub()
+                   Dim f = My.Forms.Contratti
+                   f.TextBox33.Text = id
+                   f.ComboBox3.SelectedIndex = f.ComboBox4.Items.Cast(Of Object)().Select(Function(x) CStr(x)).ToList().IndexOf(tipo)
+                   f.TextBox34.Text = "Noleggio furgone"
+                   f.TextBox35.Text = "100"
+                   f.CheckBox8.Checked = False
+                   f.Button10.PerformClick()
+               End Sub)
+            Assert.Contains("Contratto Modificato!", Messaggi())
+            Assert.Equal({IO.Path.GetFileName(modello)}, IO.Directory.GetFiles(cartella).Select(Function(x) IO.Path.GetFileName(x)).ToArray())
+            ' Deleting the contract removes its folder with the copies in it.
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub()
+                   Dim f = My.Forms.Contratti
+                   f.TextBox33.Text = id
+                   f.Button9.PerformClick()
+               End Sub)
+            Assert.Equal(0L, Valore("SELECT count(*) FROM Contratti WHERE ID=" & id))
+            Assert.False(IO.Directory.Exists(cartella))
+        Finally
+            NuoviDatabase()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Contratti_DatiDelNegozioSenzaLogo()
+        Pronto()
+        Esegui("DELETE FROM DatiFatture")
+        Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal("Negozio Prova Srl", Ui(Function() My.Forms.Contratti.TextBox6.Text))
     End Sub
 
     ' ---------------------------------------------------------------- server mode (z forms)
@@ -298,6 +565,27 @@ Public Class MerceTest
                f.TextBox13.Text = CStr(quantita)
                f.Button1.PerformClick()
            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub zCaricoMerce_ArticoloSenzaMateriale_SiRilegge()
+        ModoServer()
+        If CLng(Server("SELECT count(*) FROM Merce WHERE CODBAR='8001234568078'")) = 0 Then
+            Server("INSERT INTO Merce (CODBAR,CODINT,Campo1,Campo2,Campo7,FornitoreNome,FornitoreID,MultiBC) VALUES ('8001234568078','GOM1','Gomma','0,20','0,60','Non definito',-1,'Gomma')")
+        End If
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Messaggi()
+        ' An article with no Materiale row is read, and the lookups after it still work.
+        For Each codice In {"8001234568078", PENNA, "8001234568078"}
+            Ui(Sub()
+                   Dim f = My.Forms.zCaricoMerce
+                   f.TextBox1.Text = ""
+                   f.TextBox1.Text = codice
+               End Sub)
+        Next
+        Assert.Equal("Gomma", Ui(Function() My.Forms.zCaricoMerce.TextBox3.Text))
+        Assert.Empty(Messaggi())
+        Ui(Sub() My.Forms.zCaricoMerce.Close())
     End Sub
 
     ' In the open zCarrello: the listed product codbar double-clicked, quantita typed, Aggiungi pressed.
@@ -430,6 +718,36 @@ Public Class MerceTest
            End Sub)
         Assert.Equal({"3 25,50 22", "2 7,25 22"}, Ui(Function() My.Forms.zModFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().
                                                          Select(Function(r) r.Cells(1).Value & " " & r.Cells(4).Value & " " & r.Cells(6).Value).ToArray()))
+    End Sub
+
+    <Fact>
+    Public Sub zCaricoMerceConFattura_FatturaDellAnnoPrima_NumeroDiQuellAnno()
+        Pronto()
+        AvviaServer()
+        Dim anno = Date.Today.Year - 1
+        Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Numerazione) VALUES (7,1,12," & anno & ",'')")
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        ' No goods type: the form asks whether to load all the same.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.DateTimePicker2.Value = New Date(anno, 12, 15)
+               f.TextBox1.Text = "8001234569037"
+               f.TextBox3.Text = "Temperino"
+               f.TextBox4.Text = "0,40"
+               f.TextBox9.Text = "1,20"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "5"
+               f.Button1.PerformClick()
+               f.ComboBox6.SelectedItem = "22"
+               f.Button7.PerformClick()
+               f.TextBox20.Text = "Cartoleria Srl"
+               f.Button8.PerformClick()
+           End Sub)
+        Assert.Contains("Fattura Registrata", Messaggi())
+        ' Numbered after the last invoice of its own year, and its line goes to it.
+        Assert.Equal(anno & "|8|1", CStr(Server("SELECT concat(Anno,'|',Numero,'|',(SELECT count(*) FROM ContenutoFatturaR c WHERE c.Fattura=f.ID)) FROM FattureR f ORDER BY ID DESC LIMIT 1")))
     End Sub
 
     <Fact>

@@ -192,6 +192,65 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.DelOrdinazione.Close())
     End Sub
 
+    ' The line entry of Cancella Ordinazione: a discount up to price x quantity is allowed whichever
+    ' field is picked last, and a discount that is no number adds no half line to the order.
+    <Fact>
+    Public Sub DelOrdinazione_RigaScontoSuPrezzoPerQuantita_NessunaRigaAMeta()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.DelOrdinazione
+               f.ComboBox1.SelectedIndex = f.ComboBox1.FindStringExact(Date.Today.Year.ToString)
+               f.ComboBox9.SelectedIndex = f.ComboBox9.FindStringExact(Date.Today.Month.ToString)
+               ' 3 x 2,50 = 7,50 covers a discount of 5: the VAT rate picked last, then the unit.
+               f.TextBox11.Text = "Tasselli"
+               f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "2,50"
+               f.TextBox14.Text = "5"
+               f.ComboBox3.SelectedIndex = f.ComboBox3.FindStringExact("10")
+               Assert.True(f.Button5.Enabled)
+               f.ComboBox2.SelectedIndex = -1
+               f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+               Assert.True(f.Button5.Enabled)
+               f.TextBox14.Text = ","
+               Assert.True(f.Button5.Enabled)
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.DelOrdinazione.Button5.PerformClick())
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub()
+               Dim f = My.Forms.DelOrdinazione
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal("160,00", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
+               f.Close()
+           End Sub)
+    End Sub
+
+    ' A click on an extra-charge box (transport, packing, other) holding "0,00" empties that box and
+    ' leaves the price box as it is.
+    <Fact>
+    Public Sub DelOrdinazione_ClicSuUnCostoLoSvuota()
+        Pronto()
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.DelOrdinazione
+               For Each t In {f.TextBox15, f.TextBox16, f.TextBox17}
+                   f.TextBox12.Text = "0,00"
+                   t.Text = "0,00"
+                   f.GetType().GetMethod(t.Name & "_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {t, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                   Assert.Equal("", t.Text)
+                   Assert.Equal("0,00", f.TextBox12.Text)
+               Next
+               f.Close()
+           End Sub)
+    End Sub
+
     ' Quote 1 of Gialli (Bar Centrale snc) as zInsPreventivo stores one: 10 screws at 0,50 + 22%,
     ' 1 drill at 89,90 + 10% with 5,00 off.
     Private Shared Sub PreventivoLocale()
@@ -271,6 +330,44 @@ Public Class OrdiniPreventiviTest
         Assert.Equal("Eliminare il preventivo N°1 dell'anno " & Date.Today.Year & " ?", Messaggi().First())
         Assert.Equal(0L, Valore("SELECT count(*) FROM Preventivi"))
         Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoPreventivo WHERE Fattura=" & id))
+        Ui(Sub() My.Forms.DelPreventivo.Close())
+    End Sub
+
+    ' Cancella Preventivo: a line with 0,50 off keeps the discount off the whole line, a quote
+    ' without lines opens empty, and a line typed with the VAT rate chosen last can be added.
+    <Fact>
+    Public Sub DelPreventivo_ScontoSottoUnoPreventivoVuotoEIvaSceltaPerUltima()
+        Pronto()
+        DatiLocali()
+        PreventivoLocale()
+        Dim id = Valore("SELECT ID FROM Preventivi WHERE Numero=1")
+        Esegui("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Tassello','pz',3,10,0.22,0.5,'',10)")
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (2," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id2 = Valore("SELECT ID FROM Preventivi WHERE Numero=2")
+        Esegui("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id2 & ",0,4,10,22)")
+        Esegui("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Intestazione) VALUES (" & id2 & ",'Bar Centrale snc','Gialli','Marco','Asti','R')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
+        Messaggi()
+        Dim stato = Ui(Function()
+                           Dim f = My.Forms.DelPreventivo
+                           f.ComboBox1.SelectedIndex = f.ComboBox1.FindStringExact(Date.Today.Year.ToString)
+                           f.ComboBox9.SelectedIndex = f.ComboBox9.FindStringExact(Date.Today.Month.ToString)
+                           ' (3 x 10 - 0,50) + 22% = 35,99.
+                           Dim tassello = CStr(f.DataGridView1.Rows(2).Cells(8).Value)
+                           ' Quantity 2 at 10 allows a final price of 15 when the rate is picked last.
+                           f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+                           f.TextBox10.Text = "2"
+                           f.TextBox11.Text = "Tassello"
+                           f.TextBox12.Text = "10"
+                           f.TextBox14.Text = "15"
+                           f.ComboBox3.SelectedIndex = f.ComboBox3.FindStringExact("4")
+                           Dim aggiungi = f.Button5.Enabled
+                           f.ComboBox7.SelectedIndex = f.ComboBox7.FindStringExact("2")
+                           Return {tassello, aggiungi.ToString(), f.DataGridView1.Rows.Count.ToString()}
+                       End Function)
+        Assert.Equal({"35,99", "True", "0"}, stato)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Ui(Sub() My.Forms.DelPreventivo.Close())
     End Sub
 
@@ -363,6 +460,33 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.zRevOrdinazione.Close())
     End Sub
 
+    ' zDelOrdinazione's line entry: a discount up to price x quantity is allowed with the VAT rate
+    ' picked last, and a discount that is no number adds no half line to the order.
+    <Fact>
+    Public Sub zDelOrdinazione_RigaScontoSuPrezzoPerQuantita_NessunaRigaAMeta()
+        ModoServer()
+        OrdinazioneServer()
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zDelOrdinazione
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               Dim totale = CStr(f.DataGridView3.Rows(0).Cells(1).Value)
+               f.TextBox11.Text = "Tasselli"
+               f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "2,50"
+               f.TextBox14.Text = "5"
+               f.ComboBox3.SelectedIndex = f.ComboBox3.FindStringExact("10")
+               Assert.True(f.Button5.Enabled)
+               f.TextBox14.Text = ","
+               Assert.True(f.Button5.Enabled)
+               f.Button5.PerformClick()
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal(totale, CStr(f.DataGridView3.Rows(0).Cells(1).Value))
+               f.Close()
+           End Sub)
+    End Sub
+
     <Fact>
     Public Sub zVisualPreventivo_SalvaERicarica()
         ModoServer()
@@ -396,6 +520,36 @@ Public Class OrdiniPreventiviTest
                f.Close()
            End Sub)
         Assert.Empty(Messaggi())
+    End Sub
+
+    ' zDelPreventivo: a line with 0,50 off keeps the discount off the whole line, and a quote
+    ' without lines opens empty.
+    <Fact>
+    Public Sub zDelPreventivo_ScontoSottoUnoEPreventivoVuoto()
+        ModoServer()
+        Dim oggi = Date.Today
+        For n = 1 To 2
+            Server("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+            Dim idn = CLng(Server("SELECT ID FROM Preventivi WHERE Numero=" & n))
+            Server("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & idn & ",0,4,10,22)")
+            Server("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Intestazione) VALUES (" & idn & ",'Bar Centrale snc','Gialli','Marco','Asti','R')")
+        Next
+        Dim id = CLng(Server("SELECT ID FROM Preventivi WHERE Numero=1"))
+        Server("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Tassello','pz',3,10,0.22,0.5,'',10)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
+        Messaggi()
+        Dim stato = Ui(Function()
+                           Dim f = My.Forms.zDelPreventivo
+                           Voce(f.ComboBox1, Date.Today.Year)
+                           Voce(f.ComboBox9, Date.Today.Month)
+                           ' (3 x 10 - 0,50) + 22% = 35,99.
+                           Dim tassello = CStr(f.DataGridView1.Rows(0).Cells(8).Value)
+                           Voce(f.ComboBox7, 2)
+                           Return {tassello, f.DataGridView1.Rows.Count.ToString()}
+                       End Function)
+        Assert.Equal({"35,99", "0"}, stato)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zDelPreventivo.Close())
     End Sub
 
 End Class

@@ -198,6 +198,38 @@ Public Class RicevuteDDTTest
         Assert.Equal(1L, Valore("SELECT count(*) FROM RicevuteFiscali"))
     End Sub
 
+    ' Cancella Ricevuta: a line whose discount is within quantity x price can be added when the rate
+    ' is chosen last; a line whose quantity is only a comma is refused whole, without a stray row.
+    <Fact>
+    Public Sub CancellaRicevuta_RigaConIvaSceltaPerUltimaEQuantitaErrata()
+        Pronto()
+        Archivi()
+        Ricevuta(1, "Ricevuto", "Primo", {New Object() {3, "Penna", 2.5, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
+        Ui(Sub() Scegli(My.Forms.DelRicevutaFiscale, 1))
+        Messaggi()
+        Dim abilitato = Ui(Function()
+                               Dim f = My.Forms.DelRicevutaFiscale
+                               Voce(f.ComboBox2, "PZ")
+                               f.TextBox10.Text = "3"
+                               f.TextBox11.Text = "Gomma"
+                               f.TextBox12.Text = "2,50"
+                               f.TextBox14.Text = "5"
+                               Voce(f.ComboBox3, "4")
+                               Return f.Button5.Enabled
+                           End Function)
+        Assert.True(abilitato)
+        Ui(Sub()
+               Dim f = My.Forms.DelRicevutaFiscale
+               f.TextBox10.Text = ","
+               f.TextBox14.Text = "0,00"
+               f.Button5.PerformClick()
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({"Penna"}, Ui(Function() My.Forms.DelRicevutaFiscale.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        Ui(Sub() My.Forms.DelRicevutaFiscale.Close())
+    End Sub
+
     <Fact>
     Public Sub EmettiDDT_FornitoreRigheTrasportoENumerazione()
         Pronto()

@@ -256,6 +256,37 @@ Public Class ServerTest
     End Sub
 
     <Fact>
+    Public Sub zAnagraficaClienti_Compleanni_E_NoteSenzaOccasionali()
+        ModoServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita,Nota1,Nota2) VALUES " &
+               "('','CompleannoA','Ada','1980-03-05','nota festa',''),('','CompleannoB','Bea','1980-05-03','','')," &
+               "('Cliente Occasionale','CompleannoOcc','','1970-01-01','','nota festa')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Dim cognomi = Function() Ui(Function() My.Forms.zAnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray())
+        ' Born on 5 March: listed on 5 March, not on 3 May.
+        Ui(Sub()
+               Dim f = My.Forms.zAnagraficaClienti
+               f.RadioButton2.Checked = True
+               f.TextBox1.Text = "Compleanno"
+               f.DateTimePicker1.Value = New Date(2026, 3, 5)
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"CompleannoA"}, cognomi())
+        Assert.Equal("1 elemento trovato", Ui(Function() My.Forms.zAnagraficaClienti.Label3.Text))
+        ' Birthday search with the notes option.
+        Ui(Sub()
+               Dim f = My.Forms.zAnagraficaClienti
+               f.RadioButton5.Checked = True
+               f.TextBox1.Text = "nota festa"
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"CompleannoA"}, cognomi())
+        ' The notes search leaves the occasional customer out.
+        Ui(Sub() My.Forms.zAnagraficaClienti.Button4.PerformClick())
+        Assert.Equal({"CompleannoA"}, cognomi())
+    End Sub
+
+    <Fact>
     Public Sub zLettere_DallaSchedaCliente()
         ModoServer()
         Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
