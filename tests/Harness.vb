@@ -23,6 +23,7 @@ Public Module Harness
     Private ReadOnly errori As New List(Of Exception)
     Private ReadOnly risposteAttese As New ConcurrentQueue(Of MsgBoxResult)
     Private ponte As Control
+    Private fermoPrima As Form
     Private amministratoreSalvato As Boolean
 
     ''' <summary>The folder the program reads as its own (its Database.mdb, logs, images).</summary>
@@ -92,9 +93,12 @@ Public Module Harness
                         Dim tutti = Discendenti(f).ToList()
                         Dim b = tutti.OfType(Of Button)().FirstOrDefault(Function(x) String.Equals(x.Text.Replace("&", ""), pulsante, StringComparison.OrdinalIgnoreCase))
                         If b Is Nothing Then Continue For
-                        If testo IsNot Nothing Then tutti.OfType(Of TextBox)().First().Text = testo
-                        t.Stop()
-                        b.PerformClick()
+                        SenzaMiniature(f,
+                            Sub()
+                                If testo IsNot Nothing Then tutti.OfType(Of TextBox)().First().Text = testo
+                                t.Stop()
+                                b.PerformClick()
+                            End Sub)
                         Return
                     Next
                 End Sub
@@ -102,6 +106,50 @@ Public Module Harness
             azione()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Runs premi, a press in the dialog form dialogo, when its file view has been still for two ticks
+    ''' in a row; else does nothing, and a later tick tries again. Under Mono a file dialog reads the
+    ''' folder it lists on one thread, then makes the thumbnails of its pictures on another that holds a
+    ''' lock while it waits for the UI thread; a change of folder or a close takes that lock on the UI
+    ''' thread, so a press at that moment hangs both, and a thumbnail drawn after it ends the run. So
+    ''' the thumbnails (only drawn, never read) are stopped first.
+    ''' </summary>
+    Public Sub SenzaMiniature(dialogo As Form, premi As Action)
+        Dim vista = Interno(Interno(dialogo, "owner"), "mwfFileView")
+        If vista Is Nothing Then
+            premi()
+            Return
+        End If
+        Dim lettore = TryCast(Interno(Interno(vista, "vfs"), "worker"), Thread)
+        Dim miniature = Interno(vista, "thumbCreator")
+        Dim fermo = lettore Is Nothing OrElse Not lettore.IsAlive
+        If miniature IsNot Nothing AndAlso Not CBool(Interno(miniature, "stopped")) Then
+            Campo(miniature, "stopped").SetValue(miniature, True)
+            fermo = False
+        End If
+        If fermo AndAlso fermoPrima Is dialogo Then
+            fermoPrima = Nothing
+            premi()
+        Else
+            fermoPrima = If(fermo, dialogo, Nothing)
+        End If
+    End Sub
+
+    ' A private field of o or of its base types, by name.
+    Private Function Campo(o As Object, nome As String) As FieldInfo
+        Dim t = o?.GetType()
+        Do While t IsNot Nothing
+            Dim f = t.GetField(nome, BindingFlags.Instance Or BindingFlags.NonPublic)
+            If f IsNot Nothing Then Return f
+            t = t.BaseType
+        Loop
+        Return Nothing
+    End Function
+
+    Private Function Interno(o As Object, nome As String) As Object
+        Return Campo(o, nome)?.GetValue(o)
+    End Function
 
     Private Function Discendenti(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().Concat(c.Controls.Cast(Of Control)().SelectMany(Function(x) Discendenti(x)))

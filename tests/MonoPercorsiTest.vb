@@ -204,9 +204,12 @@ Public Class MonoPercorsiTest
                        If f Is Nothing OrElse aperte.Any(Function(x) x.GetType().Name = "MessageBoxForm") Then Return
                        Dim d = f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
                        Dim campo = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(d)
-                       DirectCast(campo("fileNameComboBox"), ComboBox).Text = passi.Dequeue()
-                       If passi.Count = 0 Then t.Dispose()
-                       DirectCast(campo("openSaveButton"), Button).PerformClick()
+                       SenzaMiniature(f,
+                           Sub()
+                               DirectCast(campo("fileNameComboBox"), ComboBox).Text = passi.Dequeue()
+                               If passi.Count = 0 Then t.Dispose()
+                               DirectCast(campo("openSaveButton"), Button).PerformClick()
+                           End Sub)
                    End Sub
                t.Start()
            End Sub)
