@@ -45,6 +45,7 @@ Partial Public Class FatturePA12
         myreader.Read()
         numcliente = myreader(0)
         myreader.Close()
+        If objConnection.State = 1 Then objConnection.Close()
         Return numcliente
     End Function
 
@@ -70,6 +71,7 @@ Partial Public Class FatturePA12
                 da = cmd.ExecuteScalar()
                 If objConnectionFTPA.State = 1 Then objConnectionFTPA.Close()
             Catch ex As Exception
+                If objConnectionFTPA.State = 1 Then objConnectionFTPA.Close()
                 MsgBox("Il File necessario per le FtPA non è installato ed, al momento, non è possibile scaricarlo dalla rete!" & vbNewLine & "Controllare la connesisone ad internet e riprovare." & vbNewLine & "Se il problema persiste contattare il fornitore del software al numero: " & Principale.TextBox3.Text & " oppure " & Principale.TextBox2.Text, MsgBoxStyle.Critical)
                 Me.Close()
             End Try
