@@ -299,6 +299,7 @@ Partial Public Class FatturePA12
 
                     'Cassa previdenziale
                     Riga = Riga & SpazioAvanti & "Cassa Previdenziale" & vbCrLf
+                    Carattere = ""
                     Riga = Riga & SpazioAvanti & SpazioAvanti & "Tipologia: " & DataGridView5.Item(2, j).Value & Carattere & vbCrLf
                     Riga = Riga & SpazioAvanti & SpazioAvanti & "Importo: " & DataGridView5.Item(3, j).Value & vbCrLf
                     Riga = Riga & SpazioAvanti & SpazioAvanti & "Aliquota: " & DataGridView5.Item(4, j).Value & vbCrLf
@@ -326,7 +327,7 @@ Partial Public Class FatturePA12
             For j = 0 To DataGridView6.RowCount - 1
                 If DataGridView6.Item(1, j).Value = k Then
                     If UNO = 0 Then
-                        Riga = Riga & SpazioAvanti & "Sconto/Maggiorazione"
+                        Riga = Riga & SpazioAvanti & "Sconto/Maggiorazione" & vbCrLf
                     End If
 
 
@@ -559,9 +560,9 @@ Partial Public Class FatturePA12
                             Riga = Riga & SpazioAvanti & "Dati SAL" & vbCrLf
                             UNO = 1
                         End If
-                        Riga = Riga & SpazioAvanti & SpazioAvanti & "Riferimento Fase: " & DataGridView12.Item(1, l).Value & vbCrLf
+                        Riga = Riga & SpazioAvanti & SpazioAvanti & "Riferimento Fase: " & DataGridView12.Item(2, l).Value & vbCrLf
+                        Riga = Riga & vbCrLf
                     End If
-                    Riga = Riga & vbCrLf
                 Next
             End If
             UNO = 0
@@ -579,8 +580,8 @@ Partial Public Class FatturePA12
                         Riga = Riga & SpazioAvanti & SpazioAvanti & "Numero DDT: " & DataGridView13.Item(3, l).Value & vbCrLf
                         Riga = Riga & SpazioAvanti & SpazioAvanti & "Data DDT: " & DataGridView13.Item(4, l).Value & vbCrLf
                         Riga = Riga & SpazioAvanti & SpazioAvanti & "Riferimento Numero Linea: " & DataGridView13.Item(5, l).Value & vbCrLf
+                        Riga = Riga & vbCrLf
                     End If
-                    Riga = Riga & vbCrLf
                 Next
             End If
             UNO = 0
@@ -681,10 +682,12 @@ Partial Public Class FatturePA12
             End If
 
             'DatiBeniServizi       Dettaglio Linee
+            Dim IntestazioneLinee As Integer = 0
             For j = 0 To DataGridView2.RowCount - 1
                 If DataGridView2.Item(1, j).Value = k Then
-                    If DataGridView2.RowCount < 2 Then
+                    If IntestazioneLinee = 0 Then
                         Riga = Riga & "Dati relativi alle linee di dettaglio della fornitura" & vbCrLf
+                        IntestazioneLinee = 1
                     End If
 
                     Riga = Riga & SpazioAvanti & "Nr. Linea: " & DataGridView2.Item(3, j).Value & vbCrLf
@@ -804,6 +807,7 @@ Partial Public Class FatturePA12
             'Riepilogo per Aliquota IVA e Natura
             Riga = Riga & vbCrLf
             Dim i2 As Double = 0
+            Dim AliquotaCassa As Double = 0
             If DataGridView2.RowCount > 0 Then
 
 
@@ -860,6 +864,7 @@ Partial Public Class FatturePA12
                         For l = 0 To DataGridView5.RowCount - 1
                             If DataGridView2.Item(1, j).Value = DataGridView5.Item(1, l).Value Then
                                 i2 = DataGridView5.Item(3, l).Value
+                                AliquotaCassa = Val(DataGridView5.Item(6, l).Value.ToString)
                             End If
                         Next
 
@@ -951,8 +956,12 @@ Partial Public Class FatturePA12
                             If Not NumeroConDecimali(ADR2.Item(1)) = "0.00" Then
                                 Riga = Riga & SpazioAvanti & "Arrotondamento: " & NumeroConDecimali(ADR2.Item(1)) & vbCrLf
                             End If
-                            Riga = Riga & SpazioAvanti & "Totale imponibile/importo: " & NumeroConDecimali(ADR2.Item(2) + i2) & vbCrLf
-                            Riga = Riga & SpazioAvanti & "Totale imposta: " & NumeroConDecimali(((ADR2.Item(2) + i2) / 100) * ADR2a.Item(0)) & vbCrLf
+                            Dim i2Aliquota As Double = 0
+                            If CDbl(ADR2a.Item(0)) = AliquotaCassa Then
+                                i2Aliquota = i2
+                            End If
+                            Riga = Riga & SpazioAvanti & "Totale imponibile/importo: " & NumeroConDecimali(ADR2.Item(2) + i2Aliquota) & vbCrLf
+                            Riga = Riga & SpazioAvanti & "Totale imposta: " & NumeroConDecimali(((ADR2.Item(2) + i2Aliquota) / 100) * ADR2a.Item(0)) & vbCrLf
 
                             ' Only the first row found for this rate supplies EsigibilitaIVA and
                             ' RifNormativa. Lines sharing a rate are assumed to share these too. A
@@ -1093,7 +1102,7 @@ Partial Public Class FatturePA12
                             Riga = Riga & SpazioAvanti & "Codice ufficio postale: " & DataGridView21.Item(9, l).Value & vbCrLf
                         End If
 
-                        If DataGridView21.Item(4, l).Value <> "MP01" Or DataGridView21.Item(4, l).Value <> "MP16" Then
+                        If DataGridView21.Item(4, l).Value <> "MP01" And DataGridView21.Item(4, l).Value <> "MP16" Then
                             Riga = Riga & SpazioAvanti & "Cognome quietanza: " & DataGridView21.Item(10, l).Value & vbCrLf
                             Riga = Riga & SpazioAvanti & "Nome quietanza: " & DataGridView21.Item(11, l).Value & vbCrLf
                             Riga = Riga & SpazioAvanti & "CFquietanza: " & DataGridView21.Item(12, l).Value & vbCrLf
