@@ -267,7 +267,6 @@ Partial Public Class FatturePA12
             VARText = VARText & VARTab & VARTab & VARTab & VARTab & VARTab & "<IdPaese>" & VARCombobox34 & "</IdPaese>" & vbNewLine
             VARText = VARText & VARTab & VARTab & VARTab & VARTab & VARTab & "<IdCodice>" & TextBox222.Text & "</IdCodice>" & vbNewLine
             VARText = VARText & VARTab & VARTab & VARTab & VARTab & "</IdFiscaleIVA>" & vbNewLine
-            VARText = VARText & VARTab & VARTab & VARTab & "</DatiAnagrafici>" & vbNewLine
             VARText = VARText & VARTab & VARTab & VARTab & VARTab & "<Anagrafica>" & vbNewLine
             If RadioButton13.Checked = True Then
                 VARText = VARText & VARTab & VARTab & VARTab & VARTab & VARTab & "<Denominazione>" & TextBox220.Text & "</Denominazione>" & vbNewLine
@@ -276,6 +275,7 @@ Partial Public Class FatturePA12
                 VARText = VARText & VARTab & VARTab & VARTab & VARTab & VARTab & "<Cognome>" & TextBox218.Text & "</Cognome>" & vbNewLine
             End If
             VARText = VARText & VARTab & VARTab & VARTab & VARTab & "</Anagrafica>" & vbNewLine
+            VARText = VARText & VARTab & VARTab & VARTab & "</DatiAnagrafici>" & vbNewLine
             VARText = VARText & VARTab & VARTab & "</RappresentanteFiscale>" & vbNewLine
         End If
         VARText = VARText & VARTab & VARTab & "</CessionarioCommittente>" & vbNewLine
@@ -413,7 +413,7 @@ Partial Public Class FatturePA12
                 VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Causale>" & DataGridView1.Item(14, VarStr).Value & "</Causale>" & vbNewLine
             End If
             If DataGridView1.Item(15, VarStr).Value <> "" Then   'ART.73
-                VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Art.73>" & vbNewLine
+                VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Art73>" & DataGridView1.Item(15, VarStr).Value & "</Art73>" & vbNewLine
             End If
             VARText = VARText & vbTab & vbTab & vbTab & "</DatiGeneraliDocumento>" & vbNewLine
 
@@ -423,8 +423,8 @@ Partial Public Class FatturePA12
                 Dim VARData, VARID, VARIdNumeroLinee, Cig, Cup As String
                 VARData = "" : VARID = "" : Cup = "" : Cig = "" : VARIdNumeroLinee = ""
                 ' One DatiOrdineAcquisto per row of this document. The RiferimentoNumeroLinea
-                ' values come from every row in the grid whose column 3 equals this IdDocumento,
-                ' without checking the document key. Two rows with the same id therefore each
+                ' values come from every row of this document whose column 3 equals this
+                ' IdDocumento. Two rows with the same id therefore each
                 ' produce a block that lists both line numbers. NumItem, CodiceCup and CodiceCIG
                 ' are written only when non-empty.
                 For VARIndexID = 0 To DataGridView7.RowCount - 1
@@ -439,7 +439,7 @@ Partial Public Class FatturePA12
 
 
                         For VARIndexRigheLinee = 0 To DataGridView7.RowCount - 1
-                            If DataGridView7.Item(3, VARIndexRigheLinee).Value = VARID Then
+                            If DataGridView7.Item(1, VARIndexRigheLinee).Value = VARConta2 And DataGridView7.Item(3, VARIndexRigheLinee).Value = VARID Then
                                 VARText = VARText & vbTab & vbTab & vbTab & vbTab & vbTab & "<RiferimentoNumeroLinea>" & DataGridView7.Item(2, VARIndexRigheLinee).Value & "</RiferimentoNumeroLinea>" & vbNewLine
                             End If
                         Next
@@ -614,7 +614,7 @@ Partial Public Class FatturePA12
                 For VARIndexID = 0 To DataGridView12.RowCount - 1
                     If DataGridView12.Item(1, VARIndexID).Value = VARConta2 Then
                         VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<DatiSAL>" & vbNewLine
-                        VARText = VARText & vbTab & vbTab & vbTab & vbTab & vbTab & "<RiferimentoFase>" & DataGridView12.Item(1, VARIndexID).Value & "</RiferimentoFase>" & vbNewLine
+                        VARText = VARText & vbTab & vbTab & vbTab & vbTab & vbTab & "<RiferimentoFase>" & DataGridView12.Item(2, VARIndexID).Value & "</RiferimentoFase>" & vbNewLine
                         VARText = VARText & vbTab & vbTab & vbTab & vbTab & "</DatiSAL>" & vbNewLine
                     End If
                 Next
@@ -742,7 +742,7 @@ Partial Public Class FatturePA12
                 If DataGridView2.Item(1, VARIndexID).Value = VARConta2 Then
                     VARText = VARText & vbTab & vbTab & vbTab & "<DettaglioLinee>" & vbNewLine
                     VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<NumeroLinea>" & DataGridView2.Item(3, VARIndexID).Value & "</NumeroLinea>" & vbNewLine
-                    VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Descrizione>" & DataGridView2.Item(5, VARIndexID).Value & "</Descrizione>" & vbNewLine
+                    VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Descrizione>" & System.Security.SecurityElement.Escape(Convert.ToString(DataGridView2.Item(5, VARIndexID).Value)) & "</Descrizione>" & vbNewLine
                     For VARIndexIDArticoli = 0 To DataGridView3.RowCount - 1
                         ' An article code is attached only when both the document key and the line
                         ' number match. A line can carry several CodiceArticolo elements, or none.
@@ -852,6 +852,8 @@ Partial Public Class FatturePA12
             Dim CONTA As Integer
             Dim Imposte As Double
             Imposte = 0
+            Dim AliquotaCassa As String
+            AliquotaCassa = ""
             Dim VARStrSpe, VARStrImp As String
             ' The VAT summary runs only when DataGridView2 has rows. The connection is opened only
             ' if it is closed, and it is closed again before the block ends. The summary is built
@@ -862,6 +864,7 @@ Partial Public Class FatturePA12
                 If objConnectionFTPA.State = ConnectionState.Closed Then
                     objConnectionFTPA.Open()
                 End If
+                Try
                 Dim ValoreTmp As Double
                 Dim SQLDel = "DELETE * FROM DatiRiepilogoLinee"
                 Dim SQLLink As New OleDb.OleDbCommand(SQLDel, objConnectionFTPA)
@@ -912,6 +915,7 @@ Partial Public Class FatturePA12
                         For IND = 0 To Me.DataGridView5.RowCount - 1
                             If DataGridView2.Item(1, CONTA).Value = DataGridView5.Item(1, IND).Value Then
                                 Imposte = DataGridView5.Item(3, IND).Value
+                                AliquotaCassa = DataGridView5.Item(6, IND).Value.ToString
                             End If
                         Next
 
@@ -1003,8 +1007,13 @@ Partial Public Class FatturePA12
                                 VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Arrotondamento>" & NumeroConDecimali(ReaRiep.Item(1)) & "</Arrotondamento>" & vbNewLine
                             End If
 
-                            VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<ImponibileImporto>" & NumeroConDecimali(ReaRiep.Item(2) + Imposte) & "</ImponibileImporto>" & vbNewLine
-                            VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Imposta>" & NumeroConDecimali(((ReaRiep.Item(2) + Imposte) / 100 * ReadA.Item(0))) & "</Imposta>" & vbNewLine
+                            Dim ImposteAliquota As Double
+                            ImposteAliquota = 0
+                            If NumeroConDecimali(ReadA.Item(0)) = NumeroConDecimali(AliquotaCassa) Then
+                                ImposteAliquota = Imposte
+                            End If
+                            VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<ImponibileImporto>" & NumeroConDecimali(ReaRiep.Item(2) + ImposteAliquota) & "</ImponibileImporto>" & vbNewLine
+                            VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<Imposta>" & NumeroConDecimali(((ReaRiep.Item(2) + ImposteAliquota) / 100 * ReadA.Item(0))) & "</Imposta>" & vbNewLine
 
                             '********* ESIGIBILITÀ, RIFERIMENTO NORMATIVO
 
@@ -1088,7 +1097,9 @@ Partial Public Class FatturePA12
 
                 End If
 
-                If objConnectionFTPA.State = ConnectionState.Open Then objConnectionFTPA.Close()
+                Finally
+                    If objConnectionFTPA.State = ConnectionState.Open Then objConnectionFTPA.Close()
+                End Try
             End If
             VARText = VARText & vbTab & vbTab & "</DatiBeniServizi>" & vbNewLine
 
@@ -1134,7 +1145,7 @@ Partial Public Class FatturePA12
                         If DataGridView21.Item(9, VARIndexID).Value <> "" Then
                             VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<CodUfficioPostale>" & DataGridView21.Item(9, VARIndexID).Value & "</CodUfficioPostale>" & vbNewLine
                         End If
-                        If DataGridView21.Item(4, VARIndexID).Value <> "MP01" Or DataGridView21.Item(4, VARIndexID).Value <> "MP16" Then
+                        If DataGridView21.Item(4, VARIndexID).Value <> "MP01" And DataGridView21.Item(4, VARIndexID).Value <> "MP16" Then
                             If DataGridView21.Item(10, VARIndexID).Value <> "" Then
                                 VARText = VARText & vbTab & vbTab & vbTab & vbTab & "<CognomeQuietanza>" & DataGridView21.Item(10, VARIndexID).Value & "</CognomeQuietanza>" & vbNewLine
                             End If
