@@ -158,6 +158,13 @@ Partial Public Class FatturePA12
                 ResetDatiPagamento()
             Else
                 If MsgBox("I Dati della Fattura Principale della fattura " & TextBox41.Text & " risultano già inseriti." & vbNewLine & "Sovrascrivere i dati?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                    ' The rows for this invoice are not yet removed at this point, so a failed
+                    ' check leaves the existing payment rows in place. Only the overwrite branch runs
+                    ' this check; the first insert does not.
+                    If VerificaDatiPagamento() = False Then
+                        MsgBox("Attenzione! I dati non sono corretti, controllare e riprovare.", MsgBoxStyle.Exclamation)
+                        Exit Sub
+                    End If
                     ' Walks backward for the same reason as the main-invoice overwrite. All
                     ' payment rows for this invoice number are removed.
                     For rigadetail = DataGridView21.RowCount - 1 To 0 Step -1
@@ -165,13 +172,6 @@ Partial Public Class FatturePA12
                             DataGridView21.Rows.RemoveAt(rigadetail)
                         End If
                     Next
-                    ' The rows for this invoice are already removed at this point, so a failed
-                    ' check leaves the invoice with no payment row. Only the overwrite branch runs
-                    ' this check; the first insert does not.
-                    If VerificaDatiPagamento() = False Then
-                        MsgBox("Attenzione! I dati non sono corretti, controllare e riprovare.", MsgBoxStyle.Exclamation)
-                        Exit Sub
-                    End If
                     InserisciDatiPagamento()
                     ResetDatiPagamento()
                 End If
@@ -338,8 +338,8 @@ Partial Public Class FatturePA12
         OpenFileDialog1.Filter = "File Tutti (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.ShowDialog()
-        ' The dialog result is not read. Only whether FileName names an existing file decides what
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        ' After a confirmed dialog, only whether FileName names an existing file decides what
         ' happens.
         If System.IO.File.Exists(OpenFileDialog1.FileName) Then
             TextBox207.Text = OpenFileDialog1.FileName
@@ -395,9 +395,9 @@ Partial Public Class FatturePA12
 
     Public Sub EncodeFile(ByVal srcFile As String, ByVal destfile As String)
         Dim fs As System.IO.FileStream
-        ' This FileStream overload asks for read-write access. A read-only file, or one held open
-        ' by another program, throws here.
-        fs = New System.IO.FileStream(srcFile, System.IO.FileMode.Open)
+        ' This FileStream overload asks for read access only and lets other programs keep the
+        ' file open for reading or writing.
+        fs = New System.IO.FileStream(srcFile, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
 
         ' The upper bound is Length - 1, so an empty file gives an empty array and an empty base64
         ' string. The bound is converted to Integer, so a file of 2 GB or more throws
@@ -416,9 +416,6 @@ Partial Public Class FatturePA12
 
     Private Sub AggiungiAllegato()
         Dim b64FileString = ""
-        DataGridView22.Rows.Add(1)
-        DataGridView22.Item(0, DataGridView22.RowCount - 1).Value = DataGridView22.RowCount - 1
-        DataGridView22.Item(1, DataGridView22.RowCount - 1).Value = TextBox41.Text
         ' The base64 text passes through a fixed file in the program folder. That folder must be
         ' writable, and the file stays there after the row is added.
         If System.IO.File.Exists(Application.StartupPath & "\FileAttchmentTemp.txt") Then
@@ -429,6 +426,9 @@ Partial Public Class FatturePA12
         Dim reader As System.IO.StreamReader = New System.IO.StreamReader(DestFileB64)
         b64FileString = reader.ReadToEnd
         reader.Close()
+        DataGridView22.Rows.Add(1)
+        DataGridView22.Item(0, DataGridView22.RowCount - 1).Value = DataGridView22.RowCount - 1
+        DataGridView22.Item(1, DataGridView22.RowCount - 1).Value = TextBox41.Text
 
         ' The full base64 text is stored in the cell, so the grid holds about 4/3 of each
         ' attachment's size.
@@ -450,7 +450,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView21_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView21.CellMouseDown
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso DataGridView21.CurrentRow IsNot Nothing Then
             Dim mousestate As Integer = MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Pagamento ID_Riga " & DataGridView21.Item(0, DataGridView21.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)
             If mousestate = MsgBoxResult.Yes Then
                 DataGridView21.Rows.RemoveAt(DataGridView21.CurrentRow.Index)
@@ -459,7 +459,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView22_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView22.CellMouseDown
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso DataGridView22.CurrentRow IsNot Nothing Then
             Dim mousestate As Integer = MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Allegato ID_Riga " & DataGridView22.Item(0, DataGridView22.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)
             If mousestate = MsgBoxResult.Yes Then
                 DataGridView22.Rows.RemoveAt(DataGridView22.CurrentRow.Index)
