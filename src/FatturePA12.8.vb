@@ -95,11 +95,11 @@ Partial Public Class FatturePA12
             SQLString = "SELECT Firmata FROM FattureElettronichePA12 WHERE DOC=" & IDDoc
             Dim objCmdSelect2 As New OleDbCommand(SQLString, objConnection)
             Dim objDR2 As OleDbDataReader = objCmdSelect2.ExecuteReader
-            objDR2.Read()
-            Dim Firmata As String = objDR2(0)
+            Dim Firmata As String = ""
+            If objDR2.Read() Then Firmata = objDR2(0).ToString
             objDR2.Close()
             ' Only the exact text "SI" counts as signed. Any other value, a missing row or a null
-            ' value (through the Catch) counts as not signed.
+            ' value counts as not signed.
             If Firmata = "SI" Then
                 DocumentoFirmato = True
             Else
@@ -228,11 +228,11 @@ Partial Public Class FatturePA12
 
             SQLString = "SELECT * FROM FattureElettronichePA12 WHERE DOC=" & IDDoc & ""
             Dim objCmdSelect3 As New OleDbCommand(SQLString, objConnection)
-            Dim objDR3 As OleDbDataReader = objCmdSelect3.ExecuteReader
             ' The loop bound is the count taken just above, not the reader's own end of data.
             For i = 0 To Quanti - 1
 
 
+                Dim objDR3 As OleDbDataReader = objCmdSelect3.ExecuteReader
                 objDR3.Read()
                 ' The saved-invoice ID is taken before the reader is closed below, because every
                 ' section delete further down is keyed on it.
