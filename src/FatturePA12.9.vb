@@ -34,6 +34,8 @@ Partial Public Class FatturePA12
         ' Each row of DataGridView1 is one invoice. An empty grid inserts nothing, though the DOC
         ' query above still runs.
         For i = 0 To DataGridView1.RowCount - 1
+            Dim transazione As OleDbTransaction = objConnection.BeginTransaction()
+            Try
             Dim numeroriga As Integer
             ' Column 1 holds the invoice number that ties this grid row to its child rows. Each
             ' body grid below keeps only the rows whose own column 1 equals numeroriga. The number
@@ -52,6 +54,7 @@ Partial Public Class FatturePA12
             Dim UltimoID1 As Object
             Dim query As String
             comando1.Connection = objConnection
+            comando1.Transaction = transazione
             comando1.CommandType = CommandType.Text
             comando1.CommandText = stringa_codici
             comando1.Parameters.AddWithValue("@FattID", numeroriga)
@@ -84,6 +87,7 @@ Partial Public Class FatturePA12
             ' through UltimoID1.
             query = "SELECT max(ID) FROM FattureElettronichePA12"
             Dim cmd As New OleDbCommand(query, objConnection)
+            cmd.Transaction = transazione
             Dim readertest As OleDbDataReader
             readertest = cmd.ExecuteReader()
             readertest.Read()
@@ -104,6 +108,7 @@ Partial Public Class FatturePA12
             stringa_codici = stringa_codici & "'" & TextBox7.Text.Replace("'", "''") & "','" & TextBox8.Text.Replace("'", "''") & "','" & TextBox209.Text.Replace("'", "''") & "')"
 
             comando2.Connection = objConnection
+            comando2.Transaction = transazione
             comando2.CommandType = CommandType.Text
             comando2.CommandText = stringa_codici
             UltimoID2 = comando2.ExecuteScalar()
@@ -175,6 +180,7 @@ Partial Public Class FatturePA12
             stringa_codici = stringa_codici & "'" & ComboBox5.Text.Replace("'", "''") & "','" & TextBox37.Text.Replace("'", "''") & "','" & TextBox38.Text.Replace("'", "''") & "','" & TextBox39.Text.Replace("'", "''") & "','" & TextBox40.Text.Replace("'", "''") & "')"
 
             comando3.Connection = objConnection
+            comando3.Transaction = transazione
             comando3.CommandType = CommandType.Text
             comando3.CommandText = stringa_codici
             UltimoID3 = comando3.ExecuteScalar()
@@ -209,6 +215,7 @@ Partial Public Class FatturePA12
             stringa_codici = stringa_codici & "'" & TextBox45.Text.Replace("'", "''") & "','" & TextBox46.Text.Replace("'", "''") & "','" & TextBox47.Text.Replace("'", "''") & "',"
             stringa_codici = stringa_codici & "'" & TextBox48.Text.Replace("'", "''") & "','" & TextBox49.Text.Replace("'", "''") & "')"
             comando4.Connection = objConnection
+            comando4.Transaction = transazione
             comando4.CommandType = CommandType.Text
             comando4.CommandText = stringa_codici
             UltimoID4 = comando4.ExecuteScalar()
@@ -261,6 +268,7 @@ Partial Public Class FatturePA12
             stringa_codici = stringa_codici & "" & riftipocomAL & ",'" & ComboBox34.Text.Replace("'", "''") & "','" & TextBox222.Text.Replace("'", "''") & "',"
             stringa_codici = stringa_codici & "" & riftipocomAI & ",'" & TextBox220.Text.Replace("'", "''") & "','" & TextBox219.Text.Replace("'", "''") & "','" & TextBox218.Text.Replace("'", "''") & "')"
             comando5.Connection = objConnection
+            comando5.Transaction = transazione
             comando5.CommandType = CommandType.Text
             comando5.CommandText = stringa_codici
             UltimoID5 = comando5.ExecuteScalar()
@@ -293,6 +301,7 @@ Partial Public Class FatturePA12
             stringa_codici = stringa_codici & "'" & TextBox65.Text.Replace("'", "''") & "','" & TextBox64.Text.Replace("'", "''") & "','" & ComboBox10.Text.Replace("'", "''") & "')"
 
             comando6.Connection = objConnection
+            comando6.Transaction = transazione
             comando6.CommandType = CommandType.Text
             comando6.CommandText = stringa_codici
             UltimoID6 = comando6.ExecuteScalar()
@@ -315,6 +324,7 @@ Partial Public Class FatturePA12
             Dim comando7 As New OleDbCommand
             Dim UltimoID7 As OleDbDataAdapter
             comando7.Connection = objConnection
+            comando7.Transaction = transazione
             comando7.CommandType = CommandType.Text
             comando7.CommandText = stringa_codici
             UltimoID7 = comando7.ExecuteScalar()
@@ -337,6 +347,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -361,6 +372,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -397,6 +409,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -418,6 +431,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -437,6 +451,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -458,6 +473,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -480,6 +496,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -500,6 +517,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -519,6 +537,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -538,6 +557,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -557,6 +577,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -574,6 +595,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -590,6 +612,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -607,6 +630,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -643,6 +667,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -660,6 +685,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -693,6 +719,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -716,6 +743,7 @@ Partial Public Class FatturePA12
                     Dim comando10 As New OleDbCommand
                     Dim UltimoID10 As OleDbDataAdapter
                     comando10.Connection = objConnection
+                    comando10.Transaction = transazione
                     comando10.CommandType = CommandType.Text
                     comando10.CommandText = stringa_codici
                     UltimoID10 = comando10.ExecuteScalar()
@@ -723,10 +751,16 @@ Partial Public Class FatturePA12
                 End If
             Next
 
+            transazione.Commit()
+            Catch
+                transazione.Rollback()
+                objConnection.Close()
+                Throw
+            End Try
         Next i
-        ' The connection is closed only after every invoice has been written. Each INSERT takes
-        ' effect on its own. If one throws, the rows already written stay in the tables, this line
-        ' is not reached, and the connection stays open.
+        ' The connection is closed only after every invoice has been written. The rows of each
+        ' invoice are committed together. If one INSERT throws, the rows of that invoice are
+        ' rolled back, earlier invoices stay in the tables, and the connection is closed above.
         If objConnection.State = ConnectionState.Open Then ' Chiudere la connessione dopo aver fatto la Insert
             objConnection.Close()
         End If

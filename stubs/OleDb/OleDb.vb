@@ -138,10 +138,44 @@ Namespace Global.System.Data.OleDb
             Next
             _sqlite.Dispose()
             _sqlite = Nothing
+            JetTransazione = Nothing
         End Sub
+
+        Public Function BeginTransaction() As OleDbTransaction
+            If _sqlite Is Nothing Then Throw New InvalidOperationException("BeginTransaction richiede una connessione aperta e disponibile. Lo stato corrente della connessione è chiuso.")
+            JetTransazione = New OleDbTransaction(Me, _sqlite.BeginTransaction())
+            Return JetTransazione
+        End Function
+
+        ' The transaction not yet committed or rolled back, which every command must carry.
+        Friend Property JetTransazione As OleDbTransaction
 
         Public Sub Dispose() Implements IDisposable.Dispose
             Close()
+        End Sub
+    End Class
+
+    ' SQLite's transaction of the connection: every statement that the connection runs until
+    ' Commit or Rollback is in it, and closing the connection first rolls it back, as in Jet. As
+    ' in OleDb, a command run meanwhile without it as its Transaction throws.
+    Public NotInheritable Class OleDbTransaction
+
+        Private ReadOnly _cn As OleDbConnection
+        Private ReadOnly _sqlite As SqliteTransaction
+
+        Friend Sub New(cn As OleDbConnection, tr As SqliteTransaction)
+            _cn = cn
+            _sqlite = tr
+        End Sub
+
+        Public Sub Commit()
+            _sqlite.Commit()
+            _cn.JetTransazione = Nothing
+        End Sub
+
+        Public Sub Rollback()
+            _sqlite.Rollback()
+            _cn.JetTransazione = Nothing
         End Sub
     End Class
 
@@ -203,8 +237,14 @@ Namespace Global.System.Data.OleDb
             Me.Connection = connection
         End Sub
 
+        Public Sub New(cmdText As String, connection As OleDbConnection, transaction As OleDbTransaction)
+            Me.New(cmdText, connection)
+            Me.Transaction = transaction
+        End Sub
+
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
+        Public Property Transaction As OleDbTransaction
         Public Property CommandType As CommandType = Data.CommandType.Text
 
         Public ReadOnly Property Parameters As OleDbParameterCollection
@@ -239,6 +279,9 @@ Namespace Global.System.Data.OleDb
                 Throw New InvalidOperationException(metodo & " richiede una connessione aperta e disponibile. Lo stato corrente della connessione è chiuso.")
             End If
             If String.IsNullOrEmpty(CommandText) Then Throw New InvalidOperationException(metodo & ": la proprietà CommandText non è stata inizializzata")
+            If cn.JetTransazione IsNot Nothing AndAlso Transaction IsNot cn.JetTransazione Then
+                Throw New InvalidOperationException(metodo & " richiede che il comando disponga di una transazione quando la connessione assegnata al comando si trova in una transazione locale in sospeso. La proprietà Transaction del comando non è stata inizializzata.")
+            End If
             Try
                 Dim piano As JetPiano = JetSql.Traduci(CommandText, cn.JetSqlite, cn.JetFile)
                 If _parametri.Count < piano.Parametri Then Throw New OleDbException("Nessun valore specificato per alcuni parametri necessari.")
