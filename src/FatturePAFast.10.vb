@@ -188,7 +188,7 @@ Partial Public Class FatturePAFast
         Dim Ritorno As String
         Dim NumeroDecimali As Boolean = True 'se è true allora ho 2 cifre massimo dopo la virgola, se falso max 6
 
-        Numero.Replace(".", ",") 'tolgo i punti
+        Numero = Numero.Replace(".", ",") 'tolgo i punti
         ' Text that is not numeric, including an empty box, becomes "0,00".
         If Not IsNumeric(Numero) Then 'se il numero messo in cassa ha una lettera allora mi refundo
             Return "0,00"
@@ -197,6 +197,10 @@ Partial Public Class FatturePAFast
         ' "5" becomes "5,00".
         If Not Numero.Contains(",") Then 'se non c'è la virgola allora mi porto dietro,00
             Return Numero & ",00" 'allora se non c'è la virgola mi porto dietro la virgola col .00
+        End If
+
+        If Numero.EndsWith(",") Then
+            Return Numero & "00"
         End If
 
         ' A single decimal is padded: "5,1" becomes "5,10".
