@@ -22,16 +22,6 @@ Partial Public Class FatturePAFast
         ' keys every section lookup below.
         Dim ID As Integer = DR1(0)
         DR1.Close()
-        ' Only when the transmission type changed are the rows for this number and year removed
-        ' from the old table set. This runs before the DOC count, so rows removed here are not
-        ' counted or walked below.
-        If Not TipoTrasmissionePreModifica = TipoTrasmissione Then
-            Sql = "DELETE * FROM FattureElettroniche" & TipoTrasmissionePreModifica & " WHERE Numero=" & NumeroI & " AND Anno=" & AnnoI & ""
-            Dim CMD As New OleDb.OleDbCommand(Sql, objConnection)
-            ' ExecuteScalar on a DELETE returns no value, so the adapter variable stays Nothing;
-            ' only the deletion matters.
-            Dim DATAS As OleDb.OleDbDataAdapter = CMD.ExecuteScalar()
-        End If
 
         Dim CMD2 As OleDb.OleDbCommand
         Dim DR2 As OleDb.OleDbDataReader
@@ -68,6 +58,7 @@ Partial Public Class FatturePAFast
                     ID2docX = DR1(0)
                     DR1.Close()
                 Catch ex As Exception
+                    If DR1 IsNot Nothing Then DR1.Close()
                 End Try
                 ' Id2 was captured before any delete, so the main record and each section are
                 ' removed by the same key whatever the order.
@@ -178,6 +169,16 @@ Partial Public Class FatturePAFast
             Next
             ' The reader stays open across all the deletes and is closed only after the last row.
             DR2X.Close()
+        End If
+        ' Only when the transmission type changed are the rows for this number and year removed
+        ' from the old table set. This runs after the DOC walk, so rows walked above have their
+        ' sections removed first.
+        If Not TipoTrasmissionePreModifica = TipoTrasmissione Then
+            Sql = "DELETE * FROM FattureElettroniche" & TipoTrasmissionePreModifica & " WHERE Numero=" & NumeroI & " AND Anno=" & AnnoI & ""
+            Dim CMD As New OleDb.OleDbCommand(Sql, objConnection)
+            ' ExecuteScalar on a DELETE returns no value, so the adapter variable stays Nothing;
+            ' only the deletion matters.
+            Dim DATAS As OleDb.OleDbDataAdapter = CMD.ExecuteScalar()
         End If
 
     End Sub
