@@ -14,6 +14,8 @@ Partial Public Class FatturePAFast
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim trans As OleDb.OleDbTransaction = objConnection.BeginTransaction()
+        Try
 
         Dim myCommand0 As OleDb.OleDbCommand
         Dim myCommand1 As OleDb.OleDbCommand
@@ -64,7 +66,7 @@ Partial Public Class FatturePAFast
         sSQL0(4) = " AND  Numero="
         sSQL0(5) = CLng(TextBox57.Text).ToString
         Dim sSQL As Object = String.Concat(sSQL0)
-        Dim myCommand17 As New OleDb.OleDbCommand(sSQL, objConnection)
+        Dim myCommand17 As New OleDb.OleDbCommand(sSQL, objConnection, trans)
         Dim myReaderDocFtPa As OleDbDataReader = myCommand17.ExecuteReader
         'Read the data to a DataReader
         myReaderDocFtPa.Read()
@@ -84,12 +86,12 @@ Partial Public Class FatturePAFast
         ' NomeFile is the upper-cased country code, TextBox3, an underscore and TextBox4, plus
         ' ".xml".
         sSQL = sSQL & "'" & TextBox1.Text.Replace("'", "''") & "','NO','NO','NO','NO'," & IDFattElConsegnata & ",'','" & TextBox172.Text.Replace("'", "''") & "','" & (ComboBox1.Text.ToUpper & TextBox3.Text & "_" & TextBox4.Text).Replace("'", "''") & ".xml','')"
-        myCommand0 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand0 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange = myCommand0.ExecuteScalar
-        ' The new header ID is taken as the table's max(ID), which holds only if no other row is
-        ' inserted into this table between the INSERT and this SELECT.
-        sSQL = "SELECT max(ID) FROM FattureElettroniche" & TipoTrasmissione
-        Dim myCommand1a As New OleDb.OleDbCommand(sSQL, objConnection)
+        ' The new header ID is the highest ID among this document's rows: the row just inserted.
+        sSQL = "SELECT max(ID) FROM FattureElettroniche" & TipoTrasmissione & " WHERE DOC=?"
+        Dim myCommand1a As New OleDb.OleDbCommand(sSQL, objConnection, trans)
+        myCommand1a.Parameters.AddWithValue("?", IDFattElConsegnata)
         myReadera = myCommand1a.ExecuteReader
         myReadera.Read()
         IDFtNuova = myReadera.Item(0)
@@ -105,7 +107,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "(" & IDFtNuova & ",'" & ComboBox1.Text.Replace("'", "''") & "','" & TextBox14.Text.Replace("'", "''") & "','" & TextBox4.Text.Replace("'", "''") & "','" & TipoTrasmissione & "','" & TextBox6.Text.Replace("'", "''") & "',"
         sSQL = sSQL & "'','','" & TextBox209.Text.Replace("'", "''") & "')"
 
-        myCommand1 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand1 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange1 = myCommand1.ExecuteScalar
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -133,7 +135,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "'','','" & SoggEm & "','','','" & CFCC & "','" & progressivo & "','" & Descrizione & "','','',"
         sSQL = sSQL & "'LS','','','','')"
 
-        myCommand2 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand2 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange2 = myCommand2.ExecuteScalar
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -146,7 +148,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "(" & IDFtNuova & ",'" & ModXML & "','','','','" & ModChiaro & "',"
         sSQL = sSQL & "'','','',"
         sSQL = sSQL & "'','')"
-        myCommand3 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand3 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange3 = myCommand3.ExecuteScalar
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -173,7 +175,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "" & CStr(n2) & ",'','',"
         sSQL = sSQL & "" & CStr(m) & ",'','','')"
 
-        myCommand4 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand4 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange4 = myCommand4.ExecuteScalar
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -186,7 +188,7 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "(" & IDFtNuova & ",'" & Numerazione & "','','','','" & SoggEm & "',"
         sSQL = sSQL & "'','','',"
         sSQL = sSQL & "'','','')"
-        myCommand5 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand5 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange5 = myCommand5.ExecuteScalar
         'Inserimento Dati Generali
         sSQL = "INSERT INTO FattureElettroniche" & TipoTrasmissione & "CorpoSalvaDatiGeneraliDG (IDFattura,IDFatt,"
@@ -212,7 +214,7 @@ Partial Public Class FatturePAFast
             sSQL = sSQL & "'','')"
         End If
 
-        myCommand6 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand6 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange6 = myCommand6.ExecuteScalar
         If CheckBox10.Checked = True Then
             ' This table name carries no TipoTrasmissione suffix, so the pension fund row always
@@ -223,7 +225,7 @@ Partial Public Class FatturePAFast
             sSQL = sSQL & "(" & IDFtNuova & "," & CStr(n) & ",'" & ComboBox16.Text.Replace("'", "''") & "','" & TextBox83.Text.Replace("'", "''") & "',"
             sSQL = sSQL & "'" & TextBox82.Text.Replace("'", "''") & "','" & TextBox81.Text.Replace("'", "''") & "','" & TextBox84.Text.Replace("'", "''") & "',"
             sSQL = sSQL & "'" & ComboBox15.Text.Replace("'", "''") & "','" & TextBox85.Text.Replace("'", "''") & "','" & TextBox86.Text.Replace("'", "''") & "')"
-            Dim myCommand2a As New OleDb.OleDbCommand(sSQL, objConnection)
+            Dim myCommand2a As New OleDb.OleDbCommand(sSQL, objConnection, trans)
             Dim rowRangea As OleDb.OleDbDataAdapter = myCommand2a.ExecuteScalar
 
         End If
@@ -233,7 +235,7 @@ Partial Public Class FatturePAFast
         ' non-null, or ToString throws.
         For r = 0 To DataGridView1.RowCount - 1
 
-            Descrizione = (DataGridView1.Item(3, r).Value.ToString.Replace("'", "''"))
+            Descrizione = (DataGridView1.Item(3, r).Value.ToString)
 
             ' The DL description is capped at 250 characters plus "...". A 300-character text is
             ' stored as 253 characters, and the full text is kept in the RigheFt table below.
@@ -253,7 +255,7 @@ Partial Public Class FatturePAFast
             ' LineaID is the zero-based row index and NumLinea is one-based, so the first row
             ' gives '0' and '1'.
             sSQL = sSQL & "(" & IDFtNuova & ",1,'" & r.ToString & "',"
-            sSQL = sSQL & "'" & (Int(r + 1)).ToString & "','','" & Descrizione & "',"
+            sSQL = sSQL & "'" & (Int(r + 1)).ToString & "','','" & Descrizione.Replace("'", "''") & "',"
             ' Column 1 is quantity, column 0 unit of measure, column 4 unit price and column 8
             ' line total. Both period dates get the fixed text 'AAAA-MM-GG'.
             sSQL = sSQL & "'" & DataGridView1.Item(1, r).Value.ToString.Replace("'", "''") & "','" & DataGridView1.Item(0, r).Value.ToString.Replace("'", "''") & "','AAAA-MM-GG',"
@@ -268,12 +270,13 @@ Partial Public Class FatturePAFast
             ' EsigibilitaIVA is always 'I'. Both amounts are stored with a dot, as Fatture
             ' Elettroniche PA/PR put them unquoted into their summary rows.
             sSQL = sSQL & "'" & (DataGridView1.Item(8, r).Value - DataGridView1.Item(5, r).Value).ToString.Replace("'", "''").Replace(",", ".") & "','I','')"
-            myCommand7 = New OleDb.OleDbCommand(sSQL, objConnection)
+            myCommand7 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
             rowRange7 = myCommand7.ExecuteScalar
             numDL = 0
             'Lettura di max(ID) della tabella in oggetto
-            sSQL = "SELECT max(ID) FROM FattureElettroniche" & TipoTrasmissione & "CorpoSalvaDatiBeniServiziDL"
-            Dim myCommand6a As New OleDb.OleDbCommand(sSQL, objConnection)
+            sSQL = "SELECT max(ID) FROM FattureElettroniche" & TipoTrasmissione & "CorpoSalvaDatiBeniServiziDL WHERE IDFattura=?"
+            Dim myCommand6a As New OleDb.OleDbCommand(sSQL, objConnection, trans)
+            myCommand6a.Parameters.AddWithValue("?", IDFtNuova)
             Dim myReader3 As OleDb.OleDbDataReader = myCommand6a.ExecuteReader
             'Read the data to a DataReader
             myReader3.Read()
@@ -283,7 +286,7 @@ Partial Public Class FatturePAFast
             sSQL = "INSERT INTO RigheFt" & TipoTrasmissione & "1000 (IDfatt,IDRiga,Testo) VALUES ("
             ' The full description is stored here with only quotes doubled and no length cap.
             sSQL = sSQL & IDFtNuova & "," & CStr(numDL) & ",'" & DataGridView1.Item(3, r).Value.ToString.Replace("'", "''") & "')"
-            Dim myCommand6b As New OleDb.OleDbCommand(sSQL, objConnection)
+            Dim myCommand6b As New OleDb.OleDbCommand(sSQL, objConnection, trans)
             Dim rowRange6b As OleDb.OleDbDataAdapter = myCommand6b.ExecuteScalar
 
         Next
@@ -307,12 +310,15 @@ Partial Public Class FatturePAFast
         sSQL = sSQL & "'" & TextBox196.Text.Replace("'", "''") & "','','',"
         sSQL = sSQL & "'','','',"
         sSQL = sSQL & "'','','')"
-        myCommand8 = New OleDb.OleDbCommand(sSQL, objConnection)
+        myCommand8 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange8 = myCommand8.ExecuteScalar
-        ' Each INSERT runs on its own with no transaction around them. If any step throws, the
-        ' rows already written stay in place and this close is skipped.
+        trans.Commit()
+        Finally
+        ' All INSERTs run in one transaction. If any step throws, closing the connection
+        ' rolls back the pending transaction and releases open readers.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
     End Sub
 End Class
