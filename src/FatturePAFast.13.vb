@@ -31,13 +31,16 @@ Partial Public Class FatturePAFast
         Dim objAdapter As OleDb.OleDbDataAdapter
         Dim sql As String = "INSERT INTO TabIBAN (IBAN) VALUES (?)"
         objRs = New OleDb.OleDbCommand(sql, objConnection)
-        ' OLE DB binds by position, so the "?" name is not used for matching.
-        objRs.Parameters.AddWithValue("?", TextBox196.Text)
-        objAdapter = objRs.ExecuteScalar()
-
-        If objConnection.State = ConnectionState.Open Then
-            objConnection.Close()
-        End If
+        Try
+            ' OLE DB binds by position, so the "?" name is not used for matching.
+            objRs.Parameters.AddWithValue("?", TextBox196.Text)
+            objAdapter = objRs.ExecuteScalar()
+        Finally
+            objRs.Dispose()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+        End Try
 
         MsgBox("IBAN Salvato.", MsgBoxStyle.Information)
     End Sub
@@ -233,6 +236,7 @@ Partial Public Class FatturePAFast
                 NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))  'setta il n° di pagine da stampare.
             End If
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog() ' crea un istanza di PrintPreviewDialog
             PrintPreviewDialog1.Document = PrintDocument2
             ' An empty printer name on the main form keeps the default printer.
@@ -259,9 +263,9 @@ Partial Public Class FatturePAFast
                     DataGridView1.Rows(J).Cells(3).Value = DataGridView1.Rows(J).Cells(3).Value.ToString.Replace("  ", " ")
                 Next
                 For I = 0 To DataGridView1.Rows.Count - 1
-                    ' Each description counts as Int(length / 36) + 1 printed lines, so 35
-                    ' characters take 1 line and 36 or 40 characters take 2.
-                    NumeroRighe = NumeroRighe + (Int(DataGridView1.Rows(I).Cells(3).Value.ToString.Length / 36) + 1)
+                    ' Each description counts as the 35-character lines it prints on, so 35
+                    ' characters take 1 line, 36 or 70 characters take 2 and 71 take 3.
+                    NumeroRighe = NumeroRighe + (Int(Math.Max(DataGridView1.Rows(I).Cells(3).Value.ToString.Length - 1, 0) / 35) + 1)
                 Next
                 ' 20 lines per page only when every description, after the space collapse, still
                 ' counts as one line. Otherwise 14, so 30 lines give Int(1 + 30/14 - 0.01) = 3
@@ -275,6 +279,7 @@ Partial Public Class FatturePAFast
                 NumPagine = Int(1 + (NumeroRighe / RigheAssegnatePerPagina - 0.01))  'setta il n° di pagine da stampare.
             End If
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog() ' crea un istanza di PrintPreviewDialog
 
             PrintPreviewDialog1.Document = PrintDocument1
