@@ -73,7 +73,9 @@ Partial Public Class FatturePAFast
         dr.Read()
         Dim file_name As String = dr.Item(10)
         If File.Exists(file_name) Then
-            e.Graphics.DrawImage(Image.FromFile(file_name), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(file_name)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
 
 
             testo = dr.Item(1).ToString
@@ -131,8 +133,8 @@ Partial Public Class FatturePAFast
         ' Customer name and address come from the form's text boxes, not the database.
         testo = TextBox54.Text
         e.Graphics.DrawString(testo, FontCliente, Brushes.Black, 450, 40)
-        ' TrimStart removes every leading capital V before "Via " is prepended.
-        testo = "Via " & TextBox63.Text.TrimStart("V") & " N° " & TextBox62.Text
+        ' A leading "Via " in the street text is dropped before "Via " is prepended.
+        testo = "Via " & If(TextBox63.Text.StartsWith("Via "), TextBox63.Text.Substring(4), TextBox63.Text) & " N° " & TextBox62.Text
         e.Graphics.DrawString(testo, FontCliente, Brushes.Black, 450, 60)
         testo = TextBox61.Text & " - " & TextBox60.Text & " (" & TextBox59.Text & ")"
         e.Graphics.DrawString(testo, FontCliente, Brushes.Black, 450, 80)
@@ -157,7 +159,7 @@ Partial Public Class FatturePAFast
         ' Invoices dated before 2013 print number/suffix. Later ones print number/year/suffix,
         ' shifted left 5 units per character so the text ends near x 210.
         If Int(TextBox74.Text.Substring(0, 4)) < 2013 Then
-            If ComboBox6.Text <> " " Or ComboBox6.Text <> "" Then
+            If ComboBox6.Text <> " " And ComboBox6.Text <> "" Then
                 testo = TextBox75.Text & "/" & ComboBox6.Text
             Else
                 testo = TextBox75.Text
@@ -165,7 +167,7 @@ Partial Public Class FatturePAFast
             e.Graphics.DrawString(testo, FontCliente, Brushes.Black, 210, 175)
 
         Else
-            If ComboBox6.Text <> " " Or ComboBox6.Text <> "" Then
+            If ComboBox6.Text <> " " And ComboBox6.Text <> "" Then
                 testo = TextBox75.Text & "/" & TextBox74.Text.Substring(0, 4) & "/" & ComboBox6.Text
             Else
                 testo = TextBox75.Text & "/" & TextBox74.Text.Substring(0, 4)
@@ -290,7 +292,7 @@ Partial Public Class FatturePAFast
                     ' IndexOf gives -1 and the substring is just the first character.
                     Dim esprImp1 As String = somma10.ToString().Substring(0, somma10.ToString().IndexOf(",") + 2)
                     If UBound(Split(somma10, ",")) = 1 Then
-                        If esprImp1.LastIndexOf(",") = esprImp1.Length - 2 Then
+                        If somma10.ToString().LastIndexOf(",") = somma10.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprImp1.LastIndexOf(",") = esprImp1.Length - 1 Then
@@ -315,7 +317,7 @@ Partial Public Class FatturePAFast
                     scontou = Math.Round(scontou, 2, MidpointRounding.AwayFromZero)
                     Dim esprIva1 As String = scontou.ToString().Substring(0, scontou.ToString().IndexOf(",") + 2)
                     If UBound(Split(scontou, ",")) = 1 Then
-                        If esprIva1.LastIndexOf(",") = esprIva1.Length - 2 Then
+                        If scontou.ToString().LastIndexOf(",") = scontou.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprIva1.LastIndexOf(",") = esprIva1.Length - 1 Then
@@ -332,7 +334,7 @@ Partial Public Class FatturePAFast
 
                     Dim esprImp2 As String = somma20.ToString().Substring(0, somma20.ToString().IndexOf(",") + 2)
                     If UBound(Split(somma20, ",")) = 1 Then
-                        If esprImp2.LastIndexOf(",") = esprImp2.Length - 2 Then
+                        If somma20.ToString().LastIndexOf(",") = somma20.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprImp2.LastIndexOf(",") = esprImp2.Length - 1 Then
@@ -351,7 +353,7 @@ Partial Public Class FatturePAFast
                     scontou2 = Math.Round(scontou2, 2, MidpointRounding.AwayFromZero)
                     Dim esprIva2 As String = scontou2.ToString().Substring(0, scontou2.ToString().IndexOf(",") + 2)
                     If UBound(Split(scontou2, ",")) = 1 Then
-                        If esprIva2.LastIndexOf(",") = esprIva2.Length - 2 Then
+                        If scontou2.ToString().LastIndexOf(",") = scontou2.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprIva2.LastIndexOf(",") = esprIva2.Length - 1 Then
@@ -368,7 +370,7 @@ Partial Public Class FatturePAFast
 
                     Dim esprImp3 As String = somma21.ToString().Substring(0, somma21.ToString().IndexOf(",") + 2)
                     If UBound(Split(somma21, ",")) = 1 Then
-                        If esprImp3.LastIndexOf(",") = esprImp3.Length - 2 Then
+                        If somma21.ToString().LastIndexOf(",") = somma21.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprImp3.LastIndexOf(",") = esprImp3.Length - 1 Then
@@ -387,7 +389,7 @@ Partial Public Class FatturePAFast
                     scontou3 = Math.Round(scontou3, 2, MidpointRounding.AwayFromZero)
                     Dim esprIva3 As String = scontou3.ToString().Substring(0, scontou3.ToString().IndexOf(",") + 2)
                     If UBound(Split(scontou3, ",")) = 1 Then
-                        If esprIva3.LastIndexOf(",") = esprIva3.Length - 2 Then
+                        If scontou3.ToString().LastIndexOf(",") = scontou3.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprIva3.LastIndexOf(",") = esprIva3.Length - 1 Then
@@ -404,7 +406,7 @@ Partial Public Class FatturePAFast
 
                     Dim esprImp4 As String = somma8.ToString().Substring(0, somma8.ToString().IndexOf(",") + 2)
                     If UBound(Split(esprImp4, ",")) = 1 Then
-                        If esprImp4.LastIndexOf(",") = esprImp4.Length - 2 Then
+                        If somma8.ToString().LastIndexOf(",") = somma8.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprImp4.LastIndexOf(",") = esprImp4.Length - 1 Then
@@ -424,7 +426,7 @@ Partial Public Class FatturePAFast
                     scontou4 = Math.Round(scontou4, 2, MidpointRounding.AwayFromZero)
                     Dim esprIva4 As String = scontou4.ToString().Substring(0, scontou4.ToString().IndexOf(",") + 2)
                     If UBound(Split(scontou4, ",")) = 1 Then
-                        If esprIva4.LastIndexOf(",") = esprIva4.Length - 2 Then
+                        If scontou4.ToString().LastIndexOf(",") = scontou4.ToString().Length - 2 Then
                             somma = 10
                             strspazio = "0"
                         ElseIf esprIva4.LastIndexOf(",") = esprIva4.Length - 1 Then
@@ -447,7 +449,7 @@ Partial Public Class FatturePAFast
 
             Dim esprTot As String = totaley.ToString().Substring(0, totaley.ToString().IndexOf(",") + 2)
             If UBound(Split(totaley, ",")) = 1 Then
-                If esprTot.LastIndexOf(",") = esprTot.Length - 2 Then
+                If totaley.ToString().LastIndexOf(",") = totaley.ToString().Length - 2 Then
                     somma = 10
                     strspazio = "0"
                 ElseIf esprTot.LastIndexOf(",") = esprTot.Length - 1 Then
@@ -467,7 +469,7 @@ Partial Public Class FatturePAFast
 
             espr = totaledascontare.ToString().Substring(0, totaledascontare.ToString().IndexOf(",") + 2)
             If UBound(Split(totaledascontare, ",")) = 1 Then
-                If espr.LastIndexOf(",") = espr.Length - 2 Then
+                If totaledascontare.ToString().LastIndexOf(",") = totaledascontare.ToString().Length - 2 Then
                     somma = 10
                     strspazio = "0"
                 ElseIf espr.LastIndexOf(",") = espr.Length - 1 Then
@@ -488,7 +490,7 @@ Partial Public Class FatturePAFast
 
             espr1 = totaleFinaledascontare.ToString().Substring(0, totaleFinaledascontare.ToString().IndexOf(",") + 2)
             If UBound(Split(totaleFinaledascontare, ",")) = 1 Then
-                If espr1.LastIndexOf(",") = espr1.Length - 2 Then
+                If totaleFinaledascontare.ToString().LastIndexOf(",") = totaleFinaledascontare.ToString().Length - 2 Then
                     somma = 10
                     strspazio = "0"
                 ElseIf espr1.LastIndexOf(",") = espr1.Length - 1 Then
@@ -509,7 +511,7 @@ Partial Public Class FatturePAFast
 
             Dim esprIva As String = totaleIva.ToString().Substring(0, totaleIva.ToString().IndexOf(",") + 2)
             If UBound(Split(totaleIva, ",")) = 1 Then
-                If esprIva.LastIndexOf(",") = esprIva.Length - 2 Then
+                If totaleIva.ToString().LastIndexOf(",") = totaleIva.ToString().Length - 2 Then
                     somma = 10
                     strspazio = "0"
                 ElseIf esprIva.LastIndexOf(",") = esprIva.Length - 1 Then
@@ -554,7 +556,7 @@ Partial Public Class FatturePAFast
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' The connection is closed only when the page completes; a jump to L0 leaves it open.
+        ' The connection is closed here when the page completes; after a jump to L0 it is closed at the end.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 L0:
@@ -573,6 +575,15 @@ L0:
                True)
         Else
         End If
+
+        If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        FontTitoliNFisc.Dispose()
+        FontCliente.Dispose()
+        FontPI.Dispose()
+        font.Dispose()
+        FontNumFisc.Dispose()
+        FontRider.Dispose()
 
     End Sub
 
