@@ -56,7 +56,9 @@ Partial Public Class FatturePAFast
         ' apart from y 111. Without one they start at y 20 in 11pt bold, 25 units apart.
         If System.IO.File.Exists(DatiEmittente) Then
             'C'è il percorso del Logo
-            e.Graphics.DrawImage(Image.FromFile(DatiEmittente), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(DatiEmittente)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
 
 
             s = (Leggi(1).ToString)
@@ -119,7 +121,7 @@ Partial Public Class FatturePAFast
         e.Graphics.DrawString(s, fnt10, Brushes.Black, 450, 40)
 
         'Indirizzo
-        s = "Via " & Me.TextBox63.Text.TrimStart("V") & " N° " & Me.TextBox62.Text
+        s = "Via " & If(Me.TextBox63.Text.StartsWith("Via "), Me.TextBox63.Text.Substring(4), Me.TextBox63.Text) & " N° " & Me.TextBox62.Text
         e.Graphics.DrawString(s, fnt10, Brushes.Black, 450, 60)
         'Comune
         s = Me.TextBox61.Text & " - " & Me.TextBox60.Text & " (" & Me.TextBox59.Text & ")"
@@ -143,7 +145,7 @@ Partial Public Class FatturePAFast
         e.Graphics.DrawString(s, fnt10, Brushes.Black, 40, 175)
         '-----Inizio aggiustamento numero fattura
         If Int(Me.TextBox74.Text.Substring(0, 4)) < 2013 Then
-            If Me.ComboBox6.Text <> " " Or Me.ComboBox6.Text <> "" Then
+            If Me.ComboBox6.Text <> " " And Me.ComboBox6.Text <> "" Then
                 s = Me.TextBox75.Text & "/" & Me.ComboBox6.Text
             Else
                 s = Me.TextBox75.Text
@@ -151,7 +153,7 @@ Partial Public Class FatturePAFast
             ' Up to year 2012 the number prints as number/suffix, left-aligned at x 210.
             e.Graphics.DrawString(s, fnt10, Brushes.Black, 210, 175)
         Else
-            If Me.ComboBox6.Text <> " " Or Me.ComboBox6.Text <> "" Then
+            If Me.ComboBox6.Text <> " " And Me.ComboBox6.Text <> "" Then
                 s = Me.TextBox75.Text & "/" & Me.TextBox74.Text.Substring(0, 4) & "/" & Me.ComboBox6.Text
             Else
                 s = Me.TextBox75.Text & "/" & Me.TextBox74.Text.Substring(0, 4)
@@ -233,11 +235,11 @@ Partial Public Class FatturePAFast
 
                 Else
 
-                    ' JJ is the number of 35-character lines the description needs, Int(len / 36)
+                    ' JJ is the number of 35-character lines the description needs, Int((len - 1) / 35)
                     ' + 1. A 40-character text gives Int(1.11) + 1 = 2 lines, characters 0-34 and
                     ' 35-39. Price, value and discount then go on the last of those lines, because
                     ' H1 has already moved.
-                    JJ = Int(Me.DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / (Lunghezza + 1)) + 1
+                    JJ = Int((Me.DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / Lunghezza) + 1
                     m = 0
                     For i = 0 To JJ - 1
                         If Me.DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > (i + 1) * Lunghezza Then
@@ -348,7 +350,7 @@ Partial Public Class FatturePAFast
                     ' character is kept.
                     VarTwoD = TotImpo1.ToString.Substring(0, TotImpo1.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpo1, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarTwoD.LastIndexOf(",") = VarTwoD.Length - 2 Then
+                        If TotImpo1.ToString.LastIndexOf(",") = TotImpo1.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -376,7 +378,7 @@ Partial Public Class FatturePAFast
                     SubTotDaStampare1 = Math.Round(SubTotDaStampare1, 2, MidpointRounding.AwayFromZero)
                     VarTwoI = SubTotDaStampare1.ToString.Substring(0, SubTotDaStampare1.ToString.IndexOf(",") + 2)
                     If UBound(Split(SubTotDaStampare1, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarTwoI.LastIndexOf(",") = VarTwoI.Length - 2 Then
+                        If SubTotDaStampare1.ToString.LastIndexOf(",") = SubTotDaStampare1.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -394,7 +396,7 @@ Partial Public Class FatturePAFast
                     e.Graphics.DrawString(SubTotDaStampare1 & SpazioCod, fnt10, Brushes.Black, 300 - Int(SubTotDaStampare1.ToString.Length) * 5 + Penalizzazione, 873)
                     VarThreeD = TotImpo2.ToString.Substring(0, TotImpo2.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpo2, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarThreeD.LastIndexOf(",") = VarThreeD.Length - 2 Then
+                        If TotImpo2.ToString.LastIndexOf(",") = TotImpo2.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -415,7 +417,7 @@ Partial Public Class FatturePAFast
                     SubTotDaStampare2 = Math.Round(SubTotDaStampare2, 2, MidpointRounding.AwayFromZero)
                     VarThreeI = SubTotDaStampare2.ToString.Substring(0, SubTotDaStampare2.ToString.IndexOf(",") + 2)
                     If UBound(Split(SubTotDaStampare2, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarThreeI.LastIndexOf(",") = VarThreeI.Length - 2 Then
+                        If SubTotDaStampare2.ToString.LastIndexOf(",") = SubTotDaStampare2.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -433,7 +435,7 @@ Partial Public Class FatturePAFast
                     e.Graphics.DrawString(SubTotDaStampare2 & SpazioCod, fnt10, Brushes.Black, 300 - Int(VarThreeI.ToString.Length) * 5 + Penalizzazione, 895)
                     VarFourD = TotImpo3.ToString.Substring(0, TotImpo3.ToString.IndexOf(",") + 2)
                     If UBound(Split(TotImpo3, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarFourD.LastIndexOf(",") = VarFourD.Length - 2 Then
+                        If TotImpo3.ToString.LastIndexOf(",") = TotImpo3.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -455,7 +457,7 @@ Partial Public Class FatturePAFast
 
                     VarFourI = SubTotDaStampare3.ToString.Substring(0, SubTotDaStampare3.ToString.IndexOf(",") + 2)
                     If UBound(Split(SubTotDaStampare3, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarFourI.LastIndexOf(",") = VarFourI.Length - 2 Then
+                        If SubTotDaStampare3.ToString.LastIndexOf(",") = SubTotDaStampare3.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -473,7 +475,7 @@ Partial Public Class FatturePAFast
                     e.Graphics.DrawString(SubTotDaStampare3 & SpazioCod, fnt10, Brushes.Black, 300 - Int(VarFourI.ToString.Length) * 5 + Penalizzazione, 917)
                     VarTotDaStampareA = TotImpo4.ToString.Substring(0, TotImpo4.ToString.IndexOf(",") + 2)
                     If UBound(Split(VarTotDaStampareA, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarTotDaStampareA.LastIndexOf(",") = VarTotDaStampareA.Length - 2 Then
+                        If TotImpo4.ToString.LastIndexOf(",") = TotImpo4.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -494,7 +496,7 @@ Partial Public Class FatturePAFast
                     SubTotDaStampare4 = Math.Round(SubTotDaStampare4, 2, MidpointRounding.AwayFromZero)
                     VarRigiaSpese = SubTotDaStampare4.ToString.Substring(0, SubTotDaStampare4.ToString.IndexOf(",") + 2)
                     If UBound(Split(SubTotDaStampare4, ",", , CompareMethod.Binary)) = 1 Then
-                        If VarRigiaSpese.LastIndexOf(",") = VarRigiaSpese.Length - 2 Then
+                        If SubTotDaStampare4.ToString.LastIndexOf(",") = SubTotDaStampare4.ToString.Length - 2 Then
                             Penalizzazione = 10
                             SpazioCod = "0"
                         Else
@@ -518,7 +520,7 @@ Partial Public Class FatturePAFast
             ' loop. Rows whose rate matches none of FIVA1-4 are therefore not counted here.
             VarTotFatture = TotImposta.ToString.Substring(0, TotImposta.ToString.IndexOf(",") + 2)
             If UBound(Split(TotImposta, ",", , CompareMethod.Binary)) = 1 Then
-                If VarTotFatture.LastIndexOf(",") = VarTotFatture.Length - 2 Then
+                If TotImposta.ToString.LastIndexOf(",") = TotImposta.ToString.Length - 2 Then
                     Penalizzazione = 10
                     SpazioCod = "0"
                 Else
@@ -540,7 +542,7 @@ Partial Public Class FatturePAFast
 
             VarSubFat = SubtotFatture.ToString.Substring(0, SubtotFatture.ToString.IndexOf(",") + 2)
             If UBound(Split(SubtotFatture, ",", , CompareMethod.Binary)) = 1 Then
-                If VarSubFat.LastIndexOf(",") = VarSubFat.Length - 2 Then
+                If SubtotFatture.ToString.LastIndexOf(",") = SubtotFatture.ToString.Length - 2 Then
                     Penalizzazione = 10
                     SpazioCod = "0"
                 Else
@@ -560,7 +562,7 @@ Partial Public Class FatturePAFast
             SubTot = SubtotFatture - TotImposta
             VarSubTot = SubTot.ToString.Substring(0, SubTot.ToString.IndexOf(",") + 2)
             If UBound(Split(SubTot, ",", , CompareMethod.Binary)) = 1 Then
-                If VarSubTot.LastIndexOf(",") = VarSubTot.Length - 2 Then
+                If SubTot.ToString.LastIndexOf(",") = SubTot.ToString.Length - 2 Then
                     Penalizzazione = 10
                     SpazioCod = "0"
                 Else
@@ -582,7 +584,7 @@ Partial Public Class FatturePAFast
             ' The document total line shows the sum of the four computed taxes.
             VarTotDaStampare = TotDaStampare.ToString.Substring(0, TotDaStampare.ToString.IndexOf(",") + 2)
             If UBound(Split(TotDaStampare, ",", , CompareMethod.Binary)) = 1 Then
-                If VarTotDaStampare.LastIndexOf(",") = VarTotDaStampare.Length - 2 Then
+                If TotDaStampare.ToString.LastIndexOf(",") = TotDaStampare.ToString.Length - 2 Then
                     Penalizzazione = 10
                     SpazioCod = "0"
                 Else
@@ -637,6 +639,8 @@ Partial Public Class FatturePAFast
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 L0:
+        If Leggi IsNot Nothing AndAlso Not Leggi.IsClosed Then Leggi.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' L0 is reached both by falling through and by an error jump. Err.Number is non-zero only
         ' in the second case.
         If Err.Number Then
@@ -650,5 +654,11 @@ L0:
 
         Else
         End If
+        fnt8.Dispose()
+        fnt10.Dispose()
+        fnt10B.Dispose()
+        fnt10GG.Dispose()
+        fnt16.Dispose()
+        fnt5.Dispose()
     End Sub
 End Class
