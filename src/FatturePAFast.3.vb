@@ -221,7 +221,7 @@ Partial Public Class FatturePAFast
                 objReader9.Read()
                 ' Only the first DatiFatture row is read. Column 17 holds the suffix used both to
                 ' filter the transmission counts and to build TextBox4.
-                Suffisso = objReader9.Item(17)
+                Suffisso = objReader9.Item(17).ToString
                 objReader9.Close()
             End If
 
@@ -315,6 +315,10 @@ Partial Public Class FatturePAFast
         Catch ex As Exception
 
         End Try
+
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
 
     End Sub
 
@@ -624,12 +628,12 @@ Partial Public Class FatturePAFast
                     TextBox24.Text = objReader5.Item(3).ToString.TrimEnd(" "c, ChrW(0)) ' Indirizzo
                     TextBox25.Text = objReader5.Item(4).ToString.TrimEnd(" "c, ChrW(0)) ' N.Civico
                     ' With column 13 empty, a town written as "Milano (MI)" is split into "Milano"
-                    ' and "(MI)", keeping the parentheses. Without both parentheses, column 5 is
+                    ' and "MI", dropping the parentheses. Without both parentheses, column 5 is
                     ' the town and column 12 the province.
                     If objReader5.Item(13).ToString = "" Then
                         If objReader5.Item(5).ToString.Contains("(") And objReader5.Item(5).ToString.Contains(")") Then
                             TextBox26.Text = objReader5.Item(5).ToString.Substring(0, objReader5.Item(5).ToString.IndexOf("(")).TrimEnd(" "c, ChrW(0)) 'Comune                        
-                            TextBox27.Text = objReader5.Item(5).ToString.Substring(objReader5.Item(5).ToString.IndexOf("("), objReader5.Item(5).ToString.Length - objReader5.Item(5).ToString.IndexOf("(")).TrimEnd(" "c, ChrW(0)) 'Provincia
+                            TextBox27.Text = objReader5.Item(5).ToString.Substring(objReader5.Item(5).ToString.IndexOf("("), objReader5.Item(5).ToString.Length - objReader5.Item(5).ToString.IndexOf("(")).Trim("("c, ")"c, " "c, ChrW(0)) 'Provincia
                         Else
                             TextBox26.Text = objReader5.Item(5).ToString.TrimEnd(" "c, ChrW(0)) 'Comune
                             TextBox27.Text = objReader5.Item(12).ToString.TrimEnd(" "c, ChrW(0)) 'Provincia
