@@ -152,6 +152,8 @@ End Sub
 
         Exit Sub
 ErrorHandler:
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Str$(Err.Number) + " in Form " + Me.Name.ToString + _
                 vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
