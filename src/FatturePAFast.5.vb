@@ -78,12 +78,12 @@ Partial Public Class FatturePAFast
         xml &= TAB & TAB & TAB & TAB & "<RegimeFiscale>" & TextBox22.Text & "</RegimeFiscale>" & vbCrLf
         xml &= TAB & TAB & TAB & "</DatiAnagrafici>" & vbCrLf
         xml &= TAB & TAB & TAB & "<Sede>" & vbCrLf
-        xml &= TAB & TAB & TAB & TAB & "<Indirizzo>" & TextBox23.Text & "</Indirizzo>" & vbCrLf
+        xml &= TAB & TAB & TAB & TAB & "<Indirizzo>" & TextBox23.Text.Replace("&", "&amp;").Replace("<", "&lt;") & "</Indirizzo>" & vbCrLf
         If TextBox24.Text <> "" Then
             xml &= TAB & TAB & TAB & TAB & "<NumeroCivico>" & TextBox24.Text & "</NumeroCivico>" & vbCrLf
         End If
         xml &= TAB & TAB & TAB & TAB & "<CAP>" & TextBox25.Text & "</CAP>" & vbCrLf
-        xml &= TAB & TAB & TAB & TAB & "<Comune>" & TextBox26.Text & "</Comune>" & vbCrLf
+        xml &= TAB & TAB & TAB & TAB & "<Comune>" & TextBox26.Text.Replace("&", "&amp;").Replace("<", "&lt;") & "</Comune>" & vbCrLf
         ' Parentheses are stripped, so "(MI)" becomes "MI".
         xml &= TAB & TAB & TAB & TAB & "<Provincia>" & TextBox27.Text.Replace("(", "").Replace(")", "") & "</Provincia>" & vbCrLf
         xml &= TAB & TAB & TAB & TAB & "<Nazione>" & TextBox7.Text & "</Nazione>" & vbCrLf
@@ -114,12 +114,12 @@ Partial Public Class FatturePAFast
         xml &= TAB & TAB & TAB & TAB & "</Anagrafica>" & vbCrLf
         xml &= TAB & TAB & TAB & "</DatiAnagrafici>" & vbCrLf
         xml &= TAB & TAB & TAB & "<Sede>" & vbCrLf
-        xml &= TAB & TAB & TAB & TAB & "<Indirizzo>" & TextBox63.Text & "</Indirizzo>" & vbCrLf
+        xml &= TAB & TAB & TAB & TAB & "<Indirizzo>" & TextBox63.Text.Replace("&", "&amp;").Replace("<", "&lt;") & "</Indirizzo>" & vbCrLf
         If TextBox62.Text <> "" Then
             xml &= TAB & TAB & TAB & TAB & "<NumeroCivico>" & TextBox62.Text & "</NumeroCivico>" & vbCrLf
         End If
         xml &= TAB & TAB & TAB & TAB & "<CAP>" & TextBox61.Text & "</CAP>" & vbCrLf
-        xml &= TAB & TAB & TAB & TAB & "<Comune>" & TextBox60.Text & "</Comune>" & vbCrLf
+        xml &= TAB & TAB & TAB & TAB & "<Comune>" & TextBox60.Text.Replace("&", "&amp;").Replace("<", "&lt;") & "</Comune>" & vbCrLf
         xml &= TAB & TAB & TAB & TAB & "<Provincia>" & TextBox59.Text.Replace("(", "").Replace(")", "") & "</Provincia>" & vbCrLf
         xml &= TAB & TAB & TAB & TAB & "<Nazione>" & TextBox8.Text & "</Nazione>" & vbCrLf
         xml &= TAB & TAB & TAB & "</Sede>" & vbCrLf
@@ -177,8 +177,8 @@ Partial Public Class FatturePAFast
             If ComboBox15.Text <> "NO" And ComboBox15.Text <> "" Then
                 xml &= TAB & TAB & TAB & TAB & TAB & "<Ritenuta>" & ComboBox15.Text & "</Ritenuta>" & vbCrLf
             End If
-            If TextBox85.Text.Replace(",", ".") = "0.00" Then
-                xml &= TAB & TAB & TAB & TAB & TAB & "<Natura>" & TextBox85.Text.Replace(",", ".") & "</Natura>" & vbCrLf
+            If ControlloDecimali(TextBox84.Text).Replace(",", ".") = "0.00" Then
+                xml &= TAB & TAB & TAB & TAB & TAB & "<Natura>" & TextBox85.Text & "</Natura>" & vbCrLf
             End If
             If TextBox86.Text.Replace(",", ".") <> "" Then
                 xml &= TAB & TAB & TAB & TAB & TAB & "<RiferimentoAmministrazione>" & TextBox86.Text.Replace(",", ".") & "</RiferimentoAmministrazione>" & vbCrLf
@@ -195,7 +195,7 @@ Partial Public Class FatturePAFast
             'numerazione
             xml &= TAB & TAB & TAB & "<DettaglioLinee>" & vbCrLf
             xml &= TAB & TAB & TAB & TAB & "<NumeroLinea>" & Int(i + 1).ToString & "</NumeroLinea>" & vbCrLf
-            xml &= TAB & TAB & TAB & TAB & "<Descrizione>" & DataGridView1.Item(3, i).Value.Replace("&", "e") & "</Descrizione>" & vbCrLf
+            xml &= TAB & TAB & TAB & TAB & "<Descrizione>" & Convert.ToString(DataGridView1.Item(3, i).Value).Replace("&", "e") & "</Descrizione>" & vbCrLf
             xml &= TAB & TAB & TAB & TAB & "<Quantita>" & ControlloDecimali(DataGridView1.Item(1, i).Value.ToString).Replace(",", ".").Replace(".00.00", ".00") & "</Quantita>" & vbCrLf
             xml &= TAB & TAB & TAB & TAB & "<UnitaMisura>" & DataGridView1.Item(0, i).Value & "</UnitaMisura>" & vbCrLf
             ' Unit price is the line total divided by quantity. Dots become commas so the implicit
@@ -220,6 +220,7 @@ Partial Public Class FatturePAFast
         ReDim Imposta(4)
         ' With no grid rows, no DatiRiepilogo is written and the connection is never opened.
         If DataGridView1.RowCount > 0 Then
+            Try
             If objConnectionFTPA.State = ConnectionState.Closed Then
                 objConnectionFTPA.Open()
             End If
@@ -351,6 +352,7 @@ Partial Public Class FatturePAFast
                             ' NumNature sets how many rows are read from the distinct Natura
                             ' query, so both queries must keep the same WHERE clause.
                             For a As Integer = 0 To NumNature - 1 Step 1
+                                If a > 0 Then xml &= TAB & TAB & TAB & "</DatiRiepilogo>" & vbCrLf & TAB & TAB & TAB & "<DatiRiepilogo>" & vbCrLf
                                 objREADER1.Read()
                                 ' Single quotes in Natura are doubled to keep the SQL literal
                                 ' intact.
@@ -386,9 +388,15 @@ Partial Public Class FatturePAFast
                 Next
                 objREADER.Close()
             End If
+            Finally
+            If objREADER3 IsNot Nothing AndAlso Not objREADER3.IsClosed Then objREADER3.Close()
+            If objREADER2 IsNot Nothing AndAlso Not objREADER2.IsClosed Then objREADER2.Close()
+            If objREADER1 IsNot Nothing AndAlso Not objREADER1.IsClosed Then objREADER1.Close()
+            If objREADER IsNot Nothing AndAlso Not objREADER.IsClosed Then objREADER.Close()
             If objConnectionFTPA.State = ConnectionState.Open Then
                 objConnectionFTPA.Close()
             End If
+            End Try
         End If
         xml &= TAB & TAB & "</DatiBeniServizi>" & vbCrLf
         xml &= TAB & TAB & "<DatiPagamento>" & vbCrLf
@@ -403,15 +411,15 @@ Partial Public Class FatturePAFast
             For i = 0 To 3 Step 1
                 TotaleFattura = TotaleFattura + DataGridView2.Item(0, i).Value
             Next
-            ' VARCassaPrev is added even when CheckBox10 is unchecked.
-            TotaleFattura = TotaleFattura + VARCassaPrev
+            ' VARCassaPrev is added only when CheckBox10 is checked.
+            If CheckBox10.Checked Then TotaleFattura = TotaleFattura + VARCassaPrev
             For w = 0 To 3 Step 1
                 TotaleFattura = TotaleFattura + Imposta(w)
             Next
 
-            ' The withholding is subtracted even when CheckBox2 is unchecked, because
+            ' The withholding is subtracted only when CheckBox2 is checked, although
             ' RitenutaAcconto is parsed regardless.
-            TotaleFattura = TotaleFattura - RitenutaAcconto
+            If CheckBox2.Checked Then TotaleFattura = TotaleFattura - RitenutaAcconto
             xml &= TAB & TAB & TAB & TAB & "<ImportoPagamento>" & ControlloDecimali(TotaleFattura.ToString).Replace(",", ".") & "</ImportoPagamento>" & vbCrLf
         Catch erro As Exception
             xml &= TAB & TAB & TAB & TAB & "<ImportoPagamento>0.00</ImportoPagamento>" & vbCrLf
