@@ -103,11 +103,15 @@ Partial Public Class FatturePAFast
         If TextBox3.Text = "" Or TextBox3.TextLength <> 11 Then
             TextBox3.BackColor = Color.Red
             ' IntestatarioDaInserire is a String, so it stores "1" or "0". TextBox3 and TextBox13
-            ' both set it, so it reflects whichever of the two changed last.
+            ' both set it, and it is "0" only when both boxes are valid.
             IntestatarioDaInserire = 1
         Else
             TextBox3.BackColor = Color.White
-            IntestatarioDaInserire = 0
+            If TextBox13.Text = "" Then
+                IntestatarioDaInserire = 1
+            Else
+                IntestatarioDaInserire = 0
+            End If
         End If
         VisualizzazioneXML()
     End Sub
@@ -118,7 +122,11 @@ Partial Public Class FatturePAFast
             IntestatarioDaInserire = 1
         Else
             TextBox13.BackColor = Color.White
-            IntestatarioDaInserire = 0
+            If TextBox3.Text = "" Or TextBox3.TextLength <> 11 Then
+                IntestatarioDaInserire = 1
+            Else
+                IntestatarioDaInserire = 0
+            End If
         End If
         VisualizzazioneXML()
     End Sub
