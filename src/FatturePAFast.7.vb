@@ -84,7 +84,7 @@ Errore:
         TextBox156.Text = ""
         TextBox162.Text = "0.00"
         TextBox158.Text = ""
-        ComboBox4.SelectedIndex = ComboBox4.SelectionStart
+        ComboBox4.SelectedIndex = 0
     End Sub
 
     ''' <summary>
@@ -178,8 +178,8 @@ Errore:
     ''' </summary>
     Private Sub sistemadecimaliMOD()
         Dim Decimali As Object = ""
-        ' Quantity and line total (cell 8) are switched from dot to comma before padding. Cells 4,
-        ' 5 and 7 are padded as stored.
+        ' Quantity, taxable amount (cell 5) and line total (cell 8) are switched from dot to comma
+        ' before padding. Cells 4 and 7 are padded as stored.
         Dim qta = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value.ToString.Replace(".", ",")
         If UBound(Split(qta, ",")) = 1 Then
             If qta.LastIndexOf(",") = qta.Length - 2 Then
@@ -208,7 +208,7 @@ Errore:
         End If
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value = val & Decimali
 
-        Dim Prezzo As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+        Dim Prezzo As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString.Replace(".", ",")
         Decimali = ""
         If UBound(Split(Prezzo, ",")) = 1 Then
             If Prezzo.LastIndexOf(",") = Prezzo.Length - 2 Then
