@@ -11,11 +11,13 @@ Partial Public Class FatturePAFast
     Private Sub SalvaFtPR()
 
         ' Writes one invoice as a document row and then one row in each header and body table, all
-        ' keyed by the new document ID. No transaction wraps the inserts, so an exception partway
-        ' leaves the rows already written in place and leaves the connection open.
+        ' keyed by the new document ID. All inserts run in one transaction; an exception partway
+        ' leaves it uncommitted, and closing the connection rolls it back.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim Transazione As OleDbTransaction = objConnection.BeginTransaction()
+        Try
 
         Dim cmdFatturaDocumento As OleDb.OleDbCommand
         Dim cmdFatturaIntestazioneDatiTrasmissione As OleDb.OleDbCommand
@@ -62,7 +64,7 @@ Partial Public Class FatturePAFast
         ' The highest ID in DocFtPA plus TipoTrasmissione, the row SalvaDOC has just written, is
         ' stored in the DOC column of the new document.
         Dim StrSQL As Object = "SELECT max(ID) FROM DocFtPA" + TipoTrasmissione
-        cmdIDFatt = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdIDFatt = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         rdIDFatt = cmdIDFatt.ExecuteReader
         rdIDFatt.Read()
         IDFatt = rdIDFatt(0)
@@ -79,7 +81,7 @@ Partial Public Class FatturePAFast
         ' must keep the order Numero, Anno, Mese, Giorno, Numerazione, ModXML, NomeFile.
         StrSQL &= "(" & FatturaID & ",?,?,?,?,"
         StrSQL &= "?,'NO','NO','NO','NO'," & IDFatt & ",'',?,?,'')"
-        cmdFatturaDocumento = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaDocumento = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         cmdFatturaDocumento.Parameters.AddWithValue("@Numero", TextBox75.Text)
         ' TextBox74 must hold the date as YYYY-MM-DD: year at 0-3, month at 5-6, day at 8-9. Text
         ' shorter than 10 characters makes Substring throw ArgumentOutOfRangeException.
@@ -97,7 +99,7 @@ Partial Public Class FatturePAFast
         ' The highest ID is taken as the row just inserted, and every later row uses it as
         ' IDFattura. Nothing may insert into this table between the two statements.
         StrSQL = "SELECT max(ID) FROM FattureElettroniche" + TipoTrasmissione
-        cmdNumDT = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdNumDT = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         rdNumDT = cmdNumDT.ExecuteReader
         rdNumDT.Read()
         NumDT = rdNumDT(0)
@@ -113,7 +115,7 @@ Partial Public Class FatturePAFast
         ' Doubling each single quote keeps typed text inside its SQL string literal.
         StrSQL &= "(" & NumDT & ",'" & ComboBox1.Text.Replace("'", "''") & "','" & TextBox14.Text.Replace("'", "''") & "','" & TextBox4.Text.Replace("'", "''") & "','" & TipoTrasmissione & "','" & TextBox6.Text.Replace("'", "''") & "',"
         StrSQL &= "'','','" + TextBox209.Text.Replace("'", "''") + "')"
-        cmdFatturaIntestazioneDatiTrasmissione = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaIntestazioneDatiTrasmissione = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaIntestazioneDatiTrasmissione = CType(cmdFatturaIntestazioneDatiTrasmissione.ExecuteScalar, OleDbDataAdapter)
 
         If objConnection.State = ConnectionState.Closed Then
@@ -147,7 +149,7 @@ Partial Public Class FatturePAFast
         StrSQL &= "'" + SiStabile + "','','','',"
         StrSQL &= "'','','" + SiREA + "','" + TextBox11.Text.Replace("'", "''") + "','" + TextBox12.Text.Replace("'", "''") + "','" + SpA + "','" + SApA + "','" + Ssrl + "','','',"
         StrSQL &= "'" + ComboBox8.Text.Replace("'", "''") + "','','','','')"
-        cmdFatturaIntestazioneCedentePrestatore = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaIntestazioneCedentePrestatore = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaIntestazioneCedentePrestatore = CType(cmdFatturaIntestazioneCedentePrestatore.ExecuteScalar, OleDbDataAdapter)
 
         If objConnection.State = ConnectionState.Closed Then
@@ -165,7 +167,7 @@ Partial Public Class FatturePAFast
         StrSQL &= "(" & NumDT & ",'" & SiRapp & "','','','','" & PGRapp & "',"
         StrSQL &= "'','','',"
         StrSQL &= "'','')"
-        cmdFatturaIntestazioneRappresentanteFiscale = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaIntestazioneRappresentanteFiscale = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaIntestazioneRappresentanteFiscale = CType(cmdFatturaIntestazioneRappresentanteFiscale.ExecuteScalar, OleDbDataAdapter)
 
         If objConnection.State = ConnectionState.Closed Then
@@ -197,7 +199,7 @@ Partial Public Class FatturePAFast
         StrSQL &= "'','','',"
         StrSQL &= "" & RappresentanteFiscale & ",'','',"
         StrSQL &= "" & AnagraficaRF & ",'','','')"
-        cmdFatturaIntestazioneCessionarioCommittente = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaIntestazioneCessionarioCommittente = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaIntestazioneCessionarioCommittente = CType(cmdFatturaIntestazioneCessionarioCommittente.ExecuteScalar, OleDbDataAdapter)
 
         If objConnection.State = ConnectionState.Closed Then
@@ -213,7 +215,7 @@ Partial Public Class FatturePAFast
         StrSQL &= "(" & NumDT & ",'" & SiTerzoIntermediario & "','','','','" & PGTerzo & "',"
         StrSQL &= "'','','',"
         StrSQL &= "'','','')"
-        cmdFatturaIntestazioneTerzoIntermediario = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaIntestazioneTerzoIntermediario = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaIntestazioneTerzoIntermediario = CType(cmdFatturaIntestazioneTerzoIntermediario.ExecuteScalar, OleDbDataAdapter)
 
 
@@ -244,7 +246,7 @@ Partial Public Class FatturePAFast
             StrSQL &= "'','','" + DataGridView3.Item(1, 0).Value.ToString.Replace("'", "''") + "','',"
             StrSQL &= "'','')"
         End If
-        cmdFatturaCorpoDatiGenerali = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaCorpoDatiGenerali = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaCorpoDatiGenerali = CType(cmdFatturaCorpoDatiGenerali.ExecuteScalar, OleDbDataAdapter)
 
 
@@ -258,7 +260,7 @@ Partial Public Class FatturePAFast
             StrSQL &= "(" & NumDT & "," & FatturaID & ",'" & ComboBox16.Text.Replace("'", "''") & "','" & TextBox83.Text.Replace("'", "''") & "',"
             StrSQL &= "'" + TextBox82.Text.Replace("'", "''") + "','" + TextBox81.Text.Replace("'", "''") + "','" + TextBox84.Text.Replace("'", "''") + "',"
             StrSQL &= "'" + ComboBox15.Text.Replace("'", "''") + "','" + TextBox85.Text.Replace("'", "''") + "','" + TextBox86.Text.Replace("'", "''") + "')"
-            Dim cmdFatturaCorpoCassa As OleDb.OleDbCommand = New OleDb.OleDbCommand(StrSQL, objConnection)
+            Dim cmdFatturaCorpoCassa As OleDb.OleDbCommand = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
             Dim daFatturaCorpoCassa As OleDb.OleDbDataAdapter = CType(cmdFatturaCorpoCassa.ExecuteScalar, OleDbDataAdapter)
         End If
 
@@ -278,7 +280,9 @@ Partial Public Class FatturePAFast
             ' The length is counted after quotes are doubled. The stored description is at most
             ' 253 characters, and the full text is saved in the RigheFt table below.
             If Descrizione.Length > 250 Then
-                Descrizione = Descrizione.Substring(0, 250) + "..."
+                Dim Tronca As String = Descrizione.Substring(0, 250)
+                If (Tronca.Length - Tronca.TrimEnd("'"c).Length) Mod 2 = 1 Then Tronca = Tronca.Substring(0, 249)
+                Descrizione = Tronca + "..."
             End If
 
             ' FT Corpo Linee
@@ -305,21 +309,21 @@ Partial Public Class FatturePAFast
             ' Imposta is column 8 minus column 5, e.g. 122 - 100 = 22. Both are stored with a dot,
             ' as Fatture Elettroniche PA/PR put them unquoted into their summary rows.
             StrSQL &= "'" + (DataGridView1.Item(8, i).Value - DataGridView1.Item(5, i).Value).ToString.Replace("'", "''").Replace(",", ".") + "','I','')"
-            cmdFatturaCorpoDettaglioLinee = New OleDb.OleDbCommand(StrSQL, objConnection)
+            cmdFatturaCorpoDettaglioLinee = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
             daFatturaCorpoDettaglioLinee = CType(cmdFatturaCorpoDettaglioLinee.ExecuteScalar, OleDbDataAdapter)
 
 
             ' ID corpo linea
             Coll = 0
             StrSQL = "SELECT max(ID) FROM FattureElettroniche" + TipoTrasmissione + "CorpoSalvaDatiBeniServiziDL"
-            cmdIDLinea = New OleDb.OleDbCommand(StrSQL, objConnection)
+            cmdIDLinea = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
             rdIDLinea = cmdIDLinea.ExecuteReader
             rdIDLinea.Read()
             Coll = rdIDLinea(0)
             rdIDLinea.Close()
 
             StrSQL = "INSERT INTO RigheFt" + TipoTrasmissione + "1000 (IDFatt,IDRiga, Testo) VALUES (" & NumDT & "," & Coll & ",'" & DataGridView1.Item(3, i).Value.ToString.Replace("'", "''") & "')"
-            cmdRigaTesto = New OleDb.OleDbCommand(StrSQL, objConnection)
+            cmdRigaTesto = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
             daRigaTesto = CType(cmdRigaTesto.ExecuteScalar, OleDbDataAdapter)
 
         Next
@@ -344,11 +348,15 @@ Partial Public Class FatturePAFast
         StrSQL &= "'" + TextBox196.Text.Replace("'", "''") + "','','',"
         StrSQL &= "'','','',"
         StrSQL &= "'','','')"
-        cmdFatturaCorpoDatiPagamento = New OleDb.OleDbCommand(StrSQL, objConnection)
+        cmdFatturaCorpoDatiPagamento = New OleDb.OleDbCommand(StrSQL, objConnection, Transazione)
         daFatturaCorpoDatiPagamento = CType(cmdFatturaCorpoDatiPagamento.ExecuteScalar, OleDbDataAdapter)
+        Transazione.Commit()
 
-        ' The connection is closed even when it was already open before this method ran.
+        Finally
+        ' The connection is closed even when it was already open before this method ran. Closing
+        ' it before the commit rolls back the transaction and releases any open reader.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
 
     End Sub
 
