@@ -87,7 +87,7 @@ Partial Public Class FatturePAFast
         ResetRitenuta()
         ResetPrevidenza()
         riempicomboNumerazione()
-        ComboBox9.SelectedIndex = ComboBox9.SelectionStart
+        ComboBox9.SelectedIndex = 0
         Button51.Text = "INSERIMENTO DOCUMENTO"
         Button51.BackColor = SystemColors.Control
         DateTimePicker1.Value = Date.Today
@@ -191,6 +191,7 @@ Partial Public Class FatturePAFast
                     objREADER4.Close()
 
                     For B = 0 To ConteggioB - 1
+                        Dim objREADER5 As OleDbDataReader = Nothing
                         ' A failure anywhere in this block drops the rest of it silently. The grid
                         ' row is added before the reads, so it stays with only some of its columns
                         ' filled.
@@ -201,15 +202,17 @@ Partial Public Class FatturePAFast
                             DataGridView4.Item(1, DataGridView4.RowCount - 1).Value = objREADER3.Item(2)
                             DataGridView4.Item(2, DataGridView4.RowCount - 1).Value = objREADER3.Item(1)
 
-                            ' This query filters on DOC only and reads a single row. Every grid
-                            ' row added for the same document shows that document's lowest-ID
-                            ' record.
-                            Query = "SELECT * FROM FattureElettroniche" & TipoTrasmissioneRicerca & " WHERE DOC=? ORDER BY ID ASC"
+                            ' This query filters on DOC and year and reads the B-th record, so
+                            ' each grid row added for the same document shows its own record.
+                            Query = "SELECT * FROM FattureElettroniche" & TipoTrasmissioneRicerca & " WHERE DOC=? AND Anno=? ORDER BY ID ASC"
                             Dim objCMD5 As OleDbCommand = New OleDbCommand(Query, objConnection)
                             objCMD5.Parameters.AddWithValue("@DOC", objREADER3.Item(0))
-                            Dim objREADER5 As OleDbDataReader = objCMD5.ExecuteReader()
+                            objCMD5.Parameters.AddWithValue("@Anno", NumericUpDown1.Value)
+                            objREADER5 = objCMD5.ExecuteReader()
 
-                            objREADER5.Read()
+                            For R = 0 To B
+                                objREADER5.Read()
+                            Next
 
                             DataGridView4.Item(3, DataGridView4.RowCount - 1).Value = objREADER5.Item(0)
                             ' Column 4 holds the number and numbering series joined by a slash,
@@ -243,7 +246,7 @@ Partial Public Class FatturePAFast
                             objREADER9.Close()
 
                         Catch ex As Exception
-
+                            If objREADER5 IsNot Nothing AndAlso Not objREADER5.IsClosed Then objREADER5.Close()
                         End Try
                     Next
                 Next
@@ -258,8 +261,9 @@ Partial Public Class FatturePAFast
 
     Private Sub DataGridView4_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView4.CellClick
         ' Collapses a doubled ".00" before "<" in column 7. For example "100.00.00<" becomes
-        ' "100.00<". The cell must hold text.
-        TextBox10.Text = DataGridView4.Item(7, DataGridView4.CurrentRow.Index).Value.Replace(".00.00<", ".00<")
+        ' "100.00<". An empty cell gives an empty box.
+        If DataGridView4.CurrentRow Is Nothing Then Exit Sub
+        TextBox10.Text = Convert.ToString(DataGridView4.Item(7, DataGridView4.CurrentRow.Index).Value).Replace(".00.00<", ".00<")
     End Sub
 
     Private Sub DataGridView4_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView4.CellContentClick
@@ -320,9 +324,8 @@ Partial Public Class FatturePAFast
         TextBox75.Text = DataGridView4.Item(4, DataGridView4.CurrentRow.Index).Value.ToString.Replace("/PA", "").Replace("/PB", "").Replace("/PC", "").Replace("/PD", "").Replace("/PE", "")
 
         ' Column 5 is always "yyyy-MM-dd", as built in RiempiElencoFatture, so fixed offsets work.
-        ' "2023-07-05" becomes "05/07/2023", and Visual Basic converts that string to a Date using
-        ' the current culture's day and month order.
-        DateTimePicker1.Value = DataGridView4.Item(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(8, 2) & "/" & DataGridView4.Item(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(5, 2) & "/" & DataGridView4.Item(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(0, 4)
+        ' "2023-07-05" becomes 5 July 2023, built from year, month and day whatever the culture.
+        DateTimePicker1.Value = New Date(CInt(DataGridView4.Item(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(0, 4)), CInt(DataGridView4.Item(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(5, 2)), CInt(DataGridView4.Item(5, DataGridView4.CurrentRow.Index).Value.ToString.Substring(8, 2)))
 
         ' Records the transmission type as it was before any edits are made.
         TipoTrasmissionePreModifica = TipoTrasmissione
@@ -475,7 +478,7 @@ Partial Public Class FatturePAFast
             objREADER5.Close()
 
         Catch ex As Exception
-
+            If objREADER5 IsNot Nothing AndAlso Not objREADER5.IsClosed Then objREADER5.Close()
         End Try
 
 
