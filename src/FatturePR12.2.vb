@@ -47,6 +47,9 @@ Partial Public Class FatturePR12
         numero = rs(0)
 
         rs.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
 
         Return numero
     End Function
@@ -77,6 +80,9 @@ Partial Public Class FatturePR12
                     objConnectionFTPA.Close()
                 End If
             Catch ex As Exception
+                If objConnectionFTPA.State = ConnectionState.Open Then
+                    objConnectionFTPA.Close()
+                End If
                 MsgBox("Il File necessario per le FtPA non è installato ed, al momento, non è possibile scaricarlo dalla rete!" & vbNewLine & "Controllare la connesisone ad internet e riprovare." & vbNewLine & "Se il problema persiste contattare il fornitore del software al numero: " & Principale.TextBox3.Text & " oppure " & Principale.TextBox2.Text, MsgBoxStyle.Critical)
                 Me.Close()
             End Try
