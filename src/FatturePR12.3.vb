@@ -306,9 +306,8 @@ Partial Public Class FatturePR12
         ComboBox66.Items.Add("D")
         ComboBox66.Items.Add("E")
         ComboBox66.Items.Add("PA")
-        ComboBox66.Items.Add("PA")
         ComboBox66.Items.Add("PB")
-        ComboBox66.Items.Add("PA")
+        ComboBox66.Items.Add("PC")
         ComboBox66.Items.Add("PD")
         ComboBox66.Items.Add("PE")
 
