@@ -293,7 +293,6 @@ Partial Public Class FatturePR12
             VarTesto &= NR & NR & NR & NR & NR & "<IdPaese>" & VARCombobox34 & "</IdPaese>" & vbNewLine
             VarTesto &= NR & NR & NR & NR & NR & "<IdCodice>" & TextBox222.Text & "</IdCodice>" & vbNewLine
             VarTesto &= NR & NR & NR & NR & "</IdFiscaleIVA>" & vbNewLine
-            VarTesto &= NR & NR & NR & "</DatiAnagrafici>" & vbNewLine
 
             VarTesto &= NR & NR & NR & NR & "<Anagrafica>" & vbNewLine
             If RadioButton13.Checked Then
@@ -303,6 +302,7 @@ Partial Public Class FatturePR12
                 VarTesto &= NR & NR & NR & NR & NR & "<Cognome>" & TextBox218.Text & "</Cognome>" & vbNewLine
             End If
             VarTesto &= NR & NR & NR & NR & "</Anagrafica>" & vbNewLine
+            VarTesto &= NR & NR & NR & "</DatiAnagrafici>" & vbNewLine
             VarTesto &= NR & NR & "</RappresentanteFiscale>" & vbNewLine
         End If
 
@@ -472,7 +472,7 @@ Partial Public Class FatturePR12
             'Art 73
 
             If DataGridView1.Item(15, MyDocOriginale).Value <> "" Then
-                VarTesto &= NR & NR & NR & NR & "<Art.73>" & vbNewLine
+                VarTesto &= NR & NR & NR & NR & "<Art73>" & DataGridView1.Item(15, MyDocOriginale).Value & "</Art73>" & vbNewLine
             End If
 
             VarTesto &= NR & NR & NR & "</DatiGeneraliDocumento>" & vbNewLine
@@ -502,9 +502,9 @@ Partial Public Class FatturePR12
                         CUPOA = DataGridView7.Item(6, K).Value
                         CIGOA = DataGridView7.Item(7, K).Value
                         For KK = 0 To DataGridView7.RowCount - 1
-                            ' The line references are collected from every row with this order
-                            ' number, whatever its document key.
-                            If DataGridView7.Item(3, KK).Value = NumeroOA Then
+                            ' The line references are collected from the rows of this document
+                            ' with this order number.
+                            If DataGridView7.Item(1, KK).Value = Z And DataGridView7.Item(3, KK).Value = NumeroOA Then
                                 VarTesto &= NR & NR & NR & NR & NR & "<RiferimentoNumeroLinea>" & DataGridView7.Item(2, KK).Value & "</RiferimentoNumeroLinea>" & vbNewLine
                             End If
                         Next
@@ -709,7 +709,7 @@ Partial Public Class FatturePR12
                 For K = 0 To DataGridView12.RowCount - 1
                     If DataGridView12.Item(1, K).Value = Z Then
                         VarTesto &= NR & NR & NR & NR & "<DatiSAL>" & vbNewLine
-                        VarTesto &= NR & NR & NR & NR & NR & "<RiferimentoFase>" & DataGridView12.Item(1, K).Value & "</RiferimentoFase>" & vbNewLine
+                        VarTesto &= NR & NR & NR & NR & NR & "<RiferimentoFase>" & DataGridView12.Item(2, K).Value & "</RiferimentoFase>" & vbNewLine
                         VarTesto &= NR & NR & NR & NR & "</DatiSAL>" & vbNewLine
                     End If
                 Next
@@ -840,7 +840,7 @@ Partial Public Class FatturePR12
                     VarTesto &= NR & NR & NR & "<DettaglioLinee>" & vbNewLine
 
                     VarTesto &= NR & NR & NR & NR & "<NumeroLinea>" & DataGridView2.Item(3, K).Value & "</NumeroLinea>" & vbNewLine
-                    VarTesto &= NR & NR & NR & NR & "<Descrizione>" & DataGridView2.Item(5, K).Value & "</Descrizione>" & vbNewLine
+                    VarTesto &= NR & NR & NR & NR & "<Descrizione>" & System.Security.SecurityElement.Escape(Convert.ToString(DataGridView2.Item(5, K).Value)) & "</Descrizione>" & vbNewLine
                     For I = 0 To DataGridView3.RowCount - 1
                         ' Article codes are matched the same way: document key in column 1, line
                         ' number in column 2. One line can carry several CodiceArticolo blocks.
@@ -951,11 +951,13 @@ Partial Public Class FatturePR12
 
             Dim ALIQUOTA As Double
             ALIQUOTA = 0
+            Dim AliquotaCassa As String = ""
             If DataGridView2.RowCount > 0 Then
 
                 ' Opens the shared connection only when it is closed, so a connection that is
                 ' already open is reused.
                 If objConnectionFTPA.State = ConnectionState.Closed Then objConnectionFTPA.Open()
+                Try
 
                 Dim Stato As Object
                 Dim condatainizialeriga As OleDb.OleDbCommand
@@ -1002,6 +1004,7 @@ Partial Public Class FatturePR12
                         For KK = 0 To DataGridView5.RowCount - 1
                             If DataGridView2.Item(1, K12).Value = DataGridView5.Item(1, KK).Value Then
                                 ALIQUOTA = DataGridView5.Item(3, KK).Value
+                                AliquotaCassa = DataGridView5.Item(6, KK).Value.ToString
                             End If
                         Next
                         ALIQUOTA /= 100
@@ -1110,8 +1113,10 @@ Partial Public Class FatturePR12
                             If NumeroConDecimali(objRSomme(1)) <> "0.00" Then
                                 VarTesto &= NR & NR & NR & NR & "<Arrotondamento>" & NumeroConDecimali(objRSomme(1)) & "</Arrotondamento>" & vbNewLine
                             End If
-                            VarTesto &= NR & NR & NR & NR & "<ImponibileImporto>" & NumeroConDecimali(objRSomme(2) + ALIQUOTA) & "</ImponibileImporto>" & vbNewLine
-                            VarTesto &= NR & NR & NR & NR & "<Imposta>" & NumeroConDecimali(((objRSomme(2) + ALIQUOTA) / 100) * objRDatainizialeriga102(0)) & "</Imposta>" & vbNewLine
+                            Dim AliquotaRiga As Double = 0
+                            If NumeroConDecimali(objRDatainizialeriga102(0)) = NumeroConDecimali(AliquotaCassa) Then AliquotaRiga = ALIQUOTA
+                            VarTesto &= NR & NR & NR & NR & "<ImponibileImporto>" & NumeroConDecimali(objRSomme(2) + AliquotaRiga) & "</ImponibileImporto>" & vbNewLine
+                            VarTesto &= NR & NR & NR & NR & "<Imposta>" & NumeroConDecimali(((objRSomme(2) + AliquotaRiga) / 100) * objRDatainizialeriga102(0)) & "</Imposta>" & vbNewLine
                             ' EsigibilitaIVA and RiferimentoNormativo are taken from the first row
                             ' found for the rate. If lines at the same rate disagree, the others
                             ' are ignored.
@@ -1184,7 +1189,9 @@ Partial Public Class FatturePR12
                     objRDatainizialeriga102.Close()
                 End If
                 '************************** MIO
+                Finally
                 If objConnectionFTPA.State = ConnectionState.Open Then objConnectionFTPA.Close()
+                End Try
             End If
 
             VarTesto &= NR & NR & "</DatiBeniServizi>" & vbNewLine
@@ -1235,7 +1242,7 @@ Partial Public Class FatturePR12
                         If DataGridView21.Item(9, K).Value <> "" Then
                             VarTesto &= NR & NR & NR & NR & "<CodUfficioPostale>" & DataGridView21.Item(9, K).Value & "</CodUfficioPostale>" & vbNewLine
                         End If
-                        If DataGridView21.Item(4, K).Value <> "MP01" Or DataGridView21.Item(4, K).Value <> "MP16" Then
+                        If DataGridView21.Item(4, K).Value <> "MP01" And DataGridView21.Item(4, K).Value <> "MP16" Then
                             If DataGridView21.Item(10, K).Value <> "" Then
                                 VarTesto &= NR & NR & NR & NR & "<CognomeQuietanza>" & DataGridView21.Item(10, K).Value & "</CognomeQuietanza>" & vbNewLine
                             End If
