@@ -167,19 +167,17 @@ Partial Public Class FatturePR12
             Else
                 Dim risposta As MsgBoxResult = MsgBox("I Dati della Fattura Principale della fattura " & TextBox41.Text & " risultano già inseriti." & Chr(13) & Chr(10) & "Sovrascrivere i dati?", MsgBoxStyle.YesNo, Nothing)
                 If risposta = MsgBoxResult.Yes Then
+                    ' This check runs before the existing rows are touched, and only on overwrite.
+                    If VerificaDatiPagamento() = False Then
+                        MsgBox("Attenzione! I dati non sono corretti, controllare e riprovare.", MsgBoxStyle.Exclamation, Nothing)
+                        Exit Sub
+                    End If
                     'Cancellazione dei dati precedenti
                     For i As Integer = DataGridView21.RowCount - 1 To 0 Step -1
                         If DataGridView21.Item(1, i).Value = TextBox41.Text Then
                             DataGridView21.Rows.RemoveAt(i)
                         End If
                     Next
-                    ' This check runs after the matching rows have already been removed. Returning
-                    ' here leaves the invoice with no payment rows until the data is entered
-                    ' again.
-                    If VerificaDatiPagamento() = False Then
-                        MsgBox("Attenzione! I dati non sono corretti, controllare e riprovare.", MsgBoxStyle.Exclamation, Nothing)
-                        Exit Sub
-                    End If
                     'Reinserimento dati
                     InserisciDatiPagamento()
                     ResetDatiPagamento()
@@ -350,9 +348,8 @@ Partial Public Class FatturePR12
         OpenFileDialog1.Filter = "File Tutti (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.ShowDialog()
-        ' The dialog result is not read, so this existence check alone decides whether the fields
-        ' are filled.
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        ' After a confirmed dialog, this existence check decides whether the fields are filled.
         If System.IO.File.Exists(OpenFileDialog1.FileName) Then
             TextBox207.Text = OpenFileDialog1.FileName
             TextBox205.Text = OpenFileDialog1.SafeFileName
@@ -404,7 +401,7 @@ Partial Public Class FatturePR12
         fs.Close()
     End Sub
     Sub EncodeFile(ByVal srcFile As String, ByVal destfile As String)
-        Dim objFileStream As New FileStream(srcFile, FileMode.Open)
+        Dim objFileStream As New FileStream(srcFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         ' VB array bounds are upper indexes, so Length - 1 gives exactly Length bytes. An empty
         ' file gives an empty array and an empty Base64 string.
         Dim ByteArray(objFileStream.Length - 1) As Byte
@@ -421,9 +418,6 @@ Partial Public Class FatturePR12
 
     Private Sub AggiungiAllegato()
         Dim testoacapo As String = ""
-        DataGridView22.Rows.Add(1)
-        DataGridView22.Item(0, DataGridView22.RowCount - 1).Value = DataGridView22.RowCount - 1
-        DataGridView22.Item(1, DataGridView22.RowCount - 1).Value = TextBox41.Text
         ' The Base64 text passes through a temporary file in the startup folder, which must be
         ' writable. The file is deleted before each encode and left in place afterwards.
         If System.IO.File.Exists(Application.StartupPath & "\FileAttchmentTemp.txt") Then IO.File.Delete(Application.StartupPath & "\FileAttchmentTemp.txt")
@@ -432,6 +426,9 @@ Partial Public Class FatturePR12
         Dim objStreamReader As New StreamReader(fileTemp)
         testoacapo = objStreamReader.ReadToEnd
         objStreamReader.Close()
+        DataGridView22.Rows.Add(1)
+        DataGridView22.Item(0, DataGridView22.RowCount - 1).Value = DataGridView22.RowCount - 1
+        DataGridView22.Item(1, DataGridView22.RowCount - 1).Value = TextBox41.Text
         ' The whole encoded file is kept in the cell, about a third larger than the file itself.
         DataGridView22.Item(2, DataGridView22.RowCount - 1).Value = testoacapo
         DataGridView22.Item(3, DataGridView22.RowCount - 1).Value = TextBox205.Text
@@ -450,7 +447,7 @@ Partial Public Class FatturePR12
     End Sub
 
     Private Sub DataGridView21_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView21.CellMouseDown
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso DataGridView21.CurrentRow IsNot Nothing Then
             ' Both the ID shown and the row removed come from CurrentRow, not from e.RowIndex.
             Dim risposta As MsgBoxResult = MsgBox("ATTENZIONE!!!" & Chr(13) & Chr(10) & "Eliminare Dati Pagamento ID_Riga " & DataGridView21.Item(0, DataGridView21.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo, Nothing)
             If risposta = MsgBoxResult.Yes Then
@@ -460,7 +457,7 @@ Partial Public Class FatturePR12
     End Sub
 
     Private Sub DataGridView22_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView22.CellMouseDown
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = Windows.Forms.MouseButtons.Right AndAlso DataGridView22.CurrentRow IsNot Nothing Then
             ' As in DataGridView21: CurrentRow, not e.RowIndex, decides which attachment is shown
             ' and removed.
             Dim risposta As MsgBoxResult = MsgBox("ATTENZIONE!!!" & Chr(13) & Chr(10) & "Eliminare Allegato ID_Riga " & DataGridView22.Item(0, DataGridView22.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo, Nothing)
