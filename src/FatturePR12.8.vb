@@ -98,15 +98,16 @@ Partial Public Class FatturePR12
         Try
             SQL = "SELECT Firmata FROM FattureElettronichePR12 WHERE DOC=" & DOC
             Dim myCommand5 As OleDbCommand = New OleDbCommand(SQL, objConnection)
-            Dim dataReader5 As OleDbDataReader = myCommand5.ExecuteReader()
-            dataReader5.Read()
-            Dim Firmata As String = dataReader5(0)
-            dataReader5.Close()
-            If Firmata = "SI" Then
-                Return True
-            Else
-                Return False
-            End If
+            Using dataReader5 As OleDbDataReader = myCommand5.ExecuteReader()
+                dataReader5.Read()
+                Dim Firmata As String = dataReader5(0)
+                dataReader5.Close()
+                If Firmata = "SI" Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         Catch ex As Exception
             ' A missing FattureElettronichePR12 row or a null Firmata lands here and is treated as
             ' not signed.
