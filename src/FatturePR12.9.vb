@@ -7,8 +7,8 @@ Partial Public Class FatturePR12
     ''' Saves every invoice listed in DataGridView1 as a new electronic invoice draft. For each
     ''' invoice it writes one header row and reads back its ID. It then writes the transmission,
     ''' party and general-data rows and every matching row of the child grids, all keyed by that ID.
-    ''' No transaction wraps these statements, so if one fails partway, the rows already written
-    ''' stay in the database.
+    ''' The rows of each invoice are committed together, so if one fails partway, none of that
+    ''' invoice's rows stay in the database.
     ''' </summary>
     Private Sub SalvaFtPR()
 
@@ -16,6 +16,7 @@ Partial Public Class FatturePR12
             Call objConnection.Open()
         End If
 
+        Try
         ' Read once before the loop, so every invoice saved in one call gets the same DOC value.
         ' DocFtPAPR12 must hold at least one row, because max(ID) of an empty table is NULL and
         ' cannot be assigned to an Integer.
@@ -30,6 +31,7 @@ Partial Public Class FatturePR12
         RiprovaReader.Close()
 
         For i As Integer = 0 To (DataGridView1.RowCount - 1)
+            Dim transazione As OleDbTransaction = objConnection.BeginTransaction()
             ' Column 1 holds the source invoice ID and must be numeric for CInt. It is the key
             ' compared against column 1 of every child grid below.
             Dim IDFatt As Integer = CInt(DataGridView1.Item(1, i).Value)
@@ -49,7 +51,7 @@ Partial Public Class FatturePR12
             ' AddWithValue calls must therefore follow the order of the "?" marks in VALUES. The
             ' four 'NO' literals and the empty FileFirmato are not placeholders. For example, @DOC
             ' is the seventh parameter and fills the seventh "?", which is the DOC column.
-            Dim IntpostInsert As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsert As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             IntpostInsert.Parameters.AddWithValue("@FattID", IDFatt)
             IntpostInsert.Parameters.AddWithValue("@Numero", DataGridView1.Item(5, i).Value)
             IntpostInsert.Parameters.AddWithValue("@Anno", CInt(DataFatt.Substring(0, 4)))
@@ -76,7 +78,7 @@ Partial Public Class FatturePR12
             ' stay directly after the header insert, before any other row is added to
             ' FattureElettronichePR12.
             strSQL = "SELECT max(ID) FROM FattureElettronichePR12"
-            Dim maxCommScript5 As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim maxCommScript5 As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim RiprovaReader5 As OleDbDataReader
             RiprovaReader5 = maxCommScript5.ExecuteReader()
             RiprovaReader5.Read()
@@ -108,7 +110,7 @@ Partial Public Class FatturePR12
             strSQL &= TextBox8.Text.Replace("'", "''") & "','"
             strSQL &= TextBox209.Text.Replace("'", "''") & "')"
 
-            Dim IntpostInsertDT As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsertDT As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim adrsDT As OleDbDataAdapter
             adrsDT = IntpostInsertDT.ExecuteScalar()
 
@@ -212,7 +214,7 @@ Partial Public Class FatturePR12
             strSQL &= TextBox39.Text.Replace("'", "''") & "','"
             strSQL &= TextBox40.Text.Replace("'", "''") & "')"
 
-            Dim IntpostInsertCP As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsertCP As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim adrsCP As OleDbDataAdapter
             adrsCP = IntpostInsertCP.ExecuteScalar()
 
@@ -250,7 +252,7 @@ Partial Public Class FatturePR12
             strSQL &= "'" & TextBox48.Text.Replace("'", "''") & "','"
             strSQL &= TextBox49.Text.Replace("'", "''") & "')"
 
-            Dim IntpostInsertRF As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsertRF As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim adrsRF As OleDbDataAdapter
             adrsRF = IntpostInsertRF.ExecuteScalar()
 
@@ -319,7 +321,7 @@ Partial Public Class FatturePR12
             strSQL &= TextBox219.Text.Replace("'", "''") & "','"
             strSQL &= TextBox218.Text.Replace("'", "''") & "')"
 
-            Dim IntpostInsertCC As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsertCC As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim adrsCC As OleDbDataAdapter
             adrsCC = IntpostInsertCC.ExecuteScalar()
 
@@ -358,7 +360,7 @@ Partial Public Class FatturePR12
             strSQL &= TextBox64.Text.Replace("'", "''") & "','"
             strSQL &= ComboBox10.Text.Replace("'", "''") & "')"
 
-            Dim IntpostInsertTI As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsertTI As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim adrsTI As OleDbDataAdapter
             adrsTI = IntpostInsertTI.ExecuteScalar()
 
@@ -388,7 +390,7 @@ Partial Public Class FatturePR12
             strSQL &= "'" & DataGridView1.Item(14, i).Value.ToString.Replace("'", "''") & "','"
             strSQL &= DataGridView1.Item(15, i).Value.ToString.Replace("'", "''") & "')"
 
-            Dim IntpostInsertDatiGeneraliDG As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim IntpostInsertDatiGeneraliDG As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
             Dim adrsDatiGeneraliDG As OleDbDataAdapter
             adrsDatiGeneraliDG = IntpostInsertDatiGeneraliDG.ExecuteScalar()
 
@@ -407,7 +409,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView6.Item(3, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView6.Item(4, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiGeneraliSM As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiGeneraliSM As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiGeneraliSM As OleDbDataAdapter
                     adrsCorpoDatiGeneraliSM = IntpostInsertCorpoDatiGeneraliSM.ExecuteScalar()
                 Else
@@ -431,7 +433,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView5.Item(8, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView5.Item(9, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiGeneraliCP As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiGeneraliCP As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiGeneraliCP As OleDbDataAdapter
                     adrsCorpoDatiGeneraliCP = IntpostInsertCorpoDatiGeneraliCP.ExecuteScalar()
                 Else
@@ -477,7 +479,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView2.Item(22, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView2.Item(23, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiBeniServiziDL As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiBeniServiziDL As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiBeniServiziDL As OleDbDataAdapter
                     adrsCorpoDatiBeniServiziDL = IntpostInsertCorpoDatiBeniServiziDL.ExecuteScalar()
                 Else
@@ -495,7 +497,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView3.Item(3, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView3.Item(4, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiBeniServiziCA As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiBeniServiziCA As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiBeniServiziCA As OleDbDataAdapter
                     adrsCorpoDatiBeniServiziCA = IntpostInsertCorpoDatiBeniServiziCA.ExecuteScalar()
                 Else
@@ -514,7 +516,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView16.Item(4, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView16.Item(5, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiBeniServiziSM As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiBeniServiziSM As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiBeniServiziSM As OleDbDataAdapter
                     adrsCorpoDatiBeniServiziSM = IntpostInsertCorpoDatiBeniServiziSM.ExecuteScalar()
                 Else
@@ -534,7 +536,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView18.Item(5, x).Value.ToString.Replace("'", "''") & "',"
                     strSQL &= "'" & DataGridView18.Item(6, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiBeniServiziDG As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiBeniServiziDG As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiBeniServiziDG As OleDbDataAdapter
                     adrsCorpoDatiBeniServiziDG = IntpostInsertCorpoDatiBeniServiziDG.ExecuteScalar()
                 Else
@@ -557,7 +559,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView7.Item(6, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView7.Item(7, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoRiferimentoOdA As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoRiferimentoOdA As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoRiferimentoOdA As OleDbDataAdapter
                     adrsCorpoRiferimentoOdA = IntpostInsertCorpoRiferimentoOdA.ExecuteScalar()
                 Else
@@ -578,7 +580,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView8.Item(6, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView8.Item(7, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim strSQLdco As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim strSQLdco As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim dco As OleDbDataAdapter
                     dco = strSQLdco.ExecuteScalar()
                 Else
@@ -599,7 +601,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView9.Item(6, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView9.Item(7, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim strSQLdce As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim strSQLdce As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim dce As OleDbDataAdapter
                     dce = strSQLdce.ExecuteScalar()
                 Else
@@ -620,7 +622,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView10.Item(6, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView10.Item(7, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim strSQLdr As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim strSQLdr As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim dr As OleDbDataAdapter
                     dr = strSQLdr.ExecuteScalar()
                 Else
@@ -641,7 +643,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView11.Item(6, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView11.Item(7, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim strSQLdfc As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim strSQLdfc As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim dfc As OleDbDataAdapter
                     dfc = strSQLdfc.ExecuteScalar()
                 Else
@@ -657,7 +659,7 @@ Partial Public Class FatturePR12
                     strSQL &= "" & IDFatt & ",'"
                     strSQL &= DataGridView12.Item(2, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim strSQLdsal As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim strSQLdsal As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim dsal As OleDbDataAdapter
                     dsal = strSQLdsal.ExecuteScalar()
                 Else
@@ -674,7 +676,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView19.Item(2, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView19.Item(3, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim strSQLdv As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim strSQLdv As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim dv As OleDbDataAdapter
                     dv = strSQLdv.ExecuteScalar()
                 Else
@@ -693,7 +695,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView13.Item(4, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView13.Item(5, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim DDTIntpostInsertCorpoDatiDDTDDT As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim DDTIntpostInsertCorpoDatiDDTDDT As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim DDTadrsCorpoDatiDDTDDT As OleDbDataAdapter
                     DDTadrsCorpoDatiDDTDDT = DDTIntpostInsertCorpoDatiDDTDDT.ExecuteScalar()
                 Else
@@ -746,7 +748,7 @@ Partial Public Class FatturePR12
                     strSQL &= "'" & DataGridView14.Item(27, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView14.Item(28, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim DDTIntpostInsertCorpoDatiDDTDT As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim DDTIntpostInsertCorpoDatiDDTDT As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim DDTadrsCorpoDatiDDTDT As OleDbDataAdapter
                     DDTadrsCorpoDatiDDTDT = DDTIntpostInsertCorpoDatiDDTDT.ExecuteScalar()
                 Else
@@ -763,7 +765,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView15.Item(2, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView15.Item(3, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim DDTstrSQLdco As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim DDTstrSQLdco As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim DDTdco As OleDbDataAdapter
                     DDTdco = DDTstrSQLdco.ExecuteScalar()
                 Else
@@ -809,7 +811,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView21.Item(22, x).Value.ToString.Replace("'", "''") & "','"
                     strSQL &= DataGridView21.Item(23, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoDatiPagamento As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoDatiPagamento As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoDatiPagamento As OleDbDataAdapter
                     adrsCorpoDatiPagamento = IntpostInsertCorpoDatiPagamento.ExecuteScalar()
                 Else
@@ -831,7 +833,7 @@ Partial Public Class FatturePR12
                     strSQL &= DataGridView22.Item(5, x).Value.ToString.Replace("'", "''") & "',"
                     strSQL &= "'" & DataGridView22.Item(6, x).Value.ToString.Replace("'", "''") & "')"
 
-                    Dim IntpostInsertCorpoSalvaAllegati As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+                    Dim IntpostInsertCorpoSalvaAllegati As OleDbCommand = New OleDbCommand(strSQL, objConnection, transazione)
                     Dim adrsCorpoSalvaAllegati As OleDbDataAdapter
                     adrsCorpoSalvaAllegati = IntpostInsertCorpoSalvaAllegati.ExecuteScalar()
                 Else
@@ -839,12 +841,15 @@ Partial Public Class FatturePR12
                 End If
             Next
 
+            transazione.Commit()
         Next
 
-        ' Reached only when the loop finishes normally. Every insert above ran on this one
-        ' connection.
+        Finally
+        ' Reached whether the loop finishes normally or not. Every insert above ran on this one
+        ' connection; closing it rolls back the rows of an invoice not yet committed.
         If objConnection.State = ConnectionState.Open Then
             Call objConnection.Close()
         End If
+        End Try
     End Sub
 End Class
