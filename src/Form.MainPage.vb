@@ -16,7 +16,7 @@ Partial Public Class Principale
     Sub EsportaPics()
         If Not IO.Directory.Exists(TextBox5.Text.Replace("\Database.mdb", "") & "\Item") Then Exit Sub
         If MsgBox("Si desidera esportare anche le immagini associate alla merce?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            FolderBrowserDialog1.ShowDialog()
+            If FolderBrowserDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
             Dim OnPercorso As String
             Dim Mesi, Percorso As String
             Dim Datas(5) As String
