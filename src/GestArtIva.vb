@@ -44,11 +44,11 @@ Public Class GestArtIva
         objCommand1 = New OleDbCommand(strSQLl, objConnection)
         objReader1 = objCommand1.ExecuteReader
         ' Rows.Add needs a count of at least one. With an empty table the grid stays empty and
-        ' Salva Nuovo is enabled instead.
+        ' Salva Nuovo is enabled instead when a new code is present.
         If vettdimensione > 0 Then
             DataGridView1.Rows.Add(vettdimensione)
         Else
-            Button3.Enabled = True
+            Button3.Enabled = (TextBox2.Text <> "")
         End If
         For i = 0 To vettdimensione - 1
             objReader1.Read()
@@ -63,10 +63,13 @@ ErrorHandler:
             ' The log line has an unpadded day/month/year and hour:minute, then the error number,
             ' Erl and description, followed by CRLF.
             File.AppendAllText(Application.StartupPath & "\Error.log", "" & Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & Chr(13) & Chr(10))
+            If objReaderconta IsNot Nothing AndAlso Not objReaderconta.IsClosed Then objReaderconta.Close()
+            If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
     End Sub
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        If Not DataGridView1.CurrentRow.IsNewRow Then
+        If DataGridView1.CurrentRow IsNot Nothing AndAlso Not DataGridView1.CurrentRow.IsNewRow Then
             '
             Button3.Enabled = False
             ' TextBox1 keeps the selected code as the key for the WHERE clauses in modifica and
@@ -87,9 +90,13 @@ ErrorHandler:
             ' OLE DB binds ? placeholders by position, and the parameter name is not used.
             objCommand.Parameters.AddWithValue("@ARTIVA", Str1)
             objReader = objCommand.ExecuteReader
-            objReader.Read()
-            TextBox4.Text = objReader(0).ToString
-            TextBox3.Text = objReader(0).ToString
+            If objReader.Read() Then
+                TextBox4.Text = objReader(0).ToString
+                TextBox3.Text = objReader(0).ToString
+            Else
+                TextBox4.Text = ""
+                TextBox3.Text = ""
+            End If
             objReader.Close()
             '
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -146,6 +153,14 @@ ErrorHandler:
     Private Sub modifica()
         On Error GoTo ErrorHandler
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim controllo As New OleDbCommand("SELECT count(*) FROM ARTIVA WHERE ARTIVA=? AND ARTIVA<>?", objConnection)
+        controllo.Parameters.AddWithValue("@ARTIVA", TextBox2.Text)
+        controllo.Parameters.AddWithValue("@ARTIVAOLD", TextBox1.Text)
+        If CInt(controllo.ExecuteScalar) > 0 Then
+            objConnection.Close()
+            MsgBox("L'Art. è già presente.", vbExclamation)
+            Exit Sub
+        End If
         Dim strSQLl As Object = "UPDATE ARTIVA SET Contenuto=?, ARTIVA=? WHERE ARTIVA=?"
         Dim objCommand As OleDbCommand
         Dim Da As OleDbDataAdapter
