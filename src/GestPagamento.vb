@@ -146,6 +146,14 @@ exception:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim controllo As New OleDbCommand("SELECT count(*) FROM Pagamento WHERE Nome=? AND Nome<>?", objConnection)
+        controllo.Parameters.AddWithValue("@NuovoNome", TextBox2.Text)
+        controllo.Parameters.AddWithValue("@Nome", TextBox1.Text)
+        If CInt(controllo.ExecuteScalar) > 0 Then
+            objConnection.Close()
+            MsgBox("Il pagamento è già presente.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         Dim sql As Object
         ' OLE DB binds ? placeholders by position and ignores parameter names, so the new name
         ' must be added first (SET) and the old name second (WHERE).
