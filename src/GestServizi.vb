@@ -70,6 +70,9 @@ Public Class GestServizi
         Exit Sub
 
 L0:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             ' handle error
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -87,7 +90,7 @@ L0:
 
         ' TextBox1 is filled before TextBox5 and TextBox6. Their TextChanged handlers then see a
         ' selected row and enable Modifica.
-        If DataGridView1.CurrentRow.Index <> DataGridView1.RowCount Then
+        If DataGridView1.CurrentRow IsNot Nothing AndAlso Not DataGridView1.CurrentRow.IsNewRow Then
             Button3.Enabled = False
             TextBox1.Text = DataGridView1.CurrentRow.Cells(1).Value.ToString
             TextBox3.Text = DataGridView1.CurrentRow.Cells(2).Value.ToString
@@ -156,6 +159,9 @@ L0:
         Exit Sub
 
 L0:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             ' handle error
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -198,6 +204,10 @@ L0:
 
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
 
+        ' The changes below run in one transaction. Closing the connection at L0 rolls back one
+        ' that was not committed.
+        Dim tx As System.Data.OleDb.OleDbTransaction = objConnection.BeginTransaction()
+
         ' The old ID is read before the delete, because the row leaves the table and the later
         ' updates still need it.
         Dim ID As Integer = DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value
@@ -207,6 +217,7 @@ L0:
         Dim dtr As System.Data.OleDb.OleDbDataAdapter
         sql = "DELETE FROM Servizi WHERE ID = " & DataGridView1.Item(0, DataGridView1.CurrentRow.Index).Value & ""
         cmd = New System.Data.OleDb.OleDbCommand(sql, objConnection)
+        cmd.Transaction = tx
         dtr = cmd.ExecuteScalar()
 
         Dim sql2 As String
@@ -214,6 +225,7 @@ L0:
         Dim dtr2 As System.Data.OleDb.OleDbDataAdapter
         sql2 = "INSERT INTO Servizi (Codice,Descrizione,Prezzo) VALUES (?,?,?)"
         cmd2 = New System.Data.OleDb.OleDbCommand(sql2, objConnection)
+        cmd2.Transaction = tx
         cmd2.Parameters.AddWithValue("@Codice", TextBox2.Text)
         cmd2.Parameters.AddWithValue("@Descrizione", TextBox5.Text)
         ' The comma is turned into a dot and parsed with the invariant culture, so "12,50" is
@@ -226,6 +238,7 @@ L0:
         Dim dtr3 As System.Data.OleDb.OleDbDataAdapter
         sql3 = "INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES (?,?,?)"
         cmd3 = New System.Data.OleDb.OleDbCommand(sql3, objConnection)
+        cmd3.Transaction = tx
         cmd3.Parameters.AddWithValue("@Codice", TextBox2.Text)
         cmd3.Parameters.AddWithValue("@Descrizione", TextBox5.Text)
         cmd3.Parameters.AddWithValue("@Prezzo", Double.Parse(TextBox6.Text.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture))
@@ -237,6 +250,7 @@ L0:
         ' else writes to ServiziOLD between that insert and this query.
         sql = "SELECT MAX(ID) FROM ServiziOLD"
         cmd1 = New System.Data.OleDb.OleDbCommand(sql, objConnection)
+        cmd1.Transaction = tx
         dtr1 = cmd1.ExecuteReader()
         dtr1.Read()
         Dim iid As Integer = dtr1.Item(0)
@@ -250,6 +264,7 @@ L0:
         ' type in the database.
         sql4 = "UPDATE Pacchetti SET IDServizio1='" & iid & "' WHERE IDServizio1='" & ID & "'"
         cmd4 = New System.Data.OleDb.OleDbCommand(sql4, objConnection)
+        cmd4.Transaction = tx
         dtr4 = cmd4.ExecuteScalar()
 
         Dim sql5 As String
@@ -257,6 +272,7 @@ L0:
         Dim dtr5 As System.Data.OleDb.OleDbDataAdapter
         sql5 = "UPDATE Pacchetti SET IDServizio2='" & iid & "' WHERE IDServizio2='" & ID & "'"
         cmd5 = New System.Data.OleDb.OleDbCommand(sql5, objConnection)
+        cmd5.Transaction = tx
         dtr5 = cmd5.ExecuteScalar()
 
         Dim sql6 As String
@@ -264,6 +280,7 @@ L0:
         Dim dtr6 As System.Data.OleDb.OleDbDataAdapter
         sql6 = "UPDATE Pacchetti SET IDServizio3='" & iid & "' WHERE IDServizio3='" & ID & "'"
         cmd6 = New System.Data.OleDb.OleDbCommand(sql6, objConnection)
+        cmd6.Transaction = tx
         dtr6 = cmd6.ExecuteScalar()
 
         Dim sql7 As String
@@ -271,6 +288,7 @@ L0:
         Dim dtr7 As System.Data.OleDb.OleDbDataAdapter
         sql7 = "UPDATE Pacchetti SET IDServizio4='" & iid & "' WHERE IDServizio4='" & ID & "'"
         cmd7 = New System.Data.OleDb.OleDbCommand(sql7, objConnection)
+        cmd7.Transaction = tx
         dtr7 = cmd7.ExecuteScalar()
 
         Dim sql8 As String
@@ -278,6 +296,7 @@ L0:
         Dim dtr8 As System.Data.OleDb.OleDbDataAdapter
         sql8 = "UPDATE Pacchetti SET IDServizio5='" & iid & "' WHERE IDServizio5='" & ID & "'"
         cmd8 = New System.Data.OleDb.OleDbCommand(sql8, objConnection)
+        cmd8.Transaction = tx
         dtr8 = cmd8.ExecuteScalar()
 
         Dim sql9 As String
@@ -285,7 +304,9 @@ L0:
         Dim dtr9 As System.Data.OleDb.OleDbDataAdapter
         sql9 = "UPDATE ABBControlS SET IDServizio=" & iid & " WHERE IDServizio=" & ID & ""
         cmd9 = New System.Data.OleDb.OleDbCommand(sql9, objConnection)
+        cmd9.Transaction = tx
         dtr9 = cmd9.ExecuteScalar()
+        tx.Commit()
 
 
         TextBox1.Text = TextBox1.Text.Replace("''", "'")
@@ -318,6 +339,9 @@ L0:
         Button2.Enabled = False
         Exit Sub
 L0:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             ' handle error
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -333,12 +357,14 @@ L0:
 
     ''' <summary>
     ''' Only the selected boxes are cleared. The input boxes keep their text, and with TextBox1
-    ''' empty, Modifica stays disabled until a row is clicked again.
+    ''' empty, Modifica stays disabled until a row is clicked again. Elimina, which deletes the
+    ''' current row, is turned off until then too.
     ''' </summary>
     Private Sub cancella()
         TextBox1.Text = ""
         TextBox3.Text = ""
         TextBox4.Text = ""
+        Button1.Enabled = False
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -348,9 +374,11 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' salva has no On Error handler, so any database or parse error here propagates to the caller.
+    ''' A database or parse error here is reported and logged by the handler at L0.
     ''' </summary>
     Private Sub salva()
+        On Error GoTo L0
+
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -382,16 +410,14 @@ L0:
             If dtr1.Item(0) > 0 Then
 
                 ' recupera ultimo numero
-                sql = "SELECT Codice FROM Servizi ORDER BY ID DESC"
+                sql = "SELECT MAX(Codice) FROM Servizi"
                 Dim cmd3 As System.Data.OleDb.OleDbCommand
                 Dim dtr3 As System.Data.OleDb.OleDbDataReader
                 cmd3 = New System.Data.OleDb.OleDbCommand(sql, objConnection)
                 dtr3 = cmd3.ExecuteReader()
                 dtr3.Read()
-                ' The next code is the Codice of the row with the highest ID plus one, so codes
-                ' follow insertion order rather than the largest code. For example "0000000041"
-                ' gives 42. A non-numeric Codice raises an error, and salva has no handler, so it
-                ' reaches Button3_Click.
+                ' The next code is the largest Codice plus one. The codes have ten digits with
+                ' leading zeros, so the largest text is the largest number: "0000000041" gives 42.
                 numero = Int(dtr3.Item(0).ToString) + 1
                 dtr3.Close()
 
@@ -448,7 +474,8 @@ L0:
             objConnection.Close()
         End If
 
-        ' The operation log below is written on both branches, whether or not the insert happened.
+        ' The operation log below is written only when the insert happened.
+        If quanti = 0 Then
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -466,6 +493,20 @@ L0:
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
+        End If
+        End If
+
+        Exit Sub
+
+L0:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
+        If Err.Number <> 0 Then
+            ' handle error
+            MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            Dim filelog As String = Application.StartupPath & "\Error.log"
+            File.AppendAllText(filelog, Now.Now.Day.ToString & "/" & Now.Now.Month.ToString & "/" & Now.Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
 
     End Sub
