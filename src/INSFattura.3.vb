@@ -43,7 +43,7 @@ Partial Public Class InsFattura
         Dim TotaleIvad As Double
         Dim ValoreAcconto As String
 
-        ' Opened here if closed, and closed at the end only when no error occurred.
+        ' Opened here if closed, and closed at the end.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -60,8 +60,8 @@ Partial Public Class InsFattura
         ' The background form image is drawn first so all text lands on top of it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
-        ' From here any error jumps to L0. That skips the rest of the drawing and the connection
-        ' close, and reports the error.
+        ' From here any error jumps to L0. That skips the rest of the drawing, and the error
+        ' branch there closes the reader and the connection and reports the error.
         On Error GoTo L0
 
         sqlDati = "Select * FROM DatiFatture"
@@ -74,7 +74,9 @@ Partial Public Class InsFattura
         ' With a logo file, the seller lines print small beneath the logo. Without one, they print
         ' in the larger bold font at the top.
         If System.IO.File.Exists(logoPath) Then
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(logoPath), 40, 10, 200, 100)
+            Dim logoImg As System.Drawing.Image = System.Drawing.Image.FromFile(logoPath)
+            e.Graphics.DrawImage(logoImg, 40, 10, 200, 100)
+            logoImg.Dispose()
             Quarter = drDati(1).ToString
             e.Graphics.DrawString(Quarter, testo11Font, Brushes.Black, 40, 111)
             Quarter = drDati(2).ToString & "   N° " & drDati(3).ToString
@@ -227,9 +229,9 @@ Partial Public Class InsFattura
                     RIGHEfatte = RIGHEfatte + 1
                 Else
 
-                    ' Lines needed for a long description. With 70 characters, Int(70/36)+1 = 2
-                    ' lines of 35.
-                    QuarterPerRow = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    ' Lines needed for a long description. With 71 characters, Int(70/35)+1 = 3
+                    ' lines of up to 35.
+                    QuarterPerRow = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / 35) + 1
 
                     x = 0
                     For i = 0 To QuarterPerRow - 1
@@ -324,7 +326,7 @@ Partial Public Class InsFattura
                     ValoreAcconto = (ImponibileIVA1.ToString.Substring(0, ImponibileIVA1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ImponibileIVA1, ",")) = 1 Then
-                        If ValoreAcconto.LastIndexOf(",") = (ValoreAcconto.Length - 2) Then
+                        If ImponibileIVA1.ToString.LastIndexOf(",") = (ImponibileIVA1.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreAcconto.LastIndexOf(",") = (ValoreAcconto.Length - 1) Then
@@ -349,7 +351,7 @@ Partial Public Class InsFattura
                     ValoreAccontoIVA2 = (ImponibileIVA2.ToString.Substring(0, ImponibileIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileIVA2, ",")) = 1 Then
 
-                        If ValoreAccontoIVA2.LastIndexOf(",") = (ValoreAccontoIVA2.Length - 2) Then
+                        If ImponibileIVA2.ToString.LastIndexOf(",") = (ImponibileIVA2.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreAccontoIVA2.LastIndexOf(",") = (ValoreAccontoIVA2.Length - 1) Then
@@ -372,7 +374,7 @@ Partial Public Class InsFattura
                     ImportoParzialeIVA2 = Math.Round(ImportoParzialeIVA2, 2, MidpointRounding.AwayFromZero)
                     Dim ValoreAccontoImponibileIVA2 As String = ImportoParzialeIVA2.ToString.Substring(0, ImportoParzialeIVA2.ToString.IndexOf(",") + 2)
                     If UBound(Split(ImportoParzialeIVA2, ",")) = 1 Then
-                        If ValoreAccontoImponibileIVA2.LastIndexOf(",") = (ValoreAccontoImponibileIVA2.Length - 2) Then
+                        If ImportoParzialeIVA2.ToString.LastIndexOf(",") = (ImportoParzialeIVA2.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreAccontoImponibileIVA2.LastIndexOf(",") = (ValoreAccontoImponibileIVA2.Length - 1) Then
@@ -389,7 +391,7 @@ Partial Public Class InsFattura
 
                     ValoreAccontoIVA3 = (ImponibileIVA3.ToString.Substring(0, ImponibileIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileIVA3, ",")) = 1 Then
-                        If ValoreAccontoIVA3.LastIndexOf(",") = (ValoreAccontoIVA3.Length - 2) Then
+                        If ImponibileIVA3.ToString.LastIndexOf(",") = (ImponibileIVA3.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreAccontoIVA3.LastIndexOf(",") = (ValoreAccontoIVA3.Length - 1) Then
@@ -408,7 +410,7 @@ Partial Public Class InsFattura
                     ImportoParzialeIVA3 = Math.Round(ImportoParzialeIVA3, 2, MidpointRounding.AwayFromZero)
                     ValoreControllo1 = ImportoParzialeIVA3.ToString.Substring(0, ImportoParzialeIVA3.ToString.IndexOf(",") + 2)
                     If UBound(Split(ImportoParzialeIVA3, ",")) = 1 Then
-                        If ValoreControllo1.LastIndexOf(",") = (ValoreControllo1.Length - 2) Then
+                        If ImportoParzialeIVA3.ToString.LastIndexOf(",") = (ImportoParzialeIVA3.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreControllo1.LastIndexOf(",") = (ValoreControllo1.Length - 1) Then
@@ -425,7 +427,7 @@ Partial Public Class InsFattura
 
                     ValoreAccontoIVA4 = (ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ValoreAccontoIVA4, ",")) = 1 Then
-                        If ValoreAccontoIVA4.LastIndexOf(",") = (ValoreAccontoIVA4.Length - 2) Then
+                        If ImponibileIVA4.ToString.LastIndexOf(",") = (ImponibileIVA4.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreAccontoIVA4.LastIndexOf(",") = (ValoreAccontoIVA4.Length - 1) Then
@@ -444,7 +446,7 @@ Partial Public Class InsFattura
                     ImportoParzialeIVA4 = Math.Round(ImportoParzialeIVA4, 2, MidpointRounding.AwayFromZero)
                     ValoreControllo3 = ImportoParzialeIVA4.ToString.Substring(0, ImportoParzialeIVA4.ToString.IndexOf(",") + 2)
                     If UBound(Split(ImportoParzialeIVA4, ",")) = 1 Then
-                        If ValoreControllo3.LastIndexOf(",") = (ValoreControllo3.Length - 2) Then
+                        If ImportoParzialeIVA4.ToString.LastIndexOf(",") = (ImportoParzialeIVA4.ToString.Length - 2) Then
                             SupData = 10
                             ValoreControllo2 = "0"
                         ElseIf ValoreControllo3.LastIndexOf(",") = (ValoreControllo3.Length - 1) Then
@@ -470,7 +472,7 @@ Partial Public Class InsFattura
             Dim TotalePagato As String = TotaleIvad.ToString.Substring(0, TotaleIvad.ToString.IndexOf(",") + 2)
 
             If UBound(Split(TotaleIvad, ",")) = 1 Then
-                If TotalePagato.LastIndexOf(",") = (TotalePagato.Length - 2) Then
+                If TotaleIvad.ToString.LastIndexOf(",") = (TotaleIvad.ToString.Length - 2) Then
                     SupData = 10
                     ValoreControllo2 = "0"
                 ElseIf TotalePagato.LastIndexOf(",") = (TotalePagato.Length - 1) Then
@@ -491,7 +493,7 @@ Partial Public Class InsFattura
             ValoreConta = (PagamentoConta.ToString.Substring(0, PagamentoConta.ToString.IndexOf(",") + 2))
 
             If UBound(Split(PagamentoConta, ",")) = 1 Then
-                If ValoreConta.LastIndexOf(",") = (ValoreConta.Length - 2) Then
+                If PagamentoConta.ToString.LastIndexOf(",") = (PagamentoConta.ToString.Length - 2) Then
                     SupData = 10
                     ValoreControllo2 = "0"
                 ElseIf ValoreConta.LastIndexOf(",") = (ValoreConta.Length - 1) Then
@@ -513,9 +515,9 @@ Partial Public Class InsFattura
             ' total plus the three charges.
             PagamentoConta2 = PagamentoConta - TotaleIvad + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            ValoreSconto = PagamentoConta2.ToString.Substring(0, ValoreSconto.ToString.IndexOf(",") + 2)
+            ValoreSconto = PagamentoConta2.ToString.Substring(0, PagamentoConta2.ToString.IndexOf(",") + 2)
             If UBound(Split(PagamentoConta2, ",")) = 1 Then
-                If ValoreSconto.LastIndexOf(",") = (ValoreSconto.Length - 2) Then
+                If PagamentoConta2.ToString.LastIndexOf(",") = (PagamentoConta2.ToString.Length - 2) Then
                     SupData = 10
                     ValoreControllo2 = "0"
                 ElseIf ValoreSconto.LastIndexOf(",") = (ValoreSconto.Length - 1) Then
@@ -534,7 +536,7 @@ Partial Public Class InsFattura
             ValoreImposte = TotaleImposte.ToString.Substring(0, TotaleImposte.ToString.IndexOf(",") + 2)
 
             If UBound(Split(TotaleImposte, ",")) = 1 Then
-                If ValoreImposte.LastIndexOf(",") = (ValoreImposte.Length - 2) Then
+                If TotaleImposte.ToString.LastIndexOf(",") = (TotaleImposte.ToString.Length - 2) Then
                     SupData = 10
                     ValoreControllo2 = "0"
                 ElseIf ValoreImposte.LastIndexOf(",") = (ValoreImposte.Length - 1) Then
@@ -621,9 +623,9 @@ Partial Public Class InsFattura
             ' fresh line count.
             STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : NumeroRighe = 0
             For rigaConta = 0 To DataGridView1.Rows.Count - 1
-                ' Each grid row counts Int(length/35)+1 lines. A 40-character description counts
-                ' 2.
-                NumeroRighe = NumeroRighe + (Int((DataGridView1.Rows(rigaConta).Cells(3).Value.ToString.Length) / (35)) + 1)
+                ' Each grid row counts one line per started group of 35 characters, at least one.
+                ' A 40-character description counts 2.
+                NumeroRighe = NumeroRighe + (Fix((DataGridView1.Rows(rigaConta).Cells(3).Value.ToString.Length - 1) / (35)) + 1)
             Next
             ' Page count rounded up. With 20 lines per page, 40 lines give Int(2.99) = 2 and 41
             ' give Int(3.04) = 3. With no lines it is 0.
@@ -649,6 +651,8 @@ L0:
             ' Appends one line per error to Error.log in the startup folder. The day, month, hour
             ' and minute are written without zero padding.
             IO.File.AppendAllText(ErrorFilePath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & CStr(Err.Number) & " Line:" & CStr(Err.Erl) & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If drDati IsNot Nothing AndAlso Not drDati.IsClosed Then drDati.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
         End If
 
