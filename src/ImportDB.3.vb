@@ -159,9 +159,9 @@ L0:
                 Principale.ToolStripMenuItem52.Enabled = False
                 Principale.ElencoUtentiToolStripMenuItem.Enabled = False
                 Dim nOME As String
-                ' There is no WHERE clause, so the name comes from the first row returned,
-                ' whatever its Attivo value.
-                Dim strCommand As String = "SELECT Nome FROM Utente"
+                ' Only the active user is read, so the name is that of the single user counted
+                ' above.
+                Dim strCommand As String = "SELECT Nome FROM Utente WHERE Attivo='SI'"
                 Codes1 = New OleDbCommand(strCommand, objConnection)
                 Dim sdatase As OleDbDataReader = Codes1.ExecuteReader()
                 sdatase.Read()
@@ -192,6 +192,10 @@ L0:
                 Codes = New OleDbCommand(strCommand, objConnection)
                 Codes.Parameters.AddWithValue("@Utente", Op)
                 DAda = Codes.ExecuteScalar()
+
+                If objConnection.State = ConnectionState.Open Then
+                    objConnection.Close()
+                End If
 
                 Exit Sub
             End If
