@@ -101,6 +101,8 @@ Partial Public Class ImportDB
             Dim rd10 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd2.ExecuteScalar()
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -135,12 +137,14 @@ Partial Public Class ImportDB
 
 
             If cn.State = ConnectionState.Closed Then cn.Open()
-            sSQL = "create table Statistica (ID Counter primary key, Valore1 text, Valore2 text, Valore3 text)"
+            sSQL = "create table Statistica (ID INTEGER NOT NULL AUTO_INCREMENT primary key, Valore1 text, Valore2 text, Valore3 text)"
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
             Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd.ExecuteScalar()
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -179,6 +183,8 @@ Partial Public Class ImportDB
             Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd.ExecuteScalar()
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -210,11 +216,13 @@ Partial Public Class ImportDB
 
 
             If cn.State = ConnectionState.Closed Then cn.Open()
-            sSQL = "create table StoricoListaVendite (ID Counter primary key, IDLista int,IDMerce int, Descrizione text(255), Qta int, PrezzoUnitario double, CodiceInterno text(255),CH text,IVA text,DataLista date)"
+            sSQL = "create table StoricoListaVendite (ID INTEGER NOT NULL AUTO_INCREMENT primary key, IDLista int,IDMerce int, Descrizione text(255), Qta int, PrezzoUnitario double, CodiceInterno text(255),CH text,IVA text,DataLista date)"
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
             Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd.ExecuteScalar()
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -265,6 +273,8 @@ Partial Public Class ImportDB
             Dim rd10 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd2.ExecuteScalar()
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -298,12 +308,14 @@ Partial Public Class ImportDB
             If cn.State = ConnectionState.Closed Then cn.Open()
             ' Consegnata here is a two-character text flag defaulting to 'NO'. In Ordinazioni, by
             ' contrast, Consegnata is an int set to 0, so the two flags are read differently.
-            sSQL = "create table MercePrenotata (ID Counter primary key, IDMerce int, IDMerceOrdinata int, IDCliente int, QtaPrenotata int, Consegnata text(2) default 'NO',Acconto double)"
+            sSQL = "create table MercePrenotata (ID INTEGER NOT NULL AUTO_INCREMENT primary key, IDMerce int, IDMerceOrdinata int, IDCliente int, QtaPrenotata int, Consegnata VARCHAR(2) default 'NO',Acconto double)"
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
             Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd.ExecuteScalar()
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -354,6 +366,8 @@ Partial Public Class ImportDB
             Dim rd10 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd3.ExecuteScalar()
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -387,12 +401,14 @@ Partial Public Class ImportDB
             If cn.State = ConnectionState.Closed Then cn.Open()
             ' IDPrenotazione defaults to 0, so an ordered item with no linked reservation holds 0
             ' rather than NULL. Consegnata uses the same 'NO' text convention as MercePrenotata.
-            sSQL = "create table MerceOrdinata (ID Counter primary key, IDOrdinazione int, IDPrenotazione int default 0, DataOrdinazione Date, DataConsegna Date, DataPrevista Date, IDMerce int, Qta int, Consegnata text(2) default 'NO')"
+            sSQL = "create table MerceOrdinata (ID INTEGER NOT NULL AUTO_INCREMENT primary key, IDOrdinazione int, IDPrenotazione int default 0, DataOrdinazione Date, DataConsegna Date, DataPrevista Date, IDMerce int, Qta int, Consegnata VARCHAR(2) default 'NO')"
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
             Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd.ExecuteScalar()
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -434,6 +450,8 @@ Partial Public Class ImportDB
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -502,6 +520,8 @@ Partial Public Class ImportDB
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -541,6 +561,8 @@ Partial Public Class ImportDB
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
@@ -580,6 +602,8 @@ Partial Public Class ImportDB
 
             If cn.State = ConnectionState.Open Then cn.Close()
 
+        Finally
+            cn.Dispose()
         End Try
 
     End Sub
