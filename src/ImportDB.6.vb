@@ -50,9 +50,9 @@ Partial Public Class ImportDB
                 connection.Open()
             End If
             ' The load queue is created only through the print queue's probe. This CREATE runs
-            ' first, so if it fails, for example because the table already exists, the print queue
-            ' below is never created.
-            sql = "create table TabCodaCaricoCodBar (ID INTEGER NOT NULL AUTO_INCREMENT primary key, CODBAR VARCHAR(255), Modello VARCHAR(255), Colore VARCHAR(255), Prezzo double(19,2), Linea VARCHAR(255))"
+            ' first and does nothing if the table already exists, so the print queue below is
+            ' still created.
+            sql = "create table if not exists TabCodaCaricoCodBar (ID INTEGER NOT NULL AUTO_INCREMENT primary key, CODBAR VARCHAR(255), Modello VARCHAR(255), Colore VARCHAR(255), Prezzo double(19,2), Linea VARCHAR(255))"
             Dim read1 As MySqlDataAdapter
             Dim command1 As New MySqlCommand(sql, connection)
             ' The statement is run only for its effect on the schema. DDL yields no scalar, and
@@ -65,6 +65,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     ''' <summary>
@@ -104,22 +106,23 @@ Partial Public Class ImportDB
             Dim Numero0 = read(0)
             read.Close()
             If Numero0 > 0 Then
-                sql = "SELECT Distinct(Merce),ID FROM Materiale ORDER BY ID DESC"
+                sql = "SELECT Merce,MAX(ID) FROM Materiale GROUP BY Merce ORDER BY MAX(ID) DESC"
                 command = New MySqlCommand(sql, connection)
                 read = command.ExecuteReader()
-                For I1 As Integer = 0 To Numero0 - 1
-                    read.Read()
-                    ' For the row just read, every other row with the same Merce is deleted and
-                    ' only that ID stays. The loop walks IDs in descending order.
+                Dim tabMerce As New DataTable()
+                tabMerce.Load(read)
+                read.Close()
+                For Each rowMerce As DataRow In tabMerce.Rows
+                    ' For each Merce, every other row with the same Merce is deleted and
+                    ' only its highest ID stays.
                     sql = "DELETE FROM Materiale WHERE Merce=@Merce AND ID<>@ID"
                     Dim command0 As New MySqlCommand(sql, connection)
-                    command0.Parameters.AddWithValue("@Merce", read(0).ToString)
-                    command0.Parameters.AddWithValue("@ID", read(1).ToString)
+                    command0.Parameters.AddWithValue("@Merce", rowMerce(0).ToString)
+                    command0.Parameters.AddWithValue("@ID", rowMerce(1).ToString)
                     Dim read0 As MySqlDataAdapter
                     read0 = command0.ExecuteScalar()
 
                 Next
-                read.Close()
             End If
             If connection.State = ConnectionState.Open Then
                 connection.Close()
@@ -136,6 +139,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     ''' <summary>
@@ -193,6 +198,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2TORVALIOOpzioni()
@@ -230,6 +237,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2Tab19Client()
@@ -266,6 +275,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2TabTab03RF()
@@ -300,6 +311,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     ''' <summary>
@@ -378,6 +391,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2TabNumeroV()
@@ -414,6 +429,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2TabAllarme()
@@ -465,6 +482,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2TabAGG()
@@ -501,6 +520,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
     End Sub
     Private Sub i2TabReteOnLine()
@@ -539,6 +560,8 @@ Partial Public Class ImportDB
             If connection.State = ConnectionState.Open Then
                 connection.Close()
             End If
+        Finally
+            connection.Close()
         End Try
 
     End Sub
