@@ -51,6 +51,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -95,11 +97,13 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
     ''' <summary>
-    ''' Creates the fiscal-receipt tables when RicevuteFiscali cannot be queried.
+    ''' Creates the fiscal-receipt tables when any of them cannot be queried.
     ''' </summary>
     Private Sub i2TabRicFisc()
 
@@ -115,8 +119,9 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Closed Then
                 con.Open()
             End If
-            ' count(*) only tests that the table exists, not which columns it has.
-            sql = "SELECT count(*) FROM RicevuteFiscali"
+            ' count(*) only tests that the tables exist, not which columns they have.
+            sql = "SELECT (SELECT count(*) FROM RicevuteFiscali) + (SELECT count(*) FROM ClienteRicevutaFiscale)"
+            sql = sql & " + (SELECT count(*) FROM ContenutoRicevutaFiscale) + (SELECT count(*) FROM IntestazioneRicevutaFiscale)"
             Command = New MySqlCommand(sql, con)
             Reader = Command.ExecuteReader
             Reader.Read()
@@ -133,9 +138,9 @@ Partial Public Class ImportDB
             End If
 
             ' This is the same layout as FattureR. The four CREATEs run in sequence with no Try of
-            ' their own. If one fails, for example because that table already exists, the
-            ' exception leaves the method and the later tables are not created.
-            sql = "create table RicevuteFiscali (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Numero int, Giorno int,"
+            ' their own and skip a table that already exists. If one fails, the exception leaves
+            ' the method and the later tables are not created.
+            sql = "create table IF NOT EXISTS RicevuteFiscali (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Numero int, Giorno int,"
             sql = sql & " Mese int, Anno int, Pagamento VARCHAR(255), ST int, SIN int,"
             sql = sql & " SIM int, ARTIVA VARCHAR(50), Numerazione VARCHAR(50))"
             Command = New MySqlCommand(sql, con)
@@ -143,7 +148,7 @@ Partial Public Class ImportDB
 
             ' Fattura is the primary key, so each receipt number can have only one client row; a
             ' second insert with the same number is rejected.
-            sql = "create table ClienteRicevutaFiscale (Fattura int primary key ,RagSociale VARCHAR(255),Cognome VARCHAR(255),"
+            sql = "create table IF NOT EXISTS ClienteRicevutaFiscale (Fattura int primary key ,RagSociale VARCHAR(255),Cognome VARCHAR(255),"
             sql = sql & "Nome VARCHAR(255),Città VARCHAR(255),Via VARCHAR(255),N VARCHAR(255),"
             sql = sql & "CAP VARCHAR(255),Piva VARCHAR(255),CF VARCHAR(255),Stato VARCHAR(255),Provincia VARCHAR(255),Intestazione VARCHAR(255))"
             Command = New MySqlCommand(sql, con)
@@ -151,14 +156,14 @@ Partial Public Class ImportDB
 
             ' double(19,2) makes MySQL round to two decimals when storing, so 1.239 is stored as
             ' 1.24. AliquotaIVA keeps four decimals.
-            sql = "create table ContenutoRicevutaFiscale (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Fattura int,Descrizione VARCHAR(255),"
+            sql = "create table IF NOT EXISTS ContenutoRicevutaFiscale (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Fattura int,Descrizione VARCHAR(255),"
             sql = sql & "Un VARCHAR(255),Quantità int,PrezzoUni double(19,2),AliquotaIVA double(19,4),"
             sql = sql & "Sconto double(19,2),CODICE VARCHAR(255))"
             Command = New MySqlCommand(sql, con)
             Da = Command.ExecuteScalar
 
             ' This table has no key, so several header rows may share the same Fattura.
-            sql = "create table IntestazioneRicevutaFiscale (Fattura int,Nome VARCHAR(255),"
+            sql = "create table IF NOT EXISTS IntestazioneRicevutaFiscale (Fattura int,Nome VARCHAR(255),"
             sql = sql & "Via VARCHAR(255),N VARCHAR(255),CAP VARCHAR(255),Citta VARCHAR(255),"
             sql = sql & "Stato VARCHAR(255),Piva VARCHAR(255),CF VARCHAR(255),Reg VARCHAR(255),Logo VARCHAR(255))"
             Command = New MySqlCommand(sql, con)
@@ -167,6 +172,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -188,7 +195,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Closed Then
                 con.Open()
             End If
-            sql = "SELECT count(*) FROM FattureR"
+            sql = "SELECT (SELECT count(*) FROM FattureR) + (SELECT count(*) FROM ClienteFatturaR)"
+            sql = sql & " + (SELECT count(*) FROM ContenutoFatturaR) + (SELECT count(*) FROM IntestazioneFatturaR)"
             Command = New MySqlCommand(sql, con)
             Reader = Command.ExecuteReader
             Reader.Read()
@@ -204,25 +212,25 @@ Partial Public Class ImportDB
                 con.Open()
             End If
 
-            sql = "create table FattureR (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Numero int, Giorno int,"
+            sql = "create table IF NOT EXISTS FattureR (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Numero int, Giorno int,"
             sql = sql & " Mese int, Anno int, Pagamento VARCHAR(255), ST int, SIN int,"
             sql = sql & " SIM int, ARTIVA VARCHAR(50), Numerazione VARCHAR(50))"
             Command = New MySqlCommand(sql, con)
             Da = Command.ExecuteScalar
 
-            sql = "create table ClienteFatturaR (Fattura int primary key ,RagSociale VARCHAR(255),Cognome VARCHAR(255),"
+            sql = "create table IF NOT EXISTS ClienteFatturaR (Fattura int primary key ,RagSociale VARCHAR(255),Cognome VARCHAR(255),"
             sql = sql & "Nome VARCHAR(255),Città VARCHAR(255),Via VARCHAR(255),N VARCHAR(255),"
             sql = sql & "CAP VARCHAR(255),Piva VARCHAR(255),CF VARCHAR(255),Stato VARCHAR(255),Provincia VARCHAR(255),Intestazione VARCHAR(255))"
             Command = New MySqlCommand(sql, con)
             Da = Command.ExecuteScalar
 
-            sql = "create table ContenutoFatturaR (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Fattura int,Descrizione VARCHAR(255),"
+            sql = "create table IF NOT EXISTS ContenutoFatturaR (ID INTEGER NOT NULL AUTO_INCREMENT primary key ,Fattura int,Descrizione VARCHAR(255),"
             sql = sql & "Un VARCHAR(255),Quantità int,PrezzoUni Double(19,2),AliquotaIVA double(19,4),"
             sql = sql & "Sconto Double(19,2),CODICE VARCHAR(255))"
             Command = New MySqlCommand(sql, con)
             Da = Command.ExecuteScalar
 
-            sql = "create table IntestazioneFatturaR (Fattura int,Nome VARCHAR(255),"
+            sql = "create table IF NOT EXISTS IntestazioneFatturaR (Fattura int,Nome VARCHAR(255),"
             sql = sql & "Via VARCHAR(255),N VARCHAR(255),CAP VARCHAR(255),Citta VARCHAR(255),"
             sql = sql & "Stato VARCHAR(255),Piva VARCHAR(255),CF VARCHAR(255),Reg VARCHAR(255),Logo VARCHAR(255))"
             Command = New MySqlCommand(sql, con)
@@ -231,6 +239,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -275,6 +285,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -318,6 +330,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -378,6 +392,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -420,6 +436,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
@@ -462,6 +480,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            If con.State = ConnectionState.Open Then con.Close()
         End Try
         ' The previous block ends with con closed, so the same connection object is reopened here.
         Try
@@ -492,6 +512,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            If con.State = ConnectionState.Open Then con.Close()
         End Try
         Try
             If con.State = ConnectionState.Closed Then
@@ -521,6 +543,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            If con.State = ConnectionState.Open Then con.Close()
         End Try
     End Sub
 
@@ -564,6 +588,8 @@ Partial Public Class ImportDB
             If con.State = ConnectionState.Open Then
                 con.Close()
             End If
+        Finally
+            con.Dispose()
         End Try
     End Sub
 
