@@ -46,6 +46,8 @@ Partial Public Class ImportDB
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
             If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
+            If conn.State = ConnectionState.Open Then conn.Close()
         End Try
         ' Each table gets its own probe and repair, so a table that already has Prez3 does not
         ' stop the next one from being checked.
@@ -67,6 +69,8 @@ Partial Public Class ImportDB
             cmd = New MySqlCommand(query, conn)
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
+            If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
             If conn.State = ConnectionState.Open Then conn.Close()
         End Try
 
@@ -91,6 +95,8 @@ Partial Public Class ImportDB
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
             If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
+            If conn.State = ConnectionState.Open Then conn.Close()
         End Try
         Try
             If conn.State = ConnectionState.Closed Then conn.Open()
@@ -110,6 +116,8 @@ Partial Public Class ImportDB
             cmd = New MySqlCommand(query, conn)
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
+            If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
             If conn.State = ConnectionState.Open Then conn.Close()
         End Try
 
@@ -131,6 +139,8 @@ Partial Public Class ImportDB
             cmd = New MySqlCommand(query, conn)
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
+            If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
             If conn.State = ConnectionState.Open Then conn.Close()
         End Try
     End Sub
@@ -167,6 +177,8 @@ Partial Public Class ImportDB
             query = "alter table LentineScheda add column MaterialeS VARCHAR(255) DEFAULT ''"
             cmd = New MySqlCommand(query, conn)
             cmd.ExecuteScalar()
+            If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
             If conn.State = ConnectionState.Open Then conn.Close()
         End Try
     End Sub
@@ -206,6 +218,8 @@ Partial Public Class ImportDB
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
             If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
+            If conn.State = ConnectionState.Open Then conn.Close()
         End Try
     End Sub
 
@@ -239,6 +253,8 @@ Partial Public Class ImportDB
             cmd = New MySqlCommand(query, conn)
             Dim myData As MySqlDataAdapter
             myData = cmd.ExecuteScalar
+            If conn.State = ConnectionState.Open Then conn.Close()
+        Finally
             If conn.State = ConnectionState.Open Then conn.Close()
         End Try
     End Sub
