@@ -75,17 +75,31 @@ Partial Public Class ImportDB
             Dim Dvalue As String
             Dim TX As DialogResult = FolderBrowserDialog1.ShowDialog()
             Dvalue = FolderBrowserDialog1.SelectedPath
+            If TX <> DialogResult.OK Then
+                RipristinaItem(Datainvio)
+                Exit Sub
+            End If
             ' A folder whose path contains "Item" is copied without asking. Any other folder needs
             ' confirmation first.
             If Dvalue.Contains("Item") Then
                 My.Computer.FileSystem.CopyDirectory(Dvalue, Principale.TextBox5.Text.Replace("\Database.mdb", "") & "\Item", True)
             ElseIf MsgBox("Attenzione! La cartella selezionata potrebbe non essere corretta. Comtinuare ugualmente?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 My.Computer.FileSystem.CopyDirectory(Dvalue, Principale.TextBox5.Text.Replace("\Database.mdb", "") & "\Item", True)
+            Else
+                RipristinaItem(Datainvio)
+                Exit Sub
             End If
             MsgBox("Importazione delle immagini completata.", MsgBoxStyle.Information)
         Catch ex As System.Exception
             MsgBox("Imp ERROR: " & ex.ToString)
         End Try
+    End Sub
+
+    Private Sub RipristinaItem(ByVal Datainvio As String)
+        Dim cartella As String = Principale.TextBox5.Text.Replace("\Database.mdb", "")
+        If System.IO.Directory.Exists(cartella & "\Item" & Datainvio) And Not System.IO.Directory.Exists(cartella & "\Item") Then
+            My.Computer.FileSystem.RenameDirectory(cartella & "\Item" & Datainvio, "Item")
+        End If
     End Sub
 
     Private Sub iimporta()
@@ -137,7 +151,7 @@ Partial Public Class ImportDB
 
                     If Not line.Contains(";") Then
 
-                        Do While Not line.Contains(";")
+                        Do While line IsNot Nothing AndAlso Not line.Contains(";")
                             line = reader.ReadLine
                             strComando = strComando & line
                         Loop
@@ -172,6 +186,7 @@ Partial Public Class ImportDB
                 line = reader.ReadLine
 
             Loop
+            reader.Close()
         Else
             MsgBox("File non trovato!", MsgBoxStyle.Critical)
         End If
@@ -228,7 +243,7 @@ Partial Public Class ImportDB
 
                         ' The current database is kept as a copy before being overwritten. Its
                         ' name is built by inserting digits and "Import" after "atabase".
-                        File.Copy(Principale.TextBox5.Text, Principale.TextBox5.Text.Replace("atabase", "atabase" & Date.Today.Year & Date.Today.Month & Date.Today.Day & Date.Today.Hour & Date.Today.Minute & Date.Today.Second & "Import"), True)
+                        File.Copy(Principale.TextBox5.Text, Principale.TextBox5.Text.Replace("atabase", "atabase" & Date.Today.Year & Date.Today.Month & Date.Today.Day & Date.Now.Hour & Date.Now.Minute & Date.Now.Second & "Import"), True)
                     End If
                     File.Copy(OpenFileDialog1.FileName, Principale.TextBox5.Text, True)
                     MsgBox("I dati sono stati importati.", MsgBoxStyle.Information)
@@ -311,6 +326,8 @@ ErrorDescription:
         End If
         Exit Sub
 ErrorDescription:
+        If data IsNot Nothing AndAlso Not data.IsClosed Then data.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim File_path As String
