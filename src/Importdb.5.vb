@@ -43,6 +43,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -69,7 +71,9 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
         Catch ex As Exception
-
+            If connectionMysql.State = ConnectionState.Open Then
+                connectionMysql.Close()
+            End If
 
         End Try
     End Sub
@@ -121,11 +125,10 @@ Partial Public Class ImportDB
                 ' checked.
                 For iD As Integer = 0 To conteggio - 1
                     readDataCmd.Read()
-                    ' Each date is built as day/month/year text and converted to Date with the
-                    ' current culture, so 5, 3, 2012 gives "5/3/2012": 5 March under a day-first
-                    ' culture, 3 May under a month-first one. A combination that is not a valid
-                    ' date throws out of this Catch block to the caller.
-                    Dim dataScrittura As Date = readDataCmd(1) & "/" & readDataCmd(2) & "/" & readDataCmd(3)
+                    ' Each date is built from its day, month and year parts regardless of the
+                    ' current culture, so 5, 3, 2012 gives 5 March 2012. A combination that is not
+                    ' a valid date throws out of this Catch block to the caller.
+                    Dim dataScrittura As Date = New Date(CInt(readDataCmd(3)), CInt(readDataCmd(2)), CInt(readDataCmd(1)))
                     Dim dataLavorazione As Object = "17/09/2011"
                 Next
                 readDataCmd.Close()
@@ -135,6 +138,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
 
     End Sub
@@ -173,7 +178,7 @@ Partial Public Class ImportDB
                 Dim readDataCmd As MySqlDataReader = cmdData.ExecuteReader
                 For iD As Integer = 0 To conteggio - 1
                     readDataCmd.Read()
-                    Dim dataScrittura As Date = readDataCmd(1) & "/" & readDataCmd(2) & "/" & readDataCmd(3)
+                    Dim dataScrittura As Date = New Date(CInt(readDataCmd(3)), CInt(readDataCmd(2)), CInt(readDataCmd(1)))
                     Dim dataLavorazione As Object = "17/09/2011"
                 Next
                 readDataCmd.Close()
@@ -183,6 +188,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
 
     End Sub
@@ -221,7 +228,7 @@ Partial Public Class ImportDB
                 Dim readDataCmd As MySqlDataReader = cmdData.ExecuteReader
                 For iD As Integer = 0 To conteggio - 1
                     readDataCmd.Read()
-                    Dim dataScrittura As Date = readDataCmd(1) & "/" & readDataCmd(2) & "/" & readDataCmd(3)
+                    Dim dataScrittura As Date = New Date(CInt(readDataCmd(3)), CInt(readDataCmd(2)), CInt(readDataCmd(1)))
                     Dim dataLavorazione As Object = "17/09/2011"
                 Next
                 readDataCmd.Close()
@@ -231,6 +238,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
 
     End Sub
@@ -269,7 +278,7 @@ Partial Public Class ImportDB
                 Dim readDataCmd As MySqlDataReader = cmdData.ExecuteReader
                 For iD As Integer = 0 To conteggio - 1
                     readDataCmd.Read()
-                    Dim dataScrittura As Date = readDataCmd(1) & "/" & readDataCmd(2) & "/" & readDataCmd(3)
+                    Dim dataScrittura As Date = New Date(CInt(readDataCmd(3)), CInt(readDataCmd(2)), CInt(readDataCmd(1)))
                     Dim dataLavorazione As Object = "17/09/2011"
                 Next
                 readDataCmd.Close()
@@ -279,6 +288,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
 
     End Sub
@@ -326,7 +337,7 @@ Partial Public Class ImportDB
                 Dim readDataCmd As MySqlDataReader = cmdData.ExecuteReader
                 For iD As Integer = 0 To conteggio - 1
                     readDataCmd.Read()
-                    Dim dataScrittura As Date = readDataCmd(1) & "/" & readDataCmd(2) & "/" & readDataCmd(3)
+                    Dim dataScrittura As Date = New Date(CInt(readDataCmd(3)), CInt(readDataCmd(2)), CInt(readDataCmd(1)))
                     Dim dataLavorazione As Object = "17/09/2011"
                 Next
                 readDataCmd.Close()
@@ -336,6 +347,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
 
     End Sub
@@ -373,6 +386,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -409,6 +424,8 @@ Partial Public Class ImportDB
                 connectionMysql.Close()
             End If
 
+        Finally
+            connectionMysql.Dispose()
         End Try
     End Sub
 End Class
