@@ -76,10 +76,12 @@ Partial Public Class InsDDT
         ' Column 10 of the first DatiDDT row holds the logo path. When that file exists, the
         ' company lines are printed small under the logo. Otherwise they are printed in 11 pt bold
         ' at the top.
-        logoditta = objdatareader4(10)
+        logoditta = objdatareader4(10).ToString
 
         If System.IO.File.Exists(logoditta) Then
-            e.Graphics.DrawImage(Image.FromFile(logoditta), 40, 10, 200, 100)
+            Dim imglogo As Image = Image.FromFile(logoditta)
+            e.Graphics.DrawImage(imglogo, 40, 10, 200, 100)
+            imglogo.Dispose()
 
             linea = objdatareader4(1).ToString 'NOME ATTIVITA
             e.Graphics.DrawString(linea, fontcapotit2, System.Drawing.Brushes.Black, 40, 111)
@@ -537,6 +539,8 @@ Partial Public Class InsDDT
 ' showing the message.
 errore:
         If Err.Number <> 0 Then
+            If objdatareader4 IsNot Nothing AndAlso Not objdatareader4.IsClosed Then objdatareader4.Close()
+            If objConnection IsNot Nothing AndAlso objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbNewLine + "Contattare il Fornitori del Software per segnalare l'errore.")
             Dim LOG As String
             LOG = Application.StartupPath & "\Error.log"
@@ -544,6 +548,13 @@ errore:
             ' is created if it does not exist.
             File.AppendAllText(LOG, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+
+        fontcarac7.Dispose()
+        fontcarac10.Dispose()
+        fontcarac11.Dispose()
+        fontcarac9.Dispose()
+        fontcapotit.Dispose()
+        fontcapotit2.Dispose()
 
     End Sub
 
