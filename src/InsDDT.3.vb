@@ -263,10 +263,10 @@ UserError:
         On Error Resume Next
         Dim dblPrezzoUnitarioIvato As Double
         Dim dblPrezzoTotaleIvato As Double
-        ' Here TextBox14 is compared with TextBox12 alone, without the quantity factor the text
-        ' box handlers use. So the button state can depend on which control changed last.
-        dblPrezzoUnitarioIvato = TextBox14.Text
-        dblPrezzoTotaleIvato = TextBox12.Text
+        ' Here TextBox14 is compared with TextBox12 times the quantity factor, as the text
+        ' box handlers do. So the button state does not depend on which control changed last.
+        dblPrezzoUnitarioIvato = TextBox14.Text * 1
+        dblPrezzoTotaleIvato = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Not dblPrezzoUnitarioIvato > dblPrezzoTotaleIvato Then
             Button5.Enabled = True
         Else
@@ -278,8 +278,8 @@ UserError:
         On Error Resume Next
         Dim dblPrezzoUnitarioIvato As Double
         Dim dblPrezzoTotaleIvato As Double
-        dblPrezzoUnitarioIvato = TextBox14.Text
-        dblPrezzoTotaleIvato = TextBox12.Text
+        dblPrezzoUnitarioIvato = TextBox14.Text * 1
+        dblPrezzoTotaleIvato = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Not dblPrezzoUnitarioIvato > dblPrezzoTotaleIvato Then
             Button5.Enabled = True
         Else
