@@ -310,9 +310,10 @@ UserError:
             Button6.Enabled = False
         End If
         ' inserisciriga must run first, because aggiornatotali reads the last row of DataGridView1
-        ' as the new line.
+        ' as the new line, and only when it did add one.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
 
     ''' <summary>

@@ -15,6 +15,9 @@ Partial Public Class InsDDT
     ''' </summary>
     Private Sub inserisciriga()
         On Error GoTo errorHandler
+        ' The row is added before any cell is filled, so an error in a later step takes it out
+        ' again at errorHandler.
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
         Dim SEGNO As Object
@@ -57,9 +60,9 @@ Partial Public Class InsDDT
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value 'Prezzo Tot
         ' Cell 7 is treated as a discount amount on the line total, not as a per-unit price.
         Dim pUnTot As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value 'prezzo tot scontato
-        ' Only the integer part of the discount is tested, so a discount below 1, such as 0,5,
-        ' takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, including one below 1 such as 0,5, takes this branch; the Else
+        ' branch handles a zero discount.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim pUn As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
             Dim pUnSc As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             Dim q As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -96,6 +99,7 @@ Partial Public Class InsDDT
 ' Also reached by normal fall-through. Err.Number is then 0, so nothing is shown or logged.
 errorHandler:
         If Err.Number Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitori del Software per segnalare l'errore.")
             Dim ErrorLoggingFunction As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(ErrorLoggingFunction, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -123,7 +127,7 @@ errorHandler:
         ComboBox5.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value.ToString
         TextBox11.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value.ToString
         TextBox12.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value.ToString
-        ComboBox3.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+        ComboBox3.SelectedItem = If(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString = "0", "Esente", DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString)
         TextBox14.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value.ToString
         Button10.Visible = True
     End Sub
