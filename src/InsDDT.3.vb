@@ -59,6 +59,7 @@ UserError:
         If Err.Number = 0 Then
             'ok
         Else
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
             ' Errors are appended to Error.log in the program folder, with the date as
             ' day/month/year.
@@ -110,6 +111,7 @@ UserError:
         If Err.Number = 0 Then
             'ok
         Else
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If

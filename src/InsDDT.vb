@@ -118,6 +118,7 @@ errorhandler:
 
         Exit Sub
 errorhandler:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " + Me.Name.ToString + vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
         Dim mylogfile As String
         mylogfile = Application.StartupPath & "\Error.log"
@@ -155,6 +156,7 @@ errorhandler:
         End If
         Exit Sub
 errorhandler:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " + Me.Name.ToString + vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
         Dim mylogfile As String
         mylogfile = Application.StartupPath & "\Error.log"
@@ -213,6 +215,7 @@ errorhandler:
         End If
         Exit Sub
 errorhandler:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " + Me.Name.ToString + vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
         Dim mylogfile As String
         mylogfile = Application.StartupPath & "\Error.log"
@@ -273,6 +276,7 @@ errorhandler:
         End If
         Exit Sub
 errorhandler:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " + Me.Name.ToString + vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
         Dim mylogfile As String
         mylogfile = Application.StartupPath & "\Error.log"
