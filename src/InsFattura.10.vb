@@ -4,7 +4,7 @@ Imports System.IO
 Partial Public Class InsFattura
     Inherits System.Windows.Forms.Form
 
-    Private Sub modificariga()
+    Private Function modificariga() As Boolean
         On Error GoTo errHandler
 
         Dim IVARIGA As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
@@ -25,6 +25,11 @@ Partial Public Class InsFattura
             INDICE = 3
             IVA = Principale.IVA4.text
         End If
+
+        ' A discount that is no number stops here, before anything changes; False tells Button10
+        ' not to add the line to the totals again.
+        Dim SCONTORIGA As Double = CDbl(TextBox14.Text)
+        modificariga = True
 
         ' The line's old taxable amount, discount and VAT are taken out of its VAT summary row and
         ' the invoice totals first, so this must run before cells 5, 7 and 8 are overwritten
@@ -76,15 +81,15 @@ Partial Public Class InsFattura
         Else
             sp = ",00"
         End If
-        ' A non-numeric or empty TextBox14 raises an error here and jumps to errHandler after the
-        ' totals above were already reduced.
+        ' A non-numeric or empty TextBox14 already raised an error above, before the totals were
+        ' reduced.
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value = 1.0 * CDbl(TextBox14.Text) & sp
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value)
 
         Dim TOTALEDATABELLA As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        ' Only the integer part is tested, so a discount of 0.5 takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' The whole value is tested, so a discount of 0.5 takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             ' INSERISCO LO SCONTO MAGGIORATO NELLA DATA GRID
             Dim Perc As Double
             Dim SCto As Double
@@ -131,7 +136,7 @@ errHandler:
         Else
         End If
 
-    End Sub
+    End Function
 
     Private Sub ComboBox6_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox6.SelectedIndexChanged
         ' The connection is opened only if it is closed, and it is closed again at the end.

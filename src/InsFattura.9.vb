@@ -238,8 +238,7 @@ Errore:
         Else
             Button6.Enabled = False
         End If
-        modificariga()
-        aggiornatotaliMOD()
+        If modificariga() Then aggiornatotaliMOD()
         ' Runs last so it pads the values that modificariga and aggiornatotaliMOD have just
         ' written.
         sistemadecimaliMOD()
