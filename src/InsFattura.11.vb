@@ -46,8 +46,8 @@ Partial Public Class InsFattura
         ' The background form is drawn first so that all the text is drawn on top of it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
-        ' From here on, any error skips the rest of the page and goes to L0, which also skips
-        ' closing the connection at the end.
+        ' From here on, any error skips the rest of the page and goes to L0, where the reader
+        ' and the connection are closed.
         On Error GoTo L0
 
         Dim sqlselect As String
@@ -67,7 +67,9 @@ Partial Public Class InsFattura
         ' With a logo the header uses small text under the image, from y 111. Without one it uses
         ' bold text from y 20, 25 apart.
         If IO.File.Exists(LogoImagePath) Then
-            e.Graphics.DrawImage(Image.FromFile(LogoImagePath), 40, 10, 200, 100)
+            Dim logoImg As Image = Image.FromFile(LogoImagePath)
+            e.Graphics.DrawImage(logoImg, 40, 10, 200, 100)
+            logoImg.Dispose()
 
             testo = DrSelect(1).ToString()
             e.Graphics.DrawString(testo, font7, Brushes.Black, 40, 111)
@@ -333,7 +335,7 @@ Partial Public Class InsFattura
                     p12 = M1d.ToString.Substring(0, M1d.ToString.IndexOf(",") + 2)
                     If UBound(Split(M1d, ",")) = 1 Then
 
-                        If p12.LastIndexOf(",") = p12.Length - 2 Then
+                        If M1d.ToString.LastIndexOf(",") = M1d.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p12.LastIndexOf(",") = p12.Length - 1 Then
@@ -362,7 +364,7 @@ Partial Public Class InsFattura
                     p13 = M2d.ToString.Substring(0, M2d.ToString.IndexOf(",") + 2)
                     If UBound(Split(M2d, ",")) = 1 Then
 
-                        If p13.LastIndexOf(",") = p13.Length - 2 Then
+                        If M2d.ToString.LastIndexOf(",") = M2d.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p13.LastIndexOf(",") = p13.Length - 1 Then
@@ -396,7 +398,7 @@ Partial Public Class InsFattura
                     If UBound(Split(a1, ",")) = 1 Then
 
 
-                        If p12.LastIndexOf(",") = p12.Length - 2 Then
+                        If a1.ToString.LastIndexOf(",") = a1.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p12.LastIndexOf(",") = p12.Length - 1 Then
@@ -416,7 +418,7 @@ Partial Public Class InsFattura
                     p1 = M3d.ToString.Substring(0, M3d.ToString.IndexOf(",") + 2)
                     If UBound(Split(M3d, ",")) = 1 Then
 
-                        If p1.LastIndexOf(",") = p1.Length - 2 Then
+                        If M3d.ToString.LastIndexOf(",") = M3d.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p1.LastIndexOf(",") = p1.Length - 1 Then
@@ -442,7 +444,7 @@ Partial Public Class InsFattura
 
                     If UBound(Split(i1, ",")) = 1 Then
 
-                        If p13.LastIndexOf(",") = p13.Length - 2 Then
+                        If i1.ToString.LastIndexOf(",") = i1.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p13.LastIndexOf(",") = p13.Length - 1 Then
@@ -463,7 +465,7 @@ Partial Public Class InsFattura
                     P14 = M4d.ToString.Substring(0, M4d.ToString.IndexOf(",") + 2)
                     If UBound(Split(p14, ",")) = 1 Then
 
-                        If p14.LastIndexOf(",") = p14.Length - 2 Then
+                        If M4d.ToString.LastIndexOf(",") = M4d.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p14.LastIndexOf(",") = p14.Length - 1 Then
@@ -488,7 +490,7 @@ Partial Public Class InsFattura
 
                     If UBound(Split(y1, ",")) = 1 Then
 
-                        If p13.LastIndexOf(",") = p13.Length - 2 Then
+                        If y1.ToString.LastIndexOf(",") = y1.ToString.Length - 2 Then
                             c = 10
                             d = "0"
                         ElseIf p13.LastIndexOf(",") = p13.Length - 1 Then
@@ -518,7 +520,7 @@ Partial Public Class InsFattura
             TOTIVA = TOTIV.ToString.Substring(0, TOTIV.ToString.IndexOf(",") + 2)
             If UBound(Split(TOTIV, ",")) = 1 Then
 
-                If TOTIVA.LastIndexOf(",") = TOTIVA.Length - 2 Then
+                If TOTIV.ToString.LastIndexOf(",") = TOTIV.ToString.Length - 2 Then
                     c = 10
                     d = "0"
                 ElseIf TOTIVA.LastIndexOf(",") = TOTIVA.Length - 1 Then
@@ -541,7 +543,7 @@ Partial Public Class InsFattura
             p1 = TOTIMP.ToString.Substring(0, TOTIMP.ToString.IndexOf(",") + 2)
             If UBound(Split(TOTIMP, ",")) = 1 Then
 
-                If p1.LastIndexOf(",") = p1.Length - 2 Then
+                If TOTIMP.ToString.LastIndexOf(",") = TOTIMP.ToString.Length - 2 Then
                     c = 10
                     d = "0"
                 ElseIf p1.LastIndexOf(",") = p1.Length - 1 Then
@@ -563,12 +565,12 @@ Partial Public Class InsFattura
             ' raises an error and jumps to L0, so nothing after this line is drawn.
             totsconto = TOTIMP - TOTIV + (TextBox15.Text) * 1 + (TextBox16.Text) * 1 + (TextBox17.Text) * 1
 
-            p13 = totsconto.ToString.Substring(0, p11.ToString.IndexOf(",") + 2)
+            p13 = totsconto.ToString.Substring(0, totsconto.ToString.IndexOf(",") + 2)
 
             If UBound(Split(totsconto, ",")) = 1 Then
 
 
-                If p13.LastIndexOf(",") = p13.Length - 2 Then
+                If totsconto.ToString.LastIndexOf(",") = totsconto.ToString.Length - 2 Then
                     c = 10
                     d = "0"
                 ElseIf p13.LastIndexOf(",") = p13.Length - 1 Then
@@ -594,7 +596,7 @@ Partial Public Class InsFattura
 
             If UBound(Split(i1, ",")) = 1 Then
 
-                If p1.LastIndexOf(",") = p1.Length - 2 Then
+                If i1.ToString.LastIndexOf(",") = i1.ToString.Length - 2 Then
                     c = 10
                     d = "0"
                 ElseIf p1.LastIndexOf(",") = p1.Length - 1 Then
@@ -710,7 +712,7 @@ Partial Public Class InsFattura
         End If
 
 
-        ' The connection is closed only on this path. An error that jumps to L0 leaves it open.
+        ' The connection is closed here, and again after L0 when the error jump was taken.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 L0:
@@ -720,6 +722,9 @@ L0:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+        If DrSelect IsNot Nothing AndAlso Not DrSelect.IsClosed Then DrSelect.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        font8.Dispose() : font10.Dispose() : font11bold.Dispose() : font11.Dispose() : font16.Dispose() : font7.Dispose()
 
 
     End Sub
