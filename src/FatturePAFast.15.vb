@@ -34,18 +34,6 @@ Partial Public Class FatturePAFast
         IDDoc = Data.Item(0)
         Data.Close()
 
-        ' When the transmission type has changed since editing began, invoices with this Numero
-        ' and Anno are removed first. This runs before the count below, so those rows are no
-        ' longer counted and their child records are not cleared by the loop.
-        If TipoTrasmissionePreModifica <> TipoTrasmissione Then
-            Dim cmdcrdfr As OleDbCommand
-            Dim adpfanr As OleDbDataAdapter
-
-            sql = "DELETE * FROM FattureElettroniche" & TipoTrasmissioneRicerca & " WHERE Numero=" & NumeroI & " AND Anno=" & AnnoI & ""
-            cmdcrdfr = New OleDbCommand(sql, objConnection)
-            ' ExecuteScalar on a DELETE returns no value; only the deletion matters.
-            adpfanr = cmdcrdfr.ExecuteScalar
-        End If
         '************inizio. nel caso scegliamo un documento del tipo diverso da quello in cui eravamo ..
 
 
@@ -78,6 +66,7 @@ Partial Public Class FatturePAFast
                 IDFattura = RowDoc.Item(0)
 
                 Dim IDFatturaOriginale As Integer = 0
+                Dim rsrmqr As OleDbDataReader = Nothing
                 'Faccio il controllo sulla possibile presenza di un documento sotto ambiente di prova
                 Try
                     sql = "SELECT ID FROM Fatture" & TipoTrasmissioneRicerca & " WHERE Numero=" & RowDoc.Item(2) & " AND ANNO=" & RowDoc.Item(3) & " AND Numerazione=?"
@@ -85,12 +74,12 @@ Partial Public Class FatturePAFast
                     ' OLE DB binds parameters by position, so the "?" name only marks the single
                     ' placeholder for Numerazione.
                     cmqmtvrc.Parameters.AddWithValue("?", RowDoc.Item(6).ToString)
-                    Dim rsrmqr As OleDbDataReader = cmqmtvrc.ExecuteReader
+                    rsrmqr = cmqmtvrc.ExecuteReader
                     rsrmqr.Read()
                     IDFatturaOriginale = rsrmqr.Item(0)
                     rsrmqr.Close()
                 Catch ex As Exception
-
+                    If rsrmqr IsNot Nothing Then rsrmqr.Close()
                 End Try
 
                 RowDoc.Close()
@@ -294,6 +283,19 @@ Partial Public Class FatturePAFast
 
             Next
 
+        End If
+
+        ' When the transmission type has changed since editing began, invoices with this Numero
+        ' and Anno are removed too. This runs after the loop, so the rows it walked have their
+        ' child records cleared first.
+        If TipoTrasmissionePreModifica <> TipoTrasmissione Then
+            Dim cmdcrdfr As OleDbCommand
+            Dim adpfanr As OleDbDataAdapter
+
+            sql = "DELETE * FROM FattureElettroniche" & TipoTrasmissioneRicerca & " WHERE Numero=" & NumeroI & " AND Anno=" & AnnoI & ""
+            cmdcrdfr = New OleDbCommand(sql, objConnection)
+            ' ExecuteScalar on a DELETE returns no value; only the deletion matters.
+            adpfanr = cmdcrdfr.ExecuteScalar
         End If
 
     End Sub
