@@ -449,6 +449,51 @@ Public Class AnagraficheTest
     End Sub
 
     <Fact>
+    Public Sub ImportDB_TieneOgniCopia_LeImmaginiNonConfermate_LAmministratoreAttivo()
+        Pronto()
+        ' An inactive user stored before the only active one.
+        Esegui("INSERT INTO Utente (ID,Nome,Cognome,[Password],Ruolo,Indirizzo,Telefono,Cellulare,Attivo) VALUES (0,'Paolo','Neri','pass2','Dipendente','-','-','-','NO')")
+        Dim copia = Path.Combine(Cartella2("import"), "Database.mdb")
+        File.Copy(Path.Combine(Cartella, "Database.mdb"), copia)
+        Dim immagini = Path.Combine(Cartella, "Item")
+        Directory.CreateDirectory(immagini)
+        File.WriteAllText(Path.Combine(immagini, "prova.jpg"), "x")
+        Dim copie = Directory.GetFiles(Cartella, "Database*Import.mdb").Length
+        Try
+            ' A folder of images that is not confirmed leaves the shop's own.
+            Messaggi()
+            Risposte(MsgBoxResult.Yes, MsgBoxResult.Ok, MsgBoxResult.Yes)
+            Ui(Sub() My.Forms.Principale.ImportaToolStripMenuItem.PerformClick())
+            Ui(Sub()
+                   My.Forms.ImportDB.OpenFileDialog1.FileName = copia
+                   My.Forms.ImportDB.FolderBrowserDialog1.SelectedPath = Cartella2("foto")
+                   NelDialogo("OK", Nothing, Sub() NelDialogo("Open", Nothing, AddressOf My.Forms.ImportDB.Button1.PerformClick))
+               End Sub)
+            Dim testi = Messaggi()
+            Assert.Contains("I dati sono stati importati.", testi)
+            Assert.DoesNotContain("Importazione delle immagini completata.", testi)
+            Assert.True(File.Exists(Path.Combine(immagini, "prova.jpg")))
+            Assert.Equal("Mario", Valore("SELECT Nome FROM Utente2 WHERE ID=1"))
+
+            ' A second import on the same day keeps the copy made by the first.
+            Threading.Thread.Sleep(1100)
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub() My.Forms.Principale.ImportaToolStripMenuItem.PerformClick())
+            Ui(Sub()
+                   My.Forms.ImportDB.OpenFileDialog1.FileName = copia
+                   NelDialogo("Open", Nothing, AddressOf My.Forms.ImportDB.Button1.PerformClick)
+               End Sub)
+            Assert.Contains("I dati sono stati importati.", Messaggi())
+            Assert.Equal(copie + 2, Directory.GetFiles(Cartella, "Database*Import.mdb").Length)
+        Finally
+            Esegui("DELETE FROM Utente WHERE Nome='Paolo'")
+            For Each d In Directory.GetDirectories(Cartella, "Item*")
+                Directory.Delete(d, True)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NumerazioniDateContabilita_CambiaLaDataDiUnaFattura()
         Pronto()
         Dim anno = 2001
