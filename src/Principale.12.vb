@@ -158,8 +158,8 @@ Partial Public Class Principale
             RDRValue.Close()
             ' With no Merce values, nothing is deleted and the column is still added.
             If consS > 0 Then
-                ' DISTINCT applies to the pair Merce, ID. Rows come back highest ID first.
-                sSQL = "SELECT Distinct(Merce),ID FROM Materiale ORDER BY ID DESC"
+                ' One row for each Merce, with its highest ID.
+                sSQL = "SELECT Merce,MAX(ID) FROM Materiale GROUP BY Merce"
                 Dim CMDTestd As New OleDbCommand(sSQL, conTab)
                 Dim RDRTestd As OleDbDataReader
                 RDRTestd = CMDTestd.ExecuteReader
