@@ -254,8 +254,7 @@ Partial Public Class Principale
             Dim cmd0 As MySqlCommand
             Dim Reader0 As MySqlDataReader
             Dim res0 As Object
-            ' The cleanup loop runs once for each row with a non-null Merce, so an empty table
-            ' skips it.
+            ' A table with no Merce skips the cleanup.
             cmdtext = "SELECT count(Merce) FROM Materiale"
             cmd0 = New MySqlCommand(cmdtext, conn)
             Reader0 = cmd0.ExecuteReader()
@@ -265,21 +264,21 @@ Partial Public Class Principale
             If res0 > 0 Then
                 Dim cmd2 As MySqlCommand
                 Dim Reader2 As MySqlDataReader
-                Dim i As Integer
-                ' Rows are read newest ID first. Each pass deletes every other row that has the
-                ' same Merce as the current row.
-                cmdtext = "SELECT Distinct(Merce),ID FROM Materiale ORDER BY ID DESC"
+                ' One row for each Merce, with its highest ID, read in full before the deletes.
+                ' Each pass deletes every other row that has the same Merce.
+                cmdtext = "SELECT Merce,MAX(ID) FROM Materiale GROUP BY Merce"
                 cmd2 = New MySqlCommand(cmdtext, conn)
                 Reader2 = cmd2.ExecuteReader()
-                For i = 0 To res0 - 1
-                    Reader2.Read()
+                Dim tabMerce As New DataTable()
+                tabMerce.Load(Reader2)
+                Reader2.Close()
+                For Each rowMerce As DataRow In tabMerce.Rows
                     cmdtext = "DELETE FROM Materiale WHERE Merce=@merce AND ID<>@id"
                     Dim cmd3 As New MySqlCommand(cmdtext, conn)
-                    cmd3.Parameters.AddWithValue("@merce", Reader2.Item(0))
-                    cmd3.Parameters.AddWithValue("@id", Reader2.Item(1))
+                    cmd3.Parameters.AddWithValue("@merce", rowMerce(0))
+                    cmd3.Parameters.AddWithValue("@id", rowMerce(1))
                     Dim result3 As MySqlDataAdapter = cmd3.ExecuteScalar
                 Next
-                Reader2.Close()
             End If
 
             If conn.State = ConnectionState.Open Then
