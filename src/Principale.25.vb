@@ -65,10 +65,8 @@ Partial Public Class Principale
                 ToolStripMenuItem51.Visible = True
                 ToolStripMenuItem52.Visible = True
 
-                ' The query has no WHERE or ORDER BY, so the first row the provider returns is
-                ' taken as the administrator. With one active user the table has at least one row,
-                ' so Read finds a value.
-                Sql = "SELECT Nome FROM Utente"
+                ' The single active user is the administrator.
+                Sql = "SELECT Nome FROM Utente WHERE Attivo='SI'"
                 objCommand = New OleDbCommand(Sql, objConnection)
                 objDataOle = objCommand.ExecuteReader()
                 objDataOle.Read()
@@ -182,7 +180,7 @@ Partial Public Class Principale
                 ToolStripMenuItem51.Visible = True
                 ToolStripMenuItem52.Visible = True
 
-                Sql = "SELECT Nome FROM Utente"
+                Sql = "SELECT Nome FROM Utente WHERE Attivo='SI'"
                 objCommand2 = New MySqlCommand(Sql, con0)
                 objDataMy = objCommand2.ExecuteReader()
                 objDataMy.Read()
