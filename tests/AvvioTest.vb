@@ -28,6 +28,9 @@ Public Class AvvioTest
     <Fact>
     Public Sub AvvioSuccessivo_ConUnUtente_EntraDaSolo()
         Pronto()
+        ' A user turned off, stored before the administrator, is not the one who enters.
+        Esegui("UPDATE Utente SET ID=ID+100")
+        Esegui("INSERT INTO Utente (ID,Nome,Cognome,[Password],Ruolo,Indirizzo,Telefono,Cellulare,Attivo) VALUES (1,'Paolo','Neri','pass3','Dipendente','-','-','-','NO')")
         Avvia()
         Assert.DoesNotContain("Per prima cosa inserire i dati dell'Utente Amministratore", Messaggi())
         Assert.False(Ui(Function() My.Forms.SelUtente.Visible))

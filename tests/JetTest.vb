@@ -12,6 +12,18 @@ Public Class JetTest
     End Sub
 
     <Fact>
+    Public Sub AggiornaDB_MaterialeConMerceDoppie_TieneUnaRigaPerMerce()
+        Pronto()
+        ' Materiale as an older database holds it, before AggiornaDB appended its two columns.
+        Esegui("ALTER TABLE Materiale DROP COLUMN IVAconsigliata")
+        Esegui("ALTER TABLE Materiale DROP COLUMN MerceDistinct")
+        Esegui("INSERT INTO Materiale (ID,Nome,Merce) VALUES (1001,'a',7001),(1002,'b',7001),(1003,'c',7002),(1004,'d',7002)")
+        Ui(Sub() My.Forms.Principale.AggiornaDB())
+        Assert.Equal("1002:7001,1004:7002", Valore("SELECT group_concat(ID || ':' || Merce) FROM (SELECT ID,Merce FROM Materiale WHERE ID>1000 ORDER BY ID)"))
+        Esegui("DELETE FROM Materiale WHERE ID>1000")
+    End Sub
+
+    <Fact>
     Public Sub ArchivioOperazioni_LeggeLaDataMeseGiornoAnno()
         Pronto()
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem53.PerformClick())
