@@ -29,7 +29,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView3_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView3.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView3.CurrentRow IsNot Nothing Then
             ' Both the prompt and the removal use CurrentRow, not the row under the pointer
             ' (e.RowIndex). The ID shown in the prompt is therefore the one that gets deleted.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare il Codice Articolo ID_Riga " & DataGridView3(0, DataGridView3.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
@@ -148,7 +148,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView16_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView16.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView16.CurrentRow IsNot Nothing Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare lo Sconto/Maggiorazione del dettaglio di linea ID_Riga " & DataGridView16(0, DataGridView16.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
                 DataGridView16.Rows.RemoveAt(DataGridView16.CurrentRow.Index)
@@ -424,7 +424,7 @@ Partial Public Class FatturePA12
 
 
     Private Sub DataGridView18_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView18.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView18.CurrentRow IsNot Nothing Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Altri Dati Gentionali ID_Riga " & DataGridView18(0, DataGridView18.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
                 DataGridView18.Rows.RemoveAt(DataGridView18.CurrentRow.Index)
@@ -525,7 +525,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView7_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView7.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView7.CurrentRow IsNot Nothing Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Ordine Acquisto ID_Riga " & DataGridView7(0, DataGridView7.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
                 DataGridView7.Rows.RemoveAt(DataGridView7.CurrentRow.Index)
@@ -534,7 +534,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView8_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView8.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView8.CurrentRow IsNot Nothing Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Contratto ID_Riga " & DataGridView8(0, DataGridView8.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
                 DataGridView8.Rows.RemoveAt(DataGridView8.CurrentRow.Index)
@@ -544,7 +544,7 @@ Partial Public Class FatturePA12
 
 
     Private Sub DataGridView9_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView9.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView9.CurrentRow IsNot Nothing Then
             ' The row removed is CurrentRow, and it is the same row whose ID the prompt shows.
             If (MsgBox("ATTENZIONE!!!" & vbNewLine & "Eliminare Dati Convenzione ID_Riga " & DataGridView9(0, DataGridView9.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo)) = MsgBoxResult.Yes Then
                 DataGridView9.Rows.RemoveAt(DataGridView9.CurrentRow.Index)
