@@ -156,6 +156,83 @@ Public Class FatturePA12Test
         Assert.Equal(-8.0, CDbl(Valore("SELECT PrezzoUni FROM ContenutoFattura WHERE Descrizione='Sconto/Maggiorazione Totale'")))
     End Sub
 
+    ' The invoices typed in the general data panel, each with one line, as the save test types them.
+    Private Shared Sub InserisciFatture(f As FatturePA12, ParamArray numeri As String())
+        f.ComboBox61.SelectedIndex = 0
+        f.ComboBox7.Text = "IT"
+        f.TextBox56.Text = "00221940364"
+        f.TextBox54.Text = "Comune di Modena"
+        For Each n In numeri
+            f.TextBox41.Text = n
+            f.ComboBox11.SelectedItem = "TD01"
+            f.TextBox74.Text = Date.Today.Year & "-03-0" & n
+            f.TextBox75.Text = n
+            Premi(f.Button15)
+            Linea(f, "1", "Taglio " & n, "1.00", "100.00", "100.00", "22.00")
+        Next
+    End Sub
+
+    ' A document of two invoices saved and then saved again as a change (its saved invoices removed
+    ' first), each invoice stored with its sections; then a second document whose second invoice
+    ' has a causale longer than its field: the save stops there, leaving no part of that invoice.
+    <Fact>
+    Public Sub FatturaPA_RisalvataEInterrottaSenzaMezzaFattura()
+        NuoviDatabase()
+        Dim f = Apri()
+        Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
+        Dim conta = Function(tabella As String) CLng(Valore("SELECT count(*) FROM FattureElettronichePA12" & tabella))
+        Dim sezioni = {"", "IntestazioneSalvaDT", "IntestazioneSalvaCC", "CorpoSalvaDatiGeneraliDG", "CorpoSalvaDatiBeniServiziDL"}
+        Try
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = "SI")
+            Ui(Sub() InserisciFatture(f, "1", "2"))
+            For Each volta In {1, 2}
+                Risposte(MsgBoxResult.Yes)
+                Ui(Sub() Premi(f.Button51))
+            Next
+            Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+            Assert.Equal(2L, Valore("SELECT count(*) FROM Fatture"))
+            Assert.Equal({2L, 2L, 2L, 2L, 2L}, sezioni.Select(conta))
+            Ui(Sub() f.Close())
+            f = Apri()
+            Ui(Sub()
+                   f.TextBox57.Text = "2"
+                   InserisciFatture(f, "3")
+                   f.TextBox91.Text = New String("x"c, 300)
+                   InserisciFatture(f, "4")
+               End Sub)
+            Risposte(MsgBoxResult.Yes)
+            Dim errore = Assert.ThrowsAny(Of Exception)(Sub() Ui(Sub() Premi(f.Button51)))
+            Assert.Contains("troppo piccolo", errore.Message)
+            Assert.Equal({3L, 3L, 3L, 3L, 3L}, sezioni.Select(conta))
+        Finally
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = modulo)
+            NuoviDatabase()
+        End Try
+    End Sub
+
+    ' Payment data entered again for the same invoice with an ABI code of the wrong length: the
+    ' overwrite is refused and the payment entered before stays.
+    <Fact>
+    Public Sub FatturaPA_PagamentoSovrascrittoConDatiErratiRestaQuelloDiPrima()
+        Dim f = Apri()
+        Dim importi = Ui(Function()
+                             f.TextBox41.Text = "1"
+                             For Each abi In {"", "123"}
+                                 f.ComboBox30.SelectedIndex = -1
+                                 f.ComboBox31.SelectedIndex = -1
+                                 f.ComboBox30.SelectedItem = "TP02"
+                                 f.ComboBox31.SelectedItem = "MP05 bonifico"
+                                 f.TextBox190.Text = If(abi = "", "219.80", "100.00")
+                                 f.TextBox197.Text = abi
+                                 If abi <> "" Then Risposte(MsgBoxResult.Yes)
+                                 Premi(f.Button21)
+                             Next
+                             Return f.DataGridView21.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(8).Value)).ToArray()
+                         End Function)
+        Assert.Equal("Attenzione! I dati non sono corretti, controllare e riprovare.", Messaggi().Last())
+        Assert.Equal({"219.80"}, importi)
+    End Sub
+
     <Fact>
     Public Sub FatturaPA_RegoleDeiCampiDelCorpo()
         Dim f = Apri()

@@ -176,6 +176,98 @@ Public Class FatturePR12Test
         Assert.Equal(-8.0, CDbl(Valore("SELECT PrezzoUni FROM ContenutoFattura WHERE Descrizione='Sconto/Maggiorazione Totale'")))
     End Sub
 
+    ' A right click on a row of a grid (row -1: its header), as the grid reports it to the form.
+    Private Shared Sub ClicDestro(f As FatturePR12, griglia As DataGridView, riga As Integer)
+        f.GetType().GetMethod(griglia.Name & "_CellMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {griglia, New DataGridViewCellMouseEventArgs(0, riga, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))})
+    End Sub
+
+    ' A document of two invoices whose second has a causale longer than its field: the save stops
+    ' at that invoice, the first stored with its sections and no part of the second left.
+    <Fact>
+    Public Sub FatturaPR_SalvataggioInterrottoSenzaMezzaFattura()
+        NuoviDatabase()
+        Dim f = Apri()
+        Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
+        Try
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = "SI")
+            Ui(Sub()
+                   f.ComboBox61.SelectedIndex = 0
+                   f.ComboBox7.Text = "IT"
+                   f.TextBox56.Text = "00221940364"
+                   f.TextBox54.Text = "Bianchi Snc"
+                   For Each n In {"1", "2"}
+                       f.TextBox41.Text = n
+                       f.ComboBox11.SelectedItem = "TD01"
+                       f.TextBox74.Text = Date.Today.Year & "-03-0" & n
+                       f.TextBox75.Text = n
+                       f.TextBox91.Text = If(n = "1", "", New String("x"c, 300))
+                       Premi(f.Button15)
+                       Linea(f, "1", "Taglio " & n, "100.00", "22.00", "22.00")
+                   Next
+               End Sub)
+            Risposte(MsgBoxResult.Yes)
+            Dim errore = Assert.ThrowsAny(Of Exception)(Sub() Ui(Sub() Premi(f.Button51)))
+            Assert.Contains("troppo piccolo", errore.Message)
+            Dim conta = Function(tabella As String) CLng(Valore("SELECT count(*) FROM FattureElettronichePR12" & tabella))
+            Assert.Equal({1L, 1L, 1L, 1L, 1L}, {"", "IntestazioneSalvaDT", "IntestazioneSalvaCC", "CorpoSalvaDatiGeneraliDG", "CorpoSalvaDatiBeniServiziDL"}.Select(conta))
+        Finally
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = modulo)
+            NuoviDatabase()
+        End Try
+    End Sub
+
+    ' Payment data entered again for the same invoice with an ABI code of the wrong length: the
+    ' overwrite is refused and the payment entered before, without ABI, stays.
+    <Fact>
+    Public Sub FatturaPR_PagamentoSovrascrittoConDatiErratiRestaQuelloDiPrima()
+        Dim f = Apri()
+        Dim importi = Ui(Function()
+                             f.TextBox41.Text = "1"
+                             For Each abi In {"", "123"}
+                                 f.ComboBox30.SelectedIndex = -1
+                                 f.ComboBox31.SelectedIndex = -1
+                                 f.ComboBox30.SelectedItem = "TP02"
+                                 f.ComboBox31.SelectedItem = "MP05 bonifico"
+                                 f.TextBox190.Text = If(abi = "", "219.80", "100.00")
+                                 f.TextBox197.Text = abi
+                                 If abi <> "" Then Risposte(MsgBoxResult.Yes)
+                                 Premi(f.Button21)
+                             Next
+                             Return f.DataGridView21.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(8).Value)).ToArray()
+                         End Function)
+        Assert.Equal("Attenzione! I dati non sono corretti, controllare e riprovare.", Messaggi().Last())
+        Assert.Equal({"219.80"}, importi)
+    End Sub
+
+    ' The DDTs of an invoice: a right click on the header of an empty grid does nothing, a DDT with
+    ' neither number nor date is refused, and after one is removed the next takes a number of its own.
+    <Fact>
+    Public Sub FatturaPR_DDTSenzaDatiRifiutatoENumeroNuovoDopoUnaRimozione()
+        Dim f = Apri()
+        Dim ddt = Ui(Function()
+                         f.TextBox41.Text = "1"
+                         ClicDestro(f, f.DataGridView10, -1)
+                         f.CheckBox19.Checked = True
+                         For Each n In {"10", "11", "", "12"}
+                             If n = "12" Then
+                                 Mostra(f.DataGridView13)
+                                 f.DataGridView13.CurrentCell = f.DataGridView13.Item(0, 0)
+                                 Risposte(MsgBoxResult.Yes)
+                                 ClicDestro(f, f.DataGridView13, 0)
+                             End If
+                             ' After an add the number is empty and the date back at its placeholder.
+                             If n <> "" Then
+                                 f.TextBox129.Text = n
+                                 f.TextBox127.Text = Date.Today.Year & "-03-01"
+                             End If
+                             Premi(f.Button8)
+                         Next
+                         Return f.DataGridView13.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value) & "/" & CStr(r.Cells(2).Value)).ToArray()
+                     End Function)
+        Assert.Equal({"Dati Inseriti.", "Dati Inseriti.", "Dati insufficienti!"}, Messaggi().Take(3))
+        Assert.Equal({"11/2", "12/3"}, ddt)
+    End Sub
+
     <Fact>
     Public Sub FatturaPR_RegoleDeiCampiDelCorpo()
         Dim f = Apri()
