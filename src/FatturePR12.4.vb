@@ -26,7 +26,7 @@ Partial Public Class FatturePR12
         Dim CMD As OleDbCommand = Nothing
         Dim Cont24 As Integer = 0
         Dim QueryString As Object = Nothing
-        Dim RivalsaINPS As Double
+        Dim RivalsaINPS, AliquotaCassa As Double
         Dim I_IMP As Integer
         Dim CMD21 As OleDbCommand = Nothing
         Dim DA21 As OleDbDataAdapter = Nothing
@@ -265,6 +265,7 @@ Partial Public Class FatturePR12
                 ' Every cassa row of this document is printed, each as its own block.
                 If DataGridView5.Item(1, II).Value = Cont24 Then
                     TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Cassa Previdenziale" & vbNewLine
+                    NumeroSoci = ""
                     TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Tipologia: " & DataGridView5.Item(2, II).Value & NumeroSoci & vbNewLine
                     TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Importo: " & DataGridView5.Item(3, II).Value & vbNewLine
                     TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Aliquota: " & DataGridView5.Item(4, II).Value & vbNewLine
@@ -288,7 +289,7 @@ Partial Public Class FatturePR12
             ' rows of this document match.
             For II = 0 To DataGridView6.RowCount - 1
                 If DataGridView6.Item(1, II).Value = Cont24 Then
-                    If UNO = 0 Then TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Sconto/Maggiorazione"
+                    If UNO = 0 Then TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Sconto/Maggiorazione" & vbNewLine
                     UNO = 1
                     If DataGridView6.Item(2, II).Value = "SC" Then
                         NumeroSoci = " (sconto)"
@@ -480,9 +481,9 @@ Partial Public Class FatturePR12
                             TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Dati SAL" & vbNewLine
                             UNO = 1
                         End If
-                        TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Riferimento Fase: " & DataGridView12.Item(1, IV).Value & vbNewLine
+                        TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Riferimento Fase: " & DataGridView12.Item(2, IV).Value & vbNewLine
+                        TestoVisualizzazione20 = TestoVisualizzazione20 & vbNewLine
                     End If
-                    TestoVisualizzazione20 = TestoVisualizzazione20 & vbNewLine
                 Next
             End If
             UNO = 0
@@ -499,8 +500,8 @@ Partial Public Class FatturePR12
                         TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Numero DDT: " & DataGridView13.Item(3, IV).Value & vbNewLine
                         TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Data DDT: " & DataGridView13.Item(4, IV).Value & vbNewLine
                         TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Riferimento Numero Linea: " & DataGridView13.Item(5, IV).Value & vbNewLine
+                        TestoVisualizzazione20 = TestoVisualizzazione20 & vbNewLine
                     End If
-                    TestoVisualizzazione20 = TestoVisualizzazione20 & vbNewLine
                 Next
             End If
             UNO = 0
@@ -572,11 +573,13 @@ Partial Public Class FatturePR12
             '################################################################################
             '################################################################################ LINEE
 
+            Dim IntestazioneLinee As Integer = 0
             For I = 0 To DataGridView2.RowCount - 1
                 If DataGridView2.Item(1, I).Value = Cont24 Then
 
-                    If DataGridView2.RowCount < 2 Then
+                    If IntestazioneLinee = 0 Then
                         TestoVisualizzazione20 = TestoVisualizzazione20 & "Dati relativi alle linee di dettaglio della fornitura" & vbNewLine
+                        IntestazioneLinee = 1
                     End If
                     TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Nr. Linea: " & DataGridView2.Item(3, I).Value & vbNewLine
                     TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & Tab & "Descrizione bene/servizio: " & DataGridView2.Item(5, I).Value & vbNewLine
@@ -700,6 +703,7 @@ Partial Public Class FatturePR12
             '############################################################################
 
             RivalsaINPS = 0
+            AliquotaCassa = 0
             ' The summary table is rebuilt whenever the line grid has rows; lines of other
             ' documents are skipped inside the loop below.
             If DataGridView2.RowCount > 0 Then
@@ -748,6 +752,7 @@ Partial Public Class FatturePR12
                         For J = 0 To DataGridView5.RowCount - 1
                             If DataGridView2.Item(1, I).Value = DataGridView5.Item(1, J).Value Then
                                 RivalsaINPS = DataGridView5.Item(3, J).Value
+                                AliquotaCassa = Val(DataGridView5.Item(6, J).Value.ToString)
                             End If
                         Next
                         ' Column 3 of the matching cassa row is divided by 100 here: an amount of
@@ -824,12 +829,12 @@ Partial Public Class FatturePR12
                             If NumeroConDecimali(RS(0)) <> "0.00" Then TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Spese accessorie: " & NumeroConDecimali(RS(0)) & vbNewLine
                             If NumeroConDecimali(RS(1)) <> "0.00" Then TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Arrotondamento: " & NumeroConDecimali(RS(1)) & vbNewLine
 
-                            ' The contribution value is added to each nonzero rate's taxable total
-                            ' before the tax is derived from it. Example: a summed taxable of
-                            ' 1000, RivalsaINPS of 0.4 and a rate of 22 give 1000.4 and a tax of
-                            ' 220.088 before NumeroConDecimali formats them.
-                            TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Totale imponibile/importo: " & NumeroConDecimali(RS(2) + RivalsaINPS) & vbNewLine
-                            TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Totale imposta: " & NumeroConDecimali(((RS(2) + RivalsaINPS) / 100) * RS22(0)) & vbNewLine
+                            ' The contribution value is added to the taxable total of the fund's
+                            ' own VAT rate only, before the tax is derived from it.
+                            Dim RivalsaAliquota As Double = 0
+                            If CDbl(RS22(0)) = AliquotaCassa Then RivalsaAliquota = RivalsaINPS
+                            TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Totale imponibile/importo: " & NumeroConDecimali(RS(2) + RivalsaAliquota) & vbNewLine
+                            TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Totale imposta: " & NumeroConDecimali(((RS(2) + RivalsaAliquota) / 100) * RS22(0)) & vbNewLine
 
                             QueryString = "SELECT EsigibilitaIVA,RifNormativa FROM DatiRiepilogoLinee WHERE IVA=" & RS22(0)
                             CMD25 = New OleDbCommand(QueryString, objConnectionFTPA)
@@ -953,7 +958,7 @@ Partial Public Class FatturePR12
 
                         If DataGridView21.Item(9, IV).Value <> "" Then TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Codice ufficio postale: " & DataGridView21.Item(9, IV).Value & vbNewLine
 
-                        If DataGridView21.Item(4, IV).Value <> "MP01" Or DataGridView21.Item(4, IV).Value <> "MP16" Then
+                        If DataGridView21.Item(4, IV).Value <> "MP01" And DataGridView21.Item(4, IV).Value <> "MP16" Then
                             TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Cognome quietanza: " & DataGridView21.Item(10, IV).Value & vbNewLine
                             TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "Nome quietanza: " & DataGridView21.Item(11, IV).Value & vbNewLine
                             TestoVisualizzazione20 = TestoVisualizzazione20 & Tab & "CFquietanza: " & DataGridView21.Item(12, IV).Value & vbNewLine
