@@ -136,6 +136,77 @@ Public Class FatturePR12Test
         Assert.StartsWith("Funzione possibile solo con", testi(1))
     End Sub
 
+    ' With the module: a buyer's tax representative, Art. 73, a pension fund at 22% on an invoice
+    ' with lines at 22% and 10%, a work-progress phase and a description with an ampersand. The
+    ' XML must be well-formed, and the fund counts only in the summary of its own rate.
+    <Fact>
+    Public Sub FatturaPR_CassaRappresentanteSalEArt73NellXmlENellAnteprima()
+        Dim f = Apri()
+        Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
+        Dim testi As String()
+        Try
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = "SI")
+            testi = Ui(Function()
+                           f.ComboBox1.Text = "IT"
+                           f.TextBox3.Text = "01234567890"
+                           f.TextBox5.Text = "FPR12"
+                           f.TextBox6.Text = "0000000"
+                           f.RadioButton1.Checked = True
+                           f.ComboBox61.SelectedIndex = 0
+                           f.ComboBox7.Text = "IT"
+                           f.TextBox56.Text = "00221940364"
+                           f.RadioButton5.Checked = True
+                           f.TextBox54.Text = "Bianchi Snc"
+                           f.CheckBox30.Checked = True
+                           f.ComboBox34.Text = "IT"
+                           f.TextBox222.Text = "09876543210"
+                           f.RadioButton13.Checked = True
+                           f.TextBox220.Text = "Rappresentanze Srl"
+                           f.TextBox41.Text = "1"
+                           f.ComboBox11.SelectedItem = "TD01"
+                           f.ComboBox12.Text = "EUR"
+                           f.TextBox74.Text = Date.Today.Year & "-03-05"
+                           f.CheckBox12.Checked = True
+                           Premi(f.Button15)
+                           f.CheckBox10.Checked = True
+                           f.ComboBox16.SelectedIndex = 0
+                           f.TextBox83.Text = "4.00"
+                           f.TextBox82.Text = "4.00"
+                           f.TextBox81.Text = "100.00"
+                           f.TextBox84.Text = "22.00"
+                           Premi(f.Button14)
+                           Linea(f, "1", "Taglio & piega", "100.00", "22.00", "22.00")
+                           Linea(f, "2", "Shampoo", "100.00", "10.00", "10.00")
+                           f.CheckBox22.Checked = True
+                           f.ComboBox27.SelectedItem = "1"
+                           f.ComboBox21.SelectedItem = "SC"
+                           f.TextBox163.Text = "10.00"
+                           Premi(f.Button10)
+                           f.CheckBox18.Checked = True
+                           f.TextBox123.Text = "3"
+                           Premi(f.Button7)
+                           f.GetType().GetMethod("AggiornaVisulizzazioni2", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+                           Return {f.TextBox2.Text, f.TextBox172.Text}
+                       End Function)
+        Finally
+            Ui(Sub() My.Forms.Principale.TextBox7.Text = modulo)
+        End Try
+        Dim xml As New Xml.XmlDocument()
+        xml.LoadXml(testi(1))
+        Dim riepilogo = xml.SelectNodes("//DatiRiepilogo").Cast(Of Xml.XmlNode)().Select(Function(n) n("AliquotaIVA").InnerText & " " & n("ImponibileImporto").InnerText & " " & n("Imposta").InnerText)
+        Dim chiaro = testi(0)
+        Assert.Multiple(
+            Sub() Assert.Equal("Rappresentanze Srl", xml.SelectSingleNode("//RappresentanteFiscale/DatiAnagrafici/Anagrafica/Denominazione")?.InnerText),
+            Sub() Assert.Equal("SI", xml.SelectSingleNode("//DatiGeneraliDocumento/Art73")?.InnerText),
+            Sub() Assert.Equal("3", xml.SelectSingleNode("//DatiSAL/RiferimentoFase")?.InnerText),
+            Sub() Assert.Equal("Taglio & piega", xml.SelectSingleNode("//DettaglioLinee/Descrizione")?.InnerText),
+            Sub() Assert.Equal({"22.00 94.00 20.68", "10.00 100.00 10.00"}, riepilogo),
+            Sub() Assert.Contains("Aliquota IVA (%): 22.00" & vbNewLine & "    Totale imponibile/importo: 94.00" & vbNewLine & "    Totale imposta: 20.68", chiaro),
+            Sub() Assert.Contains("Aliquota IVA (%): 10.00" & vbNewLine & "    Totale imponibile/importo: 100.00" & vbNewLine & "    Totale imposta: 10.00", chiaro),
+            Sub() Assert.Contains("Riferimento Fase: 3" & vbNewLine, chiaro),
+            Sub() Assert.Single(Text.RegularExpressions.Regex.Matches(chiaro, "Dati relativi alle linee di dettaglio della fornitura")))
+    End Sub
+
     ' Two invoices saved as one document, with the module: each becomes an invoice of Fatture and
     ' the two document discounts of the first are summed.
     <Fact>
