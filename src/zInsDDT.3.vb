@@ -15,8 +15,7 @@ Partial Public Class zInsDDT
         'Settaggi della connessione
         'apro la connessione al database
         Dim objCommand As New MySqlCommand
-        ' The connection is closed again only at the end of a page that finishes without error. A
-        ' jump to Errore1 leaves it open.
+        ' The connection is closed again at the end of the page, or at Errore1 after an error.
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         'Assegno la connessione aperta al command...
         objCommand.Connection = objConnection
@@ -45,11 +44,13 @@ Partial Public Class zInsDDT
         ' Only the first row of DatiDDT is used. Columns 1 to 9 are the header fields and column
         ' 10 is the logo path.
         datareader.Read()
-        Dim LogoDDT As String = datareader(10)
+        Dim LogoDDT As String = datareader(10).ToString
         ' With a logo, the header text shrinks to 7pt and starts below the image at y=111. Without
         ' one, it is drawn in 11pt bold from y=20.
         If IO.File.Exists(LogoDDT) = True Then
-            e.Graphics.DrawImage(Image.FromFile(LogoDDT), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(LogoDDT)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
 
             Dim myString As String = datareader(1).ToString()
             e.Graphics.DrawString(myString, TestoPiccolo, Brushes.Black, 40, 111)
@@ -409,6 +410,8 @@ Errore1:
         ' The normal flow also falls through to this label, so Err.Number is what tells an error
         ' apart from a normal finish.
         If Err.Number <> 0 Then
+            If datareader IsNot Nothing AndAlso Not datareader.IsClosed Then datareader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitori del Software per segnalare l'errore.")
             IO.File.AppendAllText(Application.StartupPath + "\Error.log", Date.Now.Day.ToString & _
                                                                      "/" & _
@@ -424,6 +427,12 @@ Errore1:
                                                                      vbNewLine)
         Else
         End If
+        STE.Dispose()
+        NormalFont.Dispose()
+        BoldFont.Dispose()
+        NormalFont35.Dispose()
+        TestoGrande.Dispose()
+        TestoPiccolo.Dispose()
     End Sub
     Private Sub ComboBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox3.KeyPress
         ' Discarding every typed key means the text can only change by picking an item from the
