@@ -65,6 +65,7 @@ Partial Public Class zInsDDT
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 ErrHandler:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitori del Software per segnalare l'errore.")
         ' Errors are appended to Error.log in the program folder, together with a day/month/year
         ' and hour:minute timestamp.
@@ -102,6 +103,7 @@ ErrHandler:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 ErrHandler:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitori del Software per segnalare l'errore.")
         File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Exit Sub
@@ -252,8 +254,8 @@ ErrHandler:
         On Error Resume Next
         Dim Totale As Double
         Dim Totale1 As Double
-        Totale = TextBox14.Text
-        Totale1 = TextBox12.Text
+        Totale = TextBox14.Text * 1
+        Totale1 = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Not (Totale > Totale1) Then
             Button5.Enabled = True
         Else
@@ -265,8 +267,8 @@ ErrHandler:
         On Error Resume Next
         Dim Totale As Double
         Dim Totale1 As Double
-        Totale = TextBox14.Text
-        Totale1 = TextBox12.Text
+        Totale = TextBox14.Text * 1
+        Totale1 = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Not (Totale > Totale1) Then
             Button5.Enabled = True
         Else
@@ -297,10 +299,11 @@ ErrHandler:
         Else
             Button6.Enabled = False
         End If
+        Dim righe As Integer = DataGridView1.Rows.Count
         Call inserisciriga()
         ' This must run after inserisciriga, because aggiornatotali reads the last row of
-        ' DataGridView1 to get the new line's amounts.
-        Call aggiornatotali()
+        ' DataGridView1 to get the new line's amounts, and only when it did add that row.
+        If DataGridView1.Rows.Count > righe Then Call aggiornatotali()
     End Sub
 
     Private Sub aggiornatotali(Optional riga As Integer = -1)
