@@ -24,6 +24,9 @@ Partial Public Class zInsDDT
         Dim Virgola As Object
 
         'verifica che il prz di vendita abbia almeno la virgola
+        ' The row is added before any cell is filled, so an error in a later step takes it out
+        ' again at MyErrorHandler.
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
         ' Exactly one comma leaves the text as typed. No comma, or more than one, appends ",00",
@@ -58,7 +61,8 @@ Partial Public Class zInsDDT
         Else : Virgola = ",00"
         End If
         ' Multiplying by 1 forces a numeric conversion, so "05" is stored as "5,00". Empty or
-        ' non-numeric text raises an error and jumps to the error handler.
+        ' non-numeric text raises an error and jumps to the error handler, which takes the row
+        ' out again.
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value = 1 * TextBox14.Text & Virgola
         ' Cell 5 is quantity times unit price. It is subtracted from the per-rate summary when the
         ' line is removed.
@@ -68,9 +72,9 @@ Partial Public Class zInsDDT
 
         totalriga = (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value)
 
-        ' Int truncates, so a stock amount between 0 and 1 (for example "0,5") counts as zero and
-        ' takes the per-unit branch below.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, including one below 1 such as "0,5", takes this branch; the Else
+        ' branch handles a zero discount.
+        If CDbl(TextBox14.Text) <> 0 Then
             'TOTALE GIACENZA
             Dim PUNITARIO As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
             Dim TOTIMPORTO As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value 'DI GIACENZA
@@ -111,6 +115,7 @@ Partial Public Class zInsDDT
 ' logged.
 MyErrorHandler:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\" & "Error.log", (DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf))
         End If
@@ -137,7 +142,7 @@ MyErrorHandler:
             ComboBox5.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value.ToString
             TextBox11.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value.ToString
             TextBox12.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value.ToString
-            ComboBox3.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+            ComboBox3.SelectedItem = If(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString = "0", "Esente", DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString)
             TextBox14.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value.ToString
             ' Button10 shows only while a line is loaded into the inputs. Removal and full
             ' clearing hide it again.
