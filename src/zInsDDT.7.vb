@@ -106,7 +106,9 @@ Partial Public Class zInsDDT
 
         'SCONTI-----------------------------------------------------------------------------------------------------------------
 
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, including one below 1 such as 0,50, takes this branch; the Else
+        ' branch handles a zero discount.
+        If CDbl(TextBox14.Text) <> 0 Then
 
             Dim prezzounita As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
             Dim imponibileDopo As Double
@@ -152,9 +154,8 @@ Partial Public Class zInsDDT
         Else
 
 
-            ' Int truncates, so a discount such as 0,50 also lands here and is taken off each
-            ' unit. The taxed unit price is rounded before multiplying: 10 at 20% for 3 units
-            ' gives 12 × 3 = 36.
+            ' The taxed unit price is rounded before multiplying: 10 at 20% for 3 units gives
+            ' 12 × 3 = 36.
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(((DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value) + ((DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value / 100)))) - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
 
         End If
