@@ -521,8 +521,9 @@ errHandler:
             Button6.Enabled = False
         End If
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
         sistemadecimali()
         Button10.Visible = False

@@ -104,6 +104,9 @@ Gestione_Errore:
     Private Sub inserisciriga()
         On Error GoTo Gestione_Errore
         Dim testodecimali As Object
+        ' The row is added before any cell is filled, so an error in a later step takes it out
+        ' again at Gestione_Errore.
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
         ' One comma means the user typed decimals. Otherwise ",00" is appended, so "12" is shown
@@ -140,8 +143,9 @@ Gestione_Errore:
         COSTOART = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
 
 
-        ' Int truncates, so a supplier amount such as "0,50" also takes the else branch.
-        If (Int(TextBox14.Text) <> 0) Then
+        ' Any nonzero discount, including one below 1 such as "0,50", takes this branch; the else
+        ' branch handles a zero discount.
+        If (CDbl(TextBox14.Text) <> 0) Then
             Dim PUNART As Double = (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value)
             Dim IMPFORNITORE As Double = (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value)
             Dim QUANT As Double = (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value)
@@ -165,6 +169,7 @@ Gestione_Errore:
 
 Gestione_Errore:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(percorso, (Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf))
