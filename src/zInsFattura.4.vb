@@ -351,8 +351,9 @@ errore:
             Button6.Enabled = True
         Else : Button6.Enabled = False
         End If
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
         ' Must run after inserisciriga and aggiornatotali, because it pads the last row and the
         ' totals as they stand at that moment.
         sistemadecimali()

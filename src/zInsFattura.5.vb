@@ -104,6 +104,9 @@ Mess_Error:
     Private Sub inserisciriga()
         On Error GoTo Mess_Error
         'AGGIUNGO LA RIGA AL DATAGIRDVIEW
+        ' The row is added before any cell is filled, so an error in a later step takes it out
+        ' again at Mess_Error.
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         Dim seq As Object
         Dim sequenza, codice, descr, um, prezzo, netto, totale, iva As String
@@ -156,14 +159,15 @@ Mess_Error:
         Else
             seq = ",00" '10.00
         End If
-        ' CDbl raises on empty or non-numeric text. The row is already added, so it stays with
-        ' only cells 0–4, 6 and 9 filled.
+        ' CDbl raises on empty or non-numeric text. The row is already added; Mess_Error takes
+        ' it out again.
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value = 1 * CDbl(TextBox14.Text) & seq 'NUMERO DI RIGHE 
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value 'PRODOTTO : QT X PREZZO
         c = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value 'SOTTOTOTALE
 
-        ' Int floors the parsed text: "2,5" takes this branch, "0,75" gives 0 and takes the Else.
-        If Int(TextBox14.Text) <> 0 Then 'SE AL NETTO DI IVA C'e' la frazione
+        ' Any nonzero discount, including one below 1 such as "0,75", takes this branch; the Else
+        ' branch handles a zero discount.
+        If CDbl(TextBox14.Text) <> 0 Then 'SE AL NETTO DI IVA C'e' la frazione
             prezzoa = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value 'prezzo senza iva
             imponibile = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value 'imponibile
             quantita = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value 'quantita
@@ -186,6 +190,7 @@ Mess_Error:
 
 Mess_Error:
         If Err.Number Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
