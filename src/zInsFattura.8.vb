@@ -198,8 +198,7 @@ Partial Public Class zInsFattura
         End If
 
         ' Padding runs last so it formats the values the first two steps have just written.
-        modificariga()
-        aggiornatotaliMOD()
+        If modificariga() Then aggiornatotaliMOD()
         sistemadecimaliMOD()
 
 
@@ -331,7 +330,7 @@ Partial Public Class zInsFattura
     End Sub
 
 
-    Private Sub modificariga()
+    Private Function modificariga() As Boolean
 
         ' Any runtime error jumps to L0, where it is shown and appended to Error.log in the
         ' startup folder. The steps after the failing line do not run.
@@ -356,6 +355,11 @@ Partial Public Class zInsFattura
                 IVc = 3
                 IV = Principale.IVA4.Text
         End Select
+
+        ' A discount that is no number stops here, before anything changes; False tells Button10
+        ' not to add the line to the totals again.
+        Dim SCONTORIGA As Double = CDbl(TextBox14.Text)
+        modificariga = True
 
         ' The old row's amounts are subtracted from the VAT summary and the totals before the row
         ' cells are overwritten below. Moving this after the overwrite would subtract the new
@@ -438,7 +442,8 @@ Partial Public Class zInsFattura
         'da questo valore calcolare
         'valore msc riga prezzo unitario imponibile
 
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, including one below 1 such as 0,5, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
 
             Dim pr As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             Dim msc As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
@@ -478,7 +483,7 @@ L0:
 
         End If
 
-    End Sub
+    End Function
 
 
     ''' <summary>
