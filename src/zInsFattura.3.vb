@@ -65,7 +65,9 @@ Partial Public Class zInsFattura
         ' With the image file present, the header is drawn small under it from y 111. Without it,
         ' the header is drawn in the larger bold font from y 20.
         If System.IO.File.Exists(b) = True Then
-            e.Graphics.DrawImage(Image.FromFile(b), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(b)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
 
             s = myReader(1).ToString
             e.Graphics.DrawString(s, FontAgen, Brushes.Black, 40, 111)
@@ -229,10 +231,10 @@ Partial Public Class zInsFattura
 
                     RIGHEfatte = RIGHEfatte + 1
                 Else
-                    ' Wrapped line count: 80 characters gives Int(80/36)+1 = 3 lines of 35, 35 and
+                    ' Wrapped line count: 80 characters gives Int(79/35)+1 = 3 lines of 35, 35 and
                     ' 10 characters. The amounts below are drawn at the final y, so they sit on
                     ' the last wrapped line.
-                    SplittaRighe = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    SplittaRighe = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length - 1) / 35) + 1
                     SplittaTesto = 0
                     For x = 0 To SplittaRighe - 1
                         If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((x + 1) * 35) Then
@@ -309,7 +311,7 @@ Partial Public Class zInsFattura
                     ' 200. A whole value gets ",00".
                     BeginLine = IVA1.ToString.Substring(0, IVA1.ToString.IndexOf(",") + 2)
                     If UBound(Split(CStr(IVA1), ",")) = 1 Then
-                        If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                        If IVA1.ToString.LastIndexOf(",") = IVA1.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -327,7 +329,7 @@ Partial Public Class zInsFattura
                     e.Graphics.DrawString(ImpTerzi & ",00", FontInd, Brushes.Black, 300 - (Int(ImpTerzi.ToString.Length) * 5) + CarS, 873)
                     BeginLine = IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2)
                     If UBound(Split(CStr(IVA2), ",")) = 1 Then
-                        If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                        If IVA2.ToString.LastIndexOf(",") = IVA2.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -346,7 +348,7 @@ Partial Public Class zInsFattura
                     PercIVA2 = Math.Round(PercIVA2, 2, MidpointRounding.AwayFromZero)
                     Dim ArroPerc As String = PercIVA2.ToString.Substring(0, PercIVA2.ToString.IndexOf(",") + 2)
                     If UBound(Split(CStr(PercIVA2), ",")) = 1 Then
-                        If ArroPerc.LastIndexOf(",") = ArroPerc.Length - 2 Then
+                        If PercIVA2.ToString.LastIndexOf(",") = PercIVA2.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf ArroPerc.LastIndexOf(",") = ArroPerc.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -359,7 +361,7 @@ Partial Public Class zInsFattura
                     e.Graphics.DrawString(CStr(PercIVA2) & CarD, FontInd, Brushes.Black, 300 - (Int(ArroPerc.ToString.Length) * 5) + CarS, 895)
                     BeginLine = IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2)
                     If UBound(Split(CStr(IVA3), ",")) = 1 Then
-                        If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                        If IVA3.ToString.LastIndexOf(",") = IVA3.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -375,7 +377,7 @@ Partial Public Class zInsFattura
                     PercIVA3 = Math.Round(PercIVA3, 2, MidpointRounding.AwayFromZero)
                     Dim ArroPerc1 As String = PercIVA3.ToString.Substring(0, PercIVA3.ToString.IndexOf(",") + 2)
                     If UBound(Split(CStr(PercIVA3), ",")) = 1 Then
-                        If ArroPerc1.LastIndexOf(",") = ArroPerc1.Length - 2 Then
+                        If PercIVA3.ToString.LastIndexOf(",") = PercIVA3.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf ArroPerc1.LastIndexOf(",") = ArroPerc1.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -388,7 +390,7 @@ Partial Public Class zInsFattura
                     e.Graphics.DrawString(CStr(PercIVA3) & CarD, FontInd, Brushes.Black, 300 - (Int(ArroPerc1.ToString.Length) * 5) + CarS, 917)
                     BeginLine = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
                     If UBound(Split(BeginLine, ",")) = 1 Then
-                        If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                        If IVA4.ToString.LastIndexOf(",") = IVA4.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -404,7 +406,7 @@ Partial Public Class zInsFattura
                     PercIVA4 = Math.Round(PercIVA4, 2, MidpointRounding.AwayFromZero)
                     Dim ArroPerc2 As String = PercIVA4.ToString.Substring(0, PercIVA4.ToString.IndexOf(",") + 2)
                     If UBound(Split(CStr(PercIVA4), ",")) = 1 Then
-                        If ArroPerc2.LastIndexOf(",") = ArroPerc2.Length - 2 Then
+                        If PercIVA4.ToString.LastIndexOf(",") = PercIVA4.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf ArroPerc2.LastIndexOf(",") = ArroPerc2.Length - 1 Then
                             CarS = 20 : CarD = "00"
@@ -423,7 +425,7 @@ Partial Public Class zInsFattura
             TotPagato = aimp + bimp + cimp + dimp
             BeginLine = TotPagato.ToString.Substring(0, TotPagato.ToString.IndexOf(",") + 2)
             If UBound(Split(CStr(TotPagato), ",")) = 1 Then
-                If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                If TotPagato.ToString.LastIndexOf(",") = TotPagato.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
@@ -439,7 +441,7 @@ Partial Public Class zInsFattura
             Arrot = IVA1 + IVA2 + IVA3 + IVA4
             BeginLine = Arrot.ToString.Substring(0, Arrot.ToString.IndexOf(",") + 2)
             If UBound(Split(CStr(Arrot), ",")) = 1 Then
-                If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                If Arrot.ToString.LastIndexOf(",") = Arrot.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
@@ -453,9 +455,9 @@ Partial Public Class zInsFattura
             ' CDbl of an empty or non-numeric TextBox15, 16 or 17 throws, and the totals for this
             ' page stop at L0.
             PercFine = (Arrot - TotPagato) + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
-            BeginLine = PercFine.ToString.Substring(0, ArrotPerd.ToString.IndexOf(",") + 2)
+            BeginLine = PercFine.ToString.Substring(0, PercFine.ToString.IndexOf(",") + 2)
             If UBound(Split(CStr(PercFine), ",")) = 1 Then
-                If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                If PercFine.ToString.LastIndexOf(",") = PercFine.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
@@ -469,7 +471,7 @@ Partial Public Class zInsFattura
             Immondizia = (PercIVA1 + PercIVA2 + PercIVA3 + PercIVA4)
             BeginLine = Immondizia.ToString.Substring(0, Immondizia.ToString.IndexOf(",") + 2)
             If UBound(Split(CStr(Immondizia), ",")) = 1 Then
-                If BeginLine.LastIndexOf(",") = BeginLine.Length - 2 Then
+                If Immondizia.ToString.LastIndexOf(",") = Immondizia.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
@@ -535,9 +537,9 @@ Partial Public Class zInsFattura
             NumPagParziale = 1
             NumeroRighe = 0
             For x = 0 To DataGridView1.Rows.Count - 1
-                ' Each grid row counts Int(length/35)+1 lines. An 80-character description counts
-                ' 3.
-                NumeroRighe = NumeroRighe + Int(DataGridView1.Rows(x).Cells(3).Value.ToString.Length / 35) + 1
+                ' Each grid row counts one line per started group of 35 characters, at least one. An
+                ' 80-character description counts 3.
+                NumeroRighe = NumeroRighe + Fix((DataGridView1.Rows(x).Cells(3).Value.ToString.Length - 1) / 35) + 1
             Next
 
             ' The -0.01 stops an exact multiple from adding an empty page. With 20 lines per page,
@@ -550,7 +552,7 @@ Partial Public Class zInsFattura
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' The connection is closed only on the normal path. Going to L0 skips this.
+        ' The connection is closed here on the normal path, and at L0 after an error.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -564,6 +566,8 @@ L0:
             Dim Filesalvadati As String
             Filesalvadati = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(Filesalvadati, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
 
     End Sub
