@@ -52,7 +52,7 @@ Partial Public Class zInsFattura
 
 
         ' From here on an error jumps straight to L0. That skips the rest of the page, including
-        ' the HasMorePages setting and the connection close.
+        ' the HasMorePages setting; L0 closes the reader and the connection.
         On Error GoTo L0
 
         sSQL = "Select * FROM DatiFatture"
@@ -68,7 +68,9 @@ Partial Public Class zInsFattura
         ' from y 111. Without one, the same lines are drawn in 11 pt bold from y 20 at 25 px
         ' spacing. Both branches must be kept in step when a header line changes.
         If IO.File.Exists(Percorso) Then
-            e.Graphics.DrawImage(Image.FromFile(Percorso), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(Percorso)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
             Stringa = myReader.Item(1).ToString
             e.Graphics.DrawString(Stringa, _
                                       xFont7B, _
@@ -515,9 +517,8 @@ Partial Public Class zInsFattura
 
                     ' STRINGA1 keeps the integer part and one decimal digit (123,456 becomes
                     ' "123,4"). It is used only to measure width for the x position. With no
-                    ' comma, IndexOf is -1 and only the first character is kept. A kept comma
-                    ' always sits one character before the end, so when Iva1 has decimals the
-                    ' first branch below is the one taken.
+                    ' comma, IndexOf is -1 and only the first character is kept. The check below
+                    ' reads Iva1 itself, so only a value with one decimal digit gets a "0".
                     STRINGA1 = Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2)
 
 
@@ -525,7 +526,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(Iva1, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If STRINGA1.LastIndexOf(",") = STRINGA1.Length - 2 Then
+                        If Iva1.ToString.LastIndexOf(",") = Iva1.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf STRINGA1.LastIndexOf(",") = STRINGA1.Length - 1 Then
@@ -568,7 +569,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(Iva2, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If STRINGA2.LastIndexOf(",") = STRINGA2.Length - 2 Then
+                        If Iva2.ToString.LastIndexOf(",") = Iva2.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf STRINGA2.LastIndexOf(",") = STRINGA2.Length - 1 Then
@@ -603,7 +604,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(ZSCARICO2, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If ZCALCOLATOZ.LastIndexOf(",") = ZCALCOLATOZ.Length - 2 Then
+                        If ZSCARICO2.ToString.LastIndexOf(",") = ZSCARICO2.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf ZCALCOLATOZ.LastIndexOf(",") = ZCALCOLATOZ.Length - 1 Then
@@ -626,7 +627,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(Iva3, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If STRINGA3.LastIndexOf(",") = STRINGA3.Length - 2 Then
+                        If Iva3.ToString.LastIndexOf(",") = Iva3.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf STRINGA3.LastIndexOf(",") = STRINGA3.Length - 1 Then
@@ -660,7 +661,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(ZSCARICO3, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If ZCALCOLATOZ1.LastIndexOf(",") = ZCALCOLATOZ1.Length - 2 Then
+                        If ZSCARICO3.ToString.LastIndexOf(",") = ZSCARICO3.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf ZCALCOLATOZ1.LastIndexOf(",") = ZCALCOLATOZ1.Length - 1 Then
@@ -684,7 +685,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(STRINGA4, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If STRINGA4.LastIndexOf(",") = STRINGA4.Length - 2 Then
+                        If Iva4.ToString.LastIndexOf(",") = Iva4.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf STRINGA4.LastIndexOf(",") = STRINGA4.Length - 1 Then
@@ -716,7 +717,7 @@ Partial Public Class zInsFattura
 
                     If UBound(Split(ZSCARICO4, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                        If ZCALCOLATOZ3.LastIndexOf(",") = ZCALCOLATOZ3.Length - 2 Then
+                        If ZSCARICO4.ToString.LastIndexOf(",") = ZSCARICO4.ToString.Length - 2 Then
                             iAdddecimal = 10
                             sDecimali = "0"
                         ElseIf ZCALCOLATOZ3.LastIndexOf(",") = ZCALCOLATOZ3.Length - 1 Then
@@ -745,7 +746,7 @@ Partial Public Class zInsFattura
 
             If UBound(Split(Iva0TOT, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                If STRINGA5.LastIndexOf(",") = STRINGA5.Length - 2 Then
+                If Iva0TOT.ToString.LastIndexOf(",") = Iva0TOT.ToString.Length - 2 Then
                     iAdddecimal = 10
                     sDecimali = "0"
                 ElseIf STRINGA5.LastIndexOf(",") = STRINGA5.Length - 1 Then
@@ -770,7 +771,7 @@ Partial Public Class zInsFattura
 
             If UBound(Split(OBJ, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                If ZCALCOLATOZ2.LastIndexOf(",") = ZCALCOLATOZ2.Length - 2 Then
+                If OBJ.ToString.LastIndexOf(",") = OBJ.ToString.Length - 2 Then
                     iAdddecimal = 10
                     sDecimali = "0"
                 ElseIf ZCALCOLATOZ2.LastIndexOf(",") = ZCALCOLATOZ2.Length - 1 Then
@@ -793,12 +794,12 @@ Partial Public Class zInsFattura
             ' - 100 + 20 + 5 + 0,5 = 925,5. CDbl of an empty or non-numeric box fails and jumps to
             ' L0.
             OBJ1 = CDbl(OBJ - Iva0TOT + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
-            STRINGA6 = OBJ1.ToString.Substring(0, STRINGA6.ToString.IndexOf(",") + 2)
+            STRINGA6 = OBJ1.ToString.Substring(0, OBJ1.ToString.IndexOf(",") + 2)
 
 
             If UBound(Split(OBJ1, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                If STRINGA6.LastIndexOf(",") = STRINGA6.Length - 2 Then
+                If OBJ1.ToString.LastIndexOf(",") = OBJ1.ToString.Length - 2 Then
                     iAdddecimal = 10
                     sDecimali = "0"
                 ElseIf STRINGA6.LastIndexOf(",") = STRINGA6.Length - 1 Then
@@ -824,7 +825,7 @@ Partial Public Class zInsFattura
 
             If UBound(Split(ZCALCOLATOZIVATOT, ",", , CompareMethod.Binary), 1) = 1 Then
 
-                If STRINGA7.LastIndexOf(",") = STRINGA7.Length - 2 Then
+                If ZCALCOLATOZIVATOT.ToString.LastIndexOf(",") = ZCALCOLATOZIVATOT.ToString.Length - 2 Then
                     iAdddecimal = 10
                     sDecimali = "0"
                 ElseIf STRINGA7.LastIndexOf(",") = STRINGA7.Length - 1 Then
@@ -968,7 +969,7 @@ Partial Public Class zInsFattura
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' Runs only on the normal path; a jump to L0 passes over it.
+        ' Runs on the normal path; after a jump to L0 the connection is closed there.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 ' Reached both after a normal run, where Err.Number is 0 and nothing happens, and after a jump
 ' from an error.
@@ -984,6 +985,9 @@ L0:     If Err.Number <> 0 Then
                     Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf
             File.AppendAllText(sPercorsoServer, Messaggio)
         End If
+        If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        xFont8.Dispose() : xFont10.Dispose() : xFont11.Dispose() : xFont12.Dispose() : xFont16.Dispose() : xFont7B.Dispose()
 
     End Sub
 
