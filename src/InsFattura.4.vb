@@ -425,10 +425,9 @@ errHandler:
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
-        ' Here totimp is TextBox12 alone, without the TextBox10 factor used in the TextChanged
-        ' handlers. The same inputs can therefore enable Button5 differently.
-        Dim prezzo As Double = TextBox14.Text
-        Dim totimp As Double = TextBox12.Text
+        ' Here totimp is TextBox12 times TextBox10, as in the TextChanged handlers.
+        Dim prezzo As Double = TextBox14.Text * 1
+        Dim totimp As Double = (TextBox12.Text * 1) * TextBox10.Text
 
 
         If TextBox10.Text <> "" And
@@ -454,8 +453,8 @@ errHandler:
 
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
-        Dim prezzo As Double = TextBox14.Text
-        Dim totimp As Double = TextBox12.Text
+        Dim prezzo As Double = TextBox14.Text * 1
+        Dim totimp As Double = (TextBox12.Text * 1) * TextBox10.Text
 
         If TextBox10.Text <> "" And
                   TextBox11.Text <> "" And

@@ -300,8 +300,8 @@ errore:
         Dim X As Double
         Dim Y As Double
         On Error Resume Next
-        X = TextBox14.Text
-        Y = TextBox12.Text
+        X = TextBox14.Text * 1
+        Y = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" _
          And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" _
          And (X <= Y Or Y < 0) Then
@@ -314,8 +314,8 @@ errore:
         Dim X As Double
         Dim Y As Double
         On Error Resume Next
-        X = TextBox14.Text
-        Y = TextBox12.Text
+        X = TextBox14.Text * 1
+        Y = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" _
          And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" _
          And (X <= Y Or Y < 0) Then
