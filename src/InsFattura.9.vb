@@ -201,9 +201,10 @@ Errore:
                     NumeroRighe = 0
                     Dim c As Integer
                     For c = 0 To DataGridView1.Rows.Count - 1
-                        ' Each description takes one printed line per full 35 characters, plus
-                        ' one. Example: 34 characters count as 1 line, and 35 count as 2.
-                        NumeroRighe = NumeroRighe + (Int(DataGridView1.Rows(c).Cells(3).Value.ToString.Length / 35) + 1)
+                        ' Each description takes one printed line per started group of 35
+                        ' characters, at least one. Example: 35 characters count as 1 line, and 36
+                        ' count as 2.
+                        NumeroRighe = NumeroRighe + (Fix((DataGridView1.Rows(c).Cells(3).Value.ToString.Length - 1) / 35) + 1)
                     Next
                     ' Twenty lines fit on a page when no description wraps. Otherwise the page
                     ' allows 14.

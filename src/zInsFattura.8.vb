@@ -143,9 +143,9 @@ Partial Public Class zInsFattura
                     NumeroRighe = 0
                     For X As Integer = 0 To DataGridView1.Rows.Count - 1
 
-                        ' Each description takes Int(length/35)+1 printed lines. For example, 70
-                        ' characters take 3 lines.
-                        NumeroRighe = NumeroRighe + (Int((DataGridView1.Rows(X).Cells(3).Value.ToString.Length / 35)) + 1)
+                        ' Each description takes one printed line per started group of 35
+                        ' characters, at least one. For example, 70 characters take 2 lines.
+                        NumeroRighe = NumeroRighe + (Fix((DataGridView1.Rows(X).Cells(3).Value.ToString.Length - 1) / 35) + 1)
 
                     Next
 
