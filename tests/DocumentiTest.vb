@@ -354,12 +354,69 @@ Public Class DocumentiTest
         DdtScontiEModificaRiga(False)
     End Sub
 
+    ' Emetti DDT (InsDDT or zInsDDT): a discount above the unit price but within price x quantity
+    ' with the rate chosen last, a discount below 1 added and then changed with "Modifica Riga", an
+    ' exempt line picked again, and a line whose discount is no number.
+    Private Shared Sub DdtScontiSottoUnoEsenteENonNumerici(server As Boolean)
+        Ui(Sub() My.Forms.Principale.EmettiToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f As Form = If(server, CType(My.Forms.zInsDDT, Form), My.Forms.InsDDT)
+               Dim g As DataGridView = C(f, "DataGridView1")
+               Voce(C(f, "ComboBox1"), "Spedito Paolo")
+               Voce(C(f, "ComboBox4"), "Contanti")
+               C(f, "TextBox11").Text = "Carta A4"
+               Voce(C(f, "ComboBox2"), "PZ")
+               C(f, "TextBox10").Text = "3"
+               C(f, "TextBox12").Text = "2"
+               C(f, "TextBox14").Text = "5"
+               Voce(C(f, "ComboBox3"), "20")
+               Assert.True(C(f, "Button5").Enabled, "Inserisci Riga disabilitato con uno sconto entro prezzo x quantità")
+               C(f, "Button5").PerformClick()
+               CampiRigaDdt(f, "Toner", "3", "10", "20", "0,5")
+               C(f, "Button5").PerformClick()
+               CampiRigaDdt(f, "Manuale", "1", "12", "Esente", "0")
+               C(f, "Button5").PerformClick()
+               Assert.Empty(Messaggi())
+               ' (6 - 5) + 20% = 1,20; (30 - 0,50) + 20% = 35,40; 12 exempt.
+               Assert.Equal({1.2, 35.4, 12.0}, Numeri(g, 8))
+               CampiRigaDdt(f, "Buste", "1", "1", "4", ",")
+               C(f, "Button5").PerformClick()
+               Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+               Assert.Equal({"Carta A4", "Toner", "Manuale"}, Celle(g, 3))
+               Assert.Equal(48.6, Numeri(C(f, "DataGridView3"), 1)(0))
+               Clic(f, g, 1, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 1))
+               C(f, "TextBox10").Text = "4"
+               C(f, "Button10").PerformClick()
+               ' (40 - 0,50) + 20% = 47,40.
+               Assert.Equal({1.2, 47.4, 12.0}, Numeri(g, 8))
+               Assert.Equal(60.6, Numeri(C(f, "DataGridView3"), 1)(0))
+               Clic(f, g, 2, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 2))
+               Assert.Equal("Esente", C(f, "ComboBox3").Text)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EmettiDDT_ScontoSottoUnoRigaEsenteEScontoNonNumerico()
+        Avviato()
+        ArchiviDDT(False)
+        DdtScontiSottoUnoEsenteENonNumerici(False)
+    End Sub
+
     <Fact>
     Public Sub zEmettiDDT_ScontoPercentualeDueVolteEModificaRiga()
         Avviato()
         AvviaServer()
         ArchiviDDT(True)
         DdtScontiEModificaRiga(True)
+    End Sub
+
+    <Fact>
+    Public Sub zEmettiDDT_ScontoSottoUnoRigaEsenteEScontoNonNumerico()
+        Avviato()
+        AvviaServer()
+        ArchiviDDT(True)
+        DdtScontiSottoUnoEsenteENonNumerici(True)
     End Sub
 
     ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of

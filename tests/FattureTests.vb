@@ -109,6 +109,59 @@ Public Class FattureTest
         Assert.Equal(0, Ui(Function() My.Forms.InsFattura.DataGridView1.Rows.Count))
     End Sub
 
+    ' Emetti Fattura: a line with a discount below 1, changed with "Modifica Riga" (Button10), then
+    ' changed again with a discount that is no number; a line added with such a discount, and one
+    ' whose discount is above its unit price but within price x quantity.
+    <Fact>
+    Public Sub EmettiFattura_ScontoSottoUnoEModificaRigaConScontoNonNumerico()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem12.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsFattura
+               Dim riga = Sub()
+                              f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(0)
+                              f.GetType().GetMethod("DataGridView1_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(0, 0)})
+                          End Sub
+               Voce(f.ComboBox1, "Fatturato Primo")
+               RigaDocumento(f, "PZ", "3", "Cavo HDMI", "10", "22", "0,5")
+               ' (30 - 0,50) + 22% = 35,99.
+               Assert.Equal(35.99, Totale(f))
+               riga()
+               f.TextBox10.Text = "4"
+               f.Button10.PerformClick()
+               ' (40 - 0,50) + 22% = 48,19.
+               Assert.Equal(48.19, Math.Round(CDbl(f.DataGridView1.Rows(0).Cells(8).Value), 2))
+               Assert.Equal(48.19, Totale(f))
+               Assert.Empty(Messaggi())
+               riga()
+               f.TextBox10.Text = "5"
+               f.TextBox14.Text = ","
+               f.Button10.PerformClick()
+               Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+               ' The line and the totals stay as they were.
+               Assert.Equal(4.0, CDbl(f.DataGridView1.Rows(0).Cells(1).Value))
+               Assert.Equal(48.19, Totale(f))
+               Assert.Equal(48.19, Math.Round(CDbl(f.DataGridView2.Rows(3).Cells(3).Value), 2))
+               ' A new line whose discount is no number is not added.
+               RigaDocumento(f, "PZ", "1", "Mouse", "8", "22", ",")
+               Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+               Assert.Equal(1, f.DataGridView1.Rows.Count)
+               Assert.Equal(48.19, Totale(f))
+               ' A discount above the unit price but within price x quantity, the rate chosen last.
+               Voce(f.ComboBox3, "10")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "2"
+               f.TextBox14.Text = "5"
+               Voce(f.ComboBox3, "22")
+               Assert.True(f.Button5.Enabled, "Inserisci Riga disabilitato con uno sconto entro prezzo x quantità")
+               f.Button5.PerformClick()
+               ' (6 - 5) + 22% = 1,22.
+               Assert.Equal(49.41, Totale(f))
+           End Sub)
+    End Sub
+
     <Fact>
     Public Sub NumerazioneFatture_MassimoDellAnnoPiuUno()
         Pronto()
