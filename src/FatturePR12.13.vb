@@ -213,8 +213,7 @@ Partial Public Class FatturePR12
                 Dim objRead1 As OleDb.OleDbDataReader
                 objRead1 = objCmd1.ExecuteReader
 
-                objRead1.Read()
-                DataGridView23.Item(9, i).Value = objRead1(0)
+                If objRead1.Read() Then DataGridView23.Item(9, i).Value = objRead1(0)
                 objRead1.Close()
 
 
@@ -310,8 +309,7 @@ Partial Public Class FatturePR12
 #Region "PEC"
     ''' <summary>
     ''' Sends one message with one attachment through CDO settings taken from the server and port
-    ''' boxes. Any exception is rethrown to the caller, and True is returned only after Send
-    ''' completes.
+    ''' boxes. True is returned only after Send completes, False on any exception.
     ''' </summary>
     Function SendEmailPEC(ByVal Username As String, ByVal Password As String, ByVal MailTo As String, ByVal MailSubject As String, ByVal MailBody As String, ByVal MailFormat As MailFormat, ByVal Allegato As String) As Boolean
 
@@ -350,7 +348,7 @@ Partial Public Class FatturePR12
             SendEmailPEC = True
         Catch ex As Exception
 
-            Throw
+            SendEmailPEC = False
 
         End Try
     End Function
@@ -438,6 +436,7 @@ Partial Public Class FatturePR12
 
     Private Sub DataGridView23_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView23.CellClick
         ' Copies Serie, Numero and Data into the boxes quoted in the send confirmation.
+        If DataGridView23.CurrentRow Is Nothing Then Exit Sub
         TextBox344.Text = DataGridView23.Item(1, DataGridView23.CurrentRow.Index).Value 'Serie
         TextBox345.Text = DataGridView23.Item(2, DataGridView23.CurrentRow.Index).Value 'Numero
         TextBox346.Text = DataGridView23.Item(3, DataGridView23.CurrentRow.Index).Value 'Data
