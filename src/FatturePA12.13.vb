@@ -227,11 +227,10 @@ Partial Public Class FatturePA12
 
                 '------------------------ID CODICE-----------------------
                 stringa_sql2 = "SELECT IDCodice FROM FattureElettronichePA12IntestazioneSalvaDT WHERE IDFattura=" & objReader2.Item(0)
-                ' Only the first matching row is used, and a row is expected for every invoice.
+                ' Only the first matching row is used; with none the cell stays empty.
                 Dim objCommand4 As New OleDb.OleDbCommand(stringa_sql2, objConnection)
                 Dim objReader4 As OleDb.OleDbDataReader = objCommand4.ExecuteReader
-                objReader4.Read()
-                DataGridView23.Item(9, b).Value = objReader4.Item(0)
+                If objReader4.Read() Then DataGridView23.Item(9, b).Value = objReader4.Item(0)
                 objReader4.Close()
                 '-------------------------------------------------------
 
@@ -363,11 +362,10 @@ Partial Public Class FatturePA12
             SmtpMail.SmtpServer = TextBox347.Text & ":" & TextBox348.Text 'Your Mail Server
             'Send Mail
             SmtpMail.Send(MsgMail)
-            ' True is returned only after Send succeeds. Every failure is rethrown to the caller
-            ' rather than returned as False.
+            ' True is returned only after Send succeeds, False on any failure.
             SendEmailPEC = True
         Catch Ex As Exception
-            Throw
+            SendEmailPEC = False
         End Try
     End Function
 
@@ -459,6 +457,7 @@ Partial Public Class FatturePA12
     Private Sub DataGridView23_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView23.CellClick
         ' These boxes feed the confirmation message in Button53 and are updated only on a cell
         ' click.
+        If DataGridView23.CurrentRow Is Nothing Then Exit Sub
         TextBox344.Text = DataGridView23.Item(1, DataGridView23.CurrentRow.Index).Value 'ID
         TextBox345.Text = DataGridView23.Item(2, DataGridView23.CurrentRow.Index).Value 'Numerazione
         TextBox346.Text = DataGridView23.Item(3, DataGridView23.CurrentRow.Index).Value 'Data
