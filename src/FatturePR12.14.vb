@@ -226,9 +226,6 @@ Partial Public Class FatturePR12
         Dim separators As Char() = New Char() {ChrW(13)}
         strArr = MyStringBuilder.Split(separators)
         Dim i As Integer
-        If objConnection.State = ConnectionState.Closed Then
-            objConnection.Open()
-        End If
         Dim Font1 As New Font("Arial", 10)
         Dim Font2 As New Font("Arial", 11, FontStyle.Bold)
         ' Paging state lives in form fields and carries over between PrintPage calls. Every page
@@ -303,9 +300,6 @@ Partial Public Class FatturePR12
         strArr = MyStringBuilder.Split(separators)
 
         Dim i As Integer
-        If objConnection.State = ConnectionState.Closed Then
-            objConnection.Open()
-        End If
         Dim Font1 As New Font("Arial", 10)
         Dim Font2 As New Font("Arial", 10, FontStyle.Bold)
         If NumPagParziale = NumPagine Then
@@ -451,11 +445,11 @@ Partial Public Class FatturePR12
                 CheckBox57.Checked = True
                 Contatore = Contatore + 1
             End If
-            If ConfrontoCaratteri(TextBox355.Text, TextBox357.Text) = True Then
+            If Contatore > 0 AndAlso ConfrontoCaratteri(TextBox355.Text, TextBox357.Text) = True Then
                 CheckBox55.Checked = True
                 Contatore = Contatore + 1
             End If
-            If FileCompare(TextBox355.Text, TextBox357.Text) = True Then
+            If Contatore > 0 AndAlso FileCompare(TextBox355.Text, TextBox357.Text) = True Then
                 CheckBox56.Checked = True
                 Contatore = Contatore + 1
             End If
@@ -507,7 +501,7 @@ Partial Public Class FatturePR12
             oRead2 = System.IO.File.OpenText(file2)
         Catch ex As Exception
             oRead1.Close()
-            Throw
+            Return False
         End Try
         Try
             Dim rr, ww As String
@@ -546,6 +540,7 @@ Partial Public Class FatturePR12
         Dim contentsFile2 As String
         contentsFile2 = System.IO.File.ReadAllText(file2)
         Dim i As Integer
+        If contentsFile2.Length < contentsFile1.Length Then Return False
         For i = 0 To contentsFile1.ToString.Length - 1
             If contentsFile1.ToString.Substring(i, 1) = contentsFile2.ToString.Substring(i, 1) Then
 
