@@ -258,10 +258,6 @@ Partial Public Class FatturePA12
 
         Dim Righe() As String = DataGridView23.Item(12, DataGridView23.CurrentRow.Index).Value.ToString.Split(vbCr)
 
-        If objConnection.State = ConnectionState.Closed Then
-            objConnection.Open()
-        End If
-
         Dim font As Font = New Font("Arial", 10)
         Dim font2 As Font = New Font("Arial", 11, FontStyle.Bold)
 
@@ -342,10 +338,6 @@ Partial Public Class FatturePA12
     Private Sub PrintDocument2_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument2.PrintPage
         On Error Resume Next
         Dim Righe() As String = DataGridView23.Item(13, DataGridView23.CurrentRow.Index).Value.ToString.Split(vbCr)
-
-        If objConnection.State = ConnectionState.Closed Then
-            objConnection.Open()
-        End If
 
         Dim font As Font = New Font("Arial", 10)
         Dim font2 As Font = New Font("Arial", 10, FontStyle.Bold)
@@ -519,12 +511,12 @@ Partial Public Class FatturePA12
                 i = i + 1
             End If
 
-            If ConfrontoCaratteri(TextBox355.Text, TextBox357.Text) = True Then
+            If i > 0 AndAlso ConfrontoCaratteri(TextBox355.Text, TextBox357.Text) = True Then
                 CheckBox55.Checked = True
                 i = i + 1
             End If
 
-            If FileCompare(TextBox355.Text, TextBox357.Text) = True Then
+            If i > 0 AndAlso FileCompare(TextBox355.Text, TextBox357.Text) = True Then
                 CheckBox56.Checked = True
                 i = i + 1
             End If
@@ -588,7 +580,7 @@ Partial Public Class FatturePA12
             oRead2 = IO.File.OpenText(file2)
         Catch ex As Exception
             oRead1.Close()
-            Throw
+            Return False
         End Try
 
         Try
