@@ -101,9 +101,8 @@ Partial Public Class FatturePR12
             End If
             Try
                 ' The copy runs before the INSERT. It does not overwrite, so if the file is already
-                ' in the package folder the exception lands in the empty Catch and no row is
-                ' inserted.
-                File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPR12\Pda\" & DataGridView24.Item(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
+                ' in the package folder the exception is shown by the Catch and no row is inserted.
+                File.Copy(Principale.PercorsoDati & "\ArchivioFtPR12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPR12\PdA\" & DataGridView24.Item(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
                 ' FileID is the file name with ".xml" and ".p7m" removed wherever they occur, so
                 ' "IT01_abc.xml.p7m" becomes "IT01_abc". FileImpronta holds the algorithm name,
                 ' and Impronta is left empty.
@@ -115,10 +114,12 @@ Partial Public Class FatturePR12
                 dataset = command.ExecuteScalar
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
             End Try
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If
+            AggiornaListaFilePdA()
         End If
     End Sub
 
