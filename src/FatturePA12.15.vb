@@ -82,7 +82,7 @@ Partial Public Class FatturePA12
         If MsgBox("Inserire il file " & TextBox365.Text & " nell'archivio ID:" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' The copy runs without overwrite, so it throws if the package folder already holds a
             ' file of that name. It runs before the connection is opened and before the INSERT.
-            File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPA12\Pda\" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
+            File.Copy(Principale.PercorsoDati & "\ArchivioFtPA12\File\" & TextBox365.Text, Principale.PercorsoDati & "\ArchivioFtPA12\PdA\" & DataGridView24(1, DataGridView24.CurrentRow.Index).Value & "\" & TextBox365.Text)
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
             ' IDiPDAPA12 and Impronta are stored empty here, and FileImpronta is always the
             ' literal 'SHA-256'.
@@ -95,6 +95,7 @@ Partial Public Class FatturePA12
             objCmd.Parameters.AddWithValue("?", TextBox365.Text)
             Dim objAdapter As OleDb.OleDbDataAdapter = objCmd.ExecuteScalar()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            AggiornaListaFilePdA()
         End If
     End Sub
     Private Sub AggiornaListaFilePdA()
