@@ -85,7 +85,7 @@ Partial Public Class FatturePR12
             JSON = JSON & T & "<FileGruppoPR12>" & vbNewLine
             For x = 0 To DataGridView25.RowCount - 1
                 JSON = JSON & T & T & "<File>" & vbNewLine
-                JSON = JSON & T & T & T & "<ID>" & DataGridView25.Item(2, x).Value & "</ID>" & vbNewLine
+                JSON = JSON & T & T & T & "<ID>" & System.Security.SecurityElement.Escape("" & DataGridView25.Item(2, x).Value) & "</ID>" & vbNewLine
                 ' Only the algorithm name is written here. The digest itself is kept per file in
                 ' FileGruppoPR12.Impronta by Button90_Click.
                 JSON = JSON & T & T & T & "<Impronta>SHA-256</Impronta>" & vbNewLine
@@ -214,7 +214,7 @@ Partial Public Class FatturePR12
             Dim mioreaderPdA2, mioreaderPdA3 As OleDbDataReader
             strSQL = "SELECT count(*) FROM FileGruppoPR12  WHERE FileNome=?"
             cmdPdA2 = New OleDbCommand(strSQL, objConnection)
-            cmdPdA2.Parameters.AddWithValue("FileNome", NOMEFILE)
+            cmdPdA2.Parameters.AddWithValue("FileNome", NOMEFILE.Substring(1))
             mioreaderPdA2 = cmdPdA2.ExecuteReader()
             mioreaderPdA2.Read()
 
@@ -225,7 +225,7 @@ Partial Public Class FatturePR12
                 ' fingerprint.
                 strSQL = "SELECT ID FROM FileGruppoPR12  WHERE FileNome=?"
                 cmdPdA3 = New OleDbCommand(strSQL, objConnection)
-                cmdPdA3.Parameters.AddWithValue("FileNome", NOMEFILE)
+                cmdPdA3.Parameters.AddWithValue("FileNome", NOMEFILE.Substring(1))
                 mioreaderPdA3 = cmdPdA3.ExecuteReader()
                 mioreaderPdA3.Read()
                 strSQL = "UPDATE FileGruppoPR12 SET Impronta=? WHERE ID=?"
