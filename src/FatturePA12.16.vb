@@ -119,7 +119,7 @@ Partial Public Class FatturePA12
             ' One <File> element is written per grid row, with column 2 as the file name.
             For xy = 0 To DataGridView25.RowCount - 1
                 ID_XML += indent & indent & "<File>" & vbCrLf
-                ID_XML += indent & indent & indent & "<ID>" & DataGridView25.Item(2, xy).Value & "</ID>" & vbCrLf
+                ID_XML += indent & indent & indent & "<ID>" & System.Security.SecurityElement.Escape("" & DataGridView25.Item(2, xy).Value) & "</ID>" & vbCrLf
                 ' Impronta holds only the algorithm name, not a digest value. The XML and text
                 ' files carry the same value.
                 ID_XML += indent & indent & indent & "<Impronta>" & "SHA-256" & "</Impronta>" & vbCrLf
@@ -314,13 +314,12 @@ Partial Public Class FatturePA12
             Dim OleDbDA As OleDbDataAdapter
             Dim MyReader3 As OleDbDataReader
 
-            ' NomeFile still carries the leading backslash here, so a row matches only if FileNome
-            ' was stored the same way. When no row matches, nothing is inserted and only the .hash
-            ' file on disk is updated.
+            ' FileNome is stored without the leading backslash of NomeFile. When no row matches,
+            ' nothing is inserted and only the .hash file on disk is updated.
             Comando = "SELECT count(*) FROM FileGruppoPA12 " & " WHERE FileNome=?"
 
             OleDbComando1 = New OleDb.OleDbCommand(Comando, objConnection)
-            OleDbComando1.Parameters.AddWithValue("?", NomeFile)
+            OleDbComando1.Parameters.AddWithValue("?", NomeFile.Substring(1))
 
             MyReader3 = OleDbComando1.ExecuteReader()
             MyReader3.Read()
@@ -333,7 +332,7 @@ Partial Public Class FatturePA12
 
                 Dim OleDbComando2 As OleDbCommand
                 OleDbComando2 = New OleDb.OleDbCommand(Comando, objConnection)
-                OleDbComando2.Parameters.AddWithValue("?", NomeFile)
+                OleDbComando2.Parameters.AddWithValue("?", NomeFile.Substring(1))
 
                 Dim MyReader4 As OleDbDataReader
                 MyReader4 = OleDbComando2.ExecuteReader()
