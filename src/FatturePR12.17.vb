@@ -166,7 +166,7 @@ Partial Public Class FatturePR12
         Dim NomeFileMarcato As String
         sSQL = "SELECT NomeFileMarcato FROM iPDAPR12 WHERE ID=?"
         cmdDB2 = New OleDbCommand(sSQL, objConnection)
-        cmdDB2.Parameters.AddWithValue("ID", TextBox371.Text)
+        cmdDB2.Parameters.AddWithValue("ID", TextBox373.Text)
         dtrDB2 = cmdDB2.ExecuteReader
         dtrDB2.Read()
         NomeFileMarcato = dtrDB2.Item(0).ToString
@@ -178,7 +178,7 @@ Partial Public Class FatturePR12
         ' along with the file fields.
         sSQL = "UPDATE iPDAPR12 SET MarcaturaTemporale2='',Marcato='NO',FileMarcato='',NomeFileMarcato='' WHERE ID=?"
         cmdDB = New OleDbCommand(sSQL, objConnection)
-        cmdDB.Parameters.AddWithValue("ID", TextBox371.Text)
+        cmdDB.Parameters.AddWithValue("ID", TextBox373.Text)
         dtaDB = cmdDB.ExecuteScalar
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -383,6 +383,7 @@ Partial Public Class FatturePR12
         cmdLoc = New OleDbCommand(sSQL, objConnection)
         cmdLoc.Parameters.AddWithValue("ID", DataGridView26.Item(0, DataGridView26.CurrentRow.Index).Value)
         dtrLoc = cmdLoc.ExecuteReader
+        Try
         dtrLoc.Read()
         ' AppendAllText adds to an existing file. Deleting first makes this a full rewrite, so the
         ' XML is not written twice into the same file.
@@ -390,7 +391,10 @@ Partial Public Class FatturePR12
             File.Delete(My.Forms.Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & TextBox371.Text & "\iPDAPR12_" & TextBox371.Text & ".xml")
         End If
         IO.File.AppendAllText(My.Forms.Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & TextBox371.Text & "\iPDAPR12_" & TextBox371.Text & ".xml", dtrLoc.Item(0))
+        Finally
         dtrLoc.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
 
     End Sub
 
@@ -402,7 +406,6 @@ Partial Public Class FatturePR12
                 ' Overwrite is True, so attaching a file with the same name replaces the copy
                 ' already in the package folder.
                 File.Copy(path, My.Forms.Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & TextBox371.Text & "\" & OpenFileDialog1.SafeFileName, True)
-                DataGridView26.Item(1, DataGridView26.CurrentRow.Index).Value = OpenFileDialog1.SafeFileName
                 If objConnection.State = ConnectionState.Closed Then
                     objConnection.Open()
                 End If
@@ -444,7 +447,6 @@ Partial Public Class FatturePR12
             If File.Exists(OpenFileDialog1.FileName) Then
                 Dim path As String = OpenFileDialog1.FileName
                 File.Copy(path, My.Forms.Principale.PercorsoDati & "\ArchivioFtPR12\iPDAPR12\" & TextBox371.Text & "\" & OpenFileDialog1.SafeFileName, True)
-                DataGridView26.Item(1, DataGridView26.CurrentRow.Index).Value = OpenFileDialog1.SafeFileName
                 If objConnection.State = ConnectionState.Closed Then
                     objConnection.Open()
                 End If
