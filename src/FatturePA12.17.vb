@@ -203,7 +203,7 @@ Partial Public Class FatturePA12
         ' Read before the UPDATE, which blanks NomeFileMarcato.
         sql = "SELECT NomeFileMarcato FROM iPDAPA12 WHERE ID=?"
         cmd1 = New System.Data.OleDb.OleDbCommand(sql, objConnection)
-        cmd1.Parameters.AddWithValue("@ID", TextBox371.Text)
+        cmd1.Parameters.AddWithValue("@ID", TextBox373.Text)
         dr = cmd1.ExecuteReader()
         dr.Read()
 
@@ -216,7 +216,7 @@ Partial Public Class FatturePA12
 
         sql = "UPDATE iPDAPA12 SET MarcaturaTemporale2='',Marcato='NO',FileMarcato='',NomeFileMarcato='' WHERE ID=?"
         cmd = New System.Data.OleDb.OleDbCommand(sql, objConnection)
-        cmd.Parameters.AddWithValue("@ID", TextBox371.Text)
+        cmd.Parameters.AddWithValue("@ID", TextBox373.Text)
         da = cmd.ExecuteScalar()
 
         If objConnection.State = ConnectionState.Open Then
@@ -456,6 +456,7 @@ Partial Public Class FatturePA12
         cmd = New System.Data.OleDb.OleDbCommand(sql, objConnection)
         cmd.Parameters.AddWithValue("@ID", DataGridView26.Item(0, DataGridView26.CurrentRow.Index).Value)
         dr = cmd.ExecuteReader
+        Try
         dr.Read()
 
         ' AppendAllText adds to any existing file, so the old copy is deleted first to leave only
@@ -465,7 +466,10 @@ Partial Public Class FatturePA12
         End If
 
         File.AppendAllText(Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & TextBox371.Text & "\iPDAPA12_" & TextBox371.Text & ".xml", dr(0))
+        Finally
         dr.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -484,8 +488,6 @@ Partial Public Class FatturePA12
                 Dim da As System.Data.OleDb.OleDbDataAdapter
 
                 File.Copy(percorso, Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & TextBox371.Text & "\" & OpenFileDialog1.SafeFileName, True)
-                ' Changes only the grid cell; the database is updated below.
-                DataGridView26.Item(1, DataGridView26.CurrentRow.Index).Value = OpenFileDialog1.SafeFileName
 
                 If objConnection.State = ConnectionState.Closed Then
                     objConnection.Open()
@@ -532,7 +534,6 @@ Partial Public Class FatturePA12
                 Dim da As System.Data.OleDb.OleDbDataAdapter
 
                 File.Copy(percorso, Principale.PercorsoDati & "\ArchivioFtPA12\iPDAPA12\" & TextBox371.Text & "\" & OpenFileDialog1.SafeFileName, True)
-                DataGridView26.Item(1, DataGridView26.CurrentRow.Index).Value = OpenFileDialog1.SafeFileName
 
                 If objConnection.State = ConnectionState.Closed Then
                     objConnection.Open()
