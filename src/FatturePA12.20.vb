@@ -252,9 +252,9 @@ Partial Public Class FatturePA12
         DataGridView13.Item(0, DataGridView13.RowCount - 1).Value = DataGridView13.RowCount - 1
         DataGridView13.Item(1, DataGridView13.RowCount - 1).Value = TextBox41.Text
         ' Column 0 is the zero-based row index and column 2 the one-based DDT number. For example,
-        ' the third row gets ID 2 and number 3. Neither is recalculated when a row is removed, so
-        ' after a deletion a new row can repeat an existing number.
-        DataGridView13.Item(2, DataGridView13.RowCount - 1).Value = DataGridView13.RowCount
+        ' the third row gets ID 2 and number 3. Neither is recalculated when a row is removed; a
+        ' new DDT number follows the highest number already in the grid.
+        DataGridView13.Item(2, DataGridView13.RowCount - 1).Value = ProssimoNumeroDDT()
         DataGridView13.Item(3, DataGridView13.RowCount - 1).Value = TextBox129.Text
         DataGridView13.Item(4, DataGridView13.RowCount - 1).Value = TextBox127.Text
         DataGridView13.Item(5, DataGridView13.RowCount - 1).Value = ComboBox64.Text
@@ -262,6 +262,17 @@ Partial Public Class FatturePA12
         TabControl4.SelectedTab = TabPage21
         MsgBox("Dati Inseriti.", MsgBoxStyle.Information)
     End Sub
+
+    Private Function ProssimoNumeroDDT() As Integer
+        Dim massimo As Integer = 0
+        Dim n As Integer
+        For riga = 0 To DataGridView13.RowCount - 1
+            If Integer.TryParse(Convert.ToString(DataGridView13.Item(2, riga).Value), n) AndAlso n > massimo Then
+                massimo = n
+            End If
+        Next
+        Return massimo + 1
+    End Function
 
     ''' <summary>
     ''' ComboBox25 is refilled with the DDT numbers (column 2) of the current invoice only. Rows of
@@ -377,7 +388,7 @@ Partial Public Class FatturePA12
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         'Aggiunta DDT
-        If TextBox129.Text <> "" Or TextBox127.Text = "AAAA-MM-GG" Then
+        If TextBox129.Text <> "" AndAlso TextBox127.Text <> "AAAA-MM-GG" Then
             AggiungiDDT()
             ResetDDT()
             ' This must run after AggiungiDDT so the new DDT number is already in the grid when
@@ -426,7 +437,7 @@ Partial Public Class FatturePA12
     '<-Sezione Fattura Elettronica->
     '<-Gestione DatiTerzi->
     Private Sub DataGridView10_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView10.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView10.CurrentRow IsNot Nothing Then
             ' The row removed is CurrentRow, not the row under the pointer (e.RowIndex). A right
             ' click does not move the current cell, so the prompt names and deletes the row that
             ' was current before the click.
@@ -437,7 +448,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView11_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView11.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView11.CurrentRow IsNot Nothing Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare Dati Fatture Collegate ID_Riga " & DataGridView11.Item(0, DataGridView11.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 DataGridView11.Rows.RemoveAt(DataGridView11.CurrentRow.Index)
             End If
@@ -445,7 +456,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView12_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView12.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView12.CurrentRow IsNot Nothing Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare Dati SAL ID_Riga " & DataGridView12.Item(0, DataGridView12.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 DataGridView12.Rows.RemoveAt(DataGridView12.CurrentRow.Index)
             End If
@@ -453,7 +464,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView13_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView13.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView13.CurrentRow IsNot Nothing Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare il DDT ID_Riga " & DataGridView13.Item(0, DataGridView13.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
                 DataGridView13.Rows.RemoveAt(DataGridView13.CurrentRow.Index)
@@ -465,7 +476,7 @@ Partial Public Class FatturePA12
     End Sub
 
     Private Sub DataGridView19_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridView19.CellMouseDown
-        If e.Button = MouseButtons.Right Then
+        If e.Button = MouseButtons.Right AndAlso DataGridView19.CurrentRow IsNot Nothing Then
             If MsgBox("ATTENZIONE!!!" & vbCrLf & "Eliminare Dati Veicoli ID_Riga " & DataGridView19.Item(0, DataGridView19.CurrentRow.Index).Value & "?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 DataGridView19.Rows.RemoveAt(DataGridView19.CurrentRow.Index)
             End If
