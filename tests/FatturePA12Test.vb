@@ -303,6 +303,38 @@ Public Class FatturePA12Test
         Assert.Equal({"219.80"}, importi)
     End Sub
 
+    ' A DDT without its number is refused, and a DDT added after a removal takes a number of its own.
+    <Fact>
+    Public Sub FatturaPA_DDTSenzaDatiRifiutatoENumeroNuovoDopoUnaRimozione()
+        Dim f = Apri()
+        Dim ddt = Ui(Function()
+                         f.TextBox41.Text = "1"
+                         ClicDestro(f, f.DataGridView10, -1)
+                         f.CheckBox19.Checked = True
+                         For Each n In {"10", "11", "", "12"}
+                             If n = "12" Then
+                                 Mostra(f.DataGridView13)
+                                 f.DataGridView13.CurrentCell = f.DataGridView13.Item(0, 0)
+                                 Risposte(MsgBoxResult.Yes)
+                                 ClicDestro(f, f.DataGridView13, 0)
+                             End If
+                             If n <> "" Then
+                                 f.TextBox129.Text = n
+                                 f.TextBox127.Text = Date.Today.Year & "-03-01"
+                             End If
+                             Premi(f.Button8)
+                         Next
+                         Return f.DataGridView13.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value) & "/" & CStr(r.Cells(2).Value)).ToArray()
+                     End Function)
+        Assert.Equal({"Dati Inseriti.", "Dati Inseriti.", "Dati insufficienti!"}, Messaggi().Take(3))
+        Assert.Equal({"11/2", "12/3"}, ddt)
+    End Sub
+
+    ' A right click on a row of a grid (row -1: its header), as the grid reports it to the form.
+    Private Shared Sub ClicDestro(f As FatturePA12, griglia As DataGridView, riga As Integer)
+        f.GetType().GetMethod(griglia.Name & "_CellMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {griglia, New DataGridViewCellMouseEventArgs(0, riga, 1, 1, New MouseEventArgs(MouseButtons.Right, 1, 1, 1, 0))})
+    End Sub
+
     <Fact>
     Public Sub FatturaPA_RegoleDeiCampiDelCorpo()
         Dim f = Apri()
