@@ -168,6 +168,15 @@ Err_Handler:
             objConnection.Open()
         End If
 
+        Dim controllo As New OleDbCommand("SELECT count(*) FROM Misura WHERE Nome=? AND Nome<>?", objConnection)
+        controllo.Parameters.AddWithValue("@NuovoNome", TextBox2.Text)
+        controllo.Parameters.AddWithValue("@Nome", TextBox1.Text)
+        If CInt(controllo.ExecuteScalar) > 0 Then
+            objConnection.Close()
+            MsgBox("L'unità di misura è già presente.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+
         ' OLE DB parameters are positional: the new name must be added before the old one,
         ' whatever their names.
         sql = "UPDATE Misura SET Nome=? WHERE Nome=?"
