@@ -182,6 +182,15 @@ L0:
             objConnection.Open()
         End If
 
+        Dim controllo As New MySqlCommand("SELECT count(*) FROM Misura WHERE Nome=@NuovoNome AND Nome<>@Nome", objConnection)
+        controllo.Parameters.AddWithValue("@NuovoNome", TextBox2.Text)
+        controllo.Parameters.AddWithValue("@Nome", TextBox1.Text)
+        If CInt(controllo.ExecuteScalar) > 0 Then
+            objConnection.Close()
+            MsgBox("L'unità di misura è già presente.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
+
         ' Renames every row whose name equals the selected one.
         Dim strSQL = "UPDATE Misura SET Nome=@NuovoNome WHERE Nome=@Nome"
         Dim objCommand As New MySqlCommand(strSQL, objConnection)
