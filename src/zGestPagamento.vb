@@ -168,6 +168,14 @@ Error_Handler:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim controllo As New MySqlCommand("SELECT count(*) FROM Pagamento WHERE Nome=@nuovo AND Nome<>@vecchio", objConnection)
+        controllo.Parameters.AddWithValue("@nuovo", TextBox2.Text)
+        controllo.Parameters.AddWithValue("@vecchio", TextBox1.Text)
+        If CInt(controllo.ExecuteScalar) > 0 Then
+            objConnection.Close()
+            MsgBox("Il pagamento è già presente.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         sSQL = "UPDATE Pagamento SET Nome=@nuovo WHERE Nome=@vecchio"
         objCmdUpdate = New MySqlCommand(sSQL, objConnection)
         objCmdUpdate.Parameters.AddWithValue("@nuovo", TextBox2.Text)
