@@ -48,11 +48,12 @@ Public Class zGestArtIva
         sqlt = "SELECT ARTIVA,Contenuto FROM ARTIVA "
         cmd = New MySqlCommand(sqlt, objConnection)
         dr = cmd.ExecuteReader
-        ' With no articles there is nothing to select, so saving a new one is allowed right away.
+        ' With no articles there is nothing to select, so saving a new one is allowed as soon as
+        ' a code is present.
         If cont > 0 Then
             DataGridView1.Rows.Add(cont)
         Else
-            Button3.Enabled = True
+            Button3.Enabled = (TextBox2.Text <> "")
         End If
         For i = 0 To cont - 1 Step 1
 
@@ -77,6 +78,9 @@ Exit Sub
             MsgBox("Unexpected error" & Str$(Err().Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts are not zero-padded, so 9:07 is written as 9:7.
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err().Number & " Line:" & Err().Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err().Description & vbCrLf)
+            If dr1 IsNot Nothing AndAlso Not dr1.IsClosed Then dr1.Close()
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
         End If
         '-------------------------------------------------  
@@ -105,9 +109,13 @@ Exit Sub
             dr = cmd.ExecuteReader
             ' TextBox4 is a disabled copy of the stored text, used in the delete prompt. TextBox3
             ' is the one that gets edited and saved.
-            dr.Read()
-            TextBox4.Text = dr(0).ToString
-            TextBox3.Text = dr(0).ToString
+            If dr.Read() Then
+                TextBox4.Text = dr(0).ToString
+                TextBox3.Text = dr(0).ToString
+            Else
+                TextBox4.Text = ""
+                TextBox3.Text = ""
+            End If
             dr.Close()
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
@@ -169,8 +177,7 @@ Exit Sub
     '--------------------------------------------------
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' The order matters here. cancella empties TextBox2, whose TextChanged handler turns off
-        ' Modifica and Salva Nuovo. riempi runs last, so on an empty table it can turn Salva Nuovo
-        ' back on.
+        ' Modifica and Salva Nuovo. riempi runs last.
         elimina()
         cancella()
         riempi()
@@ -189,6 +196,14 @@ Exit Sub
 
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
+        End If
+        Dim controllo As New MySqlCommand("SELECT count(*) FROM ARTIVA WHERE ARTIVA=@nuovo AND ARTIVA<>@vecchio", objConnection)
+        controllo.Parameters.AddWithValue("@nuovo", TextBox2.Text)
+        controllo.Parameters.AddWithValue("@vecchio", TextBox1.Text)
+        If CInt(controllo.ExecuteScalar) > 0 Then
+            objConnection.Close()
+            MsgBox("L'Art. è già presente.", MsgBoxStyle.Exclamation)
+            Exit Sub
         End If
 
         ' The rename and the text change go in one statement. The old key from TextBox1 locates
