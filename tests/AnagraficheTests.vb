@@ -529,6 +529,31 @@ Public Class AnagraficheTest
     End Sub
 
     <Fact>
+    Public Sub Uscita_CartellaDelleImmaginiAnnullata_NonLeCopia()
+        Pronto()
+        Dim immagini = Path.Combine(Cartella, "Item")
+        Directory.CreateDirectory(immagini)
+        File.WriteAllText(Path.Combine(immagini, "1.jpg"), "x")
+        Dim d = Cartella2("immagini")
+        Try
+            Messaggi()
+            Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes)
+            Ui(Sub()
+                   My.Forms.Principale.FolderBrowserDialog1.SelectedPath = d
+                   NelDialogo("Cancel", Nothing, AddressOf My.Forms.Principale.ExitToolStripMenuItem.PerformClick)
+               End Sub)
+            Dim m = Messaggi()
+            Assert.Equal({"Uscire dal programma?", "Si desidera esportare anche le immagini associate alla merce?"}, m.Take(2).ToArray())
+            Assert.DoesNotContain("Esportazione delle immagini completata.", m)
+            Assert.Empty(Directory.GetDirectories(d))
+        Finally
+            Directory.Delete(immagini, True)
+            Directory.Delete(d, True)
+            NuoviDatabase()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CaclocaCodFisc_CalcolaEScriveNellaScheda()
         Pronto()
         ' The form lists the towns of the Comuni table the build fills.

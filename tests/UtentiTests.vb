@@ -326,6 +326,150 @@ Public Class UtentiTest
     End Sub
 
     <Fact>
+    Public Sub ListinoServizi_PrezzoErrato_NonPerdeIlServizio_CodiceDopoUnaModifica()
+        Fresco()
+        Ui(Sub() My.Forms.Principale.TipoContattoToolStripMenuItem1.PerformClick())
+        ' A click on the header of the empty list selects nothing.
+        Ui(Sub()
+               Dim f = My.Forms.GestServizi
+               f.GetType().GetMethod("DataGridView1_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(1, -1)})
+           End Sub)
+        Assert.False(Ui(Function() My.Forms.GestServizi.Button1.Enabled))
+        ' A price of a lone comma is no number: Salva reports it and stores nothing.
+        For Each s In {({"Taglio", "10"}), ({"Piega", "8"}), ({"Taglio", "1"}), ({"Colore", ","})}
+            Ui(Sub()
+                   Dim f = My.Forms.GestServizi
+                   f.TextBox5.Text = s(0)
+                   f.TextBox6.Text = s(1)
+                   f.Button3.PerformClick()
+               End Sub)
+        Next
+        Dim m = Messaggi()
+        Assert.Equal({"Servizio Salvato.", "Servizio Salvato.", "Servizio già presente."}, m.Take(3).ToArray())
+        Assert.StartsWith("Unexpected error", m(3))
+        Assert.Equal(0L, Conta("SELECT count(*) FROM Servizi WHERE Descrizione='Colore'"))
+        ' Only the two services stored are logged as inserted.
+        Assert.Equal(2L, Conta("SELECT count(*) FROM Operazioni WHERE Testo LIKE 'Inserito nuovo servizio :%'"))
+        ' Modifica with that price keeps the service it would have replaced.
+        Ui(Sub()
+               Dim f = My.Forms.GestServizi
+               Clic(f, f.DataGridView1, 0, 1)
+               f.TextBox5.Text = "Taglio donna"
+               f.TextBox6.Text = ","
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.StartsWith("Unexpected error", Messaggi().Single())
+        Assert.Equal("0000000001|Taglio|10.0;0000000002|Piega|8.0", Valore("SELECT group_concat(Codice||'|'||Descrizione||'|'||Prezzo,';') FROM (SELECT * FROM Servizi ORDER BY ID)"))
+        ' After a change the first service is the last row, yet a new one takes the next code.
+        Ui(Sub()
+               Dim f = My.Forms.GestServizi
+               Clic(f, f.DataGridView1, 0, 1)
+               f.TextBox5.Text = "Taglio donna"
+               f.TextBox6.Text = "15"
+               f.Button2.PerformClick()
+               f.TextBox5.Text = "Colore"
+               f.TextBox6.Text = "20"
+               f.Button3.PerformClick()
+           End Sub)
+        Assert.Equal("0000000002|Piega;0000000001|Taglio donna;0000000003|Colore", Valore("SELECT group_concat(Codice||'|'||Descrizione,';') FROM (SELECT * FROM Servizi ORDER BY ID)"))
+        ' Elimina deletes the row chosen, then waits for another choice.
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.GestServizi
+               Clic(f, f.DataGridView1, 0, 1)
+               f.Button1.PerformClick()
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal({"Eliminare il servizio Piega (0000000002) ?"}, Messaggi().ToArray())
+        Assert.Equal(2L, Conta("SELECT count(*) FROM Servizi"))
+    End Sub
+
+    <Fact>
+    Public Sub ArticoliIvaEsente_TabellaVuota_ArticoloTolto()
+        Fresco()
+        Ui(Sub() My.Forms.Principale.ArtIvaToolStripMenuItem.PerformClick())
+        ' On an empty table a header click selects nothing and Salva Nuovo waits for a code.
+        Ui(Sub()
+               Dim f = My.Forms.GestArtIva
+               f.GetType().GetMethod("DataGridView1_CellClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(0, -1)})
+               f.TextBox3.Text = "Esente"
+               f.Button3.PerformClick()
+           End Sub)
+        Assert.Equal(0L, Conta("SELECT count(*) FROM ARTIVA"))
+        Ui(Sub()
+               Dim f = My.Forms.GestArtIva
+               f.TextBox2.Text = "Art.10"
+               f.TextBox3.Text = "Esente art. 10"
+               f.Button3.PerformClick()
+           End Sub)
+        Assert.Equal({"Art. salvato."}, Messaggi().ToArray())
+        ' An article deleted meanwhile (from another workstation) is chosen with no text.
+        Esegui("DELETE FROM ARTIVA")
+        Ui(Sub()
+               Dim f = My.Forms.GestArtIva
+               Clic(f, f.DataGridView1, 0)
+           End Sub)
+        Assert.Equal({"Art.10", ""}, Ui(Function() {My.Forms.GestArtIva.TextBox1.Text, My.Forms.GestArtIva.TextBox3.Text}))
+    End Sub
+
+    <Fact>
+    Public Sub Misure_Pagamenti_NonRinominaSuUnNomePresente()
+        Fresco()
+        Rinomina(Ui(Function() My.Forms.Principale.MisureToolStripMenuItem1), Function() My.Forms.GestMisura, "PZ", "KG", "L'unità di misura è già presente.")
+        Rinomina(Ui(Function() My.Forms.Principale.TipoPagamentoToolStripMenuItem), Function() My.Forms.GestPagamento, "Contanti", "Bonifico", "Il pagamento è già presente.")
+    End Sub
+
+    ' Saves two names, then renames the second to the first: refused, both stay listed.
+    Private Shared Sub Rinomina(voce As ToolStripMenuItem, f As Func(Of Form), primo As String, secondo As String, presente As String)
+        Dim c = Function(nome As String) f().Controls.Find(nome, True)(0)
+        Ui(Sub() voce.PerformClick())
+        For Each n In {primo, secondo}
+            Ui(Sub()
+                   c("TextBox2").Text = n
+                   CType(c("Button3"), Button).PerformClick()
+               End Sub)
+        Next
+        Messaggi()
+        Ui(Sub()
+               Clic(f(), CType(c("DataGridView1"), DataGridView), 1)
+               c("TextBox2").Text = primo
+               CType(c("Button2"), Button).PerformClick()
+           End Sub)
+        Assert.Equal({presente}, Messaggi().ToArray())
+        Assert.Equal({primo, secondo}, Ui(Function() Colonna(CType(c("DataGridView1"), DataGridView), 0)))
+    End Sub
+
+    <Fact>
+    Public Sub Server_Misure_Pagamenti_NonRinominaSuUnNomePresente_ArticoliIva()
+        ModoServer()
+        Rinomina(Ui(Function() My.Forms.Principale.MisureToolStripMenuItem1), Function() My.Forms.zGestMisura, "PZ", "KG", "L'unità di misura è già presente.")
+        Rinomina(Ui(Function() My.Forms.Principale.TipoPagamentoToolStripMenuItem), Function() My.Forms.zGestPagamento, "Contanti", "Bonifico", "Il pagamento è già presente.")
+        ' On an empty table Salva Nuovo waits for a code; an article deleted meanwhile is chosen with no text.
+        Ui(Sub() My.Forms.Principale.ArtIvaToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zGestArtIva
+               f.TextBox3.Text = "Esente"
+               f.Button3.PerformClick()
+           End Sub)
+        Assert.Equal(0L, CLng(Server("SELECT count(*) FROM ARTIVA")))
+        Ui(Sub()
+               Dim f = My.Forms.zGestArtIva
+               f.TextBox2.Text = "Art.10"
+               f.TextBox3.Text = "Esente art. 10"
+               f.Button3.PerformClick()
+           End Sub)
+        Server("DELETE FROM ARTIVA")
+        Ui(Sub()
+               Dim f = My.Forms.zGestArtIva
+               Clic(f, f.DataGridView1, 0)
+           End Sub)
+        Assert.Equal({"Art.10", ""}, Ui(Function() {My.Forms.zGestArtIva.TextBox1.Text, My.Forms.zGestArtIva.TextBox3.Text}))
+    End Sub
+
+    <Fact>
     Public Sub Protocollo_InserisciModificaRimuovi_LaNumerazioneResta()
         Fresco()
         Ui(Sub() My.Forms.Principale.ProtocolloToolStripMenuItem.PerformClick())
