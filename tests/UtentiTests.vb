@@ -387,7 +387,7 @@ Public Class UtentiTest
     End Sub
 
     <Fact>
-    Public Sub ArticoliIvaEsente_TabellaVuota_ArticoloTolto()
+    Public Sub ArticoliIvaEsente_TabellaVuota_CodicePresente_ArticoloTolto()
         Fresco()
         Ui(Sub() My.Forms.Principale.ArtIvaToolStripMenuItem.PerformClick())
         ' On an empty table a header click selects nothing and Salva Nuovo waits for a code.
@@ -399,13 +399,24 @@ Public Class UtentiTest
                f.Button3.PerformClick()
            End Sub)
         Assert.Equal(0L, Conta("SELECT count(*) FROM ARTIVA"))
+        For Each a In {"Art.10", "Art.15"}
+            Ui(Sub()
+                   Dim f = My.Forms.GestArtIva
+                   f.TextBox2.Text = a
+                   f.TextBox3.Text = "Esente"
+                   f.Button3.PerformClick()
+               End Sub)
+        Next
+        Messaggi()
+        ' A code cannot become one already present.
         Ui(Sub()
                Dim f = My.Forms.GestArtIva
+               Clic(f, f.DataGridView1, 1)
                f.TextBox2.Text = "Art.10"
-               f.TextBox3.Text = "Esente art. 10"
-               f.Button3.PerformClick()
+               f.Button2.PerformClick()
            End Sub)
-        Assert.Equal({"Art. salvato."}, Messaggi().ToArray())
+        Assert.Equal({"L'Art. è già presente."}, Messaggi().ToArray())
+        Assert.Equal({"Art.10", "Art.15"}, Ui(Function() Colonna(My.Forms.GestArtIva.DataGridView1, 0)))
         ' An article deleted meanwhile (from another workstation) is chosen with no text.
         Esegui("DELETE FROM ARTIVA")
         Ui(Sub()
@@ -443,11 +454,12 @@ Public Class UtentiTest
     End Sub
 
     <Fact>
-    Public Sub Server_Misure_Pagamenti_NonRinominaSuUnNomePresente_ArticoliIva()
+    Public Sub Server_Misure_Pagamenti_ArticoliIva_NonRinominaSuUnNomePresente()
         ModoServer()
         Rinomina(Ui(Function() My.Forms.Principale.MisureToolStripMenuItem1), Function() My.Forms.zGestMisura, "PZ", "KG", "L'unità di misura è già presente.")
         Rinomina(Ui(Function() My.Forms.Principale.TipoPagamentoToolStripMenuItem), Function() My.Forms.zGestPagamento, "Contanti", "Bonifico", "Il pagamento è già presente.")
-        ' On an empty table Salva Nuovo waits for a code; an article deleted meanwhile is chosen with no text.
+        ' On an empty table Salva Nuovo waits for a code; a code cannot become one already present;
+        ' an article deleted meanwhile is chosen with no text.
         Ui(Sub() My.Forms.Principale.ArtIvaToolStripMenuItem.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.zGestArtIva
@@ -455,12 +467,23 @@ Public Class UtentiTest
                f.Button3.PerformClick()
            End Sub)
         Assert.Equal(0L, CLng(Server("SELECT count(*) FROM ARTIVA")))
+        For Each a In {"Art.10", "Art.15"}
+            Ui(Sub()
+                   Dim f = My.Forms.zGestArtIva
+                   f.TextBox2.Text = a
+                   f.TextBox3.Text = "Esente"
+                   f.Button3.PerformClick()
+               End Sub)
+        Next
+        Messaggi()
         Ui(Sub()
                Dim f = My.Forms.zGestArtIva
+               Clic(f, f.DataGridView1, 1)
                f.TextBox2.Text = "Art.10"
-               f.TextBox3.Text = "Esente art. 10"
-               f.Button3.PerformClick()
+               f.Button2.PerformClick()
            End Sub)
+        Assert.Equal({"L'Art. è già presente."}, Messaggi().ToArray())
+        Assert.Equal({"Art.10", "Art.15"}, Ui(Function() Colonna(My.Forms.zGestArtIva.DataGridView1, 0)))
         Server("DELETE FROM ARTIVA")
         Ui(Sub()
                Dim f = My.Forms.zGestArtIva
