@@ -188,6 +188,8 @@ Public Class FatturePA12Test
     ' numbering with an apostrophe in its heading line and the two document discounts summed.
     <Fact>
     Public Sub FatturaPA_SalvaDueFattureConDueScontiDelDocumento()
+        ' On new databases: the invoices saved by a test before would share the numbers.
+        NuoviDatabase()
         Dim f = Apri()
         Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
         Try

@@ -211,6 +211,8 @@ Public Class FatturePR12Test
     ' the two document discounts of the first are summed.
     <Fact>
     Public Sub FatturaPR_SalvaDueFattureConDueScontiDelDocumento()
+        ' On new databases: the invoices saved by a test before would share the numbers.
+        NuoviDatabase()
         Dim f = Apri()
         Dim modulo = Ui(Function() My.Forms.Principale.TextBox7.Text)
         Try
