@@ -51,6 +51,11 @@ Partial Public Class InsFattura
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             ' AppendAllText creates Error.log next to the executable if it does not exist yet.
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        Finally
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
+            Conn.Close()
         End Try
 
     End Sub
