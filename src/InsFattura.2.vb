@@ -39,6 +39,7 @@ Partial Public Class InsFattura
 
 
         Dim numero As Integer
+        Dim READER1 As OleDbDataReader
 
 
         Dim COMMAND As OleDbCommand
@@ -57,7 +58,6 @@ Partial Public Class InsFattura
             ReDim CLIENTE(0 To numero - 1)
             SQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             Dim COMMAND1 As OleDbCommand
-            Dim READER1 As OleDbDataReader
 
             COMMAND1 = New OleDbCommand(SQL, objConnection)
             READER1 = COMMAND1.ExecuteReader
@@ -83,6 +83,9 @@ Partial Public Class InsFattura
 Fine:
 
         If Err.Number <> 0 Then
+            If READER IsNot Nothing AndAlso Not READER.IsClosed Then READER.Close()
+            If READER1 IsNot Nothing AndAlso Not READER1.IsClosed Then READER1.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
 
             System.IO.File.AppendAllText(Application.StartupPath + "\Error.log", Now.Day.ToString + "/" + Now.Month.ToString + "/" + Now.Year.ToString + " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -160,6 +163,8 @@ Fine:
 Fine:
 
         If Err.Number <> 0 Then
+            If READER IsNot Nothing AndAlso Not READER.IsClosed Then READER.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
 
             System.IO.File.AppendAllText(Application.StartupPath + "\Error.log", Now.Day.ToString + "/" + Now.Month.ToString + "/" + Now.Year.ToString + " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -194,6 +199,7 @@ Fine:
             End If
 
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument2
 
@@ -237,6 +243,7 @@ Fine:
                 NumPagine = Int(1 + (NumeroRighe / RigheAssegnatePerPagina - 0.01))
             End If
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument1
             If Principale.TextBox8.Text <> "" Then
