@@ -151,6 +151,8 @@ Partial Public Class InsFattura
 ' A successful run also falls through to this label. Err.Number is then 0, so nothing is reported.
 errHand:
         If Err.Number <> 0 Then
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If (objConnection.State = ConnectionState.Open) Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.", vbOKOnly)
             Dim path As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -198,6 +200,8 @@ errHand:
         ' ComboBox4.
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
             emettifattura()
+            ' emettifattura leaves Immediata at 1 when it stopped on an error.
+            If Immediata = 1 Then Exit Sub
             MsgBox("Fattura emessa", vbOKOnly)
             richiedistampa()
             ' This empties the rows and the customer fields, so anything that reads them must run
