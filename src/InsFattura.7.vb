@@ -69,6 +69,7 @@ Partial Public Class InsFattura
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim tran As OleDbTransaction = objConnection.BeginTransaction()
 
         Dim numero As Integer
         numero = TextBox1.Text
@@ -81,29 +82,29 @@ Partial Public Class InsFattura
         franco = earlierDate1.Year
         ComboBox4.Text = ComboBox4.Text.Replace("'", "''")
         strSQL = "INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,Pagata,DataPag) VALUES (" & _
-            TextBox1.Text & "," & ventuno & "," & pippa & "," & franco & ",'" & ComboBox4.Text & "','" & TextBox15.Text & _
-            "','" & TextBox16.Text & "','" & TextBox17.Text & "','" & ComboBox6.Text & "','" & ComboBox7.Text & "','" & _
+            TextBox1.Text & "," & ventuno & "," & pippa & "," & franco & ",'" & ComboBox4.Text & "','" & TextBox15.Text.Replace("'", "''") & _
+            "','" & TextBox16.Text.Replace("'", "''") & "','" & TextBox17.Text.Replace("'", "''") & "','" & ComboBox6.Text.Replace("'", "''") & "','" & ComboBox7.Text.Replace("'", "''") & "','" & _
             TestoAggiunto & "','" & giorno_Datep & "')"
 
-        cmdCerca1 = New OleDbCommand(strSQL, objConnection)
+        cmdCerca1 = New OleDbCommand(strSQL, objConnection, tran)
         Dim myDa12 As OleDbDataAdapter = cmdCerca1.ExecuteScalar
         ComboBox4.Text = ComboBox4.Text.Replace("''", "'")
-        strSQL = "SELECT ID FROM Fatture WHERE Numero=" & TextBox1.Text & " AND Anno=" & franco & " AND Numerazione='" & ComboBox7.Text & "'"
-        oleDbSelect = New OleDbCommand(strSQL, objConnection)
+        strSQL = "SELECT ID FROM Fatture WHERE Numero=" & TextBox1.Text & " AND Anno=" & franco & " AND Numerazione='" & ComboBox7.Text.Replace("'", "''") & "'"
+        oleDbSelect = New OleDbCommand(strSQL, objConnection, tran)
         prendiIDfattura = oleDbSelect.ExecuteReader()
         prendiIDfattura.Read()
         numero = prendiIDfattura(0)
         prendiIDfattura.Close()
 
         strSQL = "SELECT count(*) FROM DatiFatture"
-        cmdRecupera = New OleDbCommand(strSQL, objConnection)
+        cmdRecupera = New OleDbCommand(strSQL, objConnection, tran)
         controllofattura = cmdRecupera.ExecuteReader()
         controllofattura.Read()
         Dim controfatt As Object = controllofattura(0)
         controllofattura.Close()
         If controfatt = 1 Then
             strSQL = "SELECT * FROM DatiFatture"
-            cmdRecupera = New OleDbCommand(strSQL, objConnection)
+            cmdRecupera = New OleDbCommand(strSQL, objConnection, tran)
             Dim Rifai As OleDbDataReader = cmdRecupera.ExecuteReader()
             Rifai.Read()
 
@@ -132,11 +133,11 @@ Partial Public Class InsFattura
         strSQL = "INSERT INTO IntestazioneFattura (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & _
             numero & ",'" & Destinatario & "','" & Via & "','" & N & "','" & Cap & "','" & Citta & "','" & _
             Provincia & "','" & Stato & "','" & Piva & "','" & CF & "','" & Reg & "')"
-        newcmd = New OleDbCommand(strSQL, objConnection)
+        newcmd = New OleDbCommand(strSQL, objConnection, tran)
         Dim myDa10 As OleDbDataAdapter = newcmd.ExecuteScalar
         strSQL = "INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & _
             numero & "," & Principale.IVA1.Text & "," & Principale.IVA2.Text & "," & Principale.IVA3.Text & "," & Principale.IVA4.Text & ")"
-        newcmd = New OleDbCommand(strSQL, objConnection)
+        newcmd = New OleDbCommand(strSQL, objConnection, tran)
         Dim myDa13 As OleDbDataAdapter = newcmd.ExecuteScalar
         Dim IDcliente As String = ""
         If Immediata = 0 Then
@@ -146,13 +147,15 @@ Partial Public Class InsFattura
         End If
 
         strSQL = "SELECT count(*) FROM Anagrafica WHERE ID=" & IDcliente & ""
-        oldcmd = New OleDbCommand(strSQL, objConnection)
+        oldcmd = New OleDbCommand(strSQL, objConnection, tran)
         riga = oldcmd.ExecuteReader()
         riga.Read()
-        If riga(0) = 1 Then
+        Dim contaCliente As Object = riga(0)
+        riga.Close()
+        If contaCliente = 1 Then
 
             strSQL = "SELECT * FROM Anagrafica WHERE ID=" & IDcliente & ""
-            oldcmd = New OleDbCommand(strSQL, objConnection)
+            oldcmd = New OleDbCommand(strSQL, objConnection, tran)
             Dim riga2 As OleDb.OleDbDataReader
             riga2 = oldcmd.ExecuteReader()
             riga2.Read()
@@ -192,11 +195,11 @@ Partial Public Class InsFattura
             End If
             strSQL = "INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & _
                 numero & ",'" & Destinatario_Sede & "','" & Destinatario & "','" & Via & "','" & Via_Sede & "','" & N_Sede & "','" & Cap_Sede & "','" & Citta_Sede & "','" & Provincia & "','" & Piva & "','" & Stato & "','" & Reg & "','" & intesta & "')"
-            oldcmd = New OleDbCommand(strSQL, objConnection)
+            oldcmd = New OleDbCommand(strSQL, objConnection, tran)
             Dim ackk3 As OleDbDataAdapter = oldcmd.ExecuteScalar
 
         Else
-            If IDcliente = 0 Then
+            If IDcliente <> 0 Then
                 MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La fattura sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
             End If
             ComboBox1.Text = ComboBox1.Text.Replace("'", "''")
@@ -223,7 +226,7 @@ Partial Public Class InsFattura
 
             strSQL = "INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & _
                      numero & ",'" & TextBox20.Text & "','" & TextBox19.Text & "','" & TextBox21.Text & "','" & TextBox4.Text & "','" & TextBox5.Text & "','" & TextBox7.Text & "','" & TextBox3.Text & "','" & TextBox8.Text & "','" & TextBox9.Text & "','" & TextBox18.Text & "','" & TextBox22.Text & "','" & intesta & "')"
-            oldcmd = New OleDbCommand(strSQL, objConnection)
+            oldcmd = New OleDbCommand(strSQL, objConnection, tran)
             Dim ackk3 As OleDbDataAdapter = oldcmd.ExecuteScalar
             ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
             TextBox8.Text = TextBox8.Text.Replace("''", "'")
@@ -255,7 +258,7 @@ Partial Public Class InsFattura
                 un = un.Replace("'", "''")
                 strSQL = "INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & _
                          numero & ",'" & iva & "','" & un & "','" & quant & "','" & sconto & "','" & IVA2 & "','" & sommaprezzo2 & "','" & prezzo & "','" & prezzoivato & "')"
-                oldcmd = New OleDbCommand(strSQL, objConnection)
+                oldcmd = New OleDbCommand(strSQL, objConnection, tran)
                 Dim myDa3 As OleDbDataAdapter = oldcmd.ExecuteScalar
             Next
         End With
@@ -265,18 +268,18 @@ Partial Public Class InsFattura
         'Leggo ID Fattura appena inserito
         '04/07/2009
         strSQL = "SELECT max(ID) FROM Fatture"
-        oldcmd = New OleDbCommand(strSQL, objConnection)
+        oldcmd = New OleDbCommand(strSQL, objConnection, tran)
         Dim dr As OleDbDataReader = oldcmd.ExecuteReader()
         dr.Read()
         Dim PROVA As Integer
-        PROVA = dr(0)
+        PROVA = numero
         dr.Close()
 
         Dim TextBox231 As String
         TextBox231 = TextBox23.Text
         TextBox231 = TextBox231.ToString.Replace("'", "''")
         strSQL = "INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & PROVA & "','" & TextBox231 & "')"
-        Dim newcmd2 As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+        Dim newcmd2 As OleDbCommand = New OleDbCommand(strSQL, objConnection, tran)
         Dim myDa6 As OleDbDataAdapter = newcmd2.ExecuteScalar
         Dim generoartiva As String
         Dim generoartiva2 As String
@@ -293,12 +296,12 @@ Partial Public Class InsFattura
             TextBox13.Text = TextBox13.Text.Replace("''", "'")
 
             strSQL = "INSERT INTO Table03 (Codice,CampoA1,Note1) VALUES ('" & PROVA.ToString & "','" & generoartiva & "','" & generoartiva2 & "')"
-            newcmd2 = New OleDbCommand(strSQL, objConnection)
+            newcmd2 = New OleDbCommand(strSQL, objConnection, tran)
             Dim Daaaaa As OleDbDataAdapter = newcmd2.ExecuteScalar
 
             'articoloIVA
             strSQL = "SELECT ID FROM Table03 WHERE Codice='" & PROVA & "'"
-            oleDbSelect = New OleDbCommand(strSQL, objConnection)
+            oleDbSelect = New OleDbCommand(strSQL, objConnection, tran)
             Dim prendiIDartiva As OleDbDataReader = oleDbSelect.ExecuteReader()
             prendiIDartiva.Read()
             Dim artivaID As Object
@@ -307,7 +310,7 @@ Partial Public Class InsFattura
 
 
             strSQL = "UPDATE Fatture SET ARTIVA='" & artivaID.ToString & "' WHERE ID=" & PROVA & ""
-            Dim newcmd3 As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+            Dim newcmd3 As OleDbCommand = New OleDbCommand(strSQL, objConnection, tran)
             Dim Daaaaa3 As OleDbDataAdapter = newcmd3.ExecuteScalar
         End If
 
@@ -321,8 +324,9 @@ Partial Public Class InsFattura
         strSQL = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & _
         "','Emessa la Fattura N°" & TextBox1.Text & " del " & TextBox2.Text & "','" & noteop & "');"
 
-        Dim newcmd4 As OleDbCommand = New OleDbCommand(strSQL, objConnection)
+        Dim newcmd4 As OleDbCommand = New OleDbCommand(strSQL, objConnection, tran)
         Dim Daaaaa4 As OleDbDataAdapter = newcmd4.ExecuteScalar
+        tran.Commit()
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -336,6 +340,10 @@ Partial Public Class InsFattura
 ErrorHandler:
         ' Gestione errori attraverso file di log e avviso a video.
         If Err.Number <> 0 Then
+            ' La chiusura della connessione annulla la transazione in sospeso e i lettori aperti.
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")   'Show message to advise programmers
             Dim path As String = Application.StartupPath & "\Error.log"
             ' This text is always added, making the file longer over time
@@ -353,8 +361,8 @@ ErrorHandler:
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -365,8 +373,8 @@ ErrorHandler:
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -377,8 +385,8 @@ ErrorHandler:
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
