@@ -141,18 +141,14 @@ Partial Public Class InsFattura
                     Dim strdataA As DateTime = CDate(datafieldA)
                     oraA += strdataA.Minute
                     oraA += strdataA.Hour * 60
-                    ' Minutes are counted on a flat calendar of 30-day months and 365-day years,
+                    ' Minutes are counted from the first calendar day using real day counts,
                     ' so both ends must be built the same way for the difference to hold. Int32
                     ' holds this sum for years up to about 4085.
-                    oraA += strdataA.Date.Day * 24 * 60
-                    oraA += strdataA.Date.Month * 30 * 24 * 60
-                    oraA += strdataA.Date.Year * 365 * 24 * 60
+                    oraA += strdataA.Date.Subtract(Date.MinValue).Days * 24 * 60
                 Else
                     oraA += Date.Now.Minute
                     oraA += Date.Now.Hour * 60
-                    oraA += Date.Now.Date.Day * 24 * 60
-                    oraA += Date.Now.Date.Month * 30 * 24 * 60
-                    oraA += Date.Now.Date.Year * 365 * 24 * 60
+                    oraA += Date.Now.Date.Subtract(Date.MinValue).Days * 24 * 60
                 End If
 
                 Dim oraP As Integer = 0
@@ -160,9 +156,7 @@ Partial Public Class InsFattura
                 Dim strdataP As DateTime = CDate(datafieldP)
                 oraP += strdataP.Minute
                 oraP += strdataP.Hour * 60
-                oraP += strdataP.Date.Day * 24 * 60
-                oraP += strdataP.Date.Month * 30 * 24 * 60
-                oraP += strdataP.Date.Year * 365 * 24 * 60
+                oraP += strdataP.Date.Subtract(Date.MinValue).Days * 24 * 60
                 ' The +1 charges the starting minute as well: a start of 09:50 and an end of 10:05
                 ' gives 15 + 1 = 16 units, times the rate factor in column 16.
                 NumeroGiorni = Math.Round(((oraA - oraP) + 1) * rdr.Item(16), 2)
@@ -171,26 +165,20 @@ Partial Public Class InsFattura
                 If rdr.Item(6) = "1" Then
                     Dim datafieldA As String = rdr.Item(12).ToString.Substring(0, 10) & " " & rdr.Item(21).ToString() & ":" & rdr.Item(22).ToString()
                     Dim strdataA As DateTime = CDate(datafieldA)
-                    ' Same flat calendar as the minute case, counted in hours; minutes are
+                    ' Same day count as the minute case, counted in hours; minutes are
                     ' dropped, so 09:50 to 10:05 counts 1 + 1 = 2 hours.
                     oraA += strdataA.Hour
-                    oraA += strdataA.Date.Day * 24
-                    oraA += strdataA.Date.Month * 30 * 24
-                    oraA += strdataA.Date.Year * 365 * 24
+                    oraA += strdataA.Date.Subtract(Date.MinValue).Days * 24
                 Else
                     oraA += Date.Now.Hour
-                    oraA += Date.Now.Date.Day * 24
-                    oraA += Date.Now.Date.Month * 30 * 24
-                    oraA += Date.Now.Date.Year * 365 * 24
+                    oraA += Date.Now.Date.Subtract(Date.MinValue).Days * 24
                 End If
 
                 Dim oraP As Integer = 0
                 Dim datafieldP As String = rdr.Item(11).ToString.Substring(0, 10) & " " & rdr.Item(19).ToString() & ":" & rdr.Item(20).ToString()
                 Dim strdataP As DateTime = CDate(datafieldP)
                 oraP += strdataP.Hour
-                oraP += strdataP.Date.Day * 24
-                oraP += strdataP.Date.Month * 30 * 24
-                oraP += strdataP.Date.Year * 365 * 24
+                oraP += strdataP.Date.Subtract(Date.MinValue).Days * 24
                 NumeroGiorni = Math.Round(((oraA - oraP) + 1) * rdr.Item(16), 2)
             Case "Giorno"
                 If rdr.Item(6) = "1" Then
@@ -245,8 +233,8 @@ Partial Public Class InsFattura
 
         Dim TipoNN As String
         TipoNN = rdr.Item(15)
-        ' These buttons change only the mode named in the description; the charge above always
-        ' follows column 15. If several are checked, the last one tested wins.
+        ' These buttons change only TipoNN; the description and the charge above always
+        ' follow column 15. If several are checked, the last one tested wins.
         If My.Forms.Noleggio.RadioButton5.Checked = True Then
             TipoNN = "Minuto"
         End If
@@ -262,7 +250,7 @@ Partial Public Class InsFattura
         If My.Forms.Noleggio.RadioButton4.Checked = True Then
             TipoNN = "Anno"
         End If
-        TotaleArticolo += " (Modlità " & TipoNN & ")"
+        TotaleArticolo += " (Modlità " & rdr.Item(15).ToString & ")"
 
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(0).Value = "n°"
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value = "1"
@@ -284,6 +272,7 @@ Partial Public Class InsFattura
 errh:
 
         If Err.Number <> 0 Then
+            DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
 
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogName As String = Application.StartupPath & "\Error.log"
