@@ -67,6 +67,8 @@ Errore:
         ' every operand.
         If (DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "") Then
             emettifattura()
+            ' emettifattura leaves Immediata at 1 when it stopped on an error.
+            If Immediata = 1 Then Exit Sub
             ' A non-zero TextBoxFOL value turns on online sync. The text is converted to a number
             ' for this comparison.
             If Principale.TextBoxFOL.Text <> 0 Then
@@ -145,9 +147,9 @@ Errore:
                 PercIVA = Principale.IVA4.Text
         End Select
         PrezzoTotale = ((TextBox14.Text * 1) + ((TextBox14.Text * 1) / 100 * PercIVA))
-        TOTnoleggio = ((TextBox12.Text * 1) * TextBox10.Text)
-        ' This is simply PrezzoTotale <= TOTnoleggio, where the left side includes VAT and the
-        ' right side is net × TextBox10 without VAT. Example: 20 at 22% is 24.40, against 200, so
+        TOTnoleggio = ((TextBox12.Text * 1) * TextBox10.Text) + (((TextBox12.Text * 1) * TextBox10.Text) / 100 * PercIVA)
+        ' This is simply PrezzoTotale <= TOTnoleggio, where both sides include VAT and the
+        ' right side is net × TextBox10 plus VAT. Example: 20 at 22% is 24.40, against 244, so
         ' the buttons are enabled.
         If Not (PrezzoTotale > TOTnoleggio) Or PrezzoTotale = TOTnoleggio Then
             Button5.Enabled = True
