@@ -233,8 +233,8 @@ errHandler:
                 stringa = objreader(0).ToString
                 ComboBox6.Items.Add(stringa)
             Next
-            objreader.Close()
         End If
+        objreader.Close()
         If (objConnection.State = ConnectionState.Open) Then
             objConnection.Close()
         End If
