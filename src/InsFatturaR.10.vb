@@ -136,9 +136,9 @@ Partial Public Class InsFatturaR
             Dim nrig As Integer
             Dim sco As Integer
             For inte = 0 To DataGridView1.RowCount - 1
-                ' The rate in cell 6 is compared as text against IVA2 and IVA4, with both bounds
+                ' The rate in cell 6 is compared as a number against IVA2 and IVA4, with both bounds
                 ' excluded. Only rows that pass are rewritten to the IVA3 rate.
-                If DataGridView1.Rows(inte).Cells(6).Value.ToString > Principale.IVA2.Text And DataGridView1.Rows(inte).Cells(6).Value.ToString < Principale.IVA4.Text Then
+                If CDbl(DataGridView1.Rows(inte).Cells(6).Value.ToString) > CDbl(Principale.IVA2.Text) And CDbl(DataGridView1.Rows(inte).Cells(6).Value.ToString) < CDbl(Principale.IVA4.Text) Then
                     rigasconto = 0
                     rigasconto = 2
                     Iva = CInt(Principale.IVA3.Text)
