@@ -7,9 +7,9 @@ Partial Public Class InsFatturaR
         On Error GoTo errore
         If DataGridView1.RowCount > 0 Then
             For i = 0 To DataGridView1.RowCount - 1
-                ' The line's rate and IVA3.Text are compared as text, not as numbers. Only lines
+                ' The line's rate and IVA3.Text are compared as numbers. Only lines
                 ' that pass move to the IVA4 rate.
-                If DataGridView1.Rows(i).Cells(6).Value.ToString > My.Forms.Principale.IVA3.Text Then
+                If CDbl(DataGridView1.Rows(i).Cells(6).Value.ToString) > CDbl(My.Forms.Principale.IVA3.Text) Then
                     Dim se3 As Integer
                     Dim k As Integer = 0
                     ' Row 3 of DataGridView2 holds the totals for the rate that lines are moved
