@@ -70,6 +70,7 @@ Partial Public Class InsFatturaR
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 ErrorHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' The error is shown, then appended to Error.log in the program folder.
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf, True)
@@ -125,6 +126,7 @@ ErrorHandler:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 ErrorHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf, True)
         Exit Sub
@@ -152,6 +154,7 @@ ErrorHandler:
                 PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
             End If
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         Else
             STARTC = 0
             ENDC = 0
@@ -185,6 +188,7 @@ ErrorHandler:
                 PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
             End If
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
     End Sub
 End Class
