@@ -248,16 +248,17 @@ Partial Public Class InsFatturaR
 
                     ' STR03 keeps the digits up to one place after the comma. Only its length sets
                     ' the x position: 123,45 gives "123,4", so x = 210 - 25 + Linea. Without a
-                    ' comma, IndexOf returns -1 and only the first character is kept.
-                    STR03 = TOTALE_IMPONIBILE.ToString.Substring(0, TOTALE_IMPONIBILE.ToString.IndexOf(",") + 2)
+                    ' comma, the whole text is kept.
+                    STR03 = If(TOTALE_IMPONIBILE.ToString.IndexOf(",") < 0, TOTALE_IMPONIBILE.ToString, TOTALE_IMPONIBILE.ToString.Substring(0, TOTALE_IMPONIBILE.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALE_IMPONIBILE, ",")) = 1 Then
-                        If STR03.LastIndexOf(",") = STR03.Length - 2 Then
+                        If TOTALE_IMPONIBILE.ToString.LastIndexOf(",") = TOTALE_IMPONIBILE.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR03.LastIndexOf(",") = STR03.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -271,15 +272,16 @@ Partial Public Class InsFatturaR
                     ALIQUOTA_IVA01 = "0,00"
                     e.Graphics.DrawString(ALIQUOTA_IVA01 & ",00", ANSI2, Brushes.Black, 300 - Int(ALIQUOTA_IVA01.ToString().Length) * 5 + Linea, 873)
 
-                    STR01 = TIva02ok.ToString.Substring(0, TIva02ok.ToString.IndexOf(",") + 2)
+                    STR01 = If(TIva02ok.ToString.IndexOf(",") < 0, TIva02ok.ToString, TIva02ok.ToString.Substring(0, TIva02ok.ToString.IndexOf(",") + 2))
                     If UBound(Split(TIva02ok, ",")) = 1 Then
-                        If STR01.LastIndexOf(",") = STR01.Length - 2 Then
+                        If TIva02ok.ToString.LastIndexOf(",") = TIva02ok.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR01.LastIndexOf(",") = STR01.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -296,15 +298,16 @@ Partial Public Class InsFatturaR
                     ' Rounding is to 2 decimals, with halves away from zero, so 0,125 becomes
                     ' 0,13.
                     APPV1 = System.Math.Round(APPV1, 2, MidpointRounding.AwayFromZero)
-                    STR00 = APPV1.ToString.Substring(0, APPV1.ToString.IndexOf(",") + 2)
+                    STR00 = If(APPV1.ToString.IndexOf(",") < 0, APPV1.ToString, APPV1.ToString.Substring(0, APPV1.ToString.IndexOf(",") + 2))
                     If UBound(Split(APPV1, ",")) = 1 Then
-                        If STR00.LastIndexOf(",") = STR00.Length - 2 Then
+                        If APPV1.ToString.LastIndexOf(",") = APPV1.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR00.LastIndexOf(",") = STR00.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -314,15 +317,16 @@ Partial Public Class InsFatturaR
                     e.Graphics.DrawString(APPV1 & STR07, ANSI2, Brushes.Black, 300 - Int(STR00.ToString().Length) * 5 + Linea, 895)
 
 
-                    STR02 = TIva03ok.ToString.Substring(0, TIva03ok.ToString.IndexOf(",") + 2)
+                    STR02 = If(TIva03ok.ToString.IndexOf(",") < 0, TIva03ok.ToString, TIva03ok.ToString.Substring(0, TIva03ok.ToString.IndexOf(",") + 2))
                     If UBound(Split(TIva03ok, ",")) = 1 Then
-                        If STR02.LastIndexOf(",") = STR02.Length - 2 Then
+                        If TIva03ok.ToString.LastIndexOf(",") = TIva03ok.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR02.LastIndexOf(",") = STR02.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -336,15 +340,16 @@ Partial Public Class InsFatturaR
 
                     APPV3 = (TIva03ok - TOTALE_IMPONIBILE3) / 100 * Principale.IVA3.Text
                     APPV3 = System.Math.Round(APPV3, 2, MidpointRounding.AwayFromZero)
-                    TOTALE_IMPOSTA = APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2)
+                    TOTALE_IMPOSTA = If(APPV3.ToString.IndexOf(",") < 0, APPV3.ToString, APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2))
                     If UBound(Split(APPV3, ",")) = 1 Then
-                        If TOTALE_IMPOSTA.LastIndexOf(",") = TOTALE_IMPOSTA.Length - 2 Then
+                        If APPV3.ToString.LastIndexOf(",") = APPV3.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf TOTALE_IMPOSTA.LastIndexOf(",") = TOTALE_IMPOSTA.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -354,15 +359,16 @@ Partial Public Class InsFatturaR
                     e.Graphics.DrawString(APPV3 & STR07, ANSI2, Brushes.Black, 300 - Int(TOTALE_IMPOSTA.ToString().Length) * 5 + Linea, 917)
 
 
-                    STR06 = TIva04ok.ToString.Substring(0, TIva04ok.ToString.IndexOf(",") + 2)
+                    STR06 = If(TIva04ok.ToString.IndexOf(",") < 0, TIva04ok.ToString, TIva04ok.ToString.Substring(0, TIva04ok.ToString.IndexOf(",") + 2))
                     If UBound(Split(STR06, ",")) = 1 Then
-                        If STR06.LastIndexOf(",") = STR06.Length - 2 Then
+                        If TIva04ok.ToString.LastIndexOf(",") = TIva04ok.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR06.LastIndexOf(",") = STR06.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -375,15 +381,16 @@ Partial Public Class InsFatturaR
 
                     APPV4 = (TIva04ok - TOTALE_IMPONIBILE5) / 100 * Principale.IVA4.Text
                     APPV4 = System.Math.Round(APPV4, 2, MidpointRounding.AwayFromZero)
-                    STR05 = APPV4.ToString.Substring(0, APPV4.ToString.IndexOf(",") + 2)
+                    STR05 = If(APPV4.ToString.IndexOf(",") < 0, APPV4.ToString, APPV4.ToString.Substring(0, APPV4.ToString.IndexOf(",") + 2))
                     If UBound(Split(APPV4, ",")) = 1 Then
-                        If STR05.LastIndexOf(",") = STR05.Length - 2 Then
+                        If APPV4.ToString.LastIndexOf(",") = APPV4.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR05.LastIndexOf(",") = STR05.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -396,15 +403,16 @@ Partial Public Class InsFatturaR
 
 
             APPV = TIva01ok + TOTALE_IMPONIBILE1 + TOTALE_IMPONIBILE3 + TOTALE_IMPONIBILE5
-            STR01 = APPV.ToString.Substring(0, APPV.ToString.IndexOf(",") + 2)
+            STR01 = If(APPV.ToString.IndexOf(",") < 0, APPV.ToString, APPV.ToString.Substring(0, APPV.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV, ",")) = 1 Then
-                If STR01.LastIndexOf(",") = STR01.Length - 2 Then
+                If APPV.ToString.LastIndexOf(",") = APPV.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf STR01.LastIndexOf(",") = STR01.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -415,15 +423,16 @@ Partial Public Class InsFatturaR
 
             '***************TOTALE_IMPORTO***************
             APPV2 = TOTALE_IMPONIBILE + TIva02ok + TIva03ok + TIva04ok
-            Totale1 = APPV2.ToString.Substring(0, APPV2.ToString.IndexOf(",") + 2)
+            Totale1 = If(APPV2.ToString.IndexOf(",") < 0, APPV2.ToString, APPV2.ToString.Substring(0, APPV2.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV2, ",")) = 1 Then
-                If Totale1.LastIndexOf(",") = Totale1.Length - 2 Then
+                If APPV2.ToString.LastIndexOf(",") = APPV2.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf Totale1.LastIndexOf(",") = Totale1.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -433,16 +442,17 @@ Partial Public Class InsFatturaR
             e.Graphics.DrawString(APPV2 & STR07, ANSI2, Brushes.Black, 90 - Int(Totale1.ToString().Length) * 5 + Linea, 807)
 
             '***************TRASPORTO***************
-            APPV5 = APPV2 - APPV + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            Totale2 = APPV5.ToString.Substring(0, Totale2.ToString.IndexOf(",") + 2)
+            APPV5 = APPV2 - APPV + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
+            Totale2 = If(APPV5.ToString.IndexOf(",") < 0, APPV5.ToString, APPV5.ToString.Substring(0, APPV5.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV5, ",")) = 1 Then
-                If Totale2.LastIndexOf(",") = Totale2.Length - 2 Then
+                If APPV5.ToString.LastIndexOf(",") = APPV5.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf Totale2.LastIndexOf(",") = Totale2.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -453,15 +463,16 @@ Partial Public Class InsFatturaR
 
             '***************TOTALE_IVA***************
             APPV3 = ALIQUOTA_IVA01 + APPV1 + APPV3 + APPV4
-            STR04 = APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2)
+            STR04 = If(APPV3.ToString.IndexOf(",") < 0, APPV3.ToString, APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV3, ",")) = 1 Then
-                If STR04.LastIndexOf(",") = STR04.Length - 2 Then
+                If APPV3.ToString.LastIndexOf(",") = APPV3.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf STR04.LastIndexOf(",") = STR04.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -570,10 +581,18 @@ Partial Public Class InsFatturaR
 L0:
         ' The log date is written day/month/year without zero padding.
         If Err.Number <> 0 Then
+            If Record4 IsNot Nothing AndAlso Not Record4.IsClosed Then Record4.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(String.Concat(System.Windows.Forms.Application.StartupPath, "\Error.log"), DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Else
         End If
+        ANSI.Dispose() : ANSI2.Dispose() : ANSI3.Dispose() : ANSI4.Dispose() : ANSI5.Dispose() : ANSI6.Dispose()
     End Sub
 #End Region
 End Class
