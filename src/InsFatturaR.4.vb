@@ -311,7 +311,9 @@ Partial Public Class InsFatturaR
         End If
         ' Button9 is enabled only for values above 0 and below 100.01, so 100 passes while 0 and
         ' 100,5 do not.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        Dim inRange As Boolean = False
+        inRange = (TextBox14.Text > 0 And TextBox14.Text < 100.01)
+        If inRange Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
@@ -320,9 +322,9 @@ Partial Public Class InsFatturaR
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim varnetto As Double = CDbl(TextBox14.Text)
-        Dim varlordo As Double = CDbl(TextBox12.Text)
-        ' Unlike the TextChanged handlers, this check compares TextBox14 with TextBox12 alone, not
-        ' with TextBox12 × TextBox10.
+        Dim varlordo As Double = (TextBox12.Text * 1) * TextBox10.Text
+        ' Like the TextChanged handlers, this check compares TextBox14 with
+        ' TextBox12 × TextBox10.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (varnetto <= varlordo Or varlordo < 0) Then
             Button5.Enabled = True
         Else
@@ -334,7 +336,7 @@ Partial Public Class InsFatturaR
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim varnetto As Double = CDbl(TextBox14.Text)
-        Dim varlordo As Double = CDbl(TextBox12.Text)
+        Dim varlordo As Double = (TextBox12.Text * 1) * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (varnetto <= varlordo Or varlordo < 0) Then
             Button5.Enabled = True
         Else
