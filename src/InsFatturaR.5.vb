@@ -163,10 +163,10 @@ errore:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = IIVA
         Else
             Double.TryParse(TextBox12.Text, valorer)
-            valorer = Math.Round(valorer, 3, MidpointRounding.AwayFromZero).ToString & comp
+            valorer = Math.Round(valorer, 3, MidpointRounding.AwayFromZero)
             ' The per-unit amount with VAT is rounded before multiplying by quantity. Price 10,
             ' rate 22, quantity 3: 12,20 × 3 = 36,60.
-            DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(valorer + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
+            DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(valorer + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * (1 + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100), 2, MidpointRounding.AwayFromZero)
         End If
         Exit Sub
 errore:
@@ -204,7 +204,7 @@ errore:
             ' Reloads the 3-decimal price from cell 9, not the 2-decimal one shown in cell 4.
             TextBox12.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value.ToString
             ComboBox3.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
-            TextBox14.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value.ToString
+            TextBox14.Text = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value)
             Button10.Visible = True
         End If
     End Sub
