@@ -106,9 +106,10 @@ Partial Public Class InsFatturaR
         objDR = objCmdSelect.ExecuteReader()
         ' Columns are read by position, so reordering the Materiale columns changes what lands in
         ' TextBox11 and TextBox12.
-        objDR.Read()
-        TextBox11.Text = objDR(1).ToString
-        TextBox12.Text = objDR(4).ToString
+        If objDR.Read() Then
+            TextBox11.Text = objDR(1).ToString
+            TextBox12.Text = objDR(4).ToString
+        End If
         objDR.Close()
 
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -133,6 +134,7 @@ err_err:
             ' This runs before cancellatutto, so the rows and customer fields still hold the
             ' invoice while it is recorded and printed.
             emettifattura()
+            If Immediata = 1 Then Exit Sub
             MsgBox("Fattura registrata")
             richiedistampa()
             cancellatutto()
