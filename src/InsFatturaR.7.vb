@@ -116,9 +116,10 @@ Partial Public Class InsFatturaR
 
         'Recupera l'ID della fattura
 
-        sq = "SELECT ID FROM FattureR WHERE Numero=? AND Anno=" & AA & " AND Numerazione=''"
+        sq = "SELECT max(ID) FROM FattureR WHERE Numero=? AND Anno=" & AA & " AND Numerazione=?"
         cmconta = New OleDbCommand(sq, objConnection)
         cmconta.Parameters.AddWithValue("?", anno)
+        cmconta.Parameters.AddWithValue("?", ComboBox7.Text)
         rs = cmconta.ExecuteReader()
         rs.Read()
         num = rs.Item(0)
@@ -316,9 +317,9 @@ Partial Public Class InsFatturaR
 
             Dim cmInsertCont As OleDbCommand = New OleDbCommand(sq, objConnection)
             cmInsertCont.Parameters.AddWithValue("?", num)
-            cmInsertCont.Parameters.AddWithValue("?", S1)
-            cmInsertCont.Parameters.AddWithValue("?", c)
-            ' If() turns empty (Nothing) cells into "". S1 and c are passed without this.
+            cmInsertCont.Parameters.AddWithValue("?", If(S1, ""))
+            cmInsertCont.Parameters.AddWithValue("?", If(c, ""))
+            ' If() turns empty (Nothing) cells into "".
             cmInsertCont.Parameters.AddWithValue("?", If(um, ""))
             cmInsertCont.Parameters.AddWithValue("?", If(IVA, ""))
             cmInsertCont.Parameters.AddWithValue("?", CStr(PESO))
@@ -400,6 +401,11 @@ Partial Public Class InsFatturaR
 Eout:
         ' Logs to Error.log next to the executable and shows the error number; the error is not
         ' raised again to the caller.
+        If rsD IsNot Nothing AndAlso Not rsD.IsClosed Then rsD.Close()
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+        If dtrProt IsNot Nothing AndAlso Not dtrProt.IsClosed Then dtrProt.Close()
+        If dtrDaper IsNot Nothing AndAlso Not dtrDaper.IsClosed Then dtrDaper.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbNewLine)
@@ -418,8 +424,8 @@ Eout:
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -430,8 +436,8 @@ Eout:
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -442,8 +448,8 @@ Eout:
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
@@ -468,9 +474,10 @@ Eout:
         ' and TextBox21 filled, together with a grid row and a payment choice.
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
 
-            ' emettifattura handles its own errors, so the confirmation and the reset steps below
-            ' run even when saving stopped partway.
+            ' emettifattura handles its own errors and leaves Immediata at 1 when saving stopped
+            ' partway, so the confirmation and the reset steps below run only after a full save.
             emettifattura()
+            If Immediata = 1 Then Exit Sub
 
             MsgBox("Fattura registrata")
             richiedistampa()
