@@ -342,12 +342,12 @@ Partial Public Class InsFatturaR
         Else
             Double.TryParse(TextBox12.Text, U)
             U = Math.Round(U, 3, MidpointRounding.AwayFromZero)
-            U = U.ToString & msg
 
 
-            ' Here the discount is subtracted per unit before multiplying by cell 1. Example: cell
-            ' 4 = 10, rate 22, discount 0, cell 1 = 2 gives (10 + 2.2) * 2 = 24.40.
-            DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(U + (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value / 100)) - DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
+            ' The per-unit amount with VAT is rounded before multiplying by cell 1, and the
+            ' discount is taken off with its VAT. Example: cell 4 = 10, rate 22, discount 0, cell
+            ' 1 = 2 gives 12.20 * 2 = 24.40.
+            DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(U + (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value / 100)), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value - DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value * (1 + DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value / 100), 2, MidpointRounding.AwayFromZero)
         End If
         Exit Sub
 L0:
