@@ -174,16 +174,15 @@ Partial Class InsFatturaR
                 ' that is the final row, so every row has been summed by then.
                 If riga = ENDC - 1 Then
                     ' ConDec4 keeps the text up to one digit after the comma and is used only to
-                    ' estimate the width. Without a comma, IndexOf gives -1, so only the first
-                    ' character is kept and ",00" is appended to the value.
-                    ConDec4 = TotPrezzoIVA1.ToString.Substring(0, TotPrezzoIVA1.ToString.IndexOf(",") + 2)
+                    ' estimate the width. Without a comma, the whole text is kept and ",00" is appended to the value.
+                    ConDec4 = If(TotPrezzoIVA1.ToString.IndexOf(",") < 0, TotPrezzoIVA1.ToString, TotPrezzoIVA1.ToString.Substring(0, TotPrezzoIVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPrezzoIVA1, ",")) = 1 Then
-                        If ConDec4.LastIndexOf(",") = ConDec4.Length - 2 Then
+                        If TotPrezzoIVA1.ToString.LastIndexOf(",") = TotPrezzoIVA1.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec4.LastIndexOf(",") = ConDec4.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -200,14 +199,14 @@ Partial Class InsFatturaR
                     e.Graphics.DrawString(TotIVA1 & ",00", FontIni1, Brushes.Black, 300 - Int(TotIVA1.ToString.Length) * 5 + procedimento, 873)
 
                     'Imponibile2
-                    ConDec3 = TotPrezzoIVA2.ToString.Substring(0, TotPrezzoIVA2.ToString.IndexOf(",") + 2)
+                    ConDec3 = If(TotPrezzoIVA2.ToString.IndexOf(",") < 0, TotPrezzoIVA2.ToString, TotPrezzoIVA2.ToString.Substring(0, TotPrezzoIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPrezzoIVA2, ",")) = 1 Then
-                        If ConDec3.LastIndexOf(",") = ConDec3.Length - 2 Then
+                        If TotPrezzoIVA2.ToString.LastIndexOf(",") = TotPrezzoIVA2.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec3.LastIndexOf(",") = ConDec3.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -222,14 +221,14 @@ Partial Class InsFatturaR
                     ' zero turns 0,125 into 0,13. A non-numeric rate text raises an error handled
                     ' at errore_stampa.
                     TotIVA2 = Math.Round(TotIVA2, 2, MidpointRounding.AwayFromZero)
-                    ConDec2 = TotIVA2.ToString.Substring(0, TotIVA2.ToString.IndexOf(",") + 2)
+                    ConDec2 = If(TotIVA2.ToString.IndexOf(",") < 0, TotIVA2.ToString, TotIVA2.ToString.Substring(0, TotIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA2, ",")) = 1 Then
-                        If ConDec2.LastIndexOf(",") = ConDec2.Length - 2 Then
+                        If TotIVA2.ToString.LastIndexOf(",") = TotIVA2.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec2.LastIndexOf(",") = ConDec2.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -238,14 +237,14 @@ Partial Class InsFatturaR
 
 
                     'Imponibile3
-                    ConDec1 = TotPrezzoIVA3.ToString.Substring(0, TotPrezzoIVA3.ToString.IndexOf(",") + 2)
+                    ConDec1 = If(TotPrezzoIVA3.ToString.IndexOf(",") < 0, TotPrezzoIVA3.ToString, TotPrezzoIVA3.ToString.Substring(0, TotPrezzoIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPrezzoIVA3, ",")) = 1 Then
-                        If ConDec1.LastIndexOf(",") = ConDec1.Length - 2 Then
+                        If TotPrezzoIVA3.ToString.LastIndexOf(",") = TotPrezzoIVA3.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec1.LastIndexOf(",") = ConDec1.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -256,14 +255,14 @@ Partial Class InsFatturaR
                     'Iva3
                     TotIVA3 = (TotPrezzoIVA3 - TotIvato3) / 100 * Principale.IVA3.Text
                     TotIVA3 = Math.Round(TotIVA3, 2, MidpointRounding.AwayFromZero)
-                    ConDec1 = TotIVA3.ToString.Substring(0, TotIVA3.ToString.IndexOf(",") + 2)
+                    ConDec1 = If(TotIVA3.ToString.IndexOf(",") < 0, TotIVA3.ToString, TotIVA3.ToString.Substring(0, TotIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA3, ",")) = 1 Then
-                        If ConDec1.LastIndexOf(",") = ConDec1.Length - 2 Then
+                        If TotIVA3.ToString.LastIndexOf(",") = TotIVA3.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec1.LastIndexOf(",") = ConDec1.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -271,14 +270,14 @@ Partial Class InsFatturaR
                     e.Graphics.DrawString(TotIVA3 & divisore, FontIni1, Brushes.Black, 300 - Int(ConDec1.ToString.Length) * 5 + procedimento, 917)
 
                     'Imponibile4
-                    ConDec5 = TotPrezzoIVA4.ToString.Substring(0, TotPrezzoIVA4.ToString.IndexOf(",") + 2)
+                    ConDec5 = If(TotPrezzoIVA4.ToString.IndexOf(",") < 0, TotPrezzoIVA4.ToString, TotPrezzoIVA4.ToString.Substring(0, TotPrezzoIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ConDec5, ",")) = 1 Then
-                        If ConDec5.LastIndexOf(",") = ConDec5.Length - 2 Then
+                        If TotPrezzoIVA4.ToString.LastIndexOf(",") = TotPrezzoIVA4.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec5.LastIndexOf(",") = ConDec5.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -289,14 +288,14 @@ Partial Class InsFatturaR
                     'Iva4
                     TotIVA4 = (TotPrezzoIVA4 - TotIvato4) / 100 * Principale.IVA4.Text
                     TotIVA4 = Math.Round(TotIVA4, 2, MidpointRounding.AwayFromZero)
-                    ConDec6 = TotIVA4.ToString.Substring(0, TotIVA4.ToString.IndexOf(",") + 2)
+                    ConDec6 = If(TotIVA4.ToString.IndexOf(",") < 0, TotIVA4.ToString, TotIVA4.ToString.Substring(0, TotIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA4, ",")) = 1 Then
-                        If ConDec6.LastIndexOf(",") = ConDec6.Length - 2 Then
+                        If TotIVA4.ToString.LastIndexOf(",") = TotIVA4.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec6.LastIndexOf(",") = ConDec6.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -310,14 +309,14 @@ Partial Class InsFatturaR
             SubTotal = TotIvato1 + TotIvato2 + TotIvato3 + TotIvato4
             ' Rebuilt from the Cells(7) sums of the four known rates only. This replaces the
             ' running total from the loop.
-            ConDec5 = SubTotal.ToString.Substring(0, SubTotal.ToString.IndexOf(",") + 2)
+            ConDec5 = If(SubTotal.ToString.IndexOf(",") < 0, SubTotal.ToString, SubTotal.ToString.Substring(0, SubTotal.ToString.IndexOf(",") + 2))
             If UBound(Split(SubTotal, ",")) = 1 Then
-                If ConDec5.LastIndexOf(",") = ConDec5.Length - 2 Then
+                If SubTotal.ToString.LastIndexOf(",") = SubTotal.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec5.LastIndexOf(",") = ConDec5.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -326,14 +325,14 @@ Partial Class InsFatturaR
             'Totale Documento
             Dim TotDoc
             TotDoc = TotPrezzoIVA1 + TotPrezzoIVA2 + TotPrezzoIVA3 + TotPrezzoIVA4
-            ConDec4 = TotDoc.ToString.Substring(0, TotDoc.ToString.IndexOf(",") + 2)
+            ConDec4 = If(TotDoc.ToString.IndexOf(",") < 0, TotDoc.ToString, TotDoc.ToString.Substring(0, TotDoc.ToString.IndexOf(",") + 2))
             If UBound(Split(TotDoc, ",")) = 1 Then
-                If ConDec4.LastIndexOf(",") = ConDec4.Length - 2 Then
+                If TotDoc.ToString.LastIndexOf(",") = TotDoc.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec4.LastIndexOf(",") = ConDec4.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -341,18 +340,18 @@ Partial Class InsFatturaR
             e.Graphics.DrawString(TotDoc & divisore, FontIni1, Brushes.Black, 90 - Int(ConDec4.ToString.Length) * 5 + procedimento, 807)
 
             'Totale IVA
-            TotMerce = TotDoc - SubTotal + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
-            ' TotMerce is TotDoc minus SubTotal plus the three discount boxes. CDbl fails on empty
-            ' or non-numeric text, which ends the page at errore_stampa. Example: 122 - 100 + 0 +
-            ' 0 + 0 = 22.
-            ConDec2 = TotMerce.ToString.Substring(0, TotMerce.ToString.IndexOf(",") + 2)
+            TotMerce = TotDoc - SubTotal + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
+            ' TotMerce is TotDoc minus SubTotal plus the three discount boxes, an empty box counting
+            ' as 0. CDbl fails on non-numeric text, which ends the page at errore_stampa. Example:
+            ' 122 - 100 + 0 + 0 + 0 = 22.
+            ConDec2 = If(TotMerce.ToString.IndexOf(",") < 0, TotMerce.ToString, TotMerce.ToString.Substring(0, TotMerce.ToString.IndexOf(",") + 2))
             If UBound(Split(TotMerce, ",")) = 1 Then
-                If ConDec2.LastIndexOf(",") = ConDec2.Length - 2 Then
+                If TotMerce.ToString.LastIndexOf(",") = TotMerce.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec2.LastIndexOf(",") = ConDec2.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -361,14 +360,14 @@ Partial Class InsFatturaR
             e.Graphics.DrawString(TotMerce & divisore, FontIni1, Brushes.Black, 700 - Int(TotMerce.ToString.Length) * 5 + procedimento, 807)
             'IVA Totale
             TotIVAGeneral = TotIVA1 + TotIVA2 + TotIVA3 + TotIVA4
-            ConDec2 = TotIVAGeneral.ToString.Substring(0, TotIVAGeneral.ToString.IndexOf(",") + 2)
+            ConDec2 = If(TotIVAGeneral.ToString.IndexOf(",") < 0, TotIVAGeneral.ToString, TotIVAGeneral.ToString.Substring(0, TotIVAGeneral.ToString.IndexOf(",") + 2))
             If UBound(Split(TotIVAGeneral, ",")) = 1 Then
-                If ConDec2.LastIndexOf(",") = ConDec2.Length - 2 Then
+                If TotIVAGeneral.ToString.LastIndexOf(",") = TotIVAGeneral.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec2.LastIndexOf(",") = ConDec2.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -446,12 +445,16 @@ Partial Class InsFatturaR
         ' *****************
 errore_stampa:
         If Err.Number <> 0 Then
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
             Errore = "Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore."
             MsgBox(Errore)
             ' Appends to Error.log in the application's start folder, creating it if missing. The
             ' date is written day/month/year, and the minutes are not zero-padded.
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+        FontName.Dispose() : FontIni1.Dispose() : FontIniB1.Dispose() : FontPagam.Dispose() : FontNomeUte.Dispose() : FontAppunti.Dispose()
     End Sub
 
 End Class
