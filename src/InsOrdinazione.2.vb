@@ -55,7 +55,8 @@ Partial Public Class InsOrdinazione
             ReDim CLIENTE(0 To count - 1)
             strSQL = "SELECT ID,RagioneSociale,Cognome,Nome FROM Fornitori ORDER BY RagioneSociale, Cognome, Nome"
             Dim objcommand As OleDbCommand = New OleDbCommand(strSQL, objConnection)
-            Dim objReader As OleDbDataReader = objcommand.ExecuteReader
+            objDataReader = objcommand.ExecuteReader
+            Dim objReader As OleDbDataReader = objDataReader
             Dim j As Integer
             ' Each pass adds one combo item and stores its ID under the same index j, so the combo
             ' index and CLIENTE stay aligned.
@@ -87,13 +88,20 @@ Partial Public Class InsOrdinazione
         Exit Sub
         ' leggo gli errori
 err1:
-        ' An error lands here past the Close, so the connection can be left open; the State check
-        ' at the start of each routine then reuses it.
+        ' An error lands here past the Close, so the reader and the connection are closed below
+        ' after the error is reported.
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & _
                "Contattare il Fornitore del Software per segnalare l'errore.")
 
         ' scrivo gli errori nel file di Log
         File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+
+        If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then
+            objDataReader.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
 
     End Sub
 
@@ -178,7 +186,9 @@ err1:
         ' scrivo gli errori nel file di Log
         File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
-
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
