@@ -54,7 +54,9 @@ Partial Public Class InsOrdinazione
         ' of the page. Only the first row of DatiOrdinazione is read.
         imgLoc = Dr(10)
         If File.Exists(imgLoc) Then
-            e.Graphics.DrawImage(Image.FromFile(imgLoc), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(imgLoc)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
 
             Dim TESTO_PAGINA As String
 
@@ -266,16 +268,17 @@ Partial Public Class InsOrdinazione
                     ' This keeps the integer part, the comma and one decimal digit, and uses that
                     ' length to right-align the value. For example, 1234,56 gives "1234,5": the
                     ' offset is 6*5 = 30, and with A = 10 the value is drawn at x = 190. Without a
-                    ' comma, IndexOf returns -1 and only the first character is kept.
-                    StringaTotale = (TotaleRigaIva1).ToString.Substring(0, TotaleRigaIva1.ToString.IndexOf(",") + 2)
+                    ' comma, the whole string is kept.
+                    StringaTotale = If(TotaleRigaIva1.ToString.IndexOf(",") < 0, TotaleRigaIva1.ToString, (TotaleRigaIva1).ToString.Substring(0, TotaleRigaIva1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleRigaIva1, ",")) = 1 Then
-                        If StringaTotale.LastIndexOf(",") = StringaTotale.Length - 2 Then
+                        If TotaleRigaIva1.ToString.LastIndexOf(",") = TotaleRigaIva1.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaTotale.LastIndexOf(",") = StringaTotale.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -295,15 +298,16 @@ Partial Public Class InsOrdinazione
                     e.Graphics.DrawString(TotaleIva1 & ",00", FontTesto, Brushes.Black, 300 - (CInt(TotaleIva1.ToString.Length)) * 5 + A, 873)
 
                     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                    StringaTotale = (TotaleRigaIva2).ToString.Substring(0, TotaleRigaIva2.ToString.IndexOf(",") + 2)
+                    StringaTotale = If(TotaleRigaIva2.ToString.IndexOf(",") < 0, TotaleRigaIva2.ToString, (TotaleRigaIva2).ToString.Substring(0, TotaleRigaIva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleRigaIva2, ",")) = 1 Then
-                        If StringaTotale.LastIndexOf(",") = StringaTotale.Length - 2 Then
+                        If TotaleRigaIva2.ToString.LastIndexOf(",") = TotaleRigaIva2.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaTotale.LastIndexOf(",") = StringaTotale.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -323,15 +327,16 @@ Partial Public Class InsOrdinazione
                     TotaleIva2 = ((TotaleRigaIva2 - TotaleRigaIva2_NoIva) / 100) * CDbl(Principale.IVA2.Text)
                     TotaleIva2 = Math.Round(TotaleIva2, 2, MidpointRounding.AwayFromZero)
 
-                    StringaTotaleIva = (TotaleIva2).ToString.Substring(0, TotaleIva2.ToString.IndexOf(",") + 2)
+                    StringaTotaleIva = If(TotaleIva2.ToString.IndexOf(",") < 0, TotaleIva2.ToString, (TotaleIva2).ToString.Substring(0, TotaleIva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIva2, ",")) = 1 Then
-                        If StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 2 Then
+                        If TotaleIva2.ToString.LastIndexOf(",") = TotaleIva2.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -343,15 +348,16 @@ Partial Public Class InsOrdinazione
 
 
                     '''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                    StringaTotale = (TotaleRigaIva3).ToString.Substring(0, TotaleRigaIva3.ToString.IndexOf(",") + 2)
+                    StringaTotale = If(TotaleRigaIva3.ToString.IndexOf(",") < 0, TotaleRigaIva3.ToString, (TotaleRigaIva3).ToString.Substring(0, TotaleRigaIva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleRigaIva3, ",")) = 1 Then
-                        If StringaTotale.LastIndexOf(",") = StringaTotale.Length - 2 Then
+                        If TotaleRigaIva3.ToString.LastIndexOf(",") = TotaleRigaIva3.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaTotale.LastIndexOf(",") = StringaTotale.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -367,15 +373,16 @@ Partial Public Class InsOrdinazione
                     TotaleIva3 = ((TotaleRigaIva3 - TotaleRigaIva3_NoIva) / 100) * CDbl(Principale.IVA3.Text)
                     TotaleIva3 = Math.Round(TotaleIva3, 2, MidpointRounding.AwayFromZero)
 
-                    StringaTotaleIva = (TotaleIva3).ToString.Substring(0, TotaleIva3.ToString.IndexOf(",") + 2)
+                    StringaTotaleIva = If(TotaleIva3.ToString.IndexOf(",") < 0, TotaleIva3.ToString, (TotaleIva3).ToString.Substring(0, TotaleIva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIva3, ",")) = 1 Then
-                        If StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 2 Then
+                        If TotaleIva3.ToString.LastIndexOf(",") = TotaleIva3.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -387,17 +394,18 @@ Partial Public Class InsOrdinazione
                     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
 
-                    StringaIva4 = (TotaleRigaIva4).ToString.Substring(0, TotaleRigaIva4.ToString.IndexOf(",") + 2)
+                    StringaIva4 = If(TotaleRigaIva4.ToString.IndexOf(",") < 0, TotaleRigaIva4.ToString, (TotaleRigaIva4).ToString.Substring(0, TotaleRigaIva4.ToString.IndexOf(",") + 2))
 
 
                     If UBound(Split(StringaIva4, ",")) = 1 Then
-                        If StringaIva4.LastIndexOf(",") = StringaIva4.Length - 2 Then
+                        If TotaleRigaIva4.ToString.LastIndexOf(",") = TotaleRigaIva4.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaIva4.LastIndexOf(",") = StringaIva4.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -413,16 +421,17 @@ Partial Public Class InsOrdinazione
                     TotaleIva4 = Math.Round(TotaleIva4, 2, MidpointRounding.AwayFromZero)
 
 
-                    StringaTotaleIva = (TotaleIva4).ToString.Substring(0, TotaleIva4.ToString.IndexOf(",") + 2)
+                    StringaTotaleIva = If(TotaleIva4.ToString.IndexOf(",") < 0, TotaleIva4.ToString, (TotaleIva4).ToString.Substring(0, TotaleIva4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TotaleIva4, ",")) = 1 Then
-                        If StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 2 Then
+                        If TotaleIva4.ToString.LastIndexOf(",") = TotaleIva4.ToString.Length - 2 Then
                             A = 10
                             DecString = "0"
                         ElseIf StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 1 Then
                             A = 20
                             DecString = "00"
                         Else
+                            A = 10
                             DecString = ""
                         End If
                     Else
@@ -439,15 +448,16 @@ Partial Public Class InsOrdinazione
             ' four rates are included.
             TotaleRiga_NoIva = TotaleRigaIva1_NoIva + TotaleRigaIva2_NoIva + TotaleRigaIva3_NoIva + TotaleRigaIva4_NoIva
 
-            StringaTotale = (TotaleRiga_NoIva).ToString.Substring(0, TotaleRiga_NoIva.ToString.IndexOf(",") + 2)
+            StringaTotale = If(TotaleRiga_NoIva.ToString.IndexOf(",") < 0, TotaleRiga_NoIva.ToString, (TotaleRiga_NoIva).ToString.Substring(0, TotaleRiga_NoIva.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleRiga_NoIva, ",")) = 1 Then
-                If StringaTotale.LastIndexOf(",") = StringaTotale.Length - 2 Then
+                If TotaleRiga_NoIva.ToString.LastIndexOf(",") = TotaleRiga_NoIva.ToString.Length - 2 Then
                     A = 10
                     DecString = "0"
                 ElseIf StringaTotale.LastIndexOf(",") = StringaTotale.Length - 1 Then
                     A = 20
                     DecString = "00"
                 Else
+                    A = 10
                     DecString = ""
                 End If
             Else
@@ -461,15 +471,16 @@ Partial Public Class InsOrdinazione
             VAR = TotaleRigaIva1 + TotaleRigaIva2 + TotaleRigaIva3 + TotaleRigaIva4
 
 
-            StringaTotale = (VAR).ToString.Substring(0, VAR.ToString.IndexOf(",") + 2)
+            StringaTotale = If(VAR.ToString.IndexOf(",") < 0, VAR.ToString, (VAR).ToString.Substring(0, VAR.ToString.IndexOf(",") + 2))
             If UBound(Split(VAR, ",")) = 1 Then
-                If StringaTotale.LastIndexOf(",") = StringaTotale.Length - 2 Then
+                If VAR.ToString.LastIndexOf(",") = VAR.ToString.Length - 2 Then
                     A = 10
                     DecString = "0"
                 ElseIf StringaTotale.LastIndexOf(",") = StringaTotale.Length - 1 Then
                     A = 20
                     DecString = "00"
                 Else
+                    A = 10
                     DecString = ""
                 End If
             Else
@@ -481,16 +492,17 @@ Partial Public Class InsOrdinazione
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             TotaleRigaFINALE = VAR - TotaleRiga_NoIva + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
 
-            StringaTotaleFINALE = (TotaleRigaFINALE).ToString.Substring(0, TotaleRigaFINALE.ToString.IndexOf(",") + 2)
+            StringaTotaleFINALE = If(TotaleRigaFINALE.ToString.IndexOf(",") < 0, TotaleRigaFINALE.ToString, (TotaleRigaFINALE).ToString.Substring(0, TotaleRigaFINALE.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleRigaFINALE, ",")) = 1 Then
-                If StringaTotaleFINALE.LastIndexOf(",") = StringaTotaleFINALE.Length - 2 Then
+                If TotaleRigaFINALE.ToString.LastIndexOf(",") = TotaleRigaFINALE.ToString.Length - 2 Then
                     A = 10
                     DecString = "0"
                 ElseIf StringaTotaleFINALE.LastIndexOf(",") = StringaTotaleFINALE.Length - 1 Then
                     A = 20
                     DecString = "00"
                 Else
+                    A = 10
                     DecString = ""
                 End If
             Else
@@ -504,15 +516,16 @@ Partial Public Class InsOrdinazione
 
             TOTALEIVA = TotaleIva1 + TotaleIva2 + TotaleIva3 + TotaleIva4
 
-            StringaTotaleIva = (TOTALEIVA).ToString.Substring(0, TOTALEIVA.ToString.IndexOf(",") + 2)
+            StringaTotaleIva = If(TOTALEIVA.ToString.IndexOf(",") < 0, TOTALEIVA.ToString, (TOTALEIVA).ToString.Substring(0, TOTALEIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTALEIVA, ",")) = 1 Then
-                If StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 2 Then
+                If TOTALEIVA.ToString.LastIndexOf(",") = TOTALEIVA.ToString.Length - 2 Then
                     A = 10
                     DecString = "0"
                 ElseIf StringaTotaleIva.LastIndexOf(",") = StringaTotaleIva.Length - 1 Then
                     A = 20
                     DecString = "00"
                 Else
+                    A = 10
                     DecString = ""
                 End If
             Else
@@ -608,7 +621,7 @@ Partial Public Class InsOrdinazione
         End If
 
 
-        ' The connection is closed only when this point is reached without an error.
+        ' On the normal path the connection is closed here; the Errore block also closes it.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -616,6 +629,10 @@ Partial Public Class InsOrdinazione
 ' Errore is also reached by normal flow. The message and log entry appear only when Err.Number is
 ' nonzero.
 Errore:
+        If Dr IsNot Nothing AndAlso Not Dr.IsClosed Then Dr.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Each error appends one line to Error.log in the application folder, with
@@ -624,6 +641,13 @@ Errore:
         Else
             ' Si procede Senza Errori
         End If
+
+        FontIntestazione.Dispose()
+        FontTesto.Dispose()
+        FontLineaDoc.Dispose()
+        FontTabellaTitolo.Dispose()
+        f14b.Dispose()
+        f7b.Dispose()
 
     End Sub
 
