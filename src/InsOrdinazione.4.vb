@@ -244,7 +244,7 @@ Errore_Pagamento:
 
         ' The text is compared as a number, so Button9 is enabled for values above 0 up to 100
         ' with two decimals. For example, 100,00 enables it and 100,01 does not.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        If sommasconto > 0 And sommasconto < 100.01 Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
@@ -254,9 +254,8 @@ Errore_Pagamento:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim sommasconto As Double = CDbl(TextBox14.Text)
-        Dim totalenetto As Double = CDbl(TextBox12.Text)
-        ' Here the discount is compared with the unit price alone, not with price times quantity
-        ' as in the text handlers.
+        Dim totalenetto As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
+        ' Here the discount is compared with price times quantity, as in the text handlers.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And sommasconto <= totalenetto Then
             Button5.Enabled = True
         Else
@@ -267,7 +266,7 @@ Errore_Pagamento:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim sommasconto As Double = CDbl(TextBox14.Text)
-        Dim totalenetto As Double = CDbl(TextBox12.Text)
+        Dim totalenetto As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And sommasconto <= totalenetto Then
             Button5.Enabled = True
         Else
