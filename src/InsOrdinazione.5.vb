@@ -136,8 +136,8 @@ ERRORE:
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value = 1 * TextBox14.Text & decimali
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value() = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
         VAAPP = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
-        ' Int truncates, so a discount below 1, such as 0,5, takes the Else branch, not this one.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, including one below 1 such as 0,5, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             VAAPP1 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             APPO2 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             APPO = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -152,7 +152,7 @@ ERRORE:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = PREZZOORI
         Else
             Double.TryParse(TextBox12.Text, totale)
-            totale = Math.Round(totale, 3, MidpointRounding.AwayFromZero).ToString & decimali
+            totale = Math.Round(totale, 3, MidpointRounding.AwayFromZero)
             ' Without a discount, the VAT-inclusive unit price is rounded to 2 places and then
             ' multiplied by quantity. Example: price 10, rate 10, quantity 3 gives 11 * 3 = 33.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value() = Math.Round(Math.Round((totale + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100))) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
@@ -253,9 +253,17 @@ ERRORE:
 
     Private Sub controlloartiva()
         Dim c As Integer = 0
+        If DataGridView1.RowCount = 0 Then
+            ARTIVA = 0
+            ComboBox6.Enabled = True
+            ComboBox6.Visible = False
+            TextBox13.Visible = False
+            Label17.Visible = False
+            Label18.Visible = False
+        End If
         For c = 0 To DataGridView1.RowCount - 1
             ' The first exempt line shows the exempt controls and stops the scan. If there are no
-            ' rows, the loop does not run and the previous state stays.
+            ' rows, the loop does not run and the check above has cleared the state.
             If DataGridView1.Rows(c).Cells(6).Value = "0" Then
                 ARTIVA = 1
                 ComboBox6.Enabled = False
