@@ -102,6 +102,12 @@ Err_Handle:
                    Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
         End If
+        If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then
+            rdr.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
