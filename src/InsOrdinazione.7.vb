@@ -210,7 +210,7 @@ Partial Public Class InsOrdinazione
             Dim DatiClienteSelezionatoDr9 As System.Data.OleDb.OleDbDataAdapter = SqlCommand9.ExecuteScalar
         Else
 
-            If IDCliente = 0 Then MsgBox("I Dati del Fornitore sono stati rimossi dal DataBase!" & vbCr & "L'Ordinazione sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
+            If IDCliente <> 0 Then MsgBox("I Dati del Fornitore sono stati rimossi dal DataBase!" & vbCr & "L'Ordinazione sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
 
             ComboBox1.Text = ComboBox1.Text.Replace("'", "''")
             TextBox8.Text = TextBox8.Text.Replace("'", "''")
@@ -279,12 +279,7 @@ Partial Public Class InsOrdinazione
 
 
         'ricavo id fattura
-        MySQLIMSDatiINSERT1 = "SELECT max(ID) FROM Ordinazioni"
-        SqlCommand99 = New System.Data.OleDb.OleDbCommand(MySQLIMSDatiINSERT1, objConnection)
-        DatiIntestazioneFattureDr = SqlCommand99.ExecuteReader
-        DatiIntestazioneFattureDr.Read()
-        NUMOR = DatiIntestazioneFattureDr.Item(0)
-        DatiIntestazioneFattureDr.Close()
+        NUMOR = IDFattura
 
         VI1 = TextBox23.Text
         VI1 = VI1.ToString.Replace("'", "''")
@@ -337,6 +332,7 @@ err_:
             File.AppendAllText(path, Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour.ToString() & ":" & Date.Now.Minute.ToString() & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description + vbCrLf)
         End If
 
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
     End Sub
 
@@ -420,7 +416,7 @@ err_:
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then TextBox15.Text = ""
     End Sub
 
     Private Sub TextBox16_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox16.KeyPress
@@ -430,7 +426,7 @@ err_:
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then TextBox16.Text = ""
     End Sub
 
     Private Sub TextBox17_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
@@ -440,7 +436,7 @@ err_:
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then TextBox17.Text = ""
     End Sub
 
     Private Sub DataGridView1_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
