@@ -363,9 +363,8 @@ Partial Public Class InsOrdinazione
         nettoimponibile = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
         'RICHIESTA 96
-        If Int(TextBox14.Text) <> 0 Then
-            ' Int truncates, so a discount below 1, such as 0,50, takes the Else branch as if
-            ' there were none.
+        If CDbl(TextBox14.Text) <> 0 Then
+            ' Any non-zero discount, including one below 1 such as 0,50, takes this branch.
             lordoacquistato = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
             Dim sc As Double
             sc = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
@@ -387,7 +386,7 @@ Partial Public Class InsOrdinazione
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = prezzovendita
         Else
             Double.TryParse(TextBox12.Text, nettoivato)
-            nettoivatoMOD = (Math.Round(nettoivato, 3, MidpointRounding.AwayFromZero)).ToString & c
+            nettoivatoMOD = Math.Round(nettoivato, 3, MidpointRounding.AwayFromZero)
             ' Here the discount in cell 7 is taken off the unit price with its VAT, and the
             ' result, rounded to cents, is multiplied by the quantity. With no discount: 8,197 +
             ' 8,2 * 0,22 = 10,001, which rounds to 10,00, times 3 gives 30,00.
