@@ -65,6 +65,7 @@ Leave1:
         ' Err().Number is nonzero only after a jump from On Error, so a normal run falls through
         ' the label silently.
         If Err().Number <> 0 Then
+            If (objConnection.State = ConnectionState.Open) Then objConnection.Close()
             MsgBox("Unexpected error" & Err().Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathLOG As String = Application.StartupPath & "\Error.log"
             Dim a As String() = {Date.Now.Day.ToString, "/", Date.Now.Month.ToString, "/", Date.Now.Year.ToString, " Ora:", Date.Now.Hour, ":", Date.Now.Minute, " - Error Number: ", Err().Number, " Line:", Err().Erl, " in Form ", Me.Name.ToString, " - Descrizione Tecnica: ", Err().Description, vbCrLf}
@@ -149,16 +150,22 @@ Leave1:
     ''' </summary>
     Private Sub ComboBox7_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox7.SelectedIndexChanged
         Dim str As String = ""
-        If (objConnection.State = ConnectionState.Closed) Then objConnection.Open()
-        Dim sqlstr As String = "SELECT CODINT FROM Merce WHERE CODBAR=? AND MultiBC=?"
-        Dim cmd As New OleDbCommand(sqlstr, objConnection)
-        cmd.Parameters.AddWithValue("@CODBAR", TextBox24.Text)
-        cmd.Parameters.AddWithValue("@MultiBC", ComboBox7.Text)
-        Dim dr As OleDbDataReader = cmd.ExecuteReader
-        dr.Read()
-        str = dr(0)
-        dr.Close()
-        If (objConnection.State = ConnectionState.Open) Then objConnection.Close()
+        Dim opened As Boolean = (objConnection.State = ConnectionState.Closed)
+        If opened Then objConnection.Open()
+        Dim dr As OleDbDataReader = Nothing
+        Try
+            Dim sqlstr As String = "SELECT CODINT FROM Merce WHERE CODBAR=? AND MultiBC=?"
+            Dim cmd As New OleDbCommand(sqlstr, objConnection)
+            cmd.Parameters.AddWithValue("@CODBAR", TextBox24.Text)
+            cmd.Parameters.AddWithValue("@MultiBC", ComboBox7.Text)
+            dr = cmd.ExecuteReader
+            If dr.Read() Then
+                str = dr(0)
+            End If
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            If opened AndAlso (objConnection.State = ConnectionState.Open) Then objConnection.Close()
+        End Try
         Me.ComboBox5.SelectedItem = str
     End Sub
 
