@@ -95,6 +95,8 @@ Partial Public Class InsRicevutaFiscale
 Gestione_Errore:
         ' A run without error reaches this label with Err.Number at 0 and logs nothing.
         If Err.Number <> 0 Then
+            If drResults IsNot Nothing AndAlso Not drResults.IsClosed Then drResults.Close()
+            If Me.objConnection IsNot Nothing AndAlso Me.objConnection.State = ConnectionState.Open Then Me.objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogFile As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
             Dim ErrLog = New String() {DateTime.Now.Day.ToString, "/", DateTime.Now.Month.ToString, "/", DateTime.Now.Year.ToString, " Ora:", DateTime.Now.Hour, ":", DateTime.Now.Minute, " - Error Number: ", Err.Number, " Line:", Err.Erl, " in Form ", Me.Name.ToString, " - Descrizione Tecnica: ", Err.Description, vbCrLf}
