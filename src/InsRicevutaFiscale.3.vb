@@ -31,8 +31,8 @@ Partial Public Class InsRicevutaFiscale
         ' it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
-        ' From here on, any error jumps to L0. That skips the page counters, HasMorePages and the
-        ' connection close, so HasMorePages stays False and printing ends after this page.
+        ' From here on, any error jumps to L0, which closes the reader and connection and resets the
+        ' page counters. HasMorePages stays False, so printing ends after this page.
         On Error GoTo L0
         Dim VETT_STR1_7 As String
 
@@ -52,7 +52,9 @@ Partial Public Class InsRicevutaFiscale
         ' 120).
         If File.Exists(NomeLogo) Then
 
-            e.Graphics.DrawImage(Image.FromFile(NomeLogo), 40, 10, 200, 100)
+            Dim logoImg As Image = Image.FromFile(NomeLogo)
+            e.Graphics.DrawImage(logoImg, 40, 10, 200, 100)
+            logoImg.Dispose()
 
             VETT_STR1_7 = dr.Item(1).ToString
             e.Graphics.DrawString(VETT_STR1_7, myFont6, Brushes.Black, 40, 111)
@@ -183,13 +185,13 @@ Partial Public Class InsRicevutaFiscale
                 Else
 
                     ' This branch handles descriptions longer than one line. For example, 40
-                    ' characters gives Int(40/36)+1 = 2 lines: 35 characters, then 5.
-                    Dim NumLines As Integer = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    ' characters gives Int(40/35)+1 = 2 lines: 35 characters, then 5.
+                    Dim NumLines As Integer = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
 
 
                     Dim RemainingChars As Integer = 0
                     For vint3 = 0 To NumLines - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((vint3 + 1) * 35) Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= ((vint3 + 1) * 35) Then
                             RemainingChars = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * vint3, RemainingChars), myFont2, Brushes.Black, 148, 280 + ((vint1) * 25) - ((NumPagParziale - 1) * RigheAssegnatePerPagina * 25))
                             ' Changing the For variable here makes every wrapped line take its own
@@ -277,15 +279,16 @@ Partial Public Class InsRicevutaFiscale
                     ' The amount is turned into text with a comma as the decimal separator, as
                     ' under Italian regional settings. This cut-down copy, ending after the first
                     ' decimal digit, is used only to measure width for alignment.
-                    Dim VETT_STR2_3 As String = varramo1.ToString.Substring(0, varramo1.ToString.IndexOf(",") + 2)
+                    Dim VETT_STR2_3 As String = If(varramo1.ToString.IndexOf(",") < 0, varramo1.ToString, varramo1.ToString.Substring(0, varramo1.ToString.IndexOf(",") + 2))
                     If UBound(Split(varramo1, ",")) = 1 Then
-                        If VETT_STR2_3.LastIndexOf(",") = VETT_STR2_3.Length - 2 Then
+                        If varramo1.ToString.LastIndexOf(",") = varramo1.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf VETT_STR2_3.LastIndexOf(",") = VETT_STR2_3.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -300,15 +303,16 @@ Partial Public Class InsRicevutaFiscale
                     varramo5 = "0,00"
                     e.Graphics.DrawString(varramo5 & ",00", myFont2, Brushes.Black, 300 - Int(varramo5.ToString.Length) * 5 + varprg1, 873)
 
-                    Dim VETT_STR2_4 As String = varramo2.ToString.Substring(0, varramo2.ToString.IndexOf(",") + 2)
+                    Dim VETT_STR2_4 As String = If(varramo2.ToString.IndexOf(",") < 0, varramo2.ToString, varramo2.ToString.Substring(0, varramo2.ToString.IndexOf(",") + 2))
                     If UBound(Split(varramo2, ",")) = 1 Then
-                        If VETT_STR2_4.LastIndexOf(",") = VETT_STR2_4.Length - 2 Then
+                        If varramo2.ToString.LastIndexOf(",") = varramo2.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf VETT_STR2_4.LastIndexOf(",") = VETT_STR2_4.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -325,15 +329,16 @@ Partial Public Class InsRicevutaFiscale
                     varramo6 = ((varramo2 - varramo11) / 100) * Principale.IVA2.Text
                     ' Rounded to cents, with halves going away from zero.
                     varramo6 = Math.Round(varramo6, 2, MidpointRounding.AwayFromZero)
-                    Dim VETT_STR2_5 As String = varramo6.ToString.Substring(0, varramo6.ToString.IndexOf(",") + 2)
+                    Dim VETT_STR2_5 As String = If(varramo6.ToString.IndexOf(",") < 0, varramo6.ToString, varramo6.ToString.Substring(0, varramo6.ToString.IndexOf(",") + 2))
                     If UBound(Split(varramo6, ",")) = 1 Then
-                        If VETT_STR2_5.LastIndexOf(",") = VETT_STR2_5.Length - 2 Then
+                        If varramo6.ToString.LastIndexOf(",") = varramo6.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf VETT_STR2_5.LastIndexOf(",") = VETT_STR2_5.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -342,15 +347,16 @@ Partial Public Class InsRicevutaFiscale
                     End If
                     e.Graphics.DrawString(varramo6 & varprg2, myFont2, Brushes.Black, 300 - Int(VETT_STR2_5.ToString.Length) * 5 + varprg1, 895)
 
-                    Dim VETT_STR2_6 As String = varramo3.ToString.Substring(0, varramo3.ToString.IndexOf(",") + 2)
+                    Dim VETT_STR2_6 As String = If(varramo3.ToString.IndexOf(",") < 0, varramo3.ToString, varramo3.ToString.Substring(0, varramo3.ToString.IndexOf(",") + 2))
                     If UBound(Split(varramo3, ",")) = 1 Then
-                        If VETT_STR2_6.LastIndexOf(",") = VETT_STR2_6.Length - 2 Then
+                        If varramo3.ToString.LastIndexOf(",") = varramo3.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf VETT_STR2_6.LastIndexOf(",") = VETT_STR2_6.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -363,15 +369,16 @@ Partial Public Class InsRicevutaFiscale
 
                     varramo7 = ((varramo3 - varramo12) / 100) * Principale.IVA3.Text
                     varramo7 = Math.Round(varramo7, 2, MidpointRounding.AwayFromZero)
-                    Dim varstr2_1 As String = varramo7.ToString.Substring(0, varramo7.ToString.IndexOf(",") + 2)
+                    Dim varstr2_1 As String = If(varramo7.ToString.IndexOf(",") < 0, varramo7.ToString, varramo7.ToString.Substring(0, varramo7.ToString.IndexOf(",") + 2))
                     If UBound(Split(varramo7, ",")) = 1 Then
-                        If varstr2_1.LastIndexOf(",") = varstr2_1.Length - 2 Then
+                        If varramo7.ToString.LastIndexOf(",") = varramo7.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf varstr2_1.LastIndexOf(",") = varstr2_1.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -381,15 +388,16 @@ Partial Public Class InsRicevutaFiscale
 
                     e.Graphics.DrawString(varramo7 & varprg2, myFont2, Brushes.Black, 300 - Int(varstr2_1.ToString.Length) * 5 + varprg1, 917)
 
-                    Dim VETT_STR2_7 As String = varramo4.ToString.Substring(0, varramo4.ToString.IndexOf(",") + 2)
+                    Dim VETT_STR2_7 As String = If(varramo4.ToString.IndexOf(",") < 0, varramo4.ToString, varramo4.ToString.Substring(0, varramo4.ToString.IndexOf(",") + 2))
                     If UBound(Split(VETT_STR2_7, ",")) = 1 Then
-                        If VETT_STR2_7.LastIndexOf(",") = VETT_STR2_7.Length - 2 Then
+                        If varramo4.ToString.LastIndexOf(",") = varramo4.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf VETT_STR2_7.LastIndexOf(",") = VETT_STR2_7.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -402,15 +410,16 @@ Partial Public Class InsRicevutaFiscale
 
                     varramo8 = ((varramo4 - varramo13) / 100) * Principale.IVA4.Text
                     varramo8 = Math.Round(varramo8, 2, MidpointRounding.AwayFromZero)
-                    Dim varstr2_2 As String = varramo8.ToString.Substring(0, varramo8.ToString.IndexOf(",") + 2)
+                    Dim varstr2_2 As String = If(varramo8.ToString.IndexOf(",") < 0, varramo8.ToString, varramo8.ToString.Substring(0, varramo8.ToString.IndexOf(",") + 2))
                     If UBound(Split(varramo8, ",")) = 1 Then
-                        If varstr2_2.LastIndexOf(",") = varstr2_2.Length - 2 Then
+                        If varramo8.ToString.LastIndexOf(",") = varramo8.ToString.Length - 2 Then
                             varprg1 = 10
                             varprg2 = "0"
                         ElseIf varstr2_2.LastIndexOf(",") = varstr2_2.Length - 1 Then
                             varprg1 = 20
                             varprg2 = "00"
                         Else
+                            varprg1 = 10
                             varprg2 = ""
                         End If
                     Else
@@ -423,15 +432,16 @@ Partial Public Class InsRicevutaFiscale
 
             ' This total covers only rows whose rate matched one of the four rate fields.
             varramo9 = varramo10 + varramo11 + varramo12 + varramo13
-            Dim VETT_STR2_8 As String = varramo9.ToString.Substring(0, varramo9.ToString.IndexOf(",") + 2)
+            Dim VETT_STR2_8 As String = If(varramo9.ToString.IndexOf(",") < 0, varramo9.ToString, varramo9.ToString.Substring(0, varramo9.ToString.IndexOf(",") + 2))
             If UBound(Split(varramo9, ",")) = 1 Then
-                If VETT_STR2_8.LastIndexOf(",") = VETT_STR2_8.Length - 2 Then
+                If varramo9.ToString.LastIndexOf(",") = varramo9.ToString.Length - 2 Then
                     varprg1 = 10
                     varprg2 = "0"
                 ElseIf VETT_STR2_8.LastIndexOf(",") = VETT_STR2_8.Length - 1 Then
                     varprg1 = 20
                     varprg2 = "00"
                 Else
+                    varprg1 = 10
                     varprg2 = ""
                 End If
             Else
@@ -443,15 +453,16 @@ Partial Public Class InsRicevutaFiscale
             ' Object holds a Double here, and it is formatted the same way as the other totals.
             Dim varramo14 As Object = varramo1 + varramo2 + varramo3 + varramo4
 
-            VETT_STR2_1 = varramo14.ToString.Substring(0, varramo14.ToString.IndexOf(",") + 2)
+            VETT_STR2_1 = If(varramo14.ToString.IndexOf(",") < 0, varramo14.ToString, varramo14.ToString.Substring(0, varramo14.ToString.IndexOf(",") + 2))
             If UBound(Split(varramo14, ",")) = 1 Then
-                If VETT_STR2_1.LastIndexOf(",") = VETT_STR2_1.Length - 2 Then
+                If varramo14.ToString.LastIndexOf(",") = varramo14.ToString.Length - 2 Then
                     varprg1 = 10
                     varprg2 = "0"
                 ElseIf VETT_STR2_1.LastIndexOf(",") = VETT_STR2_1.Length - 1 Then
                     varprg1 = 20
                     varprg2 = "00"
                 Else
+                    varprg1 = 10
                     varprg2 = ""
                 End If
             Else
@@ -463,15 +474,16 @@ Partial Public Class InsRicevutaFiscale
             ' "* 1" turns the text boxes into numbers. Empty or non-numeric text raises an error,
             ' which ends the page through L0.
             Dim varramo15 As Double = (varramo14 - varramo9) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            VETT_STR2_2 = varramo15.ToString.Substring(0, varramo15.ToString.IndexOf(",") + 2)
+            VETT_STR2_2 = If(varramo15.ToString.IndexOf(",") < 0, varramo15.ToString, varramo15.ToString.Substring(0, varramo15.ToString.IndexOf(",") + 2))
             If UBound(Split(varramo15, ",")) = 1 Then
-                If VETT_STR2_2.LastIndexOf(",") = VETT_STR2_2.Length - 2 Then
+                If varramo15.ToString.LastIndexOf(",") = varramo15.ToString.Length - 2 Then
                     varprg1 = 10
                     varprg2 = "0"
                 ElseIf VETT_STR2_2.LastIndexOf(",") = VETT_STR2_2.Length - 1 Then
                     varprg1 = 20
                     varprg2 = "00"
                 Else
+                    varprg1 = 10
                     varprg2 = ""
                 End If
             Else
@@ -482,15 +494,16 @@ Partial Public Class InsRicevutaFiscale
 
             ' varramo5 is always zero, so this is the tax of rates 2 to 4 only.
             Dim varramo16 As Double = (varramo5 + varramo6 + varramo7 + varramo8)
-            Dim VETT_STR2_10 As String = varramo16.ToString.Substring(0, varramo16.ToString.IndexOf(",") + 2)
+            Dim VETT_STR2_10 As String = If(varramo16.ToString.IndexOf(",") < 0, varramo16.ToString, varramo16.ToString.Substring(0, varramo16.ToString.IndexOf(",") + 2))
             If UBound(Split(varramo16, ",")) = 1 Then
-                If VETT_STR2_10.LastIndexOf(",") = VETT_STR2_10.Length - 2 Then
+                If varramo16.ToString.LastIndexOf(",") = varramo16.ToString.Length - 2 Then
                     varprg1 = 10
                     varprg2 = "0"
                 ElseIf VETT_STR2_10.LastIndexOf(",") = VETT_STR2_10.Length - 1 Then
                     varprg1 = 20
                     varprg2 = "00"
                 Else
+                    varprg1 = 10
                     varprg2 = ""
                 End If
             Else
@@ -602,9 +615,25 @@ L0:
         ' The error is shown to the user and appended to Error.log in the startup folder. The date
         ' in the log is written day/month/year with no zero padding.
         If Err.Number <> 0 Then
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                dr.Close()
+            End If
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             MsgBox("Unexpected error" + Err.Number.ToString() + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString() & "/" & System.DateTime.Now.Month.ToString() & "/" & System.DateTime.Now.Year.ToString() & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
         End If
+        myFont1.Dispose()
+        myFont2.Dispose()
+        myFont3.Dispose()
+        myFont4.Dispose()
+        myFont5.Dispose()
+        myFont6.Dispose()
     End Sub
 End Class
