@@ -87,6 +87,9 @@ Partial Public Class InsRicevutaFiscale
             objConnection.Close()
         End If
 fineriempimisura:
+        If objConnection.State <> ConnectionState.Closed Then
+            objConnection.Close()
+        End If
         ' Err.Number is 0 when the label is reached without an error, so the message and the log
         ' entry appear only after a failure.
         If Err.Number <> 0 Then
@@ -137,6 +140,9 @@ fineriempimisura:
             objConnection.Close()
         End If
 fineriempipagamento:
+        If objConnection.State <> ConnectionState.Closed Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
              "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -276,9 +282,9 @@ fineriempipagamento:
         Else
             Button5.Enabled = False
         End If
-        ' The text is converted to a number for both comparisons. Button9 is on only for values
+        ' The converted value DISPONIBILE is used for both comparisons. Button9 is on only for values
         ' above 0 and below 100.01.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        If DISPONIBILE > 0 And DISPONIBILE < 100.01 Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
@@ -290,8 +296,8 @@ fineriempipagamento:
         Dim DISPONIBILE As Double
         DISPONIBILE = CDbl(TextBox14.Text)
         Dim TOTALE As Double
-        TOTALE = CDbl(TextBox12.Text)
-        ' Here the limit is the price in TextBox12 alone, not price times quantity as in the
+        TOTALE = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
+        ' Here too the limit is the price in TextBox12 times the quantity in TextBox10, as in the
         ' text-box handlers.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And DISPONIBILE <= TOTALE Then
             Button5.Enabled = True
@@ -304,7 +310,7 @@ fineriempipagamento:
         Dim DISPONIBILE As Double
         DISPONIBILE = CDbl(TextBox14.Text)
         Dim TOTALE As Double
-        TOTALE = CDbl(TextBox12.Text)
+        TOTALE = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And DISPONIBILE <= TOTALE Then
             Button5.Enabled = True
         Else
