@@ -119,6 +119,8 @@ Partial Public Class InsRicevutaFiscale
 ' Success also falls through to this label. Err.Number is then 0, so nothing is shown or logged.
 Gestione_Errore:
         If Err.Number <> 0 Then
+            If r IsNot Nothing AndAlso Not r.IsClosed Then r.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts are not zero-padded, so 9:05 is written as "9:5".
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
