@@ -8,8 +8,11 @@ Imports System.Windows.Forms.DataGridViewCell
 Partial Public Class InsRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
+    Private emissioneRiuscita As Boolean
+
     Private Sub emettifattura()
         On Error GoTo errore
+        emissioneRiuscita = False
         Dim PrezzoUni, Quantita As String
         Dim PrezzoIVA As String
         Dim Un, Descrizione, Importo As String
@@ -46,6 +49,7 @@ Partial Public Class InsRicevutaFiscale
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim tx As OleDbTransaction = objConnection.BeginTransaction()
         creacomandos.Connection = objConnection
         Dim IDR As Integer = CInt(TextBox1.Text)
         Dim Giorno, Mese, Anno, Numero As Integer
@@ -60,11 +64,11 @@ Partial Public Class InsRicevutaFiscale
         ComboBox4.Text = ComboBox4.Text.Replace("'", "''")
         Dim query As String = "INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Pagata,DataPag) VALUES (" & TextBox1.Text & "," & Giorno & "," & Mese & "," & Anno & ",'" & ComboBox4.Text & "','" & TextBox15.Text.Replace("'", "''") & "','" & TextBox16.Text.Replace("'", "''") & "','" & TextBox17.Text.Replace("'", "''") & "','" & ComboBox6.Text.Replace("'", "''") & "','" & stampaok & "','" & datastring & "')"
 
-        creacomandofatturaricl = New OleDbCommand(query, objConnection)
+        creacomandofatturaricl = New OleDbCommand(query, objConnection, tx)
         Dim leggireggrel As OleDbDataAdapter = creacomandofatturaricl.ExecuteScalar
         ComboBox4.Text = ComboBox4.Text.Replace("''", "'")
 
-        trovaidricf = New OleDbCommand("SELECT ID FROM RicevuteFiscali WHERE Numero=" & TextBox1.Text & " AND Anno=" & Anno & "", objConnection)
+        trovaidricf = New OleDbCommand("SELECT ID FROM RicevuteFiscali WHERE Numero=" & TextBox1.Text & " AND Anno=" & Anno & "", objConnection, tx)
         IDNumro = trovaidricf.ExecuteReader
 
         IDNumro.Read()
@@ -75,7 +79,7 @@ Partial Public Class InsRicevutaFiscale
         Dim quantefatture As OleDbCommand
         Dim leggifatture As OleDbDataReader
         query = "SELECT count(*) FROM DatiFatture"
-        quantefatture = New OleDbCommand(query, objConnection)
+        quantefatture = New OleDbCommand(query, objConnection, tx)
         leggifatture = quantefatture.ExecuteReader
         leggifatture.Read()
         Dim disponibilitàfatture As Object = leggifatture.Item(0)
@@ -85,7 +89,7 @@ Partial Public Class InsRicevutaFiscale
             query = "SELECT * FROM DatiFatture"
             Dim datifatture As OleDbCommand
             Dim leggidatifatture As OleDbDataReader
-            datifatture = New OleDbCommand(query, objConnection)
+            datifatture = New OleDbCommand(query, objConnection, tx)
             leggidatifatture = datifatture.ExecuteReader
             leggidatifatture.Read()
             NomeAzz = leggidatifatture.Item(1).ToString
@@ -113,12 +117,12 @@ Partial Public Class InsRicevutaFiscale
 
         query = "INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & IDR & "," & Principale.IVA1.Text & "," & Principale.IVA2.Text & "," & Principale.IVA3.Text & "," & Principale.IVA4.Text & ")"
 
-        Dim datiiva As OleDbCommand = New OleDbCommand(query, objConnection)
+        Dim datiiva As OleDbCommand = New OleDbCommand(query, objConnection, tx)
         Dim leggidatiiva As OleDbDataAdapter = datiiva.ExecuteScalar
 
         ''// << Inserisce Dati Numero della Ricevuta Fiscale nella Tabella "IntestazioneRicevutaFiscale con Collegamento Dati Già Trovati ed Inseriti >>
         query = "INSERT INTO IntestazioneRicevutaFiscale(Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & IDR & ",'" & NomeAzz & "','" & ViaAz & "','" & NAz & "','" & CapAz & "','" & CittàAz & "','" & StatoAz & "','" & PivaAz & "','" & reggAz & "','" & CFAz & "','" & CodFiscaleAz & "')"
-        Dim IntestRic As OleDbCommand = New OleDbCommand(query, objConnection)
+        Dim IntestRic As OleDbCommand = New OleDbCommand(query, objConnection, tx)
         Dim leggiIntRic As OleDbDataAdapter = IntestRic.ExecuteScalar
 
         Dim CLuse As String = ""
@@ -131,7 +135,7 @@ Partial Public Class InsRicevutaFiscale
 
         query = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLuse & ""
 
-        Dim comandominimoric As OleDbCommand = New OleDbCommand(query, objConnection)
+        Dim comandominimoric As OleDbCommand = New OleDbCommand(query, objConnection, tx)
         Dim readerminimoric As OleDbDataReader = comandominimoric.ExecuteReader
 
         readerminimoric.Read()
@@ -139,7 +143,7 @@ Partial Public Class InsRicevutaFiscale
 
             query = "SELECT * FROM Anagrafica WHERE ID=" & CLuse & ""
 
-            Dim clientericf As OleDbCommand = New OleDbCommand(query, objConnection)
+            Dim clientericf As OleDbCommand = New OleDbCommand(query, objConnection, tx)
             Dim leggiclientericf As OleDbDataReader = clientericf.ExecuteReader
             leggiclientericf.Read()
 
@@ -180,13 +184,13 @@ Partial Public Class InsRicevutaFiscale
                 End If
             End If
             query = "INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & IDR & ",'" & RagSociale & "','" & Cognome & "','" & Nome & "','" & Via & "','" & N & "','" & CAP & "','" & Città & "','" & Stato & "','" & Provincia & "','" & Piva & "','" & Eu & "','" & tipocliente & "')"
-            Dim InserisciclientericF As OleDbCommand = New OleDbCommand(query, objConnection)
+            Dim InserisciclientericF As OleDbCommand = New OleDbCommand(query, objConnection, tx)
 
             Dim leggiInserisciclientericF As OleDbDataAdapter = InserisciclientericF.ExecuteScalar
 
             ''// << Inserimento Dati Cliente nella Tabella "ClienteRicevutaFiscale"
         Else
-            If CLuse = 0 Then
+            If Immediata = 0 Then
                 MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La Ricevuta Fiscale sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
             End If
             ComboBox1.Text = ComboBox1.Text.Replace("'", "''")
@@ -212,7 +216,7 @@ Partial Public Class InsRicevutaFiscale
             End If
 
             query = "INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & IDR & ",'" & TextBox20.Text & "','" & TextBox19.Text & "','" & TextBox21.Text & "','" & TextBox4.Text & "','" & TextBox5.Text & "','" & TextBox7.Text & "','" & TextBox3.Text & "','" & TextBox8.Text & "','" & TextBox9.Text & "','" & TextBox18.Text & "','" & TextBox22.Text & "','" & tipocliente & "')"
-            Dim InserisciclientericF As OleDbCommand = New OleDbCommand(query, objConnection)
+            Dim InserisciclientericF As OleDbCommand = New OleDbCommand(query, objConnection, tx)
             Dim leggiInserisciclientericF As OleDbDataAdapter = InserisciclientericF.ExecuteScalar
 
             ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
@@ -249,12 +253,12 @@ Partial Public Class InsRicevutaFiscale
 
             ''// << Inserimento Dei dati che compongono il corpo della Ricevuta Fiscale >>
             query = "INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & IDR & ",'" & Importo & "','" & Descrizione & "','" & Un & "','" & Quantita & "','" & ImportoEuro & "','" & Prez3 & "','" & PrezzoUni & "','" & PrezzoIVA & "')"
-            Dim contenutorf As OleDbCommand = New OleDbCommand(query, objConnection)
+            Dim contenutorf As OleDbCommand = New OleDbCommand(query, objConnection, tx)
             Dim rfrf As OleDbDataAdapter = contenutorf.ExecuteScalar
         Next
 
         query = "SELECT max(ID) FROM RicevuteFiscali"
-        Dim datincf As OleDbCommand = New OleDbCommand(query, objConnection)
+        Dim datincf As OleDbCommand = New OleDbCommand(query, objConnection, tx)
         Dim IDRRF As OleDbDataReader = datincf.ExecuteReader
         IDRRF.Read()
 
@@ -266,7 +270,7 @@ Partial Public Class InsRicevutaFiscale
 
         query = "INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & Numero & "','" & arDA & "')"
 
-        Dim logicarf As OleDbCommand = New OleDbCommand(query, objConnection)
+        Dim logicarf As OleDbCommand = New OleDbCommand(query, objConnection, tx)
         Dim ridrf As OleDbDataAdapter = logicarf.ExecuteScalar
 
         ''// << PARTE INSERIMENTO ARTICOLI IVA ESENTE >>
@@ -278,15 +282,15 @@ Partial Public Class InsRicevutaFiscale
             Dim NoteArtIvaA As String = TextBox13.Text
             TextBox13.Text = TextBox13.Text.Replace("''", "'")
             query = "INSERT INTO Table03RF (Codice,CampoA1,Note1) VALUES ('" & Numero.ToString & "','" & CODARESE & "','" & NoteArtIvaA & "')"
-            Dim inserisciarticoloesente As OleDbCommand = New OleDbCommand(query, objConnection)
+            Dim inserisciarticoloesente As OleDbCommand = New OleDbCommand(query, objConnection, tx)
             Dim leggiinserisciarticoloesente As OleDbDataAdapter = inserisciarticoloesente.ExecuteScalar
             query = "SELECT ID FROM Table03RF WHERE Codice='" & Numero & "'"
-            Dim IDRicercaArticolo As OleDbCommand = New OleDbCommand(query, objConnection)
+            Dim IDRicercaArticolo As OleDbCommand = New OleDbCommand(query, objConnection, tx)
             Dim leggiIDRicercaArticolo As OleDbDataReader = IDRicercaArticolo.ExecuteReader
             leggiIDRicercaArticolo.Read()
             Dim ValoreID As Object = leggiIDRicercaArticolo.Item(0)
             leggiIDRicercaArticolo.Close()
-            Dim link As OleDbCommand = New OleDbCommand("UPDATE RicevuteFiscali SET ARTIVA='" & ValoreID.ToString & "' WHERE ID=" & Numero & "", objConnection)
+            Dim link As OleDbCommand = New OleDbCommand("UPDATE RicevuteFiscali SET ARTIVA='" & ValoreID.ToString & "' WHERE ID=" & Numero & "", objConnection, tx)
             Dim leggilink As OleDbDataAdapter = link.ExecuteScalar
         End If
         ''// << FINE PARTE INSERIMENTO ARTICOLI IVA ESENTE >>
@@ -298,8 +302,9 @@ Partial Public Class InsRicevutaFiscale
         Dim Op As String = Principale.TextBox6.Text
         Op = Op.Replace("'", "''")
 
-        Dim comandoope As OleDbCommand = New OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Emessa la Ricevuta Fiscale N°" & TextBox1.Text & " del " & TextBox2.Text & "','" & Op & "');", objConnection)
+        Dim comandoope As OleDbCommand = New OleDbCommand("INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Emessa la Ricevuta Fiscale N°" & TextBox1.Text & " del " & TextBox2.Text & "','" & Op & "');", objConnection, tx)
         Dim leggicomando As OleDbDataAdapter = comandoope.ExecuteScalar
+        tx.Commit()
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -310,9 +315,14 @@ Partial Public Class InsRicevutaFiscale
             objConnection.Close()
         End If
         Immediata = 0
+        emissioneRiuscita = True
         Exit Sub
 
 errore:
+        If readerminimoric IsNot Nothing Then readerminimoric.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " " & "in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -326,7 +336,7 @@ errore:
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then TextBox15.Text = ""
     End Sub
 
     Private Sub TextBox16_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox16.KeyPress
@@ -336,7 +346,7 @@ errore:
     End Sub
 
     Private Sub TextBox16_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then TextBox16.Text = ""
     End Sub
 
     Private Sub TextBox17_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
@@ -346,7 +356,7 @@ errore:
     End Sub
 
     Private Sub TextBox17_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then TextBox17.Text = ""
     End Sub
 
     Private Sub DataGridView1_CellContentClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
@@ -363,6 +373,7 @@ errore:
         Immediata = 1
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or (TextBox19.Text <> "" And TextBox21.Text <> "")) And ComboBox4.Text <> "" Then
             emettifattura()
+            If Not emissioneRiuscita Then Exit Sub
             MsgBox("Rivevuta Fiscale emessa")
             richiedistampa()
             cancellatutto()
