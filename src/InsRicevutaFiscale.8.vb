@@ -37,8 +37,8 @@ Partial Public Class InsRicevutaFiscale
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
         ' From here on, any error jumps to L0 and skips the rest of the page, including setting
-        ' HasMorePages, resetting the counters and closing the connection. HasMorePages keeps its
-        ' default of False, so printing stops.
+        ' HasMorePages and resetting the counters. HasMorePages keeps its default of False, so
+        ' printing stops.
         On Error GoTo L0
 
         Dim strSQL As String
@@ -54,7 +54,9 @@ Partial Public Class InsRicevutaFiscale
         ' With a logo file, the header goes under the 200x100 logo in 7 pt at 10 px steps from y
         ' 111. Without one, it starts at y 20 in 11 pt bold at 25 px steps.
         If IO.File.Exists(strlogotitolo) Then
-            e.Graphics.DrawImage(Image.FromFile(strlogotitolo), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(strlogotitolo)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
             i = rs(1).ToString
             e.Graphics.DrawString(i, fnt0, Brushes.Black, 40, 111)
             i = rs(2).ToString & "   N° " & rs(3).ToString
@@ -265,19 +267,20 @@ Partial Public Class InsRicevutaFiscale
                 If nicontatore = ENDC - 1 Then
 
                     ' Keeps the text up to the comma plus one decimal: 123,456 becomes "123,4".
-                    ' Without a comma, IndexOf gives -1 and only the first character is kept: 150
-                    ' becomes "1". This text only sizes the x offset.
-                    stmpimponibileiva1 = dblimponibileiva1.ToString.Substring(0, dblimponibileiva1.ToString.IndexOf(",") + 2)
-                    ' Values with a decimal comma get "0" appended and shift 10 px right, so 12,5
+                    ' Without a comma, the whole text is kept: 150
+                    ' stays "150". This text only sizes the x offset.
+                    stmpimponibileiva1 = If(dblimponibileiva1.ToString.IndexOf(",") < 0, dblimponibileiva1.ToString, dblimponibileiva1.ToString.Substring(0, dblimponibileiva1.ToString.IndexOf(",") + 2))
+                    ' Values with one decimal get "0" appended and shift 10 px right, so 12,5
                     ' prints as "12,50". Whole values get ",00" and no shift.
                     If UBound(Split(dblimponibileiva1, ",")) = 1 Then
-                        If stmpimponibileiva1.LastIndexOf(",") = stmpimponibileiva1.Length - 2 Then
+                        If dblimponibileiva1.ToString.LastIndexOf(",") = dblimponibileiva1.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpimponibileiva1.LastIndexOf(",") = stmpimponibileiva1.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -295,15 +298,16 @@ Partial Public Class InsRicevutaFiscale
                     dbliva1 = "0,00"
                     e.Graphics.DrawString(dbliva1 & ",00", fnt4, Brushes.Black, 300 - Int(dbliva1.ToString.Length) * 5 + lngContaNeg, 873)
 
-                    stmpimponibileiva2 = dblimponibileiva2.ToString.Substring(0, dblimponibileiva2.ToString.IndexOf(",") + 2)
+                    stmpimponibileiva2 = If(dblimponibileiva2.ToString.IndexOf(",") < 0, dblimponibileiva2.ToString, dblimponibileiva2.ToString.Substring(0, dblimponibileiva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(dblimponibileiva2, ",")) = 1 Then
-                        If stmpimponibileiva2.LastIndexOf(",") = stmpimponibileiva2.Length - 2 Then
+                        If dblimponibileiva2.ToString.LastIndexOf(",") = dblimponibileiva2.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpimponibileiva2.LastIndexOf(",") = stmpimponibileiva2.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -319,15 +323,16 @@ Partial Public Class InsRicevutaFiscale
                     ' AwayFromZero rounds 10,125 to 10,13. The default banker's rounding would
                     ' give 10,12.
                     dbliva2 = Math.Round(dbliva2, 2, MidpointRounding.AwayFromZero)
-                    stmpiva2 = dbliva2.ToString.Substring(0, dbliva2.ToString.IndexOf(",") + 2)
+                    stmpiva2 = If(dbliva2.ToString.IndexOf(",") < 0, dbliva2.ToString, dbliva2.ToString.Substring(0, dbliva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(dbliva2, ",")) = 1 Then
-                        If stmpiva2.LastIndexOf(",") = stmpiva2.Length - 2 Then
+                        If dbliva2.ToString.LastIndexOf(",") = dbliva2.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpiva2.LastIndexOf(",") = stmpiva2.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -336,15 +341,16 @@ Partial Public Class InsRicevutaFiscale
                     End If
                     e.Graphics.DrawString(dbliva2 & lngContaComp, fnt4, Brushes.Black, 300 - Int(stmpiva2.ToString.Length) * 5 + lngContaNeg, 895)
 
-                    stmpimponibileiva3 = dblimponibileiva3.ToString.Substring(0, dblimponibileiva3.ToString.IndexOf(",") + 2)
+                    stmpimponibileiva3 = If(dblimponibileiva3.ToString.IndexOf(",") < 0, dblimponibileiva3.ToString, dblimponibileiva3.ToString.Substring(0, dblimponibileiva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(dblimponibileiva3, ",")) = 1 Then
-                        If stmpimponibileiva3.LastIndexOf(",") = stmpimponibileiva3.Length - 2 Then
+                        If dblimponibileiva3.ToString.LastIndexOf(",") = dblimponibileiva3.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpimponibileiva3.LastIndexOf(",") = stmpimponibileiva3.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -356,15 +362,16 @@ Partial Public Class InsRicevutaFiscale
 
                     dbliva3 = (dblimponibileiva3 - dblIVA4Ai3) / 100 * Principale.IVA3.Text
                     dbliva3 = Math.Round(dbliva3, 2, MidpointRounding.AwayFromZero)
-                    stmpiva3 = dbliva3.ToString.Substring(0, dbliva3.ToString.IndexOf(",") + 2)
+                    stmpiva3 = If(dbliva3.ToString.IndexOf(",") < 0, dbliva3.ToString, dbliva3.ToString.Substring(0, dbliva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(dbliva3, ",")) = 1 Then
-                        If stmpiva3.LastIndexOf(",") = stmpiva3.Length - 2 Then
+                        If dbliva3.ToString.LastIndexOf(",") = dbliva3.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpiva3.LastIndexOf(",") = stmpiva3.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -373,15 +380,16 @@ Partial Public Class InsRicevutaFiscale
                     End If
                     e.Graphics.DrawString(dbliva3 & lngContaComp, fnt4, Brushes.Black, 300 - Int(stmpiva3.ToString.Length) * 5 + lngContaNeg, 917)
 
-                    stmpimponibileiva4 = dblimponibileiva4.ToString.Substring(0, dblimponibileiva4.ToString.IndexOf(",") + 2)
+                    stmpimponibileiva4 = If(dblimponibileiva4.ToString.IndexOf(",") < 0, dblimponibileiva4.ToString, dblimponibileiva4.ToString.Substring(0, dblimponibileiva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(stmpimponibileiva4, ",")) = 1 Then
-                        If stmpimponibileiva4.LastIndexOf(",") = stmpimponibileiva4.Length - 2 Then
+                        If dblimponibileiva4.ToString.LastIndexOf(",") = dblimponibileiva4.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpimponibileiva4.LastIndexOf(",") = stmpimponibileiva4.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -393,15 +401,16 @@ Partial Public Class InsRicevutaFiscale
 
                     dbliva4 = (dblimponibileiva4 - dblIVA3Ai4) / 100 * Principale.IVA4.Text
                     dbliva4 = Math.Round(dbliva4, 2, MidpointRounding.AwayFromZero)
-                    stmpiva4 = dbliva4.ToString.Substring(0, dbliva4.ToString.IndexOf(",") + 2)
+                    stmpiva4 = If(dbliva4.ToString.IndexOf(",") < 0, dbliva4.ToString, dbliva4.ToString.Substring(0, dbliva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(dbliva4, ",")) = 1 Then
-                        If stmpiva4.LastIndexOf(",") = stmpiva4.Length - 2 Then
+                        If dbliva4.ToString.LastIndexOf(",") = dbliva4.ToString.Length - 2 Then
                             lngContaNeg = 10
                             lngContaComp = "0"
                         ElseIf stmpiva4.LastIndexOf(",") = stmpiva4.Length - 1 Then
                             lngContaNeg = 20
                             lngContaComp = "00"
                         Else
+                            lngContaNeg = 10
                             lngContaComp = ""
                         End If
                     Else
@@ -418,15 +427,16 @@ Partial Public Class InsRicevutaFiscale
             ' out.
             dblimponibile = dblIVA5Ai4 + dblIVA5Ai5 + dblIVA4Ai3 + dblIVA3Ai4
 
-            stmptotimponibile = dblimponibile.ToString.Substring(0, dblimponibile.ToString.IndexOf(",") + 2)
+            stmptotimponibile = If(dblimponibile.ToString.IndexOf(",") < 0, dblimponibile.ToString, dblimponibile.ToString.Substring(0, dblimponibile.ToString.IndexOf(",") + 2))
             If UBound(Split(dblimponibile, ",")) = 1 Then
-                If stmptotimponibile.LastIndexOf(",") = stmptotimponibile.Length - 2 Then
+                If dblimponibile.ToString.LastIndexOf(",") = dblimponibile.ToString.Length - 2 Then
                     lngContaNeg = 10
                     lngContaComp = "0"
                 ElseIf stmptotimponibile.LastIndexOf(",") = stmptotimponibile.Length - 1 Then
                     lngContaNeg = 20
                     lngContaComp = "00"
                 Else
+                    lngContaNeg = 10
                     lngContaComp = ""
                 End If
             Else
@@ -439,15 +449,16 @@ Partial Public Class InsRicevutaFiscale
             ' 90.
             dbliva = dblimponibileiva1 + dblimponibileiva2 + dblimponibileiva3 + dblimponibileiva4
 
-            stmpiva = dbliva.ToString.Substring(0, dbliva.ToString.IndexOf(",") + 2)
+            stmpiva = If(dbliva.ToString.IndexOf(",") < 0, dbliva.ToString, dbliva.ToString.Substring(0, dbliva.ToString.IndexOf(",") + 2))
             If UBound(Split(dbliva, ",")) = 1 Then
-                If stmpiva.LastIndexOf(",") = stmpiva.Length - 2 Then
+                If dbliva.ToString.LastIndexOf(",") = dbliva.ToString.Length - 2 Then
                     lngContaNeg = 10
                     lngContaComp = "0"
                 ElseIf stmpiva.LastIndexOf(",") = stmpiva.Length - 1 Then
                     lngContaNeg = 20
                     lngContaComp = "00"
                 Else
+                    lngContaNeg = 10
                     lngContaComp = ""
                 End If
             Else
@@ -460,15 +471,16 @@ Partial Public Class InsRicevutaFiscale
             ' non-numeric box raises an error and jumps to L0, leaving the totals unprinted.
             dblimponibiletot = dbliva - dblimponibile + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
 
-            stmpimponibiletot = dblimponibiletot.ToString.Substring(0, stmpimponibiletot.ToString.IndexOf(",") + 2)
+            stmpimponibiletot = If(dblimponibiletot.ToString.IndexOf(",") < 0, dblimponibiletot.ToString, dblimponibiletot.ToString.Substring(0, dblimponibiletot.ToString.IndexOf(",") + 2))
             If UBound(Split(dblimponibiletot, ",")) = 1 Then
-                If stmpimponibiletot.LastIndexOf(",") = stmpimponibiletot.Length - 2 Then
+                If dblimponibiletot.ToString.LastIndexOf(",") = dblimponibiletot.ToString.Length - 2 Then
                     lngContaNeg = 10
                     lngContaComp = "0"
                 ElseIf stmpimponibiletot.LastIndexOf(",") = stmpimponibiletot.Length - 1 Then
                     lngContaNeg = 20
                     lngContaComp = "00"
                 Else
+                    lngContaNeg = 10
                     lngContaComp = ""
                 End If
             Else
@@ -479,15 +491,16 @@ Partial Public Class InsRicevutaFiscale
 
             dbliva1tot = dbliva1 + dbliva2 + dbliva3 + dbliva4
 
-            stmpiva1tot = dbliva1tot.ToString.Substring(0, dbliva1tot.ToString.IndexOf(",") + 2)
+            stmpiva1tot = If(dbliva1tot.ToString.IndexOf(",") < 0, dbliva1tot.ToString, dbliva1tot.ToString.Substring(0, dbliva1tot.ToString.IndexOf(",") + 2))
             If UBound(Split(dbliva1tot, ",")) = 1 Then
-                If stmpiva1tot.LastIndexOf(",") = stmpiva1tot.Length - 2 Then
+                If dbliva1tot.ToString.LastIndexOf(",") = dbliva1tot.ToString.Length - 2 Then
                     lngContaNeg = 10
                     lngContaComp = "0"
                 ElseIf stmpiva1tot.LastIndexOf(",") = stmpiva1tot.Length - 1 Then
                     lngContaNeg = 20
                     lngContaComp = "00"
                 Else
+                    lngContaNeg = 10
                     lngContaComp = ""
                 End If
             Else
@@ -580,11 +593,19 @@ Partial Public Class InsRicevutaFiscale
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' The shared connection is opened at the start if it was closed. It is only closed here
-        ' when the page finishes without jumping to L0.
+        ' The shared connection is opened at the start if it was closed. It is closed here, or at
+        ' L0 after an error.
         If objConnection.State = Data.ConnectionState.Open Then objConnection.Close()
 
 L0:
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+        If objConnection.State = Data.ConnectionState.Open Then objConnection.Close()
+        fnt.Dispose()
+        fnt4.Dispose()
+        FontPiccolo.Dispose()
+        FontPiccolo10.Dispose()
+        FontPiccolo16.Dispose()
+        fnt0.Dispose()
 
         ' Err is nonzero only when an error after the second On Error statement brought execution
         ' here.
