@@ -93,6 +93,10 @@ ErrRoutine:
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         On Error GoTo ErrRoutine
 
+        Dim orig1 As String = TextBox1.Text, orig2 As String = TextBox2.Text, orig3 As String = TextBox3.Text
+        Dim orig5 As String = TextBox5.Text, orig6 As String = TextBox6.Text, orig7 As String = TextBox7.Text
+        Dim origCombo As String = ComboBox1.Text
+
         Dim cmdOleDB As New OleDbCommand ' lo scasso per l'OleDb
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -235,7 +239,7 @@ ErrRoutine:
 
         End If
 
-        If ComboBox1.Text = "Amministratore" Then
+        If ComboBox1.Text = "Amministratore" AndAlso riga = 0 Then
 
             If objConnection.State = ConnectionState.Closed Then
                 objConnection.Open()
@@ -328,6 +332,11 @@ ErrRoutine:
 
 ErrRoutine:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
+            If objConnection2.State <> ConnectionState.Closed Then objConnection2.Close()
+            TextBox1.Text = orig1 : TextBox2.Text = orig2 : TextBox3.Text = orig3
+            TextBox5.Text = orig5 : TextBox6.Text = orig6 : TextBox7.Text = orig7
+            ComboBox1.Text = origCombo
             ' se sono qui vuol dire che è successo qualche cosazza
             MsgBox("Unexpected error" & Str$(Err.Number) & " in Form " & Me.Name.ToString & _
             vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
