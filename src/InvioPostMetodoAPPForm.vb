@@ -85,8 +85,12 @@ Public Class InvioPostMetodoAPPForm
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         If TextBox1.Text.Replace(" ", "") <> "" And TextBox2.Text.Replace(" ", "") <> "" And TextBox3.Text.Replace(" ", "") <> "" Then
             MsgBox("Attendere la fine del trasferimento dati.")
-            NuovoInvioMA()
-            MsgBox("L'elenco visualizzato è stato inoltrato alla rubrica MetodoAPP.", MsgBoxStyle.Information)
+            Try
+                NuovoInvioMA()
+                MsgBox("L'elenco visualizzato è stato inoltrato alla rubrica MetodoAPP.", MsgBoxStyle.Information)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
+            End Try
         Else
             MsgBox("I campi non possono essere vuoti!!! Impossibile Procedere!!!", MsgBoxStyle.Critical)
         End If
@@ -108,7 +112,7 @@ Public Class InvioPostMetodoAPPForm
 
         aaaUserPost = TextBox2.Text
         aaaPWDPost = TextBox3.Text
-        POSTData = System.Text.Encoding.ASCII.GetBytes("usr=" & aaaUserPost & "&psw=" & aaaPWDPost)
+        POSTData = System.Text.Encoding.ASCII.GetBytes("usr=" & Uri.EscapeDataString(aaaUserPost) & "&psw=" & Uri.EscapeDataString(aaaPWDPost))
         response = Page.UploadData(TextBox1.Text.Replace("addcontact.asp", "delallcontacts.asp"), "POST", POSTData)
 
 
@@ -147,12 +151,13 @@ Public Class InvioPostMetodoAPPForm
 
                     Page.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
 
-                    aaaBodyPost = "usr=" & TextBox2.Text & "&psw=" & TextBox3.Text & "&nvis=" & ID & "&cell=" & Ntel & "&note=" & nome
+                    aaaBodyPost = "usr=" & Uri.EscapeDataString(TextBox2.Text) & "&psw=" & Uri.EscapeDataString(TextBox3.Text) & "&nvis=" & Uri.EscapeDataString(ID) & "&cell=" & Uri.EscapeDataString(Ntel) & "&note=" & Uri.EscapeDataString(nome)
                     POSTData = System.Text.Encoding.ASCII.GetBytes(aaaBodyPost)
                     response = Page.UploadData(TextBox1.Text, "POST", POSTData)
                 End If
             Next
         Catch ex As Exception
+            Throw
         End Try
 
 
