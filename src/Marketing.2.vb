@@ -67,16 +67,17 @@ Partial Public Class Marketing
                 Dim Lettore3, Lettore4 As OleDbDataReader
                 Dim NItem1 As Integer
 
-                Query = "SELECT Count(*) FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE CampoA11=?)"
+                Query = "SELECT Count(*) FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE " & If(IsDBNull(Lettore2.Item(0)), "CampoA11 IS NULL", "CampoA11=?") & ")"
                 Comando3 = New OleDbCommand(Query, objConnection)
-                Comando3.Parameters.AddWithValue("@CampoA11", Lettore2.Item(0).ToString)
+                If Not IsDBNull(Lettore2.Item(0)) Then Comando3.Parameters.AddWithValue("@CampoA11", Lettore2.Item(0).ToString)
                 Lettore3 = Comando3.ExecuteReader
                 Lettore3.Read()
                 NItem1 = Lettore3.Item(0)
+                Lettore3.Close()
                 If NItem1 > 0 Then
-                    Query = "SELECT CampoA6 FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE CampoA11=?) ORDER BY CampoA6"
+                    Query = "SELECT CampoA6 FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE " & If(IsDBNull(Lettore2.Item(0)), "CampoA11 IS NULL", "CampoA11=?") & ") ORDER BY CampoA6"
                     Comando4 = New OleDbCommand(Query, objConnection)
-                    Comando4.Parameters.AddWithValue("@CampoA11", Lettore2.Item(0).ToString)
+                    If Not IsDBNull(Lettore2.Item(0)) Then Comando4.Parameters.AddWithValue("@CampoA11", Lettore2.Item(0).ToString)
                     Lettore4 = Comando4.ExecuteReader
                     For p = 0 To NItem1 - 1
 
@@ -89,10 +90,12 @@ Partial Public Class Marketing
                         Dim Lettore5 As OleDbDataReader
 
                         Query = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20" _
-                                   & " WHERE CampoA11=? AND CampoA6=?"
+                                   & " WHERE " & If(IsDBNull(Lettore2.Item(0)), "CampoA11 IS NULL", "CampoA11=?") & " AND " & If(IsDBNull(Lettore4.Item(0)), "CampoA6 IS NULL", "CampoA6=?")
                         Comando5 = New OleDbCommand(Query, objConnection)
-                        Comando5.Parameters.AddWithValue("@CampoA11", Lettore2.Item(0).ToString)
-                        Comando5.Parameters.AddWithValue("@CampoA6", Lettore4.Item(0).ToString)
+                        If Not IsDBNull(Lettore2.Item(0)) Then Comando5.Parameters.AddWithValue("@CampoA11", Lettore2.Item(0).ToString)
+                        If Not IsDBNull(Lettore4.Item(0)) Then
+                            Comando5.Parameters.AddWithValue("@CampoA6", Lettore4.Item(0).ToString)
+                        End If
                         Lettore5 = Comando5.ExecuteReader
 
 
@@ -148,6 +151,7 @@ Partial Public Class Marketing
                         Lettore5.Close()
                     Next
                     Lettore4.Read()
+                    Lettore4.Close()
                 End If
             Next
             Lettore2.Close()
@@ -158,6 +162,10 @@ Partial Public Class Marketing
             TextBox1.Text = npezziT
             TextBox2.Text = "€ " & costototaleT
             TextBox3.Text = "€ " & ricavototaleT
+        End If
+
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
     End Sub
 
@@ -239,8 +247,9 @@ Partial Public Class Marketing
 
                 Lettore.Read()
 
+                If IsDBNull(Lettore.Item(0)) Then Continue For
                 dataN = Lettore.Item(0)
-                sesso = Lettore.Item(1)
+                sesso = Lettore.Item(1).ToString
 
                 ' The match is case-sensitive. "M", or any text containing "masch" or "uomo",
                 ' counts as male, and every other non-empty value counts as female.
@@ -267,9 +276,16 @@ Partial Public Class Marketing
                     Catch ex As Exception
                     End Try
                 Else
-                    ' An empty SESSO lands in this third column. This branch is not capped at
-                    ' index 10 and has no Try, so an exception here leaves the method.
-                    contSositUomini(Int((Date.Today.Year - dataN.Year) / 10)) = contSositUomini(Int((Date.Today.Year - dataN.Year) / 10)) + 1
+                    ' An empty SESSO lands in this third column, capped at index 10 like the
+                    ' other branches.
+                    Try
+                        If Int((Date.Today.Year - dataN.Year) / 10) > 10 Then
+                            contSositUomini(10) = contSositUomini(10) + 1
+                        Else
+                            contSositUomini(Int((Date.Today.Year - dataN.Year) / 10)) = contSositUomini(Int((Date.Today.Year - dataN.Year) / 10)) + 1
+                        End If
+                    Catch ex As Exception
+                    End Try
                 End If
 
             Next
