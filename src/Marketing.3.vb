@@ -57,6 +57,7 @@ Partial Public Class Marketing
             Righe.Read()
 
             Dim Contatore2 As Integer = Righe(0)
+            Righe.Close()
             If Contatore2 > 0 Then
                 If Corsia = "*Tutti*" Then
                     Query = "SELECT CampoA10 FROM (SELECT Distinct(CampoA10) FROM Table20 ORDER BY CampoA10)"
@@ -152,7 +153,7 @@ Partial Public Class Marketing
 
                     Righe1X.Close()
                 Next
-                Righe1.Read()
+                Righe1.Close()
             End If
         End If
     End Sub
@@ -213,7 +214,8 @@ Partial Public Class Marketing
                     Dim Righe1X As OleDbDataReader = Comando1X.ExecuteReader
 
                     Righe1X.Read()
-                    NomeMagazzino(ContatoreX) = Righe1X(0)
+                    If NomeMagazzino.Length <= CInt(Righe1(0)) Then ReDim Preserve NomeMagazzino(CInt(Righe1(0)))
+                    NomeMagazzino(CInt(Righe1(0))) = Righe1X(0)
                     Righe1X.Close()
                 Next
                 Righe1.Close()
@@ -244,7 +246,7 @@ Partial Public Class Marketing
                 Righe1.Read()
 
                 If CheckBox1.Checked = True Then
-                    Query = "SELECT SUM(Quantita) FROM Movimenti WHERE Merce=" & Righe1(0) & " AND Tipologia='CARICO' AND (Data>=#" & DateTimePicker1.Value & "# AND DATA<=#" & DateTimePicker2.Value & "#)"
+                    Query = "SELECT SUM(Quantita) FROM Movimenti WHERE Merce=" & Righe1(0) & " AND Tipologia='CARICO' AND (Data>=#" & DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year & "# AND DATA<=#" & DateTimePicker2.Value.Month & "/" & DateTimePicker2.Value.Day & "/" & DateTimePicker2.Value.Year & "#)"
 
                 Else
                     Query = "SELECT SUM(Quantita) FROM Movimenti WHERE Merce=" & Righe1(0) & " AND Tipologia='CARICO'"
