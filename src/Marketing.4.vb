@@ -184,8 +184,7 @@ Partial Public Class Marketing
             oleCmd2.Parameters.AddWithValue("@id", dbReader1(0))
 
             dbReader2 = oleCmd2.ExecuteReader()
-            dbReader2.Read()
-            IDfornitore = dbReader2(0)
+            If dbReader2.Read() Then IDfornitore = dbReader2(0) Else IDfornitore = -1
             dbReader2.Close()
 
             querysearch2 = "SELECT PrezzoV,PrezzoA FROM Materiale WHERE Merce=?"
@@ -213,12 +212,14 @@ Partial Public Class Marketing
 
             ' Finds the grid row whose column 0 holds this supplier ID; if several match, the last
             ' one is used.
+            riga = -1
             For n = 0 To DataGridView6.Rows.Count - 1
                 If DataGridView6.Rows(n).Cells(0).Value = IDfornitore Then
                     riga = n
                 End If
 
             Next
+            If riga = -1 Then Continue For
 
             ' Movements whose supplier ID is -1 are left out of every total.
             If tipologia = "CARICO" And CheckBox3.Checked And IDfornitore <> "-1" Then
