@@ -95,8 +95,9 @@ Partial Public Class Marketing
             Dim strsq4 As OleDbCommand = New OleDbCommand(strsql, objConnection)
             Dim ObjReader7 As OleDbDataReader = strsq4.ExecuteReader
             ObjReader7.Read()
-            Mcf = ObjReader7.Item(0) 'massimo campo 10
+            Dim massimo As Object = ObjReader7.Item(0)
             ObjReader7.Close()
+            Mcf = massimo 'massimo campo 10
         Catch ex As Exception
         End Try
         Dim stringamassimo As String = (Mcf / 10).ToString
@@ -121,12 +122,12 @@ Partial Public Class Marketing
             For i As Integer = 0 To Mcv
                 If cat = "*Tutti*" Then
                     ' fine is always a whole number, so concatenating it into the SQL never
-                    ' inserts a decimal separator. For whole CampoV2 values, band i covers i*fine
-                    ' up to (i+1)*fine-1. With i = 0 the lower bound is -1, so a value of 0 is
+                    ' inserts a decimal separator. Band i covers i*fine up to, but not including,
+                    ' (i+1)*fine. With i = 0 the lower bound is 0, so a value of 0 is
                     ' included.
-                    strsql = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE (CampoV2>" & i * fine - 1 & " AND CampoV2<" & (i + 1) * fine & ")"
+                    strsql = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE (CampoV2>=" & i * fine & " AND CampoV2<" & (i + 1) * fine & ")"
                 Else
-                    strsql = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=? AND (CampoV2>" & i * fine - 1 & " AND CampoV2<" & (i + 1) * fine & ")"
+                    strsql = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=? AND (CampoV2>=" & i * fine & " AND CampoV2<" & (i + 1) * fine & ")"
                 End If
                 strsq2 = New OleDbCommand(strsql, objConnection)
                 ' OLE DB matches "?" placeholders by position, not by name. The parameter is added
@@ -227,27 +228,28 @@ Partial Public Class Marketing
             For i As Integer = 0 To Ma - 1 'foreach a11
                 objReader5.Read()
                 'insieme delle sottocategorie merceologiche con quella categoria
-                strsql = "SELECT Count(*) FROM (SELECT Distinct(CampoA10) FROM Table20 WHERE CampoA11=?)"
+                strsql = "SELECT Count(*) FROM (SELECT Distinct(CampoA10) FROM Table20 WHERE " & Condizione("CampoA11", objReader5.Item(0)) & ")"
                 objCommand6 = New OleDbCommand(strsql, objConnection)
-                objCommand6.Parameters.AddWithValue("@CampoA11", objReader5.Item(0).ToString)
+                If objReader5.Item(0) IsNot DBNull.Value Then objCommand6.Parameters.AddWithValue("@CampoA11", objReader5.Item(0).ToString)
                 objReader6 = objCommand6.ExecuteReader
                 objReader6.Read()
                 Mv = objReader6.Item(0) 'insieme delle merceologiche con quella categoria
+                objReader6.Close()
                 If Mv > 0 Then
-                    strsql = "SELECT CampoA10 FROM (SELECT Distinct(CampoA10) FROM Table20 WHERE CampoA11=?) ORDER BY CampoA10"
+                    strsql = "SELECT CampoA10 FROM (SELECT Distinct(CampoA10) FROM Table20 WHERE " & Condizione("CampoA11", objReader5.Item(0)) & ") ORDER BY CampoA10"
                     Dim strsq2 As OleDbCommand = New OleDbCommand(strsql, objConnection)
-                    strsq2.Parameters.AddWithValue("@CampoA11", objReader5.Item(0).ToString)
+                    If objReader5.Item(0) IsNot DBNull.Value Then strsq2.Parameters.AddWithValue("@CampoA11", objReader5.Item(0).ToString)
                     Dim objReader8 As OleDbDataReader = strsq2.ExecuteReader
                     ' Reads the reader Mv times, so the count query and this DISTINCT CampoA10
                     ' list, with the same filter, must yield the same number of rows.
                     For x As Integer = 0 To Mv - 1
                         objReader8.Read()
-                        strsql = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=? AND CampoA10=?"
+                        strsql = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE " & Condizione("CampoA11", objReader5.Item(0)) & " AND " & Condizione("CampoA10", objReader8.Item(0))
                         Dim strsql3 As OleDbCommand = New OleDbCommand(strsql, objConnection)
                         ' The parameters are positional, so this order must match the order of the
-                        ' two "?" in the SQL: CampoA11 first, then CampoA10.
-                        strsql3.Parameters.AddWithValue("@CampoA11", objReader5.Item(0).ToString)
-                        strsql3.Parameters.AddWithValue("@CampoA10", objReader8.Item(0).ToString)
+                        ' "?" in the SQL: CampoA11 first, then CampoA10.
+                        If objReader5.Item(0) IsNot DBNull.Value Then strsql3.Parameters.AddWithValue("@CampoA11", objReader5.Item(0).ToString)
+                        If objReader8.Item(0) IsNot DBNull.Value Then strsql3.Parameters.AddWithValue("@CampoA10", objReader8.Item(0).ToString)
                         Dim ObjReader7 As OleDbDataReader = strsql3.ExecuteReader
                         ObjReader7.Read()
                         DataGridView3.Rows.Add(1)
@@ -279,6 +281,7 @@ Partial Public Class Marketing
                         ObjReader7.Close()
                     Next x
                     objReader8.Read()
+                    objReader8.Close()
                 End If
             Next i
             objReader5.Close()
@@ -287,4 +290,9 @@ Partial Public Class Marketing
             TextBox6.Text = "€ " & estremoprec
         End If
     End Sub
+
+    Private Function Condizione(campo As String, valore As Object) As String
+        If valore Is DBNull.Value Then Return campo & " IS NULL"
+        Return campo & "=?"
+    End Function
 End Class
