@@ -113,6 +113,8 @@ Errore:
             Dim elencoerrori As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(elencoerrori, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute _
             & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If lettoreDDT IsNot Nothing AndAlso Not lettoreDDT.IsClosed Then lettoreDDT.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
     End Sub
 
@@ -135,5 +137,6 @@ Errore:
         ' With no printer name set, the preview uses the default printer.
         If Principale.TextBox8.Text <> "" Then PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text 'sTampante
         PrintPreviewDialog1.ShowDialog()
+        PrintPreviewDialog1.Dispose()
     End Sub
 End Class
