@@ -57,6 +57,7 @@ Partial Public Class ModDDT
         Dim TotImponibileSTAMPA1 As String
         Dim RigaExc() As String
         Dim LOGO As Image
+        Dim LogoFile As Image
 
         myfont = New Drawing.Font("Arial", 8)
         myfont1 = New Drawing.Font("Arial", 10)
@@ -79,7 +80,8 @@ Partial Public Class ModDDT
         ' With a logo, the header moves below the 200×100 image in 7 pt bold. Without one, it uses
         ' 11 pt bold from the top of the page.
         If IO.File.Exists(filename) Then
-            e.Graphics.DrawImage(Image.FromFile(filename), 40, 10, 200, 100)
+            LogoFile = Image.FromFile(filename)
+            e.Graphics.DrawImage(LogoFile, 40, 10, 200, 100)
             ValoreStringa = (MyReader.Item(1)).ToString
             e.Graphics.DrawString(ValoreStringa, myfont4, Brushes.Black, 40, 111)
             ValoreStringa = (MyReader.Item(2)).ToString & "   N° " & (MyReader.Item(3)).ToString
@@ -249,7 +251,7 @@ Partial Public Class ModDDT
                     ' The substring only feeds the width estimate at 5 px per character. For
                     ' example, "123,45" gives "123,4" (5 characters, a 25 px shift). With no
                     ' comma, IndexOf is -1, so the length is 1.
-                    STRINGAsenzaIVA = Esenzione.ToString.Substring(0, Esenzione.ToString.IndexOf(",") + 2)
+                    STRINGAsenzaIVA = If(Esenzione.ToString.IndexOf(",") < 0, Esenzione.ToString, Esenzione.ToString.Substring(0, Esenzione.ToString.IndexOf(",") + 2))
                     RigaExc = Split(Esenzione, ",")
                     If UBound(RigaExc) = 1 Then
                         d = 20
@@ -263,7 +265,7 @@ Partial Public Class ModDDT
                     d = 0
                     IVA0 = "0,00"
                     e.Graphics.DrawString(IVA0 & ",00", myfont1, Brushes.Black, 300 - (Int(IVA0.ToString.Length) * 5) + d, 873)
-                    ImponibileIVA4STRINGA = ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2)
+                    ImponibileIVA4STRINGA = If(ImponibileIVA4.ToString.IndexOf(",") < 0, ImponibileIVA4.ToString, ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2))
                     RigaExc = Split(ImponibileIVA4, ",")
                     If UBound(RigaExc) = 1 Then
                         d = 20
@@ -280,7 +282,7 @@ Partial Public Class ModDDT
                     IVA4 = (ImponibileIVA4 - ScontoIVA4) / 100 * 4
                     IVA4 = Math.Round(IVA4, 2, MidpointRounding.AwayFromZero)
 
-                    IVA4STRINGA = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
+                    IVA4STRINGA = If(IVA4.ToString.IndexOf(",") < 0, IVA4.ToString, IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2))
 
                     RigaExc = Split(IVA4, ",")
 
@@ -294,7 +296,7 @@ Partial Public Class ModDDT
 
                     e.Graphics.DrawString(IVA4 & LineaStringa, myfont1, Brushes.Black, 300 - (Int(IVA4STRINGA.ToString.Length) * 5) + d, 895)
 
-                    ImponibileIVA10STRINGA = ImponibileIVA10.ToString.Substring(0, ImponibileIVA10.ToString.IndexOf(",") + 2)
+                    ImponibileIVA10STRINGA = If(ImponibileIVA10.ToString.IndexOf(",") < 0, ImponibileIVA10.ToString, ImponibileIVA10.ToString.Substring(0, ImponibileIVA10.ToString.IndexOf(",") + 2))
 
                     RigaExc = Split(ImponibileIVA10, ",")
 
@@ -310,7 +312,7 @@ Partial Public Class ModDDT
                     e.Graphics.DrawString(ImponibileIVA10 & LineaStringa, myfont1, Brushes.Black, 210 - (Int(ImponibileIVA10STRINGA.ToString.Length) * 5) + d, 917)
                     IVA10 = (ImponibileIVA10 - ScontoIVA10) / 100 * 10
                     IVA10 = Math.Round(IVA10, 2, MidpointRounding.AwayFromZero)
-                    IVA10STRINGA = IVA10.ToString.Substring(0, IVA10.ToString.IndexOf(",") + 2)
+                    IVA10STRINGA = If(IVA10.ToString.IndexOf(",") < 0, IVA10.ToString, IVA10.ToString.Substring(0, IVA10.ToString.IndexOf(",") + 2))
                     RigaExc = Split(IVA10, ",")
 
                     If UBound(RigaExc) = 1 Then
@@ -323,7 +325,7 @@ Partial Public Class ModDDT
 
                     e.Graphics.DrawString(IVA10 & LineaStringa, myfont1, Brushes.Black, 300 - (Int(IVA10STRINGA.ToString.Length) * 5) + d, 917)
 
-                    ImponibileIVA20STRINGA = ImponibileIVA20.ToString.Substring(0, ImponibileIVA20.ToString.IndexOf(",") + 2)
+                    ImponibileIVA20STRINGA = If(ImponibileIVA20.ToString.IndexOf(",") < 0, ImponibileIVA20.ToString, ImponibileIVA20.ToString.Substring(0, ImponibileIVA20.ToString.IndexOf(",") + 2))
                     RigaExc = Split(ImponibileIVA20STRINGA, ",")
                     If UBound(RigaExc) = 1 Then
                         d = 20
@@ -336,7 +338,7 @@ Partial Public Class ModDDT
                     e.Graphics.DrawString(ImponibileIVA20 & LineaStringa, myfont1, Brushes.Black, 210 - (Int(ImponibileIVA20STRINGA.ToString.Length) * 5) + d, 939)
                     IVA20 = (ImponibileIVA20 - ScontoIVA20) / 100 * 20
                     IVA20 = Math.Round(IVA20, 2, MidpointRounding.AwayFromZero)
-                    IVA20STRINGA = IVA20.ToString.Substring(0, IVA20.ToString.IndexOf(",") + 2)
+                    IVA20STRINGA = If(IVA20.ToString.IndexOf(",") < 0, IVA20.ToString, IVA20.ToString.Substring(0, IVA20.ToString.IndexOf(",") + 2))
                     RigaExc = Split(IVA20, ",")
                     If UBound(RigaExc) = 1 Then
                         d = 20
@@ -353,7 +355,7 @@ Partial Public Class ModDDT
             ' with one of the listed rates count.
             TotImponibile = ScontoEsente + ScontoIVA4 + ScontoIVA10 + ScontoIVA20
 
-            TotImponibileSTAMPA1 = TotImponibile.ToString.Substring(0, TotImponibile.ToString.IndexOf(",") + 2)
+            TotImponibileSTAMPA1 = If(TotImponibile.ToString.IndexOf(",") < 0, TotImponibile.ToString, TotImponibile.ToString.Substring(0, TotImponibile.ToString.IndexOf(",") + 2))
             RigaExc = Split(TotImponibile, ",")
             If UBound(RigaExc) = 1 Then
                 d = 20
@@ -364,7 +366,7 @@ Partial Public Class ModDDT
             End If
             e.Graphics.DrawString(TotImponibile & LineaStringa, myfont1, Brushes.Black, 250 - (Int(TotImponibileSTAMPA1.ToString.Length) * 5) + d, 807)
             TotaleImponibili = Esenzione + ImponibileIVA4 + ImponibileIVA10 + ImponibileIVA20
-            TotaleImponibiliSTRINGA = TotaleImponibili.ToString.Substring(0, TotaleImponibili.ToString.IndexOf(",") + 2)
+            TotaleImponibiliSTRINGA = If(TotaleImponibili.ToString.IndexOf(",") < 0, TotaleImponibili.ToString, TotaleImponibili.ToString.Substring(0, TotaleImponibili.ToString.IndexOf(",") + 2))
             RigaExc = Split(TotaleImponibili, ",")
             If UBound(RigaExc) = 1 Then
                 d = 20
@@ -379,7 +381,7 @@ Partial Public Class ModDDT
             TotaleDocumento = TotaleImponibili - TotImponibile + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
 
 
-            TotaleDocumentoSTRINGA = TotaleDocumento.ToString.Substring(0, TotaleDocumentoSTRINGA.ToString.IndexOf(",") + 2)
+            TotaleDocumentoSTRINGA = If(TotaleDocumento.ToString.IndexOf(",") < 0, TotaleDocumento.ToString, TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2))
             RigaExc = Split(TotaleDocumento, ",")
             If UBound(RigaExc) = 1 Then
                 d = 20
@@ -390,7 +392,7 @@ Partial Public Class ModDDT
             End If
             e.Graphics.DrawString(TotaleDocumento & LineaStringa, myfont1, Brushes.Black, 700 - (Int(TotaleDocumento.ToString.Length) * 5) + d, 807)
             TotaleIVA = IVA0 + IVA4 + IVA10 + IVA20
-            TotaleIvaSTRINGA = TotaleIVA.ToString.Substring(0, TotaleIVA.ToString.IndexOf(",") + 2)
+            TotaleIvaSTRINGA = If(TotaleIVA.ToString.IndexOf(",") < 0, TotaleIVA.ToString, TotaleIVA.ToString.Substring(0, TotaleIVA.ToString.IndexOf(",") + 2))
             RigaExc = Split(TotaleIVA, ",")
             If UBound(RigaExc) = 1 Then
                 d = 20
@@ -466,6 +468,15 @@ Partial Public Class ModDDT
 ' finish apart from a jump here.
 herr:
 
+        If MyReader IsNot Nothing AndAlso Not MyReader.IsClosed Then MyReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If LogoFile IsNot Nothing Then LogoFile.Dispose()
+        If myfont IsNot Nothing Then myfont.Dispose()
+        If myfont1 IsNot Nothing Then myfont1.Dispose()
+        If myfont2 IsNot Nothing Then myfont2.Dispose()
+        If myfont24 IsNot Nothing Then myfont24.Dispose()
+        If myfont3 IsNot Nothing Then myfont3.Dispose()
+        If myfont4 IsNot Nothing Then myfont4.Dispose()
         If Err.Number <> 0 Then
 
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
