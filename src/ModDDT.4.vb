@@ -69,6 +69,9 @@ Partial Public Class ModDDT
         End If
         Exit Sub
 gestione:
+        If objConnection.State <> ConnectionState.Closed Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
 
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + _
@@ -130,6 +133,9 @@ gestione:
         End If
         Exit Sub
 gestione:
+        If objConnection.State <> ConnectionState.Closed Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
 
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + _
@@ -215,15 +221,15 @@ gestione:
     End Sub
 
     Private Sub TextBox12_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox12.Leave
-        If TextBox14.Text = "" Then
-            TextBox14.Text = "0,00"
+        If TextBox12.Text = "" Then
+            TextBox12.Text = "0,00"
         End If
 
-        Dim d() As String = Split(TextBox14.Text, ",")
+        Dim d() As String = Split(TextBox12.Text, ",")
         Dim l As Integer = UBound(d)
 
         If l > 1 Then
-            TextBox14.Text = "0,00"
+            TextBox12.Text = "0,00"
             MsgBox("Cifra NON corretta")
         End If
     End Sub
@@ -309,7 +315,7 @@ gestione:
 
 
         Dim Prezzo As Double = CDbl(TextBox14.Text)
-        Dim Imponibile As Double = CDbl(TextBox12.Text)
+        Dim Imponibile As Double = CDbl(TextBox12.Text * 1 * TextBox10.Text)
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Prezzo <= Imponibile Then
             Button5.Enabled = True
@@ -324,7 +330,7 @@ gestione:
         On Error Resume Next
 
         Dim Prezzo As Double = CDbl(TextBox14.Text)
-        Dim Imponibile As Double = CDbl(TextBox12.Text)
+        Dim Imponibile As Double = CDbl(TextBox12.Text * 1 * TextBox10.Text)
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Prezzo <= Imponibile Then
             Button5.Enabled = True
