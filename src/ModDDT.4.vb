@@ -373,9 +373,10 @@ gestione:
             Button6.Enabled = False
         End If
         ' The new line must be inserted before the totals are updated, because aggiornatotali
-        ' takes its figures from the last grid row.
+        ' takes its figures from the last grid row, and only when it did add one.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
 
     ''' <summary>

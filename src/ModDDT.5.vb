@@ -15,8 +15,8 @@ Partial Public Class ModDDT
     Private Sub inserisciriga()
         On Error GoTo Err_
 
-        ' The row is added before any value is converted, so an error further down leaves a partly
-        ' filled row in the grid.
+        ' The row is added before any value is converted, so an error further down removes the
+        ' partly filled row from the grid again.
         Me.DataGridView1.Rows.Add(1)
         Dim intscrivicent As Object
         ' Exactly one comma means the price already has decimals. Anything else gets ",00"
@@ -52,9 +52,9 @@ Partial Public Class ModDDT
         Me.DataGridView1.Rows(Me.DataGridView1.Rows.Count - 1).Cells(5).Value = (Me.DataGridView1.Rows(Me.DataGridView1.Rows.Count - 1).Cells(1).Value * Me.DataGridView1.Rows(Me.DataGridView1.Rows.Count - 1).Cells(4).Value)
         Dim scrivi As Double
         scrivi = (Me.DataGridView1.Rows(Me.DataGridView1.Rows.Count - 1).Cells(5).Value - Me.DataGridView1.Rows(Me.DataGridView1.Rows.Count - 1).Cells(7).Value)
-        ' Int drops the decimals, so a deduction below 1, such as 0,50, takes the per-unit formula
-        ' in the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero deduction, including one below 1 such as 0,50, takes the per-line formula
+        ' below.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim artket As Double
             Dim artkil As Double
             Dim residore As Double
@@ -93,6 +93,8 @@ Err_:
         ' Err_ is also reached when the code falls through normally. Err.Number is 0 then, and
         ' nothing is reported.
         If Err.Number <> 0 Then
+            Me.DataGridView1.Rows.RemoveAt(Me.DataGridView1.Rows.Count - 1)
+            controlloartiva()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
@@ -117,8 +119,8 @@ Err_:
         ComboBox5.SelectedItem = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(2).Value.ToString
         TextBox11.Text = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(3).Value.ToString
         TextBox12.Text = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value.ToString
-        ComboBox3.SelectedItem = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
-        TextBox14.Text = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value.ToString
+        ComboBox3.SelectedItem = Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value)
+        TextBox14.Text = Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value)
         Button2.Visible = True
     End Sub
 
@@ -131,7 +133,7 @@ Err_:
                 Dim intvar As Integer
                 Dim iva As String
                 Dim ivanum As Integer
-                iva = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                iva = Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value)
                 Select Case iva
                     Case "Esente"
                         variva = 0
@@ -148,11 +150,11 @@ Err_:
                 End Select
                 ' Rows 0 to 3 of DataGridView2 hold Esente, 4, 10 and 20. A value matching none of
                 ' them leaves variva at 0.
-                Me.DataGridView2.Rows(variva).Cells(0).Value = Me.DataGridView2.Rows(variva).Cells(0).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value
-                Me.DataGridView2.Rows(variva).Cells(2).Value = Me.DataGridView2.Rows(variva).Cells(2).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value
-                Me.DataGridView2.Rows(variva).Cells(3).Value = Me.DataGridView2.Rows(variva).Cells(3).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
-                Me.DataGridView3.Rows(0).Cells(0).Value = Me.DataGridView3.Rows(0).Cells(0).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value
-                Me.DataGridView3.Rows(0).Cells(1).Value = Me.DataGridView3.Rows(0).Cells(1).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
+                Me.DataGridView2.Rows(variva).Cells(0).Value = Me.DataGridView2.Rows(variva).Cells(0).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(5).Value
+                Me.DataGridView2.Rows(variva).Cells(2).Value = Me.DataGridView2.Rows(variva).Cells(2).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
+                Me.DataGridView2.Rows(variva).Cells(3).Value = Me.DataGridView2.Rows(variva).Cells(3).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(8).Value
+                Me.DataGridView3.Rows(0).Cells(0).Value = Me.DataGridView3.Rows(0).Cells(0).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
+                Me.DataGridView3.Rows(0).Cells(1).Value = Me.DataGridView3.Rows(0).Cells(1).Value - Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(8).Value
                 ' The totals above read the current row, so they must be subtracted before the row
                 ' is removed.
                 Me.DataGridView1.Rows.RemoveAt(Me.DataGridView1.CurrentRow.Index)
@@ -185,10 +187,16 @@ errore:
     ''' <summary>
     ''' Stops at the first row with rate "0", leaving ARTIVA at 1 and the exempt fields shown. Only
     ''' when no row matches does the last pass leave them hidden. With no rows the loop does not
-    ''' run, and the controls keep their current state.
+    ''' run, and the fields stay hidden with ARTIVA at 0.
     ''' </summary>
     Private Sub controlloartiva()
         Dim intnriga As Integer
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For intnriga = 0 To Me.DataGridView1.RowCount - 1
             If Me.DataGridView1.Rows(intnriga).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -221,6 +229,7 @@ errore:
     ''' </summary>
     Private Sub cancellafattura()
         Me.DataGridView1.Rows.Clear()
+        controlloartiva()
         Dim iva As Integer
         For iva = 0 To 3
             Me.DataGridView2.Rows(iva).Cells(0).Value = "0,00"
@@ -289,12 +298,13 @@ errore:
         ' calls must follow the order of the query.
         mycommand.Parameters.AddWithValue("@CodInterno", cercast)
         myreader = mycommand.ExecuteReader()
-        ' When no product matches, reading Item raises an error, control jumps to Err_, and the
-        ' Close calls below are skipped.
-        myreader.Read()
-        ' Columns are read by ordinal from SELECT *, so they follow the column order of Materiale.
-        TextBox11.Text = myreader.Item(1).ToString
-        TextBox12.Text = myreader.Item(3).ToString
+        ' When no product matches, the fields are left as they are and the Close calls below
+        ' still run.
+        If myreader.Read() Then
+            ' Columns are read by ordinal from SELECT *, so they follow the column order of Materiale.
+            TextBox11.Text = myreader.Item(1).ToString
+            TextBox12.Text = myreader.Item(3).ToString
+        End If
         myreader.Close()
         If Me.objConnection.State = ConnectionState.Open Then
             Me.objConnection.Close()
