@@ -79,14 +79,13 @@ Partial Public Class ModDDT
 
                 importo = CDbl((objDR2.Item(4) * objDR2.Item(5) - objDR2.Item(7)) + ((objDR2.Item(4) * objDR2.Item(5) - objDR2.Item(7)) * objDR2.Item(6)))
 
-                ' Int truncates the discount cell, so only a discount of at least one whole unit
-                ' takes this branch.
-                If Int(DataGridView1.Rows(m).Cells(7).Value) <> 0 Then
+                ' Any nonzero discount takes this branch.
+                If CDbl(DataGridView1.Rows(m).Cells(7).Value) <> 0 Then
                     imp1 = CDbl(DataGridView1.Rows(m).Cells(4).Value)
                     sconto = CDbl(DataGridView1.Rows(m).Cells(7).Value)
                     sm = CDbl(DataGridView1.Rows(m).Cells(1).Value)
                     Dim u As Object = DataGridView1.Rows(m).Cells(6).Value
-                    If u = 0 Then
+                    If u.ToString = "Esente" Then
                         iva_valore = 0
                     ElseIf u = 4 Then
                         iva_valore = 4
@@ -153,6 +152,8 @@ Partial Public Class ModDDT
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 ' The normal path also reaches this label. Err.Number is then 0, so nothing is shown or logged.
 Err_Form_Activate:
+        If objDR IsNot Nothing AndAlso Not objDR.IsClosed Then objDR.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim File As String = Application.StartupPath & "\Error.log"
@@ -206,6 +207,8 @@ Err_Form_Activate:
         
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Err_Form_Activate:
+        If objDR IsNot Nothing AndAlso Not objDR.IsClosed Then objDR.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim File As String = Application.StartupPath & "\Error.log"
@@ -265,6 +268,7 @@ Err_Form_Activate:
 
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        If Not IsNumeric(TextBox12.Text) Then Exit Sub
         Dim imponible As Double = TextBox12.Text
         Dim CalcIva As Integer
         Select Case ComboBox3.Text
