@@ -301,6 +301,10 @@ errorLabel:
 
 
 errorLabel:
+        ' Closing the connection also closes any reader still open on it.
+        If objConnection IsNot Nothing AndAlso objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> Nothing Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
