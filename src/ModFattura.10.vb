@@ -30,8 +30,7 @@ Partial Public Class ModFattura
         ' The form background is drawn first so that all later text prints on top of it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
-        ' From here on, any error jumps to Err_Handler. That jump skips the connection close
-        ' further down.
+        ' From here on, any error jumps to Err_Handler, which closes the readers and the connection.
         On Error GoTo Err_Handler
         Dim i As Integer
 
@@ -80,7 +79,9 @@ Partial Public Class ModFattura
         ' With a logo, the heading prints in 7pt text below the image, starting at y=111. Without
         ' one, it prints in 11pt bold from y=20 in 25-pixel steps.
         If System.IO.File.Exists(NomeLogo) = True Then
-            e.Graphics.DrawImage(System.Drawing.Bitmap.FromFile(NomeLogo), 40, 10, 200, 100)
+            Dim Logo As System.Drawing.Image = System.Drawing.Bitmap.FromFile(NomeLogo)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100)
+            Logo.Dispose()
 
             Strin = rdr(1).ToString
             e.Graphics.DrawString(Strin, FSizeST, Brushes.Black, 40, 111)
@@ -271,9 +272,9 @@ Partial Public Class ModFattura
                 ' page. By then every rate sum already includes all earlier rows.
                 If NLinea = ENDC - 1 Then
 
-                    ImpImp = Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2)
+                    ImpImp = If(Iva1.ToString.IndexOf(",") < 0, Iva1.ToString, Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva1, ",")) = 1 Then
-                        If ImpImp.LastIndexOf(",") = ImpImp.Length - 2 Then
+                        If Iva1.ToString.LastIndexOf(",") = Iva1.ToString.Length - 2 Then
                             ' j shifts the x position to line up the padded decimals. The value of
                             ' stampa is the padding appended to the printed number.
                             j = 10
@@ -282,6 +283,7 @@ Partial Public Class ModFattura
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -296,15 +298,16 @@ Partial Public Class ModFattura
                     TotImponibileD = "0,00"
                     e.Graphics.DrawString(TotImponibileD & ",00", FSize10, Brushes.Black, 300 - (Int(TotImponibileD.ToString.Length) * 5) + j, 873)
                     '-------------------------------------------IVA  2-----------------------------------------------------------------------------
-                    ImpSpe = TotImp2.ToString.Substring(0, TotImp2.ToString.IndexOf(",") + 2)
+                    ImpSpe = If(TotImp2.ToString.IndexOf(",") < 0, TotImp2.ToString, TotImp2.ToString.Substring(0, TotImp2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImp2, ",")) = 1 Then
-                        If ImpSpe.LastIndexOf(",") = ImpSpe.Length - 2 Then
+                        If TotImp2.ToString.LastIndexOf(",") = TotImp2.ToString.Length - 2 Then
                             j = 10
                             stampa = "0"
                         ElseIf ImpSpe.LastIndexOf(",") = ImpSpe.Length - 1 Then
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -319,15 +322,16 @@ Partial Public Class ModFattura
                     ' Rounding is away from zero, so 0.125 becomes 0.13 rather than the banker's
                     ' 0.12.
                     TotSpeseD = Math.Round(TotSpeseD, 2, MidpointRounding.AwayFromZero)
-                    ImpSpe = TotSpeseD.ToString.Substring(0, TotSpeseD.ToString.IndexOf(",") + 2)
+                    ImpSpe = If(TotSpeseD.ToString.IndexOf(",") < 0, TotSpeseD.ToString, TotSpeseD.ToString.Substring(0, TotSpeseD.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotSpeseD, ",")) = 1 Then
-                        If ImpSpe.LastIndexOf(",") = ImpSpe.Length - 2 Then
+                        If TotSpeseD.ToString.LastIndexOf(",") = TotSpeseD.ToString.Length - 2 Then
                             j = 10
                             stampa = "0"
                         ElseIf ImpSpe.LastIndexOf(",") = ImpSpe.Length - 1 Then
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -337,15 +341,16 @@ Partial Public Class ModFattura
                     e.Graphics.DrawString(TotSpeseD & stampa, FSize10, Brushes.Black, 300 - (Int(ImpSpe.ToString.Length) * 5) + j, 895)
                     '------------------------------------------------------------------------------------------------
                     '-----------------------------------------------IVA 3------------------------------------------------------------------------
-                    ImpImp = IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2)
+                    ImpImp = If(IVA3.ToString.IndexOf(",") < 0, IVA3.ToString, IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(IVA3, ",")) = 1 Then
-                        If ImpImp.LastIndexOf(",") = ImpImp.Length - 2 Then
+                        If IVA3.ToString.LastIndexOf(",") = IVA3.ToString.Length - 2 Then
                             j = 10
                             stampa = "0"
                         ElseIf ImpImp.LastIndexOf(",") = ImpImp.Length - 1 Then
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -356,15 +361,16 @@ Partial Public Class ModFattura
                     e.Graphics.DrawString(IVA3 & stampa, FSize10, Brushes.Black, 210 - (Int(ImpImp.ToString.Length) * 5) + j, 917)      ' Imposta Importo da Prodotto a Prodotto
                     TotBolloD = ((IVA3 - TotBolloA) / 100) * FIVA3
                     TotBolloD = Math.Round(TotBolloD, 2, MidpointRounding.AwayFromZero)
-                    ImpBollo = TotBolloD.ToString.Substring(0, TotBolloD.ToString.IndexOf(",") + 2)
+                    ImpBollo = If(TotBolloD.ToString.IndexOf(",") < 0, TotBolloD.ToString, TotBolloD.ToString.Substring(0, TotBolloD.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotBolloD, ",")) = 1 Then
-                        If ImpBollo.LastIndexOf(",") = ImpBollo.Length - 2 Then
+                        If TotBolloD.ToString.LastIndexOf(",") = TotBolloD.ToString.Length - 2 Then
                             j = 10
                             stampa = "0"
                         ElseIf ImpBollo.LastIndexOf(",") = ImpBollo.Length - 1 Then
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -374,15 +380,16 @@ Partial Public Class ModFattura
                     e.Graphics.DrawString(TotBolloD & stampa, FSize10, Brushes.Black, 300 - (Int(ImpBollo.ToString.Length) * 5) + j, 917)
                     '------------------------------------------------------------------------------------------------
                     '-------------------------------------IVA  4---------------------------------------------------------
-                    ImpAss = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
+                    ImpAss = If(IVA4.ToString.IndexOf(",") < 0, IVA4.ToString, IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImpAss, ",")) = 1 Then
-                        If ImpAss.LastIndexOf(",") = ImpAss.Length - 2 Then
+                        If IVA4.ToString.LastIndexOf(",") = IVA4.ToString.Length - 2 Then
                             j = 10
                             stampa = "0"
                         ElseIf ImpAss.LastIndexOf(",") = ImpAss.Length - 1 Then
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -393,15 +400,16 @@ Partial Public Class ModFattura
                     e.Graphics.DrawString(IVA4 & stampa, FSize10, Brushes.Black, 210 - (Int(ImpAss.ToString.Length) * 5) + j, 939)      ' Imposta Importo da Prodotto a Prodotto
                     TotAssicurazioneD = ((IVA4 - TotAssicurazioneA) / 100) * FIVA4
                     TotAssicurazioneD = Math.Round(TotAssicurazioneD, 2, MidpointRounding.AwayFromZero)
-                    ImpBollo = TotAssicurazioneD.ToString.Substring(0, TotAssicurazioneD.ToString.IndexOf(",") + 2)
+                    ImpBollo = If(TotAssicurazioneD.ToString.IndexOf(",") < 0, TotAssicurazioneD.ToString, TotAssicurazioneD.ToString.Substring(0, TotAssicurazioneD.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotAssicurazioneD, ",")) = 1 Then
-                        If ImpBollo.LastIndexOf(",") = ImpBollo.Length - 2 Then
+                        If TotAssicurazioneD.ToString.LastIndexOf(",") = TotAssicurazioneD.ToString.Length - 2 Then
                             j = 10
                             stampa = "0"
                         ElseIf ImpBollo.LastIndexOf(",") = ImpBollo.Length - 1 Then
                             j = 20
                             stampa = "00"
                         Else
+                            j = 10
                             stampa = ""
                         End If
                     Else
@@ -414,16 +422,17 @@ Partial Public Class ModFattura
             ' This replaces the running sum from the loop, so rows that match none of the four
             ' rates drop out of this total.
             TotImpT = TotImponibileA + TotSpeseA + TotBolloA + TotAssicurazioneA
-            TotImpPS = TotImpT.ToString.Substring(0, TotImpT.ToString.IndexOf(",") + 2)
+            TotImpPS = If(TotImpT.ToString.IndexOf(",") < 0, TotImpT.ToString, TotImpT.ToString.Substring(0, TotImpT.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotImpT, ",")) = 1 Then
-                If TotImpPS.LastIndexOf(",") = TotImpPS.Length - 2 Then
+                If TotImpT.ToString.LastIndexOf(",") = TotImpT.ToString.Length - 2 Then
                     j = 10
                     stampa = "0"
                 ElseIf TotImpPS.LastIndexOf(",") = TotImpPS.Length - 1 Then
                     j = 20
                     stampa = "00"
                 Else
+                    j = 10
                     stampa = ""
                 End If
             Else
@@ -434,16 +443,17 @@ Partial Public Class ModFattura
 
             ' This is the sum of the column 5 totals over the four rates.
             TotImp = Iva1 + TotImp2 + IVA3 + IVA4
-            TotImpPS = TotImp.ToString.Substring(0, TotImp.ToString.IndexOf(",") + 2)
+            TotImpPS = If(TotImp.ToString.IndexOf(",") < 0, TotImp.ToString, TotImp.ToString.Substring(0, TotImp.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotImp, ",")) = 1 Then
-                If TotImpPS.LastIndexOf(",") = TotImpPS.Length - 2 Then
+                If TotImp.ToString.LastIndexOf(",") = TotImp.ToString.Length - 2 Then
                     j = 10
                     stampa = "0"
                 ElseIf TotImpPS.LastIndexOf(",") = TotImpPS.Length - 1 Then
                     j = 20
                     stampa = "00"
                 Else
+                    j = 10
                     stampa = ""
                 End If
             Else
@@ -455,15 +465,16 @@ Partial Public Class ModFattura
             ' Multiplying by 1 converts the withholding text to a number using the current
             ' culture. Non-numeric text raises an error and goes to the handler.
             TotImp3 = TotImp - TotImpT + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            TotImpPB = TotImp3.ToString.Substring(0, TotImpPB.ToString.IndexOf(",") + 2)
+            TotImpPB = If(TotImp3.ToString.IndexOf(",") < 0, TotImp3.ToString, TotImp3.ToString.Substring(0, TotImp3.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImp3, ",")) = 1 Then
-                If TotImpPB.LastIndexOf(",") = TotImpPB.Length - 2 Then
+                If TotImp3.ToString.LastIndexOf(",") = TotImp3.ToString.Length - 2 Then
                     j = 10
                     stampa = "0"
                 ElseIf TotImpPB.LastIndexOf(",") = TotImpPB.Length - 1 Then
                     j = 20
                     stampa = "00"
                 Else
+                    j = 10
                     stampa = ""
                 End If
             Else
@@ -472,16 +483,17 @@ Partial Public Class ModFattura
             End If
             e.Graphics.DrawString(TotImp3 & stampa, FSize10, Brushes.Black, 700 - (Int(TotImp3.ToString.Length) * 5) + j, 807)      'Imponibile
             TotImp4 = TotImponibileD + TotSpeseD + TotBolloD + TotAssicurazioneD
-            TotImpPS = TotImp4.ToString.Substring(0, TotImp4.ToString.IndexOf(",") + 2)
+            TotImpPS = If(TotImp4.ToString.IndexOf(",") < 0, TotImp4.ToString, TotImp4.ToString.Substring(0, TotImp4.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotImp4, ",")) = 1 Then
-                If TotImpPS.LastIndexOf(",") = TotImpPS.Length - 2 Then
+                If TotImp4.ToString.LastIndexOf(",") = TotImp4.ToString.Length - 2 Then
                     j = 10
                     stampa = "0"
                 ElseIf TotImpPS.LastIndexOf(",") = TotImpPS.Length - 1 Then
                     j = 20
                     stampa = "00"
                 Else
+                    j = 10
                     stampa = ""
                 End If
             Else
@@ -579,11 +591,20 @@ Err_Handler:
         ' The normal path also falls through to this label, so Err.Number is what separates a real
         ' error from normal completion.
         If Err.Number <> 0 Then
+            If rdrt IsNot Nothing Then rdrt.Close()
+            If rdr IsNot Nothing Then rdr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             ' Each error appends one line to Error.log in the application's startup folder.
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+        FSize8.Dispose()
+        FSize10.Dispose()
+        FSize11.Dispose()
+        FSize10N.Dispose()
+        FSize16N.Dispose()
+        FSizeST.Dispose()
     End Sub
 
 
