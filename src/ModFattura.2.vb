@@ -34,7 +34,7 @@ Partial Public Class ModFattura
     Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
 
     Private Sub riempicomboclienti()
-        ' Any error jumps to Err_FormLoad, which skips the Close call below.
+        ' Any error jumps to Err_FormLoad, which closes the reader and the connection.
         On Error GoTo Err_FormLoad
 
         ComboBox8.Items.Clear()
@@ -82,6 +82,8 @@ Err_FormLoad:
         ' Err.Number is 0 when the label is reached without an error, so the message and the
         ' Error.log entry appear only after an error.
         If Err.Number <> 0 Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " & Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & _
                          Date.Now.Month.ToString & "/" & _
@@ -170,6 +172,10 @@ Err_FormLoad:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Err_FormLoad:
         If Err.Number <> 0 Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objDataReader2 IsNot Nothing AndAlso Not objDataReader2.IsClosed Then objDataReader2.Close()
+            If objDataReader3 IsNot Nothing AndAlso Not objDataReader3.IsClosed Then objDataReader3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " & Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & _
                          Date.Now.Month.ToString & "/" & _
