@@ -81,7 +81,9 @@ Partial Public Class ModFattura
         ' from y 20, 25 units apart. The health registration line appears only when column 9 has
         ' text.
         If File.Exists(logo) = True Then
-            e.Graphics.DrawImage(Image.FromFile(logo), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(logo)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
 
             temp = rscmd.Item(1).ToString
             e.Graphics.DrawString(temp, FontVoci, Brushes.Black, 40, 111)
@@ -245,12 +247,12 @@ Partial Public Class ModFattura
 
 
                     'Calcola le quantità di voci con tanto di descrizione per fare andare a capo la descrizione le volte che servono
-                    HEIGHT = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    HEIGHT = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
 
                     RIGHEspare = 0
                     'Stampa Descrizione prodotto
                     For l = 0 To HEIGHT - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((l + 1) * 35) Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= ((l + 1) * 35) Then
                             RIGHEspare = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * l, RIGHEspare), FontNomeCliente, Brushes.Black, 148, (280 + (s * 25)) - ((NumPagParziale - 1) * RigheAssegnatePerPagina * 25))
                             ' Moving the For counter on here uses up a slot, so the next grid row
@@ -351,10 +353,10 @@ Partial Public Class ModFattura
 
                     '' ''''''''''''''''''''''''''''''''''''''''''''''''''''''PRIMO MONTANTE''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-                    s1 = TotaleIVA1.ToString.Substring(0, (TotaleIVA1.ToString.IndexOf(",") + 2))
+                    s1 = If(TotaleIVA1.ToString.IndexOf(",") < 0, TotaleIVA1.ToString, TotaleIVA1.ToString.Substring(0, (TotaleIVA1.ToString.IndexOf(",") + 2)))
 
                     If UBound(Split(TotaleIVA1, ",")) = 1 Then
-                        If (s1.LastIndexOf(",") = s1.Length - 2) Then
+                        If (TotaleIVA1.ToString.LastIndexOf(",") = TotaleIVA1.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (s1.LastIndexOf(",") = s1.Length - 1) Then
@@ -383,10 +385,10 @@ Partial Public Class ModFattura
 
                     '' ''''''''''''''''''''''''''''''''''''''''''''''''''''''''SECONDO MONTANTE''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-                    s5 = TotaleIVA2.ToString.Substring(0, (TotaleIVA2.ToString.IndexOf(",") + 2))
+                    s5 = If(TotaleIVA2.ToString.IndexOf(",") < 0, TotaleIVA2.ToString, TotaleIVA2.ToString.Substring(0, (TotaleIVA2.ToString.IndexOf(",") + 2)))
 
                     If UBound(Split(TotaleIVA2, ",")) = 1 Then
-                        If (s5.LastIndexOf(",") = s5.Length - 2) Then
+                        If (TotaleIVA2.ToString.LastIndexOf(",") = TotaleIVA2.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (s5.LastIndexOf(",") = s5.Length - 1) Then
@@ -406,10 +408,10 @@ Partial Public Class ModFattura
                     ' 100 * 22 = 22,00, and a raw 0,125 becomes 0,13, not 0,12.
                     SCONTATOPercentuale = (TotaleIVA2 - IVAPAGAMENTO) / 100 * FIVA2
                     SCONTATOPercentuale = Math.Round(SCONTATOPercentuale, 2, MidpointRounding.AwayFromZero)
-                    s4 = SCONTATOPercentuale.ToString.Substring(0, (SCONTATOPercentuale.ToString.IndexOf(",") + 2))
+                    s4 = If(SCONTATOPercentuale.ToString.IndexOf(",") < 0, SCONTATOPercentuale.ToString, SCONTATOPercentuale.ToString.Substring(0, (SCONTATOPercentuale.ToString.IndexOf(",") + 2)))
 
                     If UBound(Split(SCONTATOPercentuale, ",")) = 1 Then
-                        If (s4.LastIndexOf(",") = s4.Length - 2) Then
+                        If (SCONTATOPercentuale.ToString.LastIndexOf(",") = SCONTATOPercentuale.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (s4.LastIndexOf(",") = s4.Length - 1) Then
@@ -426,10 +428,10 @@ Partial Public Class ModFattura
 
                     '' ''''''''''''''''''''''''''''''''''''''''''''''''''''''''TERZO MONTANTE''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-                    s6 = TotaleIVA3.ToString.Substring(0, (TotaleIVA3.ToString.IndexOf(",") + 2))
+                    s6 = If(TotaleIVA3.ToString.IndexOf(",") < 0, TotaleIVA3.ToString, TotaleIVA3.ToString.Substring(0, (TotaleIVA3.ToString.IndexOf(",") + 2)))
 
                     If UBound(Split(TotaleIVA3, ",")) = 1 Then
-                        If (s6.LastIndexOf(",") = s6.Length - 2) Then
+                        If (TotaleIVA3.ToString.LastIndexOf(",") = TotaleIVA3.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (s6.LastIndexOf(",") = s6.Length - 1) Then
@@ -450,9 +452,9 @@ Partial Public Class ModFattura
 
                     cad = (TotaleIVA3 - PREZZOSCONTATO) / 100 * FIVA3
                     cad = Math.Round(cad, 2, MidpointRounding.AwayFromZero)
-                    s7 = cad.ToString.Substring(0, (cad.ToString.IndexOf(",") + 2))
+                    s7 = If(cad.ToString.IndexOf(",") < 0, cad.ToString, cad.ToString.Substring(0, (cad.ToString.IndexOf(",") + 2)))
                     If UBound(Split(cad, ",")) = 1 Then
-                        If (s7.LastIndexOf(",") = s7.Length - 2) Then
+                        If (cad.ToString.LastIndexOf(",") = cad.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (s7.LastIndexOf(",") = s7.Length - 1) Then
@@ -471,9 +473,9 @@ Partial Public Class ModFattura
 
                     '' ''''''''''''''''''''''''''''''''''''''''''''''''''''''''QUARTO MONTANTE''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-                    Mask1 = TotaleIVA4.ToString.Substring(0, (TotaleIVA4.ToString.IndexOf(",") + 2))
+                    Mask1 = If(TotaleIVA4.ToString.IndexOf(",") < 0, TotaleIVA4.ToString, TotaleIVA4.ToString.Substring(0, (TotaleIVA4.ToString.IndexOf(",") + 2)))
                     If UBound(Split(Mask1, ",")) = 1 Then
-                        If (Mask1.LastIndexOf(",") = Mask1.Length - 2) Then
+                        If (TotaleIVA4.ToString.LastIndexOf(",") = TotaleIVA4.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (Mask1.LastIndexOf(",") = Mask1.Length - 1) Then
@@ -491,9 +493,9 @@ Partial Public Class ModFattura
                     e.Graphics.DrawString(TotaleIVA4 & mask, FontNomeCliente, Brushes.Black, 210 - (Int(Mask1.ToString.Length) * 5) + m, 939)
                     IMPORTOFINALE = (TotaleIVA4 - ImportoTotale) / 100 * FIVA4
                     IMPORTOFINALE = Math.Round(IMPORTOFINALE, 2, MidpointRounding.AwayFromZero)
-                    s8 = IMPORTOFINALE.ToString.Substring(0, (IMPORTOFINALE.ToString.IndexOf(",") + 2))
+                    s8 = If(IMPORTOFINALE.ToString.IndexOf(",") < 0, IMPORTOFINALE.ToString, IMPORTOFINALE.ToString.Substring(0, (IMPORTOFINALE.ToString.IndexOf(",") + 2)))
                     If UBound(Split(IMPORTOFINALE, ",")) = 1 Then
-                        If (s8.LastIndexOf(",") = s8.Length - 2) Then
+                        If (IMPORTOFINALE.ToString.LastIndexOf(",") = IMPORTOFINALE.ToString.Length - 2) Then
                             m = 10
                             mask = "0"
                         ElseIf (s8.LastIndexOf(",") = s8.Length - 1) Then
@@ -518,9 +520,9 @@ Partial Public Class ModFattura
             ' four bands count toward this total.
             PREZZOTOtale = IMPONIBILE + IVAPAGAMENTO + PREZZOSCONTATO + ImportoTotale
 
-            s2 = PREZZOTOtale.ToString.Substring(0, (PREZZOTOtale.ToString.IndexOf(",") + 2))
+            s2 = If(PREZZOTOtale.ToString.IndexOf(",") < 0, PREZZOTOtale.ToString, PREZZOTOtale.ToString.Substring(0, (PREZZOTOtale.ToString.IndexOf(",") + 2)))
             If UBound(Split(PREZZOTOtale, ",")) = 1 Then
-                If (s2.LastIndexOf(",") = s2.Length - 2) Then
+                If (PREZZOTOtale.ToString.LastIndexOf(",") = PREZZOTOtale.ToString.Length - 2) Then
                     m = 10
                     mask = "0"
                 ElseIf (s2.LastIndexOf(",") = s2.Length - 1) Then
@@ -539,9 +541,9 @@ Partial Public Class ModFattura
             ' Adds the four Cells(5) band totals for the left end of the totals row.
             TotaleRighe = TotaleIVA1 + TotaleIVA2 + TotaleIVA3 + TotaleIVA4
 
-            s3 = TotaleRighe.ToString.Substring(0, (TotaleRighe.ToString.IndexOf(",") + 2))
+            s3 = If(TotaleRighe.ToString.IndexOf(",") < 0, TotaleRighe.ToString, TotaleRighe.ToString.Substring(0, (TotaleRighe.ToString.IndexOf(",") + 2)))
             If UBound(Split(TotaleRighe, ",")) = 1 Then
-                If (s3.LastIndexOf(",") = s3.Length - 2) Then
+                If (TotaleRighe.ToString.LastIndexOf(",") = TotaleRighe.ToString.Length - 2) Then
                     m = 10
                     mask = "0"
                 ElseIf (s3.LastIndexOf(",") = s3.Length - 1) Then
@@ -562,9 +564,9 @@ Partial Public Class ModFattura
             ' non-numeric box raises a conversion error, and the page jumps to err1.
             DISPARI = TotaleRighe - PREZZOTOtale + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            imponibiledisc = DISPARI.ToString.Substring(0, (imponibiledisc.ToString.IndexOf(",") + 2))
+            imponibiledisc = If(DISPARI.ToString.IndexOf(",") < 0, DISPARI.ToString, DISPARI.ToString.Substring(0, (DISPARI.ToString.IndexOf(",") + 2)))
             If UBound(Split(DISPARI, ",")) = 1 Then
-                If (imponibiledisc.LastIndexOf(",") = imponibiledisc.Length - 2) Then
+                If (DISPARI.ToString.LastIndexOf(",") = DISPARI.ToString.Length - 2) Then
                     m = 10
                     mask = "0"
                 ElseIf (imponibiledisc.LastIndexOf(",") = imponibiledisc.Length - 1) Then
@@ -584,10 +586,10 @@ Partial Public Class ModFattura
             ' Sum of the four band taxes; the first band's is always 0.
             NETTO = SCONTATOImporto + SCONTATOPercentuale + cad + IMPORTOFINALE
 
-            s9 = NETTO.ToString.Substring(0, (NETTO.ToString.IndexOf(",") + 2))
+            s9 = If(NETTO.ToString.IndexOf(",") < 0, NETTO.ToString, NETTO.ToString.Substring(0, (NETTO.ToString.IndexOf(",") + 2)))
 
             If UBound(Split(NETTO, ",")) = 1 Then
-                If (s9.LastIndexOf(",") = s9.Length - 2) Then
+                If (NETTO.ToString.LastIndexOf(",") = NETTO.ToString.Length - 2) Then
                     m = 10
                     mask = "0"
                 ElseIf (s9.LastIndexOf(",") = s9.Length - 1) Then
@@ -708,6 +710,9 @@ err1:
             Dim path As String
             path = Application.StartupPath & "\Error.log"
             File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If rscmd1 IsNot Nothing AndAlso Not rscmd1.IsClosed Then rscmd1.Close()
+            If rscmd IsNot Nothing AndAlso Not rscmd.IsClosed Then rscmd.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
 
         End If
