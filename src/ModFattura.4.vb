@@ -85,6 +85,7 @@ Partial Public Class ModFattura
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 ' The normal path also falls through to this label. Err.Number is then 0 and the Sub exits.
 gestErrore:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         ' On error, shows a message and appends a line with date, error number and description to
         ' Error.log in the program's startup folder.
         If Err.Number <> 0 Then MsgBox("Unexpected error " & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.") : FileIO.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & _
@@ -120,6 +121,7 @@ gestErrore:
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 gestErrore:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         If Err.Number <> 0 Then MsgBox("Unexpected error " & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.") : FileIO.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & _
       " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine, True) Else Exit Sub
 
@@ -251,7 +253,7 @@ gestErrore:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim ARTNETTO As Double = TextBox14.Text
-        Dim ARTIMPONIBILE As Double = TextBox12.Text
+        Dim ARTIMPONIBILE As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (ARTNETTO <= ARTIMPONIBILE Or ARTIMPONIBILE < 0) Then Button5.Enabled = True Else Button5.Enabled = False
 
 
