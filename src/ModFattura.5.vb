@@ -90,9 +90,9 @@ ErrorHandler:
         Dim sconto1 As Double
         Dim aliquota As Integer
         Dim prezzofinale, prezzoscontato, importo, iniziale As Double
-        ' Int truncates, so a discount below 1 such as 0,50 takes the Else branch. Empty or
+        ' Any non-zero discount, including one below 1 such as 0,50, takes this branch. Empty or
         ' non-numeric text raises an error and jumps to ErrorHandler.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             prezzo = (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value)
             sconto1 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             iniziale = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -106,10 +106,10 @@ ErrorHandler:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = prezzofinale
         Else
             Double.TryParse(TextBox12.Text, prezzounitati)
-            prezzounitati = (Math.Round(prezzounitati, 3, MidpointRounding.AwayFromZero).ToString & decimali)
-            ' In this branch cell 7 is taken off each unit before multiplying by the quantity.
-            ' Example: price 10, quantity 2, discount 0,5, rate 22 gives round(10 + 2,2 - 0,5) * 2
-            ' = 23,40.
+            prezzounitati = Math.Round(prezzounitati, 3, MidpointRounding.AwayFromZero)
+            ' In this branch the discount is zero, so the unit price plus VAT is multiplied by the
+            ' quantity. Example: price 10, quantity 2, rate 22 gives round(10 + 2,2) * 2
+            ' = 24,40.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(prezzounitati + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
         End If
 ErrorHandler:
@@ -331,6 +331,12 @@ ErrorHandler:
         End If
 ErrorHandler:
         If Err.Number <> 0 Then
+            If OleDbDataReader1 IsNot Nothing AndAlso Not OleDbDataReader1.IsClosed Then
+                OleDbDataReader1.Close()
+            End If
+            If objConnection.State = 1 Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Path As String = Application.StartupPath & "\Error.log"
             Dim ErrorString As String
