@@ -83,6 +83,7 @@ Partial Public Class ModFattura
             objConnection.Open()
         End If
         NFE.Connection = objConnection
+        Try
 
         Dim DINDONE As Date = Date.Now
         Dim DataSup As Date = DINDONE.Date
@@ -399,6 +400,7 @@ Partial Public Class ModFattura
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Catch
 
         '    ERRORI
         If Err.Number <> 0 Then
@@ -408,6 +410,11 @@ Partial Public Class ModFattura
             File.AppendAllText(pat, DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString() & " - Descrizione Tecnica: " & Err.Description & ControlChars.NewLine)
 
         End If
+        Finally
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+        End Try
 
     End Sub
 
@@ -420,8 +427,8 @@ Partial Public Class ModFattura
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
 
     End Sub
@@ -434,8 +441,8 @@ Partial Public Class ModFattura
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -447,8 +454,8 @@ Partial Public Class ModFattura
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
