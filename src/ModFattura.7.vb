@@ -426,10 +426,10 @@ ERRORE:
             objConnection.Open()
         End If
 
+        Dim rdrM As OleDbDataReader = Nothing
         Try
             Dim strSQL As Object
             Dim cmdM As OleDb.OleDbCommand
-            Dim rdrM As OleDbDataReader
 
             strSQL = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
             cmdM = New OleDbCommand(strSQL, objConnection)
@@ -447,6 +447,10 @@ ERRORE:
             rdrM.Close()
 
         Catch ex As Exception
+
+            If rdrM IsNot Nothing AndAlso Not rdrM.IsClosed Then
+                rdrM.Close()
+            End If
 
             Me.DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             Me.DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
