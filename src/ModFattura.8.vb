@@ -89,8 +89,8 @@ Partial Public Class ModFattura
                 DataGridView1.Rows(i).Cells(7).Value = dtr1(7)
                 d = (dtr1(4) * dtr1(5) - dtr1(7)) + (dtr1(4) * dtr1(5) - dtr1(7)) * dtr1(6)
 
-                ' Int truncates, so a fixed discount below 1, such as 0.50, takes the Else branch.
-                If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+                ' Any non-zero fixed discount, including one below 1 such as 0.50, takes this branch.
+                If DataGridView1.Rows(i).Cells(7).Value <> 0 Then
                     Dim prezzo As Double
                     prezzo = e
                     Dim impsconto As Double 'fissodasconto
@@ -155,6 +155,8 @@ sistemi1:
 ' logged.
 Err_:
         If Err.Number <> 0 Then
+            If Not dtr2 Is Nothing AndAlso Not dtr2.IsClosed Then dtr2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString & _
                     vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Log As String = Application.StartupPath & "\Error.log"
@@ -334,6 +336,9 @@ Err_:
         End If
 Err_:
         If Err.Number <> 0 Then
+            If Not dtr1 Is Nothing AndAlso Not dtr1.IsClosed Then dtr1.Close()
+            If Not dtr Is Nothing AndAlso Not dtr.IsClosed Then dtr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString & _
                     vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Log As String = Application.StartupPath & "\Error.log"
