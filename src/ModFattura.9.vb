@@ -39,11 +39,11 @@ Partial Public Class ModFattura
                 tiva = FIVA4
 
         End Select
-        DataGridView2.Rows(ind).Cells(0).Value = (DataGridView2.Rows(ind).Cells(0).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value) * 1
+        DataGridView2.Rows(ind).Cells(0).Value = DataGridView2.Rows(ind).Cells(0).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value * 1)
         ' Multiplying the cell by 1 turns its text into a number, so + adds instead of joining
         ' strings.
         DataGridView2.Rows(ind).Cells(2).Value = DataGridView2.Rows(ind).Cells(2).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
-        DataGridView2.Rows(ind).Cells(3).Value = (DataGridView2.Rows(ind).Cells(3).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value) * 1
+        DataGridView2.Rows(ind).Cells(3).Value = DataGridView2.Rows(ind).Cells(3).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value * 1)
 
         DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
         DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value * 1)
@@ -275,8 +275,8 @@ aggiornatotaliMOD_Error:
 
         totimp = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        ' Int truncates, so a value in TextBox14 below 1, such as 0,5, takes the Else branch.
-        If Not Int(TextBox14.Text) = 0 Then
+        ' Any nonzero value in TextBox14, including one below 1 such as 0,5, takes this branch.
+        If Not CDbl(TextBox14.Text) = 0 Then
 
             ipf = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             totfat = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
@@ -297,7 +297,7 @@ aggiornatotaliMOD_Error:
         Else
 
             Double.TryParse(TextBox12.Text, prezzo)
-            prezzo = Math.Round(prezzo, 3, MidpointRounding.AwayFromZero).ToString & decim
+            prezzo = Math.Round(prezzo, 3, MidpointRounding.AwayFromZero)
             ' Here VAT is added per unit before multiplying by quantity. Price 10, rate 22, cell 7
             ' at 0 and quantity 3 give (10 + 2,2) * 3 = 36,6.
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(prezzo + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
