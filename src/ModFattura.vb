@@ -238,6 +238,7 @@ errorhandler:
             Dim objCmdSelect1 As New System.Data.OleDb.OleDbCommand(sQuery, objConnection)
             objCmdSelect1.Parameters.AddWithValue("?", ComboBox10.Text)
             Dim objDR1 As System.Data.OleDb.OleDbDataReader = objCmdSelect1.ExecuteReader()
+            objDR = objDR1
             For i = 0 To intNumerodiRecord - 1
                 objDR1.Read()
                 ComboBox1.Items.Add(objDR1(0))
@@ -257,6 +258,8 @@ errorhandler:
         End If
 errorhandler:
         If Err.Number <> 0 Then
+            If objDR IsNot Nothing AndAlso Not objDR.IsClosed Then objDR.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
@@ -286,6 +289,7 @@ errorhandler:
             sQuery = "SELECT CodInterno FROM Materiale"
             Dim objCmdSelect1 As New System.Data.OleDb.OleDbCommand(sQuery, objConnection)
             Dim objDR1 As System.Data.OleDb.OleDbDataReader = objCmdSelect1.ExecuteReader()
+            objDR = objDR1
             For i = 0 To intNumerodiRecord - 1
                 objDR1.Read()
                 ComboBox5.Items.Add(objDR1(0))
@@ -298,6 +302,8 @@ errorhandler:
         End If
 errorhandler:
         If Err.Number <> 0 Then
+            If objDR IsNot Nothing AndAlso Not objDR.IsClosed Then objDR.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
