@@ -248,20 +248,21 @@ Partial Public Class ModFatturaR
                 If i = ENDC - 1 Then
 
                     'scrive i totali
-                    StrTI1 = TotaleImp1.ToString.Substring(0, TotaleImp1.ToString.IndexOf(",") + 2)
+                    StrTI1 = If(TotaleImp1.ToString.IndexOf(",") < 0, TotaleImp1.ToString, TotaleImp1.ToString.Substring(0, TotaleImp1.ToString.IndexOf(",") + 2))
 
                     ' StrTI1 keeps the digits up to the first decimal, so 123,45 gives 123,4. With
-                    ' no comma, IndexOf is -1 and only the first character is kept. Its length
+                    ' no comma, the whole text is kept. Its length
                     ' sets the x offset below, and the comma tests assume a comma as the decimal
                     ' separator.
                     If UBound(Split(CStr(TotaleImp1), ",")) = 1 Then
-                        If StrTI1.LastIndexOf(",") = StrTI1.Length - 2 Then
+                        If TotaleImp1.ToString.LastIndexOf(",") = TotaleImp1.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTI1.LastIndexOf(",") = StrTI1.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -287,16 +288,17 @@ Partial Public Class ModFatturaR
                     'codice iva 2
                     'calcola il totale iva
                     'scrive il totale dell'imponibile sulla pagina
-                    StrTI2 = TotaleImp2.ToString.Substring(0, TotaleImp2.ToString.IndexOf(",") + 2)
+                    StrTI2 = If(TotaleImp2.ToString.IndexOf(",") < 0, TotaleImp2.ToString, TotaleImp2.ToString.Substring(0, TotaleImp2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(CStr(TotaleImp2), ",")) = 1 Then
-                        If StrTI2.LastIndexOf(",") = StrTI2.Length - 2 Then
+                        If TotaleImp2.ToString.LastIndexOf(",") = TotaleImp2.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTI2.LastIndexOf(",") = StrTI2.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -315,16 +317,17 @@ Partial Public Class ModFatturaR
                     ' result is rounded to cents, with halves going away from zero. For example
                     ' (200 - 50) / 100 * 22 = 33.
                     TotaleIva2 = System.Math.Round(TotaleIva2, 2, MidpointRounding.AwayFromZero)
-                    StrTIVA1 = TotaleIva2.ToString.Substring(0, TotaleIva2.ToString.IndexOf(",") + 2)
+                    StrTIVA1 = If(TotaleIva2.ToString.IndexOf(",") < 0, TotaleIva2.ToString, TotaleIva2.ToString.Substring(0, TotaleIva2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(CStr(TotaleIva2), ",")) = 1 Then
-                        If StrTIVA1.LastIndexOf(",") = StrTIVA1.Length - 2 Then
+                        If TotaleIva2.ToString.LastIndexOf(",") = TotaleIva2.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTIVA1.LastIndexOf(",") = StrTIVA1.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -338,16 +341,17 @@ Partial Public Class ModFatturaR
                     'codice iva 3
                     'calcola il totale iva
                     'scrive il totale dell'imponibile sulla pagina
-                    StrTI3 = TotaleImp3.ToString.Substring(0, TotaleImp3.ToString.IndexOf(",") + 2)
+                    StrTI3 = If(TotaleImp3.ToString.IndexOf(",") < 0, TotaleImp3.ToString, TotaleImp3.ToString.Substring(0, TotaleImp3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(CStr(TotaleImp3), ",")) = 1 Then
-                        If StrTI3.LastIndexOf(",") = StrTI3.Length - 2 Then
+                        If TotaleImp3.ToString.LastIndexOf(",") = TotaleImp3.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTI3.LastIndexOf(",") = StrTI3.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -363,16 +367,17 @@ Partial Public Class ModFatturaR
                     'calcolo iva
                     TotaleIva3 = (TotaleImp3 - TotaleNet3) / 100 * FIVA3
                     TotaleIva3 = System.Math.Round(TotaleIva3, 2, MidpointRounding.AwayFromZero)
-                    StrTIVA = TotaleIva3.ToString.Substring(0, TotaleIva3.ToString.IndexOf(",") + 2)
+                    StrTIVA = If(TotaleIva3.ToString.IndexOf(",") < 0, TotaleIva3.ToString, TotaleIva3.ToString.Substring(0, TotaleIva3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(CStr(TotaleIva3), ",")) = 1 Then
-                        If StrTIVA.LastIndexOf(",") = StrTIVA.Length - 2 Then
+                        If TotaleIva3.ToString.LastIndexOf(",") = TotaleIva3.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTIVA.LastIndexOf(",") = StrTIVA.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -386,16 +391,17 @@ Partial Public Class ModFatturaR
                     'scrive codice iva 4
                     'calcola il totale iva
                     'scrive il totale dell'imponibile sulla pagina
-                    StrTI4 = TotaleImp4.ToString.Substring(0, TotaleImp4.ToString.IndexOf(",") + 2)
+                    StrTI4 = If(TotaleImp4.ToString.IndexOf(",") < 0, TotaleImp4.ToString, TotaleImp4.ToString.Substring(0, TotaleImp4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(StrTI4, ",")) = 1 Then
-                        If StrTI4.LastIndexOf(",") = StrTI4.Length - 2 Then
+                        If TotaleImp4.ToString.LastIndexOf(",") = TotaleImp4.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTI4.LastIndexOf(",") = StrTI4.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -412,16 +418,17 @@ Partial Public Class ModFatturaR
                     'calcolo iva
                     TotaleIva4 = (TotaleImp4 - TotaleNet4) / 100 * FIVA4
                     TotaleIva4 = System.Math.Round(TotaleIva4, 2, MidpointRounding.AwayFromZero)
-                    StrTIVA4 = TotaleIva4.ToString.Substring(0, TotaleIva4.ToString.IndexOf(",") + 2)
+                    StrTIVA4 = If(TotaleIva4.ToString.IndexOf(",") < 0, TotaleIva4.ToString, TotaleIva4.ToString.Substring(0, TotaleIva4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(CStr(TotaleIva4), ",")) = 1 Then
-                        If StrTIVA4.LastIndexOf(",") = StrTIVA4.Length - 2 Then
+                        If TotaleIva4.ToString.LastIndexOf(",") = TotaleIva4.ToString.Length - 2 Then
                             SpazioPunti = 10
                             puntitot = "0"
                         ElseIf StrTIVA4.LastIndexOf(",") = StrTIVA4.Length - 1 Then
                             SpazioPunti = 20
                             puntitot = "00"
                         Else
+                            SpazioPunti = 10
                             puntitot = ""
                         End If
                     Else
@@ -437,15 +444,16 @@ Partial Public Class ModFatturaR
             'totale imponibile
 
             TotaleNet = TotaleNet1 + TotaleNet2 + TotaleNet3 + TotaleNet4
-            StrTN = TotaleNet.ToString.Substring(0, TotaleNet.ToString.IndexOf(",") + 2)
+            StrTN = If(TotaleNet.ToString.IndexOf(",") < 0, TotaleNet.ToString, TotaleNet.ToString.Substring(0, TotaleNet.ToString.IndexOf(",") + 2))
             If UBound(Split(CStr(TotaleNet), ",")) = 1 Then
-                If StrTN.LastIndexOf(",") = StrTN.Length - 2 Then
+                If TotaleNet.ToString.LastIndexOf(",") = TotaleNet.ToString.Length - 2 Then
                     SpazioPunti = 10
                     puntitot = "0"
                 ElseIf StrTN.LastIndexOf(",") = StrTN.Length - 1 Then
                     SpazioPunti = 20
                     puntitot = "00"
                 Else
+                    SpazioPunti = 10
                     puntitot = ""
                 End If
             Else
@@ -457,16 +465,17 @@ Partial Public Class ModFatturaR
 
             'scrive il totale fattura
             TotaleFatt = TotaleImp1 + TotaleImp2 + TotaleImp3 + TotaleImp4
-            StrTF = TotaleFatt.ToString.Substring(0, TotaleFatt.ToString.IndexOf(",") + 2)
+            StrTF = If(TotaleFatt.ToString.IndexOf(",") < 0, TotaleFatt.ToString, TotaleFatt.ToString.Substring(0, TotaleFatt.ToString.IndexOf(",") + 2))
 
             If UBound(Split(CStr(TotaleFatt), ",")) = 1 Then
-                If StrTF.LastIndexOf(",") = StrTF.Length - 2 Then
+                If TotaleFatt.ToString.LastIndexOf(",") = TotaleFatt.ToString.Length - 2 Then
                     SpazioPunti = 10
                     puntitot = "0"
                 ElseIf StrTF.LastIndexOf(",") = StrTF.Length - 1 Then
                     SpazioPunti = 20
                     puntitot = "00"
                 Else
+                    SpazioPunti = 10
                     puntitot = ""
                 End If
             Else
@@ -481,16 +490,17 @@ Partial Public Class ModFatturaR
             ' For example 500 - 100 + 10 + 0 + 5 = 415.
             ImponibilePagamento = TotaleFatt - TotaleNet + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
 
-            StrImPag = ImponibilePagamento.ToString.Substring(0, StrImPag.ToString.IndexOf(",") + 2)
+            StrImPag = If(ImponibilePagamento.ToString.IndexOf(",") < 0, ImponibilePagamento.ToString, ImponibilePagamento.ToString.Substring(0, ImponibilePagamento.ToString.IndexOf(",") + 2))
 
             If UBound(Split(CStr(ImponibilePagamento), ",")) = 1 Then
-                If StrImPag.LastIndexOf(",") = StrImPag.Length - 2 Then
+                If ImponibilePagamento.ToString.LastIndexOf(",") = ImponibilePagamento.ToString.Length - 2 Then
                     SpazioPunti = 10
                     puntitot = "0"
                 ElseIf StrImPag.LastIndexOf(",") = StrImPag.Length - 1 Then
                     SpazioPunti = 20
                     puntitot = "00"
                 Else
+                    SpazioPunti = 10
                     puntitot = ""
                 End If
             Else
@@ -501,16 +511,17 @@ Partial Public Class ModFatturaR
             e.Graphics.DrawString(ImponibilePagamento & puntitot, Font4, Brushes.Black, 700 - Int(ImponibilePagamento.ToString.Length) * 5 + SpazioPunti, 807)
 
             TotaleIva = TotaleIva1 + TotaleIva2 + TotaleIva3 + TotaleIva4
-            StrTotIva = TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2)
+            StrTotIva = If(TotaleIva.ToString.IndexOf(",") < 0, TotaleIva.ToString, TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2))
 
             If UBound(Split(CStr(TotaleIva), ",")) = 1 Then
-                If StrTotIva.LastIndexOf(",") = StrTotIva.Length - 2 Then
+                If TotaleIva.ToString.LastIndexOf(",") = TotaleIva.ToString.Length - 2 Then
                     SpazioPunti = 10
                     puntitot = "0"
                 ElseIf StrTotIva.LastIndexOf(",") = StrTotIva.Length - 1 Then
                     SpazioPunti = 20
                     puntitot = "00"
                 Else
+                    SpazioPunti = 10
                     puntitot = ""
                 End If
             Else
@@ -616,9 +627,20 @@ L0:
             ' Appends one line to Error.log in the application folder. The date and time parts are
             ' not zero-padded, so 9:05 is written as 9:5.
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " " & "Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If rs4 IsNot Nothing AndAlso Not rs4.IsClosed Then rs4.Close()
+            If rs3 IsNot Nothing AndAlso Not rs3.IsClosed Then rs3.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
         Else
 
         End If
+        Font3.Dispose()
+        Font4.Dispose()
+        Font5.Dispose()
+        Font6.Dispose()
+        Font7.Dispose()
+        Font8.Dispose()
     End Sub
 
 #End Region
