@@ -54,9 +54,8 @@ Partial Public Class ModFatturaR
         MODrighe2()
     End Sub
     Private Sub MODrighe2()
-        ' Any failure jumps to errore with earlier rows already rewritten, and the current row's
-        ' old amounts possibly subtracted from the summary grids but not yet added back. The
-        ' normal path also falls through into errore.
+        ' Any failure jumps to errore with earlier rows already rewritten. The normal path also
+        ' falls through into errore.
         On Error GoTo errore
 
         If DataGridView1.RowCount > 0 Then
@@ -78,6 +77,10 @@ Partial Public Class ModFatturaR
                     ' Summary row 2 of DataGridView2 receives the recalculated lines.
                     FORZA = 2
                     FIVA = FIVA3
+                    ' Price and quantity are read first, so a bad value stops the pass before the
+                    ' totals change.
+                    PAZZO = CDbl(DataGridView1.Rows(ABC).Cells(4).Value)
+                    QUANTITA = CDbl(DataGridView1.Rows(ABC).Cells(1).Value)
                     ' Removes this line's old taxable amount, discount and total from summary row
                     ' 2 and from DataGridView3. These must stay paired with the additions after
                     ' the recalculation, or the totals drift by the line's old values.
@@ -116,14 +119,14 @@ Partial Public Class ModFatturaR
                         ' 36,63.
                         DataGridView1.Rows(ABC).Cells(8).Value = Math.Round((DataGridView1.Rows(ABC).Cells(4).Value + (DataGridView1.Rows(ABC).Cells(4).Value * (DataGridView1.Rows(ABC).Cells(6).Value / 100)) - DataGridView1.Rows(ABC).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(ABC).Cells(1).Value
                     End If
-                    ' Adds the recalculated values back to the same summary row without rounding.
-                    ' Two-decimal display comes only from the padding below.
-                    DataGridView2.Rows(FORZA).Cells(0).Value = (DataGridView2.Rows(FORZA).Cells(0).Value + DataGridView1.Rows(ABC).Cells(5).Value) * 1
-                    DataGridView2.Rows(FORZA).Cells(2).Value = DataGridView2.Rows(FORZA).Cells(2).Value + (DataGridView1.Rows(ABC).Cells(7).Value * 1)
-                    DataGridView2.Rows(FORZA).Cells(3).Value = (DataGridView2.Rows(FORZA).Cells(3).Value + DataGridView1.Rows(ABC).Cells(8).Value) * 1
+                    ' Adds the recalculated values back to the same summary row, rounded to two
+                    ' decimals. The padding below fills in missing trailing zeros.
+                    DataGridView2.Rows(FORZA).Cells(0).Value = Math.Round((DataGridView2.Rows(FORZA).Cells(0).Value + DataGridView1.Rows(ABC).Cells(5).Value) * 1, 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(FORZA).Cells(2).Value = Math.Round(DataGridView2.Rows(FORZA).Cells(2).Value + (DataGridView1.Rows(ABC).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(FORZA).Cells(3).Value = Math.Round((DataGridView2.Rows(FORZA).Cells(3).Value + DataGridView1.Rows(ABC).Cells(8).Value) * 1, 2, MidpointRounding.AwayFromZero)
 
-                    DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(ABC).Cells(7).Value * 1)
-                    DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(ABC).Cells(8).Value * 1)
+                    DataGridView3.Rows(0).Cells(0).Value = Math.Round(DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(ABC).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(1).Value = Math.Round(DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(ABC).Cells(8).Value * 1), 2, MidpointRounding.AwayFromZero)
 
                     ' Pads the text to two decimals with a comma separator. "12,5" becomes
                     ' "12,50", "12," becomes "12,00", and "12" becomes "12,00". Three or more
