@@ -15,6 +15,10 @@ Partial Public Class ModFatturaR
                     Dim V = FIVA4
                     ' Row 3 of DataGridView2 is always the totals row that gets updated.
                     K = 3
+                    ' Price and quantity are read first, so a bad value stops the pass before the
+                    ' totals change.
+                    Dim prezzoVerifica = CDbl(DataGridView1.Rows(H).Cells(4).Value)
+                    Dim quantaVerifica = CDbl(DataGridView1.Rows(H).Cells(1).Value)
                     ' The row's old amounts come off the totals here and its new amounts are added
                     ' back below. Without the subtraction first, the totals would count the row
                     ' twice.
@@ -50,11 +54,11 @@ Partial Public Class ModFatturaR
                     End If
                     ' The new amounts are added back to the totals only after cells 7 and 8 have
                     ' been recomputed.
-                    DataGridView2.Rows(K).Cells(0).Value = (DataGridView2.Rows(K).Cells(0).Value + DataGridView1.Rows(H).Cells(5).Value) * 1
-                    DataGridView2.Rows(K).Cells(2).Value = DataGridView2.Rows(K).Cells(2).Value + (DataGridView1.Rows(H).Cells(7).Value * 1)
-                    DataGridView2.Rows(K).Cells(3).Value = (DataGridView2.Rows(K).Cells(3).Value + DataGridView1.Rows(H).Cells(8).Value) * 1
-                    DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(H).Cells(7).Value * 1)
-                    DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(H).Cells(8).Value * 1)
+                    DataGridView2.Rows(K).Cells(0).Value = Math.Round((DataGridView2.Rows(K).Cells(0).Value + DataGridView1.Rows(H).Cells(5).Value) * 1, 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(K).Cells(2).Value = Math.Round(DataGridView2.Rows(K).Cells(2).Value + (DataGridView1.Rows(H).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(K).Cells(3).Value = Math.Round((DataGridView2.Rows(K).Cells(3).Value + DataGridView1.Rows(H).Cells(8).Value) * 1, 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(0).Value = Math.Round(DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(H).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(1).Value = Math.Round(DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(H).Cells(8).Value * 1), 2, MidpointRounding.AwayFromZero)
                     svuota = ""
 
                     ' Amounts use a comma as the decimal separator. "12,5" becomes "12,50", "12,"
@@ -200,7 +204,7 @@ Errore:
         ' If a conversion fails, that variable stays 0 and the check goes on.
         On Error Resume Next
         Dim spesatot As Double = CDbl(TextBox14.Text)
-        Dim importotot As Double = CDbl(TextBox12.Text)
+        Dim importotot As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" Then
             ' Saving is allowed when the costs do not exceed the amount. A negative amount always
             ' passes.
@@ -215,10 +219,17 @@ Errore:
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        ' CDbl raises an error on empty or non-numeric text, and this handler does not catch it.
-        Dim spesatot As Double = CDbl(TextBox14.Text)
-        Dim prov As Double = CDbl(TextBox10.Text)
-        Dim importotot As Double = CDbl(TextBox12.Text)
+        ' CDbl raises an error on empty or non-numeric text; the handler then returns and nothing changes.
+        Dim spesatot As Double
+        Dim prov As Double
+        Dim importotot As Double
+        Try
+            spesatot = CDbl(TextBox14.Text)
+            prov = CDbl(TextBox10.Text)
+            importotot = CDbl(TextBox12.Text)
+        Catch ex As InvalidCastException
+            Exit Sub
+        End Try
         ' For example, an amount of 200, a rate of 5 and 2 in TextBox14 give 200 * 5 / 100 * 2 =
         ' 20. The result replaces TextBox14 and is read back below.
         Dim provvigione As Double = Math.Round(((importotot * prov) / 100) * spesatot, 2, MidpointRounding.AwayFromZero)
