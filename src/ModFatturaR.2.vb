@@ -198,6 +198,10 @@ Errore:
         End If
 
 Errore:
+        If OleDbDataReader IsNot Nothing AndAlso Not OleDbDataReader.IsClosed Then OleDbDataReader.Close()
+        If OleDbDataReader1 IsNot Nothing AndAlso Not OleDbDataReader1.IsClosed Then OleDbDataReader1.Close()
+        If OleDbDataReader2 IsNot Nothing AndAlso Not OleDbDataReader2.IsClosed Then OleDbDataReader2.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath() + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description + vbCrLf)
