@@ -158,8 +158,8 @@ Partial Public Class ModFatturaR
                     RIGHEfatte = RIGHEfatte + 1
                 Else
                     ' Number of 35-character chunks to print, e.g. a 50-character description
-                    ' gives Int(50 / 36) + 1 = 2 lines: characters 0-34 and 35-49.
-                    Dim NumeroLeggiBili As Integer = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString().Length / 36) + 1
+                    ' gives Int(50 / 35) + 1 = 2 lines: characters 0-34 and 35-49.
+                    Dim NumeroLeggiBili As Integer = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString().Length / 35) + 1
                     Dim XX As Integer
                     Dim StringaLen As Integer = 0
                     For XX = 0 To NumeroLeggiBili - 1
@@ -255,17 +255,18 @@ Partial Public Class ModFatturaR
                 ' The summary is drawn only once, after the last row has been added to its group.
                 If R = DataGridView1.RowCount - 1 Then
                     ' Keeps the text up to one digit after the comma, e.g. "123,45" becomes
-                    ' "123,4"; with no comma IndexOf is -1 and only the first character is kept.
+                    ' "123,4"; with no comma the whole text is kept.
                     ' The result is used only to place the amount.
-                    Dim ImponibileIvaStr As String = IVA_IMPONIBILE.ToString.Substring(0, IVA_IMPONIBILE.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr As String = If(IVA_IMPONIBILE.ToString.IndexOf(",") < 0, IVA_IMPONIBILE.ToString, IVA_IMPONIBILE.ToString.Substring(0, IVA_IMPONIBILE.ToString.IndexOf(",") + 2))
                     If UBound(Split(IVA_IMPONIBILE, ",")) = 1 Then
-                        If ImponibileIvaStr.LastIndexOf(",") = ImponibileIvaStr.Length - 2 Then
+                        If IVA_IMPONIBILE.ToString.LastIndexOf(",") = IVA_IMPONIBILE.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr.LastIndexOf(",") = ImponibileIvaStr.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -283,15 +284,16 @@ Partial Public Class ModFatturaR
 
                     e.Graphics.DrawString(FIVA1Imposta & ",00", myFont2, Brushes.Black, 300 - Int(FIVA1Imposta.ToString.Length) * 5 + contatore, 873)
 
-                    Dim ImponibileIvaStr1 As String = NON_IMPONIBILE.ToString.Substring(0, NON_IMPONIBILE.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr1 As String = If(NON_IMPONIBILE.ToString.IndexOf(",") < 0, NON_IMPONIBILE.ToString, NON_IMPONIBILE.ToString.Substring(0, NON_IMPONIBILE.ToString.IndexOf(",") + 2))
                     If UBound(Split(NON_IMPONIBILE, ",")) = 1 Then
-                        If ImponibileIvaStr1.LastIndexOf(",") = ImponibileIvaStr1.Length - 2 Then
+                        If NON_IMPONIBILE.ToString.LastIndexOf(",") = NON_IMPONIBILE.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr1.LastIndexOf(",") = ImponibileIvaStr1.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -305,15 +307,16 @@ Partial Public Class ModFatturaR
                     FIVA2Imposta = (((NON_IMPONIBILE) - (NON_IMPONIBILE_1)) / 100 * FIVA2)
                     ' Rounded to cents, halves away from zero.
                     FIVA2Imposta = Math.Round(FIVA2Imposta, 2, MidpointRounding.AwayFromZero)
-                    Dim ImponibileIvaStr5 As String = FIVA2Imposta.ToString.Substring(0, FIVA2Imposta.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr5 As String = If(FIVA2Imposta.ToString.IndexOf(",") < 0, FIVA2Imposta.ToString, FIVA2Imposta.ToString.Substring(0, FIVA2Imposta.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA2Imposta, ",")) = 1 Then
-                        If ImponibileIvaStr5.LastIndexOf(",") = ImponibileIvaStr5.Length - 2 Then
+                        If FIVA2Imposta.ToString.LastIndexOf(",") = FIVA2Imposta.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr5.LastIndexOf(",") = ImponibileIvaStr5.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -323,15 +326,16 @@ Partial Public Class ModFatturaR
                     e.Graphics.DrawString((FIVA2Imposta & x), myFont2, Brushes.Black, 300 - Int(ImponibileIvaStr5.ToString.Length) * 5 + contatore, 895)
 
                     '=========
-                    Dim ImponibileIvaStr2 As String = RISCALDATO.ToString.Substring(0, RISCALDATO.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr2 As String = If(RISCALDATO.ToString.IndexOf(",") < 0, RISCALDATO.ToString, RISCALDATO.ToString.Substring(0, RISCALDATO.ToString.IndexOf(",") + 2))
                     If UBound(Split(RISCALDATO, ",")) = 1 Then
-                        If ImponibileIvaStr2.LastIndexOf(",") = ImponibileIvaStr2.Length - 2 Then
+                        If RISCALDATO.ToString.LastIndexOf(",") = RISCALDATO.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr2.LastIndexOf(",") = ImponibileIvaStr2.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -343,15 +347,16 @@ Partial Public Class ModFatturaR
                     e.Graphics.DrawString((RISCALDATO & x), myFont2, Brushes.Black, 210 - Int(ImponibileIvaStr2.ToString.Length) * 5 + contatore, 917)
                     FIVA3Imposta = (((RISCALDATO) - (RISCALDATO_1)) / 100 * FIVA3)
                     FIVA3Imposta = Math.Round(FIVA3Imposta, 2, MidpointRounding.AwayFromZero)
-                    Dim ImponibileIvaStr3 As String = FIVA3Imposta.ToString.Substring(0, FIVA3Imposta.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr3 As String = If(FIVA3Imposta.ToString.IndexOf(",") < 0, FIVA3Imposta.ToString, FIVA3Imposta.ToString.Substring(0, FIVA3Imposta.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA3Imposta, ",")) = 1 Then
-                        If ImponibileIvaStr3.LastIndexOf(",") = ImponibileIvaStr3.Length - 2 Then
+                        If FIVA3Imposta.ToString.LastIndexOf(",") = FIVA3Imposta.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr3.LastIndexOf(",") = ImponibileIvaStr3.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -360,15 +365,16 @@ Partial Public Class ModFatturaR
                     End If
                     e.Graphics.DrawString(FIVA3Imposta & x, myFont2, Brushes.Black, 300 - Int(ImponibileIvaStr3.ToString.Length) * 5 + contatore, 917)
 
-                    Dim ImponibileIvaStr4 As String = FIVA4Imponibile.ToString.Substring(0, FIVA4Imponibile.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr4 As String = If(FIVA4Imponibile.ToString.IndexOf(",") < 0, FIVA4Imponibile.ToString, FIVA4Imponibile.ToString.Substring(0, FIVA4Imponibile.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileIvaStr4, ",")) = 1 Then
-                        If ImponibileIvaStr4.LastIndexOf(",") = ImponibileIvaStr4.Length - 2 Then
+                        If FIVA4Imponibile.ToString.LastIndexOf(",") = FIVA4Imponibile.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr4.LastIndexOf(",") = ImponibileIvaStr4.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -379,15 +385,16 @@ Partial Public Class ModFatturaR
                     e.Graphics.DrawString((FIVA4Imponibile & x), myFont2, Brushes.Black, 210 - Int(ImponibileIvaStr4.ToString.Length) * 5 + contatore, 939)
                     FIVA4Imposta = (((FIVA4Imponibile) - (FIVA4Imponibile_1)) / 100 * FIVA4)
                     FIVA4Imposta = Math.Round(FIVA4Imposta, 2, MidpointRounding.AwayFromZero)
-                    Dim ImponibileIvaStr6 As String = FIVA4Imposta.ToString.Substring(0, FIVA4Imposta.ToString.IndexOf(",") + 2)
+                    Dim ImponibileIvaStr6 As String = If(FIVA4Imposta.ToString.IndexOf(",") < 0, FIVA4Imposta.ToString, FIVA4Imposta.ToString.Substring(0, FIVA4Imposta.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA4Imposta, ",")) = 1 Then
-                        If ImponibileIvaStr6.LastIndexOf(",") = ImponibileIvaStr6.Length - 2 Then
+                        If FIVA4Imposta.ToString.LastIndexOf(",") = FIVA4Imposta.ToString.Length - 2 Then
                             contatore = 10
                             x = "0"
                         ElseIf ImponibileIvaStr6.LastIndexOf(",") = ImponibileIvaStr6.Length - 1 Then
                             contatore = 20
                             x = "00"
                         Else
+                            contatore = 10
                             x = ""
                         End If
                     Else
@@ -403,15 +410,16 @@ Partial Public Class ModFatturaR
             ' Overwrites the running sum, so only rows in the four rate groups count toward the
             ' total VAT.
             TotaleIva = IVA_IMPONIBILE_1 + NON_IMPONIBILE_1 + RISCALDATO_1 + FIVA4Imponibile_1
-            Dim TotaleIvaStr As String = TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2)
+            Dim TotaleIvaStr As String = If(TotaleIva.ToString.IndexOf(",") < 0, TotaleIva.ToString, TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleIva, ",")) = 1 Then
-                If TotaleIvaStr.LastIndexOf(",") = TotaleIvaStr.Length - 2 Then
+                If TotaleIva.ToString.LastIndexOf(",") = TotaleIva.ToString.Length - 2 Then
                     contatore = 10
                     x = "0"
                 ElseIf TotaleIvaStr.LastIndexOf(",") = TotaleIvaStr.Length - 1 Then
                     contatore = 20
                     x = "00"
                 Else
+                    contatore = 10
                     x = ""
                 End If
             Else
@@ -421,15 +429,16 @@ Partial Public Class ModFatturaR
             e.Graphics.DrawString(TotaleIva & x, myFont2, Brushes.Black, 250 - Int(TotaleIvaStr.ToString.Length) * 5 + contatore, 807)
 
             Dim TotaleFattura As Object = IVA_IMPONIBILE + NON_IMPONIBILE + RISCALDATO + FIVA4Imponibile
-            TotaleFatturaStr = TotaleFattura.ToString.Substring(0, TotaleFattura.ToString.IndexOf(",") + 2)
+            TotaleFatturaStr = If(TotaleFattura.ToString.IndexOf(",") < 0, TotaleFattura.ToString, TotaleFattura.ToString.Substring(0, TotaleFattura.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFattura, ",")) = 1 Then
-                If TotaleFatturaStr.LastIndexOf(",") = TotaleFatturaStr.Length - 2 Then
+                If TotaleFattura.ToString.LastIndexOf(",") = TotaleFattura.ToString.Length - 2 Then
                     contatore = 10
                     x = "0"
                 ElseIf TotaleFatturaStr.LastIndexOf(",") = TotaleFatturaStr.Length - 1 Then
                     contatore = 20
                     x = "00"
                 Else
+                    contatore = 10
                     x = ""
                 End If
             Else
@@ -441,15 +450,16 @@ Partial Public Class ModFatturaR
             ' Multiplying by 1 turns the text of the three boxes into numbers; empty or
             ' non-numeric text raises an error and jumps to L0.
             Dim FISCALE As Double = TotaleFattura - TotaleIva + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            FISCALEstr = FISCALE.ToString.Substring(0, FISCALE.ToString.IndexOf(",") + 2)
+            FISCALEstr = If(FISCALE.ToString.IndexOf(",") < 0, FISCALE.ToString, FISCALE.ToString.Substring(0, FISCALE.ToString.IndexOf(",") + 2))
             If UBound(Split(FISCALE, ",")) = 1 Then
-                If FISCALEstr.LastIndexOf(",") = FISCALEstr.Length - 2 Then
+                If FISCALE.ToString.LastIndexOf(",") = FISCALE.ToString.Length - 2 Then
                     contatore = 10
                     x = "0"
                 ElseIf FISCALEstr.LastIndexOf(",") = FISCALEstr.Length - 1 Then
                     contatore = 20
                     x = "00"
                 Else
+                    contatore = 10
                     x = ""
                 End If
             Else
@@ -459,15 +469,16 @@ Partial Public Class ModFatturaR
             e.Graphics.DrawString(FISCALE & x, myFont2, Brushes.Black, 700 - Int(FISCALE.ToString.Length) * 5 + contatore, 807)
 
             Dim TotaleImponibileNetto As Double = FIVA1Imposta + FIVA2Imposta + FIVA3Imposta + FIVA4Imposta
-            Dim TotaleImponibileNettoStr As String = TotaleImponibileNetto.ToString.Substring(0, TotaleImponibileNetto.ToString.IndexOf(",") + 2)
+            Dim TotaleImponibileNettoStr As String = If(TotaleImponibileNetto.ToString.IndexOf(",") < 0, TotaleImponibileNetto.ToString, TotaleImponibileNetto.ToString.Substring(0, TotaleImponibileNetto.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleImponibileNetto, ",")) = 1 Then
-                If TotaleImponibileNettoStr.LastIndexOf(",") = TotaleImponibileNettoStr.Length - 2 Then
+                If TotaleImponibileNetto.ToString.LastIndexOf(",") = TotaleImponibileNetto.ToString.Length - 2 Then
                     contatore = 10
                     x = "0"
                 ElseIf TotaleImponibileNettoStr.LastIndexOf(",") = TotaleImponibileNettoStr.Length - 1 Then
                     contatore = 20
                     x = "00"
                 Else
+                    contatore = 10
                     x = ""
                 End If
             Else
@@ -567,12 +578,24 @@ Partial Public Class ModFatturaR
 L0:
         ' L0 is also reached after a normal page; Err.Number is then 0 and nothing is reported.
         If Err.Number <> 0 Then
+            If objReader15 IsNot Nothing AndAlso Not objReader15.IsClosed Then
+                objReader15.Close()
+            End If
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim mystring As String = System.Windows.Forms.Application.StartupPath() + "\Error.log"
             ' Each error appends one line to Error.log in the application folder, creating the
             ' file if needed.
             System.IO.File.AppendAllText(mystring, Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+        myFont.Dispose()
+        myFont2.Dispose()
+        myFont3.Dispose()
+        myFont4.Dispose()
+        myFont5.Dispose()
+        myFont6.Dispose()
     End Sub
 
 End Class
