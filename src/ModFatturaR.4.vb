@@ -73,6 +73,7 @@ Partial Public Class ModFatturaR
 
         ' The count fixes how many rows the loop below reads; when it is zero the list stays empty
         ' and the second query is not run.
+        Dim Readerina As OleDb.OleDbDataReader = Nothing
         Dim strCommand As String = "SELECT count(*) FROM Misura "
         Dim objCommandSaveNome As New OleDb.OleDbCommand(strCommand, objConnection)
 
@@ -86,8 +87,6 @@ Partial Public Class ModFatturaR
         If n > 0 Then
             strCommand = "SELECT Nome FROM Misura "
             Dim objCommandSaveUser As New OleDb.OleDbCommand(strCommand, objConnection)
-
-            Dim Readerina As OleDb.OleDbDataReader
 
             Readerina = objCommandSaveUser.ExecuteReader()
 
@@ -109,6 +108,8 @@ fine:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & "" & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim log As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(log, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If Not Readerina Is Nothing AndAlso Not Readerina.IsClosed Then Readerina.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Exit Sub
         Else
 
@@ -128,6 +129,7 @@ fine:
             objConnection.Open()
         End If
 
+        Dim Readerina As OleDb.OleDbDataReader = Nothing
         Dim strCommand As String = "SELECT count(*) FROM Pagamento "
         Dim objCommandSaveNome As New OleDb.OleDbCommand(strCommand, objConnection)
 
@@ -141,8 +143,6 @@ fine:
         If n > 0 Then
             strCommand = "SELECT Nome FROM Pagamento "
             Dim objCommandSaveUser As New OleDb.OleDbCommand(strCommand, objConnection)
-
-            Dim Readerina As OleDb.OleDbDataReader
 
             Readerina = objCommandSaveUser.ExecuteReader()
 
@@ -161,6 +161,8 @@ fine:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & "" & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim log As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(log, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If Not Readerina Is Nothing AndAlso Not Readerina.IsClosed Then Readerina.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Exit Sub
         Else
 
@@ -375,7 +377,7 @@ fine:
         Dim sconto As Double
         Dim prezzo As Double
         sconto = CDbl(TextBox14.Text)
-        prezzo = CDbl(TextBox12.Text)
+        prezzo = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (sconto <= prezzo Or prezzo < 0) Then
             Button5.Enabled = True
         Else
