@@ -102,8 +102,8 @@ ErroreH:
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value) 'scontata ivata
         Dim imponibilescorporato As Double = CDbl(DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value)
 
-        ' Int truncates, so a discount below 1, such as 0,50, takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero discount, including one below 1 such as 0,50, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim prezzounitario, moltiplicatore, sconto, plivato, imponibilescorp, ivascorporata As Double
             Dim iva As Integer
             prezzounitario = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value 'iva 3 decimali
@@ -119,7 +119,7 @@ ErroreH:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = plivato 'IVA PER OGNI RIGHA della fattura
         Else
             Double.TryParse(TextBox12.Text, prezzoivata)
-            prezzoivata = Math.Round(prezzoivata, 3, MidpointRounding.AwayFromZero).ToString & sc 'hidden per controllo decimali' IVATO
+            prezzoivata = Math.Round(prezzoivata, 3, MidpointRounding.AwayFromZero) 'hidden per controllo decimali' IVATO
             ' Here the discount is taken per unit before multiplying by the quantity. Example:
             ' price 10, rate 22, discount 0, quantity 3: (10 + 2,2 - 0) * 3 = 36,60.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(prezzoivata + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
@@ -231,7 +231,15 @@ ErroreH:
 
     Private Sub controlloartiva()
         ' Stops at the first zero-rate line, so ARTIVA is 0 only when no line has rate "0". With
-        ' no rows the loop does not run and the previous state stays.
+        ' no rows the state is set as for a grid without zero-rate lines.
+        If DataGridView1.RowCount = 0 Then
+            ARTIVA = 0
+            ComboBox6.Enabled = True
+            ComboBox6.Visible = False
+            TextBox13.Visible = False
+            Label17.Visible = False
+            Label18.Visible = False
+        End If
         For RowCount As Integer = 0 To DataGridView1.RowCount - 1 Step 1
             If DataGridView1.Rows(RowCount).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -260,6 +268,7 @@ ErroreH:
 
     Private Sub cancellafattura()
         DataGridView1.Rows.Clear()
+        controlloartiva()
         ' Assumes DataGridView2 has four rate rows, one for each FIVA value.
         For RowCount As Integer = 0 To 3
             DataGridView2.Rows(RowCount).Cells(0).Value = "0,00"
@@ -336,6 +345,8 @@ ErroreH:
 
 ErroreH:
         If Err.Number Then
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             ' Str puts a leading space before a positive number.
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filelog As String
