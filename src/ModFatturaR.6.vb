@@ -17,6 +17,7 @@ Partial Public Class ModFatturaR
     ''' order.
     ''' </summary>
     Private Sub emettifattura()
+        On Error GoTo scrivierrore
 
         Dim kk As String = "NO"
         Dim cmod As OleDbCommand
@@ -334,6 +335,10 @@ Partial Public Class ModFatturaR
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Exit Sub
+
+scrivierrore:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() _
                 & vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -355,7 +360,7 @@ Partial Public Class ModFatturaR
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then TextBox15.Text = ""
     End Sub
 
     Private Sub TextBox16_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox16.KeyPress
@@ -365,7 +370,7 @@ Partial Public Class ModFatturaR
     End Sub
 
     Private Sub TextBox16_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then TextBox16.Text = ""
     End Sub
 
     Private Sub TextBox17_KeyPress(sender As System.Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
@@ -375,7 +380,7 @@ Partial Public Class ModFatturaR
     End Sub
 
     Private Sub TextBox17_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then TextBox17.Text = ""
     End Sub
 
     ''' <summary>
