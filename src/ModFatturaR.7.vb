@@ -146,13 +146,15 @@ err:
 
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
+        Dim daIVA As OleDbDataReader = Nothing
+
         Try
 
             Dim strIVA As Object
             ' IDF is an Integer, so only digits are concatenated into the query.
             strIVA = "SELECT iva1,iva2,iva3,iva4 FROM IvaFattureR WHERE IDfattura=" & IDF & ""
             Dim IVA As New OleDbCommand(strIVA, objConnection)
-            Dim daIVA As OleDbDataReader = IVA.ExecuteReader
+            daIVA = IVA.ExecuteReader
 
             daIVA.Read()
 
@@ -174,6 +176,8 @@ err:
             DataGridView2.Rows(1).Cells(1).Value = (CStr(FIVA2) & "%")
             DataGridView2.Rows(2).Cells(1).Value = (CStr(FIVA3) & "%")
             DataGridView2.Rows(3).Cells(1).Value = (CStr(FIVA4) & "%")
+
+            If daIVA IsNot Nothing Then daIVA.Close()
 
             riempiiva(FIVA1, FIVA2, FIVA3, FIVA4)
         End Try
@@ -305,6 +309,8 @@ err:
 
 err:
         If Err.Number <> 0 Then
+            If daDatifatture IsNot Nothing AndAlso Not daDatifatture.IsClosed Then daDatifatture.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
