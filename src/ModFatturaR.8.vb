@@ -419,11 +419,11 @@ Errore_Handler:
             riga = 3
             iva = FIVA4
         End If
-        Me.DataGridView2.Rows.Item(riga).Cells(0).Value = (Me.DataGridView2.Rows.Item(riga).Cells(0).Value + Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(5).Value) * 1
+        Me.DataGridView2.Rows.Item(riga).Cells(0).Value = Me.DataGridView2.Rows.Item(riga).Cells(0).Value + (Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(5).Value * 1)
         ' Multiplying the line value by 1 makes it a Double first, so + adds the two numerically
         ' instead of joining two strings.
         Me.DataGridView2.Rows.Item(riga).Cells(2).Value = Me.DataGridView2.Rows.Item(riga).Cells(2).Value + (Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
-        Me.DataGridView2.Rows.Item(riga).Cells(3).Value = (Me.DataGridView2.Rows.Item(riga).Cells(3).Value + Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(8).Value) * 1
+        Me.DataGridView2.Rows.Item(riga).Cells(3).Value = Me.DataGridView2.Rows.Item(riga).Cells(3).Value + (Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(8).Value * 1)
         Me.DataGridView3.Rows.Item(0).Cells(0).Value = Me.DataGridView3.Rows.Item(0).Cells(0).Value + (Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
         Me.DataGridView3.Rows.Item(0).Cells(1).Value = Me.DataGridView3.Rows.Item(0).Cells(1).Value + (Me.DataGridView1.Rows.Item(Me.DataGridView1.CurrentRow.Index).Cells(8).Value * 1)
 
