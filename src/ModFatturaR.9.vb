@@ -113,9 +113,9 @@ Partial Public Class ModFatturaR
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value = 1 * TextBox14.Text & arg
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
         totriga = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value 'totale riga
-        ' Only the integer part is tested, so a discount below 1, such as "0,50", takes the Else
-        ' branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' The full discount value is tested, so a discount below 1, such as "0,50", takes the
+        ' first branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             scon = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value 'prezzo listino
             val14 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value 'importo sconto
             QTA = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value 'quantità
@@ -128,7 +128,7 @@ Partial Public Class ModFatturaR
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = vat2
         Else
             Double.TryParse(TextBox12.Text, PRE)
-            PRE = (Math.Round(PRE, 3, MidpointRounding.AwayFromZero)).ToString() & arg
+            PRE = Math.Round(PRE, 3, MidpointRounding.AwayFromZero)
             ' Example with no discount: (10 + 10 * 22 / 100) * 3 = 36.6.
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round((PRE + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value / 100))) - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
         End If
