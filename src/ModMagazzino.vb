@@ -175,6 +175,8 @@ L0:     If Err.Number <> 0 Then
             ' the Nome order.
             riempicombomagazzini()
             ComboBox1.Text = ""
+            TextBox1.Enabled = False
+            Button1.Enabled = False
         End If
     End Sub
 
