@@ -69,10 +69,11 @@ Partial Public Class ModMerce
             reader111.Read()
             gidaag = reader111(0)
             reader111.Close()
-            giac = gidaag - Int(TextBox13.Text)
-            ' An existing row only gets a new description and date; Qt is written only on insert.
-            t = "UPDATE `TAB" & IDRete & "` SET `Desc`=@desc, Data=@data WHERE `CodBar`=@codbar AND `NomeLocale`=@nomelocale AND `MultiBC`=@multibc"
+            giac = gidaag + Int(TextBox13.Text)
+            ' An existing row gets the quantity loaded added to its Qt, a new description and date.
+            t = "UPDATE `TAB" & IDRete & "` SET `Qt`=@qt, `Desc`=@desc, Data=@data WHERE `CodBar`=@codbar AND `NomeLocale`=@nomelocale AND `MultiBC`=@multibc"
             Dim sqlComm3 As New MySql.Data.MySqlClient.MySqlCommand(t, objConnection3)
+            sqlComm3.Parameters.AddWithValue("@qt", giac)
             sqlComm3.Parameters.AddWithValue("@desc", TextBox3.Text & " ")
             ' Month and day are not zero-padded, so single-digit values produce a one-digit field.
             sqlComm3.Parameters.AddWithValue("@data", Date.Today.Year.ToString & "-" & Date.Today.Month.ToString & "-" & Date.Today.Day.ToString)
