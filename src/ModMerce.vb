@@ -225,9 +225,9 @@ Partial Public Class ModMerce
                 readerinis.Read()
                 Dim risp As Decimal = readerinis(0)
                 readerinis.Close()
-                ' Moves to the next number only while exactly one product holds the candidate
-                ' code. Any other count ends the search.
-                If risp = 1 Then
+                ' Moves to the next number while any product holds the candidate code. A count
+                ' of zero ends the search.
+                If risp >= 1 Then
                     CODICE = CODICE + 1
                 Else
                     Exit For
@@ -305,7 +305,7 @@ err_handler:    'SE CI SONO ERRORI
                 ' risp is an Object here, so the comparison with 1 is made at run time.
                 Dim risp = readerinis(0)
                 readerinis.Close()
-                If risp = 1 Then
+                If risp >= 1 Then
                     CODICE = CODICE + 1
                 Else
                     Exit For
