@@ -138,6 +138,14 @@ Error1:
         NomeUtente = objDataReader2(0)
         objDataReader2.Close()
 
+        If TextBox3.Text <> TextBox4.Text Then
+            TextBox8.Text = "Controllare la Password"
+            TextBox3.Text = ""
+            TextBox4.Text = ""
+            objConnection.Close()
+            Exit Sub
+        End If
+
         If NomeUtente = ComboBox2.Text Then
             Dim objCommand4 As OleDbCommand
             Dim objDataAdapter1 As OleDbDataAdapter
@@ -145,13 +153,6 @@ Error1:
             objCommand4 = New OleDbCommand(sql, objConnection)
             objCommand4.Parameters.AddWithValue("@Nome", TextBox1.Text)
             objDataAdapter1 = objCommand4.ExecuteScalar()
-        End If
-
-        If TextBox3.Text <> TextBox4.Text Then
-            TextBox8.Text = "Controllare la Password"
-            TextBox3.Text = ""
-            TextBox4.Text = ""
-            Exit Sub
         End If
 
         If TextBox2.Text = "" Then
@@ -211,6 +212,9 @@ Error1:
         TextBox8.Text = "Dati Modificati"
 Error1:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & " " & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                     "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim errMsgf As String = Application.StartupPath & "\Error.log"
