@@ -146,12 +146,12 @@ Partial Public Class Noleggio
                         CheckCommand = New OleDbCommand(QueryDaEseguire, objConnection)
                         CheckAdapter = CheckCommand.ExecuteScalar
                         'Lo ricercò
-                        QueryDaEseguire = "SELECT ID,IDProseguo FROM Noleggio WHERE ID=" & IDPrecedenteAttuale
+                        QueryDaEseguire = "SELECT ID,IDPrecedente FROM Noleggio WHERE ID=" & IDPrecedenteAttuale
                         CheckCommand = New OleDbCommand(QueryDaEseguire, objConnection)
 
                         CheckDataReader = CheckCommand.ExecuteReader
                         CheckDataReader.Read()
-                        IDSecondoNoleggio = CheckDataReader(1) 'Se torna 0 allora il secondo non è mai successo qui sopra ma è già inserito nel DB
+                        IDSecondoNoleggio = CheckDataReader(1) 'Se torna 0 allora il precedente non ha altri noleggi prima di sé e resta fuori da ogni catena
                         CheckDataReader.Close()
                         'Corraggio del BloccoNoleggio per il Precedente
                         If IDSecondoNoleggio = 0 Then
@@ -257,12 +257,12 @@ Partial Public Class Noleggio
                 CheckCommand = New OleDbCommand(QueryDaEseguire, objConnection)
                 CheckAdapter = CheckCommand.ExecuteScalar
                 'Lo ricercò
-                QueryDaEseguire = "SELECT ID,IDProseguo FROM Noleggio WHERE ID=" & IDPrecedenteAttuale
+                QueryDaEseguire = "SELECT ID,IDPrecedente FROM Noleggio WHERE ID=" & IDPrecedenteAttuale
                 CheckCommand = New OleDbCommand(QueryDaEseguire, objConnection)
 
                 CheckDataReader = CheckCommand.ExecuteReader
                 CheckDataReader.Read()
-                IDSecondoNoleggio = CheckDataReader(1) 'Se torna 0 allora il secondo non è mai successo qui sopra ma è già inserito nel DB
+                IDSecondoNoleggio = CheckDataReader(1) 'Se torna 0 allora il precedente non ha altri noleggi prima di sé e resta fuori da ogni catena
                 CheckDataReader.Close()
                 'Corraggio del BloccoNoleggio per il Precedente
                 If IDSecondoNoleggio = 0 Then
@@ -346,17 +346,27 @@ Partial Public Class Noleggio
             QueryDaEseguire = "SELECT * FROM NoleggioProdotti WHERE ID=" & CInt(TextBox4.Text)
             CheckCommand = New OleDbCommand(QueryDaEseguire, objConnection)
 
-            CheckDataReader = CheckCommand.ExecuteReader
-            CheckDataReader.Read()
-            Identificativo = CheckDataReader(1)
-            Descrizione = CheckDataReader(6)
-            Targa = CheckDataReader(2)
-            Modello = CheckDataReader(3)
-            NSerie = CheckDataReader(4)
-            Colore = CheckDataReader(5)
-            Immagine = CheckDataReader(7)
-            ProdottoNumeroRef = CheckDataReader(8)
-            CheckDataReader.Close()
+            Try
+                CheckDataReader = CheckCommand.ExecuteReader
+                CheckDataReader.Read()
+                Identificativo = CheckDataReader(1)
+                Descrizione = CheckDataReader(6)
+                Targa = CheckDataReader(2)
+                Modello = CheckDataReader(3)
+                NSerie = CheckDataReader(4)
+                Colore = CheckDataReader(5)
+                Immagine = CheckDataReader(7)
+                ProdottoNumeroRef = CheckDataReader("ID")
+                CheckDataReader.Close()
+            Catch
+                If CheckDataReader IsNot Nothing AndAlso Not CheckDataReader.IsClosed Then
+                    CheckDataReader.Close()
+                End If
+                If objConnection.State = ConnectionState.Open Then
+                    objConnection.Close()
+                End If
+                Throw
+            End Try
 
             QueryDaEseguire = "INSERT INTO NoleggioProdottiperStorico (Identificativo, Targa, Modello, NSerie, Colore, Descrizione, Immagine, IDProdotto)"
             QueryDaEseguire = QueryDaEseguire & " VALUES (?,?,?,?,?,?,?," & ProdottoNumeroRef & ")"
