@@ -64,7 +64,7 @@ Partial Public Class Noleggio
         For i As Integer = 0 To DataGridView3.RowCount - 1
             If DataGridView3.Item(1, i).Value = IDcliente Then
                 tempimporto += DataGridView3.Item(22, i).Value
-                If DataGridView3.Item(21, i).Value = "NO" Then
+                If DataGridView3.Item(21, i).Value = "NO" AndAlso DataGridView3.Item(0, i).Value <> TextBox15.Text Then
                     tempsaldato = 0
                 End If
             End If
@@ -146,7 +146,7 @@ Partial Public Class Noleggio
             End If
         Next
         Dim tempimporto As Double = 0
-        Dim tempsaldato As Integer = 1
+        Dim tempsaldato As Integer = 0
         For i As Integer = 0 To DataGridView3.RowCount - 1
             If DataGridView3.Item(1, i).Value = IDcliente Then
                 tempimporto += DataGridView3.Item(22, i).Value
