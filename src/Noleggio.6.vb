@@ -89,7 +89,7 @@ Partial Public Class Noleggio
 
             'Eliminazione afferenza al record che sta iniziando il blocco
 
-            qry = "UPDATE Noleggio SET IDProseguo=0 WHERE ID=" & IDProseguo
+            qry = "UPDATE Noleggio SET IDPrecedente=0 WHERE ID=" & IDProseguo
             cmd5 = New OleDbCommand(qry, objConnection)
             da5 = cmd5.ExecuteScalar
 
@@ -155,7 +155,7 @@ Partial Public Class Noleggio
 
                 'Eliminazione afferenza al record che sta iniziando il blocco
 
-                qry = "UPDATE Noleggio SET IDProseguo=0 WHERE ID=" & IDProseguo
+                qry = "UPDATE Noleggio SET IDPrecedente=0 WHERE ID=" & IDProseguo
                 cmd5 = New OleDbCommand(qry, objConnection)
                 da5 = cmd5.ExecuteScalar
 
