@@ -329,6 +329,9 @@ Errore:
 Errore:
         MsgBox("Unexpected error" + Str(Err.Number) + " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        If objConnection.State = ConnectionState.Open Then
+            Call objConnection.Close()
+        End If
     End Sub
 
 
@@ -366,12 +369,16 @@ Errore:
 
         ' Cell 7 holds the photo path; File.Exists returns False for an empty or invalid path, so
         ' those fall back to the no-photo image.
+        Dim vecchiaImg As Image = PictureBoxImg.Image
         If File.Exists(DataGridView2.Item(7, DataGridView2.CurrentRow.Index).Value) Then
             ' An image loaded with FromFile keeps its file locked while the image is in use.
             PictureBoxImg.Image = Bitmap.FromFile(DataGridView2.Item(7, DataGridView2.CurrentRow.Index).Value.ToString)
         Else
             'mostro image no foto
             PictureBoxImg.Image = My.Forms.ArcImg.PictureBoxNoFoto.Image
+        End If
+        If vecchiaImg IsNot Nothing AndAlso vecchiaImg IsNot PictureBoxImg.Image AndAlso vecchiaImg IsNot My.Forms.ArcImg.PictureBoxNoFoto.Image Then
+            vecchiaImg.Dispose()
         End If
 
     End Sub
@@ -430,8 +437,10 @@ Errore:
             Call objConnection.Close()
         End If
         'aggiornamento valore iniziale combo
-        ComboBox1.SelectedIndex = ComboBox1.SelectionStart
-        ComboBox3.SelectedIndex = ComboBox3.SelectionStart
+        If ConteggioRecord > 0 Then
+            ComboBox1.SelectedIndex = ComboBox1.SelectionStart
+            ComboBox3.SelectedIndex = ComboBox3.SelectionStart
+        End If
         Exit Sub
 Erroreloading:
         MsgBox("Unexpected error" + Str(Err.Number) + " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -489,8 +498,10 @@ Erroreloading:
             Call objConnection.Close()
         End If
         'aggiornamento valore iniziale combo
-        ComboBox2.SelectedIndex = ComboBox2.SelectionStart
-        ComboBox4.SelectedIndex = ComboBox4.SelectionStart
+        If ConteggioRecord > 0 Then
+            ComboBox2.SelectedIndex = ComboBox2.SelectionStart
+            ComboBox4.SelectedIndex = ComboBox4.SelectionStart
+        End If
         Exit Sub
 Erroreloading:
         MsgBox("Unexpected error" + Str(Err.Number) + " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
