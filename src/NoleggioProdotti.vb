@@ -166,6 +166,9 @@ flaplist:
 
 flaplist:
         If Err.Number Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" + Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'Salva su file l'errore in caso di necessità
             Dim percorsoErroriPgm As String = Application.StartupPath & "\Error.log"
@@ -247,7 +250,9 @@ flaplist:
         OpenFileDialog1.Filter = "File (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
+            Exit Sub
+        End If
 
         Try
             TextBoxImg.Text = OpenFileDialog1.FileName
@@ -347,8 +352,12 @@ flaplist:
             readerR.Read()
             Dim id As Integer = readerR.Item(0)
             ' Folder and file names join the new ID and the quote-doubled identifier. For example,
-            ' ID 42 with identifier AB123 gives Noleggio\42AB123\42AB123.bmp.
+            ' ID 42 with identifier AB123 gives Noleggio\42AB123\42AB123.bmp. Characters not
+            ' allowed in file names, and the backslash, become underscores.
             Dim manipola As String = readerR.Item(0).ToString & Identificativo
+            For Each c As Char In New String(Path.GetInvalidFileNameChars()) & "\"
+                manipola = manipola.Replace(c, "_"c)
+            Next
             readerR.Close()
 
             If Not Directory.Exists(Principale.PercorsoDati & "\Noleggio\" & manipola) Then
@@ -523,6 +532,9 @@ flaplist:
             ' The folder name uses the new identifier. If the identifier was changed, a new folder
             ' is made and the old one stays on disk.
             Dim manipola As String = TextBox4.Text & Identificativo
+            For Each c As Char In New String(Path.GetInvalidFileNameChars()) & "\"
+                manipola = manipola.Replace(c, "_"c)
+            Next
 
 
             If Not Directory.Exists(Principale.PercorsoDati & "\Noleggio\" & manipola) Then
