@@ -53,7 +53,9 @@ Partial Public Class zModFattura
         ' With a logo the letterhead prints in 7 pt under the image in 10-unit steps. Without one
         ' it prints in 11 pt bold from y 20 in 25-unit steps.
         If System.IO.File.Exists(ImmaginePath) = True Then
-            e.Graphics.DrawImage(Bitmap.FromFile(ImmaginePath), 40, 10, 200, 100)
+            Dim Logo As Image = Bitmap.FromFile(ImmaginePath)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100)
+            Logo.Dispose()
 
             Stringa = rs5.Item(1).ToString()
             e.Graphics.DrawString(Stringa, FontIntestazione, Brushes.Black, 40, 111)
@@ -256,7 +258,7 @@ Partial Public Class zModFattura
                     iCalc = (Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35)) + 1
 
                     For j As Integer = 0 To iCalc - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((j + 1) * 35) Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= ((j + 1) * 35) Then
                             iCalc2 = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * j, iCalc2), FontPrimaRigaXAnno, Brushes.Black, 148, 280 + (x * 25) - ((NumPagParziale - 1) * RigheAssegnatePerPagina * 25))
                             ' Moving the loop variable forward takes the next description chunk
@@ -340,15 +342,16 @@ Partial Public Class zModFattura
                     ' on a culture such as Italian. The text is cut one digit past the comma, and
                     ' that length sets the x offset. A value with no comma gets ",00" appended and
                     ' no shift.
-                    stringarid = Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2)
+                    stringarid = If(Iva1.ToString.IndexOf(",") < 0, Iva1.ToString, Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva1, ",")) = 1 Then
-                        If stringarid.LastIndexOf(",") = stringarid.Length - 2 Then
+                        If Iva1.ToString.LastIndexOf(",") = Iva1.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf stringarid.LastIndexOf(",") = stringarid.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -365,15 +368,16 @@ Partial Public Class zModFattura
                     e.Graphics.DrawString(ivai1 & ",00", FontPrimaRigaXAnno, Brushes.Black, 300 - (Int(ivai1.ToString.Length) * 5) + NGiorno, 873)
 
 
-                    Stringa2 = Iva2.ToString.Substring(0, Iva2.ToString.IndexOf(",") + 2)
+                    Stringa2 = If(Iva2.ToString.IndexOf(",") < 0, Iva2.ToString, Iva2.ToString.Substring(0, Iva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva2, ",")) = 1 Then
-                        If Stringa2.LastIndexOf(",") = Stringa2.Length - 2 Then
+                        If Iva2.ToString.LastIndexOf(",") = Iva2.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf Stringa2.LastIndexOf(",") = Stringa2.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -387,15 +391,16 @@ Partial Public Class zModFattura
                     ' away from zero. For example 122,50 at rate 10 gives 12,25.
                     ivai2 = ((Iva2 - Im2) / 100) * FIVA2
                     ivai2 = Math.Round(ivai2, 2, System.MidpointRounding.AwayFromZero)
-                    Stringa1 = ivai2.ToString.Substring(0, ivai2.ToString.IndexOf(",") + 2)
+                    Stringa1 = If(ivai2.ToString.IndexOf(",") < 0, ivai2.ToString, ivai2.ToString.Substring(0, ivai2.ToString.IndexOf(",") + 2))
                     If UBound(Split(ivai2, ",")) = 1 Then
-                        If Stringa1.LastIndexOf(",") = Stringa1.Length - 2 Then
+                        If ivai2.ToString.LastIndexOf(",") = ivai2.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf Stringa1.LastIndexOf(",") = Stringa1.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -405,15 +410,16 @@ Partial Public Class zModFattura
                     e.Graphics.DrawString(ivai2 & stringavirgola, FontPrimaRigaXAnno, Brushes.Black, 300 - (Int(Stringa1.ToString.Length) * 5) + NGiorno, 895)
 
 
-                    Stringarid = Iva3.ToString.Substring(0, Iva3.ToString.IndexOf(",") + 2)
+                    Stringarid = If(Iva3.ToString.IndexOf(",") < 0, Iva3.ToString, Iva3.ToString.Substring(0, Iva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva3, ",")) = 1 Then
-                        If Stringarid.LastIndexOf(",") = Stringarid.Length - 2 Then
+                        If Iva3.ToString.LastIndexOf(",") = Iva3.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf Stringarid.LastIndexOf(",") = Stringarid.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -426,15 +432,16 @@ Partial Public Class zModFattura
                     ivai3 = ((Iva3 - Im3) / 100) * FIVA3
                     ivai3 = Math.Round(ivai3, 2, System.MidpointRounding.AwayFromZero)
                     Dim StringaIvai3 As String
-                    StringaIvai3 = ivai3.ToString.Substring(0, ivai3.ToString.IndexOf(",") + 2)
+                    StringaIvai3 = If(ivai3.ToString.IndexOf(",") < 0, ivai3.ToString, ivai3.ToString.Substring(0, ivai3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ivai3, ",")) = 1 Then
-                        If StringaIvai3.LastIndexOf(",") = StringaIvai3.Length - 2 Then
+                        If ivai3.ToString.LastIndexOf(",") = ivai3.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf StringaIvai3.LastIndexOf(",") = StringaIvai3.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -443,15 +450,16 @@ Partial Public Class zModFattura
                     End If
                     e.Graphics.DrawString(ivai3 & stringavirgola, FontPrimaRigaXAnno, Brushes.Black, 300 - (Int(StringaIvai3.ToString.Length) * 5) + NGiorno, 917)
 
-                    Stringarid = Iva4.ToString.Substring(0, Iva4.ToString.IndexOf(",") + 2)
+                    Stringarid = If(Iva4.ToString.IndexOf(",") < 0, Iva4.ToString, Iva4.ToString.Substring(0, Iva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Stringarid, ",")) = 1 Then
-                        If Stringarid.LastIndexOf(",") = Stringarid.Length - 2 Then
+                        If Iva4.ToString.LastIndexOf(",") = Iva4.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf Stringarid.LastIndexOf(",") = Stringarid.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -464,15 +472,16 @@ Partial Public Class zModFattura
                     ivai4 = ((Iva4 - im4) / 100) * FIVA4
                     ivai4 = Math.Round(ivai4, 2, System.MidpointRounding.AwayFromZero)
                     Dim StringaIvai4 As String
-                    StringaIvai4 = ivai4.ToString.Substring(0, ivai4.ToString.IndexOf(",") + 2)
+                    StringaIvai4 = If(ivai4.ToString.IndexOf(",") < 0, ivai4.ToString, ivai4.ToString.Substring(0, ivai4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ivai4, ",")) = 1 Then
-                        If StringaIvai4.LastIndexOf(",") = StringaIvai4.Length - 2 Then
+                        If ivai4.ToString.LastIndexOf(",") = ivai4.ToString.Length - 2 Then
                             NGiorno = 10
                             stringavirgola = "0"
                         ElseIf StringaIvai4.LastIndexOf(",") = StringaIvai4.Length - 1 Then
                             NGiorno = 20
                             stringavirgola = "00"
                         Else
+                            NGiorno = 10
                             stringavirgola = ""
                         End If
                     Else
@@ -486,15 +495,16 @@ Partial Public Class zModFattura
             'TRASFORMO LA STRINGA IN VARIABILE DOUBLE PER SOMMARLE E MOSTRARLE SUL FOGLIO
             ImposRid = Im1 + Im2 + Im3 + im4
             Dim StringaImposRid As String
-            StringaImposRid = ImposRid.ToString.Substring(0, ImposRid.ToString.IndexOf(",") + 2)
+            StringaImposRid = If(ImposRid.ToString.IndexOf(",") < 0, ImposRid.ToString, ImposRid.ToString.Substring(0, ImposRid.ToString.IndexOf(",") + 2))
             If UBound(Split(ImposRid, ",")) = 1 Then
-                If StringaImposRid.LastIndexOf(",") = StringaImposRid.Length - 2 Then
+                If ImposRid.ToString.LastIndexOf(",") = ImposRid.ToString.Length - 2 Then
                     NGiorno = 10
                     stringavirgola = "0"
                 ElseIf StringaImposRid.LastIndexOf(",") = StringaImposRid.Length - 1 Then
                     NGiorno = 20
                     stringavirgola = "00"
                 Else
+                    NGiorno = 10
                     stringavirgola = ""
                 End If
             Else
@@ -504,15 +514,16 @@ Partial Public Class zModFattura
             e.Graphics.DrawString(ImposRid & stringavirgola, FontPrimaRigaXAnno, Brushes.Black, 250 - (Int(StringaImposRid.ToString.Length) * 5) + NGiorno, 807)
 
             Dim iva As Object = Iva1 + Iva2 + Iva3 + Iva4
-            StringaIva = iva.ToString.Substring(0, iva.ToString.IndexOf(",") + 2)
+            StringaIva = If(iva.ToString.IndexOf(",") < 0, iva.ToString, iva.ToString.Substring(0, iva.ToString.IndexOf(",") + 2))
             If UBound(Split(iva, ",")) = 1 Then
-                If StringaIva.LastIndexOf(",") = StringaIva.Length - 2 Then
+                If iva.ToString.LastIndexOf(",") = iva.ToString.Length - 2 Then
                     NGiorno = 10
                     stringavirgola = "0"
                 ElseIf StringaIva.LastIndexOf(",") = StringaIva.Length - 1 Then
                     NGiorno = 20
                     stringavirgola = "00"
                 Else
+                    NGiorno = 10
                     stringavirgola = ""
                 End If
             Else
@@ -526,15 +537,16 @@ Partial Public Class zModFattura
             ' Multiplying the expense boxes by 1 converts their text by the current culture. Text
             ' that is not numeric raises an error that goes to the handler.
             ValorTot = iva - ImposRid + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            StringaValorTot = ValorTot.ToString.Substring(0, StringaValorTot.ToString.IndexOf(",") + 2)
+            StringaValorTot = If(ValorTot.ToString.IndexOf(",") < 0, ValorTot.ToString, ValorTot.ToString.Substring(0, ValorTot.ToString.IndexOf(",") + 2))
             If UBound(Split(ValorTot, ",")) = 1 Then
-                If StringaValorTot.LastIndexOf(",") = StringaValorTot.Length - 2 Then
+                If ValorTot.ToString.LastIndexOf(",") = ValorTot.ToString.Length - 2 Then
                     NGiorno = 10
                     stringavirgola = "0"
                 ElseIf StringaValorTot.LastIndexOf(",") = StringaValorTot.Length - 1 Then
                     NGiorno = 20
                     stringavirgola = "00"
                 Else
+                    NGiorno = 10
                     stringavirgola = ""
                 End If
             Else
@@ -548,15 +560,16 @@ Partial Public Class zModFattura
             Dim TotaleIva As Double
             TotaleIva = ivai1 + ivai2 + ivai3 + ivai4
             Dim StringaTotaleiva As String
-            StringaTotaleiva = TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2)
+            StringaTotaleiva = If(TotaleIva.ToString.IndexOf(",") < 0, TotaleIva.ToString, TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleIva, ",")) = 1 Then
-                If StringaTotaleiva.LastIndexOf(",") = StringaTotaleiva.Length - 2 Then
+                If TotaleIva.ToString.LastIndexOf(",") = TotaleIva.ToString.Length - 2 Then
                     NGiorno = 10
                     stringavirgola = "0"
                 ElseIf StringaTotaleiva.LastIndexOf(",") = StringaTotaleiva.Length - 1 Then
                     NGiorno = 20
                     stringavirgola = "00"
                 Else
+                    NGiorno = 10
                     stringavirgola = ""
                 End If
             Else
@@ -660,6 +673,9 @@ Partial Public Class zModFattura
 
             Dim esito As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(esito, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If rs1 IsNot Nothing AndAlso Not rs1.IsClosed Then rs1.Close()
+            If rs5 IsNot Nothing AndAlso Not rs5.IsClosed Then rs5.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
     End Sub
 End Class
