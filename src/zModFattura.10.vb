@@ -24,7 +24,7 @@ Partial Public Class zModFattura
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
         ' From here any error jumps to L0. The rest of the page is not drawn, HasMorePages keeps
-        ' its default of False so printing ends, and the connection is not closed.
+        ' its default of False so printing ends, and the readers and the connection are closed.
         On Error GoTo L0
         'CARICO L'INTESTAZIONE
         Dim Cmd1 As MySqlCommand
@@ -57,7 +57,9 @@ Partial Public Class zModFattura
         ' the logo's place.
         Dim LogoPath As String = Rs.Item(10)
         If File.Exists(LogoPath) Then
-            e.Graphics.DrawImage(Image.FromFile(LogoPath), 40, 10, 200, 100)
+            Dim Logo As Image = Image.FromFile(LogoPath)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100)
+            Logo.Dispose()
             Str = Rs.Item(1).ToString
             e.Graphics.DrawString(Str, Font9, Brushes.Black, 40, 111)
             Str = Rs.Item(2).ToString & "   N° " & Rs.Item(3).ToString
@@ -291,15 +293,16 @@ Partial Public Class zModFattura
                     ' checks and the width estimate. Double.ToString follows the current culture,
                     ' so all these comma checks need a culture that writes a comma as the decimal
                     ' separator. For example, 12,5 prints as "12,50".
-                    sIva1 = iva1.ToString.Substring(0, iva1.ToString.IndexOf(",") + 2)
+                    sIva1 = If(iva1.ToString.IndexOf(",") < 0, iva1.ToString, iva1.ToString.Substring(0, iva1.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva1, ",")) = 1 Then
-                        If sIva1.LastIndexOf(",") = sIva1.Length - 2 Then
+                        If iva1.ToString.LastIndexOf(",") = iva1.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sIva1.LastIndexOf(",") = sIva1.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -313,15 +316,16 @@ Partial Public Class zModFattura
                     ' exemption chosen in ComboBox6.
                     imp1 = "0,00"
                     e.Graphics.DrawString(imp1 & ",00", font12, Brushes.Black, 300 - (Int(imp1.ToString.Length) * 5) + Scost, 873)
-                    sIva2 = iva2.ToString.Substring(0, iva2.ToString.IndexOf(",") + 2)
+                    sIva2 = If(iva2.ToString.IndexOf(",") < 0, iva2.ToString, iva2.ToString.Substring(0, iva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva2, ",")) = 1 Then
-                        If sIva2.LastIndexOf(",") = sIva2.Length - 2 Then
+                        If iva2.ToString.LastIndexOf(",") = iva2.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sIva2.LastIndexOf(",") = sIva2.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -334,15 +338,16 @@ Partial Public Class zModFattura
                     ' with halves away from zero. For example, 150,00 and 50,00 at 22% give 22,00.
                     imp2 = (iva2 - vdrill2) / 100 * FIVA2
                     imp2 = Math.Round(imp2, 2, MidpointRounding.AwayFromZero)
-                    sImp2 = imp2.ToString.Substring(0, imp2.ToString.IndexOf(",") + 2)
+                    sImp2 = If(imp2.ToString.IndexOf(",") < 0, imp2.ToString, imp2.ToString.Substring(0, imp2.ToString.IndexOf(",") + 2))
                     If UBound(Split(imp2, ",")) = 1 Then
-                        If sImp2.LastIndexOf(",") = sImp2.Length - 2 Then
+                        If imp2.ToString.LastIndexOf(",") = imp2.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sImp2.LastIndexOf(",") = sImp2.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -351,15 +356,16 @@ Partial Public Class zModFattura
                     End If
                     e.Graphics.DrawString(imp2 & Float, font12, Brushes.Black, 300 - (Int(sImp2.ToString.Length) * 5) + Scost, 895)
 
-                    sIva3 = iva3.ToString.Substring(0, iva3.ToString.IndexOf(",") + 2)
+                    sIva3 = If(iva3.ToString.IndexOf(",") < 0, iva3.ToString, iva3.ToString.Substring(0, iva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva3, ",")) = 1 Then
-                        If sIva3.LastIndexOf(",") = sIva3.Length - 2 Then
+                        If iva3.ToString.LastIndexOf(",") = iva3.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sIva3.LastIndexOf(",") = sIva3.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -370,15 +376,16 @@ Partial Public Class zModFattura
                     e.Graphics.DrawString(iva3 & Float, font12, Brushes.Black, 210 - (Int(sIva3.ToString.Length) * 5) + Scost, 917)
                     imp3 = (iva3 - vdrill3) / 100 * FIVA3
                     imp3 = Math.Round(imp3, 2, MidpointRounding.AwayFromZero)
-                    sImp3 = imp3.ToString.Substring(0, imp3.ToString.IndexOf(",") + 2)
+                    sImp3 = If(imp3.ToString.IndexOf(",") < 0, imp3.ToString, imp3.ToString.Substring(0, imp3.ToString.IndexOf(",") + 2))
                     If UBound(Split(imp3, ",")) = 1 Then
-                        If sImp3.LastIndexOf(",") = sImp3.Length - 2 Then
+                        If imp3.ToString.LastIndexOf(",") = imp3.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sImp3.LastIndexOf(",") = sImp3.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -387,15 +394,16 @@ Partial Public Class zModFattura
                     End If
                     e.Graphics.DrawString(imp3 & Float, font12, Brushes.Black, 300 - (Int(sImp3.ToString.Length) * 5) + Scost, 917)
 
-                    sIva4 = iva4.ToString.Substring(0, iva4.ToString.IndexOf(",") + 2)
+                    sIva4 = If(iva4.ToString.IndexOf(",") < 0, iva4.ToString, iva4.ToString.Substring(0, iva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(sIva4, ",")) = 1 Then
-                        If sIva4.LastIndexOf(",") = sIva4.Length - 2 Then
+                        If iva4.ToString.LastIndexOf(",") = iva4.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sIva4.LastIndexOf(",") = sIva4.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -406,15 +414,16 @@ Partial Public Class zModFattura
                     e.Graphics.DrawString(iva4 & Float, font12, Brushes.Black, 210 - (Int(sIva4.ToString.Length) * 5) + Scost, 939)
                     imp4 = (iva4 - vdrill4) / 100 * FIVA4
                     imp4 = Math.Round(imp4, 2, MidpointRounding.AwayFromZero)
-                    sImp4 = imp4.ToString.Substring(0, imp4.ToString.IndexOf(",") + 2)
+                    sImp4 = If(imp4.ToString.IndexOf(",") < 0, imp4.ToString, imp4.ToString.Substring(0, imp4.ToString.IndexOf(",") + 2))
                     If UBound(Split(imp4, ",")) = 1 Then
-                        If sImp4.LastIndexOf(",") = sImp4.Length - 2 Then
+                        If imp4.ToString.LastIndexOf(",") = imp4.ToString.Length - 2 Then
                             Scost = 10
                             Float = "0"
                         ElseIf sImp4.LastIndexOf(",") = sImp4.Length - 1 Then
                             Scost = 20
                             Float = "00"
                         Else
+                            Scost = 10
                             Float = ""
                         End If
                     Else
@@ -428,15 +437,16 @@ Partial Public Class zModFattura
             ' This is recomputed from the four rate sums and replaces the running total from the
             ' loop, so rows outside the four rates are left out.
             vdrill = vdrill1 + vdrill2 + vdrill3 + vdrill4
-            Dim sVdrill As String = vdrill.ToString.Substring(0, vdrill.ToString.IndexOf(",") + 2)
+            Dim sVdrill As String = If(vdrill.ToString.IndexOf(",") < 0, vdrill.ToString, vdrill.ToString.Substring(0, vdrill.ToString.IndexOf(",") + 2))
             If UBound(Split(vdrill, ",")) = 1 Then
-                If sVdrill.LastIndexOf(",") = sVdrill.Length - 2 Then
+                If vdrill.ToString.LastIndexOf(",") = vdrill.ToString.Length - 2 Then
                     Scost = 10
                     Float = "0"
                 ElseIf sVdrill.LastIndexOf(",") = sVdrill.Length - 1 Then
                     Scost = 20
                     Float = "00"
                 Else
+                    Scost = 10
                     Float = ""
                 End If
             Else
@@ -446,15 +456,16 @@ Partial Public Class zModFattura
             e.Graphics.DrawString(vdrill & Float, font12, Brushes.Black, 250 - (Int(sVdrill.ToString.Length) * 5) + Scost, 807)
 
             Dim vvtot As Object = iva1 + iva2 + iva3 + iva4
-            vdrilltemp = vvtot.ToString.Substring(0, vvtot.ToString.IndexOf(",") + 2)
+            vdrilltemp = If(vvtot.ToString.IndexOf(",") < 0, vvtot.ToString, vvtot.ToString.Substring(0, vvtot.ToString.IndexOf(",") + 2))
             If UBound(Split(vvtot, ",")) = 1 Then
-                If vdrilltemp.LastIndexOf(",") = vdrilltemp.Length - 2 Then
+                If vvtot.ToString.LastIndexOf(",") = vvtot.ToString.Length - 2 Then
                     Scost = 10
                     Float = "0"
                 ElseIf vdrilltemp.LastIndexOf(",") = vdrilltemp.Length - 1 Then
                     Scost = 20
                     Float = "00"
                 Else
+                    Scost = 10
                     Float = ""
                 End If
             Else
@@ -468,15 +479,16 @@ Partial Public Class zModFattura
             ' box jumps to L0. Total = amount sum - cell 7 sum + TextBox15 + TextBox16 +
             ' TextBox17.
             vtot = vvtot - vdrill + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            vdrilltemp2 = vtot.ToString.Substring(0, vtot.ToString.IndexOf(",") + 2)
+            vdrilltemp2 = If(vtot.ToString.IndexOf(",") < 0, vtot.ToString, vtot.ToString.Substring(0, vtot.ToString.IndexOf(",") + 2))
             If UBound(Split(vtot, ",")) = 1 Then
-                If vdrilltemp2.LastIndexOf(",") = vdrilltemp2.Length - 2 Then
+                If vtot.ToString.LastIndexOf(",") = vtot.ToString.Length - 2 Then
                     Scost = 10
                     Float = "0"
                 ElseIf vdrilltemp2.LastIndexOf(",") = vdrilltemp2.Length - 1 Then
                     Scost = 20
                     Float = "00"
                 Else
+                    Scost = 10
                     Float = ""
                 End If
             Else
@@ -486,15 +498,16 @@ Partial Public Class zModFattura
             e.Graphics.DrawString(vtot & Float, font12, Brushes.Black, 700 - (Int(vtot.ToString.Length) * 5) + Scost, 807)
 
             Dim vivatot As Double = imp1 + imp2 + imp3 + imp4
-            Dim sVivatot As String = vivatot.ToString.Substring(0, vivatot.ToString.IndexOf(",") + 2)
+            Dim sVivatot As String = If(vivatot.ToString.IndexOf(",") < 0, vivatot.ToString, vivatot.ToString.Substring(0, vivatot.ToString.IndexOf(",") + 2))
             If UBound(Split(vivatot, ",")) = 1 Then
-                If sVivatot.LastIndexOf(",") = sVivatot.Length - 2 Then
+                If vivatot.ToString.LastIndexOf(",") = vivatot.ToString.Length - 2 Then
                     Scost = 10
                     Float = "0"
                 ElseIf sVivatot.LastIndexOf(",") = sVivatot.Length - 1 Then
                     Scost = 20
                     Float = "00"
                 Else
+                    Scost = 10
                     Float = ""
                 End If
             Else
@@ -594,6 +607,9 @@ L0:     'Error Handler
         If Err.Number = 0 Then
             'No Error
         Else
+            If Rs2 IsNot Nothing AndAlso Not Rs2.IsClosed Then Rs2.Close()
+            If Rs IsNot Nothing AndAlso Not Rs.IsClosed Then Rs.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filename As String = Application.StartupPath & "\Error.log"
@@ -602,5 +618,11 @@ L0:     'Error Handler
             Dim separ() As String = {Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" + CStr(Date.Now.Hour) + ":" + CStr(Date.Now.Minute) + " - Error Number: " + CStr(Err.Number) + " Line:" + CStr(Err.Erl) + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf}
             File.AppendAllText(filename, String.Concat(separ))
         End If
+        Font11.Dispose()
+        font12.Dispose()
+        Font13.Dispose()
+        Font10.Dispose()
+        Font2b.Dispose()
+        Font9.Dispose()
     End Sub
 End Class
