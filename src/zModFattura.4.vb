@@ -352,10 +352,8 @@ gestioneErrore:
     Private Sub ComboBox3_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
 
-        ' Here TextBox14 is compared with TextBox12 alone, not with TextBox12 times the quantity
-        ' as in the text handlers.
         Dim Tot2 As Double = TextBox14.Text
-        Dim Tot4 As Double = TextBox12.Text
+        Dim Tot4 As Double = TextBox12.Text * 1 * TextBox10.Text
 
         If (TextBox10.Text <> "") And (TextBox11.Text <> "") And (TextBox12.Text <> "") And (TextBox14.Text <> "") And (ComboBox2.Text <> "") And (ComboBox3.Text <> "") Then
             If Not (Tot2 > Tot4) Or Tot4 < 0 Then
