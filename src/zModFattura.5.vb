@@ -113,9 +113,8 @@ oopsie:
         Dim Netto As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - _
                 DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value        '(INS.1)
 
-        ' Int truncates, so a discount below 1 (for example 0,50) takes the Else branch, not this
-        ' one.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero discount, including one below 1 such as 0,50, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
 
             Dim cPrezzoBase As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             Dim cSconto As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
@@ -132,9 +131,9 @@ oopsie:
 
         Else
             Double.TryParse(TextBox12.Text, nd)
-            nd = (Math.Round(nd, 3, MidpointRounding.AwayFromZero).ToString) & t
-            ' Here the discount comes off each unit before multiplying by quantity, with rounding
-            ' to 2 decimals before and after. With price 10, rate 22, discount 0 and quantity 2:
+            nd = Math.Round(nd, 3, MidpointRounding.AwayFromZero)
+            ' Here the discount is zero, so the unit price plus VAT is multiplied by the quantity,
+            ' with rounding to 2 decimals before and after. With price 10, rate 22 and quantity 2:
             ' 10 + 2,2 = 12,2, then 12,2 * 2 = 24,4.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(nd + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * _
                                                                                   (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100) - _
@@ -401,6 +400,8 @@ bump:
 oopsie:
 
         If Err.Number <> 0 Then
+            If rd3 IsNot Nothing AndAlso Not rd3.IsClosed Then rd3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf _
                 & "Contattare il Fornitore del Software per segnalare l'errore.")
 
