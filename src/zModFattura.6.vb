@@ -96,6 +96,7 @@ Partial Public Class zModFattura
             objConnection.Open()
         End If
         cmd.Connection = objConnection
+        Try
 
         'AZIENDA
         data1 = Date.Now.Date
@@ -397,6 +398,7 @@ Partial Public Class zModFattura
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Catch
 
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & (Err.Number).ToString() & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -408,6 +410,11 @@ Partial Public Class zModFattura
             System.IO.File.AppendAllText(filepath, ((Date.Now.Day.ToString() & "/") + (Date.Now.Month.ToString() & "/") + (Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description)) & vbNewLine)
             Exit Sub
         End If
+        Finally
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+        End Try
 
 
     End Sub
@@ -421,8 +428,8 @@ Partial Public Class zModFattura
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -433,8 +440,8 @@ Partial Public Class zModFattura
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -445,8 +452,8 @@ Partial Public Class zModFattura
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
