@@ -93,9 +93,8 @@ Partial Public Class zModFattura
 
                 appoggio1 = (myReader2(4)) * (myReader2(5)) - myReader2(7) + (((myReader2(4)) * (myReader2(5)) - myReader2(7)) * myReader2(6))
 
-                ' Int truncates, so a cell 7 amount between 0 and 1, such as 0,50, counts as zero
-                ' and takes the Else branch.
-                If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+                ' Any non-zero cell 7 amount, including one below 1 such as 0,50, takes this branch.
+                If DataGridView1.Rows(i).Cells(7).Value <> 0 Then
                     Dim Prezzoscontato, CalcolaScontoInEuro, Prezzoscontatoeuro As Double
                     Dim SCONTO, Q, TOT As Double
                     Dim score As Integer
@@ -165,6 +164,8 @@ errlabel:   'VECCHIO MODO DI GESTIONEDEGLI ERRORI'
         ' Normal flow also falls through errlabel, so the message and log entry depend on
         ' Err.Number being nonzero.
         If Err.Number <> 0 Then
+            If myReader2 IsNot Nothing AndAlso Not myReader2.IsClosed Then myReader2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString _
                    & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -347,6 +348,9 @@ errlabel:   'VECCHIO MODO DI GESTIONEDEGLI ERRORI'
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 errlabel:   'VECCHIO MODO DI GESTIONEDEGLI ERRORI'
         If Err.Number <> 0 Then
+            If myReader2 IsNot Nothing AndAlso Not myReader2.IsClosed Then myReader2.Close()
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString _
                    & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
