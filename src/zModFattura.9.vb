@@ -37,11 +37,11 @@ Partial Public Class zModFattura
                 Fiva = FIVA4
         End Select
 
-        DataGridView2.Rows(FIVAPOSIZIONE).Cells(0).Value = (DataGridView2.Rows(FIVAPOSIZIONE).Cells(0).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value) * 1
+        DataGridView2.Rows(FIVAPOSIZIONE).Cells(0).Value = DataGridView2.Rows(FIVAPOSIZIONE).Cells(0).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value * 1)
         ' Multiplying by 1 turns the cell text into a number, so += adds instead of joining
         ' strings.
         DataGridView2.Rows(FIVAPOSIZIONE).Cells(2).Value += DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1
-        DataGridView2.Rows(FIVAPOSIZIONE).Cells(3).Value = (DataGridView2.Rows(FIVAPOSIZIONE).Cells(3).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value) * 1
+        DataGridView2.Rows(FIVAPOSIZIONE).Cells(3).Value = DataGridView2.Rows(FIVAPOSIZIONE).Cells(3).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value * 1)
         DataGridView3.Rows(0).Cells(0).Value += DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1
         DataGridView3.Rows(0).Cells(1).Value += DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value * 1
 ' Normal completion also falls through here, with Err.Number 0, so only real errors are shown and
@@ -258,8 +258,8 @@ EXITSUB:
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
 
         imponibilevaloreS = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-        ' Int truncates, so a TextBox14 value below 1, such as 0,50, takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero TextBox14 value, including one below 1 such as 0,50, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             PrezzostornoS = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             vailvax2 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             Netto = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
