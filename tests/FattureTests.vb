@@ -204,6 +204,40 @@ Public Class FattureTest
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
     End Sub
 
+    ' Modifica Fattura: a line with a discount below 1, one with a decimal price and no discount,
+    ' a discount above the unit price but within price x quantity with the rate chosen last, and
+    ' a save that fails on an empty amount box.
+    <Fact>
+    Public Sub ModificaFattura_ScontoSottoUnoPrezzoDecimaleEErroreNelSalvataggio()
+        Pronto()
+        Archivi()
+        Fattura(1, "Fatturato", "Primo", {New Object() {1, "Libro", 10, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Ui(Sub() Scegli(My.Forms.ModFattura, Date.Today.Year, Date.Today.Month, 1))
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.ModFattura
+               ' (30 - 0,50) + 22% = 35,99.
+               RigaDocumento(f, "PZ", "3", "Cavo HDMI", "10", "22", "0,5")
+               Assert.Equal(35.99, Math.Round(CDbl(f.DataGridView1.Rows(1).Cells(8).Value), 2))
+               ' (12,50 + 22%) x 2 = 30,50.
+               RigaDocumento(f, "PZ", "2", "Mouse", "12,5", "22", "0")
+               Assert.Equal(30.5, Math.Round(CDbl(f.DataGridView1.Rows(2).Cells(8).Value), 2))
+               Voce(f.ComboBox3, "10")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "2"
+               f.TextBox14.Text = "5"
+               Voce(f.ComboBox3, "22")
+               Assert.True(f.Button5.Enabled, "Inserisci Riga disabilitato con uno sconto entro prezzo x quantità")
+           End Sub)
+        Assert.Empty(Messaggi())
+        Ui(Sub()
+               My.Forms.ModFattura.TextBox15.Text = ""
+               My.Forms.ModFattura.Button6.PerformClick()
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
     <Fact>
     Public Sub CancellaFattura_TogliFatturaERighe()
         Pronto()
