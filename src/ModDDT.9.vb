@@ -60,9 +60,8 @@ Partial Public Class ModDDT
         dl = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
 
-        ' Only the whole part of the discount is tested, so a discount below 1 takes the per-unit
-        ' branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim QQX As Double
             QQX = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
             Dim QQS, QQZ As Double
