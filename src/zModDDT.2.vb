@@ -136,6 +136,7 @@ ErrHandler:   'termine della tabella D.D.T.
             file = My.Computer.FileSystem.OpenTextFileWriter(Application.StartupPath & "\Error.log", True)
             file.WriteLine(Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description)
             file.Close()
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         Else
 
         End If
@@ -168,6 +169,7 @@ ErrHandler:   'termine della tabella D.D.T.
         End If
 
         PrintPreviewDialog1.ShowDialog()
+        PrintPreviewDialog1.Dispose()
 
 
     End Sub
