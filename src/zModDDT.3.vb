@@ -34,6 +34,7 @@ Partial Public Class zModDDT
         Dim ComandoSql1 As String
         Dim Dcomando1 As MySqlCommand
         Dim Dlettura1 As MySqlDataReader
+        Dim LogoFile As Image
         Dim posdue, IvaEsente, IvaQ4, IvaQ10, IvaQ20 As Double
         Dim ImponibileEsente, ImponibileQ4, ImponibileQ10, ImponibileQ20 As Double
         Dim ScontoEsente, ScontoQ4, ScontoQ10, ScontoQ20 As Double
@@ -78,7 +79,8 @@ Partial Public Class zModDDT
         ' Without one, it goes at the top in 11-point bold on 25-point steps (y 20 to 120).
         If IO.File.Exists(Percorso) = True Then
 
-            e.Graphics.DrawImage(Image.FromFile(Percorso), 40, 10, 200, 100)
+            LogoFile = Image.FromFile(Percorso)
+            e.Graphics.DrawImage(LogoFile, 40, 10, 200, 100)
             Dim Intestazione1 As String = (Dlettura1(1).ToString)
 
             e.Graphics.DrawString(Intestazione1, Font8, Brushes.Black, 40, 111)
@@ -255,9 +257,8 @@ Partial Public Class zModDDT
                 If i3 = ENDC - 1 Then
 
                     ' Keeps the text up to one digit after the comma and uses it only to measure
-                    ' width for alignment. "1234,56" gives "1234,5". With no comma, IndexOf
-                    ' returns -1 and only the first character is kept.
-                    ImportoImpEsente = ImponibileEsente.ToString.Substring(0, ImponibileEsente.ToString.IndexOf(",") + 2)
+                    ' width for alignment. "1234,56" gives "1234,5". With no comma, the whole text is kept.
+                    ImportoImpEsente = If(ImponibileEsente.ToString.IndexOf(",") < 0, ImponibileEsente.ToString, ImponibileEsente.ToString.Substring(0, ImponibileEsente.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ImponibileEsente, ",")) = 1 Then
                         deci = 20
@@ -272,7 +273,7 @@ Partial Public Class zModDDT
                     IvaEsente = "0,00"
                     e.Graphics.DrawString(IvaEsente & ",00", Font10, Brushes.Black, 300 - Int(IvaEsente.ToString.Length) * 5 + deci, 873)
 
-                    ImportoImpQ4 = ImponibileQ4.ToString.Substring(0, ImponibileQ4.ToString.IndexOf(",") + 2)
+                    ImportoImpQ4 = If(ImponibileQ4.ToString.IndexOf(",") < 0, ImponibileQ4.ToString, ImponibileQ4.ToString.Substring(0, ImponibileQ4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileQ4, ",")) = 1 Then
                         deci = 20
                         SpazioCod = ""
@@ -286,7 +287,7 @@ Partial Public Class zModDDT
                     ' away from zero. For example, taxable 200 with discount 10 at 4% gives 7,6.
                     IvaQ4 = (ImponibileQ4 - ScontoQ4) / 100 * 4
                     IvaQ4 = Math.Round(IvaQ4, 2, MidpointRounding.AwayFromZero)
-                    ImportoIVAQ4 = IvaQ4.ToString.Substring(0, IvaQ4.ToString.IndexOf(",") + 2)
+                    ImportoIVAQ4 = If(IvaQ4.ToString.IndexOf(",") < 0, IvaQ4.ToString, IvaQ4.ToString.Substring(0, IvaQ4.ToString.IndexOf(",") + 2))
                     If UBound(Split(IvaQ4, ",")) = 1 Then
                         deci = 20
                         SpazioCod = ""
@@ -297,7 +298,7 @@ Partial Public Class zModDDT
 
                     e.Graphics.DrawString(IvaQ4 & SpazioCod, Font10, Brushes.Black, 300 - Int(ImportoIVAQ4.ToString.Length) * 5 + deci, 895)
 
-                    ImportoImpQ10 = ImponibileQ10.ToString.Substring(0, ImponibileQ10.ToString.IndexOf(",") + 2)
+                    ImportoImpQ10 = If(ImponibileQ10.ToString.IndexOf(",") < 0, ImponibileQ10.ToString, ImponibileQ10.ToString.Substring(0, ImponibileQ10.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileQ10, ",")) = 1 Then
                         deci = 20
                         SpazioCod = ""
@@ -309,7 +310,7 @@ Partial Public Class zModDDT
                     e.Graphics.DrawString(ImponibileQ10 & SpazioCod, Font10, Brushes.Black, 210 - Int(ImportoImpQ10.ToString.Length) * 5 + deci, 917)
                     IvaQ10 = (ImponibileQ10 - ScontoQ10) / 100 * 10
                     IvaQ10 = Math.Round(IvaQ10, 2, MidpointRounding.AwayFromZero)
-                    ImportoIvaQ10 = IvaQ10.ToString.Substring(0, IvaQ10.ToString.IndexOf(",") + 2)
+                    ImportoIvaQ10 = If(IvaQ10.ToString.IndexOf(",") < 0, IvaQ10.ToString, IvaQ10.ToString.Substring(0, IvaQ10.ToString.IndexOf(",") + 2))
                     If UBound(Split(IvaQ10, ",")) = 1 Then
                         deci = 20
                         SpazioCod = ""
@@ -321,7 +322,7 @@ Partial Public Class zModDDT
 
 
                     'ImportoIVA20
-                    ImportoImpQ20 = ImponibileQ20.ToString.Substring(0, ImponibileQ20.ToString.IndexOf(",") + 2)
+                    ImportoImpQ20 = If(ImponibileQ20.ToString.IndexOf(",") < 0, ImponibileQ20.ToString, ImponibileQ20.ToString.Substring(0, ImponibileQ20.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImportoImpQ20, ",")) = 1 Then
                         deci = 20
                         SpazioCod = ""
@@ -334,7 +335,7 @@ Partial Public Class zModDDT
                     e.Graphics.DrawString(ImponibileQ20 & SpazioCod, Font10, Brushes.Black, 210 - Int(ImportoImpQ20.ToString.Length) * 5 + deci, 939)
                     IvaQ20 = (ImponibileQ20 - ScontoQ20) / 100 * 20
                     IvaQ20 = Math.Round(IvaQ20, 2, MidpointRounding.AwayFromZero)
-                    ImportoIvaQ20 = IvaQ20.ToString.Substring(0, IvaQ20.ToString.IndexOf(",") + 2)
+                    ImportoIvaQ20 = If(IvaQ20.ToString.IndexOf(",") < 0, IvaQ20.ToString, IvaQ20.ToString.Substring(0, IvaQ20.ToString.IndexOf(",") + 2))
                     If UBound(Split(IvaQ20, ",")) = 1 Then
                         deci = 20
                         SpazioCod = ""
@@ -354,7 +355,7 @@ Partial Public Class zModDDT
             posdue = (ScontoEsente + ScontoQ4 + ScontoQ10 + ScontoQ20)
 
 
-            ImportoPosd = posdue.ToString.Substring(0, posdue.ToString.IndexOf(",") + 2)
+            ImportoPosd = If(posdue.ToString.IndexOf(",") < 0, posdue.ToString, posdue.ToString.Substring(0, posdue.ToString.IndexOf(",") + 2))
             If UBound(Split(posdue, ",")) = 1 Then
                 deci = 20
                 SpazioCod = ""
@@ -368,7 +369,7 @@ Partial Public Class zModDDT
             'STAMPA TOTALE IMPONIBILE
             TI = ImponibileEsente + ImponibileQ4 + ImponibileQ10 + ImponibileQ20
 
-            ImportoTI = TI.ToString.Substring(0, TI.ToString.IndexOf(",") + 2)
+            ImportoTI = If(TI.ToString.IndexOf(",") < 0, TI.ToString, TI.ToString.Substring(0, TI.ToString.IndexOf(",") + 2))
             If UBound(Split(TI, ",")) = 1 Then
                 deci = 20
                 SpazioCod = ""
@@ -382,7 +383,7 @@ Partial Public Class zModDDT
 
             TOT = ((TI) - posdue + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
 
-            ImportoTO = TOT.ToString.Substring(0, ImportoTO.ToString.IndexOf(",") + 2)
+            ImportoTO = If(TOT.ToString.IndexOf(",") < 0, TOT.ToString, TOT.ToString.Substring(0, TOT.ToString.IndexOf(",") + 2))
             If UBound(Split(TOT, ",")) = 1 Then
                 deci = 20
                 SpazioCod = ""
@@ -395,7 +396,7 @@ Partial Public Class zModDDT
             'STAMPA TOTALE IVA   B29
             TIva = (IvaEsente + IvaQ4 + IvaQ10 + IvaQ20)
 
-            ImportoTIva = TIva.ToString.Substring(0, TIva.ToString.IndexOf(",") + 2)
+            ImportoTIva = If(TIva.ToString.IndexOf(",") < 0, TIva.ToString, TIva.ToString.Substring(0, TIva.ToString.IndexOf(",") + 2))
             If UBound(Split(TIva, ",")) = 1 Then
                 deci = 20
                 SpazioCod = ""
@@ -471,9 +472,17 @@ Partial Public Class zModDDT
         End If
 
 ' Normal execution also falls through to this label. Err.Number is then 0 and nothing happens.
-' After an error, HasMorePages keeps its default of False, so printing stops, and the connection
-' is left as it was.
+' After an error, HasMorePages keeps its default of False, so printing stops.
 errorHand:
+        If Dlettura1 IsNot Nothing AndAlso Not Dlettura1.IsClosed Then Dlettura1.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If LogoFile IsNot Nothing Then LogoFile.Dispose()
+        If Font9 IsNot Nothing Then Font9.Dispose()
+        If Font10 IsNot Nothing Then Font10.Dispose()
+        If Font11 IsNot Nothing Then Font11.Dispose()
+        If Font11r IsNot Nothing Then Font11r.Dispose()
+        If Font16 IsNot Nothing Then Font16.Dispose()
+        If Font8 IsNot Nothing Then Font8.Dispose()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number & " in Form " & Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Appends a line to Error.log in the application folder, with the error number, line
