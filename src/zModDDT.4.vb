@@ -42,8 +42,6 @@ Partial Public Class zModDDT
 
         ComboBox2.Items.Clear()
 
-        ' Checks the state first, since the error path skips the Close below and can leave the
-        ' connection open.
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         Dim sql As String
         ' The count sets how many rows the loop reads. With zero rows the second query is skipped
@@ -75,6 +73,7 @@ Partial Public Class zModDDT
 ' The normal path also falls through to this label. Err.Number is then 0, so nothing is shown or
 ' logged.
 Err_Routine:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts are not zero-padded, so 9:05 is written as "9:5".
@@ -116,6 +115,7 @@ Err_Routine:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 Err_Routine:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -202,13 +202,13 @@ Err_Routine:
         Dim [char]
         Dim UBarr As Integer
 
-        If TextBox14.Text = "" Then
-            TextBox14.Text = "0,00"
+        If TextBox12.Text = "" Then
+            TextBox12.Text = "0,00"
         End If
-        [char] = Split(TextBox14.Text, ",")
+        [char] = Split(TextBox12.Text, ",")
         UBarr = UBound([char])
         If UBarr > 1 Then
-            TextBox14.Text = "0,00"
+            TextBox12.Text = "0,00"
             MsgBox("Cifra NON corretta")
         End If
     End Sub
@@ -299,7 +299,7 @@ Err_Routine:
         On Error Resume Next
 
         Dim newText As Double = TextBox14.Text
-        Dim oldText As Double = TextBox12.Text
+        Dim oldText As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And newText <= oldText Then
             Button5.Enabled = True
         Else
@@ -311,7 +311,7 @@ Err_Routine:
         On Error Resume Next
 
         Dim newText As Double = TextBox14.Text
-        Dim oldText As Double = TextBox12.Text
+        Dim oldText As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And newText <= oldText Then
             Button5.Enabled = True
         Else
@@ -345,10 +345,12 @@ Err_Routine:
             Button6.Enabled = False
         End If
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
 
-        ' Must run after inserisciriga, because the totals come from the row it appends.
-        aggiornatotali()
+        ' Must run after inserisciriga, because the totals come from the row it appends, and
+        ' only when it did append one.
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
 
