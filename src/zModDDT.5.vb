@@ -51,12 +51,12 @@ Partial Public Class zModDDT
             VirgolaS = ",00"
         End If
         ' Multiplying by 1 turns the text into a number before ",00" is appended. Blank or
-        ' non-numeric text raises an error here, after the row was already added.
+        ' non-numeric text raises an error here, and the row already added is removed again.
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value = 1 * TextBox14.Text & VirgolaS
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
         Dim lordototale As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
-        ' Int truncates, so a discount below 1, such as 0,50, takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, including one below 1 such as 0,50, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim Pz As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
             Dim sc As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             Dim qt As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -92,6 +92,8 @@ Partial Public Class zModDDT
 ' plain exit.
 errorHandler:
         If Err.Number <> 0 Then
+            DataGridView1.Rows().RemoveAt(DataGridView1.Rows.Count - 1)
+            controlloartiva()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogFileName As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
             ' Erl returns 0 unless statements carry line labels. Day, month, hour and minute are
@@ -117,8 +119,8 @@ errorHandler:
         ComboBox5.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value.ToString()
         TextBox11.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value.ToString()
         TextBox12.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value.ToString()
-        ComboBox3.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString()
-        TextBox14.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value.ToString()
+        ComboBox3.SelectedItem = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value)
+        TextBox14.Text = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value)
         Button2.Visible = True
 
     End Sub
@@ -184,9 +186,15 @@ errorHandler:
     End Sub
     ''' <summary>
     ''' Stops at the first row with rate "0", leaving the exempt controls shown. With no rows the
-    ''' loop never runs, so ARTIVA and the controls keep their previous state.
+    ''' loop never runs, and the controls stay hidden with ARTIVA at 0.
     ''' </summary>
     Private Sub controlloartiva()
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For r As Integer = 0 To (DataGridView1.RowCount - 1)
             If DataGridView1.Rows(r).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -212,6 +220,7 @@ errorHandler:
     End Sub
     Private Sub cancellafattura()
         DataGridView1.Rows.Clear()
+        controlloartiva()
         For r = 0 To 3
             DataGridView2.Rows(r).Cells(0).Value = "0,00"
             DataGridView2.Rows(r).Cells(2).Value = "0,00"
@@ -282,13 +291,13 @@ errorHandler:
         ' The code is passed as a parameter rather than concatenated into the SQL text.
         comand.Parameters.AddWithValue("@CodInterno", del)
         reader = comand.ExecuteReader()
-        ' Read's result is not checked. If no row matches, reading the columns raises an error
-        ' that goes to errorHandler.
-        reader.Read()
-        ' Columns are taken by position, 1 for the description and 3 for the unit price, so they
-        ' depend on the column order of Materiale.
-        TextBox11.Text = reader(1).ToString()
-        TextBox12.Text = reader(3).ToString()
+        ' If no row matches, the fields are left as they are and the Close calls below still run.
+        If reader.Read() Then
+            ' Columns are taken by position, 1 for the description and 3 for the unit price, so
+            ' they depend on the column order of Materiale.
+            TextBox11.Text = reader(1).ToString()
+            TextBox12.Text = reader(3).ToString()
+        End If
         reader.Close()
 
         If objConnection.State = ConnectionState.Open Then
