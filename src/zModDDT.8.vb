@@ -84,9 +84,8 @@ Partial Public Class zModDDT
                 DataGridView1.Rows(riga).Cells(7).Value = rd(7)
 
                 valore1 = (rd(4) * rd(5)) - rd(7) + ((rd(4) * rd(5)) - rd(7)) * rd(6)
-                ' Int truncates, so a discount between 0 and 1 takes the Else branch, where it is
-                ' subtracted per unit rather than once per line.
-                If Int(DataGridView1.Rows(riga).Cells(7).Value) <> 0 Then
+                ' Any nonzero discount takes this branch.
+                If CDbl(DataGridView1.Rows(riga).Cells(7).Value) <> 0 Then
 
                     'propongo il valore di imponibile nella cella qui sotto''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                     Dim prezzo As Double = DataGridView1.Rows(riga).Cells(4).Value
@@ -182,6 +181,7 @@ Partial Public Class zModDDT
         End If
 ' The normal path also reaches this label. Err.Number is then 0, and nothing is shown or logged.
 errore:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -249,6 +249,7 @@ errore:
             objConnectionbis.Close()
         End If
 errore:
+        If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -318,7 +319,7 @@ errore:
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        ' TextBox12 must hold a number, since it is converted before anything else.
+        If Not IsNumeric(TextBox12.Text) Then Exit Sub
         Dim importo As Double = TextBox12.Text
         Dim intIva As Integer
         Dim ImpNoIva As Double
