@@ -57,9 +57,8 @@ Partial Public Class zModDDT
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
         Dim ARTIMPORESC As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        ' Only the whole part is tested, so a discount such as 0,5 takes the Else branch, which
-        ' takes it off each unit before multiplying by quantity.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any nonzero discount, such as 0,5, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim ARTIPREZZO As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
             ' Holds the discount from cell 7 and hides the field of the same name inside this
             ' block.
