@@ -224,6 +224,20 @@ Public Class DocumentiTest
         Assert.Equal({162.0, 31.2}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView1, 8)))
         Assert.Equal({0.0, 31.2, 0.0, 162.0}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView2, 3).Take(4).ToArray()))
         Assert.Equal(193.2, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView3, 1)(0)))
+        ' A right click removes the 4% line from the 4% totals.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() Clic(My.Forms.ModDDT, My.Forms.ModDDT.DataGridView1, 1, "DataGridView1_MouseDown", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+        Assert.Equal({0.0, 0.0, 0.0, 162.0}, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView2, 3).Take(4).ToArray()))
+        Assert.Equal(162.0, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView3, 1)(0)))
+        Ui(Sub() My.Forms.ModDDT.Close())
+        ' A discount below one unit is taken once from the line: (2 x 45 - 0,50) + 20% = 107,40.
+        Db(False, "UPDATE ContenutoDDT SET Sconto=0.5 WHERE Descrizione='Toner'")
+        Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Voce(My.Forms.ModDDT.ComboBox1, Date.Today.Year)
+               Voce(My.Forms.ModDDT.ComboBox9, Date.Today.Month)
+           End Sub)
+        Assert.Equal(107.4, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView1, 8)(0)))
         Ui(Sub() My.Forms.ModDDT.Close())
     End Sub
 
