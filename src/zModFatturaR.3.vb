@@ -171,9 +171,9 @@ Partial Public Class zModFatturaR
                     RIGHEfatte = RIGHEfatte + 1
                 Else
                     Dim Righerestanti, Vettoreultimorigo As Integer
-                    ' Example: an 80-character description gives Int(80/36) + 1 = 3 lines, drawn
+                    ' Example: an 80-character description gives Int(80/35) + 1 = 3 lines, drawn
                     ' as 35, 35 and 10 characters.
-                    Righerestanti = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    Righerestanti = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
                     Vettoreultimorigo = 0
                     For x = 0 To Righerestanti - 1
                         If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((x + 1) * 35) Then
@@ -259,15 +259,16 @@ Partial Public Class zModFatturaR
                     ' This truncated text is used only to measure width for alignment. "123,45"
                     ' becomes "123,4". With no comma, IndexOf gives −1 and only the first
                     ' character is kept. The same pattern repeats for every amount below.
-                    PIMP1 = TOTIMP1.ToString.Substring(0, TOTIMP1.ToString.IndexOf(",") + 2)
+                    PIMP1 = If(TOTIMP1.ToString.IndexOf(",") < 0, TOTIMP1.ToString, TOTIMP1.ToString.Substring(0, TOTIMP1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTIMP1, ",")) = 1 Then
-                        If PIMP1.LastIndexOf(",") = PIMP1.Length - 2 Then
+                        If TOTIMP1.ToString.LastIndexOf(",") = TOTIMP1.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PIMP1.LastIndexOf(",") = PIMP1.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -284,15 +285,16 @@ Partial Public Class zModFatturaR
                     TOTPC1 = "0,00"
                     e.Graphics.DrawString(TOTPC1 & ",00", fnt10, Brushes.Black, 300 - (Int(TOTPC1.ToString.Length) * 5) + decade, 873)
 
-                    PIMP2 = TOTIMP2.ToString.Substring(0, TOTIMP2.ToString.IndexOf(",") + 2)
+                    PIMP2 = If(TOTIMP2.ToString.IndexOf(",") < 0, TOTIMP2.ToString, TOTIMP2.ToString.Substring(0, TOTIMP2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTIMP2, ",")) = 1 Then
-                        If PIMP2.LastIndexOf(",") = PIMP2.Length - 2 Then
+                        If TOTIMP2.ToString.LastIndexOf(",") = TOTIMP2.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PIMP2.LastIndexOf(",") = PIMP2.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -308,15 +310,16 @@ Partial Public Class zModFatturaR
                     TOTPC2 = (TOTIMP2 - IMP2) / 100 * FIVA2
                     ' Rounds to cents, with halves going away from zero rather than to even.
                     TOTPC2 = Math.Round(TOTPC2, 2, MidpointRounding.AwayFromZero)
-                    PAPC2 = TOTPC2.ToString.Substring(0, TOTPC2.ToString.IndexOf(",") + 2)
+                    PAPC2 = If(TOTPC2.ToString.IndexOf(",") < 0, TOTPC2.ToString, TOTPC2.ToString.Substring(0, TOTPC2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTPC2, ",")) = 1 Then
-                        If PAPC2.LastIndexOf(",") = PAPC2.Length - 2 Then
+                        If TOTPC2.ToString.LastIndexOf(",") = TOTPC2.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PAPC2.LastIndexOf(",") = PAPC2.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -325,15 +328,16 @@ Partial Public Class zModFatturaR
                     End If
                     e.Graphics.DrawString(TOTPC2 & lineawect, fnt10, Brushes.Black, 300 - (Int(PAPC2.ToString.Length) * 5) + decade, 895)
 
-                    PIMP3 = TOTIMP3.ToString.Substring(0, TOTIMP3.ToString.IndexOf(",") + 2)
+                    PIMP3 = If(TOTIMP3.ToString.IndexOf(",") < 0, TOTIMP3.ToString, TOTIMP3.ToString.Substring(0, TOTIMP3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTIMP3, ",")) = 1 Then
-                        If PIMP3.LastIndexOf(",") = PIMP3.Length - 2 Then
+                        If TOTIMP3.ToString.LastIndexOf(",") = TOTIMP3.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PIMP3.LastIndexOf(",") = PIMP3.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -346,15 +350,16 @@ Partial Public Class zModFatturaR
 
                     TOTPC3 = (TOTIMP3 - IMP3) / 100 * FIVA3
                     TOTPC3 = Math.Round(TOTPC3, 2, MidpointRounding.AwayFromZero)
-                    PAPC3 = TOTPC3.ToString.Substring(0, TOTPC3.ToString.IndexOf(",") + 2)
+                    PAPC3 = If(TOTPC3.ToString.IndexOf(",") < 0, TOTPC3.ToString, TOTPC3.ToString.Substring(0, TOTPC3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTPC3, ",")) = 1 Then
-                        If PAPC3.LastIndexOf(",") = PAPC3.Length - 2 Then
+                        If TOTPC3.ToString.LastIndexOf(",") = TOTPC3.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PAPC3.LastIndexOf(",") = PAPC3.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -363,15 +368,16 @@ Partial Public Class zModFatturaR
                     End If
                     e.Graphics.DrawString(TOTPC3 & lineawect, fnt10, Brushes.Black, 300 - (Int(PAPC3.ToString.Length) * 5) + decade, 917)
 
-                    PIMP4 = TOTIMP4.ToString.Substring(0, TOTIMP4.ToString.IndexOf(",") + 2)
+                    PIMP4 = If(TOTIMP4.ToString.IndexOf(",") < 0, TOTIMP4.ToString, TOTIMP4.ToString.Substring(0, TOTIMP4.ToString.IndexOf(",") + 2))
                     If UBound(Split(PIMP4, ",")) = 1 Then
-                        If PIMP4.LastIndexOf(",") = PIMP4.Length - 2 Then
+                        If TOTIMP4.ToString.LastIndexOf(",") = TOTIMP4.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PIMP4.LastIndexOf(",") = PIMP4.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -384,15 +390,16 @@ Partial Public Class zModFatturaR
 
                     TOTPC4 = (TOTIMP4 - IMP4) / 100 * FIVA4
                     TOTPC4 = Math.Round(TOTPC4, 2, MidpointRounding.AwayFromZero)
-                    PAPC4 = TOTPC4.ToString.Substring(0, TOTPC4.ToString.IndexOf(",") + 2)
+                    PAPC4 = If(TOTPC4.ToString.IndexOf(",") < 0, TOTPC4.ToString, TOTPC4.ToString.Substring(0, TOTPC4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTPC4, ",")) = 1 Then
-                        If PAPC4.LastIndexOf(",") = PAPC4.Length - 2 Then
+                        If TOTPC4.ToString.LastIndexOf(",") = TOTPC4.ToString.Length - 2 Then
                             decade = 10
                             lineawect = "0"
                         ElseIf PAPC4.LastIndexOf(",") = PAPC4.Length - 1 Then
                             decade = 20
                             lineawect = "00"
                         Else
+                            decade = 10
                             lineawect = ""
                         End If
                     Else
@@ -405,15 +412,16 @@ Partial Public Class zModFatturaR
             ' This replaces the running total with the four per-rate IMP sums, so rows with an
             ' unmatched rate drop out of the printed figure.
             TOTTOT = IMP1 + IMP2 + IMP3 + IMP4
-            PTOTIVA = TOTTOT.ToString.Substring(0, TOTTOT.ToString.IndexOf(",") + 2)
+            PTOTIVA = If(TOTTOT.ToString.IndexOf(",") < 0, TOTTOT.ToString, TOTTOT.ToString.Substring(0, TOTTOT.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTTOT, ",")) = 1 Then
-                If PTOTIVA.LastIndexOf(",") = PTOTIVA.Length - 2 Then
+                If TOTTOT.ToString.LastIndexOf(",") = TOTTOT.ToString.Length - 2 Then
                     decade = 10
                     lineawect = "0"
                 ElseIf PTOTIVA.LastIndexOf(",") = PTOTIVA.Length - 1 Then
                     decade = 20
                     lineawect = "00"
                 Else
+                    decade = 10
                     lineawect = ""
                 End If
             Else
@@ -423,15 +431,16 @@ Partial Public Class zModFatturaR
             e.Graphics.DrawString(TOTTOT & lineawect, fnt10, Brushes.Black, 250 - (Int(PTOTIVA.ToString.Length) * 5) + decade, 807)
 
             TOTIMPONIBILE = TOTIMP1 + TOTIMP2 + TOTIMP3 + TOTIMP4
-            PTOTIMPONIBILE = TOTIMPONIBILE.ToString.Substring(0, TOTIMPONIBILE.ToString.IndexOf(",") + 2)
+            PTOTIMPONIBILE = If(TOTIMPONIBILE.ToString.IndexOf(",") < 0, TOTIMPONIBILE.ToString, TOTIMPONIBILE.ToString.Substring(0, TOTIMPONIBILE.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTIMPONIBILE, ",")) = 1 Then
-                If PTOTIMPONIBILE.LastIndexOf(",") = PTOTIMPONIBILE.Length - 2 Then
+                If TOTIMPONIBILE.ToString.LastIndexOf(",") = TOTIMPONIBILE.ToString.Length - 2 Then
                     decade = 10
                     lineawect = "0"
                 ElseIf PTOTIMPONIBILE.LastIndexOf(",") = PTOTIMPONIBILE.Length - 1 Then
                     decade = 20
                     lineawect = "00"
                 Else
+                    decade = 10
                     lineawect = ""
                 End If
             Else
@@ -444,15 +453,16 @@ Partial Public Class zModFatturaR
             ' Multiplying by 1 turns the text-box contents into numbers using the current culture.
             ' An empty box raises a conversion error and goes to the handler.
             TOTNETTO = TOTIMPONIBILE - TOTTOT + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            PTOTNETTO = TOTNETTO.ToString.Substring(0, PTOTNETTO.ToString.IndexOf(",") + 2)
+            PTOTNETTO = If(TOTNETTO.ToString.IndexOf(",") < 0, TOTNETTO.ToString, TOTNETTO.ToString.Substring(0, TOTNETTO.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTNETTO, ",")) = 1 Then
-                If PTOTNETTO.LastIndexOf(",") = PTOTNETTO.Length - 2 Then
+                If TOTNETTO.ToString.LastIndexOf(",") = TOTNETTO.ToString.Length - 2 Then
                     decade = 10
                     lineawect = "0"
                 ElseIf PTOTNETTO.LastIndexOf(",") = PTOTNETTO.Length - 1 Then
                     decade = 20
                     lineawect = "00"
                 Else
+                    decade = 10
                     lineawect = ""
                 End If
             Else
@@ -462,15 +472,16 @@ Partial Public Class zModFatturaR
             e.Graphics.DrawString(TOTNETTO & lineawect, fnt10, Brushes.Black, 700 - (Int(TOTNETTO.ToString.Length) * 5) + decade, 807)
 
             TOTIMPOSTE = TOTPC1 + TOTPC2 + TOTPC3 + TOTPC4
-            PTOTIMPOSTE = TOTIMPOSTE.ToString.Substring(0, TOTIMPOSTE.ToString.IndexOf(",") + 2)
+            PTOTIMPOSTE = If(TOTIMPOSTE.ToString.IndexOf(",") < 0, TOTIMPOSTE.ToString, TOTIMPOSTE.ToString.Substring(0, TOTIMPOSTE.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTIMPOSTE, ",")) = 1 Then
-                If PTOTIMPOSTE.LastIndexOf(",") = PTOTIMPOSTE.Length - 2 Then
+                If TOTIMPOSTE.ToString.LastIndexOf(",") = TOTIMPOSTE.ToString.Length - 2 Then
                     decade = 10
                     lineawect = "0"
                 ElseIf PTOTIMPOSTE.LastIndexOf(",") = PTOTIMPOSTE.Length - 1 Then
                     decade = 20
                     lineawect = "00"
                 Else
+                    decade = 10
                     lineawect = ""
                 End If
             Else
@@ -578,7 +589,14 @@ ErrorHandler:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Each error appends one line to Error.log in the application's startup folder.
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
+        fnt8.Dispose()
+        fnt10.Dispose()
+        fnt11gr.Dispose()
+        fnt10gr.Dispose()
+        fnt16gr.Dispose()
+        fnt7gr.Dispose()
     End Sub
 
 End Class
