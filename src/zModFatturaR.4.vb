@@ -282,8 +282,7 @@ errorHandler:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim importoLordo As Double = CDbl(TextBox14.Text)
-        ' Here netto is the unit price alone, not price times quantity as in the TextBox handlers.
-        Dim importoNetto As Double = CDbl(TextBox12.Text)
+        Dim importoNetto As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (importoLordo <= importoNetto Or importoNetto < 0) Then
             Button5.Enabled = True ' 11-5
         Else
