@@ -90,9 +90,8 @@ fineok:
         Dim iva As Integer
         Dim sconto1 As Double
         imponibile = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
-        ' Int truncates, so a deduction below 1 (for example 0,50) takes the Else branch, where it
-        ' is taken off each unit before multiplying by quantity.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero deduction, including one below 1 such as 0,50, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             prezzo = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             sconto1 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             quantita = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -105,7 +104,7 @@ fineok:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = prezzivaincl
         Else
             Double.TryParse(TextBox12.Text, prezzoint)
-            Dim p1 As Double = (Math.Round(prezzoint, 3, MidpointRounding.AwayFromZero)).ToString & cambriva
+            Dim p1 As Double = Math.Round(prezzoint, 3, MidpointRounding.AwayFromZero)
             prezzoint = p1
             ' The unit price with VAT is rounded to 2 decimals before multiplying by quantity.
             ' Example: price 10, rate 22, quantity 3 gives 12.20 × 3 = 36.60.
@@ -202,7 +201,15 @@ errore:
     End Sub
     Private Sub controlloartiva()
         ' Stops at the first zero-rate row and leaves the zero-rate fields shown. If no row has
-        ' rate "0", the last row hides them. An empty grid leaves them as they were.
+        ' rate "0", the last row hides them. An empty grid hides them too.
+        If Me.DataGridView1.RowCount = 0 Then
+            ARTIVA = 0
+            ComboBox6.Enabled = True
+            ComboBox6.Visible = False
+            TextBox13.Visible = False
+            Label17.Visible = False
+            Label18.Visible = False
+        End If
         For i As Integer = 0 To Me.DataGridView1.RowCount - 1
             If Me.DataGridView1.Rows(i).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -231,6 +238,7 @@ errore:
     End Sub
     Private Sub cancellafattura()
         DataGridView1.Rows.Clear()
+        controlloartiva()
         ' DataGridView2 is expected to have exactly four rows, one per VAT rate.
         For i = 0 To 3
             DataGridView2.Rows(i).Cells(0).Value = "0,00"
