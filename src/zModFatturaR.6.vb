@@ -21,6 +21,7 @@ Partial Public Class zModFatturaR
     ''' the change. Each of these statements runs on its own.
     ''' </summary>
     Private Sub emettifattura()
+        On Error GoTo scrivierrore
         'Declare variables.
         Dim ANNO As Integer
         Dim GIORNOOGGI As Integer
@@ -349,8 +350,10 @@ Partial Public Class zModFatturaR
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        Exit Sub
 
-
+scrivierrore:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString + " in Form " + Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filename As String = Application.StartupPath & "\Error.log"
