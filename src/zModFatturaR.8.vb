@@ -394,12 +394,12 @@ Handle:
             valimposta = FIVA4
         End If
 
-        DataGridView2.Rows(rigaRif).Cells(0).Value = (DataGridView2.Rows(rigaRif).Cells(0).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value) * 1
+        DataGridView2.Rows(rigaRif).Cells(0).Value = DataGridView2.Rows(rigaRif).Cells(0).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value * 1)
 
         ' Multiplying the line value by 1 turns it into a number, so + adds the amounts instead of
         ' joining two strings.
         DataGridView2.Rows(rigaRif).Cells(2).Value = DataGridView2.Rows(rigaRif).Cells(2).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
-        DataGridView2.Rows(rigaRif).Cells(3).Value = (DataGridView2.Rows(rigaRif).Cells(3).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value) * 1
+        DataGridView2.Rows(rigaRif).Cells(3).Value = DataGridView2.Rows(rigaRif).Cells(3).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value * 1)
 
         ' Cells 7 and 8 of the current row go into the first and second grand totals.
         DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
