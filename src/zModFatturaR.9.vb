@@ -81,9 +81,9 @@ Partial Public Class zModFatturaR
 
         Dim TotaleRiga As Double = DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        ' Int drops the decimals, so a discount below 1 (for example 0,50) goes to the Else
+        ' The full discount value is tested, so a discount below 1, such as 0,50, takes this
         ' branch.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim zPrezzoListino, zSconto1, zquantita As Double
             Dim zIva As Integer
             Dim app1, app2 As Double
