@@ -237,16 +237,17 @@ Partial Public Class zModFatturaR
 
                     ' This keeps the text up to one digit after the comma. For example, 12.5 gives
                     ' "12,5", which then gets "0" appended and prints as "12,50".
-                    TotPT = PTPrimo.ToString.Substring(0, PTPrimo.ToString.IndexOf(",") + 2)
+                    TotPT = If(PTPrimo.ToString.IndexOf(",") < 0, PTPrimo.ToString, PTPrimo.ToString.Substring(0, PTPrimo.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(PTPrimo, ",")) = 1 Then
-                        If TotPT.LastIndexOf(",") = TotPT.Length - 2 Then
+                        If PTPrimo.ToString.LastIndexOf(",") = PTPrimo.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf TotPT.LastIndexOf(",") = TotPT.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -268,15 +269,16 @@ Partial Public Class zModFatturaR
 
                     e.Graphics.DrawString(PTPrimoImp & ",00", arialfontgrassa12, Brushes.Black, 300 - Int(PTPrimoImp.ToString.Length) * 5 + RigaImpedisci, 873)
 
-                    TotPT = PTSecondo.ToString.Substring(0, PTSecondo.ToString.IndexOf(",") + 2)
+                    TotPT = If(PTSecondo.ToString.IndexOf(",") < 0, PTSecondo.ToString, PTSecondo.ToString.Substring(0, PTSecondo.ToString.IndexOf(",") + 2))
                     If UBound(Split(PTSecondo, ",")) = 1 Then
-                        If TotPT.LastIndexOf(",") = TotPT.Length - 2 Then
+                        If PTSecondo.ToString.LastIndexOf(",") = PTSecondo.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf TotPT.LastIndexOf(",") = TotPT.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -296,16 +298,17 @@ Partial Public Class zModFatturaR
                     PTSecondoImp = Round(PTSecondoImp, 2, MidpointRounding.AwayFromZero)
 
 
-                    Dim PTPrimoImp1 As String = PTSecondoImp.ToString.Substring(0, PTSecondoImp.ToString.IndexOf(",") + 2)
+                    Dim PTPrimoImp1 As String = If(PTSecondoImp.ToString.IndexOf(",") < 0, PTSecondoImp.ToString, PTSecondoImp.ToString.Substring(0, PTSecondoImp.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(PTSecondoImp, ",")) = 1 Then
-                        If PTPrimoImp1.LastIndexOf(",") = PTPrimoImp1.Length - 2 Then
+                        If PTSecondoImp.ToString.LastIndexOf(",") = PTSecondoImp.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf PTPrimoImp1.LastIndexOf(",") = PTPrimoImp1.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -315,16 +318,17 @@ Partial Public Class zModFatturaR
                     End If
                     e.Graphics.DrawString(PTSecondoImp & STDatabollo, arialfontgrassa12, Brushes.Black, 300 - Int(PTPrimoImp1.ToString.Length) * 5 + RigaImpedisci, 895)
 
-                    TotPT = PTTerzo.ToString.Substring(0, PTTerzo.ToString.IndexOf(",") + 2)
+                    TotPT = If(PTTerzo.ToString.IndexOf(",") < 0, PTTerzo.ToString, PTTerzo.ToString.Substring(0, PTTerzo.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(PTTerzo, ",")) = 1 Then
-                        If TotPT.LastIndexOf(",") = TotPT.Length - 2 Then
+                        If PTTerzo.ToString.LastIndexOf(",") = PTTerzo.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf TotPT.LastIndexOf(",") = TotPT.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -338,15 +342,16 @@ Partial Public Class zModFatturaR
 
                     PTTerzoImp = (PTTerzo - PTTerzoIVA) / 100 * FIVA3
                     PTTerzoImp = Round(PTTerzoImp, 2, MidpointRounding.AwayFromZero)
-                    Dim PTTerzoImp1 As String = PTTerzoImp.ToString.Substring(0, PTTerzoImp.ToString.IndexOf(",") + 2)
+                    Dim PTTerzoImp1 As String = If(PTTerzoImp.ToString.IndexOf(",") < 0, PTTerzoImp.ToString, PTTerzoImp.ToString.Substring(0, PTTerzoImp.ToString.IndexOf(",") + 2))
                     If UBound(Split(PTTerzoImp, ",")) = 1 Then
-                        If PTTerzoImp1.LastIndexOf(",") = PTTerzoImp1.Length - 2 Then
+                        If PTTerzoImp.ToString.LastIndexOf(",") = PTTerzoImp.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf PTTerzoImp1.LastIndexOf(",") = PTTerzoImp1.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -358,15 +363,16 @@ Partial Public Class zModFatturaR
 
                     e.Graphics.DrawString(PTTerzoImp & STDatabollo, arialfontgrassa12, Brushes.Black, 300 - Int(PTTerzoImp1.ToString.Length) * 5 + RigaImpedisci, 917)
 
-                    TotPT = PTQuarto.ToString.Substring(0, PTQuarto.ToString.IndexOf(",") + 2)
+                    TotPT = If(PTQuarto.ToString.IndexOf(",") < 0, PTQuarto.ToString, PTQuarto.ToString.Substring(0, PTQuarto.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPT, ",")) = 1 Then
-                        If TotPT.LastIndexOf(",") = TotPT.Length - 2 Then
+                        If PTQuarto.ToString.LastIndexOf(",") = PTQuarto.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf TotPT.LastIndexOf(",") = TotPT.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -383,15 +389,16 @@ Partial Public Class zModFatturaR
 
                     PTQuartoImp = (PTQuarto - PTQuartoIVA) / 100 * FIVA4
                     PTQuartoImp = Round(PTQuartoImp, 2, MidpointRounding.AwayFromZero)
-                    Dim PTPrimoImp4 As String = PTQuartoImp.ToString.Substring(0, PTQuartoImp.ToString.IndexOf(",") + 2)
+                    Dim PTPrimoImp4 As String = If(PTQuartoImp.ToString.IndexOf(",") < 0, PTQuartoImp.ToString, PTQuartoImp.ToString.Substring(0, PTQuartoImp.ToString.IndexOf(",") + 2))
                     If UBound(Split(PTQuartoImp, ",")) = 1 Then
-                        If PTPrimoImp4.LastIndexOf(",") = PTPrimoImp4.Length - 2 Then
+                        If PTQuartoImp.ToString.LastIndexOf(",") = PTQuartoImp.ToString.Length - 2 Then
                             RigaImpedisci = 10
                             STDatabollo = "0"
                         ElseIf PTPrimoImp4.LastIndexOf(",") = PTPrimoImp4.Length - 1 Then
                             RigaImpedisci = 20
                             STDatabollo = "00"
                         Else
+                            RigaImpedisci = 10
                             STDatabollo = ""
                         End If
                     Else
@@ -405,16 +412,17 @@ Partial Public Class zModFatturaR
 
             'nuove modifiche
             TotImp = PTPrimoIVA + PTSecondoIVA + PTTerzoIVA + PTQuartoIVA
-            TotRit = TotImp.ToString.Substring(0, TotImp.ToString.IndexOf(",") + 2)
+            TotRit = If(TotImp.ToString.IndexOf(",") < 0, TotImp.ToString, TotImp.ToString.Substring(0, TotImp.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotImp, ",")) = 1 Then
-                If TotRit.LastIndexOf(",") = TotRit.Length - 2 Then
+                If TotImp.ToString.LastIndexOf(",") = TotImp.ToString.Length - 2 Then
                     RigaImpedisci = 10
                     STDatabollo = "0"
                 ElseIf TotRit.LastIndexOf(",") = TotRit.Length - 1 Then
                     RigaImpedisci = 20
                     STDatabollo = "00"
                 Else
+                    RigaImpedisci = 10
                     STDatabollo = ""
                 End If
             Else
@@ -429,16 +437,17 @@ Partial Public Class zModFatturaR
             'dentro il blocco SE
             '************************************************************
             TotIvata = PTPrimo + PTSecondo + PTTerzo + PTQuarto
-            TotImposta = TotIvata.ToString.Substring(0, TotIvata.ToString.IndexOf(",") + 2)
+            TotImposta = If(TotIvata.ToString.IndexOf(",") < 0, TotIvata.ToString, TotIvata.ToString.Substring(0, TotIvata.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotIvata, ",")) = 1 Then
-                If TotImposta.LastIndexOf(",") = TotImposta.Length - 2 Then
+                If TotIvata.ToString.LastIndexOf(",") = TotIvata.ToString.Length - 2 Then
                     RigaImpedisci = 10
                     STDatabollo = "0"
                 ElseIf TotImposta.LastIndexOf(",") = TotImposta.Length - 1 Then
                     RigaImpedisci = 20
                     STDatabollo = "00"
                 Else
+                    RigaImpedisci = 10
                     STDatabollo = ""
                 End If
             Else
@@ -455,16 +464,17 @@ Partial Public Class zModFatturaR
 
             'dentro il blocco SE
             '************************************************************
-            TotRit = RitEN.ToString.Substring(0, RitEN.ToString.IndexOf(",") + 2)
+            TotRit = If(RitEN.ToString.IndexOf(",") < 0, RitEN.ToString, RitEN.ToString.Substring(0, RitEN.ToString.IndexOf(",") + 2))
 
             If UBound(Split(RitEN, ",")) = 1 Then
-                If TotRit.LastIndexOf(",") = TotRit.Length - 2 Then
+                If RitEN.ToString.LastIndexOf(",") = RitEN.ToString.Length - 2 Then
                     RigaImpedisci = 10
                     STDatabollo = "0"
                 ElseIf TotRit.LastIndexOf(",") = TotRit.Length - 1 Then
                     RigaImpedisci = 20
                     STDatabollo = "00"
                 Else
+                    RigaImpedisci = 10
                     STDatabollo = ""
                 End If
             Else
@@ -481,16 +491,17 @@ Partial Public Class zModFatturaR
 
             'dentro il blocco SE
             '************************************************************
-            TotImposta = RitEN2.ToString.Substring(0, RitEN2.ToString.IndexOf(",") + 2)
+            TotImposta = If(RitEN2.ToString.IndexOf(",") < 0, RitEN2.ToString, RitEN2.ToString.Substring(0, RitEN2.ToString.IndexOf(",") + 2))
 
             If UBound(Split(RitEN2, ",")) = 1 Then
-                If TotImposta.LastIndexOf(",") = TotImposta.Length - 2 Then
+                If RitEN2.ToString.LastIndexOf(",") = RitEN2.ToString.Length - 2 Then
                     RigaImpedisci = 10
                     STDatabollo = "0"
                 ElseIf TotImposta.LastIndexOf(",") = TotImposta.Length - 1 Then
                     RigaImpedisci = 20
                     STDatabollo = "00"
                 Else
+                    RigaImpedisci = 10
                     STDatabollo = ""
                 End If
             Else
@@ -608,6 +619,13 @@ L0:
             ' The entry is appended to Error.log in the application folder, and AppendAllText
             ' creates the file if it does not exist.
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
+        arialfont.Dispose()
+        arialfontgrassa12.Dispose()
+        arialfontgrassa13.Dispose()
+        arialfontgrassa10.Dispose()
+        arialfontgrassa16.Dispose()
+        arialfontgrassa7.Dispose()
     End Sub
 End Class
