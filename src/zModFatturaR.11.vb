@@ -49,8 +49,7 @@ Partial Public Class zModFatturaR
         MODrighe2()
     End Sub
     Private Sub MODrighe2()
-        ' Any failure jumps to errore. Rows already handled stay changed, and a failure between
-        ' the subtraction and the re-addition leaves the totals reduced.
+        ' Any failure jumps to errore. Rows already handled stay changed.
         On Error GoTo errore
         If Not DataGridView1.RowCount <= 0 Then
             Dim eff As Integer = 0
@@ -79,6 +78,10 @@ Partial Public Class zModFatturaR
                     Dim ctr As Integer
                     Dim rte As Integer
                     Cent7 = FIVA3
+                    ' Price and quantity are read first, so a bad value stops the pass before the
+                    ' totals change.
+                    Cent2 = CDbl(DataGridView1.Rows(i).Cells(4).Value)
+                    Cent3 = CDbl(DataGridView1.Rows(i).Cells(1).Value)
                     ' This row's old amounts leave the totals first; the same cells are added back
                     ' after the recalculation, so the totals track the new values.
                     DataGridView2.Rows(k).Cells(0).Value = Math.Round(DataGridView2.Rows(k).Cells(0).Value - DataGridView1.Rows(i).Cells(5).Value, 2, MidpointRounding.AwayFromZero)
@@ -113,13 +116,13 @@ Partial Public Class zModFatturaR
                     End If
                     ' Cell 5 is subtracted and added unchanged, so the net change is only
                     ' rounding.
-                    DataGridView2.Rows(k).Cells(0).Value = (DataGridView2.Rows(k).Cells(0).Value + DataGridView1.Rows(i).Cells(5).Value) * 1
+                    DataGridView2.Rows(k).Cells(0).Value = Math.Round((DataGridView2.Rows(k).Cells(0).Value + DataGridView1.Rows(i).Cells(5).Value) * 1, 2, MidpointRounding.AwayFromZero)
                     ' The * 1 turns a text cell into a number, so + adds instead of joining
                     ' strings.
-                    DataGridView2.Rows(k).Cells(2).Value = DataGridView2.Rows(k).Cells(2).Value + (DataGridView1.Rows(i).Cells(7).Value * 1)
-                    DataGridView2.Rows(k).Cells(3).Value = (DataGridView2.Rows(k).Cells(3).Value + DataGridView1.Rows(i).Cells(8).Value) * 1
-                    DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(i).Cells(7).Value * 1)
-                    DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(i).Cells(8).Value * 1)
+                    DataGridView2.Rows(k).Cells(2).Value = Math.Round(DataGridView2.Rows(k).Cells(2).Value + (DataGridView1.Rows(i).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(k).Cells(3).Value = Math.Round((DataGridView2.Rows(k).Cells(3).Value + DataGridView1.Rows(i).Cells(8).Value) * 1, 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(0).Value = Math.Round(DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(i).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(1).Value = Math.Round(DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(i).Cells(8).Value * 1), 2, MidpointRounding.AwayFromZero)
                     Cent = ""
                     cento = DataGridView1.Rows(i).Cells(4).Value
                     ' Pads to two decimals with a comma separator: "12,5" becomes "12,50", "12,"
