@@ -25,6 +25,10 @@ Partial Public Class zModFatturaR
                     nfIVA = 0
                     nfIVA = 3
                     i3IVA = FIVA4
+                    ' Price and quantity are read first, so a bad value stops the pass before the
+                    ' totals change.
+                    salvP = CDbl(DataGridView1.Rows(nfr).Cells(4).Value)
+                    salvQ = CDbl(DataGridView1.Rows(nfr).Cells(1).Value)
                     DataGridView2.Rows(nfIVA).Cells(0).Value = Math.Round((DataGridView2.Rows(nfIVA).Cells(0).Value - DataGridView1.Rows(nfr).Cells(5).Value), 2, MidpointRounding.AwayFromZero)
                     DataGridView2.Rows(nfIVA).Cells(2).Value = Math.Round((DataGridView2.Rows(nfIVA).Cells(2).Value - DataGridView1.Rows(nfr).Cells(7).Value), 2, MidpointRounding.AwayFromZero)
                     DataGridView2.Rows(nfIVA).Cells(3).Value = Math.Round((DataGridView2.Rows(nfIVA).Cells(3).Value - DataGridView1.Rows(nfr).Cells(8).Value), 2, MidpointRounding.AwayFromZero)
@@ -52,11 +56,11 @@ Partial Public Class zModFatturaR
                         DataGridView1.Rows(nfr).Cells(8).Value = Math.Round(DataGridView1.Rows(nfr).Cells(4).Value + ((DataGridView1.Rows(nfr).Cells(4).Value) * (DataGridView1.Rows(nfr).Cells(6).Value / 100)) - (DataGridView1.Rows(nfr).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(nfr).Cells(1).Value
                     End If
 
-                    DataGridView2.Rows(nfIVA).Cells(0).Value = ((DataGridView2.Rows(nfIVA).Cells(0).Value + DataGridView1.Rows(nfr).Cells(5).Value) * 1)
-                    DataGridView2.Rows(nfIVA).Cells(2).Value = (DataGridView2.Rows(nfIVA).Cells(2).Value + (DataGridView1.Rows(nfr).Cells(7).Value * 1))
-                    DataGridView2.Rows(nfIVA).Cells(3).Value = ((DataGridView2.Rows(nfIVA).Cells(3).Value + DataGridView1.Rows(nfr).Cells(8).Value) * 1)
-                    DataGridView3.Rows(0).Cells(0).Value = (DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(nfr).Cells(7).Value * 1))
-                    DataGridView3.Rows(0).Cells(1).Value = (DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(nfr).Cells(8).Value * 1))
+                    DataGridView2.Rows(nfIVA).Cells(0).Value = Math.Round((DataGridView2.Rows(nfIVA).Cells(0).Value + DataGridView1.Rows(nfr).Cells(5).Value) * 1, 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(nfIVA).Cells(2).Value = Math.Round(DataGridView2.Rows(nfIVA).Cells(2).Value + (DataGridView1.Rows(nfr).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(nfIVA).Cells(3).Value = Math.Round((DataGridView2.Rows(nfIVA).Cells(3).Value + DataGridView1.Rows(nfr).Cells(8).Value) * 1, 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(0).Value = Math.Round(DataGridView3.Rows(0).Cells(0).Value + (DataGridView1.Rows(nfr).Cells(7).Value * 1), 2, MidpointRounding.AwayFromZero)
+                    DataGridView3.Rows(0).Cells(1).Value = Math.Round(DataGridView3.Rows(0).Cells(1).Value + (DataGridView1.Rows(nfr).Cells(8).Value * 1), 2, MidpointRounding.AwayFromZero)
                     dol = ""
                     cst1 = DataGridView1.Rows(nfr).Cells(4).Value
                     ' The comma is the decimal separator. "12,5" gets "0", "12," gets "00", and
@@ -207,9 +211,9 @@ Flag1:
         On Error Resume Next
         Dim tAm, tIVA As Double
         tAm = TextBox14.Text
-        tIVA = TextBox12.Text
+        tIVA = TextBox12.Text * TextBox10.Text
         ' Button5 is enabled only when all six fields are non-empty and TextBox14 is not greater
-        ' than TextBox12, or TextBox12 is negative. This check runs only when ComboBox2's
+        ' than TextBox12 times TextBox10, or that product is negative. This check runs only when ComboBox2's
         ' selection changes.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (Not tAm > tIVA Or tIVA < 0) Then
             Button5.Enabled = True
