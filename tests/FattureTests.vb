@@ -509,6 +509,15 @@ Public Class FattureTest
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM FattureR WHERE ID=" & id))
         Assert.Equal(2L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & id))
         Assert.Equal(0.1, Valore("SELECT AliquotaIVA FROM ContenutoFatturaR WHERE Descrizione='Lampada'"))
+        ' A decimal price with a discount typed as 0, and a discount below 1 taken once from the
+        ' line: 10,50 + 22% = 12,81; (2 x 5 - 0,50) + 22% = 11,59.
+        Ui(Sub()
+               Dim f = My.Forms.ModFatturaR
+               RigaDocumento(f, "PZ", "1", "Cavo", "10,50", "22", "0")
+               RigaDocumento(f, "PZ", "2", "Spina", "5", "22", "0,50")
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(192.8, Ui(Function() Totale(My.Forms.ModFatturaR)))
     End Sub
 
     <Fact>
