@@ -106,9 +106,9 @@ Partial Public Class zNoleggio
                         myAdapter = myCommand5.ExecuteScalar
 
 
-                        ' This reads back the value just set. When the row exists it is 0, so the
-                        ' block reset below runs.
-                        sSql = "SELECT ID,IDProseguo FROM Noleggio WHERE ID=" & NoleggioNonConsegnato
+                        ' The old predecessor leaves its block only when it has no predecessor of
+                        ' its own.
+                        sSql = "SELECT ID,IDPrecedente FROM Noleggio WHERE ID=" & NoleggioNonConsegnato
                         Dim myCommand3 As New MySqlCommand(sSql, objConnection)
 
                         Dim myReader As MySqlDataReader = myCommand3.ExecuteReader
@@ -230,14 +230,14 @@ Partial Public Class zNoleggio
 
             Else
                 ' Continuation is unchecked here, so the old predecessor's forward link is
-                ' cleared. Its block is reset only if that link reads back as 0.
+                ' cleared. Its block is reset only if it has no predecessor of its own.
                 sSql = "UPDATE Noleggio SET IDProseguo=0 WHERE ID=" & NoleggioNonConsegnato
                 Dim myCommand4 As New MySqlCommand(sSql, objConnection)
 
                 myAdapter = myCommand4.ExecuteScalar
 
 
-                sSql = "SELECT ID,IDProseguo FROM Noleggio WHERE ID=" & NoleggioNonConsegnato
+                sSql = "SELECT ID,IDPrecedente FROM Noleggio WHERE ID=" & NoleggioNonConsegnato
                 Dim myCommand3 As New MySqlCommand(sSql, objConnection)
 
                 Dim myReader As MySqlDataReader = myCommand3.ExecuteReader
@@ -348,18 +348,30 @@ Partial Public Class zNoleggio
 
             Dim myCommand24 As New MySqlCommand(sSql, objConnection)
             Dim myReader24 As MySqlDataReader = myCommand24.ExecuteReader
+            Dim vNum, vIde, vTar, vMod, vNSer, vCol, vImm As String
+            Dim vStart As Integer
 
-            myReader24.Read()
+            Try
+                myReader24.Read()
 
-            Dim vNum As String = myReader24.Item(1)
-            Dim vIde As String = myReader24.Item(6)
-            Dim vTar As String = myReader24.Item(2)
-            Dim vMod As String = myReader24.Item(3)
-            Dim vNSer As String = myReader24.Item(4)
-            Dim vCol As String = myReader24.Item(5)
-            Dim vImm As String = myReader24.Item(7)
-            Dim vStart As Integer = myReader24.Item(8)
-            myReader24.Close()
+                vNum = myReader24.Item(1)
+                vIde = myReader24.Item(6)
+                vTar = myReader24.Item(2)
+                vMod = myReader24.Item(3)
+                vNSer = myReader24.Item(4)
+                vCol = myReader24.Item(5)
+                vImm = myReader24.Item(7)
+                vStart = myReader24.Item(0)
+                myReader24.Close()
+            Catch
+                If Not myReader24.IsClosed Then
+                    myReader24.Close()
+                End If
+                If objConnection.State = ConnectionState.Open Then
+                    objConnection.Close()
+                End If
+                Throw
+            End Try
 
 
             sSql = "INSERT INTO NoleggioProdottiperStorico (Identificativo, Targa, Modello, NSerie, Colore, Descrizione, Immagine, IDProdotto)"
