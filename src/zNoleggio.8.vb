@@ -75,7 +75,7 @@ Partial Public Class zNoleggio
         End If
         If NoleggioPrecedente = Nothing And NoleggioProseguo <> Nothing Then
             strSql = "UPDATE Noleggio SET " & _
-            "IDProseguo=0" & _
+            "IDPrecedente=0" & _
             " WHERE ID=" & NoleggioProseguo
             comm1 = New MySqlCommand(strSql, objConnection)
             da1 = comm1.ExecuteScalar
@@ -143,7 +143,7 @@ Partial Public Class zNoleggio
 
                 'chiudo il Proseguo
                 strSql = "UPDATE Noleggio SET " & _
-                "IDProseguo=0" & _
+                "IDPrecedente=0" & _
                 " WHERE ID=" & NoleggioProseguo
                 ' chiudo il Noleggio Proseguo
                 comm1 = New MySqlCommand(strSql, objConnection)
