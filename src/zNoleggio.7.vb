@@ -73,7 +73,7 @@ Partial Public Class zNoleggio
             ' two rows of 10.5 and 4.5 give 15, and one "NO" among them clears CheckBox7.
             If DataGridView3(1, a).Value = IDTessera Then
                 TotaleTessera += DataGridView3(22, a).Value
-                If DataGridView3(21, a).Value = "NO" Then
+                If DataGridView3(21, a).Value = "NO" AndAlso DataGridView3(0, a).Value <> TextBox15.Text Then
                     TesseraSaldata = 0
                 End If
             End If
@@ -169,7 +169,7 @@ Partial Public Class zNoleggio
         Next
 
         Dim TotaleTessera As Double = 0.0 'CICLO FOR PER CALCOLO SALDO TESSERA
-        Dim TesseraSaldata As Integer = 1
+        Dim TesseraSaldata As Integer = 0
         For a = 0 To DataGridView3.RowCount - 1
             If DataGridView3(1, a).Value = IDTessera Then
                 TotaleTessera += DataGridView3(22, a).Value
