@@ -321,6 +321,8 @@ err_:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
         End If
     End Sub
 
@@ -355,12 +357,16 @@ err_:
         TextBox4.Text = DataGridView2.Item(0, DataGridView2.CurrentRow.Index).Value
         TextBox5.Text = DataGridView2.Item(1, DataGridView2.CurrentRow.Index).Value
         TextBox7.Text = DataGridView2.Item(8, DataGridView2.CurrentRow.Index).Value
+        Dim vecchiaImg As Image = PictureBoxImg.Image
         If IO.File.Exists(DataGridView2.Item(7, DataGridView2.CurrentRow.Index).Value) Then
             ' Image.FromFile keeps the file open for as long as the image is shown.
             PictureBoxImg.Image = Image.FromFile(DataGridView2.Item(7, DataGridView2.CurrentRow.Index).Value.ToString)
         Else
             ' The placeholder image is used when the path is empty or the file no longer exists.
             PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+        End If
+        If vecchiaImg IsNot Nothing AndAlso vecchiaImg IsNot PictureBoxImg.Image AndAlso vecchiaImg IsNot ArcImg.PictureBoxNoFoto.Image Then
+            vecchiaImg.Dispose()
         End If
     End Sub
 
@@ -412,8 +418,10 @@ err_:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-        ComboBox1.SelectedIndex = ComboBox1.SelectionStart
-        ComboBox3.SelectedIndex = ComboBox3.SelectionStart
+        If counter > 0 Then
+            ComboBox1.SelectedIndex = ComboBox1.SelectionStart
+            ComboBox3.SelectedIndex = ComboBox3.SelectionStart
+        End If
 err_:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
