@@ -54,8 +54,10 @@ Partial Public Class zNoleggio
 
 
         'Impostazione dei valori immediati, imposta automaticamento il codice in base al titolo selezionato e viceversa
-        ComboBox2.SelectedIndex = ComboBox2.SelectionStart
-        ComboBox4.SelectedIndex = ComboBox4.SelectionStart
+        If numrecord > 0 Then
+            ComboBox2.SelectedIndex = ComboBox2.SelectionStart
+            ComboBox4.SelectedIndex = ComboBox4.SelectionStart
+        End If
         'Se va in errore grazie alla direttiva precendete segnala in una casella di messaggio l'errore e lo scrive nel file di log
 errore:
 
