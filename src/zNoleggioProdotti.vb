@@ -190,6 +190,7 @@ L1:
 L0:
 
         If Err.Number <> 0 Then
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
 
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & ControlChars.NewLine & "Contattare il Fornitore del Software per segnalare l'errore.", vbOKOnly)
 
@@ -257,7 +258,9 @@ L1:
         OpenFileDialog1.Filter = "File (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
+            Exit Sub
+        End If
         Try
             TextBoxImg.Text = OpenFileDialog1.FileName
             ' Any file can be picked. If it cannot be loaded as an image, the placeholder is shown
@@ -352,10 +355,12 @@ L1:
             MyData1.Read()
             Dim myInt As Integer = MyData1.Item(0)
             ' The image folder and file are named from the row ID followed by the identifier. For
-            ' example, ID 42 and "BICI7" give Noleggio\42BICI7\42BICI7.bmp under PercorsoDati. An
-            ' identifier holding characters not allowed in file names makes this step throw after
-            ' the row is already inserted.
+            ' example, ID 42 and "BICI7" give Noleggio\42BICI7\42BICI7.bmp under PercorsoDati.
+            ' Characters not allowed in file names, and the backslash, become underscores.
             Dim NomeDir = MyData1.Item(0).ToString & NuovoProdottoNoleggio
+            For Each c As Char In New String(IO.Path.GetInvalidFileNameChars()) & "\"
+                NomeDir = NomeDir.Replace(c, "_"c)
+            Next
             MyData1.Close()
             If System.IO.Directory.Exists(Principale.PercorsoDati & "\Noleggio\" & NomeDir) = False Then
                 System.IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Noleggio\" & NomeDir) ' Se la directory dei dati non esiste viene creata
@@ -546,6 +551,9 @@ L1:
             'Ritrovo ID
             Dim myInt As Integer = TextBox4.Text
             Dim NomeDir = TextBox4.Text & ProdottoNoleggio
+            For Each c As Char In New String(IO.Path.GetInvalidFileNameChars()) & "\"
+                NomeDir = NomeDir.Replace(c, "_"c)
+            Next
             If System.IO.Directory.Exists(Principale.PercorsoDati & "\Noleggio\" & NomeDir) = False Then
                 System.IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Noleggio\" & NomeDir) ' Se la directory dei dati non esiste viene creata
             End If
