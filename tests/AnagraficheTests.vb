@@ -250,6 +250,18 @@ Public Class AnagraficheTest
                f.Button3.PerformClick()
            End Sub)
         Assert.Equal("BIKE01", Valore("SELECT group_concat(Identificativo) FROM NoleggioProdotti"))
+        ' A slash in the identifier becomes an underscore in the picture's folder and file name.
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.NoleggioProdotti
+               f.TextBox2.Text = "BICI/02"
+               f.TextBox3.Text = "Bicicletta"
+               f.TextBoxImg.Text = "foto.bmp"
+               f.PictureBoxImg.Image = New Drawing.Bitmap(8, 8)
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Contains("Prodotto per il Noleggio BICI/02 Caricato!", Messaggi())
+        Assert.EndsWith("BICI_02.bmp", CStr(Valore("SELECT Immagine FROM NoleggioProdotti WHERE Identificativo='BICI/02'")))
     End Sub
 
     <Fact>
