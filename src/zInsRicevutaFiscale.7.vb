@@ -6,14 +6,17 @@ Imports System.IO
 Partial Public Class zInsRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
+    Private emissioneRiuscita As Boolean
+
     ''' <summary>
     ''' Saves the receipt in a fixed order: the header row first, then the row's ID, then the VAT
     ''' rates, issuer header, customer, line items, Table01 row, optional stamp duty and log entry.
     ''' Every child row is keyed on the ID read back after the first insert. On an error, control
-    ''' jumps to errprog, and any rows already written stay in the database.
+    ''' jumps to errprog, which closes the connection and so rolls back the rows already written.
     ''' </summary>
     Private Sub emettifattura()
         On Error GoTo errprog
+        emissioneRiuscita = False
 
         Dim imposta, x As Integer
         Dim x1, RagSocF, IntesC, qta, un, cfisc, FormaPag, tabella, note1, Note2, tipodoc As String
@@ -34,6 +37,7 @@ Partial Public Class zInsRicevutaFiscale
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim tx As MySqlTransaction = objConnection.BeginTransaction()
         datnum.Connection = objConnection
 
 
@@ -213,9 +217,9 @@ Partial Public Class zInsRicevutaFiscale
             comcmd4b.Parameters.AddWithValue("@Intestazione", rettifica)
             Dim DMyData7 As MySqlDataAdapter = comcmd4b.ExecuteScalar
         Else
-            ' The warning appears only for code 0. In both cases the customer is saved from the
-            ' form fields below.
-            If codelem = 0 Then MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La Ricevuta Fiscale sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
+            ' The warning appears only for a stored customer no longer found. In both cases the
+            ' customer is saved from the form fields below.
+            If Immediata = 0 Then MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La Ricevuta Fiscale sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
 
             '********************************************************************************
             '***************************Rettifica Cliente************************************
@@ -358,6 +362,7 @@ Partial Public Class zInsRicevutaFiscale
         command.Parameters.AddWithValue("@Testo", "Emessa la Ricevuta Fiscale N°" & TextBox1.Text & " del " & TextBox2.Text)
         command.Parameters.AddWithValue("@Utente", user)
         opdata = command.ExecuteScalar
+        tx.Commit()
 
 
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -365,10 +370,12 @@ Partial Public Class zInsRicevutaFiscale
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' Reached only when no error occurred. After a failure Immediata keeps its value.
         Immediata = 0
+        emissioneRiuscita = True
 errprog:
         ' Execution also falls into this label on success, when Err.Number is 0 and nothing is
         ' done.
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + (Err.Number).ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             Dim filepath As String = Application.StartupPath & "\Error.log"
             Dim netline As String
@@ -387,8 +394,8 @@ errprog:
         End If
     End Sub
     Private Sub TextBox15_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
 
     End Sub
@@ -398,8 +405,8 @@ errprog:
         End If
     End Sub
     Private Sub TextBox16_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
 
     End Sub
@@ -409,8 +416,8 @@ errprog:
         End If
     End Sub
     Private Sub TextBox17_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
 
     End Sub
@@ -430,9 +437,9 @@ errprog:
         ' And binds tighter than Or, so a customer needs either a company name, or both a surname
         ' and a name. A payment method and at least one grid row are always required.
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
-            ' emettifattura handles its own errors, so the message and the steps below run even
-            ' when saving failed.
+            ' emettifattura handles its own errors; after a failure the form is kept as it is.
             emettifattura()
+            If Not emissioneRiuscita Then Exit Sub
             MsgBox("Rivevuta Fiscale emessa")
             richiedistampa()
             cancellatutto()
