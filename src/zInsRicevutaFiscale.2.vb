@@ -98,6 +98,8 @@ Partial Public Class zInsRicevutaFiscale
 Errore:
         If Err.Number = 0 Then
         Else
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Applicationpath As String
             Dim sFile As String
