@@ -58,7 +58,9 @@ Partial Public Class zInsRicevutaFiscale
         ' Otherwise it starts at the top in 11pt bold.
         If System.IO.File.Exists(LOGOCLI) Then
 
-            e.Graphics.DrawImage(Image.FromFile(LOGOCLI), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(LOGOCLI)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
             Variabile = MyReader5.Item(1).ToString 'ragione sociale
             e.Graphics.DrawString(Variabile, Font16, Brushes.Black, 40, 71 + 40)
             Variabile = MyReader5.Item(2).ToString & "   N° " & MyReader5.Item(3).ToString 'via
@@ -175,11 +177,11 @@ Partial Public Class zInsRicevutaFiscale
                     Dim NumRigheDescr, NumCaratDescr, ii As Integer
 
                     ' Wraps the description at 35 characters per line. An 80 character text gives
-                    ' Int(80/36)+1 = 3 lines: characters 0-34, 35-69 and 70-79.
-                    NumRigheDescr = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    ' Int(80/35)+1 = 3 lines: characters 0-34, 35-69 and 70-79.
+                    NumRigheDescr = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
                     NumCaratDescr = 0
                     For ii = 0 To NumRigheDescr - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > (ii + 1) * 35 Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= (ii + 1) * 35 Then
                             NumCaratDescr = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * ii, NumCaratDescr), Font20, Brushes.Black, 40 + 108, 280 + RIGA * 25 - (NumPagParziale - 1) * RigheAssegnatePerPagina * 25)
                             ' Moving RIGA inside the For takes extra slots for the wrapped lines.
@@ -266,20 +268,21 @@ Partial Public Class zInsRicevutaFiscale
                 If RIGA = DataGridView1.RowCount - 1 Then 'last
 
                     ' Keeps the integer part, the comma and the first decimal: "12,75" becomes
-                    ' "12,7". With no comma, IndexOf is -1, so only the first character is kept:
-                    ' "120" becomes "1".
-                    ImportoTotale1 = Totvendita1.ToString.Substring(0, Totvendita1.ToString.IndexOf(",") + 2)
+                    ' "12,7". With no comma, the whole text is kept:
+                    ' "120" stays "120".
+                    ImportoTotale1 = If(Totvendita1.ToString.IndexOf(",") < 0, Totvendita1.ToString, Totvendita1.ToString.Substring(0, Totvendita1.ToString.IndexOf(",") + 2))
                     If UBound(Split(Totvendita1, ",")) = 1 Then
 
                         ' A comma second from last means one decimal, so "0" is appended and the
                         ' text shifts 10. A comma in last place appends "00" and shifts 20.
-                        If ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 2 Then
+                        If Totvendita1.ToString.LastIndexOf(",") = Totvendita1.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -295,17 +298,18 @@ Partial Public Class zInsRicevutaFiscale
                     ImportoIvaDbl = "0,00"
                     e.Graphics.DrawString(ImportoIvaDbl & ",00", Font20, Brushes.Black, 300 - (Int(ImportoIvaDbl.ToString.Length) * 5) + ValoreAddLeft, 873)
 
-                    ImportoTotale1 = Totvendita2.ToString.Substring(0, Totvendita2.ToString.IndexOf(",") + 2)
+                    ImportoTotale1 = If(Totvendita2.ToString.IndexOf(",") < 0, Totvendita2.ToString, Totvendita2.ToString.Substring(0, Totvendita2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Totvendita2, ",")) = 1 Then
 
-                        If ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 2 Then
+                        If Totvendita2.ToString.LastIndexOf(",") = Totvendita2.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -320,16 +324,17 @@ Partial Public Class zInsRicevutaFiscale
                     ' from zero, so 4,845 becomes 4,85.
                     ImportoDbl2 = (Totvendita2 - Totnetto2) / 100 * CDbl(Principale.IVA2.Text)
                     ImportoDbl2 = Math.Round(ImportoDbl2, 2, MidpointRounding.AwayFromZero)
-                    ImportoStr = ImportoDbl2.ToString.Substring(0, ImportoDbl2.ToString.IndexOf(",") + 2)
+                    ImportoStr = If(ImportoDbl2.ToString.IndexOf(",") < 0, ImportoDbl2.ToString, ImportoDbl2.ToString.Substring(0, ImportoDbl2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ImportoDbl2, ",")) = 1 Then 'Then solo se ha la virgola
-                        If ImportoStr.LastIndexOf(",") = ImportoStr.Length - 2 Then
+                        If ImportoDbl2.ToString.LastIndexOf(",") = ImportoDbl2.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoStr.LastIndexOf(",") = ImportoStr.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -339,16 +344,17 @@ Partial Public Class zInsRicevutaFiscale
 
                     e.Graphics.DrawString(ImportoDbl2 & CostDelim, Font20, Brushes.Black, 300 - (Int(ImportoStr.ToString.Length) * 5) + ValoreAddLeft, 837 + 58)
 
-                    ImportoTotale1 = Totvendita3.ToString.Substring(0, Totvendita3.ToString.IndexOf(",") + 2)
+                    ImportoTotale1 = If(Totvendita3.ToString.IndexOf(",") < 0, Totvendita3.ToString, Totvendita3.ToString.Substring(0, Totvendita3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Totvendita3, ",")) = 1 Then
-                        If ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 2 Then
+                        If Totvendita3.ToString.LastIndexOf(",") = Totvendita3.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -361,16 +367,17 @@ Partial Public Class zInsRicevutaFiscale
                     ImportoDbl3 = (Totvendita3 - Totnetto3) / 100 * CDbl(Principale.IVA3.Text)
 
                     ImportoDbl3 = Math.Round(ImportoDbl3, 2, MidpointRounding.AwayFromZero)
-                    ImportoStr = ImportoDbl3.ToString.Substring(0, ImportoDbl3.ToString.IndexOf(",") + 2)
+                    ImportoStr = If(ImportoDbl3.ToString.IndexOf(",") < 0, ImportoDbl3.ToString, ImportoDbl3.ToString.Substring(0, ImportoDbl3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ImportoDbl3, ",")) = 1 Then
-                        If ImportoStr.LastIndexOf(",") = ImportoStr.Length - 2 Then
+                        If ImportoDbl3.ToString.LastIndexOf(",") = ImportoDbl3.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoStr.LastIndexOf(",") = ImportoStr.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -379,15 +386,16 @@ Partial Public Class zInsRicevutaFiscale
                     End If
 
                     e.Graphics.DrawString(ImportoDbl3 & CostDelim, Font20, Brushes.Black, 300 - (Int(ImportoStr.ToString.Length) * 5) + ValoreAddLeft, 837 + 80)
-                    ImportoTotale1 = Totvendita4.ToString.Substring(0, Totvendita4.ToString.IndexOf(",") + 2)
+                    ImportoTotale1 = If(Totvendita4.ToString.IndexOf(",") < 0, Totvendita4.ToString, Totvendita4.ToString.Substring(0, Totvendita4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImportoTotale1, ",")) = 1 Then
-                        If ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 2 Then
+                        If Totvendita4.ToString.LastIndexOf(",") = Totvendita4.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -400,16 +408,17 @@ Partial Public Class zInsRicevutaFiscale
                     ImportoDbl4 = (Totvendita4 - Totnetto4) / 100 * CDbl(Principale.IVA4.Text)
 
                     ImportoDbl4 = Math.Round(ImportoDbl4, 2, MidpointRounding.AwayFromZero)
-                    ImportoStr = ImportoDbl4.ToString.Substring(0, ImportoDbl4.ToString.IndexOf(",") + 2)
+                    ImportoStr = If(ImportoDbl4.ToString.IndexOf(",") < 0, ImportoDbl4.ToString, ImportoDbl4.ToString.Substring(0, ImportoDbl4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ImportoDbl4, ",")) = 1 Then
-                        If ImportoStr.LastIndexOf(",") = ImportoStr.Length - 2 Then
+                        If ImportoDbl4.ToString.LastIndexOf(",") = ImportoDbl4.ToString.Length - 2 Then
                             ValoreAddLeft = 10
                             CostDelim = "0"
                         ElseIf ImportoStr.LastIndexOf(",") = ImportoStr.Length - 1 Then
                             ValoreAddLeft = 20
                             CostDelim = "00"
                         Else
+                            ValoreAddLeft = 10
                             CostDelim = ""
                         End If
                     Else
@@ -425,15 +434,16 @@ Partial Public Class zInsRicevutaFiscale
             ' Rebuilt from the four groups only, so rows with an unmatched rate are left out of
             ' this figure.
             TotaleFatturatoLordo = Totnetto1 + Totnetto2 + Totnetto3 + Totnetto4
-            ImportoTotale1 = TotaleFatturatoLordo.ToString.Substring(0, TotaleFatturatoLordo.ToString.IndexOf(",") + 2)
+            ImportoTotale1 = If(TotaleFatturatoLordo.ToString.IndexOf(",") < 0, TotaleFatturatoLordo.ToString, TotaleFatturatoLordo.ToString.Substring(0, TotaleFatturatoLordo.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFatturatoLordo, ",")) = 1 Then
-                If ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 2 Then
+                If TotaleFatturatoLordo.ToString.LastIndexOf(",") = TotaleFatturatoLordo.ToString.Length - 2 Then
                     ValoreAddLeft = 10
                     CostDelim = "0"
                 ElseIf ImportoTotale1.LastIndexOf(",") = ImportoTotale1.Length - 1 Then
                     ValoreAddLeft = 20
                     CostDelim = "00"
                 Else
+                    ValoreAddLeft = 10
                     CostDelim = ""
                 End If
             Else
@@ -449,15 +459,16 @@ Partial Public Class zInsRicevutaFiscale
             ImportoTotaleDbl = (Totvendita1 + Totvendita2 + Totvendita3 + Totvendita4)
 
 
-            ImportoTotaleStr = ImportoTotaleDbl.ToString.Substring(0, ImportoTotaleDbl.ToString.IndexOf(",") + 2)
+            ImportoTotaleStr = If(ImportoTotaleDbl.ToString.IndexOf(",") < 0, ImportoTotaleDbl.ToString, ImportoTotaleDbl.ToString.Substring(0, ImportoTotaleDbl.ToString.IndexOf(",") + 2))
             If UBound(Split(ImportoTotaleDbl, ",")) = 1 Then
-                If ImportoTotaleStr.LastIndexOf(",") = ImportoTotaleStr.Length - 2 Then
+                If ImportoTotaleDbl.ToString.LastIndexOf(",") = ImportoTotaleDbl.ToString.Length - 2 Then
                     ValoreAddLeft = 10
                     CostDelim = "0"
                 ElseIf ImportoTotaleStr.LastIndexOf(",") = ImportoTotaleStr.Length - 1 Then
                     ValoreAddLeft = 20
                     CostDelim = "00"
                 Else
+                    ValoreAddLeft = 10
                     CostDelim = ""
                 End If
             Else
@@ -471,16 +482,17 @@ Partial Public Class zInsRicevutaFiscale
             ' CDbl fails on an empty or non-numeric payment box. That jumps to Eccezione, and the
             ' page ends without the rest of the totals.
             ResoDouble = ImportoTotaleDbl - TotaleFatturatoLordo + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
-            ResoString = ResoDouble.ToString.Substring(0, ResoString.ToString.IndexOf(",") + 2)
+            ResoString = If(ResoDouble.ToString.IndexOf(",") < 0, ResoDouble.ToString, ResoDouble.ToString.Substring(0, ResoDouble.ToString.IndexOf(",") + 2))
 
             If UBound(Split(ResoDouble, ",")) = 1 Then
-                If ResoString.LastIndexOf(",") = ResoString.Length - 2 Then
+                If ResoDouble.ToString.LastIndexOf(",") = ResoDouble.ToString.Length - 2 Then
                     ValoreAddLeft = 10
                     CostDelim = "0"
                 ElseIf ResoString.LastIndexOf(",") = ResoString.Length - 1 Then
                     ValoreAddLeft = 20
                     CostDelim = "00"
                 Else
+                    ValoreAddLeft = 10
                     CostDelim = ""
                 End If
             Else
@@ -493,15 +505,16 @@ Partial Public Class zInsRicevutaFiscale
             Dim ImportoTotaleFatturatoLordoDbl As Double
             ' The tax total is the four rounded rate taxes, the first always zero.
             ImportoTotaleFatturatoLordoDbl = ImportoIvaDbl + ImportoDbl2 + ImportoDbl3 + ImportoDbl4
-            ImportoTotaleFatturatoLordoStr = ImportoTotaleFatturatoLordoDbl.ToString.Substring(0, ImportoTotaleFatturatoLordoDbl.ToString.IndexOf(",") + 2)
+            ImportoTotaleFatturatoLordoStr = If(ImportoTotaleFatturatoLordoDbl.ToString.IndexOf(",") < 0, ImportoTotaleFatturatoLordoDbl.ToString, ImportoTotaleFatturatoLordoDbl.ToString.Substring(0, ImportoTotaleFatturatoLordoDbl.ToString.IndexOf(",") + 2))
             If UBound(Split(ImportoTotaleFatturatoLordoDbl, ",")) = 1 Then
-                If ImportoTotaleFatturatoLordoStr.LastIndexOf(",") = ImportoTotaleFatturatoLordoStr.Length - 2 Then
+                If ImportoTotaleFatturatoLordoDbl.ToString.LastIndexOf(",") = ImportoTotaleFatturatoLordoDbl.ToString.Length - 2 Then
                     ValoreAddLeft = 10
                     CostDelim = "0"
                 ElseIf ImportoTotaleFatturatoLordoStr.LastIndexOf(",") = ImportoTotaleFatturatoLordoStr.Length - 1 Then
                     ValoreAddLeft = 20
                     CostDelim = "00"
                 Else
+                    ValoreAddLeft = 10
                     CostDelim = ""
                 End If
             Else
@@ -605,17 +618,29 @@ Partial Public Class zInsRicevutaFiscale
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' On the error path this step is skipped and the connection state is left unchanged.
+        ' On the error path the connection is closed at Eccezione.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
 ' Also reached on normal completion, when Err.Number is 0 and nothing is shown or logged.
 Eccezione:
         If Err.Number <> 0 Then
+            If MyReader5 IsNot Nothing AndAlso Not MyReader5.IsClosed Then MyReader5.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Day, month, hour and minute are not zero padded, so 9:05 is written "Ora:9:5".
             System.IO.File.AppendAllText(Application.StartupPath & "\" & "Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
         End If
+        Fontx.Dispose()
+        Font20.Dispose()
+        Font14.Dispose()
+        Font15.Dispose()
+        Font22.Dispose()
+        Font16.Dispose()
     End Sub
 End Class
