@@ -327,9 +327,9 @@ PROC_ERR:
             Button5.Enabled = False
         End If
 
-        ' The string is converted to Double here, so Button9 is enabled only for values above 0
+        ' The converted value Aimporto is used, so Button9 is enabled only for values above 0
         ' and below 100.01, e.g. 100,00 passes and 100,01 does not.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        If Aimporto > 0 And Aimporto < 100.01 Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
@@ -340,7 +340,7 @@ PROC_ERR:
         ' condizioni di selezione x markup/sconto
         On Error Resume Next
         Dim Aimporto As Double = TextBox14.Text
-        Dim bimporto As Double = TextBox12.Text
+        Dim bimporto As Double = TextBox12.Text * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Aimporto <= bimporto Then
             Button5.Enabled = True
@@ -354,7 +354,7 @@ PROC_ERR:
         ' condizioni di selezione x markup/sconto
         On Error Resume Next
         Dim Aimporto As Double = TextBox14.Text
-        Dim bimporto As Double = TextBox12.Text
+        Dim bimporto As Double = TextBox12.Text * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Aimporto <= bimporto Then
             Button5.Enabled = True
