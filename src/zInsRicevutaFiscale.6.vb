@@ -110,6 +110,8 @@ Partial Public Class zInsRicevutaFiscale
 ' Successful runs also reach this label, but Err.Number is 0 then, so nothing is shown or logged.
 Err_CMD_APRI_Click:
         If Err.Number <> 0 Then
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString, , Err.Description)
             Dim ricorda As String = Application.StartupPath & "\Error.log"
             ' Minutes are not zero-padded, so 9:05 is written as "9:5".
