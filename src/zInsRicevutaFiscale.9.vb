@@ -64,7 +64,9 @@ Partial Public Class zInsRicevutaFiscale
         ' With a logo file, the header goes in small print under the image. Without one, the same
         ' fields are printed larger at the top left.
         If System.IO.File.Exists(strImmagineLogo) = True Then
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(strImmagineLogo), 40, 10, 200, 100)
+            Dim imgLogo As Image = System.Drawing.Image.FromFile(strImmagineLogo)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
             strRigaDatiFattura = cImmagineLogo(1).ToString
             e.Graphics.DrawString(strRigaDatiFattura, font7, Brushes.Black, 40, 111)
             strRigaDatiFattura = cImmagineLogo(2).ToString & "   N° " & cImmagineLogo(3).ToString
@@ -248,17 +250,18 @@ Partial Public Class zInsRicevutaFiscale
                     ' Keeps the text up to one digit after the comma to decide padding. 12.5 gives
                     ' "12,5", the comma is second to last, so "0" is added and "12,50" is printed.
                     ' With no comma, IndexOf is -1, and the value gets ",00" from the Else branch.
-                    TotaleDocRiga = Parziale4.ToString.Substring(0, Parziale4.ToString.IndexOf(",") + 2)
+                    TotaleDocRiga = If(Parziale4.ToString.IndexOf(",") < 0, Parziale4.ToString, Parziale4.ToString.Substring(0, Parziale4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Parziale4, ",")) = 1 Then
 
-                        If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                        If Parziale4.ToString.LastIndexOf(",") = Parziale4.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -277,17 +280,18 @@ Partial Public Class zInsRicevutaFiscale
                     Sconto4 = "0,00"
                     e.Graphics.DrawString(Sconto4 & ",00", font10, Brushes.Black, 300 - Int(Sconto4.ToString.Length) * 5 + CarattereSC, 873)
 
-                    TotaleDocRiga = Parziale10.ToString.Substring(0, Parziale10.ToString.IndexOf(",") + 2)
+                    TotaleDocRiga = If(Parziale10.ToString.IndexOf(",") < 0, Parziale10.ToString, Parziale10.ToString.Substring(0, Parziale10.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Parziale10, ",")) = 1 Then
 
-                        If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                        If Parziale10.ToString.LastIndexOf(",") = Parziale10.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -305,17 +309,18 @@ Partial Public Class zInsRicevutaFiscale
                     ' rounded to 2 decimals with halves going away from zero.
                     Sconto10 = ((Parziale10 - Pari10) / 100) * Principale.IVA2.Text
                     Sconto10 = Math.Round(Sconto10, 2, MidpointRounding.AwayFromZero)
-                    TotaleDocRiga = Sconto10.ToString.Substring(0, Sconto10.ToString.IndexOf(",") + 2)
+                    TotaleDocRiga = If(Sconto10.ToString.IndexOf(",") < 0, Sconto10.ToString, Sconto10.ToString.Substring(0, Sconto10.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Sconto10, ",")) = 1 Then
 
-                        If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                        If Sconto10.ToString.LastIndexOf(",") = Sconto10.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -325,17 +330,18 @@ Partial Public Class zInsRicevutaFiscale
 
                     e.Graphics.DrawString(Sconto10 & Decimali, font10, Brushes.Black, 300 - Int(TotaleDocRiga.ToString.Length) * 5 + CarattereSC, 895)
 
-                    TotaleDocRiga = Parziale21.ToString.Substring(0, Parziale21.ToString.IndexOf(",") + 2)
+                    TotaleDocRiga = If(Parziale21.ToString.IndexOf(",") < 0, Parziale21.ToString, Parziale21.ToString.Substring(0, Parziale21.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Parziale21, ",")) = 1 Then
 
-                        If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                        If Parziale21.ToString.LastIndexOf(",") = Parziale21.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -348,17 +354,18 @@ Partial Public Class zInsRicevutaFiscale
 
                     Sconto21 = ((Parziale21 - Pari21) / 100) * Principale.IVA3.Text
                     Sconto21 = Math.Round(Sconto21, 2, MidpointRounding.AwayFromZero)
-                    TotaleDocRiga = Sconto21.ToString.Substring(0, Sconto21.ToString.IndexOf(",") + 2)
+                    TotaleDocRiga = If(Sconto21.ToString.IndexOf(",") < 0, Sconto21.ToString, Sconto21.ToString.Substring(0, Sconto21.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Sconto21, ",")) = 1 Then
 
-                        If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                        If Sconto21.ToString.LastIndexOf(",") = Sconto21.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -368,16 +375,17 @@ Partial Public Class zInsRicevutaFiscale
 
                     e.Graphics.DrawString(Sconto21 & Decimali, font10, Brushes.Black, 300 - Int(TotaleDocRiga.ToString.Length) * 5 + CarattereSC, 917)
 
-                    TotaleDocRiga = ParzialeIva4.ToString.Substring(0, ParzialeIva4.ToString.IndexOf(",") + 2)
+                    TotaleDocRiga = If(ParzialeIva4.ToString.IndexOf(",") < 0, ParzialeIva4.ToString, ParzialeIva4.ToString.Substring(0, ParzialeIva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleDocRiga, ",")) = 1 Then
 
-                        If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                        If ParzialeIva4.ToString.LastIndexOf(",") = ParzialeIva4.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -390,16 +398,17 @@ Partial Public Class zInsRicevutaFiscale
 
                     ScontoIva4 = ((ParzialeIva4 - PariIva4) / 100) * Principale.IVA4.Text
                     ScontoIva4 = Math.Round(ScontoIva4, 2, MidpointRounding.AwayFromZero)
-                    TotaleReale1 = ScontoIva4.ToString.Substring(0, ScontoIva4.ToString.IndexOf(",") + 2)
+                    TotaleReale1 = If(ScontoIva4.ToString.IndexOf(",") < 0, ScontoIva4.ToString, ScontoIva4.ToString.Substring(0, ScontoIva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ScontoIva4, ",")) = 1 Then
 
-                        If TotaleReale1.LastIndexOf(",") = TotaleReale1.Length - 2 Then
+                        If ScontoIva4.ToString.LastIndexOf(",") = ScontoIva4.ToString.Length - 2 Then
                             CarattereSC = 10
                             Decimali = "0"
                         ElseIf TotaleReale1.LastIndexOf(",") = TotaleReale1.Length - 1 Then
                             CarattereSC = 20
                             Decimali = "00"
                         Else
+                            CarattereSC = 10
                             Decimali = ""
                         End If
                     Else
@@ -417,17 +426,18 @@ Partial Public Class zInsRicevutaFiscale
             ' matches none of IVA1 to IVA4 drops out of this figure.
             Totale21 = Pari4 + Pari10 + Pari21 + PariIva4
 
-            TotaleDocRiga = Totale21.ToString.Substring(0, Totale21.ToString.IndexOf(",") + 2)
+            TotaleDocRiga = If(Totale21.ToString.IndexOf(",") < 0, Totale21.ToString, Totale21.ToString.Substring(0, Totale21.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Totale21, ",")) = 1 Then
 
-                If TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 2 Then
+                If Totale21.ToString.LastIndexOf(",") = Totale21.ToString.Length - 2 Then
                     CarattereSC = 10
                     Decimali = "0"
                 ElseIf TotaleDocRiga.LastIndexOf(",") = TotaleDocRiga.Length - 1 Then
                     CarattereSC = 20
                     Decimali = "00"
                 Else
+                    CarattereSC = 10
                     Decimali = ""
                 End If
 
@@ -441,17 +451,18 @@ Partial Public Class zInsRicevutaFiscale
             ' Taxable total over all four rates, drawn at the left of the total line.
             TotaleIva = Parziale4 + Parziale10 + Parziale21 + ParzialeIva4
 
-            TotaleReale2 = TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2)
+            TotaleReale2 = If(TotaleIva.ToString.IndexOf(",") < 0, TotaleIva.ToString, TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleIva, ",")) = 1 Then
 
-                If TotaleReale2.LastIndexOf(",") = TotaleReale2.Length - 2 Then
+                If TotaleIva.ToString.LastIndexOf(",") = TotaleIva.ToString.Length - 2 Then
                     CarattereSC = 10
                     Decimali = "0"
                 ElseIf TotaleReale2.LastIndexOf(",") = TotaleReale2.Length - 1 Then
                     CarattereSC = 20
                     Decimali = "00"
                 Else
+                    CarattereSC = 10
                     Decimali = ""
                 End If
             Else
@@ -463,17 +474,18 @@ Partial Public Class zInsRicevutaFiscale
             ' Multiplying by 1 converts the three text boxes to numbers. An empty or non-numeric
             ' box raises an error and ends the page at L0.
             somma = TotaleIva - Totale21 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            NetAPagare = somma.ToString.Substring(0, NetAPagare.ToString.IndexOf(",") + 2)
+            NetAPagare = If(somma.ToString.IndexOf(",") < 0, somma.ToString, somma.ToString.Substring(0, somma.ToString.IndexOf(",") + 2))
 
             If UBound(Split(somma, ",")) = 1 Then
 
-                If NetAPagare.LastIndexOf(",") = NetAPagare.Length - 2 Then
+                If somma.ToString.LastIndexOf(",") = somma.ToString.Length - 2 Then
                     CarattereSC = 10
                     Decimali = "0"
                 ElseIf NetAPagare.LastIndexOf(",") = NetAPagare.Length - 1 Then
                     CarattereSC = 20
                     Decimali = "00"
                 Else
+                    CarattereSC = 10
                     Decimali = ""
                 End If
             Else
@@ -485,17 +497,18 @@ Partial Public Class zInsRicevutaFiscale
 
             'Totale iva
             TotaleIva4 = Sconto4 + Sconto10 + Sconto21 + ScontoIva4
-            TotaleReale1 = TotaleIva4.ToString.Substring(0, TotaleIva4.ToString.IndexOf(",") + 2)
+            TotaleReale1 = If(TotaleIva4.ToString.IndexOf(",") < 0, TotaleIva4.ToString, TotaleIva4.ToString.Substring(0, TotaleIva4.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleIva4, ",")) = 1 Then
 
-                If TotaleReale1.LastIndexOf(",") = TotaleReale1.Length - 2 Then
+                If TotaleIva4.ToString.LastIndexOf(",") = TotaleIva4.ToString.Length - 2 Then
                     CarattereSC = 10
                     Decimali = "0"
                 ElseIf TotaleReale1.LastIndexOf(",") = TotaleReale1.Length - 1 Then
                     CarattereSC = 20
                     Decimali = "00"
                 Else
+                    CarattereSC = 10
                     Decimali = ""
                 End If
             Else
@@ -600,12 +613,20 @@ Partial Public Class zInsRicevutaFiscale
 
         End If
 
-        ' The connection is closed only on the normal path, which does not jump to L0.
+        ' The connection is closed here, or at L0 after an error.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 
 ' Reached both by falling through (Err.Number 0, nothing happens) and by an error jump.
 L0:
+        If cImmagineLogo IsNot Nothing AndAlso Not cImmagineLogo.IsClosed Then cImmagineLogo.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        font8.Dispose()
+        font10.Dispose()
+        font11.Dispose()
+        font12.Dispose()
+        font16.Dispose()
+        font7.Dispose()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The log line gives day/month/year and hour:minute without zero padding. Err.Erl is 0
