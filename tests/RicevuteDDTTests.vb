@@ -111,11 +111,25 @@ Public Class RicevuteDDTTest
         Assert.Contains("Dati insufficienti per emettere la Rivevuta Fiscale!!!", Messaggi())
         Assert.Equal(0L, Valore("SELECT count(*) FROM RicevuteFiscali"))
 
+        ' A mistyped date: the receipt is not issued, and the form keeps its lines for a new try.
         Ui(Sub()
+               Voce(My.Forms.InsRicevutaFiscale.ComboBox4, "Contanti")
+               My.Forms.InsRicevutaFiscale.TextBox2.Text = "31/02/" & Date.Today.Year
+               My.Forms.InsRicevutaFiscale.Button2.PerformClick()
+           End Sub)
+        Assert.DoesNotContain("Rivevuta Fiscale emessa", Messaggi())
+        Assert.Equal(3, Ui(Function() My.Forms.InsRicevutaFiscale.DataGridView1.Rows.Count))
+        Assert.Equal(0L, Valore("SELECT count(*) FROM RicevuteFiscali"))
+
+        Ui(Sub()
+               My.Forms.InsRicevutaFiscale.TextBox2.Text = Date.Today.Day & "/" & Date.Today.Month & "/" & Date.Today.Year
                Voce(My.Forms.InsRicevutaFiscale.ComboBox4, "Contanti")
                My.Forms.InsRicevutaFiscale.Button2.PerformClick()
            End Sub)
-        Assert.Contains("Rivevuta Fiscale emessa", Messaggi())
+        Dim msg = Messaggi()
+        Assert.Contains("Rivevuta Fiscale emessa", msg)
+        ' The customer picked from the list is not reported as removed from the database.
+        Assert.DoesNotContain(msg, Function(m) m.StartsWith("I Dati del Cliente sono stati rimossi"))
         Dim id = Valore("SELECT ID FROM RicevuteFiscali WHERE Numero=1 AND Anno=" & Date.Today.Year)
         Assert.NotNull(id)
         Assert.Equal(3L, Valore("SELECT count(*) FROM ContenutoRicevutaFiscale WHERE Fattura=" & id))
