@@ -257,17 +257,18 @@ Partial Public Class DelPreventivo
 
 
                     ' aa keeps the text up to one digit past the comma, and its length sets the x
-                    ' position. If the value has no comma, IndexOf gives -1 and aa is just the
-                    ' first character: 150 gives "1", so x = 205 and the text printed is "150,00".
-                    Dim aa = ValIVA1.ToString.Substring(0, ValIVA1.ToString.IndexOf(",") + 2)
+                    ' position. If the value has no comma, aa is the whole text: 150 gives "150", so
+                    ' x = 195 and the text printed is "150,00".
+                    Dim aa = If(ValIVA1.ToString.IndexOf(",") < 0, ValIVA1.ToString, ValIVA1.ToString.Substring(0, ValIVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(ValIVA1, ",")) = 1 Then
-                        If aa.LastIndexOf(",") = aa.Length - 2 Then
+                        If ValIVA1.ToString.LastIndexOf(",") = ValIVA1.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf aa.LastIndexOf(",") = aa.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -283,15 +284,16 @@ Partial Public Class DelPreventivo
                     TotIVA1 = "0,00"
                     e.Graphics.DrawString(TotIVA1 & ",00", f2, Brushes.Black, CInt(300 - Int(TotIVA1.ToString.Length) * 5) + n, 873)
 
-                    Dim aa2 = ValIVA2.ToString.Substring(0, ValIVA2.ToString.IndexOf(",") + 2)
+                    Dim aa2 = If(ValIVA2.ToString.IndexOf(",") < 0, ValIVA2.ToString, ValIVA2.ToString.Substring(0, ValIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(ValIVA2, ",")) = 1 Then
-                        If aa2.LastIndexOf(",") = aa2.Length - 2 Then
+                        If ValIVA2.ToString.LastIndexOf(",") = ValIVA2.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf aa2.LastIndexOf(",") = aa2.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -307,15 +309,16 @@ Partial Public Class DelPreventivo
                     TotIVA2 = (ValIVA2 - TotCpIVA2) / 100 * CDbl(FIVA2)
 
                     TotIVA2 = Math.Round(TotIVA2, 2, MidpointRounding.AwayFromZero)
-                    Dim bb = TotIVA2.ToString.Substring(0, TotIVA2.ToString.IndexOf(",") + 2)
+                    Dim bb = If(TotIVA2.ToString.IndexOf(",") < 0, TotIVA2.ToString, TotIVA2.ToString.Substring(0, TotIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA2, ",")) = 1 Then
-                        If bb.LastIndexOf(",") = bb.Length - 2 Then
+                        If TotIVA2.ToString.LastIndexOf(",") = TotIVA2.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf bb.LastIndexOf(",") = bb.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -326,15 +329,16 @@ Partial Public Class DelPreventivo
                     e.Graphics.DrawString(TotIVA2 & stringa, f2, Brushes.Black, CInt(300 - Int(bb.ToString.Length) * 5) + n, 895)
 
 
-                    Dim aa3 = ValIVA3.ToString.Substring(0, ValIVA3.ToString.IndexOf(",") + 2)
+                    Dim aa3 = If(ValIVA3.ToString.IndexOf(",") < 0, ValIVA3.ToString, ValIVA3.ToString.Substring(0, ValIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ValIVA3, ",")) = 1 Then
-                        If aa3.LastIndexOf(",") = aa3.Length - 2 Then
+                        If ValIVA3.ToString.LastIndexOf(",") = ValIVA3.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf aa3.LastIndexOf(",") = aa3.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -350,15 +354,16 @@ Partial Public Class DelPreventivo
                     'calcolo la differenza
                     TotIVA3 = (ValIVA3 - TotCpIVA3) / 100 * CDbl(FIVA3)
                     TotIVA3 = Math.Round(TotIVA3, 2, MidpointRounding.AwayFromZero)
-                    Dim cc = TotIVA3.ToString.Substring(0, TotIVA3.ToString.IndexOf(",") + 2)
+                    Dim cc = If(TotIVA3.ToString.IndexOf(",") < 0, TotIVA3.ToString, TotIVA3.ToString.Substring(0, TotIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA3, ",")) = 1 Then
-                        If cc.LastIndexOf(",") = cc.Length - 2 Then
+                        If TotIVA3.ToString.LastIndexOf(",") = TotIVA3.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf cc.LastIndexOf(",") = cc.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -369,15 +374,16 @@ Partial Public Class DelPreventivo
                     e.Graphics.DrawString(TotIVA3 & stringa, f2, Brushes.Black, CInt(300 - Int(cc.ToString.Length) * 5) + n, 917)
 
 
-                    Dim aa4 = ValIVA4.ToString.Substring(0, ValIVA4.ToString.IndexOf(",") + 2)
+                    Dim aa4 = If(ValIVA4.ToString.IndexOf(",") < 0, ValIVA4.ToString, ValIVA4.ToString.Substring(0, ValIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(aa4, ",")) = 1 Then
-                        If aa4.LastIndexOf(",") = aa4.Length - 2 Then
+                        If ValIVA4.ToString.LastIndexOf(",") = ValIVA4.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf aa4.LastIndexOf(",") = aa4.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -393,15 +399,16 @@ Partial Public Class DelPreventivo
                     'calcolo la differenza
                     TotIVA4 = (ValIVA4 - TotCpIVA4) / 100 * CDbl(FIVA4)
                     TotIVA4 = Math.Round(TotIVA4, 2, MidpointRounding.AwayFromZero)
-                    Dim dd = TotIVA4.ToString.Substring(0, TotIVA4.ToString.IndexOf(",") + 2)
+                    Dim dd = If(TotIVA4.ToString.IndexOf(",") < 0, TotIVA4.ToString, TotIVA4.ToString.Substring(0, TotIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA4, ",")) = 1 Then
-                        If dd.LastIndexOf(",") = dd.Length - 2 Then
+                        If TotIVA4.ToString.LastIndexOf(",") = TotIVA4.ToString.Length - 2 Then
                             n = 10
                             stringa = "0"
                         ElseIf dd.LastIndexOf(",") = dd.Length - 1 Then
                             n = 20
                             stringa = "00"
                         Else
+                            n = 10
                             stringa = ""
                         End If
 
@@ -417,15 +424,16 @@ Partial Public Class DelPreventivo
             ' This replaces the running total from the loop with the sum of the four rate groups
             ' only, so rows with an unmatched rate are not counted.
             TotDocumento = TotCpIVA1 + TotCpIVA2 + TotCpIVA3 + TotCpIVA4
-            Dim aa10 = TotDocumento.ToString.Substring(0, TotDocumento.ToString.IndexOf(",") + 2)
+            Dim aa10 = If(TotDocumento.ToString.IndexOf(",") < 0, TotDocumento.ToString, TotDocumento.ToString.Substring(0, TotDocumento.ToString.IndexOf(",") + 2))
             If UBound(Split(TotDocumento, ",")) = 1 Then
-                If aa10.LastIndexOf(",") = aa10.Length - 2 Then
+                If TotDocumento.ToString.LastIndexOf(",") = TotDocumento.ToString.Length - 2 Then
                     n = 10
                     stringa = "0"
                 ElseIf aa10.LastIndexOf(",") = aa10.Length - 1 Then
                     n = 20
                     stringa = "00"
                 Else
+                    n = 10
                     stringa = ""
                 End If
 
@@ -436,15 +444,16 @@ Partial Public Class DelPreventivo
             e.Graphics.DrawString(TotDocumento & stringa, f2, Brushes.Black, 250 - Int(aa10.ToString.Length) * 5 + n, 807)
             Totale = ValIVA1 + ValIVA2 + ValIVA3 + ValIVA4
 
-            Dim aa8 = Totale.ToString.Substring(0, Totale.ToString.IndexOf(",") + 2)
+            Dim aa8 = If(Totale.ToString.IndexOf(",") < 0, Totale.ToString, Totale.ToString.Substring(0, Totale.ToString.IndexOf(",") + 2))
             If UBound(Split(Totale, ",")) = 1 Then
-                If aa8.LastIndexOf(",") = aa8.Length - 2 Then
+                If Totale.ToString.LastIndexOf(",") = Totale.ToString.Length - 2 Then
                     n = 10
                     stringa = "0"
                 ElseIf aa8.LastIndexOf(",") = aa8.Length - 1 Then
                     n = 20
                     stringa = "00"
                 Else
+                    n = 10
                     stringa = ""
                 End If
 
@@ -459,15 +468,16 @@ Partial Public Class DelPreventivo
             Netto = Totale - TotDocumento + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
 
 
-            Dim aa9 = Netto.ToString.Substring(0, Netto.ToString.IndexOf(",") + 2)
+            Dim aa9 = If(Netto.ToString.IndexOf(",") < 0, Netto.ToString, Netto.ToString.Substring(0, Netto.ToString.IndexOf(",") + 2))
             If UBound(Split(Netto, ",")) = 1 Then
-                If aa9.LastIndexOf(",") = aa9.Length - 2 Then
+                If Netto.ToString.LastIndexOf(",") = Netto.ToString.Length - 2 Then
                     n = 10
                     stringa = "0"
                 ElseIf aa9.LastIndexOf(",") = aa9.Length - 1 Then
                     n = 20
                     stringa = "00"
                 Else
+                    n = 10
                     stringa = ""
                 End If
 
@@ -479,15 +489,16 @@ Partial Public Class DelPreventivo
             'Totale IVA
             TotaleFin = (TotIVA1 + TotIVA2 + TotIVA3 + TotIVA4)
 
-            Dim aa5 = TotaleFin.ToString.Substring(0, TotaleFin.ToString.IndexOf(",") + 2)
+            Dim aa5 = If(TotaleFin.ToString.IndexOf(",") < 0, TotaleFin.ToString, TotaleFin.ToString.Substring(0, TotaleFin.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFin, ",")) = 1 Then
-                If aa5.LastIndexOf(",") = aa5.Length - 2 Then
+                If TotaleFin.ToString.LastIndexOf(",") = TotaleFin.ToString.Length - 2 Then
                     n = 10
                     stringa = "0"
                 ElseIf aa5.LastIndexOf(",") = aa5.Length - 1 Then
                     n = 20
                     stringa = "00"
                 Else
+                    n = 10
                     stringa = ""
                 End If
 
