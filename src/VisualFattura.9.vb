@@ -377,16 +377,17 @@ Partial Public Class VisualFattura
 
                     ' This keeps the integer part plus one decimal digit, and is used only to
                     ' measure the width for right alignment: 123,45 gives "123,4". With no comma,
-                    ' IndexOf is -1 and only the first character is kept.
-                    strmbase = Mbase.ToString.Substring(0, Mbase.ToString.IndexOf(",") + 2)
+                    ' the whole text is kept.
+                    strmbase = If(Mbase.ToString.IndexOf(",") < 0, Mbase.ToString, Mbase.ToString.Substring(0, Mbase.ToString.IndexOf(",") + 2))
                     If UBound(Split(Mbase, ",")) = 1 Then
-                        If strmbase.LastIndexOf(",") = strmbase.Length - 2 Then
+                        If Mbase.ToString.LastIndexOf(",") = Mbase.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strmbase.LastIndexOf(",") = strmbase.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -403,15 +404,16 @@ Partial Public Class VisualFattura
                     Iva1 = "0,00"
                     e.Graphics.DrawString(Iva1 & ",00", FontIntest, Brushes.Black, 300 - (Int(Iva1.ToString.Length) * 5) + numdecim, 873)
 
-                    strmbase2 = Mbase2.ToString.Substring(0, Mbase2.ToString.IndexOf(",") + 2)
+                    strmbase2 = If(Mbase2.ToString.IndexOf(",") < 0, Mbase2.ToString, Mbase2.ToString.Substring(0, Mbase2.ToString.IndexOf(",") + 2))
                     If UBound(Split(Mbase2, ",")) = 1 Then
-                        If strmbase2.LastIndexOf(",") = strmbase2.Length - 2 Then
+                        If Mbase2.ToString.LastIndexOf(",") = Mbase2.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strmbase2.LastIndexOf(",") = strmbase2.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -427,15 +429,16 @@ Partial Public Class VisualFattura
                     ' 22 gives 22,00.
                     Iva2 = (Mbase2 - Imp2) / 100 * FIVA2
                     Iva2 = Math.Round(Iva2, 2, MidpointRounding.AwayFromZero)
-                    strIva2 = Iva2.ToString.Substring(0, Iva2.ToString.IndexOf(",") + 2)
+                    strIva2 = If(Iva2.ToString.IndexOf(",") < 0, Iva2.ToString, Iva2.ToString.Substring(0, Iva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva2, ",")) = 1 Then
-                        If strIva2.LastIndexOf(",") = strIva2.Length - 2 Then
+                        If Iva2.ToString.LastIndexOf(",") = Iva2.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strIva2.LastIndexOf(",") = strIva2.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -445,15 +448,16 @@ Partial Public Class VisualFattura
 
                     e.Graphics.DrawString(Iva2 & Risultato, FontIntest, Brushes.Black, 300 - (Int(strIva2.ToString.Length) * 5) + numdecim, 895)
 
-                    strmbase3 = Mbase3.ToString.Substring(0, Mbase3.ToString.IndexOf(",") + 2)
+                    strmbase3 = If(Mbase3.ToString.IndexOf(",") < 0, Mbase3.ToString, Mbase3.ToString.Substring(0, Mbase3.ToString.IndexOf(",") + 2))
                     If UBound(Split(Mbase3, ",")) = 1 Then
-                        If strmbase3.LastIndexOf(",") = strmbase3.Length - 2 Then
+                        If Mbase3.ToString.LastIndexOf(",") = Mbase3.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strmbase3.LastIndexOf(",") = strmbase3.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -466,15 +470,16 @@ Partial Public Class VisualFattura
 
                     Iva3 = (Mbase3 - Imp3) / 100 * FIVA3
                     Iva3 = Math.Round(Iva3, 2, MidpointRounding.AwayFromZero)
-                    strIva3 = Iva3.ToString.Substring(0, Iva3.ToString.IndexOf(",") + 2)
+                    strIva3 = If(Iva3.ToString.IndexOf(",") < 0, Iva3.ToString, Iva3.ToString.Substring(0, Iva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva3, ",")) = 1 Then
-                        If strIva3.LastIndexOf(",") = strIva3.Length - 2 Then
+                        If Iva3.ToString.LastIndexOf(",") = Iva3.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strIva3.LastIndexOf(",") = strIva3.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -484,15 +489,16 @@ Partial Public Class VisualFattura
 
                     e.Graphics.DrawString(Iva3 & Risultato, FontIntest, Brushes.Black, 300 - (Int(strIva3.ToString.Length) * 5) + numdecim, 917)
 
-                    strmbase4 = Mbase4.ToString.Substring(0, Mbase4.ToString.IndexOf(",") + 2)
+                    strmbase4 = If(Mbase4.ToString.IndexOf(",") < 0, Mbase4.ToString, Mbase4.ToString.Substring(0, Mbase4.ToString.IndexOf(",") + 2))
                     If UBound(Split(strmbase4, ",")) = 1 Then
-                        If strmbase4.LastIndexOf(",") = strmbase4.Length - 2 Then
+                        If Mbase4.ToString.LastIndexOf(",") = Mbase4.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strmbase4.LastIndexOf(",") = strmbase4.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -505,15 +511,16 @@ Partial Public Class VisualFattura
 
                     Iva4 = (Mbase4 - Imp4) / 100 * FIVA4
                     Iva4 = Math.Round(Iva4, 2, MidpointRounding.AwayFromZero)
-                    strIva4 = Iva4.ToString.Substring(0, Iva4.ToString.IndexOf(",") + 2)
+                    strIva4 = If(Iva4.ToString.IndexOf(",") < 0, Iva4.ToString, Iva4.ToString.Substring(0, Iva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Iva4, ",")) = 1 Then
-                        If strIva4.LastIndexOf(",") = strIva4.Length - 2 Then
+                        If Iva4.ToString.LastIndexOf(",") = Iva4.ToString.Length - 2 Then
                             numdecim = 10
                             Risultato = "0"
                         ElseIf strIva4.LastIndexOf(",") = strIva4.Length - 1 Then
                             numdecim = 20
                             Risultato = "00"
                         Else
+                            numdecim = 10
                             Risultato = ""
                         End If
                     Else
@@ -530,16 +537,17 @@ Partial Public Class VisualFattura
             ' This replaces the running sum from the loop, so only rows in the four rate buckets
             ' count towards this figure.
             ImponibileTotale = Imp1 + Imp2 + Imp3 + Imp4
-            strImponibileTotale = ImponibileTotale.ToString.Substring(0, ImponibileTotale.ToString.IndexOf(",") + 2)
+            strImponibileTotale = If(ImponibileTotale.ToString.IndexOf(",") < 0, ImponibileTotale.ToString, ImponibileTotale.ToString.Substring(0, ImponibileTotale.ToString.IndexOf(",") + 2))
 
             If UBound(Split(ImponibileTotale, ",")) = 1 Then
-                If strImponibileTotale.LastIndexOf(",") = strImponibileTotale.Length - 2 Then
+                If ImponibileTotale.ToString.LastIndexOf(",") = ImponibileTotale.ToString.Length - 2 Then
                     numdecim = 10
                     Risultato = "0"
                 ElseIf strImponibileTotale.LastIndexOf(",") = strImponibileTotale.Length - 1 Then
                     numdecim = 20
                     Risultato = "00"
                 Else
+                    numdecim = 10
                     Risultato = ""
                 End If
             Else
@@ -550,16 +558,17 @@ Partial Public Class VisualFattura
             e.Graphics.DrawString(ImponibileTotale & Risultato, FontIntest, Brushes.Black, 250 - (Int(strImponibileTotale.ToString.Length) * 5) + numdecim, 807)
 
             TotaleMbase = Mbase + Mbase2 + Mbase3 + Mbase4
-            SommImp = TotaleMbase.ToString.Substring(0, TotaleMbase.ToString.IndexOf(",") + 2)
+            SommImp = If(TotaleMbase.ToString.IndexOf(",") < 0, TotaleMbase.ToString, TotaleMbase.ToString.Substring(0, TotaleMbase.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleMbase, ",")) = 1 Then
-                If SommImp.LastIndexOf(",") = SommImp.Length - 2 Then
+                If TotaleMbase.ToString.LastIndexOf(",") = TotaleMbase.ToString.Length - 2 Then
                     numdecim = 10
                     Risultato = "0"
                 ElseIf SommImp.LastIndexOf(",") = SommImp.Length - 1 Then
                     numdecim = 20
                     Risultato = "00"
                 Else
+                    numdecim = 10
                     Risultato = ""
                 End If
             Else
@@ -572,16 +581,17 @@ Partial Public Class VisualFattura
             ' Multiplying each text box by 1 turns its text into a number. Text that does not
             ' convert raises an error and jumps to errore.
             Rit = TotaleMbase - ImponibileTotale + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            STRRIT = Rit.ToString.Substring(0, Rit.ToString.IndexOf(",") + 2)
+            STRRIT = If(Rit.ToString.IndexOf(",") < 0, Rit.ToString, Rit.ToString.Substring(0, Rit.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Rit, ",")) = 1 Then
-                If STRRIT.LastIndexOf(",") = STRRIT.Length - 2 Then
+                If Rit.ToString.LastIndexOf(",") = Rit.ToString.Length - 2 Then
                     numdecim = 10
                     Risultato = "0"
                 ElseIf STRRIT.LastIndexOf(",") = STRRIT.Length - 1 Then
                     numdecim = 20
                     Risultato = "00"
                 Else
+                    numdecim = 10
                     Risultato = ""
                 End If
             Else
@@ -592,16 +602,17 @@ Partial Public Class VisualFattura
             e.Graphics.DrawString(Rit & Risultato, FontIntest, Brushes.Black, 700 - (Int(Rit.ToString.Length) * 5) + numdecim, 807)
 
             TotIVA = Iva1 + Iva2 + Iva3 + Iva4
-            strTotIVA = TotIVA.ToString.Substring(0, TotIVA.ToString.IndexOf(",") + 2)
+            strTotIVA = If(TotIVA.ToString.IndexOf(",") < 0, TotIVA.ToString, TotIVA.ToString.Substring(0, TotIVA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotIVA, ",")) = 1 Then
-                If strTotIVA.LastIndexOf(",") = strTotIVA.Length - 2 Then
+                If TotIVA.ToString.LastIndexOf(",") = TotIVA.ToString.Length - 2 Then
                     numdecim = 10
                     Risultato = "0"
                 ElseIf strTotIVA.LastIndexOf(",") = strTotIVA.Length - 1 Then
                     numdecim = 20
                     Risultato = "00"
                 Else
+                    numdecim = 10
                     Risultato = ""
                 End If
             Else
