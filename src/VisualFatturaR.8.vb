@@ -231,20 +231,21 @@ Partial Public Class VisualFatturaR
                     ' This code relies on a comma decimal separator in the current culture. va
                     ' keeps the text up to one digit after the comma, so 12,5 gives "12,5", a
                     ' comma at Length - 2, and one "0" is added to print 12,50.
-                    va = TotImponibile.ToString.Substring(0, TotImponibile.ToString.IndexOf(",") + 2)
+                    va = If(TotImponibile.ToString.IndexOf(",") < 0, TotImponibile.ToString, TotImponibile.ToString.Substring(0, TotImponibile.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImponibile, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va.LastIndexOf(",") = va.Length - 2 Then
+                        If TotImponibile.ToString.LastIndexOf(",") = TotImponibile.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va.LastIndexOf(",") = va.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
-                        ' With no comma the value is whole, so ",00" is added, and IndexOf returns
-                        ' -1, so va is just the first character.
+                        ' With no comma the value is whole, so ",00" is added, and va is the whole
+                        ' text.
                         NRit = 0
                         RigaVuota = ",00"
                     End If
@@ -256,15 +257,16 @@ Partial Public Class VisualFatturaR
                     NRit = 0
                     Imposta4 = "0,00"
                     e.Graphics.DrawString(Imposta4 & ",00", ff10, Brushes.Black, 300 - Int(Imposta4.ToString.Length) * 5 + NRit, 873)
-                    va2 = TotIva4.ToString.Substring(0, TotIva4.ToString.IndexOf(",") + 2)
+                    va2 = If(TotIva4.ToString.IndexOf(",") < 0, TotIva4.ToString, TotIva4.ToString.Substring(0, TotIva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIva4, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va2.LastIndexOf(",") = va2.Length - 2 Then
+                        If TotIva4.ToString.LastIndexOf(",") = TotIva4.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va2.LastIndexOf(",") = va2.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
@@ -279,15 +281,16 @@ Partial Public Class VisualFatturaR
                     ' AwayFromZero rounds 0.125 to 0.13, where default banker's rounding would
                     ' give 0.12.
                     Imposta1 = Math.Round(Imposta1, 2, MidpointRounding.AwayFromZero)
-                    va2 = Imposta1.ToString.Substring(0, Imposta1.ToString.IndexOf(",") + 2)
+                    va2 = If(Imposta1.ToString.IndexOf(",") < 0, Imposta1.ToString, Imposta1.ToString.Substring(0, Imposta1.ToString.IndexOf(",") + 2))
                     If UBound(Split(Imposta1, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va2.LastIndexOf(",") = va2.Length - 2 Then
+                        If Imposta1.ToString.LastIndexOf(",") = Imposta1.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va2.LastIndexOf(",") = va2.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
@@ -296,15 +299,16 @@ Partial Public Class VisualFatturaR
                     End If
                     e.Graphics.DrawString(Imposta1 & RigaVuota, ff10, Brushes.Black, 300 - Int(va2.ToString.Length) * 5 + NRit, 895)
                     'stampo TOT
-                    va2 = TotIva3.ToString.Substring(0, TotIva3.ToString.IndexOf(",") + 2)
+                    va2 = If(TotIva3.ToString.IndexOf(",") < 0, TotIva3.ToString, TotIva3.ToString.Substring(0, TotIva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIva3, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va2.LastIndexOf(",") = va2.Length - 2 Then
+                        If TotIva3.ToString.LastIndexOf(",") = TotIva3.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va2.LastIndexOf(",") = va2.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
@@ -316,15 +320,16 @@ Partial Public Class VisualFatturaR
                     'stampo differenza
                     Imposta3 = (TotIva3 - TotImposta1) / 100 * FIVA3
                     Imposta3 = Math.Round(Imposta3, 2, MidpointRounding.AwayFromZero)
-                    va2 = Imposta3.ToString.Substring(0, Imposta3.ToString.IndexOf(",") + 2)
+                    va2 = If(Imposta3.ToString.IndexOf(",") < 0, Imposta3.ToString, Imposta3.ToString.Substring(0, Imposta3.ToString.IndexOf(",") + 2))
                     If UBound(Split(Imposta3, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va2.LastIndexOf(",") = va2.Length - 2 Then
+                        If Imposta3.ToString.LastIndexOf(",") = Imposta3.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va2.LastIndexOf(",") = va2.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
@@ -334,15 +339,16 @@ Partial Public Class VisualFatturaR
                     e.Graphics.DrawString(Imposta3 & RigaVuota, ff10, Brushes.Black, 300 - Int(va2.ToString.Length) * 5 + NRit, 917)
 
                     'stampo tot
-                    va = TotIva2.ToString.Substring(0, TotIva2.ToString.IndexOf(",") + 2)
+                    va = If(TotIva2.ToString.IndexOf(",") < 0, TotIva2.ToString, TotIva2.ToString.Substring(0, TotIva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(va, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va.LastIndexOf(",") = va.Length - 2 Then
+                        If TotIva2.ToString.LastIndexOf(",") = TotIva2.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va.LastIndexOf(",") = va.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
@@ -354,15 +360,16 @@ Partial Public Class VisualFatturaR
                     'stampo differenza
                     Imposta2 = (TotIva2 - TotImposta2) / 100 * FIVA4
                     Imposta2 = Math.Round(Imposta2, 2, MidpointRounding.AwayFromZero)
-                    va2 = Imposta2.ToString.Substring(0, Imposta2.ToString.IndexOf(",") + 2)
+                    va2 = If(Imposta2.ToString.IndexOf(",") < 0, Imposta2.ToString, Imposta2.ToString.Substring(0, Imposta2.ToString.IndexOf(",") + 2))
                     If UBound(Split(Imposta2, ",", -1, CompareMethod.Binary)) = 1 Then
-                        If va2.LastIndexOf(",") = va2.Length - 2 Then
+                        If Imposta2.ToString.LastIndexOf(",") = Imposta2.ToString.Length - 2 Then
                             NRit = 10
                             RigaVuota = "0"
                         ElseIf va2.LastIndexOf(",") = va2.Length - 1 Then
                             NRit = 20
                             RigaVuota = "00"
                         Else
+                            NRit = 10
                             RigaVuota = ""
                         End If
                     Else
@@ -378,15 +385,16 @@ Partial Public Class VisualFatturaR
 
             'totale imposta
             TotaleDocumento = TotImpostaParziale + TotIvaParziale + TotImposta1 + TotImposta2
-            stringa = TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2)
+            stringa = If(TotaleDocumento.ToString.IndexOf(",") < 0, TotaleDocumento.ToString, TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleDocumento, ",", -1, CompareMethod.Binary)) = 1 Then
-                If stringa.LastIndexOf(",") = stringa.Length - 2 Then
+                If TotaleDocumento.ToString.LastIndexOf(",") = TotaleDocumento.ToString.Length - 2 Then
                     NRit = 10
                     RigaVuota = "0"
                 ElseIf stringa.LastIndexOf(",") = stringa.Length - 1 Then
                     NRit = 20
                     RigaVuota = "00"
                 Else
+                    NRit = 10
                     RigaVuota = ""
                 End If
             Else
@@ -398,15 +406,16 @@ Partial Public Class VisualFatturaR
             e.Graphics.DrawString(TotaleDocumento & RigaVuota, ff10, Brushes.Black, 250 - Int(stringa.ToString.Length) * 5 + NRit, 807)
             Dim FIVA5
             FIVA5 = TotImponibile + TotIva4 + TotIva3 + TotIva2
-            stringa = FIVA5.ToString.Substring(0, FIVA5.ToString.IndexOf(",") + 2)
+            stringa = If(FIVA5.ToString.IndexOf(",") < 0, FIVA5.ToString, FIVA5.ToString.Substring(0, FIVA5.ToString.IndexOf(",") + 2))
             If UBound(Split(FIVA5, ",", -1, CompareMethod.Binary)) = 1 Then
-                If stringa.LastIndexOf(",") = stringa.Length - 2 Then
+                If FIVA5.ToString.LastIndexOf(",") = FIVA5.ToString.Length - 2 Then
                     NRit = 10
                     RigaVuota = "0"
                 ElseIf stringa.LastIndexOf(",") = stringa.Length - 1 Then
                     NRit = 20
                     RigaVuota = "00"
                 Else
+                    NRit = 10
                     RigaVuota = ""
                 End If
             Else
@@ -424,16 +433,17 @@ Partial Public Class VisualFatturaR
             Imponibile = (FIVA5 - TotaleDocumento) + CDbl(TextBox15.Text * 1) + CDbl(TextBox16.Text * 1) + CDbl(TextBox17.Text * 1)
 
 
-            va3 = Imponibile.ToString.Substring(0, va3.ToString.IndexOf(",") + 2)
+            va3 = If(Imponibile.ToString.IndexOf(",") < 0, Imponibile.ToString, Imponibile.ToString.Substring(0, Imponibile.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Imponibile, ",", -1, CompareMethod.Binary)) = 1 Then
-                If va3.LastIndexOf(",") = va3.Length - 2 Then
+                If Imponibile.ToString.LastIndexOf(",") = Imponibile.ToString.Length - 2 Then
                     NRit = 10
                     RigaVuota = "0"
                 ElseIf va3.LastIndexOf(",") = va3.Length - 1 Then
                     NRit = 20
                     RigaVuota = "00"
                 Else
+                    NRit = 10
                     RigaVuota = ""
                 End If
             Else
@@ -445,15 +455,16 @@ Partial Public Class VisualFatturaR
             'stampo l'iva 
             Dim TotImposte As Double
             TotImposte = Imposta4 + Imposta1 + Imposta3 + Imposta2
-            stringa = TotImposte.ToString.Substring(0, TotImposte.ToString.IndexOf(",") + 2)
+            stringa = If(TotImposte.ToString.IndexOf(",") < 0, TotImposte.ToString, TotImposte.ToString.Substring(0, TotImposte.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImposte, ",", -1, CompareMethod.Binary)) = 1 Then
-                If stringa.LastIndexOf(",") = stringa.Length - 2 Then
+                If TotImposte.ToString.LastIndexOf(",") = TotImposte.ToString.Length - 2 Then
                     NRit = 10
                     RigaVuota = "0"
                 ElseIf stringa.LastIndexOf(",") = stringa.Length - 1 Then
                     NRit = 20
                     RigaVuota = "00"
                 Else
+                    NRit = 10
                     RigaVuota = ""
                 End If
             Else
