@@ -223,13 +223,14 @@ Partial Public Class VisualOrdinazione
                     ' The text keeps the integer part and the first decimal digit only, and its
                     ' length sets the right-aligned x. A whole number has no comma, so ",00" is
                     ' appended with no shift.
-                    ImponibileText = FIVA1tot.ToString.Substring(0, FIVA1tot.ToString.IndexOf(",") + 2)
+                    ImponibileText = If(FIVA1tot.ToString.IndexOf(",") < 0, FIVA1tot.ToString, FIVA1tot.ToString.Substring(0, FIVA1tot.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA1tot, ",")) = 1 Then
-                        If ImponibileText.LastIndexOf(",") = ImponibileText.Length - 2 Then
+                        If FIVA1tot.ToString.LastIndexOf(",") = FIVA1tot.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf ImponibileText.LastIndexOf(",") = ImponibileText.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
 
@@ -244,13 +245,14 @@ Partial Public Class VisualOrdinazione
                     SCONTO1 = "0,00"
                     e.Graphics.DrawString(SCONTO1 & ",00", ArialFont10, Brushes.Black, 300 - Int(SCONTO1.ToString.Length) * 5 + SPAZIO, 873)
 
-                    ImponibileI4 = FIVA2tot.ToString.Substring(0, FIVA2tot.ToString.IndexOf(",") + 2)
+                    ImponibileI4 = If(FIVA2tot.ToString.IndexOf(",") < 0, FIVA2tot.ToString, FIVA2tot.ToString.Substring(0, FIVA2tot.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA2tot, ",")) = 1 Then
-                        If ImponibileI4.LastIndexOf(",") = ImponibileI4.Length - 2 Then
+                        If FIVA2tot.ToString.LastIndexOf(",") = FIVA2tot.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf ImponibileI4.LastIndexOf(",") = ImponibileI4.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
                     Else
@@ -266,13 +268,14 @@ Partial Public Class VisualOrdinazione
                     ' give 11.
                     SCONTO2PER = (FIVA2tot - PREVtot2) / 100 * FIVA2
                     SCONTO2PER = Math.Round(SCONTO2PER, 2, MidpointRounding.AwayFromZero)
-                    OutDeci = SCONTO2PER.ToString.Substring(0, SCONTO2PER.ToString.IndexOf(",") + 2)
+                    OutDeci = If(SCONTO2PER.ToString.IndexOf(",") < 0, SCONTO2PER.ToString, SCONTO2PER.ToString.Substring(0, SCONTO2PER.ToString.IndexOf(",") + 2))
                     If UBound(Split(SCONTO2PER, ",")) = 1 Then
-                        If OutDeci.LastIndexOf(",") = OutDeci.Length - 2 Then
+                        If SCONTO2PER.ToString.LastIndexOf(",") = SCONTO2PER.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf OutDeci.LastIndexOf(",") = OutDeci.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
                     Else
@@ -281,13 +284,14 @@ Partial Public Class VisualOrdinazione
                     End If
                     e.Graphics.DrawString(SCONTO2PER & descr, ArialFont10, Brushes.Black, 300 - Int(OutDeci.ToString.Length) * 5 + SPAZIO, 895)
 
-                    ImponibileI123 = FIVA3tot.ToString.Substring(0, FIVA3tot.ToString.IndexOf(",") + 2)
+                    ImponibileI123 = If(FIVA3tot.ToString.IndexOf(",") < 0, FIVA3tot.ToString, FIVA3tot.ToString.Substring(0, FIVA3tot.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA3tot, ",")) = 1 Then
-                        If ImponibileI123.LastIndexOf(",") = ImponibileI123.Length - 2 Then
+                        If FIVA3tot.ToString.LastIndexOf(",") = FIVA3tot.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf ImponibileI123.LastIndexOf(",") = ImponibileI123.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
                     Else
@@ -299,13 +303,14 @@ Partial Public Class VisualOrdinazione
                     e.Graphics.DrawString(FIVA3tot & descr, ArialFont10, Brushes.Black, 210 - Int(ImponibileI123.ToString.Length) * 5 + SPAZIO, 917)
                     SCONTO3PER = (FIVA3tot - PREVtot3) / 100 * FIVA3
                     SCONTO3PER = Math.Round(SCONTO3PER, 2, MidpointRounding.AwayFromZero)
-                    OutDeci = SCONTO3PER.ToString.Substring(0, SCONTO3PER.ToString.IndexOf(",") + 2)
+                    OutDeci = If(SCONTO3PER.ToString.IndexOf(",") < 0, SCONTO3PER.ToString, SCONTO3PER.ToString.Substring(0, SCONTO3PER.ToString.IndexOf(",") + 2))
                     If UBound(Split(SCONTO3PER, ",")) = 1 Then
-                        If OutDeci.LastIndexOf(",") = OutDeci.Length - 2 Then
+                        If SCONTO3PER.ToString.LastIndexOf(",") = SCONTO3PER.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf OutDeci.LastIndexOf(",") = OutDeci.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
                     Else
@@ -314,13 +319,14 @@ Partial Public Class VisualOrdinazione
                     End If
                     e.Graphics.DrawString(SCONTO3PER & descr, ArialFont10, Brushes.Black, 300 - Int(OutDeci.ToString.Length) * 5 + SPAZIO, 917)
 
-                    ImponibileI4 = FIVA4tot.ToString.Substring(0, FIVA4tot.ToString.IndexOf(",") + 2)
+                    ImponibileI4 = If(FIVA4tot.ToString.IndexOf(",") < 0, FIVA4tot.ToString, FIVA4tot.ToString.Substring(0, FIVA4tot.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileI4, ",")) = 1 Then
-                        If ImponibileI4.LastIndexOf(",") = ImponibileI4.Length - 2 Then
+                        If FIVA4tot.ToString.LastIndexOf(",") = FIVA4tot.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf ImponibileI4.LastIndexOf(",") = ImponibileI4.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
                     Else
@@ -333,13 +339,14 @@ Partial Public Class VisualOrdinazione
 
                     SCONTO4PER = (FIVA4tot - PREVtot4) / 100 * FIVA4
                     SCONTO4PER = Math.Round(SCONTO4PER, 2, MidpointRounding.AwayFromZero)
-                    OutDeci = SCONTO4PER.ToString.Substring(0, SCONTO4PER.ToString.IndexOf(",") + 2)
+                    OutDeci = If(SCONTO4PER.ToString.IndexOf(",") < 0, SCONTO4PER.ToString, SCONTO4PER.ToString.Substring(0, SCONTO4PER.ToString.IndexOf(",") + 2))
                     If UBound(Split(SCONTO4PER, ",")) = 1 Then
-                        If OutDeci.LastIndexOf(",") = OutDeci.Length - 2 Then
+                        If SCONTO4PER.ToString.LastIndexOf(",") = SCONTO4PER.ToString.Length - 2 Then
                             SPAZIO = 10 : descr = "0"
                         ElseIf OutDeci.LastIndexOf(",") = OutDeci.Length - 1 Then
                             SPAZIO = 20 : descr = "00"
                         Else
+                            SPAZIO = 10
                             descr = ""
                         End If
                     Else
@@ -353,13 +360,14 @@ Partial Public Class VisualOrdinazione
             Next
 
             PREVtot = PREVtot1 + PREVtot2 + PREVtot3 + PREVtot4
-            ImponibileI1234 = PREVtot.ToString.Substring(0, PREVtot.ToString.IndexOf(",") + 2)
+            ImponibileI1234 = If(PREVtot.ToString.IndexOf(",") < 0, PREVtot.ToString, PREVtot.ToString.Substring(0, PREVtot.ToString.IndexOf(",") + 2))
             If UBound(Split(PREVtot, ",")) = 1 Then
-                If ImponibileI1234.LastIndexOf(",") = ImponibileI1234.Length - 2 Then
+                If PREVtot.ToString.LastIndexOf(",") = PREVtot.ToString.Length - 2 Then
                     SPAZIO = 10 : descr = "0"
                 ElseIf ImponibileI1234.LastIndexOf(",") = ImponibileI1234.Length - 1 Then
                     SPAZIO = 20 : descr = "00"
                 Else
+                    SPAZIO = 10
                     descr = ""
                 End If
             Else
@@ -369,13 +377,14 @@ Partial Public Class VisualOrdinazione
             e.Graphics.DrawString(PREVtot & descr, ArialFont10, Brushes.Black, 250 - Int(ImponibileI1234.ToString.Length) * 5 + SPAZIO, 807)
 
             IIII = FIVA1tot + FIVA2tot + FIVA3tot + FIVA4tot
-            OutDeci = IIII.ToString.Substring(0, IIII.ToString.IndexOf(",") + 2)
+            OutDeci = If(IIII.ToString.IndexOf(",") < 0, IIII.ToString, IIII.ToString.Substring(0, IIII.ToString.IndexOf(",") + 2))
             If UBound(Split(IIII, ",")) = 1 Then
-                If OutDeci.LastIndexOf(",") = OutDeci.Length - 2 Then
+                If IIII.ToString.LastIndexOf(",") = IIII.ToString.Length - 2 Then
                     SPAZIO = 10 : descr = "0"
                 ElseIf OutDeci.LastIndexOf(",") = OutDeci.Length - 1 Then
                     SPAZIO = 20 : descr = "00"
                 Else
+                    SPAZIO = 10
                     descr = ""
                 End If
             Else
@@ -388,13 +397,14 @@ Partial Public Class VisualOrdinazione
             ' Multiplying by 1 forces the three charge boxes to numbers. Empty or non-numeric text
             ' raises an error, which jumps to L0.
             ImponibileI14 = (IIII - PREVtot) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            ImponibileI14Text = ImponibileI14.ToString.Substring(0, ImponibileI14Text.ToString.IndexOf(",") + 2)
+            ImponibileI14Text = If(ImponibileI14.ToString.IndexOf(",") < 0, ImponibileI14.ToString, ImponibileI14.ToString.Substring(0, ImponibileI14.ToString.IndexOf(",") + 2))
             If UBound(Split(ImponibileI14, ",")) = 1 Then
-                If ImponibileI14Text.LastIndexOf(",") = ImponibileI14Text.Length - 2 Then
+                If ImponibileI14.ToString.LastIndexOf(",") = ImponibileI14.ToString.Length - 2 Then
                     SPAZIO = 10 : descr = "0"
                 ElseIf ImponibileI14Text.LastIndexOf(",") = ImponibileI14Text.Length - 1 Then
                     SPAZIO = 20 : descr = "00"
                 Else
+                    SPAZIO = 10
                     descr = ""
                 End If
             Else
@@ -407,13 +417,14 @@ Partial Public Class VisualOrdinazione
             SCONTOTOT = SCONTO1 + SCONTO2PER + SCONTO3PER + SCONTO4PER
 
 
-            SCONTOTOTtext = SCONTOTOT.ToString.Substring(0, SCONTOTOT.ToString.IndexOf(",") + 2)
+            SCONTOTOTtext = If(SCONTOTOT.ToString.IndexOf(",") < 0, SCONTOTOT.ToString, SCONTOTOT.ToString.Substring(0, SCONTOTOT.ToString.IndexOf(",") + 2))
             If UBound(Split(SCONTOTOT, ",")) = 1 Then
-                If SCONTOTOTtext.LastIndexOf(",") = SCONTOTOTtext.Length - 2 Then
+                If SCONTOTOT.ToString.LastIndexOf(",") = SCONTOTOT.ToString.Length - 2 Then
                     SPAZIO = 10 : descr = "0"
                 ElseIf SCONTOTOTtext.LastIndexOf(",") = SCONTOTOTtext.Length - 1 Then
                     SPAZIO = 20 : descr = "00"
                 Else
+                    SPAZIO = 10
                     descr = ""
                 End If
             Else
