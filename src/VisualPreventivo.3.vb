@@ -241,12 +241,11 @@ Partial Public Class VisualPreventivo
                 If x = ENDC - 1 Then
 
                     ' Assumes a comma decimal separator from ToString under the current culture.
-                    ' For example, 1234,5 gives "1234,5" (length 6). Without a comma IndexOf
-                    ' returns -1 and only the first character is kept.
-                    Dim mprezzounit1 As String = benlung1.ToString.Substring(0, benlung1.ToString.IndexOf(",") + 2)
+                    ' For example, 1234,5 gives "1234,5" (length 6). Without a comma the whole text is kept.
+                    Dim mprezzounit1 As String = If(benlung1.ToString.IndexOf(",") < 0, benlung1.ToString, benlung1.ToString.Substring(0, benlung1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(benlung1, ",", -1), 1) = 1 Then
-                        If mprezzounit1.LastIndexOf(",") = mprezzounit1.Length - 2 Then
+                        If benlung1.ToString.LastIndexOf(",") = benlung1.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -254,6 +253,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -271,10 +271,10 @@ Partial Public Class VisualPreventivo
                     netlung1 = "0,00"
                     e.Graphics.DrawString(netlung1 & ",00", f2, Brushes.Black, 300 - (Int(netlung1.ToString.Length) * 5) + condizione, 873)
 
-                    Dim mprezzounit As String = benlung2.ToString.Substring(0, benlung2.ToString.IndexOf(",") + 2)
+                    Dim mprezzounit As String = If(benlung2.ToString.IndexOf(",") < 0, benlung2.ToString, benlung2.ToString.Substring(0, benlung2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(benlung2, ",", -1), 1) = 1 Then
-                        If mprezzounit.LastIndexOf(",") = mprezzounit.Length - 2 Then
+                        If benlung2.ToString.LastIndexOf(",") = benlung2.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -282,6 +282,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -297,10 +298,10 @@ Partial Public Class VisualPreventivo
                     netlung2 = (benlung2 - benFB1) / 100 * FIVA2
                     netlung2 = Math.Round(netlung2, 2, MidpointRounding.AwayFromZero)
 
-                    Dim mprezzounitn As String = netlung2.ToString.Substring(0, netlung2.ToString.IndexOf(",") + 2)
+                    Dim mprezzounitn As String = If(netlung2.ToString.IndexOf(",") < 0, netlung2.ToString, netlung2.ToString.Substring(0, netlung2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(netlung2, ",", -1), 1) = 1 Then
-                        If mprezzounitn.LastIndexOf(",") = mprezzounitn.Length - 2 Then
+                        If netlung2.ToString.LastIndexOf(",") = netlung2.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -308,6 +309,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -317,10 +319,10 @@ Partial Public Class VisualPreventivo
                     End If
                     e.Graphics.DrawString(netlung2 & spazio, f2, Brushes.Black, 300 - (Int(mprezzounitn.ToString.Length) * 5) + condizione, 895)
 
-                    Dim mprezzounitb3 As String = benlung3.ToString.Substring(0, benlung3.ToString.IndexOf(",") + 2)
+                    Dim mprezzounitb3 As String = If(benlung3.ToString.IndexOf(",") < 0, benlung3.ToString, benlung3.ToString.Substring(0, benlung3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(benlung3, ",", -1), 1) = 1 Then
-                        If mprezzounitb3.LastIndexOf(",") = mprezzounitb3.Length - 2 Then
+                        If benlung3.ToString.LastIndexOf(",") = benlung3.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -328,6 +330,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -340,10 +343,10 @@ Partial Public Class VisualPreventivo
                     netlung3 = (benlung3 - benGB1) / 100 * FIVA3
                     netlung3 = Math.Round(netlung3, 2, MidpointRounding.AwayFromZero)
 
-                    Dim mprezzounitb3n As String = netlung3.ToString.Substring(0, netlung3.ToString.IndexOf(",") + 2)
+                    Dim mprezzounitb3n As String = If(netlung3.ToString.IndexOf(",") < 0, netlung3.ToString, netlung3.ToString.Substring(0, netlung3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(netlung3, ",", -1), 1) = 1 Then
-                        If mprezzounitb3n.LastIndexOf(",") = mprezzounitb3n.Length - 2 Then
+                        If netlung3.ToString.LastIndexOf(",") = netlung3.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -351,6 +354,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -361,10 +365,10 @@ Partial Public Class VisualPreventivo
                     e.Graphics.DrawString(netlung3 & spazio, f2, Brushes.Black, 300 - (Int(mprezzounitb3n.ToString.Length) * 5) + condizione, 917)
 
 
-                    Dim mprezzounitb4 As String = benlung4.ToString.Substring(0, benlung4.ToString.IndexOf(",") + 2)
+                    Dim mprezzounitb4 As String = If(benlung4.ToString.IndexOf(",") < 0, benlung4.ToString, benlung4.ToString.Substring(0, benlung4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(mprezzounitb4, ",", -1), 1) = 1 Then
-                        If mprezzounitb4.LastIndexOf(",") = mprezzounitb4.Length - 2 Then
+                        If benlung4.ToString.LastIndexOf(",") = benlung4.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -372,6 +376,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -384,10 +389,10 @@ Partial Public Class VisualPreventivo
                     netlung4 = (benlung4 - benHB1) / 100 * FIVA4
                     netlung4 = Math.Round(netlung4, 2, MidpointRounding.AwayFromZero)
 
-                    Dim mprezzounitb4n As String = netlung4.ToString.Substring(0, netlung4.ToString.IndexOf(",") + 2)
+                    Dim mprezzounitb4n As String = If(netlung4.ToString.IndexOf(",") < 0, netlung4.ToString, netlung4.ToString.Substring(0, netlung4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(netlung4, ",", -1), 1) = 1 Then
-                        If mprezzounitb4n.LastIndexOf(",") = mprezzounitb4n.Length - 2 Then
+                        If netlung4.ToString.LastIndexOf(",") = netlung4.ToString.Length - 2 Then
                             condizione = 10
                             spazio = "0"
                         Else
@@ -395,6 +400,7 @@ Partial Public Class VisualPreventivo
                                 condizione = 20
                                 spazio = "00"
                             Else
+                                condizione = 10
                                 spazio = ""
                             End If
                         End If
@@ -416,9 +422,9 @@ Partial Public Class VisualPreventivo
             totnet = (benEB1 + benFB1 + benGB1 + benHB1)
 
 
-            Dim prezzounitt As String = totnet.ToString.Substring(0, totnet.ToString.IndexOf(",") + 2)
+            Dim prezzounitt As String = If(totnet.ToString.IndexOf(",") < 0, totnet.ToString, totnet.ToString.Substring(0, totnet.ToString.IndexOf(",") + 2))
             If UBound(Split(totnet, ",", -1), 1) = 1 Then
-                If prezzounitt.LastIndexOf(",") = prezzounitt.Length - 2 Then
+                If totnet.ToString.LastIndexOf(",") = totnet.ToString.Length - 2 Then
                     condizione = 10
                     spazio = "0"
                 Else
@@ -426,6 +432,7 @@ Partial Public Class VisualPreventivo
                         condizione = 20
                         spazio = "00"
                     Else
+                        condizione = 10
                         spazio = ""
                     End If
                 End If
@@ -439,10 +446,10 @@ Partial Public Class VisualPreventivo
 
             ' Taxable total across the four rates, printed at y 807 on the left.
             totben = benlung1 + benlung2 + benlung3 + benlung4
-            SBben = totben.ToString.Substring(0, totben.ToString.IndexOf(",") + 2)
+            SBben = If(totben.ToString.IndexOf(",") < 0, totben.ToString, totben.ToString.Substring(0, totben.ToString.IndexOf(",") + 2))
 
             If UBound(Split(totben, ",", -1), 1) = 1 Then
-                If SBben.LastIndexOf(",") = SBben.Length - 2 Then
+                If totben.ToString.LastIndexOf(",") = totben.ToString.Length - 2 Then
                     condizione = 10
                     spazio = "0"
                 Else
@@ -450,6 +457,7 @@ Partial Public Class VisualPreventivo
                         condizione = 20
                         spazio = "00"
                     Else
+                        condizione = 10
                         spazio = ""
                     End If
                 End If
@@ -465,10 +473,10 @@ Partial Public Class VisualPreventivo
             ' Multiplying the TextBox15-17 text by 1 forces numeric conversion. An empty or
             ' non-numeric box raises and the page ends in L0.
             totsco = (totben - totnet + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1))
-            SBnet = totsco.ToString.Substring(0, totsco.ToString.IndexOf(",") + 2)
+            SBnet = If(totsco.ToString.IndexOf(",") < 0, totsco.ToString, totsco.ToString.Substring(0, totsco.ToString.IndexOf(",") + 2))
 
             If UBound(Split(totsco, ",", -1), 1) = 1 Then
-                If SBnet.LastIndexOf(",") = SBnet.Length - 2 Then
+                If totsco.ToString.LastIndexOf(",") = totsco.ToString.Length - 2 Then
                     condizione = 10
                     spazio = "0"
                 Else
@@ -476,6 +484,7 @@ Partial Public Class VisualPreventivo
                         condizione = 20
                         spazio = "00"
                     Else
+                        condizione = 10
                         spazio = ""
                     End If
                 End If
@@ -487,10 +496,10 @@ Partial Public Class VisualPreventivo
 
             ' Total VAT across the four rates. Rate 1 always contributes zero.
             Dim tottot As Double = netlung1 + netlung2 + netlung3 + netlung4
-            Dim SBtot As String = tottot.ToString.Substring(0, tottot.ToString.IndexOf(",") + 2)
+            Dim SBtot As String = If(tottot.ToString.IndexOf(",") < 0, tottot.ToString, tottot.ToString.Substring(0, tottot.ToString.IndexOf(",") + 2))
 
             If UBound(Split(tottot, ",", -1), 1) = 1 Then
-                If SBtot.LastIndexOf(",") = SBtot.Length - 2 Then
+                If tottot.ToString.LastIndexOf(",") = tottot.ToString.Length - 2 Then
                     condizione = 10
                     spazio = "0"
                 Else
@@ -498,6 +507,7 @@ Partial Public Class VisualPreventivo
                         condizione = 20
                         spazio = "00"
                     Else
+                        condizione = 10
                         spazio = ""
                     End If
                 End If
