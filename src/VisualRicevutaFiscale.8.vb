@@ -248,20 +248,21 @@ Partial Public Class VisualRicevutaFiscale
                 If J = ENDC - 1 Then
 
                     ' Cuts the text to one digit after the comma and is used only for width. If
-                    ' there is no comma, IndexOf gives -1 and only the first character is kept.
-                    RXR = EUR1.ToString.Substring(0, EUR1.ToString.IndexOf(",") + 2)
+                    ' there is no comma, the whole text is kept.
+                    RXR = If(EUR1.ToString.IndexOf(",") < 0, EUR1.ToString, EUR1.ToString.Substring(0, EUR1.ToString.IndexOf(",") + 2))
 
                     ' The comma test relies on the current culture using a comma as the decimal
                     ' separator. 12,5 becomes "12,50" with a 10 px shift; a whole number gets
                     ' ",00".
                     If UBound(Split(EUR1, ",")) = 1 Then
-                        If RXR.LastIndexOf(",") = RXR.Length - 2 Then
+                        If EUR1.ToString.LastIndexOf(",") = EUR1.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXR.LastIndexOf(",") = RXR.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -278,16 +279,17 @@ Partial Public Class VisualRicevutaFiscale
                     IMP1 = "0,00"
                     e.Graphics.DrawString(IMP1 & ",00", FontBig, Brushes.Black, 300 - Int(IMP1.ToString.Length * 5) + arg, 873)
 
-                    RXT = EUR2.ToString.Substring(0, EUR2.ToString.IndexOf(",") + 2)
+                    RXT = If(EUR2.ToString.IndexOf(",") < 0, EUR2.ToString, EUR2.ToString.Substring(0, EUR2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(EUR2, ",")) = 1 Then
-                        If RXT.LastIndexOf(",") = RXT.Length - 2 Then
+                        If EUR2.ToString.LastIndexOf(",") = EUR2.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXT.LastIndexOf(",") = RXT.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -304,17 +306,18 @@ Partial Public Class VisualRicevutaFiscale
                     IMP2 = (EUR2 - TOTF2) / 100 * FIVA2
                     IMP2 = Math.Round(IMP2, 2, MidpointRounding.AwayFromZero)
 
-                    RXI2 = IMP2.ToString.Substring(0, IMP2.ToString.IndexOf(",") + 2)
+                    RXI2 = If(IMP2.ToString.IndexOf(",") < 0, IMP2.ToString, IMP2.ToString.Substring(0, IMP2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IMP2, ",")) = 1 Then
 
-                        If RXI2.LastIndexOf(",") = RXI2.Length - 2 Then
+                        If IMP2.ToString.LastIndexOf(",") = IMP2.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXI2.LastIndexOf(",") = RXI2.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -324,16 +327,17 @@ Partial Public Class VisualRicevutaFiscale
 
                     e.Graphics.DrawString(IMP2 & arg2, FontBig, Brushes.Black, 300 - Int(RXI2.ToString.Length * 5) + arg, 895)
 
-                    RXR3 = EUR3.ToString.Substring(0, EUR3.ToString.IndexOf(",") + 2)
+                    RXR3 = If(EUR3.ToString.IndexOf(",") < 0, EUR3.ToString, EUR3.ToString.Substring(0, EUR3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(EUR3, ",")) = 1 Then
-                        If RXR3.LastIndexOf(",") = RXR3.Length - 2 Then
+                        If EUR3.ToString.LastIndexOf(",") = EUR3.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXR3.LastIndexOf(",") = RXR3.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -347,16 +351,17 @@ Partial Public Class VisualRicevutaFiscale
                     IMP3 = (EUR3 - TOTF3) / 100 * FIVA3
                     IMP3 = Math.Round(IMP3, 2, MidpointRounding.AwayFromZero)
 
-                    RXI3 = IMP3.ToString.Substring(0, IMP3.ToString.IndexOf(",") + 2)
+                    RXI3 = If(IMP3.ToString.IndexOf(",") < 0, IMP3.ToString, IMP3.ToString.Substring(0, IMP3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IMP3, ",")) = 1 Then
-                        If RXI3.LastIndexOf(",") = RXI3.Length - 2 Then
+                        If IMP3.ToString.LastIndexOf(",") = IMP3.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXI3.LastIndexOf(",") = RXI3.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -366,16 +371,17 @@ Partial Public Class VisualRicevutaFiscale
 
                     e.Graphics.DrawString(IMP3 & arg2, FontBig, Brushes.Black, 300 - Int(RXI3.ToString.Length * 5) + arg, 917)
 
-                    RXR4 = EUR4.ToString.Substring(0, EUR4.ToString.IndexOf(",") + 2)
+                    RXR4 = If(EUR4.ToString.IndexOf(",") < 0, EUR4.ToString, EUR4.ToString.Substring(0, EUR4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(RXR4, ",")) = 1 Then
-                        If RXR4.LastIndexOf(",") = RXR4.Length - 2 Then
+                        If EUR4.ToString.LastIndexOf(",") = EUR4.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXR4.LastIndexOf(",") = RXR4.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -389,16 +395,17 @@ Partial Public Class VisualRicevutaFiscale
                     IMP4 = (EUR4 - TOTF4) / 100 * FIVA4
                     IMP4 = Math.Round(IMP4, 2, MidpointRounding.AwayFromZero)
 
-                    RXI4 = IMP4.ToString.Substring(0, IMP4.ToString.IndexOf(",") + 2)
+                    RXI4 = If(IMP4.ToString.IndexOf(",") < 0, IMP4.ToString, IMP4.ToString.Substring(0, IMP4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IMP4, ",")) = 1 Then
-                        If RXI4.LastIndexOf(",") = RXI4.Length - 2 Then
+                        If IMP4.ToString.LastIndexOf(",") = IMP4.ToString.Length - 2 Then
                             arg = 10
                             arg2 = "0"
                         ElseIf RXI4.LastIndexOf(",") = RXI4.Length - 1 Then
                             arg = 20
                             arg2 = "00"
                         Else
+                            arg = 10
                             arg2 = ""
                         End If
                     Else
@@ -414,17 +421,18 @@ Partial Public Class VisualRicevutaFiscale
             ' This replaces the running total from the loop with the four rate sums only. Rows
             ' whose rate matches none of FIVA1..FIVA4 are left out.
             TOTCON = TOTF1 + TOTF2 + TOTF3 + TOTF4
-            RXC = TOTCON.ToString.Substring(0, TOTCON.ToString.IndexOf(",") + 2)
+            RXC = If(TOTCON.ToString.IndexOf(",") < 0, TOTCON.ToString, TOTCON.ToString.Substring(0, TOTCON.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTCON, ",")) = 1 Then
 
-                If RXC.LastIndexOf(",") = RXC.Length - 2 Then
+                If TOTCON.ToString.LastIndexOf(",") = TOTCON.ToString.Length - 2 Then
                     arg = 10
                     arg2 = "0"
                 ElseIf RXC.LastIndexOf(",") = RXC.Length - 1 Then
                     arg = 20
                     arg2 = "00"
                 Else
+                    arg = 10
                     arg2 = ""
                 End If
             Else
@@ -437,17 +445,18 @@ Partial Public Class VisualRicevutaFiscale
             TOTAL = EUR1 + EUR2 + EUR3 + EUR4
 
             'NO ERRORE CONVERSIONE SU 1VA DOPO VIRGOLA
-            STRTOTIVA = TOTAL.ToString.Substring(0, TOTAL.ToString.IndexOf(",") + 2)
+            STRTOTIVA = If(TOTAL.ToString.IndexOf(",") < 0, TOTAL.ToString, TOTAL.ToString.Substring(0, TOTAL.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTAL, ",")) = 1 Then
 
-                If STRTOTIVA.LastIndexOf(",") = STRTOTIVA.Length - 2 Then
+                If TOTAL.ToString.LastIndexOf(",") = TOTAL.ToString.Length - 2 Then
                     arg = 10
                     arg2 = "0"
                 ElseIf STRTOTIVA.LastIndexOf(",") = STRTOTIVA.Length - 1 Then
                     arg = 20
                     arg2 = "00"
                 Else
+                    arg = 10
                     arg2 = ""
                 End If
             Else
@@ -460,17 +469,18 @@ Partial Public Class VisualRicevutaFiscale
             ' Multiplying by 1 forces the text fields to numbers. Empty or non-numeric text raises
             ' an error and goes to the handler, so nothing after this line on the page is drawn.
             TOTIVA = TOTAL - TOTCON + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            STR = TOTIVA.ToString.Substring(0, STR.ToString.IndexOf(",") + 2)
+            STR = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTIVA, ",")) = 1 Then
 
-                If STR.LastIndexOf(",") = STR.Length - 2 Then
+                If TOTIVA.ToString.LastIndexOf(",") = TOTIVA.ToString.Length - 2 Then
                     arg = 10
                     arg2 = "0"
                 ElseIf STR.LastIndexOf(",") = STR.Length - 1 Then
                     arg = 20
                     arg2 = "00"
                 Else
+                    arg = 10
                     arg2 = ""
                 End If
             Else
@@ -481,17 +491,18 @@ Partial Public Class VisualRicevutaFiscale
             e.Graphics.DrawString(TOTIVA & arg2, FontBig, Brushes.Black, 700 - Int(TOTIVA.ToString.Length * 5) + arg, 807)
 
             TOTIMP = IMP1 + IMP2 + IMP3 + IMP4
-            RXP = TOTIMP.ToString.Substring(0, TOTIMP.ToString.IndexOf(",") + 2)
+            RXP = If(TOTIMP.ToString.IndexOf(",") < 0, TOTIMP.ToString, TOTIMP.ToString.Substring(0, TOTIMP.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTIMP, ",")) = 1 Then
 
-                If RXP.LastIndexOf(",") = RXP.Length - 2 Then
+                If TOTIMP.ToString.LastIndexOf(",") = TOTIMP.ToString.Length - 2 Then
                     arg = 10
                     arg2 = "0"
                 ElseIf RXP.LastIndexOf(",") = RXP.Length - 1 Then
                     arg = 20
                     arg2 = "00"
                 Else
+                    arg = 10
                     arg2 = ""
                 End If
             Else
