@@ -371,15 +371,16 @@ Partial Public Class zVisualFattura
                     ' gets "0" and moves 10 to the right; for example, 12,5 prints "12,50" at 210
                     ' - 20 + 10 = 200. The substring is used only for its length in the x
                     ' position.
-                    STIVA1 = IIVA1.ToString.Substring(0, IIVA1.ToString.IndexOf(",") + 2)
+                    STIVA1 = If(IIVA1.ToString.IndexOf(",") < 0, IIVA1.ToString, IIVA1.ToString.Substring(0, IIVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(IIVA1, ",")) = 1 Then
-                        If STIVA1.LastIndexOf(",") = STIVA1.Length - 2 Then
+                        If IIVA1.ToString.LastIndexOf(",") = IIVA1.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIVA1.LastIndexOf(",") = STIVA1.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -395,15 +396,16 @@ Partial Public Class zVisualFattura
                     IvaNonOber = "0,00"
                     e.Graphics.DrawString(IvaNonOber & ",00", stdFont10, System.Drawing.Brushes.Black, 300 - (Int(IvaNonOber.ToString.Length) * 5) + Offset, 873)
 
-                    STIVA2 = IIVA2.ToString.Substring(0, IIVA2.ToString.IndexOf(",") + 2)
+                    STIVA2 = If(IIVA2.ToString.IndexOf(",") < 0, IIVA2.ToString, IIVA2.ToString.Substring(0, IIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(IIVA2, ",")) = 1 Then
-                        If STIVA2.LastIndexOf(",") = STIVA2.Length - 2 Then
+                        If IIVA2.ToString.LastIndexOf(",") = IIVA2.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIVA2.LastIndexOf(",") = STIVA2.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -417,15 +419,16 @@ Partial Public Class zVisualFattura
                     ' 180 / 100 * 22 = 39,60.
                     IMPSCO2 = (IIVA2 - IMPSconto2) / 100 * (FIVA2) 'ImpSconto2
                     IMPSCO2 = Math.Round(IMPSCO2, 2, MidpointRounding.AwayFromZero)
-                    STIMPSCO2 = IMPSCO2.ToString.Substring(0, IMPSCO2.ToString.IndexOf(",") + 2)
+                    STIMPSCO2 = If(IMPSCO2.ToString.IndexOf(",") < 0, IMPSCO2.ToString, IMPSCO2.ToString.Substring(0, IMPSCO2.ToString.IndexOf(",") + 2))
                     If UBound(Split(IMPSCO2, ",")) = 1 Then
-                        If STIMPSCO2.LastIndexOf(",") = STIMPSCO2.Length - 2 Then
+                        If IMPSCO2.ToString.LastIndexOf(",") = IMPSCO2.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIMPSCO2.LastIndexOf(",") = STIMPSCO2.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -434,15 +437,16 @@ Partial Public Class zVisualFattura
                     End If
                     e.Graphics.DrawString(IMPSCO2 & Carattere, stdFont10, System.Drawing.Brushes.Black, 300 - (Int(STIMPSCO2.ToString.Length) * 5) + Offset, 895)
 
-                    STIVA3 = IIVA3.ToString.Substring(0, IIVA3.ToString.IndexOf(",") + 2)
+                    STIVA3 = If(IIVA3.ToString.IndexOf(",") < 0, IIVA3.ToString, IIVA3.ToString.Substring(0, IIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(IIVA3, ",")) = 1 Then
-                        If STIVA3.LastIndexOf(",") = STIVA3.Length - 2 Then
+                        If IIVA3.ToString.LastIndexOf(",") = IIVA3.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIVA3.LastIndexOf(",") = STIVA3.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -453,15 +457,16 @@ Partial Public Class zVisualFattura
                     e.Graphics.DrawString(IIVA3 & Carattere, stdFont10, System.Drawing.Brushes.Black, 210 - (Int(STIVA3.ToString.Length) * 5) + Offset, 917)
                     IMPSCO3 = (IIVA3 - IMPSconto3) / 100 * (FIVA3) 'ImpSconto3
                     IMPSCO3 = Math.Round(IMPSCO3, 2, MidpointRounding.AwayFromZero)
-                    STIMPSCO3 = IMPSCO3.ToString.Substring(0, IMPSCO3.ToString.IndexOf(",") + 2)
+                    STIMPSCO3 = If(IMPSCO3.ToString.IndexOf(",") < 0, IMPSCO3.ToString, IMPSCO3.ToString.Substring(0, IMPSCO3.ToString.IndexOf(",") + 2))
                     If UBound(Split(IMPSCO3, ",")) = 1 Then
-                        If STIMPSCO3.LastIndexOf(",") = STIMPSCO3.Length - 2 Then
+                        If IMPSCO3.ToString.LastIndexOf(",") = IMPSCO3.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIMPSCO3.LastIndexOf(",") = STIMPSCO3.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -470,15 +475,16 @@ Partial Public Class zVisualFattura
                     End If
                     e.Graphics.DrawString(IMPSCO3 & Carattere, stdFont10, System.Drawing.Brushes.Black, 300 - (Int(STIMPSCO3.ToString.Length) * 5) + Offset, 917)
 
-                    STIVA4 = IIVA4.ToString.Substring(0, IIVA4.ToString.IndexOf(",") + 2)
+                    STIVA4 = If(IIVA4.ToString.IndexOf(",") < 0, IIVA4.ToString, IIVA4.ToString.Substring(0, IIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(STIVA4, ",")) = 1 Then
-                        If STIVA4.LastIndexOf(",") = STIVA4.Length - 2 Then
+                        If IIVA4.ToString.LastIndexOf(",") = IIVA4.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIVA4.LastIndexOf(",") = STIVA4.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -489,15 +495,16 @@ Partial Public Class zVisualFattura
                     e.Graphics.DrawString(IIVA4 & Carattere, stdFont10, System.Drawing.Brushes.Black, 210 - (Int(STIVA4.ToString.Length) * 5) + Offset, 939)
                     IMPSCO4 = (IIVA4 - IMPSconto4) / 100 * (FIVA4) 'ImpSconto4
                     IMPSCO4 = Math.Round(IMPSCO4, 2, MidpointRounding.AwayFromZero)
-                    STIMPSCO4 = IMPSCO4.ToString.Substring(0, IMPSCO4.ToString.IndexOf(",") + 2)
+                    STIMPSCO4 = If(IMPSCO4.ToString.IndexOf(",") < 0, IMPSCO4.ToString, IMPSCO4.ToString.Substring(0, IMPSCO4.ToString.IndexOf(",") + 2))
                     If UBound(Split(IMPSCO4, ",")) = 1 Then
-                        If STIMPSCO4.LastIndexOf(",") = STIMPSCO4.Length - 2 Then
+                        If IMPSCO4.ToString.LastIndexOf(",") = IMPSCO4.ToString.Length - 2 Then
                             Offset = 10
                             Carattere = "0"
                         ElseIf STIMPSCO4.LastIndexOf(",") = STIMPSCO4.Length - 1 Then
                             Offset = 20
                             Carattere = "00"
                         Else
+                            Offset = 10
                             Carattere = ""
                         End If
                     Else
@@ -513,15 +520,16 @@ Partial Public Class zVisualFattura
             IMPSCO = IMPSconto1 + IMPSconto2 + IMPSconto3 + IMPSconto4
             ' IMPSCO now holds only the discounts of the four rate groups; the running sum from
             ' the loop is replaced.
-            STIMPSCO = IMPSCO.ToString.Substring(0, IMPSCO.ToString.IndexOf(",") + 2)
+            STIMPSCO = If(IMPSCO.ToString.IndexOf(",") < 0, IMPSCO.ToString, IMPSCO.ToString.Substring(0, IMPSCO.ToString.IndexOf(",") + 2))
             If UBound(Split(IMPSCO, ",")) = 1 Then
-                If STIMPSCO.LastIndexOf(",") = STIMPSCO.Length - 2 Then
+                If IMPSCO.ToString.LastIndexOf(",") = IMPSCO.ToString.Length - 2 Then
                     Offset = 10
                     Carattere = "0"
                 ElseIf STIMPSCO.LastIndexOf(",") = STIMPSCO.Length - 1 Then
                     Offset = 20
                     Carattere = "00"
                 Else
+                    Offset = 10
                     Carattere = ""
                 End If
             Else
@@ -532,15 +540,16 @@ Partial Public Class zVisualFattura
 
             'Imponibile TOT
             TOTFat = IIVA1 + IIVA2 + IIVA3 + IIVA4
-            STTOTFat = TOTFat.ToString.Substring(0, TOTFat.ToString.IndexOf(",") + 2)
+            STTOTFat = If(TOTFat.ToString.IndexOf(",") < 0, TOTFat.ToString, TOTFat.ToString.Substring(0, TOTFat.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTFat, ",")) = 1 Then
-                If STTOTFat.LastIndexOf(",") = STTOTFat.Length - 2 Then
+                If TOTFat.ToString.LastIndexOf(",") = TOTFat.ToString.Length - 2 Then
                     Offset = 10
                     Carattere = "0"
                 ElseIf STTOTFat.LastIndexOf(",") = STTOTFat.Length - 1 Then
                     Offset = 20
                     Carattere = "00"
                 Else
+                    Offset = 10
                     Carattere = ""
                 End If
             Else
@@ -553,15 +562,16 @@ Partial Public Class zVisualFattura
             ' to TextBox17. For example, 1000 - 50 + 10 + 0 + 5 = 965. CDbl reads the charges in
             ' the current culture, and an empty box raises an error that jumps to L0.
             TOTNET = TOTFat - IMPSCO + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text * 1) + CDbl(TextBox17.Text * 1)
-            STTOTNET = TOTNET.ToString.Substring(0, STTOTNET.ToString.IndexOf(",") + 2)
+            STTOTNET = If(TOTNET.ToString.IndexOf(",") < 0, TOTNET.ToString, TOTNET.ToString.Substring(0, TOTNET.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTNET, ",")) = 1 Then
-                If STTOTNET.LastIndexOf(",") = STTOTNET.Length - 2 Then
+                If TOTNET.ToString.LastIndexOf(",") = TOTNET.ToString.Length - 2 Then
                     Offset = 10
                     Carattere = "0"
                 ElseIf STTOTNET.LastIndexOf(",") = STTOTNET.Length - 1 Then
                     Offset = 20
                     Carattere = "00"
                 Else
+                    Offset = 10
                     Carattere = ""
                 End If
             Else
@@ -572,15 +582,16 @@ Partial Public Class zVisualFattura
 
             ' Only rates 2 to 4 add VAT. IvaNonOber is always 0 here.
             TOTIVA = IvaNonOber + IMPSCO2 + IMPSCO3 + IMPSCO4
-            STTOTIVA = TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2)
+            STTOTIVA = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTIVA, ",")) = 1 Then
-                If STTOTIVA.LastIndexOf(",") = STTOTIVA.Length - 2 Then
+                If TOTIVA.ToString.LastIndexOf(",") = TOTIVA.ToString.Length - 2 Then
                     Offset = 10
                     Carattere = "0"
                 ElseIf STTOTIVA.LastIndexOf(",") = STTOTIVA.Length - 1 Then
                     Offset = 20
                     Carattere = "00"
                 Else
+                    Offset = 10
                     Carattere = ""
                 End If
 
