@@ -216,15 +216,16 @@ Partial Class zDelOrdinazione
                     ' feeds the x position. For 123,4 ARROT is "123,4" and the amount prints as
                     ' "123,40". With no comma, IndexOf gives -1 and ARROT is just the first
                     ' character.
-                    ARROT = E12.ToString.Substring(0, E12.ToString.IndexOf(",") + 2)
+                    ARROT = If(E12.ToString.IndexOf(",") < 0, E12.ToString, E12.ToString.Substring(0, E12.ToString.IndexOf(",") + 2))
                     If UBound(Split(E12, ",")) = 1 Then
-                        If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                        If E12.ToString.LastIndexOf(",") = E12.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -240,15 +241,16 @@ Partial Class zDelOrdinazione
                     TOTALE_IVA1 = CDbl("0,00")
                     e.Graphics.DrawString(TOTALE_IVA1 & ",00", titleFont1, Brushes.Black, 300 - (Int(TOTALE_IVA1.ToString.Length) * 5) + Offset1, 873)
 
-                    ARROT = E22.ToString.Substring(0, E22.ToString.IndexOf(",") + 2)
+                    ARROT = If(E22.ToString.IndexOf(",") < 0, E22.ToString, E22.ToString.Substring(0, E22.ToString.IndexOf(",") + 2))
                     If UBound(Split(E22, ",")) = 1 Then
-                        If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                        If E22.ToString.LastIndexOf(",") = E22.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -264,15 +266,16 @@ Partial Class zDelOrdinazione
                     ' Midpoints round away from zero, so 1.125 gives 1.13, where the default
                     ' banker's rounding would give 1.12.
                     TOTALE_IVA2 = System.Math.Round(TOTALE_IVA2, 2, MidpointRounding.AwayFromZero)
-                    ARROTD = TOTALE_IVA2.ToString.Substring(0, TOTALE_IVA2.ToString.IndexOf(",") + 2)
+                    ARROTD = If(TOTALE_IVA2.ToString.IndexOf(",") < 0, TOTALE_IVA2.ToString, TOTALE_IVA2.ToString.Substring(0, TOTALE_IVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALE_IVA2, ",")) = 1 Then
-                        If ARROTD.LastIndexOf(",") = ARROTD.Length - 2 Then
+                        If TOTALE_IVA2.ToString.LastIndexOf(",") = TOTALE_IVA2.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROTD.LastIndexOf(",") = ARROTD.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -281,15 +284,16 @@ Partial Class zDelOrdinazione
                     End If
                     e.Graphics.DrawString(TOTALE_IVA2 & tipo_carat, titleFont1, Brushes.Black, 300 - (Int(ARROTD.ToString.Length) * 5) + Offset1, 895)
 
-                    ARROT = E32.ToString.Substring(0, E32.ToString.IndexOf(",") + 2)
+                    ARROT = If(E32.ToString.IndexOf(",") < 0, E32.ToString, E32.ToString.Substring(0, E32.ToString.IndexOf(",") + 2))
                     If UBound(Split(E32, ",")) = 1 Then
-                        If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                        If E32.ToString.LastIndexOf(",") = E32.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -301,15 +305,16 @@ Partial Class zDelOrdinazione
 
                     TOTALE_IVA3 = (E32 - TOTALE_IMPONIBILE_N3) / 100 * FIVA3
                     TOTALE_IVA3 = System.Math.Round(TOTALE_IVA3, 2, MidpointRounding.AwayFromZero)
-                    ARROTD = TOTALE_IVA3.ToString.Substring(0, TOTALE_IVA3.ToString.IndexOf(",") + 2)
+                    ARROTD = If(TOTALE_IVA3.ToString.IndexOf(",") < 0, TOTALE_IVA3.ToString, TOTALE_IVA3.ToString.Substring(0, TOTALE_IVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALE_IVA3, ",")) = 1 Then
-                        If ARROTD.LastIndexOf(",") = ARROTD.Length - 2 Then
+                        If TOTALE_IVA3.ToString.LastIndexOf(",") = TOTALE_IVA3.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROTD.LastIndexOf(",") = ARROTD.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -318,15 +323,16 @@ Partial Class zDelOrdinazione
                     End If
                     e.Graphics.DrawString(TOTALE_IVA3 & tipo_carat, titleFont1, Brushes.Black, 300 - (Int(ARROTD.ToString.Length) * 5) + Offset1, 917)
 
-                    ARROT = E42.ToString.Substring(0, E42.ToString.IndexOf(",") + 2)
+                    ARROT = If(E42.ToString.IndexOf(",") < 0, E42.ToString, E42.ToString.Substring(0, E42.ToString.IndexOf(",") + 2))
                     If UBound(Split(ARROT, ",")) = 1 Then
-                        If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                        If E42.ToString.LastIndexOf(",") = E42.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -338,15 +344,16 @@ Partial Class zDelOrdinazione
 
                     TOTALE_IVA4 = (E42 - TOTALE_IMPONIBILE_N4) / 100 * FIVA4
                     TOTALE_IVA4 = System.Math.Round(TOTALE_IVA4, 2, MidpointRounding.AwayFromZero)
-                    ARROTD = TOTALE_IVA4.ToString.Substring(0, TOTALE_IVA4.ToString.IndexOf(",") + 2)
+                    ARROTD = If(TOTALE_IVA4.ToString.IndexOf(",") < 0, TOTALE_IVA4.ToString, TOTALE_IVA4.ToString.Substring(0, TOTALE_IVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALE_IVA4, ",")) = 1 Then
-                        If ARROTD.LastIndexOf(",") = ARROTD.Length - 2 Then
+                        If TOTALE_IVA4.ToString.LastIndexOf(",") = TOTALE_IVA4.ToString.Length - 2 Then
                             Offset1 = 10
                             tipo_carat = "0"
                         ElseIf ARROTD.LastIndexOf(",") = ARROTD.Length - 1 Then
                             Offset1 = 20
                             tipo_carat = "00"
                         Else
+                            Offset1 = 10
                             tipo_carat = ""
                         End If
                     Else
@@ -362,15 +369,16 @@ Partial Class zDelOrdinazione
             ' This is the sum of cell 7 over rows with one of the four rates only.
             ' TOTALE_IMPONIBILET also counts the other rows but is not printed.
             TOTALE_IMPOSTA = TOTALE_IMPONIBILE_N1 + TOTALE_IMPONIBILE_N2 + TOTALE_IMPONIBILE_N3 + TOTALE_IMPONIBILE_N4
-            ARROT = TOTALE_IMPOSTA.ToString.Substring(0, TOTALE_IMPOSTA.ToString.IndexOf(",") + 2)
+            ARROT = If(TOTALE_IMPOSTA.ToString.IndexOf(",") < 0, TOTALE_IMPOSTA.ToString, TOTALE_IMPOSTA.ToString.Substring(0, TOTALE_IMPOSTA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTALE_IMPOSTA, ",")) = 1 Then
-                If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                If TOTALE_IMPOSTA.ToString.LastIndexOf(",") = TOTALE_IMPOSTA.ToString.Length - 2 Then
                     Offset1 = 10
                     tipo_carat = "0"
                 ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                     Offset1 = 20
                     tipo_carat = "00"
                 Else
+                    Offset1 = 10
                     tipo_carat = ""
                 End If
             Else
@@ -379,15 +387,16 @@ Partial Class zDelOrdinazione
             End If
             e.Graphics.DrawString(TOTALE_IMPOSTA & tipo_carat, titleFont1, Brushes.Black, 250 - (Int(ARROT.ToString.Length) * 5) + Offset1, 807)
             TotaleF = (E12 + E22 + E32 + E42)
-            ARROT = TotaleF.ToString.Substring(0, TotaleF.ToString.IndexOf(",") + 2)
+            ARROT = If(TotaleF.ToString.IndexOf(",") < 0, TotaleF.ToString, TotaleF.ToString.Substring(0, TotaleF.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleF, ",")) = 1 Then
-                If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                If TotaleF.ToString.LastIndexOf(",") = TotaleF.ToString.Length - 2 Then
                     Offset1 = 10
                     tipo_carat = "0"
                 ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                     Offset1 = 20
                     tipo_carat = "00"
                 Else
+                    Offset1 = 10
                     tipo_carat = ""
                 End If
             Else
@@ -400,15 +409,16 @@ Partial Class zDelOrdinazione
             ' non-numeric text throws and goes to uscita. For example, 500 - 50 + 10 + 0 + 5 =
             ' 465.
             FINALE = TotaleF - TOTALE_IMPOSTA + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            ARROTD = FINALE.ToString.Substring(0, FINALE.ToString.IndexOf(",") + 2)
+            ARROTD = If(FINALE.ToString.IndexOf(",") < 0, FINALE.ToString, FINALE.ToString.Substring(0, FINALE.ToString.IndexOf(",") + 2))
             If UBound(Split(FINALE, ",")) = 1 Then
-                If ARROTD.LastIndexOf(",") = ARROTD.Length - 2 Then
+                If FINALE.ToString.LastIndexOf(",") = FINALE.ToString.Length - 2 Then
                     Offset1 = 10
                     tipo_carat = "0"
                 ElseIf ARROTD.LastIndexOf(",") = ARROTD.Length - 1 Then
                     Offset1 = 20
                     tipo_carat = "00"
                 Else
+                    Offset1 = 10
                     tipo_carat = ""
                 End If
             Else
@@ -418,15 +428,16 @@ Partial Class zDelOrdinazione
             e.Graphics.DrawString(FINALE & tipo_carat, titleFont1, Brushes.Black, 700 - (Int(FINALE.ToString.Length) * 5) + Offset1, 807)
 
             FINALETOT = TOTALE_IVA1 + TOTALE_IVA2 + TOTALE_IVA3 + TOTALE_IVA4
-            ARROT = FINALETOT.ToString.Substring(0, FINALETOT.ToString.IndexOf(",") + 2)
+            ARROT = If(FINALETOT.ToString.IndexOf(",") < 0, FINALETOT.ToString, FINALETOT.ToString.Substring(0, FINALETOT.ToString.IndexOf(",") + 2))
             If UBound(Split(FINALETOT, ",")) = 1 Then
-                If ARROT.LastIndexOf(",") = ARROT.Length - 2 Then
+                If FINALETOT.ToString.LastIndexOf(",") = FINALETOT.ToString.Length - 2 Then
                     Offset1 = 10
                     tipo_carat = "0"
                 ElseIf ARROT.LastIndexOf(",") = ARROT.Length - 1 Then
                     Offset1 = 20
                     tipo_carat = "00"
                 Else
+                    Offset1 = 10
                     tipo_carat = ""
                 End If
             Else
