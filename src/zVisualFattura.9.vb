@@ -382,16 +382,17 @@ Partial Public Class zVisualFattura
                 If x = ENDC - 1 Then
                     ' This text is cut to one digit after the comma and is used only to size the x
                     ' offset and the padding suffix.
-                    OkS1 = TotaleImponibile1.ToString.Substring(0, TotaleImponibile1.ToString.IndexOf(",") + 2)
+                    OkS1 = If(TotaleImponibile1.ToString.IndexOf(",") < 0, TotaleImponibile1.ToString, TotaleImponibile1.ToString.Substring(0, TotaleImponibile1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleImponibile1, ",")) = 1 Then
 
-                        If OkS1.LastIndexOf(",") = OkS1.Length - 2 Then
+                        If TotaleImponibile1.ToString.LastIndexOf(",") = TotaleImponibile1.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf OkS1.LastIndexOf(",") = OkS1.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -411,16 +412,17 @@ Partial Public Class zVisualFattura
                     TotaleIVA1 = CType("0,00", Double)
                     e.Graphics.DrawString(TotaleIVA1 & ",00", font2, Brushes.Black, 300 - (Int(CType(TotaleIVA1.ToString.Length, Integer)) * 5) + OkStampaRighe, 873)
 
-                    OkS2 = TotaleImponibile2.ToString.Substring(0, TotaleImponibile2.ToString.IndexOf(",") + 2)
+                    OkS2 = If(TotaleImponibile2.ToString.IndexOf(",") < 0, TotaleImponibile2.ToString, TotaleImponibile2.ToString.Substring(0, TotaleImponibile2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleImponibile2, ",")) = 1 Then
 
-                        If OkS2.LastIndexOf(",") = OkS2.Length - 2 Then
+                        If TotaleImponibile2.ToString.LastIndexOf(",") = TotaleImponibile2.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf OkS2.LastIndexOf(",") = OkS2.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -436,16 +438,17 @@ Partial Public Class zVisualFattura
                     ' decimals, with halves rounded away from zero.
                     TotaleIVA2 = (TotaleImponibile2 - Totaleimposta2) / 100 * FIVA2
                     TotaleIVA2 = Math.Round(TotaleIVA2, 2, MidpointRounding.AwayFromZero)
-                    SpazioIvaA = TotaleIVA2.ToString.Substring(0, TotaleIVA2.ToString.IndexOf(",") + 2)
+                    SpazioIvaA = If(TotaleIVA2.ToString.IndexOf(",") < 0, TotaleIVA2.ToString, TotaleIVA2.ToString.Substring(0, TotaleIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIVA2, ",")) = 1 Then
 
-                        If SpazioIvaA.LastIndexOf(",") = SpazioIvaA.Length - 2 Then
+                        If TotaleIVA2.ToString.LastIndexOf(",") = TotaleIVA2.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf SpazioIvaA.LastIndexOf(",") = SpazioIvaA.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -457,17 +460,18 @@ Partial Public Class zVisualFattura
 
                     e.Graphics.DrawString(TotaleIVA2 & NomeLogo, font2, Brushes.Black, 300 - (Int(CType(SpazioIvaA.ToString.Length, Integer)) * 5) + OkStampaRighe, 895)
 
-                    OkS3 = TotaleImponibile3.ToString.Substring(0, TotaleImponibile3.ToString.IndexOf(",") + 2)
+                    OkS3 = If(TotaleImponibile3.ToString.IndexOf(",") < 0, TotaleImponibile3.ToString, TotaleImponibile3.ToString.Substring(0, TotaleImponibile3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TotaleImponibile3, ",")) = 1 Then
 
-                        If OkS3.LastIndexOf(",") = OkS3.Length - 2 Then
+                        If TotaleImponibile3.ToString.LastIndexOf(",") = TotaleImponibile3.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf OkS3.LastIndexOf(",") = OkS3.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -481,17 +485,18 @@ Partial Public Class zVisualFattura
                     e.Graphics.DrawString(TotaleImponibile3 & NomeLogo, font2, Brushes.Black, 210 - (Int(CType(OkS3.ToString.Length, Integer)) * 5) + OkStampaRighe, 917)
                     TotaleIVA3 = (TotaleImponibile3 - Totaleimposta3) / 100 * FIVA3
                     TotaleIVA3 = Math.Round(TotaleIVA3, 2, MidpointRounding.AwayFromZero)
-                    SpazioIvaB = TotaleIVA3.ToString.Substring(0, TotaleIVA3.ToString.IndexOf(",") + 2)
+                    SpazioIvaB = If(TotaleIVA3.ToString.IndexOf(",") < 0, TotaleIVA3.ToString, TotaleIVA3.ToString.Substring(0, TotaleIVA3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TotaleIVA3, ",")) = 1 Then
 
-                        If SpazioIvaB.LastIndexOf(",") = SpazioIvaB.Length - 2 Then
+                        If TotaleIVA3.ToString.LastIndexOf(",") = TotaleIVA3.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf SpazioIvaB.LastIndexOf(",") = SpazioIvaB.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -501,17 +506,18 @@ Partial Public Class zVisualFattura
                         NomeLogo = ",00"
                     End If
                     e.Graphics.DrawString(TotaleIVA3 & NomeLogo, font2, Brushes.Black, 300 - (Int(CType(SpazioIvaB.ToString.Length, Integer)) * 5) + OkStampaRighe, 917)
-                    OkS4 = TotaleImponibile4.ToString.Substring(0, TotaleImponibile4.ToString.IndexOf(",") + 2)
+                    OkS4 = If(TotaleImponibile4.ToString.IndexOf(",") < 0, TotaleImponibile4.ToString, TotaleImponibile4.ToString.Substring(0, TotaleImponibile4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(OkS4, ",")) = 1 Then
 
-                        If OkS4.LastIndexOf(",") = OkS4.Length - 2 Then
+                        If TotaleImponibile4.ToString.LastIndexOf(",") = TotaleImponibile4.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf OkS4.LastIndexOf(",") = OkS4.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -526,16 +532,17 @@ Partial Public Class zVisualFattura
                     TotaleIVA4 = (TotaleImponibile4 - Totaleimposta4) / 100 * FIVA4
                     TotaleIVA4 = Math.Round(TotaleIVA4, 2, MidpointRounding.AwayFromZero)
 
-                    SpazioIvaA = TotaleIVA4.ToString.Substring(0, TotaleIVA4.ToString.IndexOf(",") + 2)
+                    SpazioIvaA = If(TotaleIVA4.ToString.IndexOf(",") < 0, TotaleIVA4.ToString, TotaleIVA4.ToString.Substring(0, TotaleIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIVA4, ",")) = 1 Then
 
-                        If SpazioIvaA.LastIndexOf(",") = SpazioIvaA.Length - 2 Then
+                        If TotaleIVA4.ToString.LastIndexOf(",") = TotaleIVA4.ToString.Length - 2 Then
                             OkStampaRighe = 10
                             NomeLogo = "0"
                         ElseIf SpazioIvaA.LastIndexOf(",") = SpazioIvaA.Length - 1 Then
                             OkStampaRighe = 20
                             NomeLogo = "00"
                         Else
+                            OkStampaRighe = 10
                             NomeLogo = ""
                         End If
 
@@ -552,17 +559,18 @@ Partial Public Class zVisualFattura
 
 
             TotaleImposta = TotaleIvaFinale + Totaleimposta2 + Totaleimposta3 + Totaleimposta4
-            SpazioIvaA = TotaleImposta.ToString.Substring(0, TotaleImposta.ToString.IndexOf(",") + 2)
+            SpazioIvaA = If(TotaleImposta.ToString.IndexOf(",") < 0, TotaleImposta.ToString, TotaleImposta.ToString.Substring(0, TotaleImposta.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleImposta, ",")) = 1 Then
 
-                If SpazioIvaA.LastIndexOf(",") = SpazioIvaA.Length - 2 Then
+                If TotaleImposta.ToString.LastIndexOf(",") = TotaleImposta.ToString.Length - 2 Then
                     OkStampaRighe = 10
                     NomeLogo = "0"
                 ElseIf SpazioIvaA.LastIndexOf(",") = SpazioIvaA.Length - 1 Then
                     OkStampaRighe = 20
                     NomeLogo = "00"
                 Else
+                    OkStampaRighe = 10
                     NomeLogo = ""
                 End If
 
@@ -579,17 +587,18 @@ Partial Public Class zVisualFattura
             ' TotaleC is the sum of the four per-rate taxable totals, so rows with other rates are
             ' excluded here as well.
             TotaleC = TotaleImponibile1 + TotaleImponibile2 + TotaleImponibile3 + TotaleImponibile4
-            SpazioIvaB = TotaleC.ToString.Substring(0, TotaleC.ToString.IndexOf(",") + 2)
+            SpazioIvaB = If(TotaleC.ToString.IndexOf(",") < 0, TotaleC.ToString, TotaleC.ToString.Substring(0, TotaleC.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleC, ",")) = 1 Then
 
-                If SpazioIvaB.LastIndexOf(",") = SpazioIvaB.Length - 2 Then
+                If TotaleC.ToString.LastIndexOf(",") = TotaleC.ToString.Length - 2 Then
                     OkStampaRighe = 10
                     NomeLogo = "0"
                 ElseIf SpazioIvaB.LastIndexOf(",") = SpazioIvaB.Length - 1 Then
                     OkStampaRighe = 20
                     NomeLogo = "00"
                 Else
+                    OkStampaRighe = 10
                     NomeLogo = ""
                 End If
 
@@ -607,17 +616,18 @@ Partial Public Class zVisualFattura
             TotaleDoc = TotaleC - TotaleImposta + (CType(TextBox15.Text, Double) * 1) + (CType(TextBox16.Text, Double) * 1) + (CType(TextBox17.Text, Double) * 1)
 
 
-            SpazioIva = TotaleDoc.ToString.Substring(0, SpazioIva.ToString.IndexOf(",") + 2)
+            SpazioIva = If(TotaleDoc.ToString.IndexOf(",") < 0, TotaleDoc.ToString, TotaleDoc.ToString.Substring(0, TotaleDoc.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleDoc, ",")) = 1 Then
 
 
-                If SpazioIva.LastIndexOf(",") = SpazioIva.Length - 2 Then
+                If TotaleDoc.ToString.LastIndexOf(",") = TotaleDoc.ToString.Length - 2 Then
                     OkStampaRighe = 10
                     NomeLogo = "0"
                 ElseIf SpazioIva.LastIndexOf(",") = SpazioIva.Length - 1 Then
                     OkStampaRighe = 20
                     NomeLogo = "00"
                 Else
+                    OkStampaRighe = 10
                     NomeLogo = ""
                 End If
 
@@ -632,17 +642,18 @@ Partial Public Class zVisualFattura
             ' Totaleimposta1 is the sum of the recomputed VAT per rate, with the first rate always
             ' contributing zero.
             Totaleimposta1 = TotaleIVA1 + TotaleIVA2 + TotaleIVA3 + TotaleIVA4
-            SpazioIvaB = Totaleimposta1.ToString.Substring(0, Totaleimposta1.ToString.IndexOf(",") + 2)
+            SpazioIvaB = If(Totaleimposta1.ToString.IndexOf(",") < 0, Totaleimposta1.ToString, Totaleimposta1.ToString.Substring(0, Totaleimposta1.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Totaleimposta1, ",")) = 1 Then
 
-                If SpazioIvaB.LastIndexOf(",") = SpazioIvaB.Length - 2 Then
+                If Totaleimposta1.ToString.LastIndexOf(",") = Totaleimposta1.ToString.Length - 2 Then
                     OkStampaRighe = 10
                     NomeLogo = "0"
                 ElseIf SpazioIvaB.LastIndexOf(",") = SpazioIvaB.Length - 1 Then
                     OkStampaRighe = 20
                     NomeLogo = "00"
                 Else
+                    OkStampaRighe = 10
                     NomeLogo = ""
                 End If
 
