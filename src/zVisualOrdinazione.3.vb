@@ -232,15 +232,16 @@ Partial Public Class zVisualOrdinazione
                     ' This keeps the integer part, the comma and one decimal, so 123,45 becomes
                     ' "123,4", and x is measured on that string. A whole number has no comma,
                     ' IndexOf returns -1, and only its first character is kept.
-                    F1valor = FIVA1total.ToString.Substring(0, FIVA1total.ToString.IndexOf(",") + 2)
+                    F1valor = If(FIVA1total.ToString.IndexOf(",") < 0, FIVA1total.ToString, FIVA1total.ToString.Substring(0, FIVA1total.ToString.IndexOf(",") + 2))
                     If (UBound(Split(FIVA1total, ","))) = 1 Then
-                        If F1valor.LastIndexOf(",") = F1valor.Length - 2 Then
+                        If FIVA1total.ToString.LastIndexOf(",") = FIVA1total.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F1valor.LastIndexOf(",") = F1valor.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -262,15 +263,16 @@ Partial Public Class zVisualOrdinazione
                     'valre2
 
                     Dim F2valor As String
-                    F2valor = FIVA2total.ToString.Substring(0, FIVA2total.ToString.IndexOf(",") + 2)
+                    F2valor = If(FIVA2total.ToString.IndexOf(",") < 0, FIVA2total.ToString, FIVA2total.ToString.Substring(0, FIVA2total.ToString.IndexOf(",") + 2))
                     If (UBound(Split(FIVA2total, ","))) = 1 Then
-                        If F2valor.LastIndexOf(",") = F2valor.Length - 2 Then
+                        If FIVA2total.ToString.LastIndexOf(",") = FIVA2total.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F2valor.LastIndexOf(",") = F2valor.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -290,15 +292,16 @@ Partial Public Class zVisualOrdinazione
                     FIVA2parz = Math.Round(FIVA2parz, 2, MidpointRounding.AwayFromZero)
 
                     Dim F2valorb As String
-                    F2valorb = FIVA2parz.ToString.Substring(0, FIVA2parz.ToString.IndexOf(",") + 2)
+                    F2valorb = If(FIVA2parz.ToString.IndexOf(",") < 0, FIVA2parz.ToString, FIVA2parz.ToString.Substring(0, FIVA2parz.ToString.IndexOf(",") + 2))
                     If (UBound(Split(FIVA2parz, ","))) = 1 Then
-                        If F2valorb.LastIndexOf(",") = F2valorb.Length - 2 Then
+                        If FIVA2parz.ToString.LastIndexOf(",") = FIVA2parz.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F2valorb.LastIndexOf(",") = F2valorb.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -309,15 +312,16 @@ Partial Public Class zVisualOrdinazione
 
                     'valre3
                     Dim F3valor As String
-                    F3valor = FIVA3total.ToString.Substring(0, FIVA3total.ToString.IndexOf(",") + 2)
+                    F3valor = If(FIVA3total.ToString.IndexOf(",") < 0, FIVA3total.ToString, FIVA3total.ToString.Substring(0, FIVA3total.ToString.IndexOf(",") + 2))
                     If (UBound(Split(FIVA3total, ","))) = 1 Then
-                        If F3valor.LastIndexOf(",") = F3valor.Length - 2 Then
+                        If FIVA3total.ToString.LastIndexOf(",") = FIVA3total.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F3valor.LastIndexOf(",") = F3valor.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -332,15 +336,16 @@ Partial Public Class zVisualOrdinazione
                     FIVA3parz = (FIVA3total - FIVA3imp) / 100 * FIVA3
                     FIVA3parz = Math.Round(FIVA3parz, 2, MidpointRounding.AwayFromZero)
                     Dim F3valorb As String
-                    F3valorb = FIVA3parz.ToString.Substring(0, FIVA3parz.ToString.IndexOf(",") + 2)
+                    F3valorb = If(FIVA3parz.ToString.IndexOf(",") < 0, FIVA3parz.ToString, FIVA3parz.ToString.Substring(0, FIVA3parz.ToString.IndexOf(",") + 2))
                     If (UBound(Split(FIVA3parz, ","))) = 1 Then
-                        If F3valorb.LastIndexOf(",") = F3valorb.Length - 2 Then
+                        If FIVA3parz.ToString.LastIndexOf(",") = FIVA3parz.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F3valorb.LastIndexOf(",") = F3valorb.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -351,15 +356,16 @@ Partial Public Class zVisualOrdinazione
 
                     'valre4
                     Dim F4valor As String
-                    F4valor = FIVA4total.ToString.Substring(0, FIVA4total.ToString.IndexOf(",") + 2)
+                    F4valor = If(FIVA4total.ToString.IndexOf(",") < 0, FIVA4total.ToString, FIVA4total.ToString.Substring(0, FIVA4total.ToString.IndexOf(",") + 2))
                     If (UBound(Split(F4valor, ","))) = 1 Then
-                        If F4valor.LastIndexOf(",") = F4valor.Length - 2 Then
+                        If FIVA4total.ToString.LastIndexOf(",") = FIVA4total.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F4valor.LastIndexOf(",") = F4valor.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -373,15 +379,16 @@ Partial Public Class zVisualOrdinazione
                     FIVA4parz = (FIVA4total - FIVA4imp) / 100 * FIVA4
                     FIVA4parz = Math.Round(FIVA4parz, 2, MidpointRounding.AwayFromZero)
                     Dim F4valorb As String
-                    F4valorb = FIVA4parz.ToString.Substring(0, FIVA4parz.ToString.IndexOf(",") + 2)
+                    F4valorb = If(FIVA4parz.ToString.IndexOf(",") < 0, FIVA4parz.ToString, FIVA4parz.ToString.Substring(0, FIVA4parz.ToString.IndexOf(",") + 2))
                     If (UBound(Split(FIVA4parz, ","))) = 1 Then
-                        If F4valorb.LastIndexOf(",") = F4valorb.Length - 2 Then
+                        If FIVA4parz.ToString.LastIndexOf(",") = FIVA4parz.ToString.Length - 2 Then
                             spazio = 10
                             spazioc = "0"
                         ElseIf F4valorb.LastIndexOf(",") = F4valorb.Length - 1 Then
                             spazio = 20
                             spazioc = "00"
                         Else
+                            spazio = 10
                             spazioc = ""
                         End If
                     Else
@@ -398,15 +405,16 @@ Partial Public Class zVisualOrdinazione
             ' value.
             FIVAtot = FIVA1imp + FIVA2imp + FIVA3imp + FIVA4imp
             Dim Ftot As String
-            Ftot = FIVAtot.ToString.Substring(0, FIVAtot.ToString.IndexOf(",") + 2)
+            Ftot = If(FIVAtot.ToString.IndexOf(",") < 0, FIVAtot.ToString, FIVAtot.ToString.Substring(0, FIVAtot.ToString.IndexOf(",") + 2))
             If (UBound(Split(FIVAtot, ","))) = 1 Then
-                If Ftot.LastIndexOf(",") = Ftot.Length - 2 Then
+                If FIVAtot.ToString.LastIndexOf(",") = FIVAtot.ToString.Length - 2 Then
                     spazio = 10
                     spazioc = "0"
                 ElseIf Ftot.LastIndexOf(",") = Ftot.Length - 1 Then
                     spazio = 20
                     spazioc = "00"
                 Else
+                    spazio = 10
                     spazioc = ""
                 End If
             Else
@@ -420,15 +428,16 @@ Partial Public Class zVisualOrdinazione
             Dim finale As Object
             finale = FIVA1total + FIVA2total + FIVA3total + FIVA4total
 
-            Fvalor = finale.ToString.Substring(0, finale.ToString.IndexOf(",") + 2)
+            Fvalor = If(finale.ToString.IndexOf(",") < 0, finale.ToString, finale.ToString.Substring(0, finale.ToString.IndexOf(",") + 2))
             If (UBound(Split(finale, ","))) = 1 Then
-                If Fvalor.LastIndexOf(",") = Fvalor.Length - 2 Then
+                If finale.ToString.LastIndexOf(",") = finale.ToString.Length - 2 Then
                     spazio = 10
                     spazioc = "0"
                 ElseIf Fvalor.LastIndexOf(",") = Fvalor.Length - 1 Then
                     spazio = 20
                     spazioc = "00"
                 Else
+                    spazio = 10
                     spazioc = ""
                 End If
             Else
@@ -442,15 +451,16 @@ Partial Public Class zVisualOrdinazione
             ' box raises an error, which jumps to saltoEsr. Everything after this is then skipped,
             ' including the counter reset and the connection close.
             totaledocumento = (finale - FIVAtot) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            Fvalora = totaledocumento.ToString.Substring(0, totaledocumento.ToString.IndexOf(",") + 2)
+            Fvalora = If(totaledocumento.ToString.IndexOf(",") < 0, totaledocumento.ToString, totaledocumento.ToString.Substring(0, totaledocumento.ToString.IndexOf(",") + 2))
             If (UBound(Split(totaledocumento, ","))) = 1 Then
-                If Fvalora.LastIndexOf(",") = Fvalora.Length - 2 Then
+                If totaledocumento.ToString.LastIndexOf(",") = totaledocumento.ToString.Length - 2 Then
                     spazio = 10
                     spazioc = "0"
                 ElseIf Fvalora.LastIndexOf(",") = Fvalora.Length - 1 Then
                     spazio = 20
                     spazioc = "00"
                 Else
+                    spazio = 10
                     spazioc = ""
                 End If
             Else
@@ -462,15 +472,16 @@ Partial Public Class zVisualOrdinazione
             Dim FIVAtot2 As Double
             FIVAtot2 = FIVA1parz + FIVA2parz + FIVA3parz + FIVA4parz
             Dim Ftot2 As String
-            Ftot2 = FIVAtot2.ToString.Substring(0, FIVAtot2.ToString.IndexOf(",") + 2)
+            Ftot2 = If(FIVAtot2.ToString.IndexOf(",") < 0, FIVAtot2.ToString, FIVAtot2.ToString.Substring(0, FIVAtot2.ToString.IndexOf(",") + 2))
             If (UBound(Split(FIVAtot2, ","))) = 1 Then
-                If Ftot2.LastIndexOf(",") = Ftot2.Length - 2 Then
+                If FIVAtot2.ToString.LastIndexOf(",") = FIVAtot2.ToString.Length - 2 Then
                     spazio = 10
                     spazioc = "0"
                 ElseIf Ftot2.LastIndexOf(",") = Ftot2.Length - 1 Then
                     spazio = 20
                     spazioc = "00"
                 Else
+                    spazio = 10
                     spazioc = ""
                 End If
             Else
