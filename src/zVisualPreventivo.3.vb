@@ -237,9 +237,9 @@ Partial Public Class zVisualPreventivo
                     ' imp keeps the text up to the first digit after the comma, and its length
                     ' sets the right-aligned x. For example, 12,5 gives "12,5", and the padding
                     ' makes it print as "12,50".
-                    imp = iv1.ToString.Substring(0, iv1.ToString.IndexOf(",") + 2)
+                    imp = If(iv1.ToString.IndexOf(",") < 0, iv1.ToString, iv1.ToString.Substring(0, iv1.ToString.IndexOf(",") + 2))
                     If UBound(Split(iv1, ",")) = 1 Then
-                        If imp.LastIndexOf(",") = imp.Length - 2 Then
+                        If iv1.ToString.LastIndexOf(",") = iv1.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -247,6 +247,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -263,9 +264,9 @@ Partial Public Class zVisualPreventivo
                     imposta1 = "0,00"
                     e.Graphics.DrawString(imposta1 & ",00", GT, System.Drawing.Brushes.Black, 300 - Int(imposta1.ToString.Length) * 5 + PERC, 873) 'IVA 5 Imponibile
 
-                    imp2 = iv2.ToString.Substring(0, iv2.ToString.IndexOf(",") + 2)
+                    imp2 = If(iv2.ToString.IndexOf(",") < 0, iv2.ToString, iv2.ToString.Substring(0, iv2.ToString.IndexOf(",") + 2))
                     If UBound(Split(iv2, ",")) = 1 Then
-                        If imp2.LastIndexOf(",") = imp2.Length - 2 Then
+                        If iv2.ToString.LastIndexOf(",") = iv2.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -273,6 +274,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -288,9 +290,9 @@ Partial Public Class zVisualPreventivo
                     ' away from zero rather than to even.
                     imposta2 = (iv2 - so12) / 100 * FIVA2
                     imposta2 = Math.Round(imposta2, 2, MidpointRounding.AwayFromZero)
-                    imp3 = imposta2.ToString.Substring(0, imposta2.ToString.IndexOf(",") + 2)
+                    imp3 = If(imposta2.ToString.IndexOf(",") < 0, imposta2.ToString, imposta2.ToString.Substring(0, imposta2.ToString.IndexOf(",") + 2))
                     If UBound(Split(imposta2, ",")) = 1 Then
-                        If imp3.LastIndexOf(",") = imp3.Length - 2 Then
+                        If imposta2.ToString.LastIndexOf(",") = imposta2.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -298,6 +300,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -307,9 +310,9 @@ Partial Public Class zVisualPreventivo
                     End If
                     e.Graphics.DrawString(imposta2 & Sep, GT, System.Drawing.Brushes.Black, 300 - Int(imp3.ToString.Length) * 5 + PERC, 895) 'IVA 5 Imponibile
 
-                    imp4 = iv3.ToString.Substring(0, iv3.ToString.IndexOf(",") + 2)
+                    imp4 = If(iv3.ToString.IndexOf(",") < 0, iv3.ToString, iv3.ToString.Substring(0, iv3.ToString.IndexOf(",") + 2))
                     If UBound(Split(iv3, ",")) = 1 Then
-                        If imp4.LastIndexOf(",") = imp4.Length - 2 Then
+                        If iv3.ToString.LastIndexOf(",") = iv3.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -317,6 +320,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -329,9 +333,9 @@ Partial Public Class zVisualPreventivo
 
                     imposta3 = (iv3 - so13) / 100 * FIVA3
                     imposta3 = Math.Round(imposta3, 2, MidpointRounding.AwayFromZero)
-                    imp5 = imposta3.ToString.Substring(0, imposta3.ToString.IndexOf(",") + 2)
+                    imp5 = If(imposta3.ToString.IndexOf(",") < 0, imposta3.ToString, imposta3.ToString.Substring(0, imposta3.ToString.IndexOf(",") + 2))
                     If UBound(Split(imposta3, ",")) = 1 Then
-                        If imp5.LastIndexOf(",") = imp5.Length - 2 Then
+                        If imposta3.ToString.LastIndexOf(",") = imposta3.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -339,6 +343,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -348,9 +353,9 @@ Partial Public Class zVisualPreventivo
                     End If
                     e.Graphics.DrawString(imposta3 & Sep, GT, System.Drawing.Brushes.Black, 300 - Int(imp5.ToString.Length) * 5 + PERC, 917) 'IVA 0 Imponibile
 
-                    imp0 = iv4.ToString.Substring(0, iv4.ToString.IndexOf(",") + 2)
+                    imp0 = If(iv4.ToString.IndexOf(",") < 0, iv4.ToString, iv4.ToString.Substring(0, iv4.ToString.IndexOf(",") + 2))
                     If UBound(Split(imp0, ",")) = 1 Then
-                        If imp0.LastIndexOf(",") = imp0.Length - 2 Then
+                        If iv4.ToString.LastIndexOf(",") = iv4.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -358,6 +363,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -371,9 +377,9 @@ Partial Public Class zVisualPreventivo
                     imposta4 = (iv4 - so14) / 100 * FIVA4
                     imposta4 = Math.Round(imposta4, 2, MidpointRounding.AwayFromZero)
 
-                    imp0 = imposta4.ToString.Substring(0, imposta4.ToString.IndexOf(",") + 2)
+                    imp0 = If(imposta4.ToString.IndexOf(",") < 0, imposta4.ToString, imposta4.ToString.Substring(0, imposta4.ToString.IndexOf(",") + 2))
                     If UBound(Split(imposta4, ",")) = 1 Then
-                        If imp0.LastIndexOf(",") = imp0.Length - 2 Then
+                        If imposta4.ToString.LastIndexOf(",") = imposta4.ToString.Length - 2 Then
                             PERC = 10
                             Sep = "0"
                         Else
@@ -381,6 +387,7 @@ Partial Public Class zVisualPreventivo
                                 PERC = 20
                                 Sep = "00"
                             Else
+                                PERC = 10
                                 Sep = ""
                             End If
                         End If
@@ -396,9 +403,9 @@ Partial Public Class zVisualPreventivo
             ' totaleP adds up Cells(7) for the four rates, and Som adds up Cells(5). Rows with a
             ' rate outside FIVA1 to FIVA4 are left out of both.
             totaleP = so11 + so12 + so13 + so14
-            T = totaleP.ToString.Substring(0, totaleP.ToString.IndexOf(",") + 2)
+            T = If(totaleP.ToString.IndexOf(",") < 0, totaleP.ToString, totaleP.ToString.Substring(0, totaleP.ToString.IndexOf(",") + 2))
             If UBound(Split(totaleP, ",")) = 1 Then
-                If T.LastIndexOf(",") = T.Length - 2 Then
+                If totaleP.ToString.LastIndexOf(",") = totaleP.ToString.Length - 2 Then
                     PERC = 10
                     Sep = "0"
                 Else
@@ -406,6 +413,7 @@ Partial Public Class zVisualPreventivo
                         PERC = 20
                         Sep = "00"
                     Else
+                        PERC = 10
                         Sep = ""
                     End If
                 End If
@@ -416,9 +424,9 @@ Partial Public Class zVisualPreventivo
             e.Graphics.DrawString(totaleP & Sep, GT, System.Drawing.Brushes.Black, 250 - Int(T.ToString.Length) * 5 + PERC, 807) ' TOTALE
 
             Som = iv1 + iv2 + iv3 + iv4
-            str2 = Som.ToString.Substring(0, Som.ToString.IndexOf(",") + 2)
+            str2 = If(Som.ToString.IndexOf(",") < 0, Som.ToString, Som.ToString.Substring(0, Som.ToString.IndexOf(",") + 2))
             If UBound(Split(Som, ",")) = 1 Then
-                If str2.LastIndexOf(",") = str2.Length - 2 Then
+                If Som.ToString.LastIndexOf(",") = Som.ToString.Length - 2 Then
                     PERC = 10
                     Sep = "0"
                 Else
@@ -426,6 +434,7 @@ Partial Public Class zVisualPreventivo
                         PERC = 20
                         Sep = "00"
                     Else
+                        PERC = 10
                         Sep = ""
                     End If
                 End If
@@ -438,9 +447,9 @@ Partial Public Class zVisualPreventivo
             ' Multiplying by 1 forces the three text boxes into numbers. An empty or non-numeric
             ' box raises an error, and the code jumps to Subend with the page part drawn.
             nettoPag = Som - totaleP + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            str1 = nettoPag.ToString.Substring(0, str1.ToString.IndexOf(",") + 2)
+            str1 = If(nettoPag.ToString.IndexOf(",") < 0, nettoPag.ToString, nettoPag.ToString.Substring(0, nettoPag.ToString.IndexOf(",") + 2))
             If UBound(Split(nettoPag, ",")) = 1 Then
-                If str1.LastIndexOf(",") = str1.Length - 2 Then
+                If nettoPag.ToString.LastIndexOf(",") = nettoPag.ToString.Length - 2 Then
                     PERC = 10
                     Sep = "0"
                 Else
@@ -448,6 +457,7 @@ Partial Public Class zVisualPreventivo
                         PERC = 20
                         Sep = "00"
                     Else
+                        PERC = 10
                         Sep = ""
                     End If
                 End If
@@ -459,9 +469,9 @@ Partial Public Class zVisualPreventivo
 
             ' The total tax is the sum of the four per-rate taxes worked out above.
             imposta0 = imposta1 + imposta2 + imposta3 + imposta4
-            fff = imposta0.ToString.Substring(0, imposta0.ToString.IndexOf(",") + 2)
+            fff = If(imposta0.ToString.IndexOf(",") < 0, imposta0.ToString, imposta0.ToString.Substring(0, imposta0.ToString.IndexOf(",") + 2))
             If UBound(Split(imposta0, ",")) = 1 Then
-                If fff.LastIndexOf(",") = fff.Length - 2 Then
+                If imposta0.ToString.LastIndexOf(",") = imposta0.ToString.Length - 2 Then
                     PERC = 10
                     Sep = "0"
                 Else
@@ -469,6 +479,7 @@ Partial Public Class zVisualPreventivo
                         PERC = 20
                         Sep = "00"
                     Else
+                        PERC = 10
                         Sep = ""
                     End If
                 End If
