@@ -220,17 +220,17 @@ Partial Public Class zVisualRicevutaFiscale
                     Dim wStr1 As String
                     ' The cut keeps up to one digit after the comma. The check assumes ToString
                     ' uses a comma as the decimal separator. With "12,5" the cut stays "12,5" and
-                    ' "0" is appended, printing "12,50". With no comma, IndexOf gives -1, so only
-                    ' the first character is kept.
-                    wStr1 = ImpFiva1.ToString.Substring(0, (ImpFiva1.ToString.IndexOf(",") + 2))
+                    ' "0" is appended, printing "12,50". With no comma, the whole text is kept.
+                    wStr1 = If(ImpFiva1.ToString.IndexOf(",") < 0, ImpFiva1.ToString, ImpFiva1.ToString.Substring(0, (ImpFiva1.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ImpFiva1, ",")) = 1 Then
-                        If wStr1.LastIndexOf(",") = wStr1.Length - 2 Then
+                        If ImpFiva1.ToString.LastIndexOf(",") = ImpFiva1.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr1.LastIndexOf(",") = wStr1.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -245,15 +245,16 @@ Partial Public Class zVisualRicevutaFiscale
                     ivaF1 = "0,00"
                     e.Graphics.DrawString(ivaF1 & ",00", Fnt11, Brushes.Black, CSng(300 - Int(ivaF1.ToString.Length) * 5 + SpazioX), CSng(873))
                     Dim wStr2 As String
-                    wStr2 = ImpFiva2.ToString.Substring(0, (ImpFiva2.ToString.IndexOf(",") + 2))
+                    wStr2 = If(ImpFiva2.ToString.IndexOf(",") < 0, ImpFiva2.ToString, ImpFiva2.ToString.Substring(0, (ImpFiva2.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ImpFiva2, ",")) = 1 Then
-                        If wStr2.LastIndexOf(",") = wStr2.Length - 2 Then
+                        If ImpFiva2.ToString.LastIndexOf(",") = ImpFiva2.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr2.LastIndexOf(",") = wStr2.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -269,15 +270,16 @@ Partial Public Class zVisualRicevutaFiscale
                     ivaF2 = (ImpFiva2 - TotIvai) / 100 * FIVA2
                     ivaF2 = Math.Round(CDbl(ivaF2), 2, MidpointRounding.AwayFromZero)
                     Dim wStr7 As String
-                    wStr7 = ivaF2.ToString.Substring(0, (ivaF2.ToString.IndexOf(",") + 2))
+                    wStr7 = If(ivaF2.ToString.IndexOf(",") < 0, ivaF2.ToString, ivaF2.ToString.Substring(0, (ivaF2.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ivaF2, ",")) = 1 Then
-                        If wStr7.LastIndexOf(",") = wStr7.Length - 2 Then
+                        If ivaF2.ToString.LastIndexOf(",") = ivaF2.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr7.LastIndexOf(",") = wStr7.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -286,15 +288,16 @@ Partial Public Class zVisualRicevutaFiscale
                     End If
                     e.Graphics.DrawString(ivaF2 & VIRGOLA, Fnt11, Brushes.Black, CSng(300 - Int(wStr7.ToString.Length) * 5 + SpazioX), CSng(895))
                     Dim wStr3 As String
-                    wStr3 = ImpFiva3.ToString.Substring(0, (ImpFiva3.ToString.IndexOf(",") + 2))
+                    wStr3 = If(ImpFiva3.ToString.IndexOf(",") < 0, ImpFiva3.ToString, ImpFiva3.ToString.Substring(0, (ImpFiva3.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ImpFiva3, ",")) = 1 Then
-                        If wStr3.LastIndexOf(",") = wStr3.Length - 2 Then
+                        If ImpFiva3.ToString.LastIndexOf(",") = ImpFiva3.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr3.LastIndexOf(",") = wStr3.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -307,15 +310,16 @@ Partial Public Class zVisualRicevutaFiscale
                     ivaF3 = (ImpFiva3 - TotIva3) / 100 * FIVA3
                     ivaF3 = Math.Round(CDbl(ivaF3), 2, MidpointRounding.AwayFromZero)
                     Dim wStr8 As String
-                    wStr8 = ivaF3.ToString.Substring(0, (ivaF3.ToString.IndexOf(",") + 2))
+                    wStr8 = If(ivaF3.ToString.IndexOf(",") < 0, ivaF3.ToString, ivaF3.ToString.Substring(0, (ivaF3.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ivaF3, ",")) = 1 Then
-                        If wStr8.LastIndexOf(",") = wStr8.Length - 2 Then
+                        If ivaF3.ToString.LastIndexOf(",") = ivaF3.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr8.LastIndexOf(",") = wStr8.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -324,15 +328,16 @@ Partial Public Class zVisualRicevutaFiscale
                     End If
                     e.Graphics.DrawString(ivaF3 & VIRGOLA, Fnt11, Brushes.Black, CSng(300 - Int(wStr8.ToString.Length) * 5 + SpazioX), CSng(917))
                     Dim wStr4 As String
-                    wStr4 = ImpFiva4.ToString.Substring(0, (ImpFiva4.ToString.IndexOf(",") + 2))
+                    wStr4 = If(ImpFiva4.ToString.IndexOf(",") < 0, ImpFiva4.ToString, ImpFiva4.ToString.Substring(0, (ImpFiva4.ToString.IndexOf(",") + 2)))
                     If UBound(Split(wStr4, ",")) = 1 Then
-                        If wStr4.LastIndexOf(",") = wStr4.Length - 2 Then
+                        If ImpFiva4.ToString.LastIndexOf(",") = ImpFiva4.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr4.LastIndexOf(",") = wStr4.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -344,15 +349,16 @@ Partial Public Class zVisualRicevutaFiscale
                     ivaF4 = (ImpFiva4 - TotIva4) / 100 * FIVA4
                     ivaF4 = Math.Round(CDbl(ivaF4), 2, MidpointRounding.AwayFromZero)
                     Dim wStr9 As String
-                    wStr9 = ivaF4.ToString.Substring(0, (ivaF4.ToString.IndexOf(",") + 2))
+                    wStr9 = If(ivaF4.ToString.IndexOf(",") < 0, ivaF4.ToString, ivaF4.ToString.Substring(0, (ivaF4.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ivaF4, ",")) = 1 Then
-                        If wStr9.LastIndexOf(",") = wStr9.Length - 2 Then
+                        If ivaF4.ToString.LastIndexOf(",") = ivaF4.ToString.Length - 2 Then
                             SpazioX = 10
                             VIRGOLA = "0"
                         ElseIf wStr9.LastIndexOf(",") = wStr9.Length - 1 Then
                             SpazioX = 20
                             VIRGOLA = "00"
                         Else
+                            SpazioX = 10
                             VIRGOLA = ""
                         End If
                     Else
@@ -367,15 +373,16 @@ Partial Public Class zVisualRicevutaFiscale
             ' of FIVA1 to FIVA4 are left out of this total.
             TotScritto = TotIva + TotIvai + TotIva3 + TotIva4
             Dim wStr10 As String
-            wStr10 = TotScritto.ToString.Substring(0, (TotScritto.ToString.IndexOf(",") + 2))
+            wStr10 = If(TotScritto.ToString.IndexOf(",") < 0, TotScritto.ToString, TotScritto.ToString.Substring(0, (TotScritto.ToString.IndexOf(",") + 2)))
             If UBound(Split(TotScritto, ",")) = 1 Then
-                If wStr10.LastIndexOf(",") = wStr10.Length - 2 Then
+                If TotScritto.ToString.LastIndexOf(",") = TotScritto.ToString.Length - 2 Then
                     SpazioX = 10
                     VIRGOLA = "0"
                 ElseIf wStr10.LastIndexOf(",") = wStr10.Length - 1 Then
                     SpazioX = 20
                     VIRGOLA = "00"
                 Else
+                    SpazioX = 10
                     VIRGOLA = ""
                 End If
             Else
@@ -386,15 +393,16 @@ Partial Public Class zVisualRicevutaFiscale
             ' Declared as Object, so the ToString, Split and arithmetic calls below are
             ' late-bound.
             Dim TotP1 As Object = ImpFiva1 + ImpFiva2 + ImpFiva3 + ImpFiva4
-            wStr11 = TotP1.ToString.Substring(0, (TotP1.ToString.IndexOf(",") + 2))
+            wStr11 = If(TotP1.ToString.IndexOf(",") < 0, TotP1.ToString, TotP1.ToString.Substring(0, (TotP1.ToString.IndexOf(",") + 2)))
             If UBound(Split(TotP1, ",")) = 1 Then
-                If wStr11.LastIndexOf(",") = wStr11.Length - 2 Then
+                If TotP1.ToString.LastIndexOf(",") = TotP1.ToString.Length - 2 Then
                     SpazioX = 10
                     VIRGOLA = "0"
                 ElseIf wStr11.LastIndexOf(",") = wStr11.Length - 1 Then
                     SpazioX = 20
                     VIRGOLA = "00"
                 Else
+                    SpazioX = 10
                     VIRGOLA = ""
                 End If
             Else
@@ -407,15 +415,16 @@ Partial Public Class zVisualRicevutaFiscale
             ' Example: TotP1 122, TotScritto 22, TextBox15 5, TextBox16 0, TextBox17 0 gives 105.
             ' CDbl fails on a blank or non-numeric box, and control then goes to L0.
             DaPagare = CDbl(TotP1 - TotScritto + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
-            wStr17 = DaPagare.ToString.Substring(0, (wStr17.ToString.IndexOf(",") + 2))
+            wStr17 = If(DaPagare.ToString.IndexOf(",") < 0, DaPagare.ToString, DaPagare.ToString.Substring(0, (DaPagare.ToString.IndexOf(",") + 2)))
             If UBound(Split(DaPagare, ",")) = 1 Then
-                If wStr17.LastIndexOf(",") = wStr17.Length - 2 Then
+                If DaPagare.ToString.LastIndexOf(",") = DaPagare.ToString.Length - 2 Then
                     SpazioX = 10
                     VIRGOLA = "0"
                 ElseIf wStr17.LastIndexOf(",") = wStr17.Length - 1 Then
                     SpazioX = 20
                     VIRGOLA = "00"
                 Else
+                    SpazioX = 10
                     VIRGOLA = ""
                 End If
             Else
@@ -426,15 +435,16 @@ Partial Public Class zVisualRicevutaFiscale
             Dim TotImponibili As Double
             TotImponibili = CDbl(ivaF1 + ivaF2 + ivaF3 + ivaF4)
             Dim wStr12 As String
-            wStr12 = TotImponibili.ToString.Substring(0, (TotImponibili.ToString.IndexOf(",") + 2))
+            wStr12 = If(TotImponibili.ToString.IndexOf(",") < 0, TotImponibili.ToString, TotImponibili.ToString.Substring(0, (TotImponibili.ToString.IndexOf(",") + 2)))
             If UBound(Split(TotImponibili, ",")) = 1 Then
-                If wStr12.LastIndexOf(",") = wStr12.Length - 2 Then
+                If TotImponibili.ToString.LastIndexOf(",") = TotImponibili.ToString.Length - 2 Then
                     SpazioX = 10
                     VIRGOLA = "0"
                 ElseIf wStr12.LastIndexOf(",") = wStr12.Length - 1 Then
                     SpazioX = 20
                     VIRGOLA = "00"
                 Else
+                    SpazioX = 10
                     VIRGOLA = ""
                 End If
             Else
