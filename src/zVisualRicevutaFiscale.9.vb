@@ -226,17 +226,18 @@ Partial Public Class zVisualRicevutaFiscale
                     ' This keeps the text up to one digit after the comma, and only its length is
                     ' used for the x offset. With no comma, IndexOf is −1 and just the first
                     ' character is kept. Example: 12,75 gives "12,7"; 12 gives "1".
-                    TotaleImport3 = oivaNzero.ToString.Substring(0, oivaNzero.ToString.IndexOf(",") + 2)
+                    TotaleImport3 = If(oivaNzero.ToString.IndexOf(",") < 0, oivaNzero.ToString, oivaNzero.ToString.Substring(0, oivaNzero.ToString.IndexOf(",") + 2))
                     ' One decimal digit gets "0" added and a shift of 10. No decimals gets ",00"
                     ' added.
                     If UBound(Split(oivaNzero, ",")) = 1 Then
-                        If TotaleImport3.LastIndexOf(",") = TotaleImport3.Length - 2 Then
+                        If oivaNzero.ToString.LastIndexOf(",") = oivaNzero.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf TotaleImport3.LastIndexOf(",") = TotaleImport3.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -252,15 +253,16 @@ Partial Public Class zVisualRicevutaFiscale
                     TotaleImport5 = "0,00"
                     e.Graphics.DrawString(TotaleImport5 & ",00", font10, Brushes.Black, 300 - CInt(TotaleImport5.ToString.Length) * 5 + og, 873)
 
-                    TotaleImport4 = oivaN1.ToString.Substring(0, oivaN1.ToString.IndexOf(",") + 2)
+                    TotaleImport4 = If(oivaN1.ToString.IndexOf(",") < 0, oivaN1.ToString, oivaN1.ToString.Substring(0, oivaN1.ToString.IndexOf(",") + 2))
                     If UBound(Split(oivaN1, ",")) = 1 Then
-                        If TotaleImport4.LastIndexOf(",") = TotaleImport4.Length - 2 Then
+                        If oivaN1.ToString.LastIndexOf(",") = oivaN1.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf TotaleImport4.LastIndexOf(",") = TotaleImport4.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -274,15 +276,16 @@ Partial Public Class zVisualRicevutaFiscale
                     ' to 2.35.
                     TOTALEivaN1 = ((oivaN1 - TOTALEivaN3) / 100) * FIVA2
                     TOTALEivaN1 = Math.Round(TOTALEivaN1, 2, MidpointRounding.AwayFromZero)
-                    Totaleiva1 = TOTALEivaN1.ToString.Substring(0, TOTALEivaN1.ToString.IndexOf(",") + 2)
+                    Totaleiva1 = If(TOTALEivaN1.ToString.IndexOf(",") < 0, TOTALEivaN1.ToString, TOTALEivaN1.ToString.Substring(0, TOTALEivaN1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALEivaN1, ",")) = 1 Then
-                        If Totaleiva1.LastIndexOf(",") = Totaleiva1.Length - 2 Then
+                        If TOTALEivaN1.ToString.LastIndexOf(",") = TOTALEivaN1.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf Totaleiva1.LastIndexOf(",") = Totaleiva1.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -292,15 +295,16 @@ Partial Public Class zVisualRicevutaFiscale
                     e.Graphics.DrawString(TOTALEivaN1 & og1, font10, Brushes.Black, 300 - CInt(Totaleiva1.ToString.Length) * 5 + og, 895)
 
 
-                    TotaleImport4 = oivaN2.ToString.Substring(0, oivaN2.ToString.IndexOf(",") + 2)
+                    TotaleImport4 = If(oivaN2.ToString.IndexOf(",") < 0, oivaN2.ToString, oivaN2.ToString.Substring(0, oivaN2.ToString.IndexOf(",") + 2))
                     If UBound(Split(oivaN2, ",")) = 1 Then
-                        If TotaleImport4.LastIndexOf(",") = TotaleImport4.Length - 2 Then
+                        If oivaN2.ToString.LastIndexOf(",") = oivaN2.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf TotaleImport4.LastIndexOf(",") = TotaleImport4.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -311,15 +315,16 @@ Partial Public Class zVisualRicevutaFiscale
                     e.Graphics.DrawString(oivaN2 & og1, font10, Brushes.Black, 210 - CInt(TotaleImport4.ToString.Length) * 5 + og, 917)
                     TOTALEivaN2 = ((oivaN2 - TOTALEivaN4) / 100) * FIVA3
                     TOTALEivaN2 = Math.Round(TOTALEivaN2, 2, MidpointRounding.AwayFromZero)
-                    Totaleiva2 = TOTALEivaN2.ToString.Substring(0, TOTALEivaN2.ToString.IndexOf(",") + 2)
+                    Totaleiva2 = If(TOTALEivaN2.ToString.IndexOf(",") < 0, TOTALEivaN2.ToString, TOTALEivaN2.ToString.Substring(0, TOTALEivaN2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALEivaN2, ",")) = 1 Then
-                        If Totaleiva2.LastIndexOf(",") = Totaleiva2.Length - 2 Then
+                        If TOTALEivaN2.ToString.LastIndexOf(",") = TOTALEivaN2.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf Totaleiva2.LastIndexOf(",") = Totaleiva2.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -328,15 +333,16 @@ Partial Public Class zVisualRicevutaFiscale
                     End If
                     e.Graphics.DrawString(TOTALEivaN2 & og1, font10, Brushes.Black, 300 - CInt(Totaleiva2.ToString.Length) * 5 + og, 917)
 
-                    TotaleImport4 = oivaN3.ToString.Substring(0, oivaN3.ToString.IndexOf(",") + 2)
+                    TotaleImport4 = If(oivaN3.ToString.IndexOf(",") < 0, oivaN3.ToString, oivaN3.ToString.Substring(0, oivaN3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleImport4, ",")) = 1 Then
-                        If TotaleImport4.LastIndexOf(",") = TotaleImport4.Length - 2 Then
+                        If oivaN3.ToString.LastIndexOf(",") = oivaN3.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf TotaleImport4.LastIndexOf(",") = TotaleImport4.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -347,15 +353,16 @@ Partial Public Class zVisualRicevutaFiscale
                     e.Graphics.DrawString(oivaN3 & og1, font10, Brushes.Black, 210 - CInt(TotaleImport4.ToString.Length) * 5 + og, 939)
                     TOTALEEsenti1 = ((oivaN3 - TOTALEEsenti2) / 100) * FIVA4
                     TOTALEEsenti1 = Math.Round(TOTALEEsenti1, 2, MidpointRounding.AwayFromZero)
-                    Totaleiva3 = TOTALEEsenti1.ToString.Substring(0, TOTALEEsenti1.ToString.IndexOf(",") + 2)
+                    Totaleiva3 = If(TOTALEEsenti1.ToString.IndexOf(",") < 0, TOTALEEsenti1.ToString, TOTALEEsenti1.ToString.Substring(0, TOTALEEsenti1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALEEsenti1, ",")) = 1 Then
-                        If Totaleiva3.LastIndexOf(",") = Totaleiva3.Length - 2 Then
+                        If TOTALEEsenti1.ToString.LastIndexOf(",") = TOTALEEsenti1.ToString.Length - 2 Then
                             og = 10
                             og1 = "0"
                         ElseIf Totaleiva3.LastIndexOf(",") = Totaleiva3.Length - 1 Then
                             og = 20
                             og1 = "00"
                         Else
+                            og = 10
                             og1 = ""
                         End If
                     Else
@@ -370,15 +377,16 @@ Partial Public Class zVisualRicevutaFiscale
 
             ' This uses only rows whose rate matched one of FIVA1–FIVA4.
             TotaleEsenti = VendutoRegalo + TOTALEivaN3 + TOTALEivaN4 + TOTALEEsenti2
-            TotaleFinale = TotaleEsenti.ToString.Substring(0, TotaleEsenti.ToString.IndexOf(",") + 2)
+            TotaleFinale = If(TotaleEsenti.ToString.IndexOf(",") < 0, TotaleEsenti.ToString, TotaleEsenti.ToString.Substring(0, TotaleEsenti.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleEsenti, ",")) = 1 Then
-                If TotaleFinale.LastIndexOf(",") = TotaleFinale.Length - 2 Then
+                If TotaleEsenti.ToString.LastIndexOf(",") = TotaleEsenti.ToString.Length - 2 Then
                     og = 10
                     og1 = "0"
                 ElseIf TotaleFinale.LastIndexOf(",") = TotaleFinale.Length - 1 Then
                     og = 20
                     og1 = "00"
                 Else
+                    og = 10
                     og1 = ""
                 End If
             Else
@@ -390,15 +398,16 @@ Partial Public Class zVisualRicevutaFiscale
             ' Declared as Object, but it always holds the Double sum of column 5 over the matched
             ' rows.
             TOTALENONIMPONIBILE = oivaNzero + oivaN1 + oivaN2 + oivaN3
-            TotaleImport7 = TOTALENONIMPONIBILE.ToString.Substring(0, TOTALENONIMPONIBILE.ToString.IndexOf(",") + 2)
+            TotaleImport7 = If(TOTALENONIMPONIBILE.ToString.IndexOf(",") < 0, TOTALENONIMPONIBILE.ToString, TOTALENONIMPONIBILE.ToString.Substring(0, TOTALENONIMPONIBILE.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTALENONIMPONIBILE, ",")) = 1 Then
-                If TotaleImport7.LastIndexOf(",") = TotaleImport7.Length - 2 Then
+                If TOTALENONIMPONIBILE.ToString.LastIndexOf(",") = TOTALENONIMPONIBILE.ToString.Length - 2 Then
                     og = 10
                     og1 = "0"
                 ElseIf TotaleImport7.LastIndexOf(",") = TotaleImport7.Length - 1 Then
                     og = 20
                     og1 = "00"
                 Else
+                    og = 10
                     og1 = ""
                 End If
             Else
@@ -410,15 +419,16 @@ Partial Public Class zVisualRicevutaFiscale
             ' Multiplying by 1 turns the text boxes into numbers. An empty or non-numeric box
             ' raises an error and goes to errorHandler.
             Totalegeneralerighe = TOTALENONIMPONIBILE - TotaleEsenti + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            TotaleFinale2 = Totalegeneralerighe.ToString.Substring(0, Totalegeneralerighe.ToString.IndexOf(",") + 2)
+            TotaleFinale2 = If(Totalegeneralerighe.ToString.IndexOf(",") < 0, Totalegeneralerighe.ToString, Totalegeneralerighe.ToString.Substring(0, Totalegeneralerighe.ToString.IndexOf(",") + 2))
             If UBound(Split(Totalegeneralerighe, ",")) = 1 Then
-                If TotaleFinale2.LastIndexOf(",") = TotaleFinale2.Length - 2 Then
+                If Totalegeneralerighe.ToString.LastIndexOf(",") = Totalegeneralerighe.ToString.Length - 2 Then
                     og = 10
                     og1 = "0"
                 ElseIf TotaleFinale2.LastIndexOf(",") = TotaleFinale2.Length - 1 Then
                     og = 20
                     og1 = "00"
                 Else
+                    og = 10
                     og1 = ""
                 End If
             Else
@@ -429,15 +439,16 @@ Partial Public Class zVisualRicevutaFiscale
 
             ' Total VAT across all rates. The FIVA1 part is always 0.
             TotaleImport1 = TotaleImport5 + TOTALEivaN1 + TOTALEivaN2 + TOTALEEsenti1
-            TotaleFinale1 = TotaleImport1.ToString.Substring(0, TotaleImport1.ToString.IndexOf(",") + 2)
+            TotaleFinale1 = If(TotaleImport1.ToString.IndexOf(",") < 0, TotaleImport1.ToString, TotaleImport1.ToString.Substring(0, TotaleImport1.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleImport1, ",")) = 1 Then
-                If TotaleFinale1.LastIndexOf(",") = TotaleFinale1.Length - 2 Then
+                If TotaleImport1.ToString.LastIndexOf(",") = TotaleImport1.ToString.Length - 2 Then
                     og = 10
                     og1 = "0"
                 ElseIf TotaleFinale1.LastIndexOf(",") = TotaleFinale1.Length - 1 Then
                     og = 20
                     og1 = "00"
                 Else
+                    og = 10
                     og1 = ""
                 End If
             Else
