@@ -152,9 +152,8 @@ err:
         Dim PREZZOLISTINO As Double
         Dim ALIQUOTA As Integer
 
-        ' The quantity's integer part decides the branch, so "0,5" gives Int 0 and goes to the
-        ' Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero discount, including one below 1 such as "0,5", takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
 
             PREZZOLISTINO = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             TOTIMPONIBILE = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
@@ -173,7 +172,7 @@ err:
         Else
 
             Double.TryParse(TextBox12.Text, copiaimporto)
-            copiaimporto = Math.Round(copiaimporto, 3, MidpointRounding.AwayFromZero).ToString & TESTO1
+            copiaimporto = Math.Round(copiaimporto, 3, MidpointRounding.AwayFromZero)
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(copiaimporto + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * ((DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value) / 100)) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
 
         End If
