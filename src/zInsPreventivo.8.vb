@@ -301,8 +301,8 @@ Partial Public Class zInsPreventivo
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
 
         subtot = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-        ' Int truncates, so a discount below 1 (for example 0,50) takes the no-discount branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero discount, including one below 1 (for example 0,50), takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             Dim sconto As Double
             Dim prezzolistaq As Double
             Dim numero, numero1 As Double
