@@ -108,9 +108,9 @@ bye:
         Dim valoreunitarioconsconto As Object
         Dim ivaunita As Double
 
-        ' Int truncates, so a discount below 1 (for example "0,50") takes the Else branch. A
+        ' Any non-zero discount, including one below 1 (for example "0,50"), takes this branch. A
         ' non-numeric discount raises an error and jumps to bye.
-        If Int(TextBox14.Text) <> 0 Then 'COLONNA 7 - sconto IN convertita in EURO
+        If CDbl(TextBox14.Text) <> 0 Then 'COLONNA 7 - sconto IN convertita in EURO
 
             pzz = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             sc = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
