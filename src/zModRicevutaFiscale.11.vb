@@ -83,11 +83,10 @@ Partial Public Class zModRicevutaFiscale
         ' Troviamo il carrello della riga selezionata su cui andare a verificare le IVA a parte (richieste dal regime forfettario) 
         varCarr = (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value)
         ' Troviamo la quota IVA corrispondente al prodotto (Prezzo*Quantità-Sconto) 
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             ' Mettiamo in via Prioritaria il Prezzo sui cui va' calcolato con senso logico lo Sconto 
             varImponibile = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
-            ' Reached only when the whole part of TextBox14 is not zero; Int truncates, so "0,5"
-            ' takes the Else branch.
+            ' Reached when TextBox14 is not zero, including a discount below 1 such as "0,5".
             varImposta2 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             varImponibile2 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             ' varIva2 is an Integer, so a fractional rate in cell 6 is rounded to a whole number
@@ -103,7 +102,7 @@ Partial Public Class zModRicevutaFiscale
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = varTotale2
         Else
             Double.TryParse(TextBox12.Text, varIva)
-            varIva = Math.Round(varIva, 3, MidpointRounding.AwayFromZero).ToString & TColo2
+            varIva = Math.Round(varIva, 3, MidpointRounding.AwayFromZero)
             ' Unlike the branch above, cell 7 is subtracted per unit before multiplying by cell 1.
             ' For example, price 10, rate 22, cell 7 = 1 and cell 1 = 3 give (10 + 2,2 − 1) × 3 =
             ' 33,6.
