@@ -118,7 +118,7 @@ L0:
 
         totrg1 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
         '///////////////////////////////////////////////////////////////////////////////IF LO SCONTO è PIU DI ZERO
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             totrg2 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             impostarg2 = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             impostarg = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -135,7 +135,7 @@ L0:
             '//////////////////////////////////////////////////SE lo sconto è zero allora
 
             Double.TryParse(TextBox12.Text, pesodouble)
-            pesodouble = Math.Round(pesodouble, 3, MidpointRounding.AwayFromZero).ToString & rep
+            pesodouble = Math.Round(pesodouble, 3, MidpointRounding.AwayFromZero)
             ' Example: 10 + 10 * 0,2 - 0 = 12, times cell 1 = 2, gives 24. Each step is rounded to
             ' two decimals away from zero.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round((pesodouble + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100))) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
