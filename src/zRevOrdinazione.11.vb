@@ -115,8 +115,8 @@ Partial Public Class zRevOrdinazione
         FP = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
 
-        ' Int truncates, so only a fixed discount of at least 1 takes this branch.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero fixed discount, including one below 1, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
 
             'calcolo da prezzo totale fisso e quantità    
             Dim PU As Double
@@ -155,7 +155,7 @@ Partial Public Class zRevOrdinazione
         Else
 
             Double.TryParse(TextBox12.Text, PP)
-            PP = Math.Round(PP, 3, MidpointRounding.AwayFromZero).ToString & cent
+            PP = Math.Round(PP, 3, MidpointRounding.AwayFromZero)
             ' With no fixed discount, the unit price plus VAT is rounded to cents before
             ' multiplying by quantity. Example: price 10, VAT 22, quantity 3 gives 12,20 * 3 =
             ' 36,60.
