@@ -176,12 +176,12 @@ Partial Public Class VisualFatturaR
                 Else 'se la riga riempie
                     Dim RigheStringa, xc, Posc As Integer
                     ' A description of 35 characters or more is cut into 35-character chunks. For
-                    ' example, 50 characters gives Int(50/36)+1 = 2 chunks: characters 0-34, then
+                    ' example, 50 characters gives Int(50/35)+1 = 2 chunks: characters 0-34, then
                     ' the remaining 15 (Posc = 50-35).
-                    RigheStringa = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    RigheStringa = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
                     Posc = 0
                     For xc = 0 To RigheStringa - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > (xc + 1) * 35 Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= (xc + 1) * 35 Then
                             Posc = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * xc, Posc), Fonte10, Brushes.Black, CInt(148) * 1, CInt(280 + xx * 25 - (NumPagParziale - 1) * RigheAssegnatePerPagina * 25) * 1)
                             ' Changing the For counter here moves the next chunk to the next slot.
@@ -276,18 +276,19 @@ Partial Public Class VisualFatturaR
 
                     ' Tal is the amount text up to one digit after the comma. For example, 12.5
                     ' gives "12,5", the comma is second to last, and "0" is appended to print
-                    ' "12,50". With no comma, IndexOf is -1, so Tal is the first character and
+                    ' "12,50". With no comma, Tal is the whole text and
                     ' ",00" is appended. All of this relies on the current culture writing a
                     ' decimal comma.
-                    Tal = SuImp1.ToString.Substring(0, SuImp1.ToString.IndexOf(",") + 2)
+                    Tal = If(SuImp1.ToString.IndexOf(",") < 0, SuImp1.ToString, SuImp1.ToString.Substring(0, SuImp1.ToString.IndexOf(",") + 2))
                     If UBound(Split(SuImp1, ",")) = 1 Then
-                        If Tal.LastIndexOf(",") = Tal.Length - 2 Then
+                        If SuImp1.ToString.LastIndexOf(",") = SuImp1.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Tal.LastIndexOf(",") = Tal.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -305,15 +306,16 @@ Partial Public Class VisualFatturaR
                     SuIva1 = "0,00"
                     e.Graphics.DrawString(SuIva1 & ",00", Fonte10, Brushes.Black, CInt(300 - ((Int(SuIva1.ToString.Length)) * 5) + DaSottrarre) * 1, CInt(873) * 1)
 
-                    Tal = SuImp2.ToString.Substring(0, SuImp2.ToString.IndexOf(",") + 2)
+                    Tal = If(SuImp2.ToString.IndexOf(",") < 0, SuImp2.ToString, SuImp2.ToString.Substring(0, SuImp2.ToString.IndexOf(",") + 2))
                     If UBound(Split(SuImp2, ",")) = 1 Then
-                        If Tal.LastIndexOf(",") = Tal.Length - 2 Then
+                        If SuImp2.ToString.LastIndexOf(",") = SuImp2.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Tal.LastIndexOf(",") = Tal.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -327,15 +329,16 @@ Partial Public Class VisualFatturaR
                     ' halves away from zero. For example, (150-100)/100*22 = 11.
                     SuIva2 = (SuImp2 - SuAli2) / 100 * FIVA2
                     SuIva2 = System.Math.Round(SuIva2, 2, System.MidpointRounding.AwayFromZero)
-                    Ivat = SuIva2.ToString.Substring(0, SuIva2.ToString.IndexOf(",") + 2)
+                    Ivat = If(SuIva2.ToString.IndexOf(",") < 0, SuIva2.ToString, SuIva2.ToString.Substring(0, SuIva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(SuIva2, ",")) = 1 Then
-                        If Ivat.LastIndexOf(",") = Ivat.Length - 2 Then
+                        If SuIva2.ToString.LastIndexOf(",") = SuIva2.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Ivat.LastIndexOf(",") = Ivat.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -344,15 +347,16 @@ Partial Public Class VisualFatturaR
                     End If
                     e.Graphics.DrawString(SuIva2 & Imp, Fonte10, Brushes.Black, CInt(300 - ((Int(Ivat.ToString.Length)) * 5) + DaSottrarre) * 1, CInt(895) * 1)
 
-                    Tal = SuImp3.ToString.Substring(0, SuImp3.ToString.IndexOf(",") + 2)
+                    Tal = If(SuImp3.ToString.IndexOf(",") < 0, SuImp3.ToString, SuImp3.ToString.Substring(0, SuImp3.ToString.IndexOf(",") + 2))
                     If UBound(Split(SuImp3, ",")) = 1 Then
-                        If Tal.LastIndexOf(",") = Tal.Length - 2 Then
+                        If SuImp3.ToString.LastIndexOf(",") = SuImp3.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Tal.LastIndexOf(",") = Tal.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -364,15 +368,16 @@ Partial Public Class VisualFatturaR
                     e.Graphics.DrawString(SuImp3 & Imp, Fonte10, Brushes.Black, CInt(210 - ((Int(Tal.ToString.Length)) * 5) + DaSottrarre) * 1, CInt(917) * 1)
                     SuIva3 = (SuImp3 - SuAli3) / 100 * FIVA3
                     SuIva3 = System.Math.Round(SuIva3, 2, System.MidpointRounding.AwayFromZero)
-                    Iva3 = SuIva3.ToString.Substring(0, SuIva3.ToString.IndexOf(",") + 2)
+                    Iva3 = If(SuIva3.ToString.IndexOf(",") < 0, SuIva3.ToString, SuIva3.ToString.Substring(0, SuIva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(SuIva3, ",")) = 1 Then
-                        If Iva3.LastIndexOf(",") = Iva3.Length - 2 Then
+                        If SuIva3.ToString.LastIndexOf(",") = SuIva3.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Iva3.LastIndexOf(",") = Iva3.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -381,15 +386,16 @@ Partial Public Class VisualFatturaR
                     End If
                     e.Graphics.DrawString(SuIva3 & Imp, Fonte10, Brushes.Black, CInt(300 - ((Int(Iva3.ToString.Length)) * 5) + DaSottrarre) * 1, CInt(917) * 1)
 
-                    Tal = SuImp4.ToString.Substring(0, SuImp4.ToString.IndexOf(",") + 2)
+                    Tal = If(SuImp4.ToString.IndexOf(",") < 0, SuImp4.ToString, SuImp4.ToString.Substring(0, SuImp4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Tal, ",")) = 1 Then
-                        If Tal.LastIndexOf(",") = Tal.Length - 2 Then
+                        If SuImp4.ToString.LastIndexOf(",") = SuImp4.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Tal.LastIndexOf(",") = Tal.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -401,15 +407,16 @@ Partial Public Class VisualFatturaR
                     e.Graphics.DrawString(SuImp4 & Imp, Fonte10, Brushes.Black, CInt(210 - ((Int(Tal.ToString.Length)) * 5) + DaSottrarre) * 1, CInt(939) * 1)
                     SuIva4 = (SuImp4 - SuAli4) / 100 * FIVA4
                     SuIva4 = System.Math.Round(SuIva4, 2, System.MidpointRounding.AwayFromZero)
-                    Tal2 = SuIva4.ToString.Substring(0, SuIva4.ToString.IndexOf(",") + 2)
+                    Tal2 = If(SuIva4.ToString.IndexOf(",") < 0, SuIva4.ToString, SuIva4.ToString.Substring(0, SuIva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(SuIva4, ",")) = 1 Then
-                        If Tal2.LastIndexOf(",") = Tal2.Length - 2 Then
+                        If SuIva4.ToString.LastIndexOf(",") = SuIva4.ToString.Length - 2 Then
                             DaSottrarre = 10
                             Imp = "0"
                         ElseIf Tal2.LastIndexOf(",") = Tal2.Length - 1 Then
                             DaSottrarre = 20
                             Imp = "00"
                         Else
+                            DaSottrarre = 10
                             Imp = ""
                         End If
                     Else
@@ -426,15 +433,16 @@ Partial Public Class VisualFatturaR
             ' are left out.
             SuImponib = SuAli1 + SuAli2 + SuAli3 + SuAli4
             Dim TempImp As String
-            TempImp = SuImponib.ToString.Substring(0, SuImponib.ToString.IndexOf(",") + 2)
+            TempImp = If(SuImponib.ToString.IndexOf(",") < 0, SuImponib.ToString, SuImponib.ToString.Substring(0, SuImponib.ToString.IndexOf(",") + 2))
             If UBound(Split(SuImponib, ",")) = 1 Then
-                If TempImp.LastIndexOf(",") = TempImp.Length - 2 Then
+                If SuImponib.ToString.LastIndexOf(",") = SuImponib.ToString.Length - 2 Then
                     DaSottrarre = 10
                     Imp = "0"
                 ElseIf TempImp.LastIndexOf(",") = TempImp.Length - 1 Then
                     DaSottrarre = 20
                     Imp = "00"
                 Else
+                    DaSottrarre = 10
                     Imp = ""
                 End If
             Else
@@ -444,15 +452,16 @@ Partial Public Class VisualFatturaR
             e.Graphics.DrawString(SuImponib & (Imp), Fonte10, Brushes.Black, CInt(250 - (Int(TempImp.ToString.Length) * 5) + DaSottrarre) * 1, CInt(807) * 1)
 
             Imponib = SuImp1 + SuImp2 + SuImp3 + SuImp4
-            SuImponibile = Imponib.ToString.Substring(0, Imponib.ToString.IndexOf(",") + 2)
+            SuImponibile = If(Imponib.ToString.IndexOf(",") < 0, Imponib.ToString, Imponib.ToString.Substring(0, Imponib.ToString.IndexOf(",") + 2))
             If UBound(Split(Imponib, ",")) = 1 Then
-                If SuImponibile.LastIndexOf(",") = SuImponibile.Length - 2 Then
+                If Imponib.ToString.LastIndexOf(",") = Imponib.ToString.Length - 2 Then
                     DaSottrarre = 10
                     Imp = "0"
                 ElseIf SuImponibile.LastIndexOf(",") = SuImponibile.Length - 1 Then
                     DaSottrarre = 20
                     Imp = "00"
                 Else
+                    DaSottrarre = 10
                     Imp = ""
                 End If
             Else
@@ -464,15 +473,16 @@ Partial Public Class VisualFatturaR
             ' Multiplying by 1 converts the text boxes to numbers. Non-numeric text raises an
             ' error and goes to GestErr.
             Raf1 = CDbl(Imponib - SuImponib + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1))
-            RF1 = Raf1.ToString.Substring(0, Raf1.ToString.IndexOf(",") + 2)
+            RF1 = If(Raf1.ToString.IndexOf(",") < 0, Raf1.ToString, Raf1.ToString.Substring(0, Raf1.ToString.IndexOf(",") + 2))
             If UBound(Split(Raf1, ",")) = 1 Then
-                If RF1.LastIndexOf(",") = RF1.Length - 2 Then
+                If Raf1.ToString.LastIndexOf(",") = Raf1.ToString.Length - 2 Then
                     DaSottrarre = 10
                     Imp = "0"
                 ElseIf RF1.LastIndexOf(",") = RF1.Length - 1 Then
                     DaSottrarre = 20
                     Imp = "00"
                 Else
+                    DaSottrarre = 10
                     Imp = ""
                 End If
             Else
@@ -482,15 +492,16 @@ Partial Public Class VisualFatturaR
             e.Graphics.DrawString(Raf1 & (Imp), Fonte10, Brushes.Black, CInt(700 - (Int(Raf1.ToString.Length) * 5) + DaSottrarre) * 1, CInt(807) * 1)
 
             TempString = SuIva1 + SuIva2 + SuIva3 + SuIva4
-            TotRiep = TempString.ToString.Substring(0, TempString.ToString.IndexOf(",") + 2)
+            TotRiep = If(TempString.ToString.IndexOf(",") < 0, TempString.ToString, TempString.ToString.Substring(0, TempString.ToString.IndexOf(",") + 2))
             If UBound(Split(TempString, ",")) = 1 Then
-                If TotRiep.LastIndexOf(",") = TotRiep.Length - 2 Then
+                If TempString.ToString.LastIndexOf(",") = TempString.ToString.Length - 2 Then
                     DaSottrarre = 10
                     Imp = "0"
                 ElseIf TotRiep.LastIndexOf(",") = TotRiep.Length - 1 Then
                     DaSottrarre = 20
                     Imp = "00"
                 Else
+                    DaSottrarre = 10
                     Imp = ""
                 End If
             Else
