@@ -177,11 +177,11 @@ Partial Public Class VisualRicevutaFiscale
 
                 Else 'Se è troppo lungo gestire la stampa
                     ' A long description is cut into 35-character chunks. A length of 80 gives
-                    ' Int(80/36)+1 = 3 lines of 35, 35 and 10 characters.
-                    RigheConBordi = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36)) + 1
+                    ' Int(80/35)+1 = 3 lines of 35, 35 and 10 characters.
+                    RigheConBordi = Int((DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35)) + 1
                     N1Riga = 0 'SONO CORRETTI
                     For GruppoCorrente = 0 To RigheConBordi - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((GruppoCorrente + 1) * 35) Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= ((GruppoCorrente + 1) * 35) Then
                             N1Riga = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * GruppoCorrente, N1Riga), FontNumeriMedio, Brushes.Black, 148, 280 + I * 25 - (NumPagParziale - 1) * RigheAssegnatePerPagina * 25)
                             I = I + 1
@@ -289,7 +289,7 @@ Partial Public Class VisualRicevutaFiscale
                     ' Cutting after the first decimal digit relies on a comma decimal separator.
                     ' The shortened text is used for positioning and padding only: 12,75 gives
                     ' "12,7".
-                    StrParz1 = ParzTot1.ToString.Substring(0, ParzTot1.ToString.IndexOf(",") + 2)
+                    StrParz1 = If(ParzTot1.ToString.IndexOf(",") < 0, ParzTot1.ToString, ParzTot1.ToString.Substring(0, ParzTot1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ParzTot1, ",")) = 1 Then
                         If StrParz1.LastIndexOf(",") = (StrParz1.Length - 2) Then
@@ -315,7 +315,7 @@ Partial Public Class VisualRicevutaFiscale
                     e.Graphics.DrawString(TotoneIVA1 & ",00", FontNumeriMedio, Brushes.Black, 300 - Int(TotoneIVA1.ToString.Length) * 5 + PiccoloBordo, 767 + 106)
 
 
-                    StrParz2 = ParzTot2.ToString.Substring(0, ParzTot2.ToString.IndexOf(",") + 2)
+                    StrParz2 = If(ParzTot2.ToString.IndexOf(",") < 0, ParzTot2.ToString, ParzTot2.ToString.Substring(0, ParzTot2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ParzTot2, ",")) = 1 Then
                         If StrParz2.LastIndexOf(",") = (StrParz2.Length - 2) Then
@@ -337,7 +337,7 @@ Partial Public Class VisualRicevutaFiscale
                     ' from zero to cents. For example, (122 - 0) / 100 × 22 = 26,84.
                     TotoneIVA2 = ((ParzTot2 - ImpVend3) / 100) * FIVA2
                     TotoneIVA2 = Math.Round(TotoneIVA2, 2, MidpointRounding.AwayFromZero)
-                    StrIVA2 = TotoneIVA2.ToString.Substring(0, TotoneIVA2.ToString.IndexOf(",") + 2)
+                    StrIVA2 = If(TotoneIVA2.ToString.IndexOf(",") < 0, TotoneIVA2.ToString, TotoneIVA2.ToString.Substring(0, TotoneIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotoneIVA2, ",")) = 1 Then
                         If StrIVA2.LastIndexOf(",") = (StrIVA2.Length - 2) Then
                             PiccoloBordo = 10
@@ -355,7 +355,7 @@ Partial Public Class VisualRicevutaFiscale
                     e.Graphics.DrawString(TotoneIVA2 & EuroCent, FontNumeriMedio, Brushes.Black, 300 - Int(StrIVA2.ToString.Length) * 5 + PiccoloBordo, 767 + 128)
 
 
-                    StrParz3 = ParzTot3.ToString.Substring(0, ParzTot3.ToString.IndexOf(",") + 2)
+                    StrParz3 = If(ParzTot3.ToString.IndexOf(",") < 0, ParzTot3.ToString, ParzTot3.ToString.Substring(0, ParzTot3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ParzTot3, ",")) = 1 Then
                         If StrParz3.LastIndexOf(",") = (StrParz3.Length - 2) Then
                             PiccoloBordo = 10
@@ -375,7 +375,7 @@ Partial Public Class VisualRicevutaFiscale
 
                     TotoneIVA3 = ((ParzTot3 - ImpVend4) / 100) * FIVA3
                     TotoneIVA3 = Math.Round(TotoneIVA3, 2, MidpointRounding.AwayFromZero)
-                    StrIVA3 = TotoneIVA3.ToString.Substring(0, TotoneIVA3.ToString.IndexOf(",") + 2)
+                    StrIVA3 = If(TotoneIVA3.ToString.IndexOf(",") < 0, TotoneIVA3.ToString, TotoneIVA3.ToString.Substring(0, TotoneIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotoneIVA3, ",")) = 1 Then
                         If StrIVA3.LastIndexOf(",") = (StrIVA3.Length - 2) Then
                             PiccoloBordo = 10
@@ -392,7 +392,7 @@ Partial Public Class VisualRicevutaFiscale
                     End If
                     e.Graphics.DrawString(TotoneIVA3 & EuroCent, FontNumeriMedio, Brushes.Black, 300 - Int(StrIVA3.ToString.Length) * 5 + PiccoloBordo, 767 + 150)
 
-                    StrParz4 = ParzTot4.ToString.Substring(0, ParzTot4.ToString.IndexOf(",") + 2)
+                    StrParz4 = If(ParzTot4.ToString.IndexOf(",") < 0, ParzTot4.ToString, ParzTot4.ToString.Substring(0, ParzTot4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(StrParz4, ",")) = 1 Then
                         If StrParz4.LastIndexOf(",") = (StrParz4.Length - 2) Then
@@ -413,7 +413,7 @@ Partial Public Class VisualRicevutaFiscale
 
                     TotoneIVA4 = ((ParzTot4 - ImpVend5) / 100) * FIVA4
                     TotoneIVA4 = Math.Round(TotoneIVA4, 2, MidpointRounding.AwayFromZero)
-                    StrIVA4 = TotoneIVA4.ToString.Substring(0, TotoneIVA4.ToString.IndexOf(",") + 2)
+                    StrIVA4 = If(TotoneIVA4.ToString.IndexOf(",") < 0, TotoneIVA4.ToString, TotoneIVA4.ToString.Substring(0, TotoneIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotoneIVA4, ",")) = 1 Then
                         If StrIVA4.LastIndexOf(",") = (StrIVA4.Length - 2) Then
                             PiccoloBordo = 10
@@ -434,7 +434,7 @@ Partial Public Class VisualRicevutaFiscale
 
             ' This total covers only the four rate groups.
             ImpVend1 = ImpVend2 + ImpVend3 + ImpVend4 + ImpVend5
-            StrImpVend = ImpVend1.ToString.Substring(0, ImpVend1.ToString.IndexOf(",") + 2)
+            StrImpVend = If(ImpVend1.ToString.IndexOf(",") < 0, ImpVend1.ToString, ImpVend1.ToString.Substring(0, ImpVend1.ToString.IndexOf(",") + 2))
 
             If UBound(Split(ImpVend1, ",")) = 1 Then
                 If StrImpVend.LastIndexOf(",") = (StrImpVend.Length - 2) Then
@@ -454,7 +454,7 @@ Partial Public Class VisualRicevutaFiscale
 
             ' The sum is kept in an Object but holds a Double.
             TotaleFinale = ParzTot1 + ParzTot2 + ParzTot3 + ParzTot4
-            Tot0ne = TotaleFinale.ToString.Substring(0, TotaleFinale.ToString.IndexOf(",") + 2)
+            Tot0ne = If(TotaleFinale.ToString.IndexOf(",") < 0, TotaleFinale.ToString, TotaleFinale.ToString.Substring(0, TotaleFinale.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFinale, ",")) = 1 Then
                 If Tot0ne.LastIndexOf(",") = (Tot0ne.Length - 2) Then
                     PiccoloBordo = 10
@@ -474,7 +474,7 @@ Partial Public Class VisualRicevutaFiscale
             ' Multiplying by 1 forces a numeric conversion of the text boxes. An empty or
             ' non-numeric box raises an error and jumps to ErrorHandler.
             ValoreContanti = TotaleFinale - ImpVend1 + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            StrContanti = ValoreContanti.ToString.Substring(0, StrContanti.ToString.IndexOf(",") + 2)
+            StrContanti = If(ValoreContanti.ToString.IndexOf(",") < 0, ValoreContanti.ToString, ValoreContanti.ToString.Substring(0, ValoreContanti.ToString.IndexOf(",") + 2))
             If UBound(Split(ValoreContanti, ",")) = 1 Then
                 If StrContanti.LastIndexOf(",") = (StrContanti.Length - 2) Then
                     PiccoloBordo = 10
@@ -492,7 +492,7 @@ Partial Public Class VisualRicevutaFiscale
             e.Graphics.DrawString(ValoreContanti & EuroCent, FontNumeriMedio, Brushes.Black, 700 - Int(ValoreContanti.ToString.Length) * 5 + PiccoloBordo, 767 + 40)
 
             TotoneIVA = TotoneIVA1 + TotoneIVA2 + TotoneIVA3 + TotoneIVA4
-            TotioneIVA = TotoneIVA.ToString.Substring(0, TotoneIVA.ToString.IndexOf(",") + 2)
+            TotioneIVA = If(TotoneIVA.ToString.IndexOf(",") < 0, TotoneIVA.ToString, TotoneIVA.ToString.Substring(0, TotoneIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(TotoneIVA, ",")) = 1 Then
                 If TotioneIVA.LastIndexOf(",") = (TotioneIVA.Length - 2) Then
                     PiccoloBordo = 10
