@@ -178,11 +178,11 @@ Partial Public Class zModRicevutaFiscale
                     Dim RigheD As Integer
                     Dim qt As Integer
                     ' The description is cut into 35-character chunks. For example, a length of 80
-                    ' gives Int(80/36)+1 = 3 chunks: 0-34, 35-69, and 70-79 with qt = 10.
-                    RigheD = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1
+                    ' gives Int(80/35)+1 = 3 chunks: 0-34, 35-69, and 70-79 with qt = 10.
+                    RigheD = Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1
                     qt = 0
                     For k As Integer = 0 To RigheD - 1
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > (k + 1) * 35 Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= (k + 1) * 35 Then
                             qt = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * k, qt), Font10, Brushes.Black, 148, 280 + i * 25 - (NumPagParziale - 1) * RigheAssegnatePerPagina * 25)
                             ' Changing the For variable inside the loop is allowed in VB. Each
@@ -274,7 +274,7 @@ Partial Public Class zModRicevutaFiscale
                     ' CSTR2 is the total cut one digit after the comma. It only sets the width
                     ' used for alignment. For example, 12,5 gives CSTR2 "12,5" and LL = Length-2,
                     ' so "0" is added and 12,50 is printed.
-                    CSTR2 = TOTFIVA1.ToString.Substring(0, TOTFIVA1.ToString.IndexOf(",") + 2)
+                    CSTR2 = If(TOTFIVA1.ToString.IndexOf(",") < 0, TOTFIVA1.ToString, TOTFIVA1.ToString.Substring(0, TOTFIVA1.ToString.IndexOf(",") + 2))
                     ' One decimal gets "0" (+10 px), a trailing comma gets "00" (+20 px), and no
                     ' comma gets ",00". The same padding rule repeats for every amount below.
                     If UBound(Split(TOTFIVA1, ",")) = 1 Then
@@ -303,7 +303,7 @@ Partial Public Class zModRicevutaFiscale
                     TOT2 = "0,00"
                     e.Graphics.DrawString(TOT2 & ",00", Font10, Brushes.Black, 300 - Int(TOT2.ToString.Length) * 5 + SpazioInt, 873)
                     '''FIVA2'''
-                    CSTRK2 = TOTFIVA2.ToString.Substring(0, TOTFIVA2.ToString.IndexOf(",") + 2)
+                    CSTRK2 = If(TOTFIVA2.ToString.IndexOf(",") < 0, TOTFIVA2.ToString, TOTFIVA2.ToString.Substring(0, TOTFIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTFIVA2, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
                         If LL = CSTRK2.Length - 2 Then
@@ -328,7 +328,7 @@ Partial Public Class zModRicevutaFiscale
                     CALCij2 = (TOTFIVA2 - TEST2) / 100 * FIVA2
                     ' Rounded to cents, with halves going away from zero.
                     CALCij2 = Math.Round(CALCij2, 2, MidpointRounding.AwayFromZero)
-                    CSTRK2 = CALCij2.ToString.Substring(0, CALCij2.ToString.IndexOf(",") + 2)
+                    CSTRK2 = If(CALCij2.ToString.IndexOf(",") < 0, CALCij2.ToString, CALCij2.ToString.Substring(0, CALCij2.ToString.IndexOf(",") + 2))
                     If UBound(Split(CALCij2, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
                         If LL = CSTRK2.Length - 2 Then
@@ -348,7 +348,7 @@ Partial Public Class zModRicevutaFiscale
                     End If
                     e.Graphics.DrawString(CALCij2 & SpazioStr, Font10, Brushes.Black, 300 - Int(CSTRK2.ToString.Length) * 5 + SpazioInt, 895)
                     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-                    CSTRK2 = TOTFIVA3.ToString.Substring(0, TOTFIVA3.ToString.IndexOf(",") + 2)
+                    CSTRK2 = If(TOTFIVA3.ToString.IndexOf(",") < 0, TOTFIVA3.ToString, TOTFIVA3.ToString.Substring(0, TOTFIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTFIVA3, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
                         If LL = CSTRK2.Length - 2 Then
@@ -370,7 +370,7 @@ Partial Public Class zModRicevutaFiscale
                     e.Graphics.DrawString(TOTFIVA3 & SpazioStr, Font10, Brushes.Black, 210 - Int(CSTRK2.ToString.Length) * 5 + SpazioInt, 917)
                     CALCij23 = (TOTFIVA3 - TEST3) / 100 * FIVA3
                     CALCij23 = Math.Round(CALCij23, 2, MidpointRounding.AwayFromZero)
-                    CSTRK23 = CALCij23.ToString.Substring(0, CALCij23.ToString.IndexOf(",") + 2)
+                    CSTRK23 = If(CALCij23.ToString.IndexOf(",") < 0, CALCij23.ToString, CALCij23.ToString.Substring(0, CALCij23.ToString.IndexOf(",") + 2))
                     If UBound(Split(CALCij23, ",")) = 1 Then
                         LL = CSTRK23.LastIndexOf(",")
                         If LL = CSTRK23.Length - 2 Then
@@ -390,7 +390,7 @@ Partial Public Class zModRicevutaFiscale
                     End If
                     e.Graphics.DrawString(CALCij23 & SpazioStr, Font10, Brushes.Black, 300 - Int(CSTRK23.ToString.Length) * 5 + SpazioInt, 917)
                     ''''''''''''''''''''''''''''''''''''''''''
-                    CSTRK2 = TOTFIVA4.ToString.Substring(0, TOTFIVA4.ToString.IndexOf(",") + 2)
+                    CSTRK2 = If(TOTFIVA4.ToString.IndexOf(",") < 0, TOTFIVA4.ToString, TOTFIVA4.ToString.Substring(0, TOTFIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(CSTRK2, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
                         If LL = CSTRK2.Length - 2 Then
@@ -412,7 +412,7 @@ Partial Public Class zModRicevutaFiscale
                     e.Graphics.DrawString(TOTFIVA4 & SpazioStr, Font10, Brushes.Black, 210 - Int(CSTRK2.ToString.Length) * 5 + SpazioInt, 939)
                     CALCij24 = (TOTFIVA4 - TEST4) / 100 * FIVA4
                     CALCij24 = Math.Round(CALCij24, 2, MidpointRounding.AwayFromZero)
-                    CSTRk24 = CALCij24.ToString.Substring(0, CALCij24.ToString.IndexOf(",") + 2)
+                    CSTRk24 = If(CALCij24.ToString.IndexOf(",") < 0, CALCij24.ToString, CALCij24.ToString.Substring(0, CALCij24.ToString.IndexOf(",") + 2))
                     If UBound(Split(CALCij24, ",")) = 1 Then
                         LL = CSTRk24.LastIndexOf(",")
                         If LL = CSTRk24.Length - 2 Then
@@ -436,7 +436,7 @@ Partial Public Class zModRicevutaFiscale
             Next
             '''tot imponibile in valuta 
             TotImponibileComunitario2 = TEST1 + TEST2 + TEST3 + TEST4 'EURO
-            STRTOTIMPFIVA1 = TotImponibileComunitario2.ToString.Substring(0, TotImponibileComunitario2.ToString.IndexOf(",") + 2)
+            STRTOTIMPFIVA1 = If(TotImponibileComunitario2.ToString.IndexOf(",") < 0, TotImponibileComunitario2.ToString, TotImponibileComunitario2.ToString.Substring(0, TotImponibileComunitario2.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImponibileComunitario2, ",")) = 1 Then
                 LL = STRTOTIMPFIVA1.LastIndexOf(",")
                 If LL = STRTOTIMPFIVA1.Length - 2 Then
@@ -457,7 +457,7 @@ Partial Public Class zModRicevutaFiscale
             e.Graphics.DrawString(TotImponibileComunitario2 & SpazioStr, Font10, Brushes.Black, 250 - Int(STRTOTIMPFIVA1.ToString.Length) * 5 + SpazioInt, 807) '''''' TOT IMPONIBILE CALCOLATO
 
             STRGTADDFIVA1 = TOTFIVA1 + TOTFIVA2 + TOTFIVA3 + TOTFIVA4
-            STRTOTADDFIVA1 = STRGTADDFIVA1.ToString.Substring(0, STRGTADDFIVA1.ToString.IndexOf(",") + 2)
+            STRTOTADDFIVA1 = If(STRGTADDFIVA1.ToString.IndexOf(",") < 0, STRGTADDFIVA1.ToString, STRGTADDFIVA1.ToString.Substring(0, STRGTADDFIVA1.ToString.IndexOf(",") + 2))
             If UBound(Split(STRGTADDFIVA1, ",")) = 1 Then
                 LL = STRTOTADDFIVA1.LastIndexOf(",")
                 If LL = STRTOTADDFIVA1.Length - 2 Then
@@ -482,7 +482,7 @@ Partial Public Class zModRicevutaFiscale
             ' expenses, discount or stamp duty field raises an error and goes to L0. All three are
             ' added to the total.
             TOTPA = STRGTADDFIVA1 - TotImponibileComunitario2 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            STRA = TOTPA.ToString.Substring(0, STRA.ToString.IndexOf(",") + 2)
+            STRA = If(TOTPA.ToString.IndexOf(",") < 0, TOTPA.ToString, TOTPA.ToString.Substring(0, TOTPA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTPA, ",")) = 1 Then
                 LL = STRA.LastIndexOf(",")
                 If LL = STRA.Length - 2 Then
@@ -505,7 +505,7 @@ Partial Public Class zModRicevutaFiscale
             Dim STRGTCALCOL2 As String
             ' TOT2 is 0, so only the taxes for rates 2-4 make up the total.
             TOTCALCOL2 = TOT2 + CALCij2 + CALCij23 + CALCij24
-            STRGTCALCOL2 = TOTCALCOL2.ToString.Substring(0, TOTCALCOL2.ToString.IndexOf(",") + 2)
+            STRGTCALCOL2 = If(TOTCALCOL2.ToString.IndexOf(",") < 0, TOTCALCOL2.ToString, TOTCALCOL2.ToString.Substring(0, TOTCALCOL2.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTCALCOL2, ",")) = 1 Then
                 LL = STRGTCALCOL2.LastIndexOf(",")
                 If LL = STRGTCALCOL2.Length - 2 Then
