@@ -189,15 +189,15 @@ Partial Public Class zVisualFatturaR
                     RIGHEfatte = RIGHEfatte + 1
                 Else
                     ' This is the number of 35-character pieces to print. Example: an 80-character
-                    ' description gives Int(2.22)+1 = 3 lines of 35, 35 and 10 characters, and p
+                    ' description gives Int(80/35)+1 = 3 lines of 35, 35 and 10 characters, and p
                     ' moves down twice.
-                    UltimaRiga = CInt(Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 36) + 1) 'Forse il 35 Deve essere il Numero di caratteri che variano a seconda delle dimensioni da scegliere in seguito
+                    UltimaRiga = CInt(Int(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length / 35) + 1)
                     cont09 = 0
                     For xu = 0 To UltimaRiga - 1
                         ' Every piece except the last is exactly 35 characters and moves p to the
                         ' next line. The last piece takes whatever is left, so quantity and prices
                         ' land on the description's final line.
-                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length > ((xu + 1) * 35) Then
+                        If DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Length >= ((xu + 1) * 35) Then
                             cont09 = 35
                             e.Graphics.DrawString(DataGridView1.Rows(RigaI).Cells(3).Value.ToString.Substring(35 * xu, cont09), fontPerson, Brushes.Black, 148, 280 + (p * 25) - ((NumPagParziale - 1) * RigheAssegnatePerPagina * 25))
                             p = p + 1
@@ -288,7 +288,7 @@ Partial Public Class zVisualFatturaR
                     'Stampa Totale Iva aliquote PRIMA di incasso proforma-fatture
 
                     'Tot Imonibile 1
-                    strA = Imponibile1.ToString.Substring(0, Imponibile1.ToString.IndexOf(",") + 2)
+                    strA = If(Imponibile1.ToString.IndexOf(",") < 0, Imponibile1.ToString, Imponibile1.ToString.Substring(0, Imponibile1.ToString.IndexOf(",") + 2))
                     If UBound(Split(Imponibile1, ",")) = 1 Then
                         If strA.LastIndexOf(",") = (strA.Length - 2) Then
                             Temp = 10
@@ -313,7 +313,7 @@ Partial Public Class zVisualFatturaR
                     SconTo1 = "0,00"
                     e.Graphics.DrawString(SconTo1 & ",00", fontPerson, Brushes.Black, 300 - (Int(SconTo1.ToString.Length) * 5) + Temp, 873)
                     'Tot Imonibile 2
-                    StringaA = Imponibile2.ToString.Substring(0, Imponibile2.ToString.IndexOf(",") + 2)
+                    StringaA = If(Imponibile2.ToString.IndexOf(",") < 0, Imponibile2.ToString, Imponibile2.ToString.Substring(0, Imponibile2.ToString.IndexOf(",") + 2))
                     If UBound(Split(Imponibile2, ",")) = 1 Then     'Controlla se ha i Decimali
                         If StringaA.LastIndexOf(",") = (StringaA.Length - 2) Then
                             Temp = 10
@@ -337,7 +337,7 @@ Partial Public Class zVisualFatturaR
                     ' The result is rounded to cents, with halves rounded away from zero.
                     SconTo2 = Math.Round(SconTo2, 2, MidpointRounding.AwayFromZero)
 
-                    stringa1 = SconTo2.ToString.Substring(0, SconTo2.ToString.IndexOf(",") + 2)
+                    stringa1 = If(SconTo2.ToString.IndexOf(",") < 0, SconTo2.ToString, SconTo2.ToString.Substring(0, SconTo2.ToString.IndexOf(",") + 2))
                     If UBound(Split(SconTo2, ",")) = 1 Then     'Controlla se ha i Decimali
                         If stringa1.LastIndexOf(",") = (stringa1.Length - 2) Then
                             Temp = 10
@@ -354,7 +354,7 @@ Partial Public Class zVisualFatturaR
                     End If
                     e.Graphics.DrawString(SconTo2 & Temp2, fontPerson, Brushes.Black, 300 - (Int(stringa1.ToString.Length) * 5) + Temp, 895)
                     'Tot Imonibile 3
-                    StringaA = Imponibile3.ToString.Substring(0, Imponibile3.ToString.IndexOf(",") + 2)
+                    StringaA = If(Imponibile3.ToString.IndexOf(",") < 0, Imponibile3.ToString, Imponibile3.ToString.Substring(0, Imponibile3.ToString.IndexOf(",") + 2))
                     If UBound(Split(Imponibile3, ",")) = 1 Then     'Controlla se ha i Decimali
                         If StringaA.LastIndexOf(",") = (StringaA.Length - 2) Then
                             Temp = 10
@@ -374,7 +374,7 @@ Partial Public Class zVisualFatturaR
                     'Sconto 2
                     SConTo3 = ((Imponibile3 - IVA3) / 100) * FIVA3
                     SConTo3 = Math.Round(SConTo3, 2, MidpointRounding.AwayFromZero)
-                    strA = SConTo3.ToString.Substring(0, SConTo3.ToString.IndexOf(",") + 2)
+                    strA = If(SConTo3.ToString.IndexOf(",") < 0, SConTo3.ToString, SConTo3.ToString.Substring(0, SConTo3.ToString.IndexOf(",") + 2))
                     If UBound(Split(SConTo3, ",")) = 1 Then     'Controlla se ha i Decimali
                         If strA.LastIndexOf(",") = (strA.Length - 2) Then
                             Temp = 10
@@ -391,7 +391,7 @@ Partial Public Class zVisualFatturaR
                     End If
                     e.Graphics.DrawString(SConTo3 & Temp2, fontPerson, Brushes.Black, 300 - (Int(strA.ToString.Length) * 5) + Temp, 917)
                     'Tot Imonibile 4
-                    StringaA = Imponibile4.ToString.Substring(0, Imponibile4.ToString.IndexOf(",") + 2)
+                    StringaA = If(Imponibile4.ToString.IndexOf(",") < 0, Imponibile4.ToString, Imponibile4.ToString.Substring(0, Imponibile4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(StringaA, ",")) = 1 Then     'Controlla se ha i Decimali
                         If StringaA.LastIndexOf(",") = (StringaA.Length - 2) Then
@@ -412,7 +412,7 @@ Partial Public Class zVisualFatturaR
                     'Sconto 1
                     SConTo4 = ((Imponibile4 - IVA4) / 100) * FIVA4
                     SConTo4 = Math.Round(SConTo4, 2, MidpointRounding.AwayFromZero)
-                    strA = SConTo4.ToString.Substring(0, SConTo4.ToString.IndexOf(",") + 2)
+                    strA = If(SConTo4.ToString.IndexOf(",") < 0, SConTo4.ToString, SConTo4.ToString.Substring(0, SConTo4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(SConTo4, ",")) = 1 Then     'Controlla se ha i Decimali
                         If strA.LastIndexOf(",") = (strA.Length - 2) Then
@@ -436,7 +436,7 @@ Partial Public Class zVisualFatturaR
             ' from the loop, so rows with an unmatched rate are left out.
             IVATOT = IVA1 + IVA2 + IVA3 + IVA4
 
-            StrSommaSconti = IVATOT.ToString.Substring(0, IVATOT.ToString.IndexOf(",") + 2)
+            StrSommaSconti = If(IVATOT.ToString.IndexOf(",") < 0, IVATOT.ToString, IVATOT.ToString.Substring(0, IVATOT.ToString.IndexOf(",") + 2))
             If UBound(Split(IVATOT, ",")) = 1 Then     'Controlla se ha i Decimali
                 If StrSommaSconti.LastIndexOf(",") = (StrSommaSconti.Length - 2) Then
                     Temp = 10
@@ -455,7 +455,7 @@ Partial Public Class zVisualFatturaR
 
             'Impongibile
             SommasIVA = Imponibile1 + Imponibile2 + Imponibile3 + Imponibile4
-            strImponibile = SommasIVA.ToString.Substring(0, SommasIVA.ToString.IndexOf(",") + 2)
+            strImponibile = If(SommasIVA.ToString.IndexOf(",") < 0, SommasIVA.ToString, SommasIVA.ToString.Substring(0, SommasIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(SommasIVA, ",")) = 1 Then     'Controlla se ha i Decimali
                 If strImponibile.LastIndexOf(",") = (strImponibile.Length - 2) Then
                     Temp = 10
@@ -476,7 +476,7 @@ Partial Public Class zVisualFatturaR
             ' non-numeric text goes to the handler.
             ValoreRigaIVA = (SommasIVA - IVATOT) + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
 
-            stringa2 = ValoreRigaIVA.ToString.Substring(0, stringa2.ToString.IndexOf(",") + 2)
+            stringa2 = If(ValoreRigaIVA.ToString.IndexOf(",") < 0, ValoreRigaIVA.ToString, ValoreRigaIVA.ToString.Substring(0, ValoreRigaIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(ValoreRigaIVA, ",")) = 1 Then     'Controlla se ha i Decimali
                 If stringa2.LastIndexOf(",") = (stringa2.Length - 2) Then
                     Temp = 10
@@ -497,7 +497,7 @@ Partial Public Class zVisualFatturaR
 
             SommaSconti = SconTo1 + SconTo2 + SConTo3 + SConTo4
 
-            StrSommaSconti = SommaSconti.ToString.Substring(0, SommaSconti.ToString.IndexOf(",") + 2)
+            StrSommaSconti = If(SommaSconti.ToString.IndexOf(",") < 0, SommaSconti.ToString, SommaSconti.ToString.Substring(0, SommaSconti.ToString.IndexOf(",") + 2))
 
             If UBound(Split(SommaSconti, ",")) = 1 Then     'Controlla se ha i Decimali
                 If StrSommaSconti.LastIndexOf(",") = (StrSommaSconti.Length - 2) Then
