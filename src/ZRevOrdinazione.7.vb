@@ -156,7 +156,7 @@ Partial Public Class zRevOrdinazione
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then TextBox15.Text = ""
     End Sub
 
     Private Sub TextBox16_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox16.KeyPress
@@ -166,7 +166,7 @@ Partial Public Class zRevOrdinazione
     End Sub
 
     Private Sub TextBox16_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then TextBox16.Text = ""
     End Sub
 
     Private Sub TextBox17_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
@@ -176,7 +176,7 @@ Partial Public Class zRevOrdinazione
     End Sub
 
     Private Sub TextBox17_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then TextBox17.Text = ""
     End Sub
 
     Private Sub ComboBox1_KeyPress1(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox1.KeyPress
