@@ -451,6 +451,12 @@ Public Class OrdiniPreventiviTest
                f.TextBox10.Text = "1"
                f.Button2.PerformClick()
                Assert.Equal({"61,00", "44,00"}, Celle(f.DataGridView1, 8))
+               ' A discount below 1 is taken once from the line, with VAT on the discounted price.
+               f.GetType().GetMethod("DataGridView1_CellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(1, 1)})
+               f.TextBox14.Text = "0,50"
+               f.Button2.PerformClick()
+               Assert.Equal({"61,00", "54,45"}, Celle(f.DataGridView1, 8))
            End Sub)
         Messaggi()
         Ui(Sub() My.Forms.zRevOrdinazione.Button6.PerformClick())

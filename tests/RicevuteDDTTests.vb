@@ -396,7 +396,10 @@ Public Class RicevuteDDTTest
                    Scegli(f, numero)
                    Clic(f, 0)
                    f.TextBox10.Text = "5"
+                   ' A discount below 1 is taken once from the line, with VAT on the discounted price.
+                   f.TextBox14.Text = "0,50"
                    f.Button2.PerformClick()
+                   Assert.Equal(14.64, Colonna(f, "DataGridView1", 8)(0))
                End Sub)
             ' The customer on file is the one picked in the list; the other one is not on file.
             Assert.Equal(If(n = 1, "Verdi Luca", Nothing), Ui(Function() CStr(My.Forms.zModRicevutaFiscale.ComboBox8.SelectedItem)))
