@@ -412,9 +412,9 @@ errHandler:
 
         End If
 
-        ' The text is converted to a number for both comparisons. The range excludes 0 and
-        ' includes 100,00, since the upper limit is 100.01.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then ' il prezzo  
+        ' Both comparisons use prezzo, which stays 0 when the text cannot be converted. The range
+        ' excludes 0 and includes 100,00, since the upper limit is 100.01.
+        If prezzo > 0 And prezzo < 100.01 Then ' il prezzo  
             Button9.Enabled = True
 
         Else
