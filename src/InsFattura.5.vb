@@ -132,7 +132,7 @@ Gestione_Errore:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
 
-        ' testodecimali is recomputed here for TextBox14, and the else branch below reuses it.
+        ' testodecimali is recomputed here for TextBox14.
         If UBound(Split(TextBox14.Text, ",")) = 1 Then testodecimali = "" Else testodecimali = ",00"
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value = (1.0 * TextBox14.Text) & testodecimali
 
@@ -161,7 +161,7 @@ Gestione_Errore:
         Else
             Dim PUNART As Double
             Double.TryParse(TextBox12.Text, PUNART)
-            PUNART = (Math.Round(PUNART, 3, MidpointRounding.AwayFromZero).ToString) & testodecimali
+            PUNART = Math.Round(PUNART, 3, MidpointRounding.AwayFromZero)
             ' Per unit: price plus VAT on the 3-decimal price, minus cell 7, rounded, then times
             ' quantity. Example: 10 at 22%, cell 7 at 0, quantity 3: 12,20 × 3 = 36,60.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round((PUNART + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
