@@ -114,7 +114,7 @@ Partial Public Class InsFattura
 
             Double.TryParse(TextBox12.Text, PREZZO)
 
-            PREZZO = Math.Round(PREZZO, 3, MidpointRounding.AwayFromZero).ToString & sp
+            PREZZO = Math.Round(PREZZO, 3, MidpointRounding.AwayFromZero)
 
             ' Worked example: PREZZO 10, cell 9 = 10, rate 22, discount 0 and quantity 2 give
             ' round(10 + 10 * 0.22 - 0) = 12.2, then 12.2 * 2 = 24.4.
