@@ -83,6 +83,7 @@ Partial Public Class zInsFattura
         Exit Sub
 Exception:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Each error appends one line to Error.log in the startup folder, with the date as
             ' day/month/year without zero padding.
@@ -162,6 +163,7 @@ Exception:
         Exit Sub
 Exception:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Else
@@ -187,7 +189,8 @@ Exception:
                 NumPagine = CInt(Int(1 + ((DataGridView1.Rows.Count) / 20 - 0.01)))
             End If
 
-            ' A fresh dialog is built on every click.
+            ' A fresh dialog is built on every click; the previous one is disposed first.
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument2
             ' The printer name comes from the main form. When it is empty, the document keeps its
@@ -231,6 +234,7 @@ Exception:
 
             End If
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument1
             If My.Forms.Principale.TextBox8.Text <> "" Then
