@@ -288,9 +288,9 @@ errore:
             Button5.Enabled = False
         End If
 
-        ' The text is converted to a number, so any value above 0 and up to 100,00 enables
-        ' Button9. For example, "22" enables it, while "0" or "150" disables it.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        ' X is the converted text, 0 when it cannot be converted, so any value above 0 and up to
+        ' 100,00 enables Button9. For example, "22" enables it, while "", "0" or "150" disables it.
+        If X > 0 And X < 100.01 Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
