@@ -182,7 +182,7 @@ Mess_Error:
         Else 'SE AL NETTO IVA E' RIPORTATO IL .00
 
             Double.TryParse(TextBox12.Text, prezzotxt)
-            prezzotxt = Math.Round(prezzotxt, 3, MidpointRounding.AwayFromZero).ToString() & seq
+            prezzotxt = Math.Round(prezzotxt, 3, MidpointRounding.AwayFromZero)
             ' Example: price 10, rate 22, cell 7 = 0,5, cell 1 = 3: round(10 + 2,2 − 0,5) = 11,7,
             ' times 3 = 35,1.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(prezzotxt + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
