@@ -153,6 +153,7 @@ Partial Public Class zInsFattura
 Err_:
 
         If Err.Number() <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number().ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Errors are appended to Error.log in the application folder. The date and time parts
             ' are not zero-padded.
@@ -216,6 +217,8 @@ Err_:
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
 
             Call emettifattura()
+            ' emettifattura leaves Immediata at 1 when it stopped on an error.
+            If Immediata = 1 Then Exit Sub
             MsgBox("Fattura emessa")
             Call richiedistampa()
             Call cancellatutto()
