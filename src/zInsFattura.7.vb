@@ -22,8 +22,8 @@ Partial Public Class zInsFattura
     ''' <summary>
     ''' Stores one invoice across Fatture, IntestazioneFattura, IvaFatture, ClienteFattura,
     ''' ContenutoFattura, Table01, Table03 and Operazioni, in that order, since the later rows are
-    ''' keyed on the invoice ID found after the header insert. Any error jumps to L0, and rows
-    ''' inserted before it are not removed here.
+    ''' keyed on the invoice ID found after the header insert. Any error jumps to L0, which rolls
+    ''' back the rows inserted before it.
     ''' </summary>
     Private Sub emettifattura()
         On Error GoTo L0
@@ -132,6 +132,7 @@ Partial Public Class zInsFattura
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim tran As MySqlTransaction = objConnection.BeginTransaction()
 
         ' The number and the date are converted before any insert, so non-numeric text or an
         ' invalid date jumps to L0 with nothing written.
@@ -167,7 +168,7 @@ Partial Public Class zInsFattura
 
         ' An invoice number is unique only together with its year and numbering series, so all
         ' three pick the row. If none matches, Read returns False and Item(0) raises an error that
-        ' jumps to L0 after the header is already stored.
+        ' jumps to L0.
         sSQL = "SELECT ID FROM Fatture WHERE Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione"
         comando = New MySqlCommand(sSQL, objConnection)
         comando.Parameters.AddWithValue("@Numero", TextBox1.Text)
@@ -304,9 +305,9 @@ Partial Public Class zInsFattura
             dataAdapter4A = comando4A.ExecuteScalar
 
         Else
-            ' The warning appears only for ID 0. A nonzero ID with no record falls through to the
-            ' typed fields without a message.
-            If IDClifatt = 0 Then MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La fattura sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
+            ' The warning appears only for a nonzero ID with no record. Both that and ID 0 (an
+            ' immediate invoice) store the fields typed on screen.
+            If IDClifatt <> 0 Then MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La fattura sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
             Cliente1 = ""
 
             If RadioButton1.Checked = True Then
@@ -342,8 +343,7 @@ Partial Public Class zInsFattura
             codice = DataGridView1.Rows(i).Cells(3).Value
             Quantità = DataGridView1.Rows(i).Cells(0).Value
             ' Grid numbers may use a comma as decimal separator, which is replaced by a dot, so
-            ' "12,50" becomes "12.50". An empty cell makes ToString fail and jumps to L0, leaving
-            ' the lines already inserted in place.
+            ' "12,50" becomes "12.50". An empty cell makes ToString fail and jumps to L0.
             Uniti = DataGridView1.Rows(i).Cells(1).Value.ToString.Replace(",", ".")
             Prezunit = DataGridView1.Rows(i).Cells(2).Value
             IVA = DataGridView1.Rows(i).Cells(4).Value.ToString.Replace(",", ".")
@@ -375,14 +375,13 @@ Partial Public Class zInsFattura
             dataAdapter6 = comando6.ExecuteScalar
         Next
 
-        ' CODDATAZERO is the largest ID in Fatture, not the IDfatt read earlier. The notes, the
-        ' brand row and the ARTIVA update below are keyed on it, so the two agree only while this
-        ' invoice is the last row inserted.
+        ' The notes, the brand row and the ARTIVA update below are keyed on CODDATAZERO, the IDfatt
+        ' read earlier, like the customer and the lines.
         sSQL = "SELECT max(ID) FROM Fatture"
         comando2 = New MySqlCommand(sSQL, objConnection)
         lettore0 = comando2.ExecuteReader
         lettore0.Read()
-        CODDATAZERO = lettore0.Item(0)
+        CODDATAZERO = IDfatt
         lettore0.Close()
 
         NoteUg = TextBox23.Text
@@ -433,6 +432,7 @@ Partial Public Class zInsFattura
         comando5.Parameters.AddWithValue("@Testo", "Emessa la Fattura N°" & TextBox1.Text & " del " & TextBox2.Text)
         comando5.Parameters.AddWithValue("@Utente", NotePR)
         dataAdapter5 = comando5.ExecuteScalar
+        tran.Commit()
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -455,9 +455,18 @@ L0:
                        DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & _
                        DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & _
                        DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            AnnullaFattura(tran, objConnection)
         Else
 
         End If
+    End Sub
+
+    Private Sub AnnullaFattura(tx As MySqlTransaction, conn As MySqlConnection)
+        Try
+            If tx IsNot Nothing Then tx.Rollback()
+        Catch ex As Exception
+        End Try
+        conn.Close()
     End Sub
 
     ''' <summary>
@@ -471,8 +480,8 @@ L0:
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -483,8 +492,8 @@ L0:
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -495,8 +504,8 @@ L0:
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
@@ -526,9 +535,9 @@ L0:
         ' both TextBox19 and TextBox21 filled. At least one grid row and a payment in ComboBox4
         ' are also required.
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
-            ' emettifattura handles its own errors and returns nothing, so the success message and
-            ' the print request follow even when it stopped at L0.
+            ' emettifattura handles its own errors and leaves Immediata at 1 when it stopped at L0.
             emettifattura()
+            If Immediata = 1 Then Exit Sub
             ' The text is converted to a number for this comparison. A nonzero value makes the
             ' form close after printing instead of being reset.
             If Principale.TextBoxFOL.Text <> 0 Then
