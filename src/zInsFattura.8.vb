@@ -65,11 +65,11 @@ Partial Public Class zInsFattura
         'CALCOLO SE IL VALORE MSC E' VICINO ALL'UNITARIO PARTENDO DA NON SCONTATO IMPONIBILE 
         Totarrivo = TextBox14.Text * 1 + TextBox14.Text * 1 / 100 * Aiva
 
-        Totpartenza = TextBox12.Text * 1 * TextBox10.Text
+        Totpartenza = TextBox12.Text * 1 * TextBox10.Text + TextBox12.Text * 1 * TextBox10.Text / 100 * Aiva
 
 
         ' Button5 stays enabled only when the discount plus its VAT does not exceed unit times
-        ' quantity. The equal case is enabled.
+        ' quantity plus its VAT. The equal case is enabled.
         If Totarrivo > Totpartenza And Not Totarrivo = Totpartenza Then
             Button5.Enabled = False
         Else
@@ -463,7 +463,7 @@ Partial Public Class zInsFattura
 
         Else
             Double.TryParse(TextBox12.Text, asd)
-            Dim B As Double = Math.Round(asd, 3, MidpointRounding.AwayFromZero).ToString & comba
+            Dim B As Double = Math.Round(asd, 3, MidpointRounding.AwayFromZero)
             ' The VAT-inclusive unit price less the discount is rounded, then multiplied by
             ' quantity. For example, 10 + 10*22/100 - 0 = 12,20, and 12,20 * 3 = 36,60.
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(B + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value / 100) - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
