@@ -208,8 +208,8 @@ Errore:
                 ' riempiiva behaves the same way.
                 ComboBox6.Items.Add(linea)
             Next
-            objReaderA.Close()
         End If
+        objReaderA.Close()
 
         ' The connection is closed after each fill; the next fill reopens it.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
