@@ -92,7 +92,10 @@ Public Class FattureTest
                Voce(My.Forms.InsFattura.ComboBox4, "Contanti")
                My.Forms.InsFattura.Button2.PerformClick()
            End Sub)
-        Assert.Contains("Fattura emessa", Messaggi())
+        Dim emessa = Messaggi()
+        Assert.Contains("Fattura emessa", emessa)
+        ' The customer chosen from the list is still on file: no warning that it was removed.
+        Assert.DoesNotContain(emessa, Function(m) m.StartsWith("I Dati del Cliente"))
         Dim id = Valore("SELECT ID FROM Fatture WHERE Numero=1 AND Anno=" & Date.Today.Year)
         Assert.NotNull(id)
         Assert.Equal("Contanti", Valore("SELECT Pagamento FROM Fatture WHERE ID=" & id))
@@ -159,6 +162,32 @@ Public Class FattureTest
                f.Button5.PerformClick()
                ' (6 - 5) + 22% = 1,22.
                Assert.Equal(49.41, Totale(f))
+               ' A price with decimals and a discount typed as a whole 0: (2,50 + 22%) x 2 = 6,10.
+               RigaDocumento(f, "PZ", "2", "Penna", "2,50", "22", "0")
+               Assert.Empty(Messaggi())
+               Assert.Equal(6.1, CDbl(f.DataGridView1.Rows(2).Cells(8).Value))
+               ' The same changed with "Modifica Riga": (10,50 + 22%) x 4 = 51,24.
+               riga()
+               f.TextBox12.Text = "10,50"
+               f.TextBox14.Text = "0"
+               f.Button10.PerformClick()
+               Assert.Empty(Messaggi())
+               Assert.Equal(51.24, Math.Round(CDbl(f.DataGridView1.Rows(0).Cells(8).Value), 2))
+               ' An emptied discount field leaves the percentage button (Button9) off.
+               f.TextBox14.Text = "5"
+               Assert.True(f.Button9.Enabled)
+               f.TextBox14.Text = ""
+               Assert.False(f.Button9.Enabled)
+               ' A 90% discount on 10 x 1 at 22%: 9 plus VAT stays within 10 plus VAT.
+               f.TextBox11.Text = "Scontata"
+               Voce(f.ComboBox2, "PZ")
+               f.TextBox10.Text = "1"
+               f.TextBox12.Text = "10"
+               Voce(f.ComboBox3, "22")
+               f.TextBox14.Text = "90"
+               f.Button9.PerformClick()
+               Assert.Equal(9.0, CDbl(f.TextBox14.Text))
+               Assert.True(f.Button5.Enabled, "Inserisci Riga disabilitato con uno sconto del 90%")
            End Sub)
     End Sub
 
@@ -172,6 +201,33 @@ Public Class FattureTest
         Esegui("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,Numerazione) VALUES (9,1,1," & Date.Today.Year - 1 & ",'Contanti',' ')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem12.PerformClick())
         Assert.Equal("4", Ui(Function() My.Forms.InsFattura.TextBox1.Text))
+    End Sub
+
+    ' Server mode: an invoice for a customer on file is stored without the warning that the
+    ' customer was removed, its lines and note keyed on its own ID.
+    <Fact>
+    Public Sub zEmettiFattura_ClienteInArchivioESalvataggio()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Fatturato','Primo','Milano')")
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Server("INSERT INTO Pagamento (Nome) VALUES ('Contanti')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem12.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zInsFattura
+               Voce(f.ComboBox1, "Fatturato Primo")
+               RigaDocumento(f, "PZ", "3", "Cavo HDMI", "10", "22", "0,00")
+               Voce(f.ComboBox4, "Contanti")
+               f.Button2.PerformClick()
+           End Sub)
+        Dim emessa = Messaggi()
+        Assert.Contains("Fattura emessa", emessa)
+        Assert.DoesNotContain(emessa, Function(m) m.StartsWith("I Dati del Cliente"))
+        Dim id = Server("SELECT ID FROM Fatture WHERE Numero=1")
+        Assert.Equal(1L, CLng(Server("SELECT count(*) FROM ContenutoFattura WHERE Fattura=" & id)))
+        Assert.Equal(1L, CLng(Server("SELECT count(*) FROM Table01 WHERE CampoA1='" & id & "'")))
     End Sub
 
     <Fact>
