@@ -32,8 +32,8 @@ Partial Public Class zInsOrdinazione
         Dim FontRagSoc As New Font("Arial", 7.0, FontStyle.Bold)
         '   Anagrafica Negozio da Logo e Intestazione
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
-        ' From here on, an error jumps to Myerror. That skips the rest of the page, the connection
-        ' close and the counter reset below. HasMorePages stays False, so printing stops.
+        ' From here on, an error jumps to Myerror. That skips the rest of the page and the counter
+        ' reset below. HasMorePages stays False, so printing stops.
         On Error GoTo myerror
         Dim Strs As String = "Select * FROM DatiOrdinazione"
         Dim Selez As New MySqlCommand(Strs, objConnection)
@@ -48,7 +48,9 @@ Partial Public Class zInsOrdinazione
         ' With a logo, the letterhead goes in 7 pt below the 100-high image, at 10 px steps from y
         ' 111. Without one, it goes in bold 11 pt from y 20, at 25 px steps.
         If IO.File.Exists(Img) Then
-            e.Graphics.DrawImage(Image.FromFile(Img), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(Img)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
             b = rs(1).ToString
             e.Graphics.DrawString(b, FontRagSoc, Brushes.Black, 40, 111)
             b = rs(2).ToString & "   N° " & rs(3).ToString
@@ -221,15 +223,16 @@ Partial Public Class zInsOrdinazione
                     ' The text is cut just after the first decimal digit, and its length drives
                     ' the right alignment. For example, 1234,5 gives "1234,5", length 6, so x =
                     ' 210 - 30 + 10 = 190.
-                    s0 = IVA1Amm.ToString.Substring(0, (IVA1Amm.ToString.IndexOf(",") + 2))
+                    s0 = If(IVA1Amm.ToString.IndexOf(",") < 0, IVA1Amm.ToString, IVA1Amm.ToString.Substring(0, (IVA1Amm.ToString.IndexOf(",") + 2)))
                     If UBound(Split(IVA1Amm, ",")) = 1 Then
-                        If s0.LastIndexOf(",") = s0.Length - 2 Then
+                        If IVA1Amm.ToString.LastIndexOf(",") = IVA1Amm.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf s0.LastIndexOf(",") = s0.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -244,15 +247,16 @@ Partial Public Class zInsOrdinazione
                     S1 = "0,00"
                     e.Graphics.DrawString(S1 & ",00", FontData, Brushes.Black, 300 - Int(S1.ToString.Length) * 5 + i, 873)
                     Dim Str1 As String
-                    Str1 = IVA2Amm.ToString.Substring(0, (IVA2Amm.ToString.IndexOf(",") + 2))
+                    Str1 = If(IVA2Amm.ToString.IndexOf(",") < 0, IVA2Amm.ToString, IVA2Amm.ToString.Substring(0, (IVA2Amm.ToString.IndexOf(",") + 2)))
                     If UBound(Split(IVA2Amm, ",")) = 1 Then
-                        If Str1.LastIndexOf(",") = Str1.Length - 2 Then
+                        If IVA2Amm.ToString.LastIndexOf(",") = IVA2Amm.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf Str1.LastIndexOf(",") = Str1.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -267,15 +271,16 @@ Partial Public Class zInsOrdinazione
                     S2 = ((IVA2Amm - AssogIVA2) / 100) * Principale.IVA2.Text
                     S2 = Math.Round(S2, 2, MidpointRounding.AwayFromZero)
                     Dim Str2 As String
-                    Str2 = S2.ToString.Substring(0, (S2.ToString.IndexOf(",") + 2))
+                    Str2 = If(S2.ToString.IndexOf(",") < 0, S2.ToString, S2.ToString.Substring(0, (S2.ToString.IndexOf(",") + 2)))
                     If UBound(Split(S2, ",")) = 1 Then
-                        If Str2.LastIndexOf(",") = Str2.Length - 2 Then
+                        If S2.ToString.LastIndexOf(",") = S2.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf Str2.LastIndexOf(",") = Str2.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -284,15 +289,16 @@ Partial Public Class zInsOrdinazione
                     End If
                     e.Graphics.DrawString(S2 & Padding, FontData, Brushes.Black, 300 - Int(Str2.ToString.Length) * 5 + i, 895)
                     Dim s11 As String
-                    s11 = IVA3Amm.ToString.Substring(0, (IVA3Amm.ToString.IndexOf(",") + 2))
+                    s11 = If(IVA3Amm.ToString.IndexOf(",") < 0, IVA3Amm.ToString, IVA3Amm.ToString.Substring(0, (IVA3Amm.ToString.IndexOf(",") + 2)))
                     If UBound(Split(IVA3Amm, ",")) = 1 Then
-                        If s11.LastIndexOf(",") = s11.Length - 2 Then
+                        If IVA3Amm.ToString.LastIndexOf(",") = IVA3Amm.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf s11.LastIndexOf(",") = s11.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -304,15 +310,16 @@ Partial Public Class zInsOrdinazione
                     S3 = ((IVA3Amm - AssogIVA3) / 100) * Principale.IVA3.Text
                     S3 = Math.Round(S3, 2, MidpointRounding.AwayFromZero)
                     Dim Str3 As String
-                    Str3 = S3.ToString.Substring(0, (S3.ToString.IndexOf(",") + 2))
+                    Str3 = If(S3.ToString.IndexOf(",") < 0, S3.ToString, S3.ToString.Substring(0, (S3.ToString.IndexOf(",") + 2)))
                     If UBound(Split(S3, ",")) = 1 Then
-                        If Str3.LastIndexOf(",") = Str3.Length - 2 Then
+                        If S3.ToString.LastIndexOf(",") = S3.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf Str3.LastIndexOf(",") = Str3.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -322,15 +329,16 @@ Partial Public Class zInsOrdinazione
                     e.Graphics.DrawString(S3 & Padding, FontData, Brushes.Black, 300 - Int(Str3.ToString.Length) * 5 + i, 917)
 
                     Dim Str4 As String
-                    Str4 = IVA4Amm.ToString.Substring(0, (IVA4Amm.ToString.IndexOf(",") + 2))
+                    Str4 = If(IVA4Amm.ToString.IndexOf(",") < 0, IVA4Amm.ToString, IVA4Amm.ToString.Substring(0, (IVA4Amm.ToString.IndexOf(",") + 2)))
                     If UBound(Split(Str4, ",")) = 1 Then
-                        If Str4.LastIndexOf(",") = Str4.Length - 2 Then
+                        If IVA4Amm.ToString.LastIndexOf(",") = IVA4Amm.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf Str4.LastIndexOf(",") = Str4.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -343,15 +351,16 @@ Partial Public Class zInsOrdinazione
                     S4 = ((IVA4Amm - AssogIVA4) / 100) * Principale.IVA4.Text
                     S4 = Math.Round(S4, 2, MidpointRounding.AwayFromZero)
                     Dim s5 As String
-                    s5 = S4.ToString.Substring(0, (S4.ToString.IndexOf(",") + 2))
+                    s5 = If(S4.ToString.IndexOf(",") < 0, S4.ToString, S4.ToString.Substring(0, (S4.ToString.IndexOf(",") + 2)))
                     If UBound(Split(S4, ",")) = 1 Then
-                        If s5.LastIndexOf(",") = s5.Length - 2 Then
+                        If S4.ToString.LastIndexOf(",") = S4.ToString.Length - 2 Then
                             i = 10
                             Padding = "0"
                         ElseIf s5.LastIndexOf(",") = s5.Length - 1 Then
                             i = 20
                             Padding = "00"
                         Else
+                            i = 10
                             Padding = ""
                         End If
                     Else
@@ -367,15 +376,16 @@ Partial Public Class zInsOrdinazione
             ' running sum built in the loop.
             SconTot4 = AssogIVA1 + AssogIVA2 + AssogIVA3 + AssogIVA4
             Dim s12 As String
-            s12 = SconTot4.ToString.Substring(0, (SconTot4.ToString.IndexOf(",") + 2))
+            s12 = If(SconTot4.ToString.IndexOf(",") < 0, SconTot4.ToString, SconTot4.ToString.Substring(0, (SconTot4.ToString.IndexOf(",") + 2)))
             If UBound(Split(SconTot4, ",")) = 1 Then
-                If s12.LastIndexOf(",") = s12.Length - 2 Then
+                If SconTot4.ToString.LastIndexOf(",") = SconTot4.ToString.Length - 2 Then
                     i = 10
                     Padding = "0"
                 ElseIf s12.LastIndexOf(",") = s12.Length - 1 Then
                     i = 20
                     Padding = "00"
                 Else
+                    i = 10
                     Padding = ""
                 End If
             Else
@@ -385,15 +395,16 @@ Partial Public Class zInsOrdinazione
             e.Graphics.DrawString(SconTot4 & Padding, FontData, Brushes.Black, 250 - Int(s12.ToString.Length) * 5 + i, 807)
             ' The taxable total covers only rows whose rate matched one of the four rate boxes.
             Dim Compos As Double = IVA1Amm + IVA2Amm + IVA3Amm + IVA4Amm
-            DescIVA1 = Compos.ToString.Substring(0, (Compos.ToString.IndexOf(",") + 2))
+            DescIVA1 = If(Compos.ToString.IndexOf(",") < 0, Compos.ToString, Compos.ToString.Substring(0, (Compos.ToString.IndexOf(",") + 2)))
             If UBound(Split(Compos, ",")) = 1 Then
-                If DescIVA1.LastIndexOf(",") = DescIVA1.Length - 2 Then
+                If Compos.ToString.LastIndexOf(",") = Compos.ToString.Length - 2 Then
                     i = 10
                     Padding = "0"
                 ElseIf DescIVA1.LastIndexOf(",") = DescIVA1.Length - 1 Then
                     i = 20
                     Padding = "00"
                 Else
+                    i = 10
                     Padding = ""
                 End If
             Else
@@ -405,15 +416,16 @@ Partial Public Class zInsOrdinazione
             ' non-numeric text raises an error and goes to Myerror.
             Totali = (Compos - SconTot4) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            DescIVA2 = Totali.ToString.Substring(0, (DescIVA2.ToString.IndexOf(",") + 2))
+            DescIVA2 = If(Totali.ToString.IndexOf(",") < 0, Totali.ToString, Totali.ToString.Substring(0, (Totali.ToString.IndexOf(",") + 2)))
             If UBound(Split(Totali, ",")) = 1 Then
-                If DescIVA2.LastIndexOf(",") = DescIVA2.Length - 2 Then
+                If Totali.ToString.LastIndexOf(",") = Totali.ToString.Length - 2 Then
                     i = 10
                     Padding = "0"
                 ElseIf DescIVA2.LastIndexOf(",") = DescIVA2.Length - 1 Then
                     i = 20
                     Padding = "00"
                 Else
+                    i = 10
                     Padding = ""
                 End If
             Else
@@ -426,15 +438,16 @@ Partial Public Class zInsOrdinazione
             ' Total VAT is the sum of the four per-rate taxes, with the first always zero.
             Tot5 = S1 + S2 + S3 + S4
             Dim s8 As String
-            s8 = Tot5.ToString.Substring(0, (Tot5.ToString.IndexOf(",") + 2))
+            s8 = If(Tot5.ToString.IndexOf(",") < 0, Tot5.ToString, Tot5.ToString.Substring(0, (Tot5.ToString.IndexOf(",") + 2)))
             If UBound(Split(Tot5, ",")) = 1 Then
-                If s8.LastIndexOf(",") = s8.Length - 2 Then
+                If Tot5.ToString.LastIndexOf(",") = Tot5.ToString.Length - 2 Then
                     i = 10
                     Padding = "0"
                 ElseIf s8.LastIndexOf(",") = s8.Length - 1 Then
                     i = 20
                     Padding = "00"
                 Else
+                    i = 10
                     Padding = ""
                 End If
             Else
@@ -522,11 +535,11 @@ Partial Public Class zInsOrdinazione
             e.HasMorePages = True
             NumPagParziale = NumPagParziale + 1
         End If
-        ' The connection is closed only when the page finishes without error.
+Myerror:
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-Myerror:
         ' Errors are shown to the user and appended to Error.log in the application folder, with
         ' day/month/year and hour:minute.
         If Err.Number <> 0 Then
@@ -536,5 +549,12 @@ Myerror:
         Else
 
         End If
+
+        FontDescrizione.Dispose()
+        FontData.Dispose()
+        FontDati.Dispose()
+        FontTitolo.Dispose()
+        FontDestinatario.Dispose()
+        FontRagSoc.Dispose()
     End Sub
 End Class
