@@ -333,7 +333,7 @@ ErrorCtrlptrzInsOrd:
         End If
         ' Enables Button9 for a VAT value above 0 and up to 100 at two decimals. 100 passes,
         ' 100,01 does not.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        If dblVa > 0 And dblVa < 100.01 Then
             Button9.Enabled = True
         Else : Button9.Enabled = False
         End If
@@ -341,9 +341,9 @@ ErrorCtrlptrzInsOrd:
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
-        ' Here the comparison uses the price alone, without multiplying by the quantity.
+        ' Here the discount is compared with price times quantity, as in the text handlers.
         Dim dblVa As Double = TextBox14.Text 'iva
-        Dim dblp As Double = TextBox12.Text 'valore parziale
+        Dim dblp As Double = TextBox12.Text * 1 * TextBox10.Text 'valore parziale
 
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" _
@@ -357,7 +357,7 @@ ErrorCtrlptrzInsOrd:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim dblVa As Double = TextBox14.Text 'iva
-        Dim dblp As Double = TextBox12.Text 'valore parziale
+        Dim dblp As Double = TextBox12.Text * 1 * TextBox10.Text 'valore parziale
 
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" _
