@@ -155,7 +155,7 @@ Swart:
 
 
         'CALCOLO iva
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
 
             Dim ivadopo As Double
             Dim prezzoUn As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
@@ -178,7 +178,7 @@ Swart:
             'calcolo iva se sconto=0
             Double.TryParse(TextBox12.Text, tmpPre)
             Dim newPre As Double = Math.Round(tmpPre, 3, MidpointRounding.AwayFromZero)
-            Dim _iva As Double = newPre.ToString() & _ultimareg
+            Dim _iva As Double = newPre
             ' The unit price with VAT is rounded first and only then multiplied by quantity. For
             ' example, price 2,333 at 10% gives 2,5663, which rounds to 2,57, and times 3 is 7,71,
             ' not the 7,70 of rounding the whole line.
@@ -313,11 +313,19 @@ Swart:
 
     ''' <summary>
     ''' Shows the extra fields and disables ComboBox6 as soon as one line has rate 0, and otherwise
-    ''' hides them. With no lines the loop does not run and the controls keep their state.
+    ''' hides them. With no lines the check before the loop hides them.
     ''' </summary>
     Private Sub controlloartiva()
 
         Dim i As Integer
+        If DataGridView1.RowCount = 0 Then
+            ARTIVA = 0
+            ComboBox6.Enabled = True
+            ComboBox6.Visible = False
+            TextBox13.Visible = False
+            Label17.Visible = False
+            Label18.Visible = False
+        End If
         For i = 0 To DataGridView1.RowCount - 1
             ' Rows entered with rate "0" hold the number 0. Comparing it with "0" is numeric, so
             ' it matches.
