@@ -375,9 +375,8 @@ Partial Public Class zInsOrdinazione
 
         TOTALE1 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        ' Int truncates, so a discount below 1 (for example 0,50) takes the Else branch just as
-        ' zero does.
-        If Int(TextBox14.Text) <> 0 Then
+        ' Any non-zero discount, including one below 1 such as 0,50, takes this branch.
+        If CDbl(TextBox14.Text) <> 0 Then
             PrezzoUnitario = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
             Sconto = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             Qta = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
@@ -399,7 +398,7 @@ Partial Public Class zInsOrdinazione
 
         Else
             Double.TryParse(TextBox12.Text, valo)
-            valo = Math.Round(valo, 3, MidpointRounding.AwayFromZero).ToString() & valore
+            valo = Math.Round(valo, 3, MidpointRounding.AwayFromZero)
             'FORMULA imcorretta
             DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(valo + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value / 100) - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
         End If
