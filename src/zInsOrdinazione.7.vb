@@ -11,8 +11,8 @@ Partial Public Class zInsOrdinazione
         On Error GoTo Fine
 
         Dim CC As Double
-        Dim Query, Query2, Query3, Query4, Query5, Query6 As String
-        Dim Command, Command2, Command3, Command4, Command5, Command6 As MySqlCommand
+        Dim Query, Query2, Query3, Query4, Query5 As String
+        Dim Command, Command2, Command3, Command4, Command5 As MySqlCommand
 
         Dim reader, reader2 As MySqlDataReader
         Dim dAdapter, dAdapter2 As MySqlDataAdapter
@@ -231,7 +231,7 @@ Partial Public Class zInsOrdinazione
             Command8.Parameters.AddWithValue("@Intestazione", DETRAZ)
             dAdapter2 = Command8.ExecuteScalar
         Else
-            If INIZIALE = 0 Then
+            If INIZIALE <> 0 Then
                 MsgBox("I Dati del Fornitore sono stati rimossi dal DataBase!" & vbCr & "L'Ordinazione sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
             End If
             DETRAZ = ""
@@ -303,14 +303,8 @@ Partial Public Class zInsOrdinazione
         Next
 
 
-        ' This is the largest ID in Ordinazioni, found separately from IDFattura. IDOrd, not
-        ' IDFattura, is what Table01 and MerceOrdinata receive.
-        Query6 = "SELECT max(ID) FROM Ordinazioni"
-        Command6 = New MySqlCommand(Query6, objConnection)
-        reader = Command6.ExecuteReader
-        reader.Read()
-        Dim IDOrd As Integer = reader(0)
-        reader.Close()
+        ' Table01 and MerceOrdinata receive the ID of the order just inserted.
+        Dim IDOrd As Integer = IDFattura
 
         Dim TESTOord As String = TextBox23.Text
 
@@ -366,6 +360,7 @@ Fine:
             System.IO.File.AppendAllText(LogPath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
 
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 
     ''' <summary>
@@ -470,8 +465,8 @@ Fine:
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -482,8 +477,8 @@ Fine:
     End Sub
 
     Private Sub TextBox16_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
