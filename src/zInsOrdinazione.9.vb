@@ -64,6 +64,7 @@ Partial Public Class zInsOrdinazione
 ' The normal path also falls through here; Err.Number is then 0 and nothing is shown or logged.
 Err_:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
@@ -76,7 +77,8 @@ Err_:
         Dim objReader As MySql.Data.MySqlClient.MySqlDataReader
         Dim CODINT As String = ""
 
-        If objConnection.State = ConnectionState.Closed Then
+        Dim opened As Boolean = (objConnection.State = ConnectionState.Closed)
+        If opened Then
             objConnection.Open()
         End If
 
@@ -86,11 +88,10 @@ Err_:
         objCommandSelect.Parameters.AddWithValue("@codbar", TextBox24.Text)
         objCommandSelect.Parameters.AddWithValue("@multibc", ComboBox7.Text)
         objReader = objCommandSelect.ExecuteReader()
-        objReader.Read()
-        CODINT = objReader(0)
+        If objReader.Read() Then CODINT = objReader(0)
         objReader.Close()
 
-        If objConnection.State = ConnectionState.Open Then
+        If opened AndAlso objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
         ComboBox5.SelectedItem = CODINT
