@@ -71,6 +71,7 @@ Partial Public Class zInsOrdinazione
         End If
 ' Normal runs also reach this label; Err.Number is 0 then, so nothing is shown or logged.
 gestErr: If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str$(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filePathE As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(filePathE, _
@@ -137,6 +138,7 @@ gestErr: If Err.Number <> 0 Then
             objConnection.Close()
         End If
 gestErr: If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str$(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filePathE As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(filePathE, _
