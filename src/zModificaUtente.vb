@@ -176,6 +176,16 @@ Err_riempiruolo:
             Exit Sub
         End If
 
+        'SE LE PASSWORD INSERITE NON SONO UGUALI EFFETTUO UNA USCITA
+
+        If TextBox3.Text <> TextBox4.Text Then
+            TextBox8.Text = "Controllare la Password"
+            TextBox3.Text = ""
+            TextBox4.Text = ""
+            objConnection.Close()
+            Exit Sub
+        End If
+
         'AGGIORNO IL NOME UTENTE AMMINISTRATORE SE E' STATO MODIFICATO
 
         ' The administrator's name is in Database.mdb's Utente2, where zInsUtente writes it.
@@ -200,15 +210,6 @@ Err_riempiruolo:
         End If
         objConnectionLOC.Close()
 
-
-        'SE LE PASSWORD INSERITE NON SONO UGUALI EFFETTUO UNA USCITA
-
-        If TextBox3.Text <> TextBox4.Text Then
-            TextBox8.Text = "Controllare la Password"
-            TextBox3.Text = ""
-            TextBox4.Text = ""
-            Exit Sub
-        End If
 
         'CONTROLLO SE I NOME, COGNOME, INDIRIZZO, TELEFONO, CELLULARE NON SONO VUOTI
 
@@ -277,6 +278,8 @@ Exit_Button1_Click:
 
 Err_Button1_Click:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If objConnectionLOC.State = ConnectionState.Open Then objConnectionLOC.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
