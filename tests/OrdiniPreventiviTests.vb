@@ -231,6 +231,41 @@ Public Class OrdiniPreventiviTest
            End Sub)
     End Sub
 
+    ' The line entry of Nuova Ordinazione: a discount below 1 is taken off once, a discount typed as
+    ' "0" leaves the line total set, a discount up to price x quantity is allowed whichever field is
+    ' picked last, and a click on an extra-charge box holding "0,00" empties that box.
+    <Fact>
+    Public Sub InsOrdinazione_ScontoSottoUnoEZero_ScontoSuPrezzoPerQuantita_ClicSuUnCosto()
+        Pronto()
+        DatiLocali()
+        Ui(Sub() My.Forms.Principale.NuovaOrdinazioneToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsOrdinazione
+               ' 2 drills at 50,00 + 10% with 0,50 off: (50 + (50 - 0,25) x 0,10) x 2 - 0,50 = 109,45.
+               Riga(f, "TRAP01", "2", "0,50")
+               ' 3 screws at 0,50 + 22% with discount 0: 0,61 x 3 = 1,83.
+               Riga(f, "VITE10", "3", "0")
+               Assert.Equal({"109,45", "1,83"}, Celle(f.DataGridView1, 8))
+               ' 3 x 2,50 = 7,50 covers a discount of 5: the VAT rate picked last.
+               f.TextBox11.Text = "Tasselli"
+               f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "2,50"
+               f.TextBox14.Text = "5"
+               f.ComboBox3.SelectedIndex = f.ComboBox3.FindStringExact("10")
+               Assert.True(f.Button5.Enabled)
+               For Each t In {f.TextBox15, f.TextBox16, f.TextBox17}
+                   t.Text = "0,00"
+                   f.GetType().GetMethod(t.Name & "_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {t, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                   Assert.Equal("", t.Text)
+               Next
+               f.Close()
+           End Sub)
+        Assert.Empty(Messaggi())
+    End Sub
+
     ' A click on an extra-charge box (transport, packing, other) holding "0,00" empties that box and
     ' leaves the price box as it is.
     <Fact>

@@ -84,6 +84,38 @@ Public Class UtentiTest
         Assert.Equal("Collaboratore", Valore("SELECT Ruolo FROM Utente WHERE Nome='Luca B' AND Telefono='0612345' AND [Password]='pass2'"))
         Assert.Equal(1L, Conta("SELECT count(*) FROM Operazioni WHERE Testo='Modificato l''Utente: Luca in Luca B con il ruolo di Collaboratore' AND Utente='Mario'"))
         Assert.Empty(Messaggi())
+
+        ' Renaming the logged-in user with passwords that differ changes nothing, not even the session.
+        Ui(Sub() My.Forms.ModificaUtente.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem50.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.ModificaUtente
+               f.ComboBox2.Text = "Mario"
+               f.TextBox9.Text = "pass1"
+               f.Button2.PerformClick()
+               f.TextBox1.Text = "Mario B"
+               f.TextBox3.Text = "pass1"
+               f.TextBox4.Text = "pass9"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("", Ui(Function() My.Forms.ModificaUtente.TextBox4.Text))
+        Assert.Equal("Mario", Valore("SELECT Nome FROM Utente2 WHERE ID=1"))
+        Ui(Sub() My.Forms.ModificaUtente.Close())
+
+        ' Another administrator added by the logged-in one leaves the session as it is, logged once.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem49.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.InsUtente
+               f.TextBox1.Text = "Anna"
+               f.TextBox3.Text = "pass4"
+               f.TextBox4.Text = "pass4"
+               f.ComboBox1.Text = "Amministratore"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        Assert.Equal("Mario", Valore("SELECT group_concat(Nome) FROM Utente2"))
+        Assert.Equal("Mario", Ui(Function() My.Forms.Principale.TextBox6.Text))
+        Assert.Equal(1L, Conta("SELECT count(*) FROM Operazioni WHERE Testo='Aggiunto l''Utente: Anna con il ruolo di Amministratore' AND Utente='Mario'"))
     End Sub
 
     <Fact>
