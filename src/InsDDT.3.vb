@@ -253,7 +253,7 @@ UserError:
         End If
         ' As in InsFattura: a discount above 0 and up to 100 enables "Sconto %" again, which its
         ' click leaves disabled.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        If dblPrezzoUnitarioIvato > 0 And dblPrezzoUnitarioIvato < 100.01 Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
