@@ -183,7 +183,7 @@ Partial Public Class zInsDDT
             Dim MyAdapter4 As MySqlDataAdapter
             MyAdapter4 = comando3.ExecuteScalar
         Else
-            If ClienteVendita = 0 Then
+            If Immediata = 0 Then
                 MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La fattura sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
             End If
 
@@ -327,8 +327,8 @@ errore:
     End Sub
 
     Private Sub TextBox15_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
 
     End Sub
@@ -340,8 +340,8 @@ errore:
     End Sub
 
     Private Sub TextBox16_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
 
     End Sub
@@ -353,8 +353,8 @@ errore:
     End Sub
 
     Private Sub TextBox17_MouseClick(sender As Object, e As MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
 
     End Sub
