@@ -280,7 +280,7 @@ ErrHandler:
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then TextBox15.Text = ""
     End Sub
 
     Private Sub TextBox16_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox16.KeyPress
@@ -290,7 +290,7 @@ ErrHandler:
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then TextBox16.Text = ""
     End Sub
 
     Private Sub TextBox17_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox17.KeyPress
@@ -300,7 +300,7 @@ ErrHandler:
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then TextBox17.Text = ""
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
