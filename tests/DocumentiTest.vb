@@ -431,6 +431,10 @@ Public Class DocumentiTest
         AvviaServer()
         ArchiviDDT(True)
         DdtScontiSottoUnoEsenteENonNumerici(True)
+        ' The chosen client removed from the registry before the DDT is issued: the warning shows.
+        Server("DELETE FROM Fornitori WHERE Cognome='Spedito'")
+        Ui(Sub() My.Forms.zInsDDT.Button6.PerformClick())
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("I Dati del Cliente sono stati rimossi"))
     End Sub
 
     ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of
