@@ -183,9 +183,7 @@ Err_aggiornatotaliMOD:
 
         Dim PRIMA As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
 
-        ' Int truncates, so a discount between 0 and 1, such as "0,50", takes the Else branch and
-        ' its per-unit formula.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
 
             Dim DF As Double
             Dim QTAS As Double
