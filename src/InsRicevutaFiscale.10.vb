@@ -125,7 +125,7 @@ Partial Public Class InsRicevutaFiscale
         Dim PRETAX As Double
         Dim QUAN, PRU As Double
         Dim TASSA As Integer
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             PRETAX = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             PRU = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             QUAN = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
