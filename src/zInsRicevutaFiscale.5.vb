@@ -144,9 +144,7 @@ errore:
         'aggiornamento di Totale Articolo
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
         Dim PREZZONETTO As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
-        ' Int rounds down, so a value from 0 up to just under 1, such as "0,50", takes the
-        ' per-unit branch below. Every other value takes the whole-line branch.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
 
             Dim Prezzo As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value 'lordo
             Dim QuantitaNetta As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value 'netta
@@ -166,8 +164,8 @@ errore:
             Double.TryParse(TextBox12.Text, PREZZOINSERITO)
             PREZZOINSERITO = Math.Round(PREZZOINSERITO, 3, MidpointRounding.AwayFromZero)
             ' Here cell 7 is taken off each unit after VAT is added to the full price, and the
-            ' result is multiplied by the quantity. Example: price 10, VAT 22, cell 7 = 0,5,
-            ' quantity 2 gives round(10 + 2,2 - 0,5) * 2 = 23,40.
+            ' result is multiplied by the quantity. Example: price 10, VAT 22, cell 7 = 0,
+            ' quantity 2 gives round(10 + 2,2 - 0) * 2 = 24,40.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(PREZZOINSERITO + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero) 'Totale Articolo
 
 
