@@ -262,8 +262,7 @@ Partial Public Class zInsRicevutaFiscale
         Dim K, QUAN, PRU, TOTXQUAN As Double
         Dim TASSA As Integer
         IMPONIBILE = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-        ' Int truncates, so a discount below 1, such as 0,50, takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             PRETAX = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             PRU = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             QUAN = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
