@@ -199,18 +199,19 @@ Partial Public Class zInsPreventivo
                 ' row is NumeroRighe - 1.
                 If i = ENDC - 1 Then
                     ' This keeps one decimal digit for the width estimate, so 1234,56 becomes
-                    ' "1234,5". With no comma, IndexOf is -1 and only the first character is kept.
-                    Dim ImpIva1visual As String = ImponibileIVA1.ToString.Substring(0, ImponibileIVA1.ToString.IndexOf(",") + 2)
+                    ' "1234,5". With no comma, the whole text is kept.
+                    Dim ImpIva1visual As String = If(ImponibileIVA1.ToString.IndexOf(",") < 0, ImponibileIVA1.ToString, ImponibileIVA1.ToString.Substring(0, ImponibileIVA1.ToString.IndexOf(",") + 2))
                     ' A value without a comma is a whole amount. It gets ",00" appended and no
                     ' shift.
                     If UBound(Split(ImponibileIVA1, ",")) = 1 Then
-                        If ImpIva1visual.LastIndexOf(",") = ImpIva1visual.Length - 2 Then
+                        If ImponibileIVA1.ToString.LastIndexOf(",") = ImponibileIVA1.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf ImpIva1visual.LastIndexOf(",") = ImpIva1visual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -225,15 +226,16 @@ Partial Public Class zInsPreventivo
                     ' always printed as 0,00.
                     TotaleIVA1 = "0,00"
                     e.Graphics.DrawString(TotaleIVA1 & ",00", font4, Brushes.Black, (300 - (Int(TotaleIVA1.ToString.Length) * 5) + aspazio), 873)
-                    Dim ImpIva2visual As String = ImponibileIVA2.ToString.Substring(0, ImponibileIVA2.ToString.IndexOf(",") + 2)
+                    Dim ImpIva2visual As String = If(ImponibileIVA2.ToString.IndexOf(",") < 0, ImponibileIVA2.ToString, ImponibileIVA2.ToString.Substring(0, ImponibileIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileIVA2, ",")) = 1 Then
-                        If ImpIva2visual.LastIndexOf(",") = ImpIva2visual.Length - 2 Then
+                        If ImponibileIVA2.ToString.LastIndexOf(",") = ImponibileIVA2.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf ImpIva2visual.LastIndexOf(",") = ImpIva2visual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -249,15 +251,16 @@ Partial Public Class zInsPreventivo
                     ' AwayFromZero rounds a half cent up, so 0,125 becomes 0,13 instead of the
                     ' banker's 0,12.
                     TotaleIVA2 = Math.Round(TotaleIVA2, 2, MidpointRounding.AwayFromZero)
-                    Dim TotScontoPercvisual As String = TotaleIVA2.ToString.Substring(0, TotaleIVA2.ToString.IndexOf(",") + 2)
+                    Dim TotScontoPercvisual As String = If(TotaleIVA2.ToString.IndexOf(",") < 0, TotaleIVA2.ToString, TotaleIVA2.ToString.Substring(0, TotaleIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIVA2, ",")) = 1 Then
-                        If TotScontoPercvisual.LastIndexOf(",") = TotScontoPercvisual.Length - 2 Then
+                        If TotaleIVA2.ToString.LastIndexOf(",") = TotaleIVA2.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf TotScontoPercvisual.LastIndexOf(",") = TotScontoPercvisual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -265,15 +268,16 @@ Partial Public Class zInsPreventivo
                         spazio = ",00"
                     End If
                     e.Graphics.DrawString(TotaleIVA2 & spazio, font4, Brushes.Black, (300 - (Int(TotScontoPercvisual.ToString.Length) * 5) + aspazio), 895)
-                    Dim ImpIva3visual As String = ImponibileIVA3.ToString.Substring(0, ImponibileIVA3.ToString.IndexOf(",") + 2)
+                    Dim ImpIva3visual As String = If(ImponibileIVA3.ToString.IndexOf(",") < 0, ImponibileIVA3.ToString, ImponibileIVA3.ToString.Substring(0, ImponibileIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImponibileIVA3, ",")) = 1 Then
-                        If ImpIva3visual.LastIndexOf(",") = ImpIva3visual.Length - 2 Then
+                        If ImponibileIVA3.ToString.LastIndexOf(",") = ImponibileIVA3.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf ImpIva3visual.LastIndexOf(",") = ImpIva3visual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -284,15 +288,16 @@ Partial Public Class zInsPreventivo
                     e.Graphics.DrawString(ImponibileIVA3 & spazio, font4, Brushes.Black, (210 - (Int(ImpIva3visual.ToString.Length) * 5) + aspazio), 917)
                     TotaleIVA3 = ((ImponibileIVA3 - TotaleIVANEW3) / 100) * Principale.IVA3.Text
                     TotaleIVA3 = Math.Round(TotaleIVA3, 2, MidpointRounding.AwayFromZero)
-                    Dim TotScontoPerc3visual As String = TotaleIVA3.ToString.Substring(0, TotaleIVA3.ToString.IndexOf(",") + 2)
+                    Dim TotScontoPerc3visual As String = If(TotaleIVA3.ToString.IndexOf(",") < 0, TotaleIVA3.ToString, TotaleIVA3.ToString.Substring(0, TotaleIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIVA3, ",")) = 1 Then
-                        If TotScontoPerc3visual.LastIndexOf(",") = TotScontoPerc3visual.Length - 2 Then
+                        If TotaleIVA3.ToString.LastIndexOf(",") = TotaleIVA3.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf TotScontoPerc3visual.LastIndexOf(",") = TotScontoPerc3visual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -300,15 +305,16 @@ Partial Public Class zInsPreventivo
                         spazio = ",00"
                     End If
                     e.Graphics.DrawString(TotaleIVA3 & spazio, font4, Brushes.Black, (300 - (Int(TotScontoPerc3visual.ToString.Length) * 5) + aspazio), 917)
-                    Dim ImpIva4visual As String = ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2)
+                    Dim ImpIva4visual As String = If(ImponibileIVA4.ToString.IndexOf(",") < 0, ImponibileIVA4.ToString, ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImpIva4visual, ",")) = 1 Then
-                        If ImpIva4visual.LastIndexOf(",") = ImpIva4visual.Length - 2 Then
+                        If ImponibileIVA4.ToString.LastIndexOf(",") = ImponibileIVA4.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf ImpIva4visual.LastIndexOf(",") = ImpIva4visual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -319,15 +325,16 @@ Partial Public Class zInsPreventivo
                     e.Graphics.DrawString(ImponibileIVA4 & spazio, font4, Brushes.Black, (210 - (Int(ImpIva4visual.ToString.Length) * 5) + aspazio), 939)
                     TotaleIVA4 = ((ImponibileIVA4 - TotaleIVANEW4) / 100) * Principale.IVA4.Text
                     TotaleIVA4 = Math.Round(TotaleIVA4, 2, MidpointRounding.AwayFromZero)
-                    Dim TotScontoPerc4visual As String = TotaleIVA4.ToString.Substring(0, TotaleIVA4.ToString.IndexOf(",") + 2)
+                    Dim TotScontoPerc4visual As String = If(TotaleIVA4.ToString.IndexOf(",") < 0, TotaleIVA4.ToString, TotaleIVA4.ToString.Substring(0, TotaleIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIVA4, ",")) = 1 Then
-                        If TotScontoPerc4visual.LastIndexOf(",") = TotScontoPerc4visual.Length - 2 Then
+                        If TotaleIVA4.ToString.LastIndexOf(",") = TotaleIVA4.ToString.Length - 2 Then
                             aspazio = 10
                             spazio = "0"
                         ElseIf TotScontoPerc4visual.LastIndexOf(",") = TotScontoPerc4visual.Length - 1 Then
                             aspazio = 20
                             spazio = "00"
                         Else
+                            aspazio = 10
                             spazio = ""
                         End If
                     Else
@@ -341,15 +348,16 @@ Partial Public Class zInsPreventivo
             ' only rows whose VAT rate text matches one of the four rates, and other rows are left
             ' out.
             TotaleScontoPercentuale = TotaleIVANEW1 + TotaleIVANEW2 + TotaleIVANEW3 + TotaleIVANEW4
-            Dim TotaleScontoPercvisual As String = TotaleScontoPercentuale.ToString.Substring(0, TotaleScontoPercentuale.ToString.IndexOf(",") + 2)
+            Dim TotaleScontoPercvisual As String = If(TotaleScontoPercentuale.ToString.IndexOf(",") < 0, TotaleScontoPercentuale.ToString, TotaleScontoPercentuale.ToString.Substring(0, TotaleScontoPercentuale.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleScontoPercentuale, ",")) = 1 Then
-                If TotaleScontoPercvisual.LastIndexOf(",") = TotaleScontoPercvisual.Length - 2 Then
+                If TotaleScontoPercentuale.ToString.LastIndexOf(",") = TotaleScontoPercentuale.ToString.Length - 2 Then
                     aspazio = 10
                     spazio = "0"
                 ElseIf TotaleScontoPercvisual.LastIndexOf(",") = TotaleScontoPercvisual.Length - 1 Then
                     aspazio = 20
                     spazio = "00"
                 Else
+                    aspazio = 10
                     spazio = ""
                 End If
             Else
@@ -358,15 +366,16 @@ Partial Public Class zInsPreventivo
             End If
             e.Graphics.DrawString(TotaleScontoPercentuale & spazio, font4, Brushes.Black, (250 - (Int(TotaleScontoPercvisual.ToString.Length) * 5) + aspazio), 807)
             Dim TotIva As Object = ImponibileIVA1 + ImponibileIVA2 + ImponibileIVA3 + ImponibileIVA4
-            Imponibile = TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2)
+            Imponibile = If(TotIva.ToString.IndexOf(",") < 0, TotIva.ToString, TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2))
             If UBound(Split(TotIva, ",")) = 1 Then
-                If Imponibile.LastIndexOf(",") = Imponibile.Length - 2 Then '10,5
+                If TotIva.ToString.LastIndexOf(",") = TotIva.ToString.Length - 2 Then '10,5
                     aspazio = 10
                     spazio = "0"
                 ElseIf Imponibile.LastIndexOf(",") = Imponibile.Length - 1 Then
                     aspazio = 20
                     spazio = "00"
                 Else
+                    aspazio = 10
                     spazio = ""
                 End If
             Else
@@ -377,15 +386,16 @@ Partial Public Class zInsPreventivo
             ' Multiplying by 1 forces the charge text boxes to numbers. An empty or non-numeric
             ' box raises an error and jumps to gesterr. Example: 300 - 20 + 10 + 5 + 0 = 295.
             TotDoc = TotIva - TotaleScontoPercentuale + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            TotDocvisual = TotDoc.ToString.Substring(0, TotDocvisual.ToString.IndexOf(",") + 2)
+            TotDocvisual = If(TotDoc.ToString.IndexOf(",") < 0, TotDoc.ToString, TotDoc.ToString.Substring(0, TotDoc.ToString.IndexOf(",") + 2))
             If UBound(Split(TotDoc, ",")) = 1 Then
-                If TotDocvisual.LastIndexOf(",") = TotDocvisual.Length - 2 Then
+                If TotDoc.ToString.LastIndexOf(",") = TotDoc.ToString.Length - 2 Then
                     aspazio = 10
                     spazio = "0"
                 ElseIf TotDocvisual.LastIndexOf(",") = TotDocvisual.Length - 1 Then
                     aspazio = 20
                     spazio = "00"
                 Else
+                    aspazio = 10
                     spazio = ""
                 End If
             Else
@@ -394,15 +404,16 @@ Partial Public Class zInsPreventivo
             End If
             e.Graphics.DrawString(TotDoc & spazio, font4, Brushes.Black, (700 - (Int(TotDoc.ToString.Length) * 5) + aspazio), 807)
             Dim TotIva1visual As Double = TotaleIVA1 + TotaleIVA2 + TotaleIVA3 + TotaleIVA4
-            Dim TotIvavisual As String = TotIva1visual.ToString.Substring(0, TotIva1visual.ToString.IndexOf(",") + 2)
+            Dim TotIvavisual As String = If(TotIva1visual.ToString.IndexOf(",") < 0, TotIva1visual.ToString, TotIva1visual.ToString.Substring(0, TotIva1visual.ToString.IndexOf(",") + 2))
             If UBound(Split(TotIva1visual, ",")) = 1 Then
-                If TotIvavisual.LastIndexOf(",") = TotIvavisual.Length - 2 Then
+                If TotIva1visual.ToString.LastIndexOf(",") = TotIva1visual.ToString.Length - 2 Then
                     aspazio = 10
                     spazio = "0"
                 ElseIf TotIvavisual.LastIndexOf(",") = TotIvavisual.Length - 1 Then
                     aspazio = 20
                     spazio = "00"
                 Else
+                    aspazio = 10
                     spazio = ""
                 End If
             Else
