@@ -185,14 +185,15 @@ Partial Public Class zModRicevutaFiscale
                 If z = ENDC - 1 Then
 
                     'FIVA1
-                    line = FIVA1TOT.ToString.Substring(0, FIVA1TOT.ToString.IndexOf(",") + 2)
+                    line = If(FIVA1TOT.ToString.IndexOf(",") < 0, FIVA1TOT.ToString, FIVA1TOT.ToString.Substring(0, FIVA1TOT.ToString.IndexOf(",") + 2))
                     'CONTROLLO SE è NECESSARIO O MENO LO ZERO
                     If UBound(Split(FIVA1TOT, ",")) = 1 Then
-                        If line.LastIndexOf(",") = line.Length - 2 Then
+                        If FIVA1TOT.ToString.LastIndexOf(",") = FIVA1TOT.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line.LastIndexOf(",") = line.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -204,14 +205,15 @@ Partial Public Class zModRicevutaFiscale
                     Indenta = 0 : FIVA1IMPON = "0,00" : e.Graphics.DrawString(FIVA1IMPON & ",00", Font11, Brushes.Black, 300 - Int(FIVA1IMPON.ToString.Length) * 5 + Indenta, 873)
 
                     'FIVA2
-                    line = FIVA2TOT.ToString.Substring(0, FIVA2TOT.ToString.IndexOf(",") + 2)
+                    line = If(FIVA2TOT.ToString.IndexOf(",") < 0, FIVA2TOT.ToString, FIVA2TOT.ToString.Substring(0, FIVA2TOT.ToString.IndexOf(",") + 2))
                     'CONTROLLO SE è NECESSARIO O MENO LO ZERO
                     If UBound(Split(FIVA2TOT, ",")) = 1 Then
-                        If line.LastIndexOf(",") = line.Length - 2 Then
+                        If FIVA2TOT.ToString.LastIndexOf(",") = FIVA2TOT.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line.LastIndexOf(",") = line.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -224,13 +226,14 @@ Partial Public Class zModRicevutaFiscale
                     ' This rounds to cents with halves going away from zero, so 2,125 becomes
                     ' 2,13.
                     FIVA2IMPON = Math.Round(FIVA2IMPON, 2, MidpointRounding.AwayFromZero)
-                    Dim line2 As String = FIVA2IMPON.ToString.Substring(0, FIVA2IMPON.ToString.IndexOf(",") + 2)
+                    Dim line2 As String = If(FIVA2IMPON.ToString.IndexOf(",") < 0, FIVA2IMPON.ToString, FIVA2IMPON.ToString.Substring(0, FIVA2IMPON.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA2IMPON, ",")) = 1 Then
-                        If line2.LastIndexOf(",") = line2.Length - 2 Then
+                        If FIVA2IMPON.ToString.LastIndexOf(",") = FIVA2IMPON.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line2.LastIndexOf(",") = line2.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -239,14 +242,15 @@ Partial Public Class zModRicevutaFiscale
                     e.Graphics.DrawString(FIVA2IMPON & PuntoZero, Font11, Brushes.Black, 300 - Int(line2.ToString.Length) * 5 + Indenta, 873 + 22)
 
                     'FIVA3
-                    line = FIVA3TOT.ToString.Substring(0, FIVA3TOT.ToString.IndexOf(",") + 2)
+                    line = If(FIVA3TOT.ToString.IndexOf(",") < 0, FIVA3TOT.ToString, FIVA3TOT.ToString.Substring(0, FIVA3TOT.ToString.IndexOf(",") + 2))
                     'CONTROLLO SE è NECESSARIO O MENO LO ZERO
                     If UBound(Split(FIVA3TOT, ",")) = 1 Then
-                        If line.LastIndexOf(",") = line.Length - 2 Then
+                        If FIVA3TOT.ToString.LastIndexOf(",") = FIVA3TOT.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line.LastIndexOf(",") = line.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -257,13 +261,14 @@ Partial Public Class zModRicevutaFiscale
                     'CALCOLO Imponibile
                     FIVA3IMPON = (FIVA3TOT - RIGAIVA3) / 100 * FIVA3
                     FIVA3IMPON = Math.Round(FIVA3IMPON, 2, MidpointRounding.AwayFromZero)
-                    Dim line3 As String = FIVA3IMPON.ToString.Substring(0, FIVA3IMPON.ToString.IndexOf(",") + 2)
+                    Dim line3 As String = If(FIVA3IMPON.ToString.IndexOf(",") < 0, FIVA3IMPON.ToString, FIVA3IMPON.ToString.Substring(0, FIVA3IMPON.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA3IMPON, ",")) = 1 Then
-                        If line3.LastIndexOf(",") = line3.Length - 2 Then
+                        If FIVA3IMPON.ToString.LastIndexOf(",") = FIVA3IMPON.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line3.LastIndexOf(",") = line3.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -272,14 +277,15 @@ Partial Public Class zModRicevutaFiscale
                     e.Graphics.DrawString(FIVA3IMPON & PuntoZero, Font11, Brushes.Black, 300 - Int(line3.ToString.Length) * 5 + Indenta, 917)
 
                     'FIVA4
-                    line = FIVA4TOT.ToString.Substring(0, FIVA4TOT.ToString.IndexOf(",") + 2)
+                    line = If(FIVA4TOT.ToString.IndexOf(",") < 0, FIVA4TOT.ToString, FIVA4TOT.ToString.Substring(0, FIVA4TOT.ToString.IndexOf(",") + 2))
                     'CONTROLLO SE è NECESSARIO O MENO LO ZERO
                     If UBound(Split(line, ",")) = 1 Then
-                        If line.LastIndexOf(",") = line.Length - 2 Then
+                        If FIVA4TOT.ToString.LastIndexOf(",") = FIVA4TOT.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line.LastIndexOf(",") = line.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -290,13 +296,14 @@ Partial Public Class zModRicevutaFiscale
                     'CALCOLO Imponibile
                     FIVA4IMPON = (FIVA4TOT - RIGAIVA4) / 100 * FIVA4
                     FIVA4IMPON = Math.Round(FIVA4IMPON, 2, MidpointRounding.AwayFromZero)
-                    Dim line4 As String = FIVA4IMPON.ToString.Substring(0, FIVA4IMPON.ToString.IndexOf(",") + 2)
+                    Dim line4 As String = If(FIVA4IMPON.ToString.IndexOf(",") < 0, FIVA4IMPON.ToString, FIVA4IMPON.ToString.Substring(0, FIVA4IMPON.ToString.IndexOf(",") + 2))
                     If UBound(Split(FIVA4IMPON, ",")) = 1 Then
-                        If line4.LastIndexOf(",") = line4.Length - 2 Then
+                        If FIVA4IMPON.ToString.LastIndexOf(",") = FIVA4IMPON.ToString.Length - 2 Then
                             Indenta = 10 : PuntoZero = "0"
                         ElseIf line4.LastIndexOf(",") = line4.Length - 1 Then
                             Indenta = 20 : PuntoZero = "00"
                         Else
+                            Indenta = 10
                             PuntoZero = ""
                         End If
                     Else
@@ -311,14 +318,15 @@ Partial Public Class zModRicevutaFiscale
             ' other rate are left out.
             TotaleDocumento = RIGAIVA1 + RIGAIVA2 + RIGAIVA3 + RIGAIVA4
 
-            line = TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2)
+            line = If(TotaleDocumento.ToString.IndexOf(",") < 0, TotaleDocumento.ToString, TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2))
             'CONTROLLO SE è NECESSARIO O MENO LO ZERO
             If UBound(Split(TotaleDocumento, ",")) = 1 Then
-                If line.LastIndexOf(",") = line.Length - 2 Then
+                If TotaleDocumento.ToString.LastIndexOf(",") = TotaleDocumento.ToString.Length - 2 Then
                     Indenta = 10 : PuntoZero = "0"
                 ElseIf line.LastIndexOf(",") = line.Length - 1 Then
                     Indenta = 20 : PuntoZero = "00"
                 Else
+                    Indenta = 10
                     PuntoZero = ""
                 End If
             Else
@@ -329,14 +337,15 @@ Partial Public Class zModRicevutaFiscale
             ' This is kept as Object, so the Split and ToString calls below work on its boxed
             ' Double.
             Dim TotaleImponibili As Object = FIVA1TOT + FIVA2TOT + FIVA3TOT + FIVA4TOT
-            TOTALEDOCUMENTOSTRINGA = TotaleImponibili.ToString.Substring(0, TotaleImponibili.ToString.IndexOf(",") + 2)
+            TOTALEDOCUMENTOSTRINGA = If(TotaleImponibili.ToString.IndexOf(",") < 0, TotaleImponibili.ToString, TotaleImponibili.ToString.Substring(0, TotaleImponibili.ToString.IndexOf(",") + 2))
             'CONTROLLO SE è NECESSARIO O MENO LO ZERO
             If UBound(Split(TotaleImponibili, ",")) = 1 Then
-                If TOTALEDOCUMENTOSTRINGA.LastIndexOf(",") = TOTALEDOCUMENTOSTRINGA.Length - 2 Then
+                If TotaleImponibili.ToString.LastIndexOf(",") = TotaleImponibili.ToString.Length - 2 Then
                     Indenta = 10 : PuntoZero = "0"
                 ElseIf TOTALEDOCUMENTOSTRINGA.LastIndexOf(",") = TOTALEDOCUMENTOSTRINGA.Length - 1 Then
                     Indenta = 20 : PuntoZero = "00"
                 Else
+                    Indenta = 10
                     PuntoZero = ""
                 End If
             Else
@@ -348,13 +357,14 @@ Partial Public Class zModRicevutaFiscale
             ' raises an error and jumps to LastLine, so the totals after this point are not
             ' printed.
             Dim TotaleImponibile As Double = TotaleImponibili - TotaleDocumento + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            TOTALEDOCUMENTOBASE = TotaleImponibile.ToString.Substring(0, TOTALEDOCUMENTOBASE.ToString.IndexOf(",") + 2)
+            TOTALEDOCUMENTOBASE = If(TotaleImponibile.ToString.IndexOf(",") < 0, TotaleImponibile.ToString, TotaleImponibile.ToString.Substring(0, TotaleImponibile.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleImponibile, ",")) = 1 Then
-                If TOTALEDOCUMENTOBASE.LastIndexOf(",") = TOTALEDOCUMENTOBASE.Length - 2 Then
+                If TotaleImponibile.ToString.LastIndexOf(",") = TotaleImponibile.ToString.Length - 2 Then
                     Indenta = 10 : PuntoZero = "0"
                 ElseIf TOTALEDOCUMENTOBASE.LastIndexOf(",") = TOTALEDOCUMENTOBASE.Length - 1 Then
                     Indenta = 20 : PuntoZero = "00"
                 Else
+                    Indenta = 10
                     PuntoZero = ""
                 End If
             Else
@@ -365,13 +375,14 @@ Partial Public Class zModRicevutaFiscale
             ' The tax total is the sum of the four rounded amounts by rate. It is not worked out
             ' again from the taxable total.
             Dim TotaleImposta As Double = FIVA1IMPON + FIVA2IMPON + FIVA3IMPON + FIVA4IMPON
-            line = TotaleImposta.ToString.Substring(0, TotaleImposta.ToString.IndexOf(",") + 2)
+            line = If(TotaleImposta.ToString.IndexOf(",") < 0, TotaleImposta.ToString, TotaleImposta.ToString.Substring(0, TotaleImposta.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleImposta, ",")) = 1 Then
-                If line.LastIndexOf(",") = line.Length - 2 Then
+                If TotaleImposta.ToString.LastIndexOf(",") = TotaleImposta.ToString.Length - 2 Then
                     Indenta = 10 : PuntoZero = "0"
                 ElseIf line.LastIndexOf(",") = line.Length - 1 Then
                     Indenta = 20 : PuntoZero = "00"
                 Else
+                    Indenta = 10
                     PuntoZero = ""
                 End If
             Else
