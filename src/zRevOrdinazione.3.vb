@@ -234,18 +234,18 @@ Partial Public Class zRevOrdinazione
                 ' grid's row count.
                 If r = ENDC - 1 Then ' nella stessa riga scrive il pezzo e il prezzo
                     ' This is the text up to one digit past the comma, used to measure width:
-                    ' 123,45 gives "123,4". With no comma, IndexOf is -1 and only the first
-                    ' character is kept.
-                    tolo = totIva1.ToString.Substring(0, totIva1.ToString.IndexOf(",") + 2)
+                    ' 123,45 gives "123,4". With no comma, the whole text is kept.
+                    tolo = If(totIva1.ToString.IndexOf(",") < 0, totIva1.ToString, totIva1.ToString.Substring(0, totIva1.ToString.IndexOf(",") + 2))
 
                     If Split(totIva1, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If tolo.LastIndexOf(",") = tolo.Length - 2 Then
+                        If totIva1.ToString.LastIndexOf(",") = totIva1.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf tolo.LastIndexOf(",") = tolo.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -263,15 +263,16 @@ Partial Public Class zRevOrdinazione
 
                     e.Graphics.DrawString(IvaScorpor1 & ",00", fnt1, Brushes.Black, (300 - Int(IvaScorpor1.ToString.Length) * 5) + valore, 873)
 
-                    tolo0 = totIva2.ToString.Substring(0, totIva2.ToString.IndexOf(",") + 2)
+                    tolo0 = If(totIva2.ToString.IndexOf(",") < 0, totIva2.ToString, totIva2.ToString.Substring(0, totIva2.ToString.IndexOf(",") + 2))
                     If Split(totIva2, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If tolo0.LastIndexOf(",") = tolo0.Length - 2 Then
+                        If totIva2.ToString.LastIndexOf(",") = totIva2.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf tolo0.LastIndexOf(",") = tolo0.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -289,15 +290,16 @@ Partial Public Class zRevOrdinazione
                     ' than 2,12.
                     IvaScorpor2 = Math.Round(IvaScorpor2, 2, MidpointRounding.AwayFromZero)
 
-                    stra0 = IvaScorpor2.ToString.Substring(0, IvaScorpor2.ToString.IndexOf(",") + 2)
+                    stra0 = If(IvaScorpor2.ToString.IndexOf(",") < 0, IvaScorpor2.ToString, IvaScorpor2.ToString.Substring(0, IvaScorpor2.ToString.IndexOf(",") + 2))
                     If Split(IvaScorpor2, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If stra0.LastIndexOf(",") = stra0.Length - 2 Then
+                        If IvaScorpor2.ToString.LastIndexOf(",") = IvaScorpor2.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf stra0.LastIndexOf(",") = stra0.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -306,15 +308,16 @@ Partial Public Class zRevOrdinazione
                     End If
                     e.Graphics.DrawString(IvaScorpor2 & str, fnt1, Brushes.Black, (300 - Int((stra0.ToString).Length) * 5) + valore, 895)
 
-                    tolo1 = totIva3.ToString.Substring(0, totIva3.ToString.IndexOf(",") + 2)
+                    tolo1 = If(totIva3.ToString.IndexOf(",") < 0, totIva3.ToString, totIva3.ToString.Substring(0, totIva3.ToString.IndexOf(",") + 2))
                     If Split(totIva3, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If tolo1.LastIndexOf(",") = tolo1.Length - 2 Then
+                        If totIva3.ToString.LastIndexOf(",") = totIva3.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf tolo1.LastIndexOf(",") = tolo1.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -327,15 +330,16 @@ Partial Public Class zRevOrdinazione
                     IvaScorpor3 = ((totIva3 - TotImponibile3) / 100) * FIVA3
                     IvaScorpor3 = Math.Round(IvaScorpor3, 2, MidpointRounding.AwayFromZero)
 
-                    stra1 = IvaScorpor3.ToString.Substring(0, IvaScorpor3.ToString.IndexOf(",") + 2)
+                    stra1 = If(IvaScorpor3.ToString.IndexOf(",") < 0, IvaScorpor3.ToString, IvaScorpor3.ToString.Substring(0, IvaScorpor3.ToString.IndexOf(",") + 2))
                     If Split(IvaScorpor3, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If stra1.LastIndexOf(",") = stra1.Length - 2 Then
+                        If IvaScorpor3.ToString.LastIndexOf(",") = IvaScorpor3.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf stra1.LastIndexOf(",") = stra1.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -344,16 +348,17 @@ Partial Public Class zRevOrdinazione
                     End If
                     e.Graphics.DrawString(IvaScorpor3 & str, fnt1, Brushes.Black, (300 - Int((stra1.ToString).Length) * 5) + valore, 917)
 
-                    tolo2 = totIva4.ToString.Substring(0, totIva4.ToString.IndexOf(",") + 2)
+                    tolo2 = If(totIva4.ToString.IndexOf(",") < 0, totIva4.ToString, totIva4.ToString.Substring(0, totIva4.ToString.IndexOf(",") + 2))
 
                     If Split(tolo2, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If tolo2.LastIndexOf(",") = tolo2.Length - 2 Then
+                        If totIva4.ToString.LastIndexOf(",") = totIva4.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf tolo2.LastIndexOf(",") = tolo2.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -366,16 +371,17 @@ Partial Public Class zRevOrdinazione
                     IvaScorpor4 = ((totIva4 - TotImponibile4) / 100) * FIVA4
                     IvaScorpor4 = Math.Round(IvaScorpor4, 2, MidpointRounding.AwayFromZero)
 
-                    stra2 = IvaScorpor4.ToString.Substring(0, IvaScorpor4.ToString.IndexOf(",") + 2)
+                    stra2 = If(IvaScorpor4.ToString.IndexOf(",") < 0, IvaScorpor4.ToString, IvaScorpor4.ToString.Substring(0, IvaScorpor4.ToString.IndexOf(",") + 2))
 
                     If Split(IvaScorpor4, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                        If stra2.LastIndexOf(",") = stra2.Length - 2 Then
+                        If IvaScorpor4.ToString.LastIndexOf(",") = IvaScorpor4.ToString.Length - 2 Then
                             valore = 10
                             str = "0"
                         ElseIf stra2.LastIndexOf(",") = stra2.Length - 1 Then
                             valore = 20
                             str = "00"
                         Else
+                            valore = 10
                             str = ""
                         End If
                     Else
@@ -390,15 +396,16 @@ Partial Public Class zRevOrdinazione
             'inserisco totAliquote
 
             totAliquote = TotImponibile1 + TotImponibile2 + TotImponibile3 + TotImponibile4
-            stra3 = totAliquote.ToString.Substring(0, totAliquote.ToString.IndexOf(",") + 2)
+            stra3 = If(totAliquote.ToString.IndexOf(",") < 0, totAliquote.ToString, totAliquote.ToString.Substring(0, totAliquote.ToString.IndexOf(",") + 2))
             If Split(totAliquote, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                If stra3.LastIndexOf(",") = stra3.Length - 2 Then
+                If totAliquote.ToString.LastIndexOf(",") = totAliquote.ToString.Length - 2 Then
                     valore = 10
                     str = "0"
                 ElseIf stra3.LastIndexOf(",") = stra3.Length - 1 Then
                     valore = 20
                     str = "00"
                 Else
+                    valore = 10
                     str = ""
                 End If
             Else
@@ -408,15 +415,16 @@ Partial Public Class zRevOrdinazione
             e.Graphics.DrawString(totAliquote & str, fnt1, Brushes.Black, (250 - Int((stra3.ToString).Length) * 5) + valore, 807)
 
             totiv = totIva1 + totIva2 + totIva3 + totIva4  'scrive i totali delle caselle iva
-            str1 = totiv.ToString.Substring(0, totiv.ToString.IndexOf(",") + 2)
+            str1 = If(totiv.ToString.IndexOf(",") < 0, totiv.ToString, totiv.ToString.Substring(0, totiv.ToString.IndexOf(",") + 2))
             If Split(totiv, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                If str1.LastIndexOf(",") = str1.Length - 2 Then
+                If totiv.ToString.LastIndexOf(",") = totiv.ToString.Length - 2 Then
                     valore = 10
                     str = "0"
                 ElseIf str1.LastIndexOf(",") = str1.Length - 1 Then
                     valore = 20
                     str = "00"
                 Else
+                    valore = 10
                     str = ""
                 End If
             Else
@@ -431,15 +439,16 @@ Partial Public Class zRevOrdinazione
             ' sconto is the VAT-inclusive total minus the taxable total, plus the three discount
             ' boxes. The boxes are converted to numbers with the current culture, and text that is
             ' not a number jumps to errore.
-            stra = sconto.ToString.Substring(0, stra.ToString.IndexOf(",") + 2)
+            stra = If(sconto.ToString.IndexOf(",") < 0, sconto.ToString, sconto.ToString.Substring(0, sconto.ToString.IndexOf(",") + 2))
             If Split(sconto, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                If stra.LastIndexOf(",") = stra.Length - 2 Then
+                If sconto.ToString.LastIndexOf(",") = sconto.ToString.Length - 2 Then
                     valore = 10
                     str = "0"
                 ElseIf stra.LastIndexOf(",") = stra.Length - 1 Then
                     valore = 20
                     str = "00"
                 Else
+                    valore = 10
                     str = ""
                 End If
             Else
@@ -453,16 +462,17 @@ Partial Public Class zRevOrdinazione
             TotaleLordo = IvaScorpor1 + IvaScorpor2 + IvaScorpor3 + IvaScorpor4
 
             ' TotaleLordo is the sum of the four per-rate VAT amounts.
-            stra = TotaleLordo.ToString.Substring(0, TotaleLordo.ToString.IndexOf(",") + 2)
+            stra = If(TotaleLordo.ToString.IndexOf(",") < 0, TotaleLordo.ToString, TotaleLordo.ToString.Substring(0, TotaleLordo.ToString.IndexOf(",") + 2))
 
             If Split(TotaleLordo, ",").GetUpperBound(0) = 1 Then 'escluso virgola
-                If stra.LastIndexOf(",") = stra.Length - 2 Then
+                If TotaleLordo.ToString.LastIndexOf(",") = TotaleLordo.ToString.Length - 2 Then
                     valore = 10
                     str = "0"
                 ElseIf stra.LastIndexOf(",") = stra.Length - 1 Then
                     valore = 20
                     str = "00"
                 Else
+                    valore = 10
                     str = ""
                 End If
             Else
