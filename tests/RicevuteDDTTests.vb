@@ -180,6 +180,17 @@ Public Class RicevuteDDTTest
         Assert.Equal(46.97, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView3", 1)(0)))
         Assert.Equal(0.0, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView3", 0)(0)))
         Assert.Equal({38.5, 46.97}, Ui(Function() {Colonna(My.Forms.InsRicevutaFiscale, "DataGridView2", 0)(3), Colonna(My.Forms.InsRicevutaFiscale, "DataGridView2", 3)(3)}))
+        ' A discount below 1 comes off the whole line before VAT, on a line taken back and on a new one.
+        Ui(Sub()
+               Dim f = My.Forms.InsRicevutaFiscale
+               Clic(f, 0)
+               f.TextBox10.Text = "2"
+               f.TextBox14.Text = "0,50"
+               f.Button10.PerformClick()
+               RigaDocumento(f, "PZ", "2", "Matita", "10", "22", "0,50")
+           End Sub)
+        ' (24 - 0,50) + 22% = 28,67; (20 - 0,50) + 22% = 23,79.
+        Assert.Equal({28.67, 3.05, 23.79}, Ui(Function() Colonna(My.Forms.InsRicevutaFiscale, "DataGridView1", 8)))
     End Sub
 
     <Fact>
