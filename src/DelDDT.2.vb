@@ -253,9 +253,8 @@ Partial Public Class DelDDT
                 ' lines are printed.
                 If K = ENDC - 1 Then
                     ' This text is only used to measure width for positioning. It runs up to one
-                    ' digit after the comma, e.g. "1234,56" gives "1234,5". With no comma, IndexOf
-                    ' returns -1 and only the first character is kept.
-                    Resto = ESE22.ToString.Substring(0, ESE22.ToString.IndexOf(",") + 2)
+                    ' digit after the comma, e.g. "1234,56" gives "1234,5". With no comma, the whole text is kept.
+                    Resto = If(ESE22.ToString.IndexOf(",") < 0, ESE22.ToString, ESE22.ToString.Substring(0, ESE22.ToString.IndexOf(",") + 2))
                     If UBound(Split(ESE22, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -271,7 +270,7 @@ Partial Public Class DelDDT
                     e.Graphics.DrawString(Esenti1 & ",00", TitoloSotto, Brushes.Black, 300 - Int(Esenti1.ToString.Length) * 5 + DecimaliSpazio, 873)
 
                     '4% Spese
-                    Resto4 = Spese13.ToString.Substring(0, Spese13.ToString.IndexOf(",") + 2)
+                    Resto4 = If(Spese13.ToString.IndexOf(",") < 0, Spese13.ToString, Spese13.ToString.Substring(0, Spese13.ToString.IndexOf(",") + 2))
                     If UBound(Split(Spese13, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -287,7 +286,7 @@ Partial Public Class DelDDT
                     ' 4,00.
                     Esenti13 = (Spese13 - Spese22) / 100 * 4
                     Esenti13 = Math.Round(Esenti13, 2, MidpointRounding.AwayFromZero)
-                    Esenti5 = Esenti13.ToString.Substring(0, Esenti13.ToString.IndexOf(",") + 2)
+                    Esenti5 = If(Esenti13.ToString.IndexOf(",") < 0, Esenti13.ToString, Esenti13.ToString.Substring(0, Esenti13.ToString.IndexOf(",") + 2))
                     If UBound(Split(Esenti13, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -298,7 +297,7 @@ Partial Public Class DelDDT
                     e.Graphics.DrawString(Esenti13 & Controllo, TitoloSotto, Brushes.Black, 300 - Int(Esenti5.ToString.Length) * 5 + DecimaliSpazio, 895)
 
                     '10% Spese
-                    Resto5 = Spese5.ToString.Substring(0, Spese5.ToString.IndexOf(",") + 2)
+                    Resto5 = If(Spese5.ToString.IndexOf(",") < 0, Spese5.ToString, Spese5.ToString.Substring(0, Spese5.ToString.IndexOf(",") + 2))
                     If UBound(Split(Spese5, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -311,7 +310,7 @@ Partial Public Class DelDDT
 
                     Esenti10 = (Spese5 - Spese10) / 100 * 10
                     Esenti10 = Math.Round(Esenti10, 2, MidpointRounding.AwayFromZero)
-                    Resto10 = Esenti10.ToString.Substring(0, Esenti10.ToString.IndexOf(",") + 2)
+                    Resto10 = If(Esenti10.ToString.IndexOf(",") < 0, Esenti10.ToString, Esenti10.ToString.Substring(0, Esenti10.ToString.IndexOf(",") + 2))
                     If UBound(Split(Esenti10, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -322,7 +321,7 @@ Partial Public Class DelDDT
                     e.Graphics.DrawString(Esenti10 & Controllo, TitoloSotto, Brushes.Black, 300 - Int(Resto10.ToString.Length) * 5 + DecimaliSpazio, 917)
 
                     '20% Spese
-                    Resto20 = Spese20.ToString.Substring(0, Spese20.ToString.IndexOf(",") + 2)
+                    Resto20 = If(Spese20.ToString.IndexOf(",") < 0, Spese20.ToString, Spese20.ToString.Substring(0, Spese20.ToString.IndexOf(",") + 2))
                     If UBound(Split(Resto20, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -335,7 +334,7 @@ Partial Public Class DelDDT
 
                     Esenti20 = (Spese20 - Spese) / 100 * 20
                     Esenti20 = Math.Round(Esenti20, 2, MidpointRounding.AwayFromZero)
-                    Resto20E = Esenti20.ToString.Substring(0, Esenti20.ToString.IndexOf(",") + 2)
+                    Resto20E = If(Esenti20.ToString.IndexOf(",") < 0, Esenti20.ToString, Esenti20.ToString.Substring(0, Esenti20.ToString.IndexOf(",") + 2))
                     If UBound(Split(Esenti20, ",")) = 1 Then
                         DecimaliSpazio = 20
                         Controllo = ""
@@ -349,7 +348,7 @@ Partial Public Class DelDDT
             ' Pagato is rebuilt from the four rate buckets, so rows whose code is not 0, 4, 10 or
             ' 20 do not count toward it. The running sum from the loop above is replaced here.
             Pagato = Spese0 + Spese22 + Spese10 + Spese
-            TotaleSpese = Pagato.ToString.Substring(0, Pagato.ToString.IndexOf(",") + 2)
+            TotaleSpese = If(Pagato.ToString.IndexOf(",") < 0, Pagato.ToString, Pagato.ToString.Substring(0, Pagato.ToString.IndexOf(",") + 2))
             If UBound(Split(Pagato, ",")) = 1 Then
                 DecimaliSpazio = 20
                 Controllo = ""
@@ -362,7 +361,7 @@ Partial Public Class DelDDT
             ' This is the total of amounts across the four rate buckets, and it is printed on the
             ' left of the totals row.
             SpeseT = ESE22 + Spese13 + Spese5 + Spese20
-            TotaleSpeseF = SpeseT.ToString.Substring(0, SpeseT.ToString.IndexOf(",") + 2)
+            TotaleSpeseF = If(SpeseT.ToString.IndexOf(",") < 0, SpeseT.ToString, SpeseT.ToString.Substring(0, SpeseT.ToString.IndexOf(",") + 2))
             If UBound(Split(SpeseT, ",")) = 1 Then
                 DecimaliSpazio = 20
                 Controllo = ""
@@ -376,7 +375,7 @@ Partial Public Class DelDDT
             ' Multiplying by 1 turns the extra-charge text boxes into numbers. Blank or
             ' non-numeric text raises an error, which jumps to L0 and leaves the totals unprinted.
             NETTO = SpeseT - Pagato + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            TotaleNetto = NETTO.ToString.Substring(0, TotaleNetto.ToString.IndexOf(",") + 2)
+            TotaleNetto = If(NETTO.ToString.IndexOf(",") < 0, NETTO.ToString, NETTO.ToString.Substring(0, NETTO.ToString.IndexOf(",") + 2))
             If UBound(Split(NETTO, ",")) = 1 Then
                 DecimaliSpazio = 20
                 Controllo = ""
@@ -387,7 +386,7 @@ Partial Public Class DelDDT
             e.Graphics.DrawString(NETTO & Controllo, TitoloSotto, Brushes.Black, 700 - Int(NETTO.ToString.Length) * 5 + DecimaliSpazio, 807)
 
             Esenti22 = Esenti1 + Esenti13 + Esenti10 + Esenti20
-            ESE = Esenti22.ToString.Substring(0, Esenti22.ToString.IndexOf(",") + 2)
+            ESE = If(Esenti22.ToString.IndexOf(",") < 0, Esenti22.ToString, Esenti22.ToString.Substring(0, Esenti22.ToString.IndexOf(",") + 2))
             If UBound(Split(Esenti22, ",")) = 1 Then
                 DecimaliSpazio = 20
                 Controllo = ""
