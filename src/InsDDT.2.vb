@@ -281,8 +281,8 @@ Partial Public Class InsDDT
 
                     ' This string is used only to size the x offset. With a comma it keeps the
                     ' integer part, the comma and one digit ("123,45" gives "123,4"). Without a
-                    ' comma IndexOf is -1, so only the first character is kept.
-                    valore_Generico_str = valore_Esente.ToString.Substring(0, valore_Esente.ToString.IndexOf(",") + 2)
+                    ' comma the whole text is kept.
+                    valore_Generico_str = If(valore_Esente.ToString.IndexOf(",") < 0, valore_Esente.ToString, valore_Esente.ToString.Substring(0, valore_Esente.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(valore_Esente, ",")) = 1 Then
                         CARATTERI = 20
@@ -303,7 +303,7 @@ Partial Public Class InsDDT
                     e.Graphics.DrawString(imponibile_Esente & ",00", fontcarac9, System.Drawing.Brushes.Black, 300 - Int(imponibile_Esente.ToString.Length) * 5 + CARATTERI, 873)
 
 
-                    valore_Generico_iva_str = valore_fourpivr.ToString.Substring(0, valore_fourpivr.ToString.IndexOf(",") + 2)
+                    valore_Generico_iva_str = If(valore_fourpivr.ToString.IndexOf(",") < 0, valore_fourpivr.ToString, valore_fourpivr.ToString.Substring(0, valore_fourpivr.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(valore_fourpivr, ",")) = 1 Then
                         CARATTERI = 20
@@ -321,7 +321,7 @@ Partial Public Class InsDDT
                     ' 9,6.
                     imponibile_fourpivr = ((valore_fourpivr - valore_ivafourpivr) / 100) * 4
                     imponibile_fourpivr = Math.Round(imponibile_fourpivr, 2, MidpointRounding.AwayFromZero)
-                    valore_Generico_imp_pura_str = imponibile_fourpivr.ToString.Substring(0, imponibile_fourpivr.ToString.IndexOf(",") + 2)
+                    valore_Generico_imp_pura_str = If(imponibile_fourpivr.ToString.IndexOf(",") < 0, imponibile_fourpivr.ToString, imponibile_fourpivr.ToString.Substring(0, imponibile_fourpivr.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(imponibile_fourpivr, ",")) = 1 Then
                         CARATTERI = 20
@@ -334,7 +334,7 @@ Partial Public Class InsDDT
                     e.Graphics.DrawString(imponibile_fourpivr & PIVIR, fontcarac9, System.Drawing.Brushes.Black, 300 - Int(valore_Generico_imp_pura_str.ToString.Length) * 5 + CARATTERI, 895)
 
 
-                    valore_Generico_iva_str = valore_dieci.ToString.Substring(0, valore_dieci.ToString.IndexOf(",") + 2)
+                    valore_Generico_iva_str = If(valore_dieci.ToString.IndexOf(",") < 0, valore_dieci.ToString, valore_dieci.ToString.Substring(0, valore_dieci.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(valore_dieci, ",")) = 1 Then
                         CARATTERI = 20
@@ -350,7 +350,7 @@ Partial Public Class InsDDT
                     imponibile_dieci = ((valore_dieci - valore_ivadieci) / 100) * 10
 
                     imponibile_dieci = Math.Round(imponibile_dieci, 2, MidpointRounding.AwayFromZero)
-                    valore_Generico_imp_str = imponibile_dieci.ToString.Substring(0, imponibile_dieci.ToString.IndexOf(",") + 2)
+                    valore_Generico_imp_str = If(imponibile_dieci.ToString.IndexOf(",") < 0, imponibile_dieci.ToString, imponibile_dieci.ToString.Substring(0, imponibile_dieci.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(imponibile_dieci, ",")) = 1 Then
                         CARATTERI = 20
@@ -362,7 +362,7 @@ Partial Public Class InsDDT
 
                     e.Graphics.DrawString(imponibile_dieci & PIVIR, fontcarac9, System.Drawing.Brushes.Black, 300 - Int(valore_Generico_imp_str.ToString.Length) * 5 + CARATTERI, 917)
 
-                    valore_Generico_iva_str = valore_venti.ToString.Substring(0, valore_venti.ToString.IndexOf(",") + 2)
+                    valore_Generico_iva_str = If(valore_venti.ToString.IndexOf(",") < 0, valore_venti.ToString, valore_venti.ToString.Substring(0, valore_venti.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(valore_Generico_iva_str, ",")) = 1 Then
                         CARATTERI = 20
@@ -379,7 +379,7 @@ Partial Public Class InsDDT
 
                     imponibile_venti = Math.Round(imponibile_venti, 2, MidpointRounding.AwayFromZero)
 
-                    valore_Generico_imp_str = imponibile_venti.ToString.Substring(0, imponibile_venti.ToString.IndexOf(",") + 2)
+                    valore_Generico_imp_str = If(imponibile_venti.ToString.IndexOf(",") < 0, imponibile_venti.ToString, imponibile_venti.ToString.Substring(0, imponibile_venti.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(imponibile_venti, ",")) = 1 Then
                         CARATTERI = 20
@@ -397,7 +397,7 @@ Partial Public Class InsDDT
             ' From here on the VAT total is only the sum of the four rate buckets.
             valore_totiva = valore_ivaesente + valore_ivafourpivr + valore_ivadieci + valore_ivaventi
 
-            Capitalizza_tot_valori_str = valore_totiva.ToString.Substring(0, valore_totiva.ToString.IndexOf(",") + 2)
+            Capitalizza_tot_valori_str = If(valore_totiva.ToString.IndexOf(",") < 0, valore_totiva.ToString, valore_totiva.ToString.Substring(0, valore_totiva.ToString.IndexOf(",") + 2))
 
             If UBound(Split(valore_totiva, ",")) = 1 Then
                 CARATTERI = 20
@@ -415,7 +415,7 @@ Partial Public Class InsDDT
             ' its Double value.
             totaleivaperiva = valore_Esente + valore_fourpivr + valore_dieci + valore_venti
             'QUI SCRIVE IL TOTALE IVA PER OGNI ALIQUOTA.
-            capitaleizza_totale_iva_str = totaleivaperiva.ToString.Substring(0, totaleivaperiva.ToString.IndexOf(",") + 2)
+            capitaleizza_totale_iva_str = If(totaleivaperiva.ToString.IndexOf(",") < 0, totaleivaperiva.ToString, totaleivaperiva.ToString.Substring(0, totaleivaperiva.ToString.IndexOf(",") + 2))
 
             If UBound(Split(totaleivaperiva, ",")) = 1 Then
                 CARATTERI = 20
@@ -431,7 +431,7 @@ Partial Public Class InsDDT
             'QUI SOTTO SCRIVE LO SCORPORA SCONTI CHE FA SOLO COSI' PRIMA SCONTI DA PIE' DI PAGINA QUI SOTTO E GLI ENTONITI IVA
             valortotaleimp = totaleivaperiva - valore_totiva + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            valortotaleimp_str = valortotaleimp.ToString.Substring(0, valortotaleimp_str.ToString.IndexOf(",") + 2)
+            valortotaleimp_str = If(valortotaleimp.ToString.IndexOf(",") < 0, valortotaleimp.ToString, valortotaleimp.ToString.Substring(0, valortotaleimp.ToString.IndexOf(",") + 2))
 
             If UBound(Split(valortotaleimp, ",")) = 1 Then
                 CARATTERI = 20
@@ -446,7 +446,7 @@ Partial Public Class InsDDT
             'QUI A RIEPILOGO COSI COME L'IVA ..
             valore_Generico_iva_imponi = imponibile_Esente + imponibile_fourpivr + imponibile_dieci + imponibile_venti
 
-            valore_Generico_iva_imponi_str = valore_Generico_iva_imponi.ToString.Substring(0, valore_Generico_iva_imponi.ToString.IndexOf(",") + 2)
+            valore_Generico_iva_imponi_str = If(valore_Generico_iva_imponi.ToString.IndexOf(",") < 0, valore_Generico_iva_imponi.ToString, valore_Generico_iva_imponi.ToString.Substring(0, valore_Generico_iva_imponi.ToString.IndexOf(",") + 2))
 
             If UBound(Split(valore_Generico_iva_imponi, ",")) = 1 Then
                 CARATTERI = 20
