@@ -252,9 +252,8 @@ Partial Public Class VisualDDT
                 ' the final row has been added.
                 If i = ENDC - 1 Then
                     ' This substring is used only to measure the width and keeps one digit after
-                    ' the comma. With no comma, IndexOf gives -1 and only the first character is
-                    ' kept.
-                    Dim PREZZO1 As String = RTOTIMPO.ToString.Substring(0, RTOTIMPO.ToString.IndexOf(",") + 2)
+                    ' the comma. With no comma, the whole text is kept.
+                    Dim PREZZO1 As String = If(RTOTIMPO.ToString.IndexOf(",") < 0, RTOTIMPO.ToString, RTOTIMPO.ToString.Substring(0, RTOTIMPO.ToString.IndexOf(",") + 2))
                     If UBound(Split(RTOTIMPO, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -270,7 +269,7 @@ Partial Public Class VisualDDT
                     RTOTIMPO5 = "0,00"
                     e.Graphics.DrawString(RTOTIMPO5 & ",00", f3, Brushes.Black, 300 - Int(RTOTIMPO5.ToString.Length * 5) + COORD, 873) 'esente
 
-                    Dim PREZZO9 As String = RTOTIMPO4.ToString.Substring(0, RTOTIMPO4.ToString.IndexOf(",") + 2)
+                    Dim PREZZO9 As String = If(RTOTIMPO4.ToString.IndexOf(",") < 0, RTOTIMPO4.ToString, RTOTIMPO4.ToString.Substring(0, RTOTIMPO4.ToString.IndexOf(",") + 2))
                     If UBound(Split(RTOTIMPO4, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -284,7 +283,7 @@ Partial Public Class VisualDDT
                     ' * 4 = 4. Rounding is half away from zero at 2 decimals.
                     RTOTIMPO9 = (RTOTIMPO4 - RTOTRIVA) / 100 * 4
                     RTOTIMPO9 = Math.Round(RTOTIMPO9, 2, MidpointRounding.AwayFromZero)
-                    Dim IVA9 As String = RTOTIMPO9.ToString.Substring(0, RTOTIMPO9.ToString.IndexOf(",") + 2)
+                    Dim IVA9 As String = If(RTOTIMPO9.ToString.IndexOf(",") < 0, RTOTIMPO9.ToString, RTOTIMPO9.ToString.Substring(0, RTOTIMPO9.ToString.IndexOf(",") + 2))
                     If UBound(Split(RTOTIMPO9, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -294,7 +293,7 @@ Partial Public Class VisualDDT
                     End If
                     e.Graphics.DrawString(RTOTIMPO9 & STRING1, f3, Brushes.Black, 300 - Int(IVA9.ToString.Length * 5) + COORD, 895) 'rivaimponibilieal4
 
-                    Dim PREZZO3 As String = RTOTIMPO3.ToString.Substring(0, RTOTIMPO3.ToString.IndexOf(",") + 2)
+                    Dim PREZZO3 As String = If(RTOTIMPO3.ToString.IndexOf(",") < 0, RTOTIMPO3.ToString, RTOTIMPO3.ToString.Substring(0, RTOTIMPO3.ToString.IndexOf(",") + 2))
                     If UBound(Split(RTOTIMPO3, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -307,7 +306,7 @@ Partial Public Class VisualDDT
                     ' Same rule at 10%. For 200 - 80 = 120, VAT is 12.
                     RTOTIMPO8 = (RTOTIMPO3 - RTOTIVA) / 100 * 10
                     RTOTIMPO8 = Math.Round(RTOTIMPO8, 2, MidpointRounding.AwayFromZero)
-                    Dim IVA8 As String = RTOTIMPO8.ToString.Substring(0, RTOTIMPO8.ToString.IndexOf(",") + 2)
+                    Dim IVA8 As String = If(RTOTIMPO8.ToString.IndexOf(",") < 0, RTOTIMPO8.ToString, RTOTIMPO8.ToString.Substring(0, RTOTIMPO8.ToString.IndexOf(",") + 2))
                     If UBound(Split(RTOTIMPO8, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -317,7 +316,7 @@ Partial Public Class VisualDDT
                     End If
                     e.Graphics.DrawString(RTOTIMPO8 & STRING1, f3, Brushes.Black, 300 - Int(IVA8.ToString.Length * 5) + COORD, 917) 'rivaimponibilieal10 
 
-                    Dim PREZZO4 As String = RTOTIMPO2.ToString.Substring(0, RTOTIMPO2.ToString.IndexOf(",") + 2)
+                    Dim PREZZO4 As String = If(RTOTIMPO2.ToString.IndexOf(",") < 0, RTOTIMPO2.ToString, RTOTIMPO2.ToString.Substring(0, RTOTIMPO2.ToString.IndexOf(",") + 2))
                     If UBound(Split(PREZZO4, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -330,7 +329,7 @@ Partial Public Class VisualDDT
                     ' Same rule at 20%. For 60 - 10 = 50, VAT is 10.
                     RTOTIMPO7 = (RTOTIMPO2 - RTOTRIVA1) / 100 * 20
                     RTOTIMPO7 = Math.Round(RTOTIMPO7, 2, MidpointRounding.AwayFromZero)
-                    Dim IVA4 As String = RTOTIMPO7.ToString.Substring(0, RTOTIMPO7.ToString.IndexOf(",") + 2)
+                    Dim IVA4 As String = If(RTOTIMPO7.ToString.IndexOf(",") < 0, RTOTIMPO7.ToString, RTOTIMPO7.ToString.Substring(0, RTOTIMPO7.ToString.IndexOf(",") + 2))
                     If UBound(Split(RTOTIMPO7, ",")) = 1 Then
                         COORD = 20
                         STRING1 = ""
@@ -345,7 +344,7 @@ Partial Public Class VisualDDT
 
             ' Replaces the running sum from the loop with the sum of the four cell 7 totals.
             RTOTDOC = RTOTPREZZO + RTOTRIVA + RTOTIVA + RTOTRIVA1
-            RTOTPREZZO1 = RTOTDOC.ToString.Substring(0, RTOTDOC.ToString.IndexOf(",") + 2)
+            RTOTPREZZO1 = If(RTOTDOC.ToString.IndexOf(",") < 0, RTOTDOC.ToString, RTOTDOC.ToString.Substring(0, RTOTDOC.ToString.IndexOf(",") + 2))
             'totale documento 
             If UBound(Split(RTOTDOC, ",")) = 1 Then
                 COORD = 20
@@ -358,7 +357,7 @@ Partial Public Class VisualDDT
 
             ' Taxable total across the exempt, 4%, 10% and 20% groups.
             RTOT1 = RTOTIMPO + RTOTIMPO4 + RTOTIMPO3 + RTOTIMPO2
-            RTOTDOC1 = RTOT1.ToString.Substring(0, RTOT1.ToString.IndexOf(",") + 2)
+            RTOTDOC1 = If(RTOT1.ToString.IndexOf(",") < 0, RTOT1.ToString, RTOT1.ToString.Substring(0, RTOT1.ToString.IndexOf(",") + 2))
             If UBound(Split(RTOT1, ",")) = 1 Then
                 COORD = 20
                 STRING1 = ""
@@ -370,7 +369,7 @@ Partial Public Class VisualDDT
 
             '*********************************************************
             Dim RTOTIMPOSTA As Double = RTOT1 - RTOTDOC + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            PREZZOIMPOSTA = RTOTIMPOSTA.ToString.Substring(0, PREZZOIMPOSTA.ToString.IndexOf(",") + 2)
+            PREZZOIMPOSTA = If(RTOTIMPOSTA.ToString.IndexOf(",") < 0, RTOTIMPOSTA.ToString, RTOTIMPOSTA.ToString.Substring(0, RTOTIMPOSTA.ToString.IndexOf(",") + 2))
             If UBound(Split(RTOTIMPOSTA, ",")) = 1 Then
                 COORD = 20
                 STRING1 = ""
@@ -383,7 +382,7 @@ Partial Public Class VisualDDT
             '*********************************************************
             Dim RTOTIMPONIBILE As Double = RTOTIMPO5 + RTOTIMPO9 + RTOTIMPO8 + RTOTIMPO7
 
-            Dim PREZZOIMPONIBILE As String = RTOTIMPONIBILE.ToString.Substring(0, RTOTIMPONIBILE.ToString.IndexOf(",") + 2)
+            Dim PREZZOIMPONIBILE As String = If(RTOTIMPONIBILE.ToString.IndexOf(",") < 0, RTOTIMPONIBILE.ToString, RTOTIMPONIBILE.ToString.Substring(0, RTOTIMPONIBILE.ToString.IndexOf(",") + 2))
             If UBound(Split(RTOTIMPONIBILE, ",")) = 1 Then
                 COORD = 20
                 STRING1 = ""
