@@ -360,9 +360,8 @@ Partial Class VisualFattura
 
                     ' CellaStr keeps the text up to one digit after the comma. It is used only to
                     ' measure width for right alignment. CStr follows the current culture, so this
-                    ' relies on a comma decimal separator. With no comma, IndexOf gives -1 and
-                    ' only the first character is kept.
-                    CellaStr = CStr(FIVA1_Amm).ToString.Substring(0, CStr(FIVA1_Amm).ToString.IndexOf(",") + 2)
+                    ' relies on a comma decimal separator. With no comma, the whole text is kept.
+                    CellaStr = If(CStr(FIVA1_Amm).IndexOf(",") < 0, CStr(FIVA1_Amm), CStr(FIVA1_Amm).ToString.Substring(0, CStr(FIVA1_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(FIVA1_Amm, ",")) = 1 Then
                         If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
                             Append = 10
@@ -388,7 +387,7 @@ Partial Class VisualFattura
                     e.Graphics.DrawString(CStr(OffsetIVA1) & ",00", font4, Brushes.Black, 300 - Int(OffsetIVA1.ToString.Length) * 5 + Append, 873)
 
 
-                    CellaStr = CStr(FIVA2_Amm).ToString.Substring(0, CStr(FIVA2_Amm).ToString.IndexOf(",") + 2)
+                    CellaStr = If(CStr(FIVA2_Amm).IndexOf(",") < 0, CStr(FIVA2_Amm), CStr(FIVA2_Amm).ToString.Substring(0, CStr(FIVA2_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(FIVA2_Amm, ",")) = 1 Then
                         If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
                             Append = 10
@@ -415,7 +414,7 @@ Partial Class VisualFattura
 
                     OffsetIVA2 = Math.Round(OffsetIVA2, 2, MidpointRounding.AwayFromZero)
 
-                    StrmFIVA1_Amm = OffsetIVA2.ToString.Substring(0, OffsetIVA2.ToString.IndexOf(",") + 2)
+                    StrmFIVA1_Amm = If(OffsetIVA2.ToString.IndexOf(",") < 0, OffsetIVA2.ToString, OffsetIVA2.ToString.Substring(0, OffsetIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(OffsetIVA2, ",")) = 1 Then
                         If StrmFIVA1_Amm.LastIndexOf(",") = (StrmFIVA1_Amm.Length - 2) Then
                             Append = 10
@@ -433,7 +432,7 @@ Partial Class VisualFattura
 
                     e.Graphics.DrawString(OffsetIVA2 & Logo, font4, Brushes.Black, 300 - Int(StrmFIVA1_Amm.ToString.Length) * 5 + Append, 895)
 
-                    CellaStr = (FIVA3_Amm).ToString.Substring(0, (FIVA3_Amm).ToString.IndexOf(",") + 2)
+                    CellaStr = If(FIVA3_Amm.ToString.IndexOf(",") < 0, FIVA3_Amm.ToString, (FIVA3_Amm).ToString.Substring(0, (FIVA3_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(FIVA3_Amm, ",")) = 1 Then
                         If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
                             Append = 10
@@ -455,7 +454,7 @@ Partial Class VisualFattura
                     OffsetIVA3 = (((FIVA3_Amm - TotOffsetIVA3) / 100) * CDbl(FIVA3))
                     OffsetIVA3 = Math.Round(OffsetIVA3, 2, MidpointRounding.AwayFromZero)
 
-                    StrmFIVA1_Amm = OffsetIVA3.ToString.Substring(0, OffsetIVA3.ToString.IndexOf(",") + 2)
+                    StrmFIVA1_Amm = If(OffsetIVA3.ToString.IndexOf(",") < 0, OffsetIVA3.ToString, OffsetIVA3.ToString.Substring(0, OffsetIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(OffsetIVA3, ",")) = 1 Then
                         If StrmFIVA1_Amm.LastIndexOf(",") = (StrmFIVA1_Amm.Length - 2) Then
                             Append = 10
@@ -473,7 +472,7 @@ Partial Class VisualFattura
 
                     e.Graphics.DrawString(CStr(OffsetIVA3) & Logo, font4, Brushes.Black, 300 - Int(StrmFIVA1_Amm.ToString.Length) * 5 + Append, 917)
 
-                    CellaStr = (FIVA4_Amm).ToString.Substring(0, (FIVA4_Amm).ToString.IndexOf(",") + 2)
+                    CellaStr = If(FIVA4_Amm.ToString.IndexOf(",") < 0, FIVA4_Amm.ToString, (FIVA4_Amm).ToString.Substring(0, (FIVA4_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(CellaStr, ",")) = 1 Then
                         If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
                             Append = 10
@@ -495,7 +494,7 @@ Partial Class VisualFattura
                     OffsetIVA4 = (((FIVA4_Amm - TotOffsetIVA4) / 100) * CDbl(FIVA4))
                     OffsetIVA4 = Math.Round(OffsetIVA4, 2, MidpointRounding.AwayFromZero)
 
-                    StrmFIVA3_Amm = OffsetIVA4.ToString.Substring(0, OffsetIVA4.ToString.IndexOf(",") + 2)
+                    StrmFIVA3_Amm = If(OffsetIVA4.ToString.IndexOf(",") < 0, OffsetIVA4.ToString, OffsetIVA4.ToString.Substring(0, OffsetIVA4.ToString.IndexOf(",") + 2))
 
                     If UBound(Strings.Split(OffsetIVA4, ",")) = 1 Then
                         If StrmFIVA3_Amm.LastIndexOf(",") = (StrmFIVA3_Amm.Length - 2) Then
@@ -523,7 +522,7 @@ Partial Class VisualFattura
             TotOffsetIVA = TotOffsetIVA1 + TotOffsetIVA2 + TotOffsetIVA3 + TotOffsetIVA4
 
 
-            StrmTotOffsetIVA = CStr(TotOffsetIVA).ToString.Substring(0, CStr(TotOffsetIVA).ToString.IndexOf(",") + 2)
+            StrmTotOffsetIVA = If(CStr(TotOffsetIVA).IndexOf(",") < 0, CStr(TotOffsetIVA), CStr(TotOffsetIVA).ToString.Substring(0, CStr(TotOffsetIVA).ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(TotOffsetIVA, ",")) = 1 Then
                 If StrmTotOffsetIVA.LastIndexOf(",") = (StrmTotOffsetIVA.Length - 2) Then
                     Append = 10
@@ -544,7 +543,7 @@ Partial Class VisualFattura
             TotNonSoggettoIVA = FIVA1_Amm + FIVA2_Amm + FIVA3_Amm + FIVA4_Amm
 
             Dim StrmTotNonSoggettoIVA As String
-            StrmTotNonSoggettoIVA = CStr(TotNonSoggettoIVA).ToString.Substring(0, CStr(TotNonSoggettoIVA).ToString.IndexOf(",") + 2)
+            StrmTotNonSoggettoIVA = If(CStr(TotNonSoggettoIVA).IndexOf(",") < 0, CStr(TotNonSoggettoIVA), CStr(TotNonSoggettoIVA).ToString.Substring(0, CStr(TotNonSoggettoIVA).ToString.IndexOf(",") + 2))
 
             If UBound(Strings.Split(TotNonSoggettoIVA, ",")) = 1 Then
                 If StrmTotNonSoggettoIVA.LastIndexOf(",") = (StrmTotNonSoggettoIVA.Length - 2) Then
@@ -569,7 +568,7 @@ Partial Class VisualFattura
             ' 1000 - 50 + 10 + 0 + 5 = 965.
             VAR_TOT_IVA = TotNonSoggettoIVA - TotOffsetIVA + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
 
-            StrmVAR_TOT_IVA = VAR_TOT_IVA.ToString.Substring(0, StrmVAR_TOT_IVA.ToString.IndexOf(",") + 2)
+            StrmVAR_TOT_IVA = If(VAR_TOT_IVA.ToString.IndexOf(",") < 0, VAR_TOT_IVA.ToString, VAR_TOT_IVA.ToString.Substring(0, VAR_TOT_IVA.ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(VAR_TOT_IVA, ",")) = 1 Then
                 If StrmVAR_TOT_IVA.LastIndexOf(",") = (StrmVAR_TOT_IVA.Length - 2) Then
                     Append = 10
@@ -590,7 +589,7 @@ Partial Class VisualFattura
             Dim TOTALE_FATTURA As Double
             TOTALE_FATTURA = OffsetIVA1 + OffsetIVA2 + OffsetIVA3 + OffsetIVA4
 
-            StrmTotOffsetIVA = TOTALE_FATTURA.ToString.Substring(0, TOTALE_FATTURA.ToString.IndexOf(",") + 2)
+            StrmTotOffsetIVA = If(TOTALE_FATTURA.ToString.IndexOf(",") < 0, TOTALE_FATTURA.ToString, TOTALE_FATTURA.ToString.Substring(0, TOTALE_FATTURA.ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(TOTALE_FATTURA, ",")) = 1 Then
                 If StrmTotOffsetIVA.LastIndexOf(",") = (StrmTotOffsetIVA.Length - 2) Then
                     Append = 10
