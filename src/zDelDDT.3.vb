@@ -225,7 +225,7 @@ Partial Public Class zDelDDT
                     ' This text is used only to measure width. It keeps the figure up to one digit
                     ' after the comma, so 123,45 becomes "123,4" (5 characters) and is drawn at
                     ' 210 - 25 + 20 = 205.
-                    STAMPAESENTE2 = TOTV0.ToString.Substring(0, TOTV0.ToString.IndexOf(",") + 2)
+                    STAMPAESENTE2 = If(TOTV0.ToString.IndexOf(",") < 0, TOTV0.ToString, TOTV0.ToString.Substring(0, TOTV0.ToString.IndexOf(",") + 2))
 
                     If (UBound(Split(TOTV0, ",")) = 1) Then
                         app = 20
@@ -244,7 +244,7 @@ Partial Public Class zDelDDT
                     ESENTE = "0,00"
                     e.Graphics.DrawString(ESENTE & ",00", font12, Brushes.Black, 300 - Int(ESENTE.ToString.Length) * 5 + app, 873) '1
                     ''''''''''''''''''''''''''''''
-                    STAMPA2 = TOTV4.ToString.Substring(0, TOTV4.ToString.IndexOf(",") + 2)
+                    STAMPA2 = If(TOTV4.ToString.IndexOf(",") < 0, TOTV4.ToString, TOTV4.ToString.Substring(0, TOTV4.ToString.IndexOf(",") + 2))
 
                     If (UBound(Split(TOTV4, ",")) = 1) Then
                         app = 20
@@ -260,7 +260,7 @@ Partial Public Class zDelDDT
                     ' half away from zero. TOTV4 = 110 with Currency4 = 10 gives 4,00.
                     IVA4 = ((TOTV4 - Currency4) / 100) * 4
                     IVA4 = Math.Round(IVA4, 2, MidpointRounding.AwayFromZero)
-                    STAMPA2 = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
+                    STAMPA2 = If(IVA4.ToString.IndexOf(",") < 0, IVA4.ToString, IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2))
 
                     If (UBound(Split(IVA4, ",")) = 1) Then
                         app = 20
@@ -271,7 +271,7 @@ Partial Public Class zDelDDT
                     End If
                     e.Graphics.DrawString(IVA4 & app2, font12, Brushes.Black, 300 - Int(STAMPA2.ToString.Length) * 5 + app, 895) '4
                     ''''''''''''''''''''''''''''
-                    STAMPA2D = TOTV10.ToString.Substring(0, TOTV10.ToString.IndexOf(",") + 2)
+                    STAMPA2D = If(TOTV10.ToString.IndexOf(",") < 0, TOTV10.ToString, TOTV10.ToString.Substring(0, TOTV10.ToString.IndexOf(",") + 2))
                     If (UBound(Split(TOTV10, ",")) = 1) Then
                         app = 20
                         app2 = ""
@@ -285,7 +285,7 @@ Partial Public Class zDelDDT
 
                     IVA10 = ((TOTV10 - Currency10) / 100) * 10
                     IVA10 = Math.Round(IVA10, 2, MidpointRounding.AwayFromZero)
-                    STAMPA2 = IVA10.ToString.Substring(0, IVA10.ToString.IndexOf(",") + 2)
+                    STAMPA2 = If(IVA10.ToString.IndexOf(",") < 0, IVA10.ToString, IVA10.ToString.Substring(0, IVA10.ToString.IndexOf(",") + 2))
 
                     If (UBound(Split(IVA10, ",")) = 1) Then
                         app = 20
@@ -296,7 +296,7 @@ Partial Public Class zDelDDT
                     End If
                     e.Graphics.DrawString(IVA10 & app2, font12, Brushes.Black, 300 - Int(STAMPA2.ToString.Length) * 5 + app, 917) '10
                     '^^^^^^^^^^^^^^^^^^^^^^
-                    STAMPA2D = TOTV20.ToString.Substring(0, TOTV20.ToString.IndexOf(",") + 2)
+                    STAMPA2D = If(TOTV20.ToString.IndexOf(",") < 0, TOTV20.ToString, TOTV20.ToString.Substring(0, TOTV20.ToString.IndexOf(",") + 2))
                     If (UBound(Split(STAMPA2D, ",")) = 1) Then
                         app = 20
                         app2 = ""
@@ -309,7 +309,7 @@ Partial Public Class zDelDDT
 
                     IVA20 = ((TOTV20 - Currency20) / 100) * 20
                     IVA20 = Math.Round(IVA20, 2, MidpointRounding.AwayFromZero)
-                    STAMPA2 = IVA20.ToString.Substring(0, IVA20.ToString.IndexOf(",") + 2)
+                    STAMPA2 = If(IVA20.ToString.IndexOf(",") < 0, IVA20.ToString, IVA20.ToString.Substring(0, IVA20.ToString.IndexOf(",") + 2))
 
                     If (UBound(Split(IVA20, ",")) = 1) Then
                         app = 20
@@ -326,7 +326,7 @@ Partial Public Class zDelDDT
             ' in the loop.
             Subtotale = Currency + Currency4 + Currency10 + Currency20
 
-            STAMPA2D = Subtotale.ToString.Substring(0, Subtotale.ToString.IndexOf(",") + 2)
+            STAMPA2D = If(Subtotale.ToString.IndexOf(",") < 0, Subtotale.ToString, Subtotale.ToString.Substring(0, Subtotale.ToString.IndexOf(",") + 2))
             If (UBound(Split(Subtotale, ",")) = 1) Then
                 app = 20
                 app2 = ""
@@ -340,7 +340,7 @@ Partial Public Class zDelDDT
             ' and adds the three text boxes. Multiplying by 1 forces numeric conversion, so empty
             ' or non-numeric text raises an error and jumps to L0.
             prz = TOTV0 + TOTV4 + TOTV10 + TOTV20
-            STAMPAESENTE2 = prz.ToString.Substring(0, prz.ToString.IndexOf(",") + 2)
+            STAMPAESENTE2 = If(prz.ToString.IndexOf(",") < 0, prz.ToString, prz.ToString.Substring(0, prz.ToString.IndexOf(",") + 2))
 
             If (UBound(Split(prz, ",")) = 1) Then
                 app = 20
@@ -353,7 +353,7 @@ Partial Public Class zDelDDT
             ''''''
             tot = prz - Subtotale + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            somma = tot.ToString.Substring(0, somma.ToString.IndexOf(",") + 2)
+            somma = If(tot.ToString.IndexOf(",") < 0, tot.ToString, tot.ToString.Substring(0, tot.ToString.IndexOf(",") + 2))
 
             If (UBound(Split(tot, ",")) = 1) Then
                 app = 20
@@ -367,7 +367,7 @@ Partial Public Class zDelDDT
             Dim TOTIVA As Double
             Dim STAMPA As String
             TOTIVA = ESENTE + IVA4 + IVA10 + IVA20
-            STAMPA = TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2)
+            STAMPA = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
 
             If (UBound(Split(TOTIVA, ",")) = 1) Then
                 app = 20
