@@ -218,9 +218,8 @@ Partial Public Class zInsDDT
                 ' so the block draws after every row up to that point has been added.
                 If I = ENDC - 1 Then
                     ' The text is cut one character after the comma and is used only to estimate
-                    ' width. For example, "123,45" becomes "123,4". With no comma, IndexOf returns
-                    ' -1 and only the first character is kept.
-                    STRINGAESE = Esente.ToString.Substring(0, Esente.ToString.IndexOf(",") + 2)
+                    ' width. For example, "123,45" becomes "123,4". With no comma, the whole text is kept.
+                    STRINGAESE = If(Esente.ToString.IndexOf(",") < 0, Esente.ToString, Esente.ToString.Substring(0, Esente.ToString.IndexOf(",") + 2))
                     If UBound(Split(Esente, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -233,7 +232,7 @@ Partial Public Class zInsDDT
                     decimali = 0
                     Esente1 = "0,00"
                     e.Graphics.DrawString(Esente1 & ",00", NormalFont, Brushes.Black, 300 - Int(Esente1.ToString.Length) * 5 + decimali, 873)
-                    STRINGA4 = _4.ToString.Substring(0, _4.ToString.IndexOf(",") + 2)
+                    STRINGA4 = If(_4.ToString.IndexOf(",") < 0, _4.ToString, _4.ToString.Substring(0, _4.ToString.IndexOf(",") + 2))
                     If UBound(Split(_4, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -248,7 +247,7 @@ Partial Public Class zInsDDT
                     iva4 = ((_4 - TOT4) / 100) * 4
                     ' Rounds to cents, with halves going away from zero: 0,125 becomes 0,13.
                     iva4 = Math.Round(iva4, 2, MidpointRounding.AwayFromZero)
-                    stringaIva4 = iva4.ToString.Substring(0, iva4.ToString.IndexOf(",") + 2)
+                    stringaIva4 = If(iva4.ToString.IndexOf(",") < 0, iva4.ToString, iva4.ToString.Substring(0, iva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva4, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -257,7 +256,7 @@ Partial Public Class zInsDDT
                         decimali2 = ",00"
                     End If
                     e.Graphics.DrawString(iva4 & decimali2, NormalFont, Brushes.Black, 300 - Int(stringaIva4.ToString.Length) * 5 + decimali, 895)
-                    STRINGA10 = iva10.ToString.Substring(0, iva10.ToString.IndexOf(",") + 2)
+                    STRINGA10 = If(iva10.ToString.IndexOf(",") < 0, iva10.ToString, iva10.ToString.Substring(0, iva10.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva10, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -269,7 +268,7 @@ Partial Public Class zInsDDT
                     e.Graphics.DrawString(iva10 & decimali2, NormalFont, Brushes.Black, 210 - Int(STRINGA10.ToString.Length) * 5 + decimali, 917)
                     iva101 = ((iva10 - TOT10) / 100) * 10
                     iva101 = Math.Round(iva101, 2, MidpointRounding.AwayFromZero)
-                    stringaIva10 = iva101.ToString.Substring(0, iva101.ToString.IndexOf(",") + 2)
+                    stringaIva10 = If(iva101.ToString.IndexOf(",") < 0, iva101.ToString, iva101.ToString.Substring(0, iva101.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva101, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -278,7 +277,7 @@ Partial Public Class zInsDDT
                         decimali2 = ",00"
                     End If
                     e.Graphics.DrawString(iva101 & decimali2, NormalFont, Brushes.Black, 300 - Int(stringaIva10.ToString.Length) * 5 + decimali, 917)
-                    STRINGA20 = iva20.ToString.Substring(0, iva20.ToString.IndexOf(",") + 2)
+                    STRINGA20 = If(iva20.ToString.IndexOf(",") < 0, iva20.ToString, iva20.ToString.Substring(0, iva20.ToString.IndexOf(",") + 2))
                     If UBound(Split(STRINGA20, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -290,7 +289,7 @@ Partial Public Class zInsDDT
                     e.Graphics.DrawString(iva20 & decimali2, NormalFont, Brushes.Black, 210 - Int(STRINGA20.ToString.Length) * 5 + decimali, 939)
                     iva201 = ((iva20 - TOT20) / 100) * 20
                     iva201 = Math.Round(iva201, 2, MidpointRounding.AwayFromZero)
-                    stringaIva20 = iva201.ToString.Substring(0, iva201.ToString.IndexOf(",") + 2)
+                    stringaIva20 = If(iva201.ToString.IndexOf(",") < 0, iva201.ToString, iva201.ToString.Substring(0, iva201.ToString.IndexOf(",") + 2))
                     If UBound(Split(iva201, ",")) = 1 Then
                         decimali = 20
                         decimali2 = ""
@@ -308,7 +307,7 @@ Partial Public Class zInsDDT
             ' This replaces the running sum from the loop with only the exempt bucket plus the 4,
             ' 10 and 20 buckets. Rows with any other rate are left out here.
             IMPONIBILETOTALE = IMPOSTATOTALE + TOT4 + TOT10 + TOT20
-            Dim TOTALESTRINGA As String = IMPONIBILETOTALE.ToString.Substring(0, IMPONIBILETOTALE.ToString.IndexOf(",") + 2)
+            Dim TOTALESTRINGA As String = If(IMPONIBILETOTALE.ToString.IndexOf(",") < 0, IMPONIBILETOTALE.ToString, IMPONIBILETOTALE.ToString.Substring(0, IMPONIBILETOTALE.ToString.IndexOf(",") + 2))
             If UBound(Split(IMPONIBILETOTALE, ",")) = 1 Then
                 decimali = 20
                 decimali2 = ""
@@ -318,7 +317,7 @@ Partial Public Class zInsDDT
             End If
             e.Graphics.DrawString(IMPONIBILETOTALE & decimali2, NormalFont, Brushes.Black, 250 - Int(TOTALESTRINGA.ToString.Length) * 5 + decimali, 807)
             SommaTotali = Esente + _4 + iva10 + iva20
-            TotaleESE = SommaTotali.ToString.Substring(0, SommaTotali.ToString.IndexOf(",") + 2)
+            TotaleESE = If(SommaTotali.ToString.IndexOf(",") < 0, SommaTotali.ToString, SommaTotali.ToString.Substring(0, SommaTotali.ToString.IndexOf(",") + 2))
             If UBound(Split(SommaTotali, ",")) = 1 Then
                 decimali = 20
                 decimali2 = ""
@@ -330,7 +329,7 @@ Partial Public Class zInsDDT
             ' Multiplying by 1 converts the text boxes to numbers. Empty or non-numeric text
             ' raises an error and jumps to Errore1, so the remaining totals are not printed.
             TotaleTotale = SommaTotali - IMPONIBILETOTALE + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            TotaleImpo = TotaleTotale.ToString.Substring(0, TotaleImpo.ToString.IndexOf(",") + 2)
+            TotaleImpo = If(TotaleTotale.ToString.IndexOf(",") < 0, TotaleTotale.ToString, TotaleTotale.ToString.Substring(0, TotaleTotale.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleTotale, ",")) = 1 Then
                 decimali = 20
                 decimali2 = ""
@@ -340,7 +339,7 @@ Partial Public Class zInsDDT
             End If
             e.Graphics.DrawString(TotaleTotale & decimali2, NormalFont, Brushes.Black, 700 - Int(TotaleTotale.ToString.Length) * 5 + decimali, 807)
             ESE = Esente1 + iva4 + iva101 + iva201
-            TotaleESE = ESE.ToString.Substring(0, ESE.ToString.IndexOf(",") + 2)
+            TotaleESE = If(ESE.ToString.IndexOf(",") < 0, ESE.ToString, ESE.ToString.Substring(0, ESE.ToString.IndexOf(",") + 2))
             If UBound(Split(ESE, ",")) = 1 Then
                 decimali = 20
                 decimali2 = ""
