@@ -542,6 +542,24 @@ Public Class FattureTest
         Assert.Equal("Ingrosso Fatture Spa", Valore("SELECT RagSociale FROM ClienteFatturaR WHERE Fattura=" & id))
         Assert.Equal(1L, Valore("SELECT count(*) FROM Protocollo WHERE Provenienza='FattureRicevute' AND IDProvenienza=" & id))
         Assert.Equal("2", Ui(Function() My.Forms.InsFatturaR.TextBox1.Text))
+        ' Numbering A, a discount below 1 on two pieces, a 4% line kept at 4% when the date
+        ' changes.
+        Ui(Sub()
+               Dim f = My.Forms.InsFatturaR
+               Voce(f.ComboBox7, "A")
+               Voce(f.ComboBox1, "Ingrosso Fatture Spa ( )")
+               RigaDocumento(f, "PZ", "2", "Buste", "2,50", "22", "0,50")
+               RigaDocumento(f, "PZ", "1", "Libro", "10", "4", "0,00")
+           End Sub)
+        ' (2 x 2,50 - 0,50) + 22% = 5,49; 10 + 4% = 10,40.
+        Assert.Equal(15.89, Ui(Function() Totale(My.Forms.InsFatturaR)))
+        Ui(Sub() My.Forms.InsFatturaR.DateTimePicker1.Value = Date.Today.AddDays(If(Date.Today.Day = 1, 1, -1)))
+        Assert.Equal(15.89, Ui(Function() Totale(My.Forms.InsFatturaR)))
+        Ui(Sub() My.Forms.InsFatturaR.Button2.PerformClick())
+        Assert.Contains("Fattura registrata", Messaggi())
+        Dim idA = Valore("SELECT ID FROM FattureR WHERE Numerazione='A'")
+        Assert.Equal(2L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & idA))
+        Assert.Equal(0.04, Valore("SELECT AliquotaIVA FROM ContenutoFatturaR WHERE Descrizione='Libro'"))
     End Sub
 
     <Fact>
