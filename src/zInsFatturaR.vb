@@ -313,6 +313,7 @@ Err1:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 ErrorHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' The error is shown, then appended to Error.log in the program folder.
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf, True)
@@ -369,6 +370,7 @@ ErrorHandler:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 ErrorHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf, True)
         Exit Sub
@@ -396,6 +398,7 @@ ErrorHandler:
                 PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
             End If
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         Else
             STARTC = 0
             ENDC = 0
@@ -429,6 +432,7 @@ ErrorHandler:
                 PrintPreviewDialog1.Document.PrinterSettings.PrinterName = Principale.TextBox8.Text
             End If
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
     End Sub
 
@@ -668,16 +672,17 @@ ErrorHandler:
 
                     ' STR03 keeps the digits up to one place after the comma. Only its length sets
                     ' the x position: 123,45 gives "123,4", so x = 210 - 25 + Linea. Without a
-                    ' comma, IndexOf returns -1 and only the first character is kept.
-                    STR03 = TOTALE_IMPONIBILE.ToString.Substring(0, TOTALE_IMPONIBILE.ToString.IndexOf(",") + 2)
+                    ' comma, the whole text is kept.
+                    STR03 = If(TOTALE_IMPONIBILE.ToString.IndexOf(",") < 0, TOTALE_IMPONIBILE.ToString, TOTALE_IMPONIBILE.ToString.Substring(0, TOTALE_IMPONIBILE.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTALE_IMPONIBILE, ",")) = 1 Then
-                        If STR03.LastIndexOf(",") = STR03.Length - 2 Then
+                        If TOTALE_IMPONIBILE.ToString.LastIndexOf(",") = TOTALE_IMPONIBILE.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR03.LastIndexOf(",") = STR03.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -691,15 +696,16 @@ ErrorHandler:
                     ALIQUOTA_IVA01 = "0,00"
                     e.Graphics.DrawString(ALIQUOTA_IVA01 & ",00", ANSI2, Brushes.Black, 300 - Int(ALIQUOTA_IVA01.ToString().Length) * 5 + Linea, 873)
 
-                    STR01 = TIva02ok.ToString.Substring(0, TIva02ok.ToString.IndexOf(",") + 2)
+                    STR01 = If(TIva02ok.ToString.IndexOf(",") < 0, TIva02ok.ToString, TIva02ok.ToString.Substring(0, TIva02ok.ToString.IndexOf(",") + 2))
                     If UBound(Split(TIva02ok, ",")) = 1 Then
-                        If STR01.LastIndexOf(",") = STR01.Length - 2 Then
+                        If TIva02ok.ToString.LastIndexOf(",") = TIva02ok.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR01.LastIndexOf(",") = STR01.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -716,15 +722,16 @@ ErrorHandler:
                     ' Rounding is to 2 decimals, with halves away from zero, so 0,125 becomes
                     ' 0,13.
                     APPV1 = System.Math.Round(APPV1, 2, MidpointRounding.AwayFromZero)
-                    STR00 = APPV1.ToString.Substring(0, APPV1.ToString.IndexOf(",") + 2)
+                    STR00 = If(APPV1.ToString.IndexOf(",") < 0, APPV1.ToString, APPV1.ToString.Substring(0, APPV1.ToString.IndexOf(",") + 2))
                     If UBound(Split(APPV1, ",")) = 1 Then
-                        If STR00.LastIndexOf(",") = STR00.Length - 2 Then
+                        If APPV1.ToString.LastIndexOf(",") = APPV1.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR00.LastIndexOf(",") = STR00.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -734,15 +741,16 @@ ErrorHandler:
                     e.Graphics.DrawString(APPV1 & STR07, ANSI2, Brushes.Black, 300 - Int(STR00.ToString().Length) * 5 + Linea, 895)
 
 
-                    STR02 = TIva03ok.ToString.Substring(0, TIva03ok.ToString.IndexOf(",") + 2)
+                    STR02 = If(TIva03ok.ToString.IndexOf(",") < 0, TIva03ok.ToString, TIva03ok.ToString.Substring(0, TIva03ok.ToString.IndexOf(",") + 2))
                     If UBound(Split(TIva03ok, ",")) = 1 Then
-                        If STR02.LastIndexOf(",") = STR02.Length - 2 Then
+                        If TIva03ok.ToString.LastIndexOf(",") = TIva03ok.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR02.LastIndexOf(",") = STR02.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -756,15 +764,16 @@ ErrorHandler:
 
                     APPV3 = (TIva03ok - TOTALE_IMPONIBILE3) / 100 * Principale.IVA3.Text
                     APPV3 = System.Math.Round(APPV3, 2, MidpointRounding.AwayFromZero)
-                    TOTALE_IMPOSTA = APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2)
+                    TOTALE_IMPOSTA = If(APPV3.ToString.IndexOf(",") < 0, APPV3.ToString, APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2))
                     If UBound(Split(APPV3, ",")) = 1 Then
-                        If TOTALE_IMPOSTA.LastIndexOf(",") = TOTALE_IMPOSTA.Length - 2 Then
+                        If APPV3.ToString.LastIndexOf(",") = APPV3.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf TOTALE_IMPOSTA.LastIndexOf(",") = TOTALE_IMPOSTA.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -774,15 +783,16 @@ ErrorHandler:
                     e.Graphics.DrawString(APPV3 & STR07, ANSI2, Brushes.Black, 300 - Int(TOTALE_IMPOSTA.ToString().Length) * 5 + Linea, 917)
 
 
-                    STR06 = TIva04ok.ToString.Substring(0, TIva04ok.ToString.IndexOf(",") + 2)
+                    STR06 = If(TIva04ok.ToString.IndexOf(",") < 0, TIva04ok.ToString, TIva04ok.ToString.Substring(0, TIva04ok.ToString.IndexOf(",") + 2))
                     If UBound(Split(STR06, ",")) = 1 Then
-                        If STR06.LastIndexOf(",") = STR06.Length - 2 Then
+                        If TIva04ok.ToString.LastIndexOf(",") = TIva04ok.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR06.LastIndexOf(",") = STR06.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -795,15 +805,16 @@ ErrorHandler:
 
                     APPV4 = (TIva04ok - TOTALE_IMPONIBILE5) / 100 * Principale.IVA4.Text
                     APPV4 = System.Math.Round(APPV4, 2, MidpointRounding.AwayFromZero)
-                    STR05 = APPV4.ToString.Substring(0, APPV4.ToString.IndexOf(",") + 2)
+                    STR05 = If(APPV4.ToString.IndexOf(",") < 0, APPV4.ToString, APPV4.ToString.Substring(0, APPV4.ToString.IndexOf(",") + 2))
                     If UBound(Split(APPV4, ",")) = 1 Then
-                        If STR05.LastIndexOf(",") = STR05.Length - 2 Then
+                        If APPV4.ToString.LastIndexOf(",") = APPV4.ToString.Length - 2 Then
                             Linea = 10
                             STR07 = "0"
                         ElseIf STR05.LastIndexOf(",") = STR05.Length - 1 Then
                             Linea = 20
                             STR07 = "00"
                         Else
+                            Linea = 10
                             STR07 = ""
                         End If
                     Else
@@ -816,15 +827,16 @@ ErrorHandler:
 
 
             APPV = TIva01ok + TOTALE_IMPONIBILE1 + TOTALE_IMPONIBILE3 + TOTALE_IMPONIBILE5
-            STR01 = APPV.ToString.Substring(0, APPV.ToString.IndexOf(",") + 2)
+            STR01 = If(APPV.ToString.IndexOf(",") < 0, APPV.ToString, APPV.ToString.Substring(0, APPV.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV, ",")) = 1 Then
-                If STR01.LastIndexOf(",") = STR01.Length - 2 Then
+                If APPV.ToString.LastIndexOf(",") = APPV.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf STR01.LastIndexOf(",") = STR01.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -835,15 +847,16 @@ ErrorHandler:
 
             '***************TOTALE_IMPORTO***************
             APPV2 = TOTALE_IMPONIBILE + TIva02ok + TIva03ok + TIva04ok
-            Totale1 = APPV2.ToString.Substring(0, APPV2.ToString.IndexOf(",") + 2)
+            Totale1 = If(APPV2.ToString.IndexOf(",") < 0, APPV2.ToString, APPV2.ToString.Substring(0, APPV2.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV2, ",")) = 1 Then
-                If Totale1.LastIndexOf(",") = Totale1.Length - 2 Then
+                If APPV2.ToString.LastIndexOf(",") = APPV2.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf Totale1.LastIndexOf(",") = Totale1.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -853,16 +866,17 @@ ErrorHandler:
             e.Graphics.DrawString(APPV2 & STR07, ANSI2, Brushes.Black, 90 - Int(Totale1.ToString().Length) * 5 + Linea, 807)
 
             '***************TRASPORTO***************
-            APPV5 = APPV2 - APPV + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            Totale2 = APPV5.ToString.Substring(0, Totale2.ToString.IndexOf(",") + 2)
+            APPV5 = APPV2 - APPV + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
+            Totale2 = If(APPV5.ToString.IndexOf(",") < 0, APPV5.ToString, APPV5.ToString.Substring(0, APPV5.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV5, ",")) = 1 Then
-                If Totale2.LastIndexOf(",") = Totale2.Length - 2 Then
+                If APPV5.ToString.LastIndexOf(",") = APPV5.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf Totale2.LastIndexOf(",") = Totale2.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -873,15 +887,16 @@ ErrorHandler:
 
             '***************TOTALE_IVA***************
             APPV3 = ALIQUOTA_IVA01 + APPV1 + APPV3 + APPV4
-            STR04 = APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2)
+            STR04 = If(APPV3.ToString.IndexOf(",") < 0, APPV3.ToString, APPV3.ToString.Substring(0, APPV3.ToString.IndexOf(",") + 2))
             If UBound(Split(APPV3, ",")) = 1 Then
-                If STR04.LastIndexOf(",") = STR04.Length - 2 Then
+                If APPV3.ToString.LastIndexOf(",") = APPV3.ToString.Length - 2 Then
                     Linea = 10
                     STR07 = "0"
                 ElseIf STR04.LastIndexOf(",") = STR04.Length - 1 Then
                     Linea = 20
                     STR07 = "00"
                 Else
+                    Linea = 10
                     STR07 = ""
                 End If
             Else
@@ -990,10 +1005,18 @@ ErrorHandler:
 L0:
         ' The log date is written day/month/year without zero padding.
         If Err.Number <> 0 Then
+            If Record4 IsNot Nothing AndAlso Not Record4.IsClosed Then Record4.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(String.Concat(System.Windows.Forms.Application.StartupPath, "\Error.log"), DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Else
         End If
+        ANSI.Dispose() : ANSI2.Dispose() : ANSI3.Dispose() : ANSI4.Dispose() : ANSI5.Dispose() : ANSI6.Dispose()
     End Sub
 #End Region
 
@@ -1290,7 +1313,9 @@ L0:
         End If
         ' Button9 is enabled only for values above 0 and below 100.01, so 100 passes while 0 and
         ' 100,5 do not.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        Dim inRange As Boolean = False
+        inRange = (TextBox14.Text > 0 And TextBox14.Text < 100.01)
+        If inRange Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
@@ -1299,9 +1324,9 @@ L0:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim varnetto As Double = CDbl(TextBox14.Text)
-        Dim varlordo As Double = CDbl(TextBox12.Text)
-        ' Unlike the TextChanged handlers, this check compares TextBox14 with TextBox12 alone, not
-        ' with TextBox12 × TextBox10.
+        Dim varlordo As Double = (TextBox12.Text * 1) * TextBox10.Text
+        ' Like the TextChanged handlers, this check compares TextBox14 with
+        ' TextBox12 × TextBox10.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (varnetto <= varlordo Or varlordo < 0) Then
             Button5.Enabled = True
         Else
@@ -1313,7 +1338,7 @@ L0:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim varnetto As Double = CDbl(TextBox14.Text)
-        Dim varlordo As Double = CDbl(TextBox12.Text)
+        Dim varlordo As Double = (TextBox12.Text * 1) * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (varnetto <= varlordo Or varlordo < 0) Then
             Button5.Enabled = True
         Else
@@ -1625,10 +1650,10 @@ errore:
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = IIVA
         Else
             Double.TryParse(TextBox12.Text, valorer)
-            valorer = Math.Round(valorer, 3, MidpointRounding.AwayFromZero).ToString & comp
+            valorer = Math.Round(valorer, 3, MidpointRounding.AwayFromZero)
             ' The per-unit amount with VAT is rounded before multiplying by quantity. Price 10,
             ' rate 22, quantity 3: 12,20 × 3 = 36,60.
-            DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(valorer + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
+            DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round(Math.Round(valorer + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * (1 + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100), 2, MidpointRounding.AwayFromZero)
         End If
         Exit Sub
 errore:
@@ -1666,7 +1691,7 @@ errore:
             ' Reloads the 3-decimal price from cell 9, not the 2-decimal one shown in cell 4.
             TextBox12.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value.ToString
             ComboBox3.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
-            TextBox14.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value.ToString
+            TextBox14.Text = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value)
             Button10.Visible = True
         End If
     End Sub
@@ -1845,9 +1870,10 @@ errore:
         objDR = objCmdSelect.ExecuteReader()
         ' Columns are read by position, so reordering the Materiale columns changes what lands in
         ' TextBox11 and TextBox12.
-        objDR.Read()
-        TextBox11.Text = objDR(1).ToString
-        TextBox12.Text = objDR(4).ToString
+        If objDR.Read() Then
+            TextBox11.Text = objDR(1).ToString
+            TextBox12.Text = objDR(4).ToString
+        End If
         objDR.Close()
 
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -1872,6 +1898,7 @@ err_err:
             ' This runs before cancellatutto, so the rows and customer fields still hold the
             ' invoice while it is recorded and printed.
             emettifattura()
+            If Immediata = 1 Then Exit Sub
             MsgBox("Fattura registrata")
             richiedistampa()
             cancellatutto()
@@ -2035,7 +2062,7 @@ err_err:
         'Recupera l'ID della fattura
 
         ' The series is the one just stored, as in zInsFattura.
-        sq = "SELECT ID FROM FattureR WHERE Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione"
+        sq = "SELECT max(ID) FROM FattureR WHERE Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione"
         cmconta = New MySqlCommand(sq, objConnection)
         cmconta.Parameters.AddWithValue("@Numero", anno)
         cmconta.Parameters.AddWithValue("@Anno", AA)
@@ -2242,9 +2269,9 @@ err_err:
 
             Dim cmInsertCont As MySqlCommand = New MySqlCommand(sq, objConnection)
             cmInsertCont.Parameters.AddWithValue("@Fattura", num)
-            cmInsertCont.Parameters.AddWithValue("@Descrizione", S1)
-            cmInsertCont.Parameters.AddWithValue("@Un", c)
-            ' If() turns empty (Nothing) cells into "". S1 and c are passed without this.
+            cmInsertCont.Parameters.AddWithValue("@Descrizione", If(S1, ""))
+            cmInsertCont.Parameters.AddWithValue("@Un", If(c, ""))
+            ' If() turns empty (Nothing) cells into "".
             ' Numbers go to MySQL with a dot, as in zInsFattura: "12,50" becomes "12.50".
             cmInsertCont.Parameters.AddWithValue("@Quantita", If(um, "").Replace(",", "."))
             cmInsertCont.Parameters.AddWithValue("@PrezzoUni", If(IVA, "").Replace(",", "."))
@@ -2328,6 +2355,11 @@ err_err:
 Eout:
         ' Logs to Error.log next to the executable and shows the error number; the error is not
         ' raised again to the caller.
+        If rsD IsNot Nothing AndAlso Not rsD.IsClosed Then rsD.Close()
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+        If dtrProt IsNot Nothing AndAlso Not dtrProt.IsClosed Then dtrProt.Close()
+        If dtrDaper IsNot Nothing AndAlso Not dtrDaper.IsClosed Then dtrDaper.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbNewLine)
@@ -2346,8 +2378,8 @@ Eout:
     End Sub
 
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -2358,8 +2390,8 @@ Eout:
     End Sub
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -2370,8 +2402,8 @@ Eout:
     End Sub
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
@@ -2396,9 +2428,10 @@ Eout:
         ' and TextBox21 filled, together with a grid row and a payment choice.
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
 
-            ' emettifattura handles its own errors, so the confirmation and the reset steps below
-            ' run even when saving stopped partway.
+            ' emettifattura handles its own errors and leaves Immediata at 1 when saving stopped
+            ' partway, so the confirmation and the reset steps below run only after a full save.
             emettifattura()
+            If Immediata = 1 Then Exit Sub
 
             MsgBox("Fattura registrata")
             richiedistampa()
@@ -2792,12 +2825,12 @@ Eout:
         Else
             Double.TryParse(TextBox12.Text, U)
             U = Math.Round(U, 3, MidpointRounding.AwayFromZero)
-            U = U.ToString & msg
 
 
-            ' Here the discount is subtracted per unit before multiplying by cell 1. Example: cell
-            ' 4 = 10, rate 22, discount 0, cell 1 = 2 gives (10 + 2.2) * 2 = 24.40.
-            DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(U + (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value / 100)) - DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
+            ' The per-unit amount with VAT is rounded before multiplying by cell 1, and the
+            ' discount is taken off with its VAT. Example: cell 4 = 10, rate 22, discount 0, cell
+            ' 1 = 2 gives 12.20 * 2 = 24.40.
+            DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(8).Value = Math.Round(Math.Round(U + (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value * (DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value / 100)), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value - DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value * (1 + DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value / 100), 2, MidpointRounding.AwayFromZero)
         End If
         Exit Sub
 L0:
@@ -3001,16 +3034,15 @@ L0:
                 ' that is the final row, so every row has been summed by then.
                 If riga = ENDC - 1 Then
                     ' ConDec4 keeps the text up to one digit after the comma and is used only to
-                    ' estimate the width. Without a comma, IndexOf gives -1, so only the first
-                    ' character is kept and ",00" is appended to the value.
-                    ConDec4 = TotPrezzoIVA1.ToString.Substring(0, TotPrezzoIVA1.ToString.IndexOf(",") + 2)
+                    ' estimate the width. Without a comma, the whole text is kept and ",00" is appended to the value.
+                    ConDec4 = If(TotPrezzoIVA1.ToString.IndexOf(",") < 0, TotPrezzoIVA1.ToString, TotPrezzoIVA1.ToString.Substring(0, TotPrezzoIVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPrezzoIVA1, ",")) = 1 Then
-                        If ConDec4.LastIndexOf(",") = ConDec4.Length - 2 Then
+                        If TotPrezzoIVA1.ToString.LastIndexOf(",") = TotPrezzoIVA1.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec4.LastIndexOf(",") = ConDec4.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3027,14 +3059,14 @@ L0:
                     e.Graphics.DrawString(TotIVA1 & ",00", FontIni1, Brushes.Black, 300 - Int(TotIVA1.ToString.Length) * 5 + procedimento, 873)
 
                     'Imponibile2
-                    ConDec3 = TotPrezzoIVA2.ToString.Substring(0, TotPrezzoIVA2.ToString.IndexOf(",") + 2)
+                    ConDec3 = If(TotPrezzoIVA2.ToString.IndexOf(",") < 0, TotPrezzoIVA2.ToString, TotPrezzoIVA2.ToString.Substring(0, TotPrezzoIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPrezzoIVA2, ",")) = 1 Then
-                        If ConDec3.LastIndexOf(",") = ConDec3.Length - 2 Then
+                        If TotPrezzoIVA2.ToString.LastIndexOf(",") = TotPrezzoIVA2.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec3.LastIndexOf(",") = ConDec3.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3049,14 +3081,14 @@ L0:
                     ' zero turns 0,125 into 0,13. A non-numeric rate text raises an error handled
                     ' at errore_stampa.
                     TotIVA2 = Math.Round(TotIVA2, 2, MidpointRounding.AwayFromZero)
-                    ConDec2 = TotIVA2.ToString.Substring(0, TotIVA2.ToString.IndexOf(",") + 2)
+                    ConDec2 = If(TotIVA2.ToString.IndexOf(",") < 0, TotIVA2.ToString, TotIVA2.ToString.Substring(0, TotIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA2, ",")) = 1 Then
-                        If ConDec2.LastIndexOf(",") = ConDec2.Length - 2 Then
+                        If TotIVA2.ToString.LastIndexOf(",") = TotIVA2.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec2.LastIndexOf(",") = ConDec2.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3065,14 +3097,14 @@ L0:
 
 
                     'Imponibile3
-                    ConDec1 = TotPrezzoIVA3.ToString.Substring(0, TotPrezzoIVA3.ToString.IndexOf(",") + 2)
+                    ConDec1 = If(TotPrezzoIVA3.ToString.IndexOf(",") < 0, TotPrezzoIVA3.ToString, TotPrezzoIVA3.ToString.Substring(0, TotPrezzoIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotPrezzoIVA3, ",")) = 1 Then
-                        If ConDec1.LastIndexOf(",") = ConDec1.Length - 2 Then
+                        If TotPrezzoIVA3.ToString.LastIndexOf(",") = TotPrezzoIVA3.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec1.LastIndexOf(",") = ConDec1.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3083,14 +3115,14 @@ L0:
                     'Iva3
                     TotIVA3 = (TotPrezzoIVA3 - TotIvato3) / 100 * Principale.IVA3.Text
                     TotIVA3 = Math.Round(TotIVA3, 2, MidpointRounding.AwayFromZero)
-                    ConDec1 = TotIVA3.ToString.Substring(0, TotIVA3.ToString.IndexOf(",") + 2)
+                    ConDec1 = If(TotIVA3.ToString.IndexOf(",") < 0, TotIVA3.ToString, TotIVA3.ToString.Substring(0, TotIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA3, ",")) = 1 Then
-                        If ConDec1.LastIndexOf(",") = ConDec1.Length - 2 Then
+                        If TotIVA3.ToString.LastIndexOf(",") = TotIVA3.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec1.LastIndexOf(",") = ConDec1.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3098,14 +3130,14 @@ L0:
                     e.Graphics.DrawString(TotIVA3 & divisore, FontIni1, Brushes.Black, 300 - Int(ConDec1.ToString.Length) * 5 + procedimento, 917)
 
                     'Imponibile4
-                    ConDec5 = TotPrezzoIVA4.ToString.Substring(0, TotPrezzoIVA4.ToString.IndexOf(",") + 2)
+                    ConDec5 = If(TotPrezzoIVA4.ToString.IndexOf(",") < 0, TotPrezzoIVA4.ToString, TotPrezzoIVA4.ToString.Substring(0, TotPrezzoIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ConDec5, ",")) = 1 Then
-                        If ConDec5.LastIndexOf(",") = ConDec5.Length - 2 Then
+                        If TotPrezzoIVA4.ToString.LastIndexOf(",") = TotPrezzoIVA4.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec5.LastIndexOf(",") = ConDec5.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3116,14 +3148,14 @@ L0:
                     'Iva4
                     TotIVA4 = (TotPrezzoIVA4 - TotIvato4) / 100 * Principale.IVA4.Text
                     TotIVA4 = Math.Round(TotIVA4, 2, MidpointRounding.AwayFromZero)
-                    ConDec6 = TotIVA4.ToString.Substring(0, TotIVA4.ToString.IndexOf(",") + 2)
+                    ConDec6 = If(TotIVA4.ToString.IndexOf(",") < 0, TotIVA4.ToString, TotIVA4.ToString.Substring(0, TotIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIVA4, ",")) = 1 Then
-                        If ConDec6.LastIndexOf(",") = ConDec6.Length - 2 Then
+                        If TotIVA4.ToString.LastIndexOf(",") = TotIVA4.ToString.Length - 2 Then
                             procedimento = 10 : divisore = "0"
                         ElseIf ConDec6.LastIndexOf(",") = ConDec6.Length - 1 Then
                             procedimento = 20 : divisore = "00"
                         Else
-                            divisore = ""
+                            procedimento = 10 : divisore = ""
                         End If
                     Else
                         procedimento = 0 : divisore = ",00"
@@ -3137,14 +3169,14 @@ L0:
             SubTotal = TotIvato1 + TotIvato2 + TotIvato3 + TotIvato4
             ' Rebuilt from the Cells(7) sums of the four known rates only. This replaces the
             ' running total from the loop.
-            ConDec5 = SubTotal.ToString.Substring(0, SubTotal.ToString.IndexOf(",") + 2)
+            ConDec5 = If(SubTotal.ToString.IndexOf(",") < 0, SubTotal.ToString, SubTotal.ToString.Substring(0, SubTotal.ToString.IndexOf(",") + 2))
             If UBound(Split(SubTotal, ",")) = 1 Then
-                If ConDec5.LastIndexOf(",") = ConDec5.Length - 2 Then
+                If SubTotal.ToString.LastIndexOf(",") = SubTotal.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec5.LastIndexOf(",") = ConDec5.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -3153,14 +3185,14 @@ L0:
             'Totale Documento
             Dim TotDoc
             TotDoc = TotPrezzoIVA1 + TotPrezzoIVA2 + TotPrezzoIVA3 + TotPrezzoIVA4
-            ConDec4 = TotDoc.ToString.Substring(0, TotDoc.ToString.IndexOf(",") + 2)
+            ConDec4 = If(TotDoc.ToString.IndexOf(",") < 0, TotDoc.ToString, TotDoc.ToString.Substring(0, TotDoc.ToString.IndexOf(",") + 2))
             If UBound(Split(TotDoc, ",")) = 1 Then
-                If ConDec4.LastIndexOf(",") = ConDec4.Length - 2 Then
+                If TotDoc.ToString.LastIndexOf(",") = TotDoc.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec4.LastIndexOf(",") = ConDec4.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -3168,18 +3200,18 @@ L0:
             e.Graphics.DrawString(TotDoc & divisore, FontIni1, Brushes.Black, 90 - Int(ConDec4.ToString.Length) * 5 + procedimento, 807)
 
             'Totale IVA
-            TotMerce = TotDoc - SubTotal + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
-            ' TotMerce is TotDoc minus SubTotal plus the three discount boxes. CDbl fails on empty
-            ' or non-numeric text, which ends the page at errore_stampa. Example: 122 - 100 + 0 +
-            ' 0 + 0 = 22.
-            ConDec2 = TotMerce.ToString.Substring(0, TotMerce.ToString.IndexOf(",") + 2)
+            TotMerce = TotDoc - SubTotal + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
+            ' TotMerce is TotDoc minus SubTotal plus the three discount boxes, an empty box counting
+            ' as 0. CDbl fails on non-numeric text, which ends the page at errore_stampa. Example:
+            ' 122 - 100 + 0 + 0 + 0 = 22.
+            ConDec2 = If(TotMerce.ToString.IndexOf(",") < 0, TotMerce.ToString, TotMerce.ToString.Substring(0, TotMerce.ToString.IndexOf(",") + 2))
             If UBound(Split(TotMerce, ",")) = 1 Then
-                If ConDec2.LastIndexOf(",") = ConDec2.Length - 2 Then
+                If TotMerce.ToString.LastIndexOf(",") = TotMerce.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec2.LastIndexOf(",") = ConDec2.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -3188,14 +3220,14 @@ L0:
             e.Graphics.DrawString(TotMerce & divisore, FontIni1, Brushes.Black, 700 - Int(TotMerce.ToString.Length) * 5 + procedimento, 807)
             'IVA Totale
             TotIVAGeneral = TotIVA1 + TotIVA2 + TotIVA3 + TotIVA4
-            ConDec2 = TotIVAGeneral.ToString.Substring(0, TotIVAGeneral.ToString.IndexOf(",") + 2)
+            ConDec2 = If(TotIVAGeneral.ToString.IndexOf(",") < 0, TotIVAGeneral.ToString, TotIVAGeneral.ToString.Substring(0, TotIVAGeneral.ToString.IndexOf(",") + 2))
             If UBound(Split(TotIVAGeneral, ",")) = 1 Then
-                If ConDec2.LastIndexOf(",") = ConDec2.Length - 2 Then
+                If TotIVAGeneral.ToString.LastIndexOf(",") = TotIVAGeneral.ToString.Length - 2 Then
                     procedimento = 10 : divisore = "0"
                 ElseIf ConDec2.LastIndexOf(",") = ConDec2.Length - 1 Then
                     procedimento = 20 : divisore = "00"
                 Else
-                    divisore = ""
+                    procedimento = 10 : divisore = ""
                 End If
             Else
                 procedimento = 0 : divisore = ",00"
@@ -3273,12 +3305,16 @@ L0:
         ' *****************
 errore_stampa:
         If Err.Number <> 0 Then
+            If DR IsNot Nothing AndAlso Not DR.IsClosed Then DR.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
             Errore = "Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore."
             MsgBox(Errore)
             ' Appends to Error.log in the application's start folder, creating it if missing. The
             ' date is written day/month/year, and the minutes are not zero-padded.
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+        FontName.Dispose() : FontIni1.Dispose() : FontIniB1.Dispose() : FontPagam.Dispose() : FontNomeUte.Dispose() : FontAppunti.Dispose()
     End Sub
 
     Private Sub ComboBox7_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox7.KeyPress
@@ -3412,9 +3448,9 @@ errore_stampa:
             Dim nrig As Integer
             Dim sco As Integer
             For inte = 0 To DataGridView1.RowCount - 1
-                ' The rate in cell 6 is compared as text against IVA2 and IVA4, with both bounds
+                ' The rate in cell 6 is compared as a number against IVA2 and IVA4, with both bounds
                 ' excluded. Only rows that pass are rewritten to the IVA3 rate.
-                If DataGridView1.Rows(inte).Cells(6).Value.ToString > Principale.IVA2.Text And DataGridView1.Rows(inte).Cells(6).Value.ToString < Principale.IVA4.Text Then
+                If CDbl(DataGridView1.Rows(inte).Cells(6).Value.ToString) > CDbl(Principale.IVA2.Text) And CDbl(DataGridView1.Rows(inte).Cells(6).Value.ToString) < CDbl(Principale.IVA4.Text) Then
                     rigasconto = 0
                     rigasconto = 2
                     Iva = CInt(Principale.IVA3.Text)
@@ -3586,9 +3622,9 @@ ERR1:
         On Error GoTo errore
         If DataGridView1.RowCount > 0 Then
             For i = 0 To DataGridView1.RowCount - 1
-                ' The line's rate and IVA3.Text are compared as text, not as numbers. Only lines
+                ' The line's rate and IVA3.Text are compared as numbers. Only lines
                 ' that pass move to the IVA4 rate.
-                If DataGridView1.Rows(i).Cells(6).Value.ToString > My.Forms.Principale.IVA3.Text Then
+                If CDbl(DataGridView1.Rows(i).Cells(6).Value.ToString) > CDbl(My.Forms.Principale.IVA3.Text) Then
                     Dim se3 As Integer
                     Dim k As Integer = 0
                     ' Row 3 of DataGridView2 holds the totals for the rate that lines are moved
