@@ -386,7 +386,7 @@ Partial Public Class DelFattura
                     ' The formatting below assumes the current culture writes a comma as decimal
                     ' separator. The substring keeps the text up to one digit after the comma, so
                     ' 123,45 gives "123,4".
-                    Imp1new = Imp1.ToString.Substring(0, Imp1.ToString.IndexOf(",") + 2)
+                    Imp1new = If(Imp1.ToString.IndexOf(",") < 0, Imp1.ToString, Imp1.ToString.Substring(0, Imp1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Imp1, ",")) = 1 Then
                         If Imp1.ToString.LastIndexOf(",") = Imp1.ToString.Length - 2 Then
@@ -397,6 +397,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -415,7 +416,7 @@ Partial Public Class DelFattura
                     Imp2 = "0,00"
                     e.Graphics.DrawString(Imp2 & ",00", printFontNote, Brushes.Black, 300 - Int(Imp2.ToString.Length) * 5 + Campo2, 873)
 
-                    Imp2new = Imp3.ToString.Substring(0, Imp3.ToString.IndexOf(",") + 2)
+                    Imp2new = If(Imp3.ToString.IndexOf(",") < 0, Imp3.ToString, Imp3.ToString.Substring(0, Imp3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Imp3, ",")) = 1 Then
                         If Imp3.ToString.LastIndexOf(",") = Imp3.ToString.Length - 2 Then
@@ -426,6 +427,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -444,7 +446,7 @@ Partial Public Class DelFattura
                     ' rate 22: 90 / 100 * 22 = 19.8.
                     Imp4 = (Imp3 - SUNTOT2A) / 100 * FIVA2
                     Imp4 = Math.Round(Imp4, 2, MidpointRounding.AwayFromZero)
-                    STRINGA2 = Imp4.ToString.Substring(0, Imp4.ToString.IndexOf(",") + 2)
+                    STRINGA2 = If(Imp4.ToString.IndexOf(",") < 0, Imp4.ToString, Imp4.ToString.Substring(0, Imp4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Imp4, ",")) = 1 Then
                         If Imp4.ToString.LastIndexOf(",") = Imp4.ToString.Length - 2 Then
@@ -455,6 +457,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -466,7 +469,7 @@ Partial Public Class DelFattura
                     End If
                     e.Graphics.DrawString(Imp4 & Campo3, printFontNote, Brushes.Black, 300 - Int(STRINGA2.ToString.Length) * 5 + Campo2, 895)
 
-                    Imp3new = Imp5.ToString.Substring(0, Imp5.ToString.IndexOf(",") + 2)
+                    Imp3new = If(Imp5.ToString.IndexOf(",") < 0, Imp5.ToString, Imp5.ToString.Substring(0, Imp5.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Imp5, ",")) = 1 Then
                         If Imp5.ToString.LastIndexOf(",") = Imp5.ToString.Length - 2 Then
@@ -477,6 +480,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -493,7 +497,7 @@ Partial Public Class DelFattura
                     ' Same rule as the second rate, applied to the third rate's sums.
                     Imp6 = (Imp5 - SUNTOT3A) / 100 * FIVA3
                     Imp6 = Math.Round(Imp6, 2, MidpointRounding.AwayFromZero)
-                    Imp4new = Imp6.ToString.Substring(0, Imp6.ToString.IndexOf(",") + 2)
+                    Imp4new = If(Imp6.ToString.IndexOf(",") < 0, Imp6.ToString, Imp6.ToString.Substring(0, Imp6.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Imp6, ",")) = 1 Then
                         If Imp6.ToString.LastIndexOf(",") = Imp6.ToString.Length - 2 Then
@@ -504,6 +508,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -515,7 +520,7 @@ Partial Public Class DelFattura
                     End If
                     e.Graphics.DrawString(Imp6 & Campo3, printFontNote, Brushes.Black, 300 - Int(Imp4new.ToString.Length) * 5 + Campo2, 917)
 
-                    STRINGA5 = Imp7.ToString.Substring(0, Imp7.ToString.IndexOf(",") + 2)
+                    STRINGA5 = If(Imp7.ToString.IndexOf(",") < 0, Imp7.ToString, Imp7.ToString.Substring(0, Imp7.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(STRINGA5, ",")) = 1 Then
                         If Imp7.ToString.LastIndexOf(",") = Imp7.ToString.Length - 2 Then
@@ -526,6 +531,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -541,7 +547,7 @@ Partial Public Class DelFattura
                     Imp8 = (Imp7 - SUNTOT4A) / 100 * FIVA4
                     Imp8 = Math.Round(Imp8, 2, MidpointRounding.AwayFromZero)
 
-                    STRINGA6 = Imp8.ToString.Substring(0, Imp8.ToString.IndexOf(",") + 2)
+                    STRINGA6 = If(Imp8.ToString.IndexOf(",") < 0, Imp8.ToString, Imp8.ToString.Substring(0, Imp8.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Imp8, ",")) = 1 Then
                         If Imp8.ToString.LastIndexOf(",") = Imp8.ToString.Length - 2 Then
@@ -552,6 +558,7 @@ Partial Public Class DelFattura
                                 Campo2 = 20
                                 Campo3 = "00"
                             Else
+                                Campo2 = 10
                                 Campo3 = ""
                             End If
 
@@ -573,7 +580,7 @@ Partial Public Class DelFattura
             'REVISIONE------------------------------------------------------------------
             SUNTOTALE = SUNTOT1A + SUNTOT2A + SUNTOT3A + SUNTOT4A
 
-            STRINGAUp = SUNTOTALE.ToString.Substring(0, SUNTOTALE.ToString.IndexOf(",") + 2)
+            STRINGAUp = If(SUNTOTALE.ToString.IndexOf(",") < 0, SUNTOTALE.ToString, SUNTOTALE.ToString.Substring(0, SUNTOTALE.ToString.IndexOf(",") + 2))
 
             If UBound(Split(SUNTOTALE, ",")) = 1 Then
                 If SUNTOTALE.ToString.LastIndexOf(",") = SUNTOTALE.ToString.Length - 2 Then
@@ -584,6 +591,7 @@ Partial Public Class DelFattura
                         Campo2 = 20
                         Campo3 = "00"
                     Else
+                        Campo2 = 10
                         Campo3 = ""
                     End If
 
@@ -598,7 +606,7 @@ Partial Public Class DelFattura
 
             ' Gross total: the column-5 sums of the four rates added together.
             SuTotLordo = Imp1 + Imp3 + Imp5 + Imp7
-            STRINGA7 = SuTotLordo.ToString.Substring(0, SuTotLordo.ToString.IndexOf(",") + 2)
+            STRINGA7 = If(SuTotLordo.ToString.IndexOf(",") < 0, SuTotLordo.ToString, SuTotLordo.ToString.Substring(0, SuTotLordo.ToString.IndexOf(",") + 2))
 
             If UBound(Split(SuTotLordo, ",")) = 1 Then
                 If SuTotLordo.ToString.LastIndexOf(",") = SuTotLordo.ToString.Length - 2 Then
@@ -609,6 +617,7 @@ Partial Public Class DelFattura
                         Campo2 = 20
                         Campo3 = "00"
                     Else
+                        Campo2 = 10
                         Campo3 = ""
                     End If
 
@@ -625,7 +634,7 @@ Partial Public Class DelFattura
             Totintero = SuTotLordo - SUNTOTALE + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1) 'SCONTO - RIVALUTAZIONE
 
 
-            STRINGA8 = Totintero.ToString.Substring(0, Totintero.ToString.IndexOf(",") + 2)
+            STRINGA8 = If(Totintero.ToString.IndexOf(",") < 0, Totintero.ToString, Totintero.ToString.Substring(0, Totintero.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Totintero, ",")) = 1 Then
                 If Totintero.ToString.LastIndexOf(",") = Totintero.ToString.Length - 2 Then
@@ -636,6 +645,7 @@ Partial Public Class DelFattura
                         Campo2 = 20
                         Campo3 = "00"
                     Else
+                        Campo2 = 10
                         Campo3 = ""
                     End If
 
@@ -649,7 +659,7 @@ Partial Public Class DelFattura
 
             TotFatt = Imp2 + Imp4 + Imp6 + Imp8
 
-            STRINGA1 = TotFatt.ToString.Substring(0, TotFatt.ToString.IndexOf(",") + 2)
+            STRINGA1 = If(TotFatt.ToString.IndexOf(",") < 0, TotFatt.ToString, TotFatt.ToString.Substring(0, TotFatt.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotFatt, ",")) = 1 Then
                 If TotFatt.ToString.LastIndexOf(",") = TotFatt.ToString.Length - 2 Then
@@ -660,6 +670,7 @@ Partial Public Class DelFattura
                         Campo2 = 20
                         Campo3 = "00"
                     Else
+                        Campo2 = 10
                         Campo3 = ""
                     End If
 
