@@ -360,8 +360,8 @@ Partial Public Class DelFatturaR
 
                     ' This keeps the integer part, the comma and one decimal, and the result is
                     ' used only to measure width. For example, "12,34" becomes "12,3". Without a
-                    ' comma, IndexOf gives -1, so only the first character is kept.
-                    STANOVA = IMPORTOPRE.ToString.Substring(0, IMPORTOPRE.ToString.IndexOf(",") + 2)
+                    ' comma, the whole text is kept.
+                    STANOVA = If(IMPORTOPRE.ToString.IndexOf(",") < 0, IMPORTOPRE.ToString, IMPORTOPRE.ToString.Substring(0, IMPORTOPRE.ToString.IndexOf(",") + 2))
                     ' The comma tests depend on Double.ToString using a comma as the decimal
                     ' separator in the current culture. If it prints a dot, every amount takes the
                     ' ",00" branch.
@@ -373,6 +373,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -391,7 +392,7 @@ Partial Public Class DelFatturaR
                     e.Graphics.DrawString(STARIVAP1 & ",00", font2, Brushes.Black, 300 - Int(STARIVAP1.ToString.Length) * 5 + valore, 873)
 
 
-                    STADOPPIO = IMPORTOPREDOPPIO.ToString.Substring(0, IMPORTOPREDOPPIO.ToString.IndexOf(",") + 2)
+                    STADOPPIO = If(IMPORTOPREDOPPIO.ToString.IndexOf(",") < 0, IMPORTOPREDOPPIO.ToString, IMPORTOPREDOPPIO.ToString.Substring(0, IMPORTOPREDOPPIO.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IMPORTOPREDOPPIO, ",")) = 1 Then
                         If IMPORTOPREDOPPIO.ToString.LastIndexOf(",") = IMPORTOPREDOPPIO.ToString.Length - 2 Then
@@ -401,6 +402,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -419,7 +421,7 @@ Partial Public Class DelFatturaR
                     STARIVAP2 = (IMPORTOPREDOPPIO - GROSSOP4) / 100 * FIVA2
                     STARIVAP2 = Math.Round(CType(STARIVAP2, Double), 2, MidpointRounding.AwayFromZero)
 
-                    STAIVA2 = STARIVAP2.ToString.Substring(0, STARIVAP2.ToString.IndexOf(",") + 2)
+                    STAIVA2 = If(STARIVAP2.ToString.IndexOf(",") < 0, STARIVAP2.ToString, STARIVAP2.ToString.Substring(0, STARIVAP2.ToString.IndexOf(",") + 2))
                     If UBound(Split(STARIVAP2, ",")) = 1 Then
                         If STARIVAP2.ToString.LastIndexOf(",") = STARIVAP2.ToString.Length - 2 Then
                             valore = 10
@@ -428,6 +430,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -439,7 +442,7 @@ Partial Public Class DelFatturaR
                     e.Graphics.DrawString(STARIVAP2 & Port, font2, Brushes.Black, 300 - Int(STAIVA2.ToString.Length) * 5 + valore, 895)
 
 
-                    Q1 = IMPORTOPREDOPPIOP3.ToString.Substring(0, IMPORTOPREDOPPIOP3.ToString.IndexOf(",") + 2)
+                    Q1 = If(IMPORTOPREDOPPIOP3.ToString.IndexOf(",") < 0, IMPORTOPREDOPPIOP3.ToString, IMPORTOPREDOPPIOP3.ToString.Substring(0, IMPORTOPREDOPPIOP3.ToString.IndexOf(",") + 2))
                     If UBound(Split(IMPORTOPREDOPPIOP3, ",")) = 1 Then
                         If IMPORTOPREDOPPIOP3.ToString.LastIndexOf(",") = IMPORTOPREDOPPIOP3.ToString.Length - 2 Then
                             valore = 10
@@ -448,6 +451,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -464,7 +468,7 @@ Partial Public Class DelFatturaR
                     STARIVAP3 = Math.Round(CType(STARIVAP3, Double), 2, MidpointRounding.AwayFromZero)
 
 
-                    STAIVA3 = STARIVAP3.ToString.Substring(0, STARIVAP3.ToString.IndexOf(",") + 2)
+                    STAIVA3 = If(STARIVAP3.ToString.IndexOf(",") < 0, STARIVAP3.ToString, STARIVAP3.ToString.Substring(0, STARIVAP3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(STARIVAP3, ",")) = 1 Then
                         If STARIVAP3.ToString.LastIndexOf(",") = STARIVAP3.ToString.Length - 2 Then
@@ -474,6 +478,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -484,7 +489,7 @@ Partial Public Class DelFatturaR
 
                     e.Graphics.DrawString(STARIVAP3 & Port, font2, Brushes.Black, 300 - Int(STAIVA3.ToString.Length) * 5 + valore, 917)
 
-                    Q2 = IMPORTOPREDOPPIOP4.ToString.Substring(0, IMPORTOPREDOPPIOP4.ToString.IndexOf(",") + 2)
+                    Q2 = If(IMPORTOPREDOPPIOP4.ToString.IndexOf(",") < 0, IMPORTOPREDOPPIOP4.ToString, IMPORTOPREDOPPIOP4.ToString.Substring(0, IMPORTOPREDOPPIOP4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Q2, ",")) = 1 Then
                         If IMPORTOPREDOPPIOP4.ToString.LastIndexOf(",") = IMPORTOPREDOPPIOP4.ToString.Length - 2 Then
                             valore = 10
@@ -493,6 +498,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -510,7 +516,7 @@ Partial Public Class DelFatturaR
                     STARIVAP4 = Math.Round(CType(STARIVAP4, Double), 2, MidpointRounding.AwayFromZero)
 
 
-                    Q3 = STARIVAP4.ToString.Substring(0, STARIVAP4.ToString.IndexOf(",") + 2)
+                    Q3 = If(STARIVAP4.ToString.IndexOf(",") < 0, STARIVAP4.ToString, STARIVAP4.ToString.Substring(0, STARIVAP4.ToString.IndexOf(",") + 2))
                     If UBound(Split(STARIVAP4, ",")) = 1 Then
                         If STARIVAP4.ToString.LastIndexOf(",") = STARIVAP4.ToString.Length - 2 Then
                             valore = 10
@@ -519,6 +525,7 @@ Partial Public Class DelFatturaR
                             valore = 20
                             Port = "00"
                         Else
+                            valore = 10
                             Port = ""
                         End If
 
@@ -537,7 +544,7 @@ Partial Public Class DelFatturaR
             ' of FIVA1 to FIVA4 are therefore left out of the taxable total.
             IMPONIBILE = GROSSOP3 + GROSSOP4 + GROSSOP1 + GROSSOP2
 
-            STAGROSSO = IMPONIBILE.ToString.Substring(0, IMPONIBILE.ToString.IndexOf(",") + 2)
+            STAGROSSO = If(IMPONIBILE.ToString.IndexOf(",") < 0, IMPONIBILE.ToString, IMPONIBILE.ToString.Substring(0, IMPONIBILE.ToString.IndexOf(",") + 2))
             If UBound(Split(IMPONIBILE, ",")) = 1 Then
                 If IMPONIBILE.ToString.LastIndexOf(",") = IMPONIBILE.ToString.Length - 2 Then
                     valore = 10
@@ -546,6 +553,7 @@ Partial Public Class DelFatturaR
                     valore = 20
                     Port = "00"
                 Else
+                    valore = 10
                     Port = ""
                 End If
 
@@ -558,7 +566,7 @@ Partial Public Class DelFatturaR
 
             SOMMAIMPORTI = IMPORTOPRE + IMPORTOPREDOPPIO + IMPORTOPREDOPPIOP3 + IMPORTOPREDOPPIOP4
 
-            STAIMPORTI = SOMMAIMPORTI.ToString.Substring(0, SOMMAIMPORTI.ToString.IndexOf(",") + 2)
+            STAIMPORTI = If(SOMMAIMPORTI.ToString.IndexOf(",") < 0, SOMMAIMPORTI.ToString, SOMMAIMPORTI.ToString.Substring(0, SOMMAIMPORTI.ToString.IndexOf(",") + 2))
             If UBound(Split(SOMMAIMPORTI, ",")) = 1 Then
                 If SOMMAIMPORTI.ToString.LastIndexOf(",") = SOMMAIMPORTI.ToString.Length - 2 Then
                     valore = 10
@@ -567,6 +575,7 @@ Partial Public Class DelFatturaR
                     valore = 20
                     Port = "00"
                 Else
+                    valore = 10
                     Port = ""
                 End If
 
@@ -583,7 +592,7 @@ Partial Public Class DelFatturaR
             STAGROSSOP3 = SOMMAIMPORTI - IMPONIBILE + CType(TextBox15.Text, Double) * 1 + CType(TextBox16.Text, Double) * 1 + CType(TextBox17.Text, Double) * 1
 
 
-            STATOTALE = STAGROSSOP3.ToString.Substring(0, STAGROSSOP3.ToString.IndexOf(",") + 2)
+            STATOTALE = If(STAGROSSOP3.ToString.IndexOf(",") < 0, STAGROSSOP3.ToString, STAGROSSOP3.ToString.Substring(0, STAGROSSOP3.ToString.IndexOf(",") + 2))
 
             If UBound(Split(STAGROSSOP3, ",")) = 1 Then
                 If STAGROSSOP3.ToString.LastIndexOf(",") = STAGROSSOP3.ToString.Length - 2 Then
@@ -593,6 +602,7 @@ Partial Public Class DelFatturaR
                     valore = 20
                     Port = "00"
                 Else
+                    valore = 10
                     Port = ""
                 End If
 
@@ -604,7 +614,7 @@ Partial Public Class DelFatturaR
             e.Graphics.DrawString(STAGROSSOP3 & Port, font2, Brushes.Black, 700 - Int(STAGROSSOP3.ToString.Length) * 5 + valore, 807)
 
             STAGROSSOP4 = STARIVAP1 + STARIVAP2 + STARIVAP3 + STARIVAP4
-            STAIVATOT = STAGROSSOP4.ToString.Substring(0, STAGROSSOP4.ToString.IndexOf(",") + 2)
+            STAIVATOT = If(STAGROSSOP4.ToString.IndexOf(",") < 0, STAGROSSOP4.ToString, STAGROSSOP4.ToString.Substring(0, STAGROSSOP4.ToString.IndexOf(",") + 2))
             If UBound(Split(STAGROSSOP4, ",")) = 1 Then
                 If STAGROSSOP4.ToString.LastIndexOf(",") = STAGROSSOP4.ToString.Length - 2 Then
                     valore = 10
@@ -613,6 +623,7 @@ Partial Public Class DelFatturaR
                     valore = 20
                     Port = "00"
                 Else
+                    valore = 10
                     Port = ""
                 End If
 
