@@ -231,7 +231,7 @@ Partial Public Class DelFatturaR
                     ' Keeps the text up to one digit after the comma, and is used only for
                     ' measuring width. With no comma, IndexOf gives −1 and only the first
                     ' character is kept; that case then takes the ",00" branch.
-                    IMP20 = TotaleIva20.ToString.Substring(0, TotaleIva20.ToString.IndexOf(",") + 2)
+                    IMP20 = If(TotaleIva20.ToString.IndexOf(",") < 0, TotaleIva20.ToString, TotaleIva20.ToString.Substring(0, TotaleIva20.ToString.IndexOf(",") + 2))
                     ' Pads to two decimals: one decimal adds "0" and shifts 10 right, a trailing
                     ' comma adds "00", and two or more decimals are left as they are. 12,5 prints
                     ' as "12,50". This depends on the comma being the decimal separator.
@@ -243,6 +243,7 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
@@ -256,7 +257,7 @@ Partial Public Class DelFatturaR
                     TotaleNC = "0,00"
                     e.Graphics.DrawString(TotaleNC & ",00", font10, Brushes.Black, 300 - Int(TotaleNC.ToString.Length) * 5 + Blank, 873) 'totale iva
 
-                    IMP21 = TotaleIva21.ToString.Substring(0, TotaleIva21.ToString.IndexOf(",") + 2)
+                    IMP21 = If(TotaleIva21.ToString.IndexOf(",") < 0, TotaleIva21.ToString, TotaleIva21.ToString.Substring(0, TotaleIva21.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIva21, ",")) = 1 Then
                         If TotaleIva21.ToString.LastIndexOf(",") = TotaleIva21.ToString.Length - 2 Then
                             Blank = 10
@@ -265,6 +266,7 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
@@ -278,7 +280,7 @@ Partial Public Class DelFatturaR
                     TotaleScontato1 = (TotaleIva21 - TotaleIvaNC) / 100 * FIVA2
                     TotaleScontato1 = Math.Round(TotaleScontato1, 2, MidpointRounding.AwayFromZero)
 
-                    TotaleScontatoS1 = TotaleScontato1.ToString.Substring(0, TotaleScontato1.ToString.IndexOf(",") + 2)
+                    TotaleScontatoS1 = If(TotaleScontato1.ToString.IndexOf(",") < 0, TotaleScontato1.ToString, TotaleScontato1.ToString.Substring(0, TotaleScontato1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleScontato1, ",")) = 1 Then
                         If TotaleScontato1.ToString.LastIndexOf(",") = TotaleScontato1.ToString.Length - 2 Then
                             Blank = 10
@@ -287,6 +289,7 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
@@ -294,7 +297,7 @@ Partial Public Class DelFatturaR
                     e.Graphics.DrawString(TotaleScontato1 & Psc2, font10, Brushes.Black, 300 - Int(TotaleScontatoS1.ToString.Length) * 5 + Blank, 895) 'totale iva
 
 
-                    IMP22 = TotaleIva22.ToString.Substring(0, TotaleIva22.ToString.IndexOf(",") + 2)
+                    IMP22 = If(TotaleIva22.ToString.IndexOf(",") < 0, TotaleIva22.ToString, TotaleIva22.ToString.Substring(0, TotaleIva22.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleIva22, ",")) = 1 Then
                         If TotaleIva22.ToString.LastIndexOf(",") = TotaleIva22.ToString.Length - 2 Then
                             Blank = 10
@@ -303,6 +306,7 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
@@ -313,7 +317,7 @@ Partial Public Class DelFatturaR
                     TotaleScontato2 = (TotaleIva22 - TotaleIva21NC) / 100 * FIVA3
                     TotaleScontato2 = Math.Round(TotaleScontato2, 2, MidpointRounding.AwayFromZero)
 
-                    TotaleScontatoS2 = TotaleScontato2.ToString.Substring(0, TotaleScontato2.ToString.IndexOf(",") + 2)
+                    TotaleScontatoS2 = If(TotaleScontato2.ToString.IndexOf(",") < 0, TotaleScontato2.ToString, TotaleScontato2.ToString.Substring(0, TotaleScontato2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleScontato2, ",")) = 1 Then
                         If TotaleScontato2.ToString.LastIndexOf(",") = TotaleScontato2.ToString.Length - 2 Then
                             Blank = 10
@@ -322,13 +326,14 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
                     End If
                     e.Graphics.DrawString(TotaleScontato2 & Psc2, font10, Brushes.Black, 300 - Int(TotaleScontatoS2.ToString.Length) * 5 + Blank, 917) 'totale iva
 
-                    IMP22I = TotaleImponibile22.ToString.Substring(0, TotaleImponibile22.ToString.IndexOf(",") + 2)
+                    IMP22I = If(TotaleImponibile22.ToString.IndexOf(",") < 0, TotaleImponibile22.ToString, TotaleImponibile22.ToString.Substring(0, TotaleImponibile22.ToString.IndexOf(",") + 2))
                     If UBound(Split(IMP22I, ",")) = 1 Then
                         If TotaleImponibile22.ToString.LastIndexOf(",") = TotaleImponibile22.ToString.Length - 2 Then
                             Blank = 10
@@ -337,6 +342,7 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
@@ -347,7 +353,7 @@ Partial Public Class DelFatturaR
                     TotaleScontato3 = (TotaleImponibile22 - TotaleIva22NC) / 100 * FIVA4
                     TotaleScontato3 = Math.Round(TotaleScontato3, 2, MidpointRounding.AwayFromZero)
 
-                    TotaleScontatoS3 = TotaleScontato3.ToString.Substring(0, TotaleScontato3.ToString.IndexOf(",") + 2)
+                    TotaleScontatoS3 = If(TotaleScontato3.ToString.IndexOf(",") < 0, TotaleScontato3.ToString, TotaleScontato3.ToString.Substring(0, TotaleScontato3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotaleScontato3, ",")) = 1 Then
                         If TotaleScontato3.ToString.LastIndexOf(",") = TotaleScontato3.ToString.Length - 2 Then
                             Blank = 10
@@ -356,6 +362,7 @@ Partial Public Class DelFatturaR
                             Blank = 20
                             Psc2 = "00"
                         Else
+                            Blank = 10
                             Psc2 = ""
                         End If
                     Else : Blank = 0 : Psc2 = ",00"
@@ -369,7 +376,7 @@ Partial Public Class DelFatturaR
             ' The discount total is rebuilt from the four per-rate sums, replacing the running sum
             ' from the loop.
             TotaleFatturaNC1 = TotaleIva20NC + TotaleIvaNC + TotaleIva21NC + TotaleIva22NC
-            TotaleFatturaNC2 = TotaleFatturaNC1.ToString.Substring(0, TotaleFatturaNC1.ToString.IndexOf(",") + 2)
+            TotaleFatturaNC2 = If(TotaleFatturaNC1.ToString.IndexOf(",") < 0, TotaleFatturaNC1.ToString, TotaleFatturaNC1.ToString.Substring(0, TotaleFatturaNC1.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleFatturaNC1, ",")) = 1 Then
                 If TotaleFatturaNC1.ToString.LastIndexOf(",") = TotaleFatturaNC1.ToString.Length - 2 Then
@@ -379,6 +386,7 @@ Partial Public Class DelFatturaR
                     Blank = 20
                     Psc2 = "00"
                 Else
+                    Blank = 10
                     Psc2 = ""
                 End If
             Else : Blank = 0 : Psc2 = ",00"
@@ -389,7 +397,7 @@ Partial Public Class DelFatturaR
             Totale = TotaleIva20 + TotaleIva21 + TotaleIva22 + TotaleImponibile22
 
 
-            TotaleImpS = Totale.ToString.Substring(0, Totale.ToString.IndexOf(",") + 2)
+            TotaleImpS = If(Totale.ToString.IndexOf(",") < 0, Totale.ToString, Totale.ToString.Substring(0, Totale.ToString.IndexOf(",") + 2))
             If UBound(Split(Totale, ",")) = 1 Then
                 If Totale.ToString.LastIndexOf(",") = Totale.ToString.Length - 2 Then
                     Blank = 10
@@ -398,6 +406,7 @@ Partial Public Class DelFatturaR
                     Blank = 20
                     Psc2 = "00"
                 Else
+                    Blank = 10
                     Psc2 = ""
                 End If
             Else : Blank = 0 : Psc2 = ",00"
@@ -408,7 +417,7 @@ Partial Public Class DelFatturaR
             ' Multiplying by 1 forces the three text fields to numbers. Non-numeric or empty text
             ' raises and goes to the handler.
             TotaleFatturaNC = (Totale - TotaleFatturaNC1) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            TotaleScontatoNC2 = TotaleFatturaNC.ToString.Substring(0, TotaleFatturaNC.ToString.IndexOf(",") + 2)
+            TotaleScontatoNC2 = If(TotaleFatturaNC.ToString.IndexOf(",") < 0, TotaleFatturaNC.ToString, TotaleFatturaNC.ToString.Substring(0, TotaleFatturaNC.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFatturaNC, ",")) = 1 Then
                 If TotaleFatturaNC.ToString.LastIndexOf(",") = TotaleFatturaNC.ToString.Length - 2 Then
                     Blank = 10
@@ -417,6 +426,7 @@ Partial Public Class DelFatturaR
                     Blank = 20
                     Psc2 = "00"
                 Else
+                    Blank = 10
                     Psc2 = ""
                 End If
             Else : Blank = 0 : Psc2 = ",00"
@@ -424,7 +434,7 @@ Partial Public Class DelFatturaR
             e.Graphics.DrawString(TotaleFatturaNC & Psc2, font10, Brushes.Black, 700 - Int(TotaleFatturaNC.ToString.Length) * 5 + Blank, 807)
 
             TotaleScontatoNC1 = TotaleNC + TotaleScontato1 + TotaleScontato2 + TotaleScontato3
-            TotaleScontatoNC = TotaleScontatoNC1.ToString.Substring(0, TotaleScontatoNC1.ToString.IndexOf(",") + 2)
+            TotaleScontatoNC = If(TotaleScontatoNC1.ToString.IndexOf(",") < 0, TotaleScontatoNC1.ToString, TotaleScontatoNC1.ToString.Substring(0, TotaleScontatoNC1.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleScontatoNC1, ",")) = 1 Then
                 If TotaleScontatoNC1.ToString.LastIndexOf(",") = TotaleScontatoNC1.ToString.Length - 2 Then
                     Blank = 10
@@ -433,6 +443,7 @@ Partial Public Class DelFatturaR
                     Blank = 20
                     Psc2 = "00"
                 Else
+                    Blank = 10
                     Psc2 = ""
                 End If
             Else : Blank = 0 : Psc2 = ",00"
