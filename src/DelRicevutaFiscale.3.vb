@@ -287,7 +287,7 @@ Partial Public Class DelRicevutaFiscale
                     ' This prefix is only used to measure width for the x offset of the amount. If
                     ' there is no comma, IndexOf returns -1 and the prefix is just the first
                     ' character.
-                    PuntoElim = PAssoCodice1.ToString.Substring(0, PAssoCodice1.ToString.IndexOf(",") + 2)
+                    PuntoElim = If(PAssoCodice1.ToString.IndexOf(",") < 0, PAssoCodice1.ToString, PAssoCodice1.ToString.Substring(0, PAssoCodice1.ToString.IndexOf(",") + 2))
                     If Split(PAssoCodice1, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If PAssoCodice1.ToString.LastIndexOf(",") = PAssoCodice1.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -296,6 +296,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -313,7 +314,7 @@ Partial Public Class DelRicevutaFiscale
                     IVA1 = "0,00"
                     e.Graphics.DrawString(IVA1 & ",00", f10, Brushes.Black, 300 - (Int(IVA1.ToString.Length) * 5) + Allineamento, 873)
 
-                    PuntoElimB = PAssoCodice2.ToString.Substring(0, PAssoCodice2.ToString.IndexOf(",") + 2)
+                    PuntoElimB = If(PAssoCodice2.ToString.IndexOf(",") < 0, PAssoCodice2.ToString, PAssoCodice2.ToString.Substring(0, PAssoCodice2.ToString.IndexOf(",") + 2))
                     If Split(PAssoCodice2, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If PAssoCodice2.ToString.LastIndexOf(",") = PAssoCodice2.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -322,6 +323,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -338,7 +340,7 @@ Partial Public Class DelRicevutaFiscale
                     ' banker's 0,12.
                     IVA2 = Math.Round(IVA2, 2, MidpointRounding.AwayFromZero)
 
-                    Dim PuntoElimC As String = IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2)
+                    Dim PuntoElimC As String = If(IVA2.ToString.IndexOf(",") < 0, IVA2.ToString, IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2))
                     If Split(IVA2, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If IVA2.ToString.LastIndexOf(",") = IVA2.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -347,6 +349,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -356,7 +359,7 @@ Partial Public Class DelRicevutaFiscale
 
                     e.Graphics.DrawString(IVA2 & PuntElim, f10, Brushes.Black, 300 - (Int(PuntoElimC.ToString.Length) * 5) + Allineamento, 895)
 
-                    Dim PuntoElimD As String = PAssoCodice3.ToString.Substring(0, PAssoCodice3.ToString.IndexOf(",") + 2)
+                    Dim PuntoElimD As String = If(PAssoCodice3.ToString.IndexOf(",") < 0, PAssoCodice3.ToString, PAssoCodice3.ToString.Substring(0, PAssoCodice3.ToString.IndexOf(",") + 2))
                     If Split(PAssoCodice3, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If PAssoCodice3.ToString.LastIndexOf(",") = PAssoCodice3.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -365,6 +368,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -377,7 +381,7 @@ Partial Public Class DelRicevutaFiscale
                     IVA3 = (PAssoCodice3 - IVARighe3) / 100 * FIVA3
                     IVA3 = Math.Round(IVA3, 2, MidpointRounding.AwayFromZero)
 
-                    Dim PuntoElimE As String = IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2)
+                    Dim PuntoElimE As String = If(IVA3.ToString.IndexOf(",") < 0, IVA3.ToString, IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2))
                     If Split(IVA3, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If IVA3.ToString.LastIndexOf(",") = IVA3.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -386,6 +390,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -394,7 +399,7 @@ Partial Public Class DelRicevutaFiscale
                     End If
                     e.Graphics.DrawString(IVA3 & PuntElim, f10, Brushes.Black, 300 - (Int(PuntoElimE.ToString.Length) * 5) + Allineamento, 917)
 
-                    Dim PuntoElimF As String = PAssoCodice4.ToString.Substring(0, PAssoCodice4.ToString.IndexOf(",") + 2)
+                    Dim PuntoElimF As String = If(PAssoCodice4.ToString.IndexOf(",") < 0, PAssoCodice4.ToString, PAssoCodice4.ToString.Substring(0, PAssoCodice4.ToString.IndexOf(",") + 2))
                     If Split(PuntoElimF, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If PAssoCodice4.ToString.LastIndexOf(",") = PAssoCodice4.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -403,6 +408,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -415,7 +421,7 @@ Partial Public Class DelRicevutaFiscale
                     IVA4 = (PAssoCodice4 - IVARighe4) / 100 * FIVA4
                     IVA4 = Math.Round(IVA4, 2, MidpointRounding.AwayFromZero)
 
-                    Dim PuntoElimG As String = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
+                    Dim PuntoElimG As String = If(IVA4.ToString.IndexOf(",") < 0, IVA4.ToString, IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2))
                     If Split(IVA4, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                         If IVA4.ToString.LastIndexOf(",") = IVA4.ToString.Length - 2 Then 'verifica presenza 1 decimale
                             Allineamento = 10
@@ -424,6 +430,7 @@ Partial Public Class DelRicevutaFiscale
                             Allineamento = 20
                             PuntElim = "00"
                         Else
+                            Allineamento = 10
                             PuntElim = ""
                         End If
                     Else
@@ -436,7 +443,7 @@ Partial Public Class DelRicevutaFiscale
             ' TOTIVA is rebuilt from the four per-rate sums, so line VAT from rows with another
             ' code is left out.
             TOTIVA = IVARighe1 + IVARighe2 + IVARighe3 + IVARighe4
-            Dim PuntoElimH As String = TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2)
+            Dim PuntoElimH As String = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
             If Split(TOTIVA, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                 If TOTIVA.ToString.LastIndexOf(",") = TOTIVA.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
@@ -445,6 +452,7 @@ Partial Public Class DelRicevutaFiscale
                     Allineamento = 20
                     PuntElim = "00"
                 Else
+                    Allineamento = 10
                     PuntElim = ""
                 End If
             Else
@@ -456,7 +464,7 @@ Partial Public Class DelRicevutaFiscale
             ' TOTDOC is the gross sum of the four rates. Its text depends on the current culture's
             ' decimal separator.
             Dim TOTDOC As Object = PAssoCodice1 + PAssoCodice2 + PAssoCodice3 + PAssoCodice4
-            PuntoElimI = TOTDOC.ToString.Substring(0, TOTDOC.ToString.IndexOf(",") + 2)
+            PuntoElimI = If(TOTDOC.ToString.IndexOf(",") < 0, TOTDOC.ToString, TOTDOC.ToString.Substring(0, TOTDOC.ToString.IndexOf(",") + 2))
             If Split(TOTDOC, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                 If TOTDOC.ToString.LastIndexOf(",") = TOTDOC.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
@@ -465,6 +473,7 @@ Partial Public Class DelRicevutaFiscale
                     Allineamento = 20
                     PuntElim = "00"
                 Else
+                    Allineamento = 10
                     PuntElim = ""
                 End If
             Else
@@ -476,7 +485,7 @@ Partial Public Class DelRicevutaFiscale
             ' The "* 1" turns each box's text into a number. An empty or non-numeric box raises an
             ' error, which jumps to label11 and stops the last page at this point.
             Dim RESTO As Double = (TOTDOC - TOTIVA) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            PuntoElimL = RESTO.ToString.Substring(0, RESTO.ToString.IndexOf(",") + 2)
+            PuntoElimL = If(RESTO.ToString.IndexOf(",") < 0, RESTO.ToString, RESTO.ToString.Substring(0, RESTO.ToString.IndexOf(",") + 2))
             If Split(RESTO, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                 If RESTO.ToString.LastIndexOf(",") = RESTO.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
@@ -485,6 +494,7 @@ Partial Public Class DelRicevutaFiscale
                     Allineamento = 20
                     PuntElim = "00"
                 Else
+                    Allineamento = 10
                     PuntElim = ""
                 End If
             Else
@@ -494,7 +504,7 @@ Partial Public Class DelRicevutaFiscale
             e.Graphics.DrawString(RESTO & PuntElim, f10, Brushes.Black, 700 - (Int(RESTO.ToString.Length) * 5) + Allineamento, 807)
 
             TOTPC = IVA1 + IVA2 + IVA3 + IVA4
-            Dim PuntoElimM As String = TOTPC.ToString.Substring(0, TOTPC.ToString.IndexOf(",") + 2)
+            Dim PuntoElimM As String = If(TOTPC.ToString.IndexOf(",") < 0, TOTPC.ToString, TOTPC.ToString.Substring(0, TOTPC.ToString.IndexOf(",") + 2))
             If Split(TOTPC, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                 If TOTPC.ToString.LastIndexOf(",") = TOTPC.ToString.Length - 2 Then 'verifica presenza 1 decimale
                     Allineamento = 10
@@ -503,6 +513,7 @@ Partial Public Class DelRicevutaFiscale
                     Allineamento = 20
                     PuntElim = "00"
                 Else
+                    Allineamento = 10
                     PuntElim = ""
                 End If
             Else
