@@ -346,9 +346,8 @@ Partial Public Class FatturePAFast
                 ' not drawn at all.
                 If i = (Me.DataGridView1.RowCount - 1) Then
                     ' The substring keeps the text up to one digit after the comma, and its length
-                    ' sets the x position. With no comma, IndexOf gives -1 and only the first
-                    ' character is kept.
-                    VarTwoD = TotImpo1.ToString.Substring(0, TotImpo1.ToString.IndexOf(",") + 2)
+                    ' sets the x position. With no comma, the whole text is kept.
+                    VarTwoD = If(TotImpo1.ToString.IndexOf(",") < 0, TotImpo1.ToString, TotImpo1.ToString.Substring(0, TotImpo1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpo1, ",", , CompareMethod.Binary)) = 1 Then
                         If TotImpo1.ToString.LastIndexOf(",") = TotImpo1.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -358,6 +357,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -376,7 +376,7 @@ Partial Public Class FatturePAFast
                     ' 2-4 take theirs from FIVA2-4.
                     SubTotDaStampare1 = (TotImpo1 - SubtotImposta) / 100 * Principale.IVA1.Text
                     SubTotDaStampare1 = Math.Round(SubTotDaStampare1, 2, MidpointRounding.AwayFromZero)
-                    VarTwoI = SubTotDaStampare1.ToString.Substring(0, SubTotDaStampare1.ToString.IndexOf(",") + 2)
+                    VarTwoI = If(SubTotDaStampare1.ToString.IndexOf(",") < 0, SubTotDaStampare1.ToString, SubTotDaStampare1.ToString.Substring(0, SubTotDaStampare1.ToString.IndexOf(",") + 2))
                     If UBound(Split(SubTotDaStampare1, ",", , CompareMethod.Binary)) = 1 Then
                         If SubTotDaStampare1.ToString.LastIndexOf(",") = SubTotDaStampare1.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -386,6 +386,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -394,7 +395,7 @@ Partial Public Class FatturePAFast
                         SpazioCod = ",00"
                     End If
                     e.Graphics.DrawString(SubTotDaStampare1 & SpazioCod, fnt10, Brushes.Black, 300 - Int(SubTotDaStampare1.ToString.Length) * 5 + Penalizzazione, 873)
-                    VarThreeD = TotImpo2.ToString.Substring(0, TotImpo2.ToString.IndexOf(",") + 2)
+                    VarThreeD = If(TotImpo2.ToString.IndexOf(",") < 0, TotImpo2.ToString, TotImpo2.ToString.Substring(0, TotImpo2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpo2, ",", , CompareMethod.Binary)) = 1 Then
                         If TotImpo2.ToString.LastIndexOf(",") = TotImpo2.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -404,6 +405,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -415,7 +417,7 @@ Partial Public Class FatturePAFast
                     e.Graphics.DrawString(TotImpo2 & SpazioCod, fnt10, Brushes.Black, 210 - Int(VarThreeD.ToString.Length) * 5 + Penalizzazione, 895)
                     SubTotDaStampare2 = (TotImpo2 - TotIVA) / 100 * FIVA2
                     SubTotDaStampare2 = Math.Round(SubTotDaStampare2, 2, MidpointRounding.AwayFromZero)
-                    VarThreeI = SubTotDaStampare2.ToString.Substring(0, SubTotDaStampare2.ToString.IndexOf(",") + 2)
+                    VarThreeI = If(SubTotDaStampare2.ToString.IndexOf(",") < 0, SubTotDaStampare2.ToString, SubTotDaStampare2.ToString.Substring(0, SubTotDaStampare2.ToString.IndexOf(",") + 2))
                     If UBound(Split(SubTotDaStampare2, ",", , CompareMethod.Binary)) = 1 Then
                         If SubTotDaStampare2.ToString.LastIndexOf(",") = SubTotDaStampare2.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -425,6 +427,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -433,7 +436,7 @@ Partial Public Class FatturePAFast
                         SpazioCod = ",00"
                     End If
                     e.Graphics.DrawString(SubTotDaStampare2 & SpazioCod, fnt10, Brushes.Black, 300 - Int(VarThreeI.ToString.Length) * 5 + Penalizzazione, 895)
-                    VarFourD = TotImpo3.ToString.Substring(0, TotImpo3.ToString.IndexOf(",") + 2)
+                    VarFourD = If(TotImpo3.ToString.IndexOf(",") < 0, TotImpo3.ToString, TotImpo3.ToString.Substring(0, TotImpo3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpo3, ",", , CompareMethod.Binary)) = 1 Then
                         If TotImpo3.ToString.LastIndexOf(",") = TotImpo3.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -443,6 +446,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -455,7 +459,7 @@ Partial Public Class FatturePAFast
                     SubTotDaStampare3 = (TotImpo3 - SubtotIVA) / 100 * FIVA3
                     SubTotDaStampare3 = Math.Round(SubTotDaStampare3, 2, MidpointRounding.AwayFromZero)
 
-                    VarFourI = SubTotDaStampare3.ToString.Substring(0, SubTotDaStampare3.ToString.IndexOf(",") + 2)
+                    VarFourI = If(SubTotDaStampare3.ToString.IndexOf(",") < 0, SubTotDaStampare3.ToString, SubTotDaStampare3.ToString.Substring(0, SubTotDaStampare3.ToString.IndexOf(",") + 2))
                     If UBound(Split(SubTotDaStampare3, ",", , CompareMethod.Binary)) = 1 Then
                         If SubTotDaStampare3.ToString.LastIndexOf(",") = SubTotDaStampare3.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -465,6 +469,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -473,7 +478,7 @@ Partial Public Class FatturePAFast
                         SpazioCod = ",00"
                     End If
                     e.Graphics.DrawString(SubTotDaStampare3 & SpazioCod, fnt10, Brushes.Black, 300 - Int(VarFourI.ToString.Length) * 5 + Penalizzazione, 917)
-                    VarTotDaStampareA = TotImpo4.ToString.Substring(0, TotImpo4.ToString.IndexOf(",") + 2)
+                    VarTotDaStampareA = If(TotImpo4.ToString.IndexOf(",") < 0, TotImpo4.ToString, TotImpo4.ToString.Substring(0, TotImpo4.ToString.IndexOf(",") + 2))
                     If UBound(Split(VarTotDaStampareA, ",", , CompareMethod.Binary)) = 1 Then
                         If TotImpo4.ToString.LastIndexOf(",") = TotImpo4.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -483,6 +488,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -494,7 +500,7 @@ Partial Public Class FatturePAFast
                     e.Graphics.DrawString(TotImpo4 & SpazioCod, fnt10, Brushes.Black, 210 - Int(VarTotDaStampareA.ToString.Length) * 5 + Penalizzazione, 939)
                     SubTotDaStampare4 = (TotImpo4 - Spese) / 100 * FIVA4
                     SubTotDaStampare4 = Math.Round(SubTotDaStampare4, 2, MidpointRounding.AwayFromZero)
-                    VarRigiaSpese = SubTotDaStampare4.ToString.Substring(0, SubTotDaStampare4.ToString.IndexOf(",") + 2)
+                    VarRigiaSpese = If(SubTotDaStampare4.ToString.IndexOf(",") < 0, SubTotDaStampare4.ToString, SubTotDaStampare4.ToString.Substring(0, SubTotDaStampare4.ToString.IndexOf(",") + 2))
                     If UBound(Split(SubTotDaStampare4, ",", , CompareMethod.Binary)) = 1 Then
                         If SubTotDaStampare4.ToString.LastIndexOf(",") = SubTotDaStampare4.ToString.Length - 2 Then
                             Penalizzazione = 10
@@ -504,6 +510,7 @@ Partial Public Class FatturePAFast
                                 Penalizzazione = 20
                                 SpazioCod = "00"
                             Else
+                                Penalizzazione = 10
                                 SpazioCod = ""
                             End If
                         End If
@@ -518,7 +525,7 @@ Partial Public Class FatturePAFast
             TotImposta = SubtotImposta + TotIVA + SubtotIVA + Spese
             ' TotImposta is rebuilt from the four rate sums, replacing the running sum kept in the
             ' loop. Rows whose rate matches none of FIVA1-4 are therefore not counted here.
-            VarTotFatture = TotImposta.ToString.Substring(0, TotImposta.ToString.IndexOf(",") + 2)
+            VarTotFatture = If(TotImposta.ToString.IndexOf(",") < 0, TotImposta.ToString, TotImposta.ToString.Substring(0, TotImposta.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImposta, ",", , CompareMethod.Binary)) = 1 Then
                 If TotImposta.ToString.LastIndexOf(",") = TotImposta.ToString.Length - 2 Then
                     Penalizzazione = 10
@@ -528,6 +535,7 @@ Partial Public Class FatturePAFast
                         Penalizzazione = 20
                         SpazioCod = "00"
                     Else
+                        Penalizzazione = 10
                         SpazioCod = ""
                     End If
                 End If
@@ -540,7 +548,7 @@ Partial Public Class FatturePAFast
 
             Dim VarSubFat As String = ""
 
-            VarSubFat = SubtotFatture.ToString.Substring(0, SubtotFatture.ToString.IndexOf(",") + 2)
+            VarSubFat = If(SubtotFatture.ToString.IndexOf(",") < 0, SubtotFatture.ToString, SubtotFatture.ToString.Substring(0, SubtotFatture.ToString.IndexOf(",") + 2))
             If UBound(Split(SubtotFatture, ",", , CompareMethod.Binary)) = 1 Then
                 If SubtotFatture.ToString.LastIndexOf(",") = SubtotFatture.ToString.Length - 2 Then
                     Penalizzazione = 10
@@ -550,6 +558,7 @@ Partial Public Class FatturePAFast
                         Penalizzazione = 20
                         SpazioCod = "00"
                     Else
+                        Penalizzazione = 10
                         SpazioCod = ""
                     End If
                 End If
@@ -560,7 +569,7 @@ Partial Public Class FatturePAFast
             e.Graphics.DrawString(SubtotFatture & SpazioCod, fnt10, Brushes.Black, 90 - Int(VarSubFat.ToString.Length) * 5 + Penalizzazione, 807)
             ' SubTot is the sum of TotImpo1-4 minus the sum of the rate totals.
             SubTot = SubtotFatture - TotImposta
-            VarSubTot = SubTot.ToString.Substring(0, SubTot.ToString.IndexOf(",") + 2)
+            VarSubTot = If(SubTot.ToString.IndexOf(",") < 0, SubTot.ToString, SubTot.ToString.Substring(0, SubTot.ToString.IndexOf(",") + 2))
             If UBound(Split(SubTot, ",", , CompareMethod.Binary)) = 1 Then
                 If SubTot.ToString.LastIndexOf(",") = SubTot.ToString.Length - 2 Then
                     Penalizzazione = 10
@@ -570,6 +579,7 @@ Partial Public Class FatturePAFast
                         Penalizzazione = 20
                         SpazioCod = "00"
                     Else
+                        Penalizzazione = 10
                         SpazioCod = ""
                     End If
                 End If
@@ -582,7 +592,7 @@ Partial Public Class FatturePAFast
             'Stampa Totale documento:    
             TotDaStampare = SubTotDaStampare1 + SubTotDaStampare2 + SubTotDaStampare3 + SubTotDaStampare4
             ' The document total line shows the sum of the four computed taxes.
-            VarTotDaStampare = TotDaStampare.ToString.Substring(0, TotDaStampare.ToString.IndexOf(",") + 2)
+            VarTotDaStampare = If(TotDaStampare.ToString.IndexOf(",") < 0, TotDaStampare.ToString, TotDaStampare.ToString.Substring(0, TotDaStampare.ToString.IndexOf(",") + 2))
             If UBound(Split(TotDaStampare, ",", , CompareMethod.Binary)) = 1 Then
                 If TotDaStampare.ToString.LastIndexOf(",") = TotDaStampare.ToString.Length - 2 Then
                     Penalizzazione = 10
@@ -592,6 +602,7 @@ Partial Public Class FatturePAFast
                         Penalizzazione = 20
                         SpazioCod = "00"
                     Else
+                        Penalizzazione = 10
                         SpazioCod = ""
                     End If
                 End If
