@@ -332,7 +332,7 @@ Partial Public Class InsFattura
                     ' p12 keeps the text up to one character past the first comma. Its length, not
                     ' the length of the full value, sets how far the printed amount is shifted
                     ' left.
-                    p12 = M1d.ToString.Substring(0, M1d.ToString.IndexOf(",") + 2)
+                    p12 = If(M1d.ToString.IndexOf(",") < 0, M1d.ToString, M1d.ToString.Substring(0, M1d.ToString.IndexOf(",") + 2))
                     If UBound(Split(M1d, ",")) = 1 Then
 
                         If M1d.ToString.LastIndexOf(",") = M1d.ToString.Length - 2 Then
@@ -342,6 +342,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
                         
@@ -361,7 +362,7 @@ Partial Public Class InsFattura
                     s1 = CDbl("0,00")
                     e.Graphics.DrawString(s1 & ",00", font10, Brushes.Black, 300 - (Int(s1.ToString.Length) * 5) + c, 873)
 
-                    p13 = M2d.ToString.Substring(0, M2d.ToString.IndexOf(",") + 2)
+                    p13 = If(M2d.ToString.IndexOf(",") < 0, M2d.ToString, M2d.ToString.Substring(0, M2d.ToString.IndexOf(",") + 2))
                     If UBound(Split(M2d, ",")) = 1 Then
 
                         If M2d.ToString.LastIndexOf(",") = M2d.ToString.Length - 2 Then
@@ -371,6 +372,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
 
@@ -393,7 +395,7 @@ Partial Public Class InsFattura
                     A1 = Math.Round(A1, 2, MidpointRounding.AwayFromZero)
 
 
-                    p12 = a1.ToString.Substring(0, a1.ToString.IndexOf(",") + 2)
+                    p12 = If(a1.ToString.IndexOf(",") < 0, a1.ToString, a1.ToString.Substring(0, a1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(a1, ",")) = 1 Then
 
@@ -405,6 +407,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
 
@@ -415,7 +418,7 @@ Partial Public Class InsFattura
 
                     e.Graphics.DrawString(a1 & d, font10, Brushes.Black, 300 - (Int(p12.ToString.Length) * 5) + c, 895)
 
-                    p1 = M3d.ToString.Substring(0, M3d.ToString.IndexOf(",") + 2)
+                    p1 = If(M3d.ToString.IndexOf(",") < 0, M3d.ToString, M3d.ToString.Substring(0, M3d.ToString.IndexOf(",") + 2))
                     If UBound(Split(M3d, ",")) = 1 Then
 
                         If M3d.ToString.LastIndexOf(",") = M3d.ToString.Length - 2 Then
@@ -425,6 +428,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
 
@@ -451,6 +455,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
                       
@@ -462,7 +467,7 @@ Partial Public Class InsFattura
 
                     e.Graphics.DrawString(i1 & d, font10, Brushes.Black, 300 - (Int(p13.ToString.Length) * 5) + c, 917)
 
-                    P14 = M4d.ToString.Substring(0, M4d.ToString.IndexOf(",") + 2)
+                    P14 = If(M4d.ToString.IndexOf(",") < 0, M4d.ToString, M4d.ToString.Substring(0, M4d.ToString.IndexOf(",") + 2))
                     If UBound(Split(p14, ",")) = 1 Then
 
                         If M4d.ToString.LastIndexOf(",") = M4d.ToString.Length - 2 Then
@@ -472,6 +477,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
 
@@ -486,7 +492,7 @@ Partial Public Class InsFattura
                     Y1 = (M4d - M4) / 100 * CDbl(Principale.IVA4.Text)
 
                     y1 = Math.Round(y1, 2, MidpointRounding.AwayFromZero)
-                    P13 = y1.ToString.Substring(0, y1.ToString.IndexOf(",") + 2)
+                    P13 = If(y1.ToString.IndexOf(",") < 0, y1.ToString, y1.ToString.Substring(0, y1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(y1, ",")) = 1 Then
 
@@ -497,6 +503,7 @@ Partial Public Class InsFattura
                             c = 20
                             d = "00"
                         Else
+                            c = 10
                             d = ""
                         End If
 
@@ -517,7 +524,7 @@ Partial Public Class InsFattura
             TOTIV = m1 + m2 + m3 + m4
 
 
-            TOTIVA = TOTIV.ToString.Substring(0, TOTIV.ToString.IndexOf(",") + 2)
+            TOTIVA = If(TOTIV.ToString.IndexOf(",") < 0, TOTIV.ToString, TOTIV.ToString.Substring(0, TOTIV.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTIV, ",")) = 1 Then
 
                 If TOTIV.ToString.LastIndexOf(",") = TOTIV.ToString.Length - 2 Then
@@ -527,6 +534,7 @@ Partial Public Class InsFattura
                     c = 20
                     d = "00"
                 Else
+                    c = 10
                     d = ""
                 End If
 
@@ -540,7 +548,7 @@ Partial Public Class InsFattura
 
             TOTIMP = M1d + M2d + M3d + M4d
 
-            p1 = TOTIMP.ToString.Substring(0, TOTIMP.ToString.IndexOf(",") + 2)
+            p1 = If(TOTIMP.ToString.IndexOf(",") < 0, TOTIMP.ToString, TOTIMP.ToString.Substring(0, TOTIMP.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTIMP, ",")) = 1 Then
 
                 If TOTIMP.ToString.LastIndexOf(",") = TOTIMP.ToString.Length - 2 Then
@@ -550,6 +558,7 @@ Partial Public Class InsFattura
                     c = 20
                     d = "00"
                 Else
+                    c = 10
                     d = ""
                 End If
 
@@ -565,7 +574,7 @@ Partial Public Class InsFattura
             ' raises an error and jumps to L0, so nothing after this line is drawn.
             totsconto = TOTIMP - TOTIV + (TextBox15.Text) * 1 + (TextBox16.Text) * 1 + (TextBox17.Text) * 1
 
-            p13 = totsconto.ToString.Substring(0, totsconto.ToString.IndexOf(",") + 2)
+            p13 = If(totsconto.ToString.IndexOf(",") < 0, totsconto.ToString, totsconto.ToString.Substring(0, totsconto.ToString.IndexOf(",") + 2))
 
             If UBound(Split(totsconto, ",")) = 1 Then
 
@@ -577,6 +586,7 @@ Partial Public Class InsFattura
                     c = 20
                     d = "00"
                 Else
+                    c = 10
                     d = ""
                 End If
 
@@ -592,7 +602,7 @@ Partial Public Class InsFattura
             i1 = s1 + A1 + I1 + Y1
 
 
-            p1 = i1.ToString.Substring(0, i1.ToString.IndexOf(",") + 2)
+            p1 = If(i1.ToString.IndexOf(",") < 0, i1.ToString, i1.ToString.Substring(0, i1.ToString.IndexOf(",") + 2))
 
             If UBound(Split(i1, ",")) = 1 Then
 
@@ -603,6 +613,7 @@ Partial Public Class InsFattura
                     c = 20
                     d = "00"
                 Else
+                    c = 10
                     d = ""
                 End If
             Else
