@@ -438,7 +438,7 @@ Partial Public Class zDelFattura
                 If i = DataGridView1.RowCount - 1 Then
                     ' ToString follows the current culture. The comma handling here and below
                     ' relies on a culture whose decimal separator is a comma.
-                    alfa = DID_ALIQ1.ToString.Substring(0, DID_ALIQ1.ToString.IndexOf(",") + 2)
+                    alfa = If(DID_ALIQ1.ToString.IndexOf(",") < 0, DID_ALIQ1.ToString, DID_ALIQ1.ToString.Substring(0, DID_ALIQ1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(DID_ALIQ1, ",")) = 1 Then
                         If DID_ALIQ1.ToString.LastIndexOf(",") = DID_ALIQ1.ToString.Length - 2 Then
@@ -448,6 +448,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -465,7 +466,7 @@ Partial Public Class zDelFattura
 
 
                     'Stampo Aliquota 2
-                    b_ALIQ2 = DID_ALIQ2.ToString.Substring(0, DID_ALIQ2.ToString.IndexOf(",") + 2)
+                    b_ALIQ2 = If(DID_ALIQ2.ToString.IndexOf(",") < 0, DID_ALIQ2.ToString, DID_ALIQ2.ToString.Substring(0, DID_ALIQ2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(DID_ALIQ2, ",")) = 1 Then
                         If DID_ALIQ2.ToString.LastIndexOf(",") = DID_ALIQ2.ToString.Length - 2 Then
@@ -475,6 +476,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -492,7 +494,7 @@ Partial Public Class zDelFattura
                     ' AwayFromZero rounds 0,125 to 0,13, where the default to-even rounding would
                     ' give 0,12.
                     Ita2 = Math.Round(Ita2, 2, MidpointRounding.AwayFromZero)
-                    appString = Ita2.ToString.Substring(0, Ita2.ToString.IndexOf(",") + 2)
+                    appString = If(Ita2.ToString.IndexOf(",") < 0, Ita2.ToString, Ita2.ToString.Substring(0, Ita2.ToString.IndexOf(",") + 2))
                     If UBound(Split(Ita2, ",")) = 1 Then
                         If Ita2.ToString.LastIndexOf(",") = Ita2.ToString.Length - 2 Then
                             da = 10
@@ -501,6 +503,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -512,7 +515,7 @@ Partial Public Class zDelFattura
 
                     '************Stampo Aliquota 3 *********************
 
-                    b_ALIQ3 = DID_ALIQ3.ToString.Substring(0, DID_ALIQ3.ToString.IndexOf(",") + 2)
+                    b_ALIQ3 = If(DID_ALIQ3.ToString.IndexOf(",") < 0, DID_ALIQ3.ToString, DID_ALIQ3.ToString.Substring(0, DID_ALIQ3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(DID_ALIQ3, ",")) = 1 Then
                         If DID_ALIQ3.ToString.LastIndexOf(",") = DID_ALIQ3.ToString.Length - 2 Then
@@ -522,6 +525,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -535,7 +539,7 @@ Partial Public Class zDelFattura
 
                     Osa1 = (DID_ALIQ3 - appIva) / 100 * FIVA3
                     Osa1 = Math.Round(Osa1, 2, MidpointRounding.AwayFromZero)
-                    App2 = Osa1.ToString.Substring(0, Osa1.ToString.IndexOf(",") + 2)
+                    App2 = If(Osa1.ToString.IndexOf(",") < 0, Osa1.ToString, Osa1.ToString.Substring(0, Osa1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Osa1, ",")) = 1 Then
                         If Osa1.ToString.LastIndexOf(",") = Osa1.ToString.Length - 2 Then
@@ -545,6 +549,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -556,7 +561,7 @@ Partial Public Class zDelFattura
                     e.Graphics.DrawString(Osa1 & d_App, font1, Brushes.Black, 300 - (Int(App2.ToString.Length) * 5) + da, 917)
 
                     '************Stampo Aliquota 4 *********************
-                    b_ALIQ4 = DID_ALIQ4.ToString.Substring(0, DID_ALIQ4.ToString.IndexOf(",") + 2)
+                    b_ALIQ4 = If(DID_ALIQ4.ToString.IndexOf(",") < 0, DID_ALIQ4.ToString, DID_ALIQ4.ToString.Substring(0, DID_ALIQ4.ToString.IndexOf(",") + 2))
                     If UBound(Split(b_ALIQ4, ",")) = 1 Then
                         If DID_ALIQ4.ToString.LastIndexOf(",") = DID_ALIQ4.ToString.Length - 2 Then
                             da = 10
@@ -565,6 +570,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -577,7 +583,7 @@ Partial Public Class zDelFattura
 
                     Osa2 = (DID_ALIQ4 - TOTALIVA) / 100 * FIVA4
                     Osa2 = Math.Round(Osa2, 2, MidpointRounding.AwayFromZero)
-                    appString2 = Osa2.ToString.Substring(0, Osa2.ToString.IndexOf(",") + 2)
+                    appString2 = If(Osa2.ToString.IndexOf(",") < 0, Osa2.ToString, Osa2.ToString.Substring(0, Osa2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Osa2, ",")) = 1 Then
                         If Osa2.ToString.LastIndexOf(",") = Osa2.ToString.Length - 2 Then
@@ -587,6 +593,7 @@ Partial Public Class zDelFattura
                             da = 20
                             d_App = "00"
                         Else
+                            da = 10
                             d_App = ""
                         End If
                     Else
@@ -598,7 +605,7 @@ Partial Public Class zDelFattura
                 End If
             Next
             TOT_INPONIB = appInp2 + appInp + appIva + TOTALIVA
-            Arrot2 = TOT_INPONIB.ToString.Substring(0, TOT_INPONIB.ToString.IndexOf(",") + 2)
+            Arrot2 = If(TOT_INPONIB.ToString.IndexOf(",") < 0, TOT_INPONIB.ToString, TOT_INPONIB.ToString.Substring(0, TOT_INPONIB.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOT_INPONIB, ",")) = 1 Then
                 If TOT_INPONIB.ToString.LastIndexOf(",") = TOT_INPONIB.ToString.Length - 2 Then
@@ -608,6 +615,7 @@ Partial Public Class zDelFattura
                     da = 20
                     d_App = "00"
                 Else
+                    da = 10
                     d_App = ""
                 End If
             Else
@@ -621,7 +629,7 @@ Partial Public Class zDelFattura
             ' FIVA4 are left out.
             appInp1 = DID_ALIQ1 + DID_ALIQ2 + DID_ALIQ3 + DID_ALIQ4
 
-            Arrot3 = appInp1.ToString.Substring(0, appInp1.ToString.IndexOf(",") + 2)
+            Arrot3 = If(appInp1.ToString.IndexOf(",") < 0, appInp1.ToString, appInp1.ToString.Substring(0, appInp1.ToString.IndexOf(",") + 2))
 
             If UBound(Split(appInp1, ",")) = 1 Then
                 If appInp1.ToString.LastIndexOf(",") = appInp1.ToString.Length - 2 Then
@@ -631,6 +639,7 @@ Partial Public Class zDelFattura
                     da = 20
                     d_App = "00"
                 Else
+                    da = 10
                     d_App = ""
                 End If
             Else
@@ -644,7 +653,7 @@ Partial Public Class zDelFattura
             ' non-numeric box raises an error and jumps to Errore, so nothing below it is drawn.
             TOT_ESE = (appInp1 - TOT_INPONIB) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            Arrot4 = TOT_ESE.ToString.Substring(0, TOT_ESE.ToString.IndexOf(",") + 2)
+            Arrot4 = If(TOT_ESE.ToString.IndexOf(",") < 0, TOT_ESE.ToString, TOT_ESE.ToString.Substring(0, TOT_ESE.ToString.IndexOf(",") + 2))
 
 
             If UBound(Split(TOT_ESE, ",")) = 1 Then
@@ -655,6 +664,7 @@ Partial Public Class zDelFattura
                     da = 20
                     d_App = "00"
                 Else
+                    da = 10
                     d_App = ""
                 End If
             Else
@@ -666,7 +676,7 @@ Partial Public Class zDelFattura
 
             ' Sum of the four per-rate taxes, each already rounded to two decimals.
             TotIva = Ita + Ita2 + Osa1 + Osa2
-            Arrot5 = TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2)
+            Arrot5 = If(TotIva.ToString.IndexOf(",") < 0, TotIva.ToString, TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotIva, ",")) = 1 Then
                 If TotIva.ToString.LastIndexOf(",") = TotIva.ToString.Length - 2 Then
@@ -676,6 +686,7 @@ Partial Public Class zDelFattura
                     da = 20
                     d_App = "00"
                 Else
+                    da = 10
                     d_App = ""
                 End If
             Else
