@@ -290,7 +290,7 @@ Partial Public Class zDelFatturaR
                 ' The rate rows are drawn once, during the last grid row.
                 If i = DataGridView1.RowCount - 1 Then
                     'Stampo Imponibile 1
-                    Sgn1 = TotImpon1.ToString.Substring(0, TotImpon1.ToString.IndexOf(",") + 2)
+                    Sgn1 = If(TotImpon1.ToString.IndexOf(",") < 0, TotImpon1.ToString, TotImpon1.ToString.Substring(0, TotImpon1.ToString.IndexOf(",") + 2))
                     ' One comma means the number has decimals. With none, ",00" is added, so 120
                     ' prints as 120,00 and 120,5 as 120,50.
                     If UBound(Split(TotImpon1, ",")) = 1 Then
@@ -302,6 +302,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -320,7 +321,7 @@ Partial Public Class zDelFatturaR
                     TotImpos1 = "0,00"
                     e.Graphics.DrawString(TotImpos1 & ",00", FontMedium, Brushes.Black, 300 - Int(TotImpos1.ToString.Length * 5) + test, 873)
                     'Stampo Imponibile 2
-                    Sgn1 = TotImpon2.ToString.Substring(0, TotImpon2.ToString.IndexOf(",") + 2)
+                    Sgn1 = If(TotImpon2.ToString.IndexOf(",") < 0, TotImpon2.ToString, TotImpon2.ToString.Substring(0, TotImpon2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpon2, ",")) = 1 Then
                         If TotImpon2.ToString.LastIndexOf(",") = TotImpon2.ToString.Length - 2 Then
                             test = 10
@@ -330,6 +331,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -345,7 +347,7 @@ Partial Public Class zDelFatturaR
                     ' midpoints away from zero. For taxable 122, VAT 22 and rate 22: 100 / 100 *
                     ' 22 = 22,00. A midpoint of 0,125 becomes 0,13.
                     TotImpos2 = Math.Round(TotImpos2, 2, MidpointRounding.AwayFromZero)
-                    Sgn2 = TotImpos2.ToString.Substring(0, TotImpos2.ToString.IndexOf(",") + 2)
+                    Sgn2 = If(TotImpos2.ToString.IndexOf(",") < 0, TotImpos2.ToString, TotImpos2.ToString.Substring(0, TotImpos2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpos2, ",")) = 1 Then
                         If TotImpos2.ToString.LastIndexOf(",") = TotImpos2.ToString.Length - 2 Then
                             test = 10
@@ -355,6 +357,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -364,7 +367,7 @@ Partial Public Class zDelFatturaR
                     End If
                     e.Graphics.DrawString(TotImpos2 & scale, FontMedium, Brushes.Black, 300 - Int(Sgn2.ToString.Length * 5) + test, 895)
                     'Stampo Imponibile 3
-                    Sgn1 = TotImpon3.ToString.Substring(0, TotImpon3.ToString.IndexOf(",") + 2)
+                    Sgn1 = If(TotImpon3.ToString.IndexOf(",") < 0, TotImpon3.ToString, TotImpon3.ToString.Substring(0, TotImpon3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpon3, ",")) = 1 Then
                         If TotImpon3.ToString.LastIndexOf(",") = TotImpon3.ToString.Length - 2 Then
                             test = 10
@@ -374,6 +377,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -386,7 +390,7 @@ Partial Public Class zDelFatturaR
                     'Stampo Imposta 3
                     TotImpos3 = (TotImpon3 - TotImpos3N) / 100 * FIVA3
                     TotImpos3 = Math.Round(TotImpos3, 2, MidpointRounding.AwayFromZero)
-                    Sgn2 = TotImpos3.ToString.Substring(0, TotImpos3.ToString.IndexOf(",") + 2)
+                    Sgn2 = If(TotImpos3.ToString.IndexOf(",") < 0, TotImpos3.ToString, TotImpos3.ToString.Substring(0, TotImpos3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpos3, ",")) = 1 Then
                         If TotImpos3.ToString.LastIndexOf(",") = TotImpos3.ToString.Length - 2 Then
                             test = 10
@@ -396,6 +400,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -405,7 +410,7 @@ Partial Public Class zDelFatturaR
                     End If
                     e.Graphics.DrawString(TotImpos3 & scale, FontMedium, Brushes.Black, 300 - Int(Sgn2.ToString.Length * 5) + test, 917)
                     'Stampo Imponibile 4
-                    Sgn1 = TotImpon4.ToString.Substring(0, TotImpon4.ToString.IndexOf(",") + 2)
+                    Sgn1 = If(TotImpon4.ToString.IndexOf(",") < 0, TotImpon4.ToString, TotImpon4.ToString.Substring(0, TotImpon4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Sgn1, ",")) = 1 Then
                         If TotImpon4.ToString.LastIndexOf(",") = TotImpon4.ToString.Length - 2 Then
                             test = 10
@@ -415,6 +420,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -428,7 +434,7 @@ Partial Public Class zDelFatturaR
                     TotImpos4 = (TotImpon4 - TotImpos4N) / 100 * FIVA4
                     TotImpos4 = Math.Round(TotImpos4, 2, MidpointRounding.AwayFromZero)
 
-                    Sgn2 = TotImpos4.ToString.Substring(0, TotImpos4.ToString.IndexOf(",") + 2)
+                    Sgn2 = If(TotImpos4.ToString.IndexOf(",") < 0, TotImpos4.ToString, TotImpos4.ToString.Substring(0, TotImpos4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImpos4, ",")) = 1 Then
                         If TotImpos4.ToString.LastIndexOf(",") = TotImpos4.ToString.Length - 2 Then
                             test = 10
@@ -438,6 +444,7 @@ Partial Public Class zDelFatturaR
                                 test = 20
                                 scale = "00"
                             Else
+                                test = 10
                                 scale = ""
                             End If
                         End If
@@ -452,7 +459,7 @@ Partial Public Class zDelFatturaR
             'Stampa totale Iva
             TotImposta = TotImpos1N + TotImpos2N + TotImpos3N + TotImpos4N
             ' Total VAT uses the column 7 sums of the four rate groups and prints at y 807.
-            Sgn1 = TotImposta.ToString.Substring(0, TotImposta.ToString.IndexOf(",") + 2)
+            Sgn1 = If(TotImposta.ToString.IndexOf(",") < 0, TotImposta.ToString, TotImposta.ToString.Substring(0, TotImposta.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImposta, ",")) = 1 Then
                 If TotImposta.ToString.LastIndexOf(",") = TotImposta.ToString.Length - 2 Then
                     test = 10
@@ -462,6 +469,7 @@ Partial Public Class zDelFatturaR
                         test = 20
                         scale = "00"
                     Else
+                        test = 10
                         scale = ""
                     End If
                 End If
@@ -473,7 +481,7 @@ Partial Public Class zDelFatturaR
             Dim TTimpono As Object
             ' Total taxable amount, drawn near x 90 on the same row as the VAT total.
             TTimpono = TotImpon1 + TotImpon2 + TotImpon3 + TotImpon4
-            Sgn2 = TTimpono.ToString.Substring(0, TTimpono.ToString.IndexOf(",") + 2)
+            Sgn2 = If(TTimpono.ToString.IndexOf(",") < 0, TTimpono.ToString, TTimpono.ToString.Substring(0, TTimpono.ToString.IndexOf(",") + 2))
             If UBound(Split(TTimpono, ",")) = 1 Then
                 If TTimpono.ToString.LastIndexOf(",") = TTimpono.ToString.Length - 2 Then
                     test = 10
@@ -483,6 +491,7 @@ Partial Public Class zDelFatturaR
                         test = 20
                         scale = "00"
                     Else
+                        test = 10
                         scale = ""
                     End If
                 End If
@@ -500,7 +509,7 @@ Partial Public Class zDelFatturaR
             ' insurance. For example 122 - 22 + 10 + 0 + 0 = 110. CDbl raises on an empty or
             ' non-numeric box, which ends at PrintError.
             Sgn2 = ""
-            Sgn2 = TTimpbil.ToString.Substring(0, TTimpbil.ToString.IndexOf(",") + 2)
+            Sgn2 = If(TTimpbil.ToString.IndexOf(",") < 0, TTimpbil.ToString, TTimpbil.ToString.Substring(0, TTimpbil.ToString.IndexOf(",") + 2))
             If UBound(Split(TTimpbil, ",")) = 1 Then
                 If TTimpbil.ToString.LastIndexOf(",") = TTimpbil.ToString.Length - 2 Then
                     test = 10
@@ -510,6 +519,7 @@ Partial Public Class zDelFatturaR
                         test = 20
                         scale = "00"
                     Else
+                        test = 10
                         scale = ""
                     End If
                 End If
@@ -523,7 +533,7 @@ Partial Public Class zDelFatturaR
             'stampa totale Imposta'
             TotImpostaNorm = TotImpos1 + TotImpos2 + TotImpos3 + TotImpos4
             ' This total sums only the tax worked out per rate, and the first rate always adds 0.
-            Sgn2 = TotImpostaNorm.ToString.Substring(0, TotImpostaNorm.ToString.IndexOf(",") + 2)
+            Sgn2 = If(TotImpostaNorm.ToString.IndexOf(",") < 0, TotImpostaNorm.ToString, TotImpostaNorm.ToString.Substring(0, TotImpostaNorm.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImpostaNorm, ",")) = 1 Then
                 If TotImpostaNorm.ToString.LastIndexOf(",") = TotImpostaNorm.ToString.Length - 2 Then
                     test = 10
@@ -533,6 +543,7 @@ Partial Public Class zDelFatturaR
                         test = 20
                         scale = "00"
                     Else
+                        test = 10
                         scale = ""
                     End If
                 End If
