@@ -230,7 +230,7 @@ Partial Public Class zDelFatturaR
                 If i = ENDC - 1 Then
                     'Aliquota 1
                     '''''''''''
-                    Rettangolo = TotImp1.ToString.Substring(0, TotImp1.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotImp1.ToString.IndexOf(",") < 0, TotImp1.ToString, TotImp1.ToString.Substring(0, TotImp1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImp1, ","), 1) = 1 Then
                         If TotImp1.ToString.LastIndexOf(",") = TotImp1.ToString.Length - 2 Then
                             decimalqta = 10
@@ -239,6 +239,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -256,7 +257,7 @@ Partial Public Class zDelFatturaR
 
                     'Aliquota 2
                     '''''''''''
-                    Rettangolo = TotImp2.ToString.Substring(0, TotImp2.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotImp2.ToString.IndexOf(",") < 0, TotImp2.ToString, TotImp2.ToString.Substring(0, TotImp2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImp2, ","), 1) = 1 Then
                         If TotImp2.ToString.LastIndexOf(",") = TotImp2.ToString.Length - 2 Then
                             decimalqta = 10
@@ -265,6 +266,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -278,7 +280,7 @@ Partial Public Class zDelFatturaR
                     ' give (100 - 10) / 100 * 22 = 19,8.
                     TotIva2 = (TotImp2 - IVAM) / 100 * (FIVA2)
                     TotIva2 = Math.Round(TotIva2, 2, MidpointRounding.AwayFromZero)
-                    Rettangolo = TotIva2.ToString.Substring(0, TotIva2.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotIva2.ToString.IndexOf(",") < 0, TotIva2.ToString, TotIva2.ToString.Substring(0, TotIva2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIva2, ","), 1) = 1 Then
                         If TotIva2.ToString.LastIndexOf(",") = TotIva2.ToString.Length - 2 Then
                             decimalqta = 10
@@ -287,6 +289,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -297,7 +300,7 @@ Partial Public Class zDelFatturaR
 
                     'Aliquota 3
                     '''''''''''
-                    Rettangolo = TotImp3.ToString.Substring(0, TotImp3.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotImp3.ToString.IndexOf(",") < 0, TotImp3.ToString, TotImp3.ToString.Substring(0, TotImp3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotImp3, ","), 1) = 1 Then
                         If TotImp3.ToString.LastIndexOf(",") = TotImp3.ToString.Length - 2 Then
                             decimalqta = 10
@@ -306,6 +309,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -316,7 +320,7 @@ Partial Public Class zDelFatturaR
                     e.Graphics.DrawString(TotImp3 & Decim, FontNoBold, Brushes.Black, 210 - Int(Rettangolo.ToString.Length) * 5 + decimalqta, 917)   'Imponibile per Aliquota
                     TotIva3 = (TotImp3 - TOT) / 100 * (FIVA3)
                     TotIva3 = Math.Round(TotIva3, 2, MidpointRounding.AwayFromZero)
-                    Rettangolo = TotIva3.ToString.Substring(0, TotIva3.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotIva3.ToString.IndexOf(",") < 0, TotIva3.ToString, TotIva3.ToString.Substring(0, TotIva3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIva3, ","), 1) = 1 Then
                         If TotIva3.ToString.LastIndexOf(",") = TotIva3.ToString.Length - 2 Then
                             decimalqta = 10
@@ -325,6 +329,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -335,7 +340,7 @@ Partial Public Class zDelFatturaR
 
                     'Aliquota 4
                     '''''''''''
-                    Rettangolo = TotImp4.ToString.Substring(0, TotImp4.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotImp4.ToString.IndexOf(",") < 0, TotImp4.ToString, TotImp4.ToString.Substring(0, TotImp4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Rettangolo, ","), 1) = 1 Then
                         If TotImp4.ToString.LastIndexOf(",") = TotImp4.ToString.Length - 2 Then
                             decimalqta = 10
@@ -344,6 +349,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -354,7 +360,7 @@ Partial Public Class zDelFatturaR
                     e.Graphics.DrawString(TotImp4 & Decim, FontNoBold, Brushes.Black, 210 - Int(Rettangolo.ToString.Length) * 5 + decimalqta, 939)   'Imponibile per Aliquota
                     TotIva4 = (TotImp4 - Importo) / 100 * (FIVA4)
                     TotIva4 = Math.Round(TotIva4, 2, MidpointRounding.AwayFromZero)
-                    Rettangolo = TotIva4.ToString.Substring(0, TotIva4.ToString.IndexOf(",") + 2)
+                    Rettangolo = If(TotIva4.ToString.IndexOf(",") < 0, TotIva4.ToString, TotIva4.ToString.Substring(0, TotIva4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIva4, ","), 1) = 1 Then
                         If TotIva4.ToString.LastIndexOf(",") = TotIva4.ToString.Length - 2 Then
                             decimalqta = 10
@@ -363,6 +369,7 @@ Partial Public Class zDelFatturaR
                             decimalqta = 20
                             Decim = "00"
                         Else
+                            decimalqta = 10
                             Decim = ""
                         End If
                     Else
@@ -377,7 +384,7 @@ Partial Public Class zDelFatturaR
             '''''''''''''''''
             OMAGTOT = TOMAG + IVAM + TOT + Importo
             'Utile per visualizzare lo 0 finale nei totalizzatori
-            Rettangolo = OMAGTOT.ToString.Substring(0, OMAGTOT.ToString.IndexOf(",") + 2)
+            Rettangolo = If(OMAGTOT.ToString.IndexOf(",") < 0, OMAGTOT.ToString, OMAGTOT.ToString.Substring(0, OMAGTOT.ToString.IndexOf(",") + 2))
             If UBound(Split(OMAGTOT, ","), 1) = 1 Then
                 If OMAGTOT.ToString.LastIndexOf(",") = OMAGTOT.ToString.Length - 2 Then
                     decimalqta = 10
@@ -386,6 +393,7 @@ Partial Public Class zDelFatturaR
                     decimalqta = 20
                     Decim = "00"
                 Else
+                    decimalqta = 10
                     Decim = ""
                 End If
             Else
@@ -399,7 +407,7 @@ Partial Public Class zDelFatturaR
             TotImpo = TotImp1 + TotImp2 + TotImp3 + TotImp4
 
             'Utile per visualizzare lo 0 finale nei totalizzatori
-            DecimResto = TotImpo.ToString.Substring(0, TotImpo.ToString.IndexOf(",") + 2)
+            DecimResto = If(TotImpo.ToString.IndexOf(",") < 0, TotImpo.ToString, TotImpo.ToString.Substring(0, TotImpo.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImpo, ","), 1) = 1 Then
                 If TotImpo.ToString.LastIndexOf(",") = TotImpo.ToString.Length - 2 Then
                     decimalqta = 10
@@ -408,6 +416,7 @@ Partial Public Class zDelFatturaR
                     decimalqta = 20
                     Decim = "00"
                 Else
+                    decimalqta = 10
                     Decim = ""
                 End If
             Else
@@ -419,7 +428,7 @@ Partial Public Class zDelFatturaR
 
             'Totale documento
             TotaleDocumento = TotImpo - OMAGTOT + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
-            DecimResto3 = TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2)
+            DecimResto3 = If(TotaleDocumento.ToString.IndexOf(",") < 0, TotaleDocumento.ToString, TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleDocumento, ","), 1) = 1 Then
                 If TotaleDocumento.ToString.LastIndexOf(",") = TotaleDocumento.ToString.Length - 2 Then
                     decimalqta = 10
@@ -428,6 +437,7 @@ Partial Public Class zDelFatturaR
                     decimalqta = 20
                     Decim = "00"
                 Else
+                    decimalqta = 10
                     Decim = ""
                 End If
             Else
@@ -441,7 +451,7 @@ Partial Public Class zDelFatturaR
             'Totale imposta
             TotaleIva = TotIva1 + TotIva2 + TotIva3 + TotIva4
             'Utile per visualizzare lo 0 finale nei totalizzatori
-            Rettangolo = TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2)
+            Rettangolo = If(TotaleIva.ToString.IndexOf(",") < 0, TotaleIva.ToString, TotaleIva.ToString.Substring(0, TotaleIva.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleIva, ","), 1) = 1 Then
                 If TotaleIva.ToString.LastIndexOf(",") = TotaleIva.ToString.Length - 2 Then
                     decimalqta = 10
@@ -450,6 +460,7 @@ Partial Public Class zDelFatturaR
                     decimalqta = 20
                     Decim = "00"
                 Else
+                    decimalqta = 10
                     Decim = ""
                 End If
             Else
