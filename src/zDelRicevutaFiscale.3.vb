@@ -243,8 +243,8 @@ Partial Public Class zDelRicevutaFiscale
                 ' grid nothing is drawn here.
                 If contTemp = DataGridView1.RowCount - 1 Then
                     ' The string is cut to one digit after the comma and used only to measure
-                    ' width. With no comma, IndexOf is -1 and only the first character is kept.
-                    ETotale = TOT1.ToString.Substring(0, (TOT1.ToString.IndexOf(",") + 2))
+                    ' width. With no comma, the whole text is kept.
+                    ETotale = If(TOT1.ToString.IndexOf(",") < 0, TOT1.ToString, TOT1.ToString.Substring(0, (TOT1.ToString.IndexOf(",") + 2)))
                     If UBound(Split(TOT1, ",")) = 1 Then
                         ' One digit after the comma gets one zero and moves the text 10 units.
                         ' Example: 12,5 prints "12,50" at 210 - 20 + 10 = 200.
@@ -255,6 +255,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -270,7 +271,7 @@ Partial Public Class zDelRicevutaFiscale
                     e.Graphics.DrawString(TOT7 & ",00", Carattere10, Brushes.Black, 300 - Int(TOT7.ToString.Length) * 5 + BOLLO, 873)
 
                     Dim ETotale1 As String
-                    ETotale1 = TOT2.ToString.Substring(0, (TOT2.ToString.IndexOf(",") + 2))
+                    ETotale1 = If(TOT2.ToString.IndexOf(",") < 0, TOT2.ToString, TOT2.ToString.Substring(0, (TOT2.ToString.IndexOf(",") + 2)))
                     If UBound(Split(TOT2, ",")) = 1 Then
                         If TOT2.ToString.LastIndexOf(",") = TOT2.ToString.Length - 2 Then
                             BOLLO = 10
@@ -279,6 +280,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -292,7 +294,7 @@ Partial Public Class zDelRicevutaFiscale
                     TOT8 = (TOT2 - TOT14) / 100 * FIVA2
                     TOT8 = Math.Round(TOT8, 2, MidpointRounding.AwayFromZero)
                     Dim ETotale0 As String
-                    ETotale0 = TOT8.ToString.Substring(0, (TOT8.ToString.IndexOf(",") + 2))
+                    ETotale0 = If(TOT8.ToString.IndexOf(",") < 0, TOT8.ToString, TOT8.ToString.Substring(0, (TOT8.ToString.IndexOf(",") + 2)))
                     If UBound(Split(TOT8, ",")) = 1 Then
                         If TOT8.ToString.LastIndexOf(",") = TOT8.ToString.Length - 2 Then
                             BOLLO = 10
@@ -301,6 +303,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -311,7 +314,7 @@ Partial Public Class zDelRicevutaFiscale
 
 
                     Dim ETotale2 As String
-                    ETotale2 = TOT3.ToString.Substring(0, (TOT3.ToString.IndexOf(",") + 2))
+                    ETotale2 = If(TOT3.ToString.IndexOf(",") < 0, TOT3.ToString, TOT3.ToString.Substring(0, (TOT3.ToString.IndexOf(",") + 2)))
                     If UBound(Split(TOT3, ",")) = 1 Then
                         If TOT3.ToString.LastIndexOf(",") = TOT3.ToString.Length - 2 Then
                             BOLLO = 10
@@ -320,6 +323,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -331,7 +335,7 @@ Partial Public Class zDelRicevutaFiscale
                     TOT9 = (TOT3 - TOT13) / 100 * FIVA3
                     TOT9 = Math.Round(TOT9, 2, MidpointRounding.AwayFromZero)
                     Dim ETotale3 As String
-                    ETotale3 = TOT9.ToString.Substring(0, (TOT9.ToString.IndexOf(",") + 2))
+                    ETotale3 = If(TOT9.ToString.IndexOf(",") < 0, TOT9.ToString, TOT9.ToString.Substring(0, (TOT9.ToString.IndexOf(",") + 2)))
                     If UBound(Split(TOT9, ",")) = 1 Then
                         If TOT9.ToString.LastIndexOf(",") = TOT9.ToString.Length - 2 Then
                             BOLLO = 10
@@ -340,6 +344,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -349,7 +354,7 @@ Partial Public Class zDelRicevutaFiscale
                     e.Graphics.DrawString(TOT9 & StrSql1, Carattere10, Brushes.Black, 300 - Int(ETotale3.ToString.Length) * 5 + BOLLO, 917)
 
                     Dim ETotale4 As String
-                    ETotale4 = TOT4.ToString.Substring(0, (TOT4.ToString.IndexOf(",") + 2))
+                    ETotale4 = If(TOT4.ToString.IndexOf(",") < 0, TOT4.ToString, TOT4.ToString.Substring(0, (TOT4.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ETotale4, ",")) = 1 Then
                         If TOT4.ToString.LastIndexOf(",") = TOT4.ToString.Length - 2 Then
                             BOLLO = 10
@@ -358,6 +363,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -369,7 +375,7 @@ Partial Public Class zDelRicevutaFiscale
                     TOT11 = (TOT4 - TOT12) / 100 * FIVA4
                     TOT11 = Math.Round(TOT11, 2, MidpointRounding.AwayFromZero)
                     Dim ETotale5 As String
-                    ETotale5 = TOT11.ToString.Substring(0, (TOT11.ToString.IndexOf(",") + 2))
+                    ETotale5 = If(TOT11.ToString.IndexOf(",") < 0, TOT11.ToString, TOT11.ToString.Substring(0, (TOT11.ToString.IndexOf(",") + 2)))
                     If UBound(Split(TOT11, ",")) = 1 Then
                         If TOT11.ToString.LastIndexOf(",") = TOT11.ToString.Length - 2 Then
                             BOLLO = 10
@@ -378,6 +384,7 @@ Partial Public Class zDelRicevutaFiscale
                             BOLLO = 20
                             StrSql1 = "00"
                         Else
+                            BOLLO = 10
                             StrSql1 = ""
                         End If
                     Else
@@ -390,7 +397,7 @@ Partial Public Class zDelRicevutaFiscale
 
             ' Sum of the cell-7 totals of the four rate groups.
             TOT5 = TOT10 + TOT14 + TOT13 + TOT12
-            Totali2 = TOT5.ToString.Substring(0, (TOT5.ToString.IndexOf(",") + 2))
+            Totali2 = If(TOT5.ToString.IndexOf(",") < 0, TOT5.ToString, TOT5.ToString.Substring(0, (TOT5.ToString.IndexOf(",") + 2)))
             If UBound(Split(TOT5, ",")) = 1 Then
                 If TOT5.ToString.LastIndexOf(",") = TOT5.ToString.Length - 2 Then
                     BOLLO = 10
@@ -399,6 +406,7 @@ Partial Public Class zDelRicevutaFiscale
                     BOLLO = 20
                     StrSql1 = "00"
                 Else
+                    BOLLO = 10
                     StrSql1 = ""
                 End If
             Else
@@ -409,7 +417,7 @@ Partial Public Class zDelRicevutaFiscale
 
             ' Sum of the cell-5 totals of the four rate groups.
             Totali = TOT1 + TOT2 + TOT3 + TOT4
-            Totali3 = Totali.ToString.Substring(0, (Totali.ToString.IndexOf(",") + 2))
+            Totali3 = If(Totali.ToString.IndexOf(",") < 0, Totali.ToString, Totali.ToString.Substring(0, (Totali.ToString.IndexOf(",") + 2)))
             If UBound(Split(Totali, ",")) = 1 Then
                 If Totali.ToString.LastIndexOf(",") = Totali.ToString.Length - 2 Then
                     BOLLO = 10
@@ -418,6 +426,7 @@ Partial Public Class zDelRicevutaFiscale
                     BOLLO = 20
                     StrSql1 = "00"
                 Else
+                    BOLLO = 10
                     StrSql1 = ""
                 End If
             Else
@@ -431,7 +440,7 @@ Partial Public Class zDelRicevutaFiscale
             ' non-numeric box raises an error and jumps to the handler. Example: 150 - 50 + 5 + 0
             ' + 2 = 107.
             TOT6 = Totali - TOT5 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            Totali5 = TOT6.ToString.Substring(0, (TOT6.ToString.IndexOf(",") + 2))
+            Totali5 = If(TOT6.ToString.IndexOf(",") < 0, TOT6.ToString, TOT6.ToString.Substring(0, (TOT6.ToString.IndexOf(",") + 2)))
 
             If UBound(Split(TOT6, ",")) = 1 Then
                 If TOT6.ToString.LastIndexOf(",") = TOT6.ToString.Length - 2 Then
@@ -441,6 +450,7 @@ Partial Public Class zDelRicevutaFiscale
                     BOLLO = 20
                     StrSql1 = "00"
                 Else
+                    BOLLO = 10
                     StrSql1 = ""
                 End If
             Else
@@ -453,7 +463,7 @@ Partial Public Class zDelRicevutaFiscale
             Dim TOT16 As String
             ' Total VAT across the four rate lines.
             TOT15 = TOT7 + TOT8 + TOT9 + TOT11
-            TOT16 = TOT15.ToString.Substring(0, (TOT15.ToString.IndexOf(",") + 2))
+            TOT16 = If(TOT15.ToString.IndexOf(",") < 0, TOT15.ToString, TOT15.ToString.Substring(0, (TOT15.ToString.IndexOf(",") + 2)))
             If UBound(Split(TOT15, ",")) = 1 Then
                 If TOT15.ToString.LastIndexOf(",") = TOT15.ToString.Length - 2 Then
                     BOLLO = 10
@@ -462,6 +472,7 @@ Partial Public Class zDelRicevutaFiscale
                     BOLLO = 20
                     StrSql1 = "00"
                 Else
+                    BOLLO = 10
                     StrSql1 = ""
                 End If
             Else
