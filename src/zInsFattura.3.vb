@@ -309,13 +309,14 @@ Partial Public Class zInsFattura
                     ' BeginLine keeps the text up to one digit after the decimal comma and sets
                     ' the alignment. For 12,5: CarD = "0", it prints "12,50" at 210 - 20 + 10 =
                     ' 200. A whole value gets ",00".
-                    BeginLine = IVA1.ToString.Substring(0, IVA1.ToString.IndexOf(",") + 2)
+                    BeginLine = If(IVA1.ToString.IndexOf(",") < 0, IVA1.ToString, IVA1.ToString.Substring(0, IVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(CStr(IVA1), ",")) = 1 Then
                         If IVA1.ToString.LastIndexOf(",") = IVA1.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
@@ -327,13 +328,14 @@ Partial Public Class zInsFattura
                     ' "0,00", at x 295.
                     CarS = 00 : ImpTerzi = "0,00"
                     e.Graphics.DrawString(ImpTerzi & ",00", FontInd, Brushes.Black, 300 - (Int(ImpTerzi.ToString.Length) * 5) + CarS, 873)
-                    BeginLine = IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2)
+                    BeginLine = If(IVA2.ToString.IndexOf(",") < 0, IVA2.ToString, IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(CStr(IVA2), ",")) = 1 Then
                         If IVA2.ToString.LastIndexOf(",") = IVA2.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
@@ -346,26 +348,28 @@ Partial Public Class zInsFattura
                     PercIVA2 = ((IVA2 - bimp) / 100) * Principale.IVA2.Text
                     ' Rounded to cents, half away from zero: 0,125 becomes 0,13.
                     PercIVA2 = Math.Round(PercIVA2, 2, MidpointRounding.AwayFromZero)
-                    Dim ArroPerc As String = PercIVA2.ToString.Substring(0, PercIVA2.ToString.IndexOf(",") + 2)
+                    Dim ArroPerc As String = If(PercIVA2.ToString.IndexOf(",") < 0, PercIVA2.ToString, PercIVA2.ToString.Substring(0, PercIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(CStr(PercIVA2), ",")) = 1 Then
                         If PercIVA2.ToString.LastIndexOf(",") = PercIVA2.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf ArroPerc.LastIndexOf(",") = ArroPerc.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
                         CarS = 00 : CarD = ",00"
                     End If
                     e.Graphics.DrawString(CStr(PercIVA2) & CarD, FontInd, Brushes.Black, 300 - (Int(ArroPerc.ToString.Length) * 5) + CarS, 895)
-                    BeginLine = IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2)
+                    BeginLine = If(IVA3.ToString.IndexOf(",") < 0, IVA3.ToString, IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(CStr(IVA3), ",")) = 1 Then
                         If IVA3.ToString.LastIndexOf(",") = IVA3.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
@@ -375,26 +379,28 @@ Partial Public Class zInsFattura
                     e.Graphics.DrawString(CStr(IVA3) & CarD, FontInd, Brushes.Black, 210 - (Int(BeginLine.ToString.Length) * 5) + CarS, 917)
                     PercIVA3 = ((IVA3 - cimp) / 100) * Principale.IVA3.Text
                     PercIVA3 = Math.Round(PercIVA3, 2, MidpointRounding.AwayFromZero)
-                    Dim ArroPerc1 As String = PercIVA3.ToString.Substring(0, PercIVA3.ToString.IndexOf(",") + 2)
+                    Dim ArroPerc1 As String = If(PercIVA3.ToString.IndexOf(",") < 0, PercIVA3.ToString, PercIVA3.ToString.Substring(0, PercIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(CStr(PercIVA3), ",")) = 1 Then
                         If PercIVA3.ToString.LastIndexOf(",") = PercIVA3.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf ArroPerc1.LastIndexOf(",") = ArroPerc1.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
                         CarS = 00 : CarD = ",00"
                     End If
                     e.Graphics.DrawString(CStr(PercIVA3) & CarD, FontInd, Brushes.Black, 300 - (Int(ArroPerc1.ToString.Length) * 5) + CarS, 917)
-                    BeginLine = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
+                    BeginLine = If(IVA4.ToString.IndexOf(",") < 0, IVA4.ToString, IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(BeginLine, ",")) = 1 Then
                         If IVA4.ToString.LastIndexOf(",") = IVA4.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
@@ -404,13 +410,14 @@ Partial Public Class zInsFattura
                     e.Graphics.DrawString(CStr(IVA4) & CarD, FontInd, Brushes.Black, 210 - (Int(BeginLine.ToString.Length) * 5) + CarS, 939)
                     PercIVA4 = ((IVA4 - dimp) / 100) * Principale.IVA4.Text
                     PercIVA4 = Math.Round(PercIVA4, 2, MidpointRounding.AwayFromZero)
-                    Dim ArroPerc2 As String = PercIVA4.ToString.Substring(0, PercIVA4.ToString.IndexOf(",") + 2)
+                    Dim ArroPerc2 As String = If(PercIVA4.ToString.IndexOf(",") < 0, PercIVA4.ToString, PercIVA4.ToString.Substring(0, PercIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(CStr(PercIVA4), ",")) = 1 Then
                         If PercIVA4.ToString.LastIndexOf(",") = PercIVA4.ToString.Length - 2 Then
                             CarS = 10 : CarD = "0"
                         ElseIf ArroPerc2.LastIndexOf(",") = ArroPerc2.Length - 1 Then
                             CarS = 20 : CarD = "00"
                         Else
+                            CarS = 10
                             CarD = ""
                         End If
                     Else
@@ -423,13 +430,14 @@ Partial Public Class zInsFattura
             ' This replaces the running sum from the loop, so only rows matching one of the four
             ' rates count.
             TotPagato = aimp + bimp + cimp + dimp
-            BeginLine = TotPagato.ToString.Substring(0, TotPagato.ToString.IndexOf(",") + 2)
+            BeginLine = If(TotPagato.ToString.IndexOf(",") < 0, TotPagato.ToString, TotPagato.ToString.Substring(0, TotPagato.ToString.IndexOf(",") + 2))
             If UBound(Split(CStr(TotPagato), ",")) = 1 Then
                 If TotPagato.ToString.LastIndexOf(",") = TotPagato.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
                 Else
+                    CarS = 10
                     CarD = ""
                 End If
             Else
@@ -439,13 +447,14 @@ Partial Public Class zInsFattura
             ' Arrot is a String. The sum goes to text here and back to a number below, which
             ' relies on the current culture using a comma as the decimal separator.
             Arrot = IVA1 + IVA2 + IVA3 + IVA4
-            BeginLine = Arrot.ToString.Substring(0, Arrot.ToString.IndexOf(",") + 2)
+            BeginLine = If(Arrot.ToString.IndexOf(",") < 0, Arrot.ToString, Arrot.ToString.Substring(0, Arrot.ToString.IndexOf(",") + 2))
             If UBound(Split(CStr(Arrot), ",")) = 1 Then
                 If Arrot.ToString.LastIndexOf(",") = Arrot.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
                 Else
+                    CarS = 10
                     CarD = ""
                 End If
             Else
@@ -455,13 +464,14 @@ Partial Public Class zInsFattura
             ' CDbl of an empty or non-numeric TextBox15, 16 or 17 throws, and the totals for this
             ' page stop at L0.
             PercFine = (Arrot - TotPagato) + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
-            BeginLine = PercFine.ToString.Substring(0, PercFine.ToString.IndexOf(",") + 2)
+            BeginLine = If(PercFine.ToString.IndexOf(",") < 0, PercFine.ToString, PercFine.ToString.Substring(0, PercFine.ToString.IndexOf(",") + 2))
             If UBound(Split(CStr(PercFine), ",")) = 1 Then
                 If PercFine.ToString.LastIndexOf(",") = PercFine.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
                 Else
+                    CarS = 10
                     CarD = ""
                 End If
             Else
@@ -469,13 +479,14 @@ Partial Public Class zInsFattura
             End If
             e.Graphics.DrawString(PercFine & CarD, FontInd, Brushes.Black, 700 - (Int(PercFine.ToString.Length) * 5) + CarS, 807)
             Immondizia = (PercIVA1 + PercIVA2 + PercIVA3 + PercIVA4)
-            BeginLine = Immondizia.ToString.Substring(0, Immondizia.ToString.IndexOf(",") + 2)
+            BeginLine = If(Immondizia.ToString.IndexOf(",") < 0, Immondizia.ToString, Immondizia.ToString.Substring(0, Immondizia.ToString.IndexOf(",") + 2))
             If UBound(Split(CStr(Immondizia), ",")) = 1 Then
                 If Immondizia.ToString.LastIndexOf(",") = Immondizia.ToString.Length - 2 Then
                     CarS = 10 : CarD = "0"
                 ElseIf BeginLine.LastIndexOf(",") = BeginLine.Length - 1 Then
                     CarS = 20 : CarD = "00"
                 Else
+                    CarS = 10
                     CarD = ""
                 End If
             Else
