@@ -517,9 +517,9 @@ Partial Public Class zInsFattura
 
                     ' STRINGA1 keeps the integer part and one decimal digit (123,456 becomes
                     ' "123,4"). It is used only to measure width for the x position. With no
-                    ' comma, IndexOf is -1 and only the first character is kept. The check below
+                    ' comma, the whole text is kept. The check below
                     ' reads Iva1 itself, so only a value with one decimal digit gets a "0".
-                    STRINGA1 = Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2)
+                    STRINGA1 = If(Iva1.ToString.IndexOf(",") < 0, Iva1.ToString, Iva1.ToString.Substring(0, Iva1.ToString.IndexOf(",") + 2))
 
 
                     ' SCARICO DELL'IVA
@@ -534,6 +534,7 @@ Partial Public Class zInsFattura
                             sDecimali = "00"
 
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -565,7 +566,7 @@ Partial Public Class zInsFattura
                                            873)
 
                     ' TOTALI IVA
-                    STRINGA2 = Iva2.ToString.Substring(0, Iva2.ToString.IndexOf(",") + 2)
+                    STRINGA2 = If(Iva2.ToString.IndexOf(",") < 0, Iva2.ToString, Iva2.ToString.Substring(0, Iva2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Iva2, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -576,6 +577,7 @@ Partial Public Class zInsFattura
                             iAdddecimal = 20
                             sDecimali = "00"
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -600,7 +602,7 @@ Partial Public Class zInsFattura
                     ' Away-from-zero rounding sends an exact half cent up: 0,125 becomes 0,13,
                     ' where the default banker's rounding would give 0,12.
                     ZSCARICO2 = Math.Round(ZSCARICO2, 2, MidpointRounding.AwayFromZero)
-                    ZCALCOLATOZ = ZSCARICO2.ToString.Substring(0, ZSCARICO2.ToString.IndexOf(",") + 2)
+                    ZCALCOLATOZ = If(ZSCARICO2.ToString.IndexOf(",") < 0, ZSCARICO2.ToString, ZSCARICO2.ToString.Substring(0, ZSCARICO2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ZSCARICO2, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -611,6 +613,7 @@ Partial Public Class zInsFattura
                             iAdddecimal = 20
                             sDecimali = "00"
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -623,7 +626,7 @@ Partial Public Class zInsFattura
                                          300 - Int(ZCALCOLATOZ.ToString.Length) * 5 + iAdddecimal, _
                                          895)
 
-                    STRINGA3 = Iva3.ToString.Substring(0, Iva3.ToString.IndexOf(",") + 2)
+                    STRINGA3 = If(Iva3.ToString.IndexOf(",") < 0, Iva3.ToString, Iva3.ToString.Substring(0, Iva3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(Iva3, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -634,6 +637,7 @@ Partial Public Class zInsFattura
                             iAdddecimal = 20
                             sDecimali = "00"
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -657,7 +661,7 @@ Partial Public Class zInsFattura
 
                     ZSCARICO3 = ((Iva3 - Iva3DEDUC) / 100) * Principale.IVA3.Text
                     ZSCARICO3 = Math.Round(ZSCARICO3, 2, MidpointRounding.AwayFromZero)
-                    ZCALCOLATOZ1 = ZSCARICO3.ToString.Substring(0, ZSCARICO3.ToString.IndexOf(",") + 2)
+                    ZCALCOLATOZ1 = If(ZSCARICO3.ToString.IndexOf(",") < 0, ZSCARICO3.ToString, ZSCARICO3.ToString.Substring(0, ZSCARICO3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ZSCARICO3, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -668,6 +672,7 @@ Partial Public Class zInsFattura
                             iAdddecimal = 20
                             sDecimali = "00"
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -681,7 +686,7 @@ Partial Public Class zInsFattura
                                              300 - Int(ZCALCOLATOZ1.ToString.Length) * 5 + iAdddecimal, _
                                              917)
 
-                    STRINGA4 = Iva4.ToString.Substring(0, Iva4.ToString.IndexOf(",") + 2)
+                    STRINGA4 = If(Iva4.ToString.IndexOf(",") < 0, Iva4.ToString, Iva4.ToString.Substring(0, Iva4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(STRINGA4, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -692,6 +697,7 @@ Partial Public Class zInsFattura
                             iAdddecimal = 20
                             sDecimali = "00"
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -713,7 +719,7 @@ Partial Public Class zInsFattura
                     'SCARICO IVA 4
                     ZSCARICO4 = ((Iva4 - Iva4DEDUC) / 100) * Principale.IVA4.Text
                     ZSCARICO4 = Math.Round(ZSCARICO4, 2, MidpointRounding.AwayFromZero)
-                    ZCALCOLATOZ3 = ZSCARICO4.ToString.Substring(0, ZSCARICO4.ToString.IndexOf(",") + 2)
+                    ZCALCOLATOZ3 = If(ZSCARICO4.ToString.IndexOf(",") < 0, ZSCARICO4.ToString, ZSCARICO4.ToString.Substring(0, ZSCARICO4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ZSCARICO4, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -724,6 +730,7 @@ Partial Public Class zInsFattura
                             iAdddecimal = 20
                             sDecimali = "00"
                         Else
+                            iAdddecimal = 10
                             sDecimali = ""
                         End If
                     Else
@@ -742,7 +749,7 @@ Partial Public Class zInsFattura
             ' Replaces the loop's running sum with the four per-rate deduction sums. Cell 7 of a
             ' row whose rate matches none of the boxes is therefore not part of this figure.
             Iva0TOT = Iva1DEDUC + Iva2DEDUC + Iva3DEDUC + Iva4DEDUC
-            STRINGA5 = Iva0TOT.ToString.Substring(0, Iva0TOT.ToString.IndexOf(",") + 2)
+            STRINGA5 = If(Iva0TOT.ToString.IndexOf(",") < 0, Iva0TOT.ToString, Iva0TOT.ToString.Substring(0, Iva0TOT.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Iva0TOT, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -753,6 +760,7 @@ Partial Public Class zInsFattura
                     iAdddecimal = 20
                     sDecimali = "00"
                 Else
+                    iAdddecimal = 10
                     sDecimali = ""
                 End If
             Else
@@ -767,7 +775,7 @@ Partial Public Class zInsFattura
                                                 807)
 
             OBJ = CDbl(Iva1 + Iva2 + Iva3 + Iva4)
-            ZCALCOLATOZ2 = OBJ.ToString.Substring(0, OBJ.ToString.IndexOf(",") + 2)
+            ZCALCOLATOZ2 = If(OBJ.ToString.IndexOf(",") < 0, OBJ.ToString, OBJ.ToString.Substring(0, OBJ.ToString.IndexOf(",") + 2))
 
             If UBound(Split(OBJ, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -778,6 +786,7 @@ Partial Public Class zInsFattura
                     iAdddecimal = 20
                     sDecimali = "00"
                 Else
+                    iAdddecimal = 10
                     sDecimali = ""
                 End If
             Else
@@ -794,7 +803,7 @@ Partial Public Class zInsFattura
             ' - 100 + 20 + 5 + 0,5 = 925,5. CDbl of an empty or non-numeric box fails and jumps to
             ' L0.
             OBJ1 = CDbl(OBJ - Iva0TOT + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
-            STRINGA6 = OBJ1.ToString.Substring(0, OBJ1.ToString.IndexOf(",") + 2)
+            STRINGA6 = If(OBJ1.ToString.IndexOf(",") < 0, OBJ1.ToString, OBJ1.ToString.Substring(0, OBJ1.ToString.IndexOf(",") + 2))
 
 
             If UBound(Split(OBJ1, ",", , CompareMethod.Binary), 1) = 1 Then
@@ -806,6 +815,7 @@ Partial Public Class zInsFattura
                     iAdddecimal = 20
                     sDecimali = "00"
                 Else
+                    iAdddecimal = 10
                     sDecimali = ""
                 End If
             Else
@@ -821,7 +831,7 @@ Partial Public Class zInsFattura
             'totale iva
 
             ZCALCOLATOZIVATOT = ZSCARICO + ZSCARICO2 + ZSCARICO3 + ZSCARICO4
-            STRINGA7 = ZCALCOLATOZIVATOT.ToString.Substring(0, ZCALCOLATOZIVATOT.ToString.IndexOf(",") + 2)
+            STRINGA7 = If(ZCALCOLATOZIVATOT.ToString.IndexOf(",") < 0, ZCALCOLATOZIVATOT.ToString, ZCALCOLATOZIVATOT.ToString.Substring(0, ZCALCOLATOZIVATOT.ToString.IndexOf(",") + 2))
 
             If UBound(Split(ZCALCOLATOZIVATOT, ",", , CompareMethod.Binary), 1) = 1 Then
 
@@ -832,6 +842,7 @@ Partial Public Class zInsFattura
                     iAdddecimal = 20
                     sDecimali = "00"
                 Else
+                    iAdddecimal = 10
                     sDecimali = ""
                 End If
             Else
