@@ -96,17 +96,17 @@ Partial Public Class zMarketing
                 If objConnection.State = ConnectionState.Closed Then
                     objConnection.Open()
                 End If
-                strSQL = "SELECT Count(*) FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE CampoA11=@CampoA11) as T1"
+                strSQL = "SELECT Count(*) FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE CampoA11<=>@CampoA11) as T1"
                 objCmdtris = New MySqlCommand(strSQL, objConnection)
-                objCmdtris.Parameters.AddWithValue("@CampoA11", objDRbis(0).ToString)
+                objCmdtris.Parameters.AddWithValue("@CampoA11", objDRbis(0))
                 objDRtris = objCmdtris.ExecuteReader
                 objDRtris.Read()
                 z = objDRtris(0)
                 objDRtris.Close()
                 If z > 0 Then
-                    strSQL = "SELECT CampoA6 FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE CampoA11=@CampoA11) as T1 ORDER BY CampoA6"
+                    strSQL = "SELECT CampoA6 FROM (SELECT Distinct(CampoA6) FROM Table20 WHERE CampoA11<=>@CampoA11) as T1 ORDER BY CampoA6"
                     objCmdbisquod = New MySqlCommand(strSQL, objConnectionquod)
-                    objCmdbisquod.Parameters.AddWithValue("@CampoA11", objDRbis(0).ToString)
+                    objCmdbisquod.Parameters.AddWithValue("@CampoA11", objDRbis(0))
                     objDRbisquod = objCmdbisquod.ExecuteReader
                     For wN1 = 0 To z - 1
                         objDRbisquod.Read()
@@ -117,10 +117,10 @@ Partial Public Class zMarketing
                         ' For each supplier and category, column 3 gets SUM(CampoN1), column 4
                         ' gets SUM(CampoV1*CampoN1), and column 5 gets SUM(CampoV2*CampoN1) minus
                         ' column 4. Example: N1=10, V1=2.50, V2=4.00 gives 10, 25,00 and 15,00.
-                        strSQL = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=@CampoA11 AND CampoA6=@CampoA6"
+                        strSQL = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11<=>@CampoA11 AND CampoA6<=>@CampoA6"
                         objCmdtris = New MySqlCommand(strSQL, objConnectiontris)
-                        objCmdtris.Parameters.AddWithValue("@CampoA11", objDRbis(0).ToString)
-                        objCmdtris.Parameters.AddWithValue("@CampoA6", objDRbisquod(0).ToString)
+                        objCmdtris.Parameters.AddWithValue("@CampoA11", objDRbis(0))
+                        objCmdtris.Parameters.AddWithValue("@CampoA6", objDRbisquod(0))
                         objDRtris = objCmdtris.ExecuteReader
                         objDRtris.Read()
 
@@ -272,10 +272,10 @@ Partial Public Class zMarketing
             For contaCl = 0 To nAnagra - 1
                 objDR.Read()
                 ' The first ten characters of the date's text are parsed back to a Date under the
-                ' current culture. This is outside any Try, so a shorter or unparsable value
-                ' raises an exception out of the method.
+                ' current culture. A customer with no birth date is left out of every band.
+                If IsDBNull(objDR(0)) Then Continue For
                 DataNascita = objDR(0).ToString.Substring(0, 10)
-                Sesso = objDR(1)
+                Sesso = objDR(1).ToString
                 ' Male means exactly "M", or text containing "masch" or "uomo" as written. Any
                 ' other non-empty value goes to the second set of columns, and an empty one to
                 ' nAnagraInizio556.
@@ -306,7 +306,15 @@ Partial Public Class zMarketing
 
                     End Try
                 Else
-                    nAnagraInizio556(Int((Date.Today.Year - DataNascita.Year) / 10)) += 1
+                    Try
+                        If Int((Date.Today.Year - DataNascita.Year) / 10) > 10 Then
+                            nAnagraInizio556(10) += 1
+                        Else
+                            nAnagraInizio556(Int((Date.Today.Year - DataNascita.Year) / 10)) += 1
+                        End If
+                    Catch ex3 As Exception
+
+                    End Try
                 End If
 
             Next
