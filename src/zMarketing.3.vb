@@ -94,13 +94,13 @@ Partial Public Class zMarketing
                 For i As Integer = 0 To temp1 - 1
                     reader03.Read()
                     If Trov = "*Tutti*" Then
-                        query = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA10=@campo"
+                        query = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA10<=>@campo"
                     Else
-                        query = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=@trov AND CampoA10=@campo"
+                        query = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=@trov AND CampoA10<=>@campo"
                     End If
                     Dim command02 As New MySqlCommand(query, objConnectiontris)
                     command02.Parameters.AddWithValue("@trov", Trov)
-                    command02.Parameters.AddWithValue("@campo", reader03(0).ToString)
+                    command02.Parameters.AddWithValue("@campo", reader03(0))
                     Dim reader02 As MySqlDataReader = command02.ExecuteReader
                     reader02.Read()
 
