@@ -186,9 +186,7 @@ Partial Public Class zMarketing
             comando = New MySqlCommand(MiaQuery, objConnection)
             comando.Parameters.AddWithValue("@ID", LettoreQuery2.Item(0))
             LettoreQuery = comando.ExecuteReader()
-            LettoreQuery.Read()
-
-            IDCOD = LettoreQuery.Item(0)
+            If LettoreQuery.Read() Then IDCOD = LettoreQuery.Item(0) Else IDCOD = -1
 
             LettoreQuery.Close()
             'Query per definire il prezzo di vendita/acquisto per ogni singolo movimento da tenere in considerazione, sia quello che qui quello sulla griglia
@@ -215,12 +213,14 @@ Partial Public Class zMarketing
 
 
                 'Determinazione della ID per la grid
+                IndiceDaInserire = -1
                 For cont_grid = 0 To DataGridView6.Rows.Count - 1
                     If DataGridView6.Rows(cont_grid).Cells(0).Value = IDCOD Then
                         IndiceDaInserire = cont_grid
 
                     End If
                 Next
+                If IndiceDaInserire = -1 Then Continue For
 
 
             ' A CARICO adds to the stock-in columns at purchase price and subtracts that value
