@@ -192,7 +192,7 @@ Errore:
             EsisteSQL.Close()
         End If
         ' Each filler opens the connection only if it is closed and closes it at the end. If a
-        ' query fails, the handler leaves the connection open, and the next State check reuses it.
+        ' query fails, the handler closes it too.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 #End Region
@@ -229,6 +229,7 @@ Errore:
             Dim cmd As MySql.Data.MySqlClient.MySqlCommand = New MySql.Data.MySqlClient.MySqlCommand(strsql, objConnection)
             cmd.Parameters.AddWithValue("@Numerazione", Me.ComboBox10.Text)
             Dim rs As MySql.Data.MySqlClient.MySqlDataReader = cmd.ExecuteReader()
+            rssql = rs
             ' The count query fixes how many rows this loop reads, so both queries must keep the
             ' same WHERE clause.
             For i As Integer = 0 To CInt(numero - 1)
@@ -250,6 +251,8 @@ Errore:
 Errore:
         Select Case Err.Number
             Case Else
+                If rssql IsNot Nothing AndAlso Not rssql.IsClosed Then rssql.Close()
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
                 MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                 "Contattare il Fornitore del Software per segnalare l'errore.")
                 Dim path As String = System.Windows.Forms.Application.StartupPath & "\" & "Error.log"
@@ -280,6 +283,7 @@ Errore:
             strsql = "SELECT CodInterno FROM Materiale"
             Dim cmd1 As MySql.Data.MySqlClient.MySqlCommand = New MySql.Data.MySqlClient.MySqlCommand(strsql, objConnection)
             Dim rs1 As MySql.Data.MySqlClient.MySqlDataReader = cmd1.ExecuteReader()
+            rs = rs1
             For i As Integer = 0 To CInt(Numero - 1)
                 rs1.Read()
                 Me.ComboBox5.Items.Add(rs1(0))
@@ -292,6 +296,8 @@ Errore:
 Errore:
         Select Case Err.Number
             Case Else
+                If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
                 MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                 "Contattare il Fornitore del Software per segnalare l'errore.")
                 Dim path As String = System.Windows.Forms.Application.StartupPath & "\" & "Error.log"
