@@ -81,6 +81,8 @@ Partial Public Class zModFattura
 ' Normal execution also reaches this label. Err.Number is 0 then, so nothing is shown or logged.
 INIZIO:
         If Err.Number <> Nothing Then
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
@@ -174,6 +176,10 @@ INIZIO:
 
 INIZIO:
         If Err.Number <> Nothing Then
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If RDR IsNot Nothing AndAlso Not RDR.IsClosed Then RDR.Close()
+            If RDR2 IsNot Nothing AndAlso Not RDR2.IsClosed Then RDR2.Close()
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
