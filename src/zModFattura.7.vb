@@ -371,11 +371,12 @@ ErrorHandler:  ' Error-handling routine.
         ' This Open sits outside the Try, so a failure here goes to the caller's handler, not to
         ' the fallback rates.
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim objReader As MySqlDataReader = Nothing
         Try
             Dim stringa As Object
             stringa = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
             Dim objCommand As New MySqlCommand(stringa, objConnection)
-            Dim objReader As MySqlDataReader = objCommand.ExecuteReader()
+            objReader = objCommand.ExecuteReader()
 
             objReader.Read()
             ' The rate is shown with a percent sign, e.g. 10 becomes "10%".
@@ -388,6 +389,10 @@ ErrorHandler:  ' Error-handling routine.
             objReader.Close()
 
         Catch ex As Exception
+
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then
+                objReader.Close()
+            End If
 
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
