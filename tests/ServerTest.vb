@@ -128,6 +128,10 @@ Public Class ServerTest
         ' Goods loaded without a supplier stay out of the totals.
         Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
         Assert.Equal("0", Ui(Function() My.Forms.zMarketing.TextBox12.Text))
+        ' Goods stored with no category and no supplier count in the goods summary.
+        Server("INSERT INTO Table20 (CODICE,CampoA1,CampoV1,CampoV2,CampoN1,CampoN2) VALUES (1,'8001234567972','2','3',5,1)")
+        Ui(Sub() My.Forms.zMarketing.Button2.PerformClick())
+        Assert.Equal("5", Ui(Function() My.Forms.zMarketing.TextBox1.Text))
     End Sub
 
     <Fact>
