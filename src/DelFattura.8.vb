@@ -322,7 +322,7 @@ Partial Public Class DelFattura
                     ' This keeps the text up to one digit after the comma, so 123,45 becomes
                     ' 123,4. Its length sets the right alignment. All this decimal handling
                     ' expects the current culture to write doubles with a comma separator.
-                    IVARIT1 = ALIQ1.ToString.Substring(0, ALIQ1.ToString.IndexOf(",") + 2)
+                    IVARIT1 = If(ALIQ1.ToString.IndexOf(",") < 0, ALIQ1.ToString, ALIQ1.ToString.Substring(0, ALIQ1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ALIQ1, ",")) = 1 Then
 
@@ -352,7 +352,7 @@ Partial Public Class DelFattura
                     e.Graphics.DrawString(TOT1 & ",00", Lfont, Brushes.Black, 300 - Int((TOT1.ToString.Length) * 5) + SPAZIO, 873)
 
 
-                    IVARIT2 = ALIQ2.ToString.Substring(0, ALIQ2.ToString.IndexOf(",") + 2)
+                    IVARIT2 = If(ALIQ2.ToString.IndexOf(",") < 0, ALIQ2.ToString, ALIQ2.ToString.Substring(0, ALIQ2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ALIQ2, ",")) = 1 Then
 
@@ -380,7 +380,7 @@ Partial Public Class DelFattura
                     ' becomes 2,35 instead of Math.Round's default 2,34.
                     TOTImp2 = (ALIQ2 - TOTMERCE) / 100 * FIVA2
                     TOTImp2 = Math.Round(TOTImp2, 2, MidpointRounding.AwayFromZero)
-                    TOTARR = TOTImp2.ToString.Substring(0, TOTImp2.ToString.IndexOf(",") + 2)
+                    TOTARR = If(TOTImp2.ToString.IndexOf(",") < 0, TOTImp2.ToString, TOTImp2.ToString.Substring(0, TOTImp2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TOTImp2, ",")) = 1 Then
 
@@ -401,7 +401,7 @@ Partial Public Class DelFattura
 
                     e.Graphics.DrawString(TOTImp2 & QI, Lfont, Brushes.Black, 300 - Int((TOTARR.ToString.Length) * 5) + SPAZIO, 895)
 
-                    IVARIT3 = ALIQ3.ToString.Substring(0, ALIQ3.ToString.IndexOf(",") + 2)
+                    IVARIT3 = If(ALIQ3.ToString.IndexOf(",") < 0, ALIQ3.ToString, ALIQ3.ToString.Substring(0, ALIQ3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ALIQ3, ",")) = 1 Then
 
@@ -425,7 +425,7 @@ Partial Public Class DelFattura
 
                     TOTIVA3 = (ALIQ3 - TOTImp5) / 100 * FIVA3
                     TOTIVA3 = Math.Round(TOTIVA3, 2, MidpointRounding.AwayFromZero)
-                    TOTARR2 = TOTIVA3.ToString.Substring(0, TOTIVA3.ToString.IndexOf(",") + 2)
+                    TOTARR2 = If(TOTIVA3.ToString.IndexOf(",") < 0, TOTIVA3.ToString, TOTIVA3.ToString.Substring(0, TOTIVA3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TOTIVA3, ",")) = 1 Then
 
@@ -446,7 +446,7 @@ Partial Public Class DelFattura
 
                     e.Graphics.DrawString(TOTIVA3 & QI, Lfont, Brushes.Black, 300 - Int((TOTARR2.ToString.Length) * 5) + SPAZIO, 917)
 
-                    IVARIT4 = ALIQ4.ToString.Substring(0, ALIQ4.ToString.IndexOf(",") + 2)
+                    IVARIT4 = If(ALIQ4.ToString.IndexOf(",") < 0, ALIQ4.ToString, ALIQ4.ToString.Substring(0, ALIQ4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IVARIT4, ",")) = 1 Then
 
@@ -472,7 +472,7 @@ Partial Public Class DelFattura
                     TOTIVA4 = (ALIQ4 - TOTImp3) / 100 * FIVA4
                     TOTIVA4 = Math.Round(TOTIVA4, 2, MidpointRounding.AwayFromZero)
 
-                    TOTARR3 = TOTIVA4.ToString.Substring(0, TOTIVA4.ToString.IndexOf(",") + 2)
+                    TOTARR3 = If(TOTIVA4.ToString.IndexOf(",") < 0, TOTIVA4.ToString, TOTIVA4.ToString.Substring(0, TOTIVA4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TOTIVA4, ",")) = 1 Then
 
@@ -502,7 +502,7 @@ Partial Public Class DelFattura
             ' total kept inside the loop.
             TOTImp = TOTImp4 + TOTMERCE + TOTImp5 + TOTImp3
 
-            IMPARR = TOTImp.ToString.Substring(0, TOTImp.ToString.IndexOf(",") + 2)
+            IMPARR = If(TOTImp.ToString.IndexOf(",") < 0, TOTImp.ToString, TOTImp.ToString.Substring(0, TOTImp.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTImp, ",")) = 1 Then
 
@@ -526,7 +526,7 @@ Partial Public Class DelFattura
 
             SUBTOTALE = ALIQ1 + ALIQ2 + ALIQ3 + ALIQ4
 
-            SUBARR = SUBTOTALE.ToString.Substring(0, SUBTOTALE.ToString.IndexOf(",") + 2)
+            SUBARR = If(SUBTOTALE.ToString.IndexOf(",") < 0, SUBTOTALE.ToString, SUBTOTALE.ToString.Substring(0, SUBTOTALE.ToString.IndexOf(",") + 2))
 
             If UBound(Split(SUBTOTALE, ",")) = 1 Then
 
@@ -552,7 +552,7 @@ Partial Public Class DelFattura
             ' Fine, so the rest of the totals are not drawn.
             RITENUTE = SUBTOTALE - TOTImp + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
 
-            RIT = RITENUTE.ToString.Substring(0, RITENUTE.ToString.IndexOf(",") + 2)
+            RIT = If(RITENUTE.ToString.IndexOf(",") < 0, RITENUTE.ToString, RITENUTE.ToString.Substring(0, RITENUTE.ToString.IndexOf(",") + 2))
 
             If UBound(Split(RITENUTE, ",")) = 1 Then
 
@@ -576,7 +576,7 @@ Partial Public Class DelFattura
 
             TOTIVA = TOT1 + TOTImp2 + TOTIVA3 + TOTIVA4
 
-            RITENVIS = TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2)
+            RITENVIS = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTIVA, ",")) = 1 Then
 
