@@ -323,7 +323,7 @@ Partial Public Class InsFattura
                     ' Keeps text up to one digit after the comma. This relies on a comma decimal
                     ' separator in ToString. Together with the checks below, 123,5 prints as
                     ' "123,50" shifted 10 right, and 123 prints as "123,00".
-                    ValoreAcconto = (ImponibileIVA1.ToString.Substring(0, ImponibileIVA1.ToString.IndexOf(",") + 2))
+                    ValoreAcconto = If(ImponibileIVA1.ToString.IndexOf(",") < 0, ImponibileIVA1.ToString, (ImponibileIVA1.ToString.Substring(0, ImponibileIVA1.ToString.IndexOf(",") + 2)))
 
                     If UBound(Split(ImponibileIVA1, ",")) = 1 Then
                         If ImponibileIVA1.ToString.LastIndexOf(",") = (ImponibileIVA1.ToString.Length - 2) Then
@@ -348,7 +348,7 @@ Partial Public Class InsFattura
                     ImportoParzialeIVA1 = "0,00"
                     ' The Double 0 prints as "0", so ",00" is appended directly.
                     e.Graphics.DrawString(ImportoParzialeIVA1 & ",00", infoFont, Brushes.Black, 300 - (Int(ImportoParzialeIVA1.ToString.Length) * 5) + SupData, 873)
-                    ValoreAccontoIVA2 = (ImponibileIVA2.ToString.Substring(0, ImponibileIVA2.ToString.IndexOf(",") + 2))
+                    ValoreAccontoIVA2 = If(ImponibileIVA2.ToString.IndexOf(",") < 0, ImponibileIVA2.ToString, (ImponibileIVA2.ToString.Substring(0, ImponibileIVA2.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ImponibileIVA2, ",")) = 1 Then
 
                         If ImponibileIVA2.ToString.LastIndexOf(",") = (ImponibileIVA2.ToString.Length - 2) Then
@@ -372,7 +372,7 @@ Partial Public Class InsFattura
                     ImportoParzialeIVA2 = (ImponibileIVA2 - TotaleIVA2) / 100 * Principale.IVA2.Text
                     ' Rounded to cents, with halves away from zero: 0,125 becomes 0,13.
                     ImportoParzialeIVA2 = Math.Round(ImportoParzialeIVA2, 2, MidpointRounding.AwayFromZero)
-                    Dim ValoreAccontoImponibileIVA2 As String = ImportoParzialeIVA2.ToString.Substring(0, ImportoParzialeIVA2.ToString.IndexOf(",") + 2)
+                    Dim ValoreAccontoImponibileIVA2 As String = If(ImportoParzialeIVA2.ToString.IndexOf(",") < 0, ImportoParzialeIVA2.ToString, ImportoParzialeIVA2.ToString.Substring(0, ImportoParzialeIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImportoParzialeIVA2, ",")) = 1 Then
                         If ImportoParzialeIVA2.ToString.LastIndexOf(",") = (ImportoParzialeIVA2.ToString.Length - 2) Then
                             SupData = 10
@@ -389,7 +389,7 @@ Partial Public Class InsFattura
                     End If
                     e.Graphics.DrawString(ImportoParzialeIVA2 & ValoreControllo2, infoFont, Brushes.Black, 300 - (Int(ValoreAccontoImponibileIVA2.ToString.Length) * 5) + SupData, 895)
 
-                    ValoreAccontoIVA3 = (ImponibileIVA3.ToString.Substring(0, ImponibileIVA3.ToString.IndexOf(",") + 2))
+                    ValoreAccontoIVA3 = If(ImponibileIVA3.ToString.IndexOf(",") < 0, ImponibileIVA3.ToString, (ImponibileIVA3.ToString.Substring(0, ImponibileIVA3.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ImponibileIVA3, ",")) = 1 Then
                         If ImponibileIVA3.ToString.LastIndexOf(",") = (ImponibileIVA3.ToString.Length - 2) Then
                             SupData = 10
@@ -408,7 +408,7 @@ Partial Public Class InsFattura
                     e.Graphics.DrawString(ImponibileIVA3 & ValoreControllo2, infoFont, Brushes.Black, 210 - (Int(ValoreAccontoIVA3.ToString.Length) * 5) + SupData, 917)
                     ImportoParzialeIVA3 = (ImponibileIVA3 - TotaleIVA3) / 100 * Principale.IVA3.Text
                     ImportoParzialeIVA3 = Math.Round(ImportoParzialeIVA3, 2, MidpointRounding.AwayFromZero)
-                    ValoreControllo1 = ImportoParzialeIVA3.ToString.Substring(0, ImportoParzialeIVA3.ToString.IndexOf(",") + 2)
+                    ValoreControllo1 = If(ImportoParzialeIVA3.ToString.IndexOf(",") < 0, ImportoParzialeIVA3.ToString, ImportoParzialeIVA3.ToString.Substring(0, ImportoParzialeIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImportoParzialeIVA3, ",")) = 1 Then
                         If ImportoParzialeIVA3.ToString.LastIndexOf(",") = (ImportoParzialeIVA3.ToString.Length - 2) Then
                             SupData = 10
@@ -425,7 +425,7 @@ Partial Public Class InsFattura
                     End If
                     e.Graphics.DrawString(ImportoParzialeIVA3 & ValoreControllo2, infoFont, Brushes.Black, 300 - (Int(ValoreControllo1.ToString.Length) * 5) + SupData, 917)
 
-                    ValoreAccontoIVA4 = (ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2))
+                    ValoreAccontoIVA4 = If(ImponibileIVA4.ToString.IndexOf(",") < 0, ImponibileIVA4.ToString, (ImponibileIVA4.ToString.Substring(0, ImponibileIVA4.ToString.IndexOf(",") + 2)))
                     If UBound(Split(ValoreAccontoIVA4, ",")) = 1 Then
                         If ImponibileIVA4.ToString.LastIndexOf(",") = (ImponibileIVA4.ToString.Length - 2) Then
                             SupData = 10
@@ -444,7 +444,7 @@ Partial Public Class InsFattura
                     e.Graphics.DrawString(ImponibileIVA4 & ValoreControllo2, infoFont, Brushes.Black, 210 - (Int(ValoreAccontoIVA4.ToString.Length) * 5) + SupData, 939)
                     ImportoParzialeIVA4 = (ImponibileIVA4 - TotaleIVA4) / 100 * Principale.IVA4.Text
                     ImportoParzialeIVA4 = Math.Round(ImportoParzialeIVA4, 2, MidpointRounding.AwayFromZero)
-                    ValoreControllo3 = ImportoParzialeIVA4.ToString.Substring(0, ImportoParzialeIVA4.ToString.IndexOf(",") + 2)
+                    ValoreControllo3 = If(ImportoParzialeIVA4.ToString.IndexOf(",") < 0, ImportoParzialeIVA4.ToString, ImportoParzialeIVA4.ToString.Substring(0, ImportoParzialeIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(ImportoParzialeIVA4, ",")) = 1 Then
                         If ImportoParzialeIVA4.ToString.LastIndexOf(",") = (ImportoParzialeIVA4.ToString.Length - 2) Then
                             SupData = 10
@@ -469,7 +469,7 @@ Partial Public Class InsFattura
 
             ' TotaleIvad is rebuilt from the four rates only. Rows counted into it in the loop
             ' above that matched no rate drop out here.
-            Dim TotalePagato As String = TotaleIvad.ToString.Substring(0, TotaleIvad.ToString.IndexOf(",") + 2)
+            Dim TotalePagato As String = If(TotaleIvad.ToString.IndexOf(",") < 0, TotaleIvad.ToString, TotaleIvad.ToString.Substring(0, TotaleIvad.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleIvad, ",")) = 1 Then
                 If TotaleIvad.ToString.LastIndexOf(",") = (TotaleIvad.ToString.Length - 2) Then
@@ -490,7 +490,7 @@ Partial Public Class InsFattura
 
             PagamentoConta = ImponibileIVA1 + ImponibileIVA2 + ImponibileIVA3 + ImponibileIVA4
 
-            ValoreConta = (PagamentoConta.ToString.Substring(0, PagamentoConta.ToString.IndexOf(",") + 2))
+            ValoreConta = If(PagamentoConta.ToString.IndexOf(",") < 0, PagamentoConta.ToString, (PagamentoConta.ToString.Substring(0, PagamentoConta.ToString.IndexOf(",") + 2)))
 
             If UBound(Split(PagamentoConta, ",")) = 1 Then
                 If PagamentoConta.ToString.LastIndexOf(",") = (PagamentoConta.ToString.Length - 2) Then
@@ -515,7 +515,7 @@ Partial Public Class InsFattura
             ' total plus the three charges.
             PagamentoConta2 = PagamentoConta - TotaleIvad + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
 
-            ValoreSconto = PagamentoConta2.ToString.Substring(0, PagamentoConta2.ToString.IndexOf(",") + 2)
+            ValoreSconto = If(PagamentoConta2.ToString.IndexOf(",") < 0, PagamentoConta2.ToString, PagamentoConta2.ToString.Substring(0, PagamentoConta2.ToString.IndexOf(",") + 2))
             If UBound(Split(PagamentoConta2, ",")) = 1 Then
                 If PagamentoConta2.ToString.LastIndexOf(",") = (PagamentoConta2.ToString.Length - 2) Then
                     SupData = 10
@@ -533,7 +533,7 @@ Partial Public Class InsFattura
             e.Graphics.DrawString(PagamentoConta2 & ValoreControllo2, infoFont, Brushes.Black, 700 - (Int(PagamentoConta2.ToString.Length) * 5) + SupData, 807)
 
             TotaleImposte = ImportoParzialeIVA1 + ImportoParzialeIVA2 + ImportoParzialeIVA3 + ImportoParzialeIVA4
-            ValoreImposte = TotaleImposte.ToString.Substring(0, TotaleImposte.ToString.IndexOf(",") + 2)
+            ValoreImposte = If(TotaleImposte.ToString.IndexOf(",") < 0, TotaleImposte.ToString, TotaleImposte.ToString.Substring(0, TotaleImposte.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TotaleImposte, ",")) = 1 Then
                 If TotaleImposte.ToString.LastIndexOf(",") = (TotaleImposte.ToString.Length - 2) Then
