@@ -302,7 +302,7 @@ Partial Public Class zDelFattura
                 If intx = ENDC - 1 Then
                     ' X holds the text up to one digit after the comma. It is used only to
                     ' estimate the width for alignment near x=210.
-                    X = TIVA1.ToString.Substring(0, TIVA1.ToString.IndexOf(",") + 2)
+                    X = If(TIVA1.ToString.IndexOf(",") < 0, TIVA1.ToString, TIVA1.ToString.Substring(0, TIVA1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TIVA1, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
@@ -329,7 +329,7 @@ Partial Public Class zDelFattura
                     ValIva1 = "0,00"
                     e.Graphics.DrawString(ValIva1 & ",00", NormalFont2, Brushes.Black, 300 - (Int(ValIva1.ToString.Length) * 5) + YY, 873)
 
-                    X = TIVA2.ToString.Substring(0, TIVA2.ToString.IndexOf(",") + 2)
+                    X = If(TIVA2.ToString.IndexOf(",") < 0, TIVA2.ToString, TIVA2.ToString.Substring(0, TIVA2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TIVA2, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
@@ -356,7 +356,7 @@ Partial Public Class zDelFattura
                     ' rounding.
                     ValIva2 = Math.Round(ValIva2, 2, MidpointRounding.AwayFromZero)
 
-                    ValTrova2 = ValIva2.ToString.Substring(0, ValIva2.ToString.IndexOf(",") + 2)
+                    ValTrova2 = If(ValIva2.ToString.IndexOf(",") < 0, ValIva2.ToString, ValIva2.ToString.Substring(0, ValIva2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ValIva2, ",")) = 1 Then
                         If ValTrova2.LastIndexOf(",") = ValTrova2.Length - 2 Then
@@ -374,7 +374,7 @@ Partial Public Class zDelFattura
                     End If
                     e.Graphics.DrawString(ValIva2 & S, NormalFont2, Brushes.Black, 300 - (Int(ValTrova2.ToString.Length) * 5) + YY, 895)
 
-                    X = TIVA3.ToString.Substring(0, TIVA3.ToString.IndexOf(",") + 2)
+                    X = If(TIVA3.ToString.IndexOf(",") < 0, TIVA3.ToString, TIVA3.ToString.Substring(0, TIVA3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(TIVA3, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
@@ -397,7 +397,7 @@ Partial Public Class zDelFattura
                     ValIva3 = ((TIVA3 - Ttrasp3) / 100) * FIVA3
                     ValIva3 = Math.Round(ValIva3, 2, MidpointRounding.AwayFromZero)
 
-                    ValTrova1 = ValIva3.ToString.Substring(0, ValIva3.ToString.IndexOf(",") + 2)
+                    ValTrova1 = If(ValIva3.ToString.IndexOf(",") < 0, ValIva3.ToString, ValIva3.ToString.Substring(0, ValIva3.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ValIva3, ",")) = 1 Then
                         If ValTrova1.LastIndexOf(",") = ValTrova1.Length - 2 Then
@@ -415,7 +415,7 @@ Partial Public Class zDelFattura
                     End If
                     e.Graphics.DrawString(ValIva3 & S, NormalFont2, Brushes.Black, 300 - (Int(ValTrova1.ToString.Length) * 5) + YY, 917)
 
-                    X = TIVA4.ToString.Substring(0, TIVA4.ToString.IndexOf(",") + 2)
+                    X = If(TIVA4.ToString.IndexOf(",") < 0, TIVA4.ToString, TIVA4.ToString.Substring(0, TIVA4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(X, ",")) = 1 Then
                         If X.LastIndexOf(",") = X.Length - 2 Then
@@ -438,7 +438,7 @@ Partial Public Class zDelFattura
                     ValIva4 = ((TIVA4 - Ttrasp4) / 100) * FIVA4
                     ValIva4 = Math.Round(ValIva4, 2, MidpointRounding.AwayFromZero)
 
-                    ValTrova2 = ValIva4.ToString.Substring(0, ValIva4.ToString.IndexOf(",") + 2)
+                    ValTrova2 = If(ValIva4.ToString.IndexOf(",") < 0, ValIva4.ToString, ValIva4.ToString.Substring(0, ValIva4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ValIva4, ",")) = 1 Then
                         If ValTrova2.LastIndexOf(",") = ValTrova2.Length - 2 Then
@@ -461,7 +461,7 @@ Partial Public Class zDelFattura
             ' This overwrites the running sum from the loop. Only transport on rows with one of
             ' the four rates reaches the printed transport total.
             VTrasp = Ttrasp1 + Ttrasp2 + Ttrasp3 + Ttrasp4
-            VTraspS = VTrasp.ToString.Substring(0, VTrasp.ToString.IndexOf(",") + 2)
+            VTraspS = If(VTrasp.ToString.IndexOf(",") < 0, VTrasp.ToString, VTrasp.ToString.Substring(0, VTrasp.ToString.IndexOf(",") + 2))
 
             If UBound(Split(VTrasp, ",")) = 1 Then
                 If VTraspS.LastIndexOf(",") = VTraspS.Length - 2 Then
@@ -485,7 +485,7 @@ Partial Public Class zDelFattura
 
             SOMMA = TIVA1 + TIVA2 + TIVA3 + TIVA4
 
-            SOMMAS = SOMMA.ToString.Substring(0, SOMMA.ToString.IndexOf(",") + 2)
+            SOMMAS = If(SOMMA.ToString.IndexOf(",") < 0, SOMMA.ToString, SOMMA.ToString.Substring(0, SOMMA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(SOMMA, ",")) = 1 Then
                 If SOMMAS.LastIndexOf(",") = SOMMAS.Length - 2 Then
@@ -511,7 +511,7 @@ Partial Public Class zDelFattura
             ' handler runs. With amounts 500, transport 20 and charges 10, 0 and 5, the total is
             ' 495.
             TOTALEFATTURA = SOMMA - VTrasp + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
-            TOTALEFATTURAS = TOTALEFATTURA.ToString.Substring(0, TOTALEFATTURA.ToString.IndexOf(",") + 2)
+            TOTALEFATTURAS = If(TOTALEFATTURA.ToString.IndexOf(",") < 0, TOTALEFATTURA.ToString, TOTALEFATTURA.ToString.Substring(0, TOTALEFATTURA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTALEFATTURA, ",")) = 1 Then
                 If TOTALEFATTURAS.LastIndexOf(",") = TOTALEFATTURAS.Length - 2 Then
@@ -535,7 +535,7 @@ Partial Public Class zDelFattura
             ' y=840.
             TOTALETRASP = ValIva1 + ValIva2 + ValIva3 + ValIva4
 
-            X = TOTALETRASP.ToString.Substring(0, TOTALETRASP.ToString.IndexOf(",") + 2)
+            X = If(TOTALETRASP.ToString.IndexOf(",") < 0, TOTALETRASP.ToString, TOTALETRASP.ToString.Substring(0, TOTALETRASP.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTALETRASP, ",")) = 1 Then
                 If X.LastIndexOf(",") = X.Length - 2 Then
