@@ -230,9 +230,8 @@ Partial Public Class zVisualDDT
                 ' when the sums include every row up to ENDC - 1.
                 If i = ENDC - 1 Then
                     ' The cut keeps text up to the first decimal digit and is used only to measure
-                    ' width for alignment, e.g. "123,45" becomes "123,4". With no comma, IndexOf
-                    ' is -1 and just the first character is kept.
-                    Dim EsentePulito = Esente.ToString.Substring(0, Esente.ToString.IndexOf(",") + 2)
+                    ' width for alignment, e.g. "123,45" becomes "123,4". With no comma, the whole text is kept.
+                    Dim EsentePulito = If(Esente.ToString.IndexOf(",") < 0, Esente.ToString, Esente.ToString.Substring(0, Esente.ToString.IndexOf(",") + 2))
                     If UBound(Split(Esente, ",")) = 1 Then ' abbiamo i centesimi
                         Spazio = 20
                         nSpazio = ""
@@ -247,7 +246,7 @@ Partial Public Class zVisualDDT
                     TotEsente = CDbl("0,00")
                     e.Graphics.DrawString(TotEsente & ",00", Font2, Brushes.Black, 300 - (Int((TotEsente.ToString).Length) * 5) + Spazio, 873)
 
-                    Dim CaterPulito = Cater.ToString.Substring(0, Cater.ToString.IndexOf(",") + 2)
+                    Dim CaterPulito = If(Cater.ToString.IndexOf(",") < 0, Cater.ToString, Cater.ToString.Substring(0, Cater.ToString.IndexOf(",") + 2))
                     If UBound(Split(Cater, ",")) = 1 Then ' abbiamo i centesimi
                         Spazio = 20
                         nSpazio = ""
@@ -264,7 +263,7 @@ Partial Public Class zVisualDDT
                     ' AwayFromZero rounds a midpoint up in magnitude, so 0.125 becomes 0.13 rather
                     ' than the 0.12 of the default to-even rounding.
                     TotCater = Math.Round(TotCater, 2, MidpointRounding.AwayFromZero)
-                    Dim TotCaterPulito = TotCater.ToString.Substring(0, TotCater.ToString.IndexOf(",") + 2)
+                    Dim TotCaterPulito = If(TotCater.ToString.IndexOf(",") < 0, TotCater.ToString, TotCater.ToString.Substring(0, TotCater.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotCater, ",")) = 1 Then ' abbiamo i centesimi
                         Spazio = 20
                         nSpazio = ""
@@ -274,7 +273,7 @@ Partial Public Class zVisualDDT
                     End If
                     e.Graphics.DrawString(TotCater & nSpazio, Font2, Brushes.Black, 300 - (Int((TotCaterPulito.ToString).Length) * 5) + Spazio, 895)
 
-                    Dim DiecePulito = Dieci.ToString.Substring(0, Dieci.ToString.IndexOf(",") + 2)
+                    Dim DiecePulito = If(Dieci.ToString.IndexOf(",") < 0, Dieci.ToString, Dieci.ToString.Substring(0, Dieci.ToString.IndexOf(",") + 2))
                     If UBound(Split(Dieci, ",")) = 1 Then ' abbiamo i centesimi
                         Spazio = 20
                         nSpazio = ""
@@ -287,7 +286,7 @@ Partial Public Class zVisualDDT
 
                     TotDieci = (Dieci - SommaDieci) / 100 * 10
                     TotDieci = Math.Round(TotDieci, 2, MidpointRounding.AwayFromZero)
-                    Dim TotDieciPulito = TotDieci.ToString.Substring(0, TotDieci.ToString.IndexOf(",") + 2)
+                    Dim TotDieciPulito = If(TotDieci.ToString.IndexOf(",") < 0, TotDieci.ToString, TotDieci.ToString.Substring(0, TotDieci.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotDieci, ",")) = 1 Then ' abbiamo i centesimi
                         Spazio = 20
                         nSpazio = ""
@@ -297,7 +296,7 @@ Partial Public Class zVisualDDT
                     End If
                     e.Graphics.DrawString(TotDieci & nSpazio, Font2, Brushes.Black, 300 - (Int((TotDieciPulito.ToString).Length) * 5) + Spazio, 917)
 
-                    Dim VentiPulito = Venti.ToString.Substring(0, Venti.ToString.IndexOf(",") + 2)
+                    Dim VentiPulito = If(Venti.ToString.IndexOf(",") < 0, Venti.ToString, Venti.ToString.Substring(0, Venti.ToString.IndexOf(",") + 2))
 
 
                     If UBound(Split(VentiPulito, ",")) = 1 Then ' abbiamo i centesimi
@@ -312,7 +311,7 @@ Partial Public Class zVisualDDT
 
                     TotVenti = (Venti - SommaVenti) / 100 * 20
                     TotVenti = Math.Round(TotVenti, 2, MidpointRounding.AwayFromZero)
-                    Dim TotVentiPulito = TotVenti.ToString.Substring(0, TotVenti.ToString.IndexOf(",") + 2)
+                    Dim TotVentiPulito = If(TotVenti.ToString.IndexOf(",") < 0, TotVenti.ToString, TotVenti.ToString.Substring(0, TotVenti.ToString.IndexOf(",") + 2))
 
 
                     If UBound(Split(TotVenti, ",")) = 1 Then ' abbiamo i centesimi
@@ -327,7 +326,7 @@ Partial Public Class zVisualDDT
                 End If
             Next
             SommaTotaleIVA = SommaTotaleImponibile + SommaCater + SommaDieci + SommaVenti
-            Dim SommaTotaleIVAPulito = SommaTotaleIVA.ToString.Substring(0, SommaTotaleIVA.ToString.IndexOf(",") + 2)
+            Dim SommaTotaleIVAPulito = If(SommaTotaleIVA.ToString.IndexOf(",") < 0, SommaTotaleIVA.ToString, SommaTotaleIVA.ToString.Substring(0, SommaTotaleIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(SommaTotaleIVA, ",")) = 1 Then ' abbiamo i centesimi
                 Spazio = 20
                 nSpazio = ""
@@ -338,7 +337,7 @@ Partial Public Class zVisualDDT
             e.Graphics.DrawString(SommaTotaleIVA & nSpazio, Font2, Brushes.Black, 250 - (Int((SommaTotaleIVAPulito.ToString).Length) * 5) + Spazio, 807)
             Dim SommaTotaleImponibilePulito
             SommaTotaleImponibile = Esente + Cater + Dieci + Venti
-            SommaTotaleImponibilePulito = SommaTotaleImponibile.ToString.Substring(0, SommaTotaleImponibile.ToString.IndexOf(",") + 2)
+            SommaTotaleImponibilePulito = If(SommaTotaleImponibile.ToString.IndexOf(",") < 0, SommaTotaleImponibile.ToString, SommaTotaleImponibile.ToString.Substring(0, SommaTotaleImponibile.ToString.IndexOf(",") + 2))
             If UBound(Split(SommaTotaleImponibile, ",")) = 1 Then ' abbiamo i centesimi
                 Spazio = 20
                 nSpazio = ""
@@ -367,7 +366,7 @@ Partial Public Class zVisualDDT
 
 
             TotaleIVA = TotEsente + TotCater + TotDieci + TotVenti
-            Dim TotaleIVAPulito = TotaleIVA.ToString.Substring(0, TotaleIVA.ToString.IndexOf(",") + 2)
+            Dim TotaleIVAPulito = If(TotaleIVA.ToString.IndexOf(",") < 0, TotaleIVA.ToString, TotaleIVA.ToString.Substring(0, TotaleIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleIVA, ",")) = 1 Then ' abbiamo i centesimi
                 Spazio = 20
                 nSpazio = ""
