@@ -252,8 +252,8 @@ Partial Public Class zVisualFatturaR
                 If i = ENDC - 1 Then
                     ' Keeps the integer part, the comma and one decimal, and is used only to
                     ' measure width for alignment. For example, 1234,56 gives "1234,5". With no
-                    ' comma, IndexOf returns -1 and only the first character is kept.
-                    STRINGATOT = IVA1.ToString.Substring(0, IVA1.ToString.IndexOf(",") + 2)
+                    ' comma, the whole text is kept.
+                    STRINGATOT = If(IVA1.ToString.IndexOf(",") < 0, IVA1.ToString, IVA1.ToString.Substring(0, IVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(IVA1, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
@@ -283,7 +283,7 @@ Partial Public Class zVisualFatturaR
                     ' x position is 300 - 1*5 = 295.
                     e.Graphics.DrawString(IVA1CALC & ",00", fontFornitore, Brushes.Black, 300 - (Int(IVA1CALC.ToString.Length) * 5) + spaziatura, 873)
 
-                    STRINGATOT = IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2)
+                    STRINGATOT = If(IVA2.ToString.IndexOf(",") < 0, IVA2.ToString, IVA2.ToString.Substring(0, IVA2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IVA2, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
@@ -310,7 +310,7 @@ Partial Public Class zVisualFatturaR
                     ' which is printed as 0,13.
                     IVA2CALC = (IVA2 - IVA2A) / 100 * FIVA2
                     IVA2CALC = Math.Round(IVA2CALC, 2, MidpointRounding.AwayFromZero)
-                    STRINGATOT2 = IVA2CALC.ToString.Substring(0, IVA2CALC.ToString.IndexOf(",") + 2)
+                    STRINGATOT2 = If(IVA2CALC.ToString.IndexOf(",") < 0, IVA2CALC.ToString, IVA2CALC.ToString.Substring(0, IVA2CALC.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IVA2CALC, ",")) = 1 Then
                         If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 2) Then
@@ -332,7 +332,7 @@ Partial Public Class zVisualFatturaR
                     End If
                     e.Graphics.DrawString(IVA2CALC & decimali, fontFornitore, Brushes.Black, (300 - Int(STRINGATOT2.ToString.Length) * 5) + spaziatura, 895)
 
-                    STRINGATOT = IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2)
+                    STRINGATOT = If(IVA3.ToString.IndexOf(",") < 0, IVA3.ToString, IVA3.ToString.Substring(0, IVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(IVA3, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
@@ -356,7 +356,7 @@ Partial Public Class zVisualFatturaR
 
                     IVA3CALC = (IVA3 - IVA3A) / 100 * FIVA3
                     IVA3CALC = Math.Round(IVA3CALC, 2, MidpointRounding.AwayFromZero)
-                    STRINGATOT2 = IVA3CALC.ToString.Substring(0, IVA3CALC.ToString.IndexOf(",") + 2)
+                    STRINGATOT2 = If(IVA3CALC.ToString.IndexOf(",") < 0, IVA3CALC.ToString, IVA3CALC.ToString.Substring(0, IVA3CALC.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IVA3CALC, ",")) = 1 Then
                         If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 2) Then
@@ -378,7 +378,7 @@ Partial Public Class zVisualFatturaR
                     End If
                     e.Graphics.DrawString(IVA3CALC & decimali, fontFornitore, Brushes.Black, (300 - Int(STRINGATOT2.ToString.Length) * 5) + spaziatura, 917)
 
-                    STRINGATOT = IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2)
+                    STRINGATOT = If(IVA4.ToString.IndexOf(",") < 0, IVA4.ToString, IVA4.ToString.Substring(0, IVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(STRINGATOT, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
@@ -401,7 +401,7 @@ Partial Public Class zVisualFatturaR
 
                     IVA4CALC = (IVA4 - IVA4A) / 100 * FIVA4
                     IVA4CALC = Math.Round(IVA4CALC, 2, MidpointRounding.AwayFromZero)
-                    STRINGATOT2 = IVA4CALC.ToString.Substring(0, IVA4CALC.ToString.IndexOf(",") + 2)
+                    STRINGATOT2 = If(IVA4CALC.ToString.IndexOf(",") < 0, IVA4CALC.ToString, IVA4CALC.ToString.Substring(0, IVA4CALC.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(IVA4CALC, ",")) = 1 Then
                         If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 2) Then
@@ -429,7 +429,7 @@ Partial Public Class zVisualFatturaR
             ' The total is rebuilt from the four rate groups only. It replaces the running sum of
             ' column 7 taken in the loop.
             TOTFATT = IVA1A + IVA2A + IVA3A + IVA4A
-            STRINGIMIFINALE = TOTFATT.ToString.Substring(0, TOTFATT.ToString.IndexOf(",") + 2)
+            STRINGIMIFINALE = If(TOTFATT.ToString.IndexOf(",") < 0, TOTFATT.ToString, TOTFATT.ToString.Substring(0, TOTFATT.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTFATT, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
@@ -449,7 +449,7 @@ Partial Public Class zVisualFatturaR
             e.Graphics.DrawString(TOTFATT & decimali, fontFornitore, Brushes.Black, 250 - (Int(STRINGIMIFINALE.ToString.Length) * 5) + spaziatura, 807)
 
             TOTIVA = IVA1 + IVA2 + IVA3 + IVA4
-            STRINGIMIFINALE = TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2)
+            STRINGIMIFINALE = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTIVA, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
@@ -472,7 +472,7 @@ Partial Public Class zVisualFatturaR
             ' non-numeric box raises an error that jumps to L0, and the remaining totals are not
             ' printed.
             totDaPagare = TOTIVA - TOTFATT + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
-            STRINGIMIFINALE = totDaPagare.ToString.Substring(0, totDaPagare.ToString.IndexOf(",") + 2)
+            STRINGIMIFINALE = If(totDaPagare.ToString.IndexOf(",") < 0, totDaPagare.ToString, totDaPagare.ToString.Substring(0, totDaPagare.ToString.IndexOf(",") + 2))
             If UBound(Split(totDaPagare, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
@@ -494,7 +494,7 @@ Partial Public Class zVisualFatturaR
 
 
             TOTFINALE = IVA1CALC + IVA2CALC + IVA3CALC + IVA4CALC
-            STRINGIMIFINALE = TOTFINALE.ToString.Substring(0, TOTFINALE.ToString.IndexOf(",") + 2)
+            STRINGIMIFINALE = If(TOTFINALE.ToString.IndexOf(",") < 0, TOTFINALE.ToString, TOTFINALE.ToString.Substring(0, TOTFINALE.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTFINALE, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
