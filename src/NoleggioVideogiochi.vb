@@ -4,6 +4,8 @@ Imports System.IO
 Partial Public Class Noleggio
     Inherits System.Windows.Forms.Form
 
+    Private fotoNoleggioCaricata As Image
+
     Private Sub SelezionaNoleggio()
         TextBox15.Text = DataGridView3.Item(0, DataGridView3.CurrentRow.Index).Value
         TextBox17.Text = DataGridView3.Item(2, DataGridView3.CurrentRow.Index).Value
@@ -111,11 +113,14 @@ Partial Public Class Noleggio
 
         TextBox21.Text = DataGridView3.Item(18, DataGridView3.CurrentRow.Index).Value
         TextBox16.Text = DataGridView3.Item(17, DataGridView3.CurrentRow.Index).Value
-        ' Column 17 holds the linked previous rental, with 0 meaning none. This branch only sets
-        ' the link fields and never clears them.
+        ' Column 17 holds the linked previous rental, with 0 meaning none, which clears the link
+        ' fields.
         If TextBox16.Text <> 0 Then
             ComboBox5.Text = TextBox16.Text
             CheckBox3.Checked = True
+        Else
+            ComboBox5.Text = ""
+            CheckBox3.Checked = False
         End If
         TextBox4.Text = DataGridView3.Item(3, DataGridView3.CurrentRow.Index).Value
         TextBox5.Text = DataGridView3.Item(5, DataGridView3.CurrentRow.Index).Value
@@ -130,22 +135,34 @@ Partial Public Class Noleggio
         ' row, because Read's result is not checked before reading items.
         objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
         Dim reader As OleDbDataReader = objCommand.ExecuteReader
-        reader.Read()
-        Dim nome As String = reader.Item(1)
-        Dim console As String = reader.Item(2)
-        Dim tipo As String = reader.Item(3)
-        Dim piattaforma As String = reader.Item(4)
-        Dim capacita As String = reader.Item(5)
-        Dim codice As String = reader.Item(6)
-        Dim foto As String = reader.Item(7)
-        Dim idProdotto As Integer = CInt(reader.Item(8))
-        reader.Close()
+        Dim foto As String = ""
+        Try
+            reader.Read()
+            Dim nome As String = reader.Item(1)
+            Dim console As String = reader.Item(2)
+            Dim tipo As String = reader.Item(3)
+            Dim piattaforma As String = reader.Item(4)
+            Dim capacita As String = reader.Item(5)
+            Dim codice As String = reader.Item(6)
+            foto = reader.Item(7)
+            Dim idProdotto As Integer = CInt(reader.Item(8))
+        Finally
+            reader.Close()
+        End Try
         ' A missing photo file falls back to the placeholder image from ArcImg.
+        Dim precedente As Image = fotoNoleggioCaricata
+        fotoNoleggioCaricata = Nothing
         If File.Exists(foto) Then
-            PictureBoxImg.Image = Image.FromFile(foto)
+            Using fs As New FileStream(foto, FileMode.Open, FileAccess.Read)
+                Using img As Image = Image.FromStream(fs)
+                    fotoNoleggioCaricata = New Bitmap(img)
+                End Using
+            End Using
+            PictureBoxImg.Image = fotoNoleggioCaricata
         Else
             PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
         End If
+        If precedente IsNot Nothing Then precedente.Dispose()
 
         TextBox8.Text = DataGridView3.Item(4, DataGridView3.CurrentRow.Index).Value
         'INZIO RICAVA DATI CLIENTE DA DATABASE
@@ -155,11 +172,14 @@ Partial Public Class Noleggio
         ' reads throw.
         objCommand2.Parameters.AddWithValue("?", CInt(TextBox8.Text))
         Dim reader2 As OleDbDataReader = objCommand2.ExecuteReader
-        reader2.Read()
-        TextBox2.Text = reader2.Item(1) & " " & reader2.Item(2) & " " & reader2.Item(3)
-        TextBox1.Text = reader2.Item(4)
-        TextBox11.Text = reader2.Item(17)
-        reader2.Close()
+        Try
+            reader2.Read()
+            TextBox2.Text = reader2.Item(1) & " " & reader2.Item(2) & " " & reader2.Item(3)
+            TextBox1.Text = reader2.Item(4)
+            TextBox11.Text = reader2.Item(17)
+        Finally
+            reader2.Close()
+        End Try
         'FINE RICAVA DATI CLIENTE DA DATABASE
     End Sub
 
