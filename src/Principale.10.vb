@@ -28,7 +28,7 @@ Partial Public Class Principale
         ' Microsoft.Jet.OLEDB.4.0 is only available to 32-bit processes, so the program has to run
         ' as x86 for this connection to open. TextBox5 must already hold the database file path,
         ' and its text goes into the connection string exactly as typed.
-        Dim DC1 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
+        Using DC1 As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
         Try
             If DC1.State = ConnectionState.Closed Then
                 DC1.Open()
@@ -1047,6 +1047,7 @@ Partial Public Class Principale
             End If
         End Try
 
+        End Using
 
     End Sub
 
