@@ -37,7 +37,7 @@ Partial Public Class Principale
 
         Catch ex As Exception
             ' The Catch block has no handler of its own. If the create, select or insert fails
-            ' here, the exception goes to the caller and the connection stays open.
+            ' here, the exception goes to the caller and the Finally block closes the connection.
             If sourceConnection.State = ConnectionState.Closed Then
                 sourceConnection.Open()
             End If
@@ -47,6 +47,8 @@ Partial Public Class Principale
             Dim mycommand2 As New OleDbCommand(sqlCreate, sourceConnection)
             ' The create statement returns no value. The call is used only to run it.
             Dim mydataadapter2 As OleDbDataAdapter = mycommand2.ExecuteScalar
+            ' A fill that does not complete removes the table, so the next run builds it again.
+            Try
             sqlCreate = "SELECT count(*) FROM RicevuteFiscali"
             Dim mycommand As New OleDbCommand(sqlCreate, sourceConnection)
             Dim myreader As OleDbDataReader
@@ -66,12 +68,11 @@ Partial Public Class Principale
                 ' count and this select.
                 For i As Integer = 0 To (numera - 1)
                     myreader2.Read()
-                    ' Giorno, Mese and Anno are joined day first into a string such as
-                    ' "16/9/2011", which Visual Basic converts to a Date using the current
-                    ' culture.
-                    Dim data1 As Date = myreader2(1) & "/" & myreader2(2) & "/" & myreader2(3)
-                    Dim data2 As Object = "17/09/2011"
-                    ' The cutoff is also a string, converted the same way for the comparison. A
+                    ' Giorno, Mese and Anno are taken as day, month and year to build a Date,
+                    ' independent of the current culture.
+                    Dim data1 As Date = New Date(CInt(myreader2(3)), CInt(myreader2(2)), CInt(myreader2(1)))
+                    Dim data2 As Object = New Date(2011, 9, 17)
+                    ' The cutoff is also a Date, built the same way for the comparison. A
                     ' date of 16/9/2011 is earlier and gets 20 in IVA4, while 17/9/2011 is not
                     ' earlier and gets 21. IVA1 to IVA3 are always 0, 4 and 10.
                     If data1 < data2 Then
@@ -85,6 +86,15 @@ Partial Public Class Principale
                 Next
                 myreader2.Close()
             End If
+            Catch
+                Dim dropCommand As New OleDbCommand("DROP TABLE IvaRicFisc", sourceConnection)
+                dropCommand.ExecuteScalar()
+                Throw
+            End Try
+            If sourceConnection.State = ConnectionState.Open Then
+                sourceConnection.Close()
+            End If
+        Finally
             If sourceConnection.State = ConnectionState.Open Then
                 sourceConnection.Close()
             End If
@@ -139,10 +149,9 @@ Partial Public Class Principale
                 ' match the rows the select returns.
                 For i As Integer = 0 To (numera - 1)
                     myreader2.Read()
-                    ' Uses the same day-first date string and the same 17/09/2011 cutoff as for
-                    ' receipts.
-                    Dim data1 As Date = myreader2(1) & "/" & myreader2(2) & "/" & myreader2(3)
-                    Dim data2 As Object = "17/09/2011"
+                    ' Builds the date and the 17/09/2011 cutoff the same way as for receipts.
+                    Dim data1 As Date = New Date(CInt(myreader2(3)), CInt(myreader2(2)), CInt(myreader2(1)))
+                    Dim data2 As Object = New Date(2011, 9, 17)
                     If data1 < data2 Then
                         sqlCreate = "INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (?,0,4,10,20)"
                     Else
@@ -218,8 +227,8 @@ Partial Public Class Principale
                     myreader2.Read()
                     ' Invoices dated before 17/09/2011 get 20 in IVA4 and the rest get 21, so one
                     ' invoice ID gives exactly one IvaFatture row.
-                    Dim data1 As Date = myreader2(1) & "/" & myreader2(2) & "/" & myreader2(3)
-                    Dim data2 As Object = "17/09/2011"
+                    Dim data1 As Date = New Date(CInt(myreader2(3)), CInt(myreader2(2)), CInt(myreader2(1)))
+                    Dim data2 As Object = New Date(2011, 9, 17)
                     If data1 < data2 Then
                         sqlCreate = "INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (?,0,4,10,20)"
                     Else
