@@ -341,7 +341,9 @@ Partial Public Class Principale
                 MyConnection.Close()
             End If
         Catch ex As Exception
-
+            If MyConnection.State = ConnectionState.Open Then
+                MyConnection.Close()
+            End If
         End Try
     End Sub
 
@@ -803,6 +805,10 @@ Partial Public Class Principale
             ccmd1.ExecuteScalar()
 
 
+            If MyConnection.State = ConnectionState.Open Then
+                MyConnection.Close()
+            End If
+        Finally
             If MyConnection.State = ConnectionState.Open Then
                 MyConnection.Close()
             End If
