@@ -105,7 +105,7 @@ Partial Public Class Principale
             ' binding.
             If rowstotal > 0 Then
 
-                SQL1 = "SELECT Piva,CF FROM DatiFatture"
+                SQL1 = "SELECT Piva,CF FROM DatiFatture WHERE Piva<>'-' OR CF<>'-'"
                 cmd = New MySqlCommand(SQL1, CI)
                 Dim reader2 As MySqlDataReader
                 reader2 = cmd.ExecuteReader()
@@ -314,6 +314,8 @@ Partial Public Class Principale
             If CI.State = ConnectionState.Open Then
                 CI.Close()
             End If
+        Finally
+            CI.Dispose()
         End Try
 
     End Sub
