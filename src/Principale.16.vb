@@ -5,7 +5,7 @@ Partial Public Class Principale
 
     ''' <summary>
     ''' Creates the flyer register table VolantiniTot if it is missing. The table counts as missing
-    ''' whenever the count query throws.
+    ''' when the count query reports that it does not exist.
     ''' </summary>
     Private Sub iTabVolantiniTot()
         Dim mysqlConn As MySqlConnection
@@ -28,9 +28,9 @@ Partial Public Class Principale
             If mysqlConn.State = ConnectionState.Open Then
                 mysqlConn.Close()
             End If
-        Catch ex As Exception
-            ' If the first Open failed, this Open throws again and the exception leaves the
-            ' method.
+        Catch ex As MySqlException When ex.Number = MySqlErrorCode.NoSuchTable
+            ' The connection is normally still open here; it is reopened only if it has
+            ' closed.
             If mysqlConn.State = ConnectionState.Closed Then
                 mysqlConn.Open()
             End If
@@ -41,6 +41,8 @@ Partial Public Class Principale
             If mysqlConn.State = ConnectionState.Open Then
                 mysqlConn.Close()
             End If
+        Finally
+            mysqlConn.Dispose()
         End Try
     End Sub
     ''' <summary>
