@@ -21,6 +21,7 @@ Partial Public Class Principale
         Dim mySQLConnectioni As New MySqlConnection("Data Source=" & TextBoxiIndirizzo.Text & ";Database=" & TextBoxiDatabase.Text & ";User=" & TextBoxiUser.Text & ";Password=" & TextBoxiPassword.Text & ";Connect Timeout=30;")
         Dim sqli As String
         Try
+        Try
             ' The state check keeps Open from being called on a connection that is already open,
             ' which would throw.
             If mySQLConnectioni.State = ConnectionState.Closed Then
@@ -883,6 +884,9 @@ Partial Public Class Principale
             End If
         End Try
         'End Tabelle Fattura PA
+        Finally
+            mySQLConnectioni.Dispose()
+        End Try
 
     End Sub
 
