@@ -51,13 +51,8 @@ Partial Public Class Principale
             End If
             'MODIFICO DATABASE
             Dim ScriptMySQLCreaTabella As String
-            ' Peso has to be added first. If a later ALTER throws, the exception leaves the Catch
-            ' branch, and the remaining conversions are skipped for good because the marker
-            ' already exists.
-            ScriptMySQLCreaTabella = "alter table Movimenti add column Peso VARCHAR(255)"
-            Dim RispostaCreaTabella As MySqlDataAdapter
-            Dim cmdCreaTabella As New MySqlCommand(ScriptMySQLCreaTabella, ConnessioneIN)
-            RispostaCreaTabella = cmdCreaTabella.ExecuteScalar
+            ' Peso is added last. If an earlier ALTER throws, the marker is still missing, so the
+            ' conversions run again on the next startup.
 
             ' Changes the quantity columns from int to double so that fractional quantities can be
             ' stored, for example 0.5 kg instead of 0 or 1.
@@ -86,6 +81,15 @@ Partial Public Class Principale
             Dim RispostaCreaTabella3 As MySqlDataAdapter
             Dim cmdCreaTabella3 As New MySqlCommand(ScriptMySQLCreaTabella, ConnessioneIN)
             RispostaCreaTabella3 = cmdCreaTabella3.ExecuteScalar
+
+            ScriptMySQLCreaTabella = "alter table Movimenti add column Peso VARCHAR(255)"
+            Dim RispostaCreaTabella As MySqlDataAdapter
+            Dim cmdCreaTabella As New MySqlCommand(ScriptMySQLCreaTabella, ConnessioneIN)
+            RispostaCreaTabella = cmdCreaTabella.ExecuteScalar
+            If ConnessioneIN.State = ConnectionState.Open Then
+                ConnessioneIN.Close()
+            End If
+        Finally
             If ConnessioneIN.State = ConnectionState.Open Then
                 ConnessioneIN.Close()
             End If
@@ -95,7 +99,7 @@ Partial Public Class Principale
     End Sub
 
     ''' <summary>
-    ''' This routine has no Try block, so a failed connection or statement goes straight to the
+    ''' This routine has no Catch block, so a failed connection or statement goes straight to the
     ''' caller. It runs in full on every call. Each UPDATE changes only empty strings, so running it
     ''' again changes nothing.
     ''' </summary>
@@ -113,17 +117,20 @@ Partial Public Class Principale
         If Connessione.State = ConnectionState.Closed Then
             Connessione.Open()
         End If
-        'MODIFICO DATABASE
-        ScriptMySQLCreaTabella = "UPDATE Merce SET Campo2='0,00' WHERE Campo2=''"
-        cmdCreaTabella = New MySqlCommand(ScriptMySQLCreaTabella, Connessione)
-        RispostaCreaTabella = cmdCreaTabella.ExecuteScalar
-        'MODIFICO DATABASE
-        ScriptMySQLCreaTabella = "UPDATE Merce SET Campo7='0,00' WHERE Campo7=''"
-        cmdCreaTabella2 = New MySqlCommand(ScriptMySQLCreaTabella, Connessione)
-        RispostaCreaTabella2 = cmdCreaTabella2.ExecuteScalar
-        If Connessione.State = ConnectionState.Open Then
-            Connessione.Close()
-        End If
+        Try
+            'MODIFICO DATABASE
+            ScriptMySQLCreaTabella = "UPDATE Merce SET Campo2='0,00' WHERE Campo2=''"
+            cmdCreaTabella = New MySqlCommand(ScriptMySQLCreaTabella, Connessione)
+            RispostaCreaTabella = cmdCreaTabella.ExecuteScalar
+            'MODIFICO DATABASE
+            ScriptMySQLCreaTabella = "UPDATE Merce SET Campo7='0,00' WHERE Campo7=''"
+            cmdCreaTabella2 = New MySqlCommand(ScriptMySQLCreaTabella, Connessione)
+            RispostaCreaTabella2 = cmdCreaTabella2.ExecuteScalar
+        Finally
+            If Connessione.State = ConnectionState.Open Then
+                Connessione.Close()
+            End If
+        End Try
 
     End Sub
 
@@ -282,7 +289,16 @@ Partial Public Class Principale
             ScriptMySQLCreaTabella = "alter table MercePrenotata add column RitirataSINO VarChar(2) default 'NO'"
             Dim RispostaCreaTabella As MySqlDataAdapter
             Dim cmdCreaTabella As New MySqlCommand(ScriptMySQLCreaTabella, ConnessioneIN)
-            RispostaCreaTabella = cmdCreaTabella.ExecuteScalar
+            Dim SINOPresente As Boolean = True
+            Try
+                Dim cmdProva As New MySqlCommand("SELECT count(RitirataSINO) FROM MercePrenotata", ConnessioneIN)
+                cmdProva.ExecuteScalar()
+            Catch exSINO As Exception
+                SINOPresente = False
+            End Try
+            If Not SINOPresente Then
+                RispostaCreaTabella = cmdCreaTabella.ExecuteScalar
+            End If
 
             ScriptMySQLCreaTabella = "alter table MercePrenotata add column Ritirata date"
             Dim RispostaCreaTabella2 As MySqlDataAdapter
