@@ -107,7 +107,7 @@ Partial Public Class Principale
             End If
             If CMySQLConnection.State = ConnectionState.Open Then CMySQLConnection.Close()
         Catch ex As Exception
-
+            If CMySQLConnection.State = ConnectionState.Open Then CMySQLConnection.Close()
         End Try
     End Sub
 
@@ -156,9 +156,10 @@ Partial Public Class Principale
             k = Lettore(0)
             Lettore.Close()
             ' Rates are filled in only when the table has just been created, so a later start
-            ' never adds duplicate rows. If this fill stops partway, the table already exists and
-            ' the rows still missing are never added on a later run.
+            ' never adds duplicate rows. If this fill stops partway, the table is dropped so that a
+            ' later run creates and fills it again.
             If k > 0 Then
+              Try
                 CMySQL = "SELECT ID,Giorno,Mese,Anno FROM Preventivi"
                 ComandoOrdinazioni = New MySqlCommand(CMySQL, CMySQLConnection)
                 LettoreOrdinazioni = ComandoOrdinazioni.ExecuteReader()
@@ -172,12 +173,10 @@ Partial Public Class Principale
                 ' rows. The return value of Read() is never checked.
                 For i = 0 To k - 1
                     LettoreOrdinazioni.Read()
-                    ' The day/month/year string is converted to a Date using the current culture.
-                    ' For example, Giorno=5, Mese=3, Anno=2012 gives "5/3/2012", which is March 5
-                    ' only under a day-first culture. Under a month-first culture, day and month
-                    ' swap, and days above 12 make the conversion throw.
-                    DataF = LettoreOrdinazioni(1) & "/" & LettoreOrdinazioni(2) & "/" & LettoreOrdinazioni(3)
-                    DataR = "17/09/2011"
+                    ' The Date is built from Anno, Mese and Giorno whatever the current culture.
+                    ' For example, Giorno=5, Mese=3, Anno=2012 gives March 5.
+                    DataF = New Date(CInt(LettoreOrdinazioni(3)), CInt(LettoreOrdinazioni(2)), CInt(LettoreOrdinazioni(1)))
+                    DataR = New Date(2011, 9, 17)
                     ' The comparison is strict, so a document dated exactly on the DataR cutoff
                     ' gets the 21 rate. Only earlier documents keep 20. The other three rates are
                     ' the same either way.
@@ -194,6 +193,13 @@ Partial Public Class Principale
                 Next
                 CMySQLConnectionScrittura.Close()
                 LettoreOrdinazioni.Close()
+              Catch
+                If CMySQLConnectionScrittura IsNot Nothing Then CMySQLConnectionScrittura.Close()
+                If LettoreOrdinazioni IsNot Nothing AndAlso Not LettoreOrdinazioni.IsClosed Then LettoreOrdinazioni.Close()
+                Comando = New MySqlCommand("drop table IvaPreventivi", CMySQLConnection)
+                Comando.ExecuteNonQuery()
+                Throw
+              End Try
             End If
             If CMySQLConnection.State = ConnectionState.Open Then CMySQLConnection.Close()
         End Try
@@ -239,6 +245,7 @@ Partial Public Class Principale
             k = Lettore(0)
             Lettore.Close()
             If k > 0 Then
+              Try
                 CMySQL = "SELECT ID,Giorno,Mese,Anno FROM Ordinazioni"
                 ComandoOrdinazioni = New MySqlCommand(CMySQL, CMySQLConnection)
                 LettoreOrdinazioni = ComandoOrdinazioni.ExecuteReader()
@@ -246,10 +253,9 @@ Partial Public Class Principale
                 CMySQLConnectionScrittura.Open()
                 For i = 0 To k - 1
                     LettoreOrdinazioni.Read()
-                    ' Same culture-dependent conversion from day/month/year as for quotes. Days
-                    ' above 12 throw under a month-first culture.
-                    DataF = LettoreOrdinazioni(1) & "/" & LettoreOrdinazioni(2) & "/" & LettoreOrdinazioni(3)
-                    DataR = "17/09/2011"
+                    ' Same conversion from day, month and year as for quotes.
+                    DataF = New Date(CInt(LettoreOrdinazioni(3)), CInt(LettoreOrdinazioni(2)), CInt(LettoreOrdinazioni(1)))
+                    DataR = New Date(2011, 9, 17)
                     If DataF < DataR Then
                         CMySQL = "INSERT INTO IvaOrdinazioni (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (@IDFattura,0,4,10,20)"
                     Else
@@ -261,6 +267,13 @@ Partial Public Class Principale
                 Next
                 CMySQLConnectionScrittura.Close()
                 LettoreOrdinazioni.Close()
+              Catch
+                If CMySQLConnectionScrittura IsNot Nothing Then CMySQLConnectionScrittura.Close()
+                If LettoreOrdinazioni IsNot Nothing AndAlso Not LettoreOrdinazioni.IsClosed Then LettoreOrdinazioni.Close()
+                Comando = New MySqlCommand("drop table IvaOrdinazioni", CMySQLConnection)
+                Comando.ExecuteNonQuery()
+                Throw
+              End Try
             End If
             If CMySQLConnection.State = ConnectionState.Open Then CMySQLConnection.Close()
         End Try
@@ -305,6 +318,7 @@ Partial Public Class Principale
             k = Lettore(0)
             Lettore.Close()
             If k > 0 Then
+              Try
                 CMySQL = "SELECT ID,Giorno,Mese,Anno FROM RicevuteFiscali"
                 ComandoOrdinazioni = New MySqlCommand(CMySQL, CMySQLConnection)
                 LettoreOrdinazioni = ComandoOrdinazioni.ExecuteReader()
@@ -313,9 +327,9 @@ Partial Public Class Principale
                 For i = 0 To k - 1
                     LettoreOrdinazioni.Read()
                     ' The date is built from Giorno, Mese and Anno of RicevuteFiscali, with the
-                    ' same parsing rules as for quotes.
-                    DataF = LettoreOrdinazioni(1) & "/" & LettoreOrdinazioni(2) & "/" & LettoreOrdinazioni(3)
-                    DataR = "17/09/2011"
+                    ' same conversion as for quotes.
+                    DataF = New Date(CInt(LettoreOrdinazioni(3)), CInt(LettoreOrdinazioni(2)), CInt(LettoreOrdinazioni(1)))
+                    DataR = New Date(2011, 9, 17)
                     If DataF < DataR Then
                         CMySQL = "INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (@IDFattura,0,4,10,20)"
                     Else
@@ -327,6 +341,13 @@ Partial Public Class Principale
                 Next
                 CMySQLConnectionScrittura.Close()
                 LettoreOrdinazioni.Close()
+              Catch
+                If CMySQLConnectionScrittura IsNot Nothing Then CMySQLConnectionScrittura.Close()
+                If LettoreOrdinazioni IsNot Nothing AndAlso Not LettoreOrdinazioni.IsClosed Then LettoreOrdinazioni.Close()
+                Comando = New MySqlCommand("drop table IvaRicFisc", CMySQLConnection)
+                Comando.ExecuteNonQuery()
+                Throw
+              End Try
             End If
             If CMySQLConnection.State = ConnectionState.Open Then CMySQLConnection.Close()
         End Try
@@ -371,6 +392,7 @@ Partial Public Class Principale
             k = Lettore(0)
             Lettore.Close()
             If k > 0 Then
+              Try
                 CMySQL = "SELECT ID,Giorno,Mese,Anno FROM FattureR"
                 ComandoOrdinazioni = New MySqlCommand(CMySQL, CMySQLConnection)
                 LettoreOrdinazioni = ComandoOrdinazioni.ExecuteReader()
@@ -380,8 +402,8 @@ Partial Public Class Principale
                     LettoreOrdinazioni.Read()
                     ' Received invoices are dated by the same Giorno, Mese and Anno fields,
                     ' compared strictly against DataR.
-                    DataF = LettoreOrdinazioni(1) & "/" & LettoreOrdinazioni(2) & "/" & LettoreOrdinazioni(3)
-                    DataR = "17/09/2011"
+                    DataF = New Date(CInt(LettoreOrdinazioni(3)), CInt(LettoreOrdinazioni(2)), CInt(LettoreOrdinazioni(1)))
+                    DataR = New Date(2011, 9, 17)
                     If DataF < DataR Then
                         CMySQL = "INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (@IDFattura,0,4,10,20)"
                     Else
@@ -393,6 +415,13 @@ Partial Public Class Principale
                 Next
                 CMySQLConnectionScrittura.Close()
                 LettoreOrdinazioni.Close()
+              Catch
+                If CMySQLConnectionScrittura IsNot Nothing Then CMySQLConnectionScrittura.Close()
+                If LettoreOrdinazioni IsNot Nothing AndAlso Not LettoreOrdinazioni.IsClosed Then LettoreOrdinazioni.Close()
+                Comando = New MySqlCommand("drop table IvaFattureR", CMySQLConnection)
+                Comando.ExecuteNonQuery()
+                Throw
+              End Try
             End If
             If CMySQLConnection.State = ConnectionState.Open Then CMySQLConnection.Close()
         End Try
