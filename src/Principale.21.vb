@@ -34,6 +34,12 @@ Partial Public Class Principale
             If DBConn.State = ConnectionState.Closed Then
                 DBConn.Open()
             End If
+            Sql = "create table TabPrivacy (ID int primary key, DPS text)"
+            Dim CMD As MySqlCommand = New MySqlCommand(Sql, DBConn)
+            Dim Rs As MySqlDataAdapter = CMD.ExecuteScalar
+            Sql = "INSERT INTO TabPrivacy (ID,DPS ) VALUES (0,'20111024')"
+            Dim CMD2 As MySqlCommand = New MySqlCommand(Sql, DBConn)
+            Dim Rs2 As MySqlDataAdapter = CMD2.ExecuteScalar
             Sql = "SELECT count(*) FROM Utente"
             Dim comandoC As MySqlCommand = New MySqlCommand(Sql, DBConn)
             Dim rcdset As MySqlDataReader = comandoC.ExecuteReader
@@ -75,13 +81,6 @@ Partial Public Class Principale
                 Next
             End If
 
-
-            Sql = "create table TabPrivacy (ID int primary key, DPS text)"
-            Dim CMD As MySqlCommand = New MySqlCommand(Sql, DBConn)
-            Dim Rs As MySqlDataAdapter = CMD.ExecuteScalar
-            Sql = "INSERT INTO TabPrivacy (ID,DPS ) VALUES (0,'20111024')"
-            Dim CMD2 As MySqlCommand = New MySqlCommand(Sql, DBConn)
-            Dim Rs2 As MySqlDataAdapter = CMD2.ExecuteScalar
             If DBConn.State = ConnectionState.Open Then
                 DBConn.Close()
             End If
@@ -195,6 +194,9 @@ Partial Public Class Principale
             End If
         Catch ex As Exception
             'la tabella non è stata ancora creata
+            If DBConn.State = ConnectionState.Open Then
+                DBConn.Close()
+            End If
         End Try
     End Sub
     Private Sub iTabAGG()
