@@ -52,8 +52,9 @@ Partial Public Class Principale
             stringasql = "alter table Ordinazioni add column Confermato VARCHAR(255) default 'NO'"
             comandosql = New MySqlCommand(stringasql, Connessione)
             ' Errors from the ALTER, or from any statement after it, are not caught in this
-            ' method. They leave the method with the connection still open.
+            ' method. They leave the method after the Finally block closes the connection.
             Dim da As MySqlDataAdapter = comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -96,6 +97,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Fornitori SET NomeMerce=RagioneSociale"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -149,6 +151,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Visite SET Sistema=' '"
             comandosql = New MySqlCommand(stringasql, Connessione)
             reader = comandosql.ExecuteReader()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -193,6 +196,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Visite SET DataControllo=Data"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -237,6 +241,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Scadenzario SET LAC=0"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -267,6 +272,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Scadenzario SET VISITA=0"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -294,6 +300,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Scadenzario SET Buste=0"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -342,6 +349,7 @@ Partial Public Class Principale
             stringasqlIns = "INSERT INTO TABNumeroAssistenza (ID,NumeroAssistenza) VALUES (0,1000000)"
             comandosqlIns = New MySqlCommand(stringasqlIns, Connessione)
             Dim DaIns As MySqlDataAdapter = comandosqlIns.ExecuteScalar()
+        Finally
             If Connessione.State = System.Data.ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -384,6 +392,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Fatture SET MarchioCE='NO'"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -427,6 +436,7 @@ Partial Public Class Principale
             stringasql = "UPDATE Fatture SET Numerazione=' '"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -471,6 +481,7 @@ Partial Public Class Principale
             stringasql = "UPDATE ContenutoFattura SET Prez3=PrezzoUni"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -501,6 +512,7 @@ Partial Public Class Principale
             stringasql = "UPDATE ContenutoFatturaR SET Prez3=PrezzoUni"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -528,6 +540,7 @@ Partial Public Class Principale
             stringasql = "UPDATE ContenutoRicevutaFiscale SET Prez3=PrezzoUni"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -555,6 +568,7 @@ Partial Public Class Principale
             stringasql = "UPDATE ContenutoOrdinazione SET Prez3=PrezzoUni"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
@@ -582,6 +596,7 @@ Partial Public Class Principale
             stringasql = "UPDATE ContenutoPreventivo SET Prez3=PrezzoUni"
             comandosql = New MySqlCommand(stringasql, Connessione)
             comandosql.ExecuteScalar()
+        Finally
             If Connessione.State = ConnectionState.Open Then
                 Connessione.Close()
             End If
