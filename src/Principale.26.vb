@@ -364,10 +364,12 @@ AvantiC:
             System.Diagnostics.Process.Start(Application.StartupPath + "/TORVALIOAssistenza.exe", "open")
 
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+            Dim objConnection202 As OleDbConnection = Nothing
+            Try
             ' The log entry is written through a second connection built from the database path in
             ' TextBox5.
             Dim strConnString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False"
-            Dim objConnection202 As New OleDbConnection(strConnString)
+            objConnection202 = New OleDbConnection(strConnString)
             If objConnection202.State = ConnectionState.Closed Then objConnection202.Open()
 
             Dim sql As String
@@ -388,10 +390,11 @@ AvantiC:
             End If
             objCmd = New OleDbCommand(sql, objConnection202)
             objAdapter = objCmd.ExecuteScalar
-            ' Both connections are closed only when no earlier line throws. There is no error
-            ' handling in this method.
+            Finally
+            ' Both connections are closed even when an earlier line throws.
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
-            If objConnection202.State = ConnectionState.Open Then objConnection202.Close()
+            If objConnection202 IsNot Nothing AndAlso objConnection202.State = ConnectionState.Open Then objConnection202.Close()
+            End Try
 
         End If
     End Sub
