@@ -38,13 +38,13 @@ Partial Public Class Principale
         Dim objReader As OleDbDataReader
         ' Jet date literals between # signs are always read month first, whatever the regional
         ' settings, so the parts are joined as month/day/year.
-        Data1_Ok = "Data1<#" & Date.Today.Month & "/" & Date.Today.AddDays(1).Day & "/" & Date.Today.Year & "#"
+        Data1_Ok = "Data1<#" & Date.Today.AddDays(1).Month & "/" & Date.Today.AddDays(1).Day & "/" & Date.Today.AddDays(1).Year & "#"
         Ora1_Ok = "Ora1<" & DateTime.Now.AddHours(1).Hour
         Min1_Ok = "Min1<" & DateTime.Now.AddMinutes(1).Minute
         ' Alarm times are compared as minutes since midnight. For example, at 9:30 the limit is 31
         ' + 9*60 = 571, so an alarm set for 9:30 (570) counts as due.
-        controllo1_Ok = "(Min1+(Ora1*60))<" & Int(Date.Now.AddMinutes(1).Minute) + Int(Date.Now.Hour) * 60
-        Riga1 = "SELECT count(*) FROM Allarme WHERE (OK=1 AND ((" & Data1_Ok & ") AND (" & Data1_Ok & " AND " & controllo1_Ok & ")))"
+        controllo1_Ok = "(Min1+(Ora1*60))<" & Int(Date.Now.Minute) + 1 + Int(Date.Now.Hour) * 60
+        Riga1 = "SELECT count(*) FROM Allarme WHERE (OK=1 AND ((Data1<#" & Date.Today.Month & "/" & Date.Today.Day & "/" & Date.Today.Year & "#) OR (" & Data1_Ok & " AND " & controllo1_Ok & ")))"
         objCommand = New OleDbCommand(Riga1, objConnection)
         objReader = objCommand.ExecuteReader()
         objReader.Read()
@@ -66,7 +66,7 @@ Partial Public Class Principale
 
         ' Unlike the first query, this one also counts any alarm with Data1 after today, whatever
         ' its OK value. A non-zero result keeps the menu icon blinking.
-        Riga1 = "SELECT count(*) FROM Allarme WHERE ((OK=1 AND ((" & Data1_Ok & ") AND (" & Data1_Ok & " AND " & controllo1_Ok & "))) OR " & Data1_Oggi & " )"
+        Riga1 = "SELECT count(*) FROM Allarme WHERE ((OK=1 AND ((Data1<#" & Date.Today.Month & "/" & Date.Today.Day & "/" & Date.Today.Year & "#) OR (" & Data1_Ok & " AND " & controllo1_Ok & "))) OR " & Data1_Oggi & " )"
         objCommand = New OleDbCommand(Riga1, objConnection)
         objReader = objCommand.ExecuteReader()
         objReader.Read()
@@ -113,8 +113,8 @@ MYERR:
 
         Else
             ConnessioneInternet()
-            ' Only states 81, 18 and 82 allow the download. The SMS file checks also accept 86.
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            ' Only a modem or LAN connection allows the download, as in the SMS file checks.
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 ' A second call while a download is running starts nothing new.
                 If Me.BackgroundWorker2.IsBusy <> True Then
                     Me.BackgroundWorker2.RunWorkerAsync()
@@ -451,7 +451,7 @@ MYERR:
 
             Else
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     downloadSMS1()
                 Else
                     ' When TextBoxSMS is not "1", a missing file that cannot be downloaded is
@@ -467,7 +467,7 @@ MYERR:
 
             Else
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     downloadSMS2()
                 Else
                     If TextBoxSMS.Text = "1" Then
@@ -481,7 +481,7 @@ MYERR:
 
             Else
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     downloadSMS3()
                 Else
                     If TextBoxSMS.Text = "1" Then
@@ -510,7 +510,7 @@ MYERR:
 
             Else
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     If Me.BackgroundWorker4.IsBusy <> True Then
                         Me.BackgroundWorker4.RunWorkerAsync()
                     End If
@@ -526,7 +526,7 @@ MYERR:
 
             Else
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     If Me.BackgroundWorker5.IsBusy <> True Then
                         Me.BackgroundWorker5.RunWorkerAsync()
                     End If
@@ -542,7 +542,7 @@ MYERR:
 
             Else
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     If Me.BackgroundWorker6.IsBusy <> True Then
                         Me.BackgroundWorker6.RunWorkerAsync()
                     End If
