@@ -503,9 +503,10 @@ Partial Public Class Principale
                         myQuery = "SELECT Data FROM Operazioni ORDER BY ID"
                         Dim myCommand10 As New OleDbCommand(myQuery, objConnectionSERVER)
                         Dim myReader10 As OleDbDataReader = myCommand10.ExecuteReader()
-                        myReader10.Read()
+                        Dim haRighe As Boolean = myReader10.Read()
 
-                        Dim dataLast As Date = myReader10.Item(0)
+                        Dim dataLast As Date
+                        If haRighe Then dataLast = myReader10.Item(0)
                         myReader10.Close()
 
                         If objConnectionSERVER.State = ConnectionState.Open Then
@@ -515,9 +516,11 @@ Partial Public Class Principale
                         ' The date is written as month/day/year, the order Jet reads in SQL date
                         ' literals. For example, day 7 of month 3 becomes '3/7/' followed by the
                         ' year.
-                        myQuery = "UPDATE DatiSoftware SET DataInstall='" & dataLast.Month & "/" & dataLast.Day & "/" & dataLast.Year & "' WHERE ID=0"
-                        Dim myCommand11 As New OleDbCommand(myQuery, objConnection)
-                        Dim myReader11 As OleDbDataAdapter = myCommand11.ExecuteScalar()
+                        If haRighe Then
+                            myQuery = "UPDATE DatiSoftware SET DataInstall='" & dataLast.Month & "/" & dataLast.Day & "/" & dataLast.Year & "' WHERE ID=0"
+                            Dim myCommand11 As New OleDbCommand(myQuery, objConnection)
+                            Dim myReader11 As OleDbDataAdapter = myCommand11.ExecuteScalar()
+                        End If
 
                         MsgBox("Postazione impostata come CLIENT." & Chr(13) & "Il software sarà riavviato per rendere effettive le modifiche.", MsgBoxStyle.Information)
                         ' The new instance starts before this one closes, so it picks up the
@@ -623,6 +626,7 @@ Partial Public Class Principale
 
         myDate = DateTime.Now.Date
         mes = "Compleanni di oggi " & DateTime.Now.ToString.Substring(0, 10) & " :" & Chr(13) & Chr(13)
+        Dim lunghezzaIntestazione As Integer = mes.Length
 
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -649,12 +653,11 @@ Partial Public Class Principale
                 myReader5.Read()
                 myPass = myReader5.Item(5)
 
-                ' Which stored part is matched against today's month depends on whether the
-                ' month/day/year text parses under the current culture. When it parses, the stored
-                ' day is compared with today's month and the stored month with today's day.
+                ' Whether or not the month/day/year text parses under the current culture, the
+                ' stored month is compared with today's month and the stored day with today's day.
                 If Date.TryParse(myPass.Month.ToString & "/" & myPass.Day.ToString & "/" & myPass.Year.ToString, dataTest) Then
-                    ggg = myPass.Month
-                    mmm = myPass.Day
+                    mmm = myPass.Month
+                    ggg = myPass.Day
                 Else
                     mmm = myPass.Month
                     ggg = myPass.Day
@@ -671,9 +674,10 @@ Partial Public Class Principale
                 End If
 
             Next
+            Dim conNomi As Boolean = mes.Length > lunghezzaIntestazione
             mes = mes & Chr(13) & "Tanti Auguri anche da TORVALIO!"
 
-            If mes.Length > 62 Then
+            If conNomi Then
                 MsgBox(mes, vbInformation, "Avviso Compleanni")
             End If
 

@@ -790,4 +790,17 @@ Public Class UtentiTest
         End If
     End Sub
 
+    <Fact>
+    Public Sub Avvio_AllarmeScadutoIeri_NessunAvvisoCompleanniSenzaNomi()
+        Fresco()
+        ' No customer, the demo one included, was born on this day of the year.
+        Esegui("UPDATE Anagrafica SET DataNascita='1980-" & Date.Today.AddMonths(6).ToString("MM") & "-28 00:00:00'")
+        ' A reminder for yesterday at 23:59, still active: it fell due while the program was closed.
+        Esegui("UPDATE Allarme SET OK=1,Ora1=23,Min1=59,Data1='" & Date.Today.AddDays(-1).ToString("yyyy-MM-dd") & " 00:00:00' WHERE ID=0")
+        Avvia()
+        Dim m = Messaggi()
+        Assert.Contains("ATTENZIONE!!!" & vbCr & "Ci sono degli allarmi che sono scaduti mentre il software non era attivo!", m)
+        Assert.DoesNotContain(m, Function(t) t.StartsWith("Compleanni di oggi"))
+    End Sub
+
 End Class
