@@ -165,7 +165,7 @@ Partial Public Class Principale
             objConnection.Close()
         End If
         'INSERT LOG
-        Dim objConnection1 As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
+        Using objConnection1 As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
         If objConnection1.State = ConnectionState.Closed Then
             objConnection1.Open()
         End If
@@ -182,6 +182,7 @@ Partial Public Class Principale
         If objConnection1.State = ConnectionState.Open Then
             objConnection1.Close()
         End If
+        End Using
     End Sub
 
     Private Sub PersonalizzaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PersonalizzaToolStripMenuItem.Click
@@ -231,7 +232,7 @@ Partial Public Class Principale
             objConnection.Close()
         End If
         'INSERT LOG
-        Dim objConnection1 As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
+        Using objConnection1 As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
         If objConnection1.State = ConnectionState.Closed Then
             objConnection1.Open()
         End If
@@ -248,6 +249,7 @@ Partial Public Class Principale
         If objConnection1.State = ConnectionState.Open Then
             objConnection1.Close()
         End If
+        End Using
 letscope:
     End Sub
 
