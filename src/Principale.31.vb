@@ -22,6 +22,7 @@ Partial Public Class Principale
         Dim MinOra As String = "(Min1+(Ora1*60))=" & (Date.Now.Minute + (Date.Now.Hour * 60))
 
 
+        Try
         If MyConnectionANT2.State = ConnectionState.Closed Then
             MyConnectionANT2.Open()
         End If
@@ -55,9 +56,11 @@ Partial Public Class Principale
 
         End If
 
-        If MyConnectionANT2.State = ConnectionState.Open Then
+        Finally
+        If MyConnectionANT2.State <> ConnectionState.Closed Then
             MyConnectionANT2.Close()
         End If
+        End Try
 
     End Sub
 
@@ -280,7 +283,7 @@ Partial Public Class Principale
     Private Sub SMSToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SMSToolStripMenuItem.Click
         If ControllaFileSMS() = True Then
             Dim AA1 As String
-            AA1 = Application.StartupPath & "/Sms_Pub.exe"
+            AA1 = """" & Application.StartupPath & "/Sms_Pub.exe"""
             Dim ProcessID As Object = Shell(AA1, vbNormalFocus, False)
         Else
             TextBoxSMS.Text = "0"
