@@ -277,7 +277,7 @@ Partial Public Class Principale
                 cmd2.Parameters.AddWithValue("@TMIDMas", TMIDMas)
                 Dim readerqqq = cmd2.ExecuteScalar()
             Catch ex As Exception
-
+                MsgBox("Punti non assegnati alla Tessera Master." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
             End Try
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
