@@ -90,9 +90,9 @@ Partial Public Class Principale
                 End If
             Next
             dr3.Close()
-            ' Only the Merce pass is written to the file. The first 10 characters keep the date
-            ' part of the culture's date string.
-            File.AppendAllText(Application.StartupPath() & "\CorrezioneCB.txt", "--- Correzione del " & DateTime.Today.Date.ToString.Substring(0, 10) & vbCrLf & testo)
+            ' Only the Merce pass is written to the file. Only the date part of the culture's
+            ' date string is written.
+            File.AppendAllText(Application.StartupPath() & "\CorrezioneCB.txt", "--- Correzione del " & DateTime.Today.ToShortDateString() & vbCrLf & testo)
         End If
 
         ' This runs after the Merce pass, so it only finds Table20 rows that pass did not fill.
@@ -118,8 +118,7 @@ Partial Public Class Principale
                 Dim cmd4 As New OleDbCommand(strsql, objConnection)
                 cmd4.Parameters.AddWithValue("?", Convert.ToString(dr7(0)))
                 Dim dr4 As OleDbDataReader = cmd4.ExecuteReader
-                dr4.Read()
-                testo2 = dr4(0)
+                If dr4.Read() AndAlso Not IsDBNull(dr4(0)) Then testo2 = dr4(0) Else testo2 = ""
                 dr4.Close()
                 ' If Merce already has a code, that code is copied into Table20.
                 If testo2 = "" Then
@@ -219,8 +218,8 @@ Partial Public Class Principale
             ' A mismatching last digit means one step up. From 4000000000006 the next valid code
             ' is 4000000000013 (ref 7, check 3).
             If riferimento = ean(13) Then
-                ' Only Merce is checked for duplicates.
-                If controlloESISTENZA(generato) = 1 Then
+                ' Both Merce and Table20 are checked for duplicates.
+                If controlloESISTENZA(generato) = 1 AndAlso Not esisteInTable20(generato) Then
                     Return generato
                 Else
                     ultimo += 1
@@ -250,6 +249,12 @@ Partial Public Class Principale
         EsistonoGlobali = dr(0)
         dr.Close()
         If EsistonoGlobali > 0 Then Return 0 Else Return 1
+    End Function
+
+    Private Function esisteInTable20(ByVal numero As Object) As Boolean
+        Dim cmd As New OleDbCommand("SELECT count(*) FROM Table20 WHERE CampoA1=?", objConnection)
+        cmd.Parameters.AddWithValue("?", Convert.ToString(numero))
+        Return CInt(cmd.ExecuteScalar()) > 0
     End Function
 
 #End Region
