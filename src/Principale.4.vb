@@ -165,8 +165,6 @@ Partial Public Class Principale
                 INetToolStripMenuItem.Visible = False
                 AggiornaDB()
             End If
-            INetToolStripMenuItem.Visible = False
-            AggiornaDB()
         End If
         '####################   NUMERO VAGGIORNAMENTI PREVISTI ####################
         TextBoxStep05.Text = "1"
@@ -302,6 +300,7 @@ ErrH:
             End If
 
         Catch ex As Exception
+            CnWord.Close()
             Exit Sub
         End Try
 

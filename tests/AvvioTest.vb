@@ -73,4 +73,12 @@ Public Class AvvioTest
            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AvvioServer_MostraLIconaINet()
+        Pronto()
+        AvviaServer()
+        Assert.True(Ui(Function() My.Forms.Principale.INetToolStripMenuItem.Available))
+        Assert.Equal(1L, Server("SELECT count(*) FROM information_schema.tables WHERE table_schema='principale' AND table_name='VolantiniTot'"))
+    End Sub
+
 End Class
