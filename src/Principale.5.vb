@@ -144,15 +144,15 @@ Partial Public Class Principale
                 If TextBoxiSystem.Text = "1" Then
                     If MsgBox("L'esportazione dei dati dal server remoto potrebbe richiedere molto tempo. Proseguire?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         Dim exportCommand As String = String.Concat(New String() {Chr(34) & Application.StartupPath, "\mysqldump.exe",
-                                                                                  Chr(34) & " --user=" & TextBoxiUser.Text, " --password=" & TextBoxiPassword.Text, " --host=" & TextBoxiIndirizzo.Text, " " & TextBoxiDatabase.Text, " -r " & Chr(34) & Application.StartupPath, "\AutoBackup\", nomemdb, Chr(34)})
+                                                                                  Chr(34) & " --user=" & TextBoxiUser.Text, " --password=" & TextBoxiPassword.Text, " --host=" & TextBoxiIndirizzo.Text, " " & TextBoxiDatabase.Text, " -r " & Chr(34) & Application.StartupPath, "\AutoBackup\", nomesql, Chr(34)})
 
                         ' Waits with no time limit until the dump process exits, so the form is
                         ' blocked for the whole export.
                         Shell(exportCommand, AppWinStyle.Hide, True, -1)
 
                         ' If the dump produced the file, nothing else is copied. Otherwise the
-                        ' local database is copied under the same name and OneSave is set.
-                        If File.Exists(Application.StartupPath & "\AutoBackup\" & nomemdb) Then
+                        ' local database is copied under the .mdb name and OneSave is set.
+                        If File.Exists(Application.StartupPath & "\AutoBackup\" & nomesql) Then
 
                         Else
                             If Directory.Exists(Application.StartupPath & "\AutoBackup") Then
@@ -193,11 +193,11 @@ Partial Public Class Principale
             End If
 
             ' Reset on every path that does not throw, including when controlli fails. An
-            ' exception skips this reset and shows nothing.
+            ' exception skips this reset and shows a message.
             ReFunControlli = 0
 
         Catch ex As Exception
-
+            MsgBox("Salvataggio automatico del DataBase non riuscito:" & vbCrLf & ex.Message, vbExclamation)
         End Try
     End Sub
 
@@ -305,6 +305,7 @@ Partial Public Class Principale
             Dim DataTemp, BirthdayDate As DateTime
             Dim MeseBirth, GiornoBirth As Integer
             Dim NomiCompleanni As String = "Compleanni di oggi " & DateTime.Now.ToString.Substring(0, 10) & " :" & Chr(13) & Chr(13)
+            Dim lunghezzaIntestazione As Integer = NomiCompleanni.Length
 
             If conn.State = ConnectionState.Closed Then conn.Open()
             Dim sqlQuery As Object
@@ -337,19 +338,18 @@ Partial Public Class Principale
                     ' stops the scan for every later customer.
                     DataTemp = CDate(Reader2.Item(5))
                     ' The month/day/year string is parsed with the current culture. When it
-                    ' parses, today's month is compared with the stored day and today's day with
-                    ' the stored month. When it fails (for example 15 March gives "3/15/1980",
-                    ' which fails where the day is read first), the stored month and day are
-                    ' compared directly.
+                    ' parses, the stored month and day are compared directly. When it fails (for
+                    ' example 15 March gives "3/15/1980", which fails where the day is read
+                    ' first), the stored month and day are also compared directly.
                     If Date.TryParse((DataTemp.Month.ToString & "/" & DataTemp.Day.ToString & "/" & DataTemp.Year.ToString), BirthdayDate) Then
-                        MeseBirth = DataTemp.Month
-                        GiornoBirth = DataTemp.Day
+                        MeseBirth = DataTemp.Day
+                        GiornoBirth = DataTemp.Month
                     Else
                         GiornoBirth = DataTemp.Month
                         MeseBirth = DataTemp.Day
                     End If
                     ' GiornoBirth is compared with today's month and MeseBirth with today's day,
-                    ' because the branch above may have swapped them.
+                    ' because both branches above store the month in GiornoBirth.
                     If (OggiData.Month = GiornoBirth And OggiData.Day = MeseBirth) Then
                         ' The value in column 1 is shown in parentheses only when something is
                         ' left after trimming trailing spaces.
@@ -360,8 +360,9 @@ Partial Public Class Principale
                         End If
                     End If
                 Next
+                Dim conNomi As Boolean = NomiCompleanni.Length > lunghezzaIntestazione
                 NomiCompleanni = NomiCompleanni & Chr(13) & "Tanti Auguri anche da TORVALIO!"
-                If NomiCompleanni.Length > 62 Then
+                If conNomi Then
                     MsgBox(NomiCompleanni, MsgBoxStyle.Information, "Avviso Compleanni")
                 End If
                 ' The reader is closed only after the message box is dismissed, so the connection
@@ -483,6 +484,7 @@ Partial Public Class Principale
 
             Return CInt(risp)
         Catch ex As Exception
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Return 0
         End Try
     End Function
