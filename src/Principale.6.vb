@@ -211,8 +211,9 @@ Partial Public Class Principale
             ' An empty StatCli skips the rewrite, but the marker table is still created, so the
             ' rewrite never runs for that database afterward.
             If conto > 0 Then
+                Dim Tr As OleDbTransaction = Cn.BeginTransaction()
                 MySql = "SELECT ID,Data FROM StatCli"
-                Dim cmdr As New OleDbCommand(MySql, Cn)
+                Dim cmdr As New OleDbCommand(MySql, Cn, Tr)
                 Dim Data1 As Date
                 Dim dbReader As OleDbDataReader = cmdr.ExecuteReader()
 
@@ -221,27 +222,35 @@ Partial Public Class Principale
 
                     dbReader.Read()
                     ' The Data column is read into a Date, so a row with an empty Data value
-                    ' throws here and leaves the Catch branch.
+                    ' is skipped and left as it is.
+                    If Not IsDBNull(dbReader(1)) AndAlso dbReader(1).ToString() <> "" Then
                     Data1 = dbReader(1)
 
                     ' Dates are written back as month/day/year text. For example, 8 October 2020
                     ' becomes '10/8/2020'.
                     MySql = "UPDATE StatCli SET Data='" & Data1.Month & "/" & Data1.Day & "/" & Data1.Year & "' WHERE ID=?"
 
-                    Dim cmdre As OleDbCommand = New OleDbCommand(MySql, Cn)
+                    Dim cmdre As OleDbCommand = New OleDbCommand(MySql, Cn, Tr)
                     cmdre.Parameters.AddWithValue("?", dbReader(0))
                     Dim dbReaderre As OleDbDataAdapter = cmdre.ExecuteScalar()
+                    End If
 
                 Next
 
+                dbReader.Close()
+                Tr.Commit()
             End If
 
             ' The marker is created only after every row has been rewritten. If the loop throws,
-            ' there is no marker, and the whole rewrite runs again at the next startup.
+            ' the rewritten rows are rolled back when the connection closes, so the next startup
+            ' starts again from the original dates.
             MySql = "create table FixStatCli08102020 (ID Counter primary key, FixN int)"
             Dim cmd As OleDbCommand = New OleDbCommand(MySql, Cn)
             Dim dbR As OleDbDataAdapter = cmd.ExecuteScalar()
 
+            If Cn.State = ConnectionState.Open Then Cn.Close()
+
+        Finally
             If Cn.State = ConnectionState.Open Then Cn.Close()
 
         End Try

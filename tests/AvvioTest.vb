@@ -74,6 +74,17 @@ Public Class AvvioTest
     End Sub
 
     <Fact>
+    Public Sub Avvio_StatCliConDataVuota_FinisceLAggiornamento()
+        Pronto()
+        ' A database from before the one-time StatCli date fix, with a sale that has no date.
+        Esegui("DROP TABLE FixStatCli08102020")
+        Esegui("INSERT INTO StatCli (IDCliente,Descrizione) VALUES (1,'senza data')")
+        Avvia()
+        Assert.Equal(1L, Valore("SELECT count(*) FROM sqlite_master WHERE name='FixStatCli08102020'"))
+        Assert.True(Ui(Function() My.Forms.Principale.ClientiToolStripMenuItem.Enabled))
+    End Sub
+
+    <Fact>
     Public Sub AvvioServer_MostraLIconaINet()
         Pronto()
         AvviaServer()
