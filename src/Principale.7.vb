@@ -63,7 +63,7 @@ Partial Public Class Principale
             If conn1.State = ConnectionState.Open Then conn1.Close()
         Catch ex As Exception
             ' An exception inside this Catch is not handled here. It leaves the method with the
-            ' remaining statements unrun and the connection still open.
+            ' remaining statements unrun, and the connection is released in Finally.
             If conn1.State = ConnectionState.Closed Then conn1.Open()
 
             Dim sqlst As String
@@ -79,6 +79,8 @@ Partial Public Class Principale
             comm1.ExecuteScalar()
 
             If conn1.State = ConnectionState.Open Then conn1.Close()
+        Finally
+            conn1.Dispose()
         End Try
     End Sub
 
