@@ -47,6 +47,8 @@ Partial Public Class Principale
             If cn.State = ConnectionState.Open Then
                 cn.Close()
             End If
+        Finally
+            cn.Dispose()
         End Try
     End Sub
 
@@ -84,6 +86,8 @@ Partial Public Class Principale
             If cn.State = ConnectionState.Open Then
                 cn.Close()
             End If
+        Finally
+            cn.Dispose()
         End Try
     End Sub
 
