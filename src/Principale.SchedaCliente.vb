@@ -50,6 +50,9 @@ Partial Public Class SchedaCliente
         conta = rdCount(0)
         rdCount.Close()
 
+        'prendo dal picturebox con immagine modello privacy
+        e.Graphics.DrawImage(ArcImg.PictureBox4.Image, 0, 0, 800, 1000)
+
         ' The company header comes from the first row of DatiFatture and is printed only if that
         ' table has rows. Otherwise PIVAazienda stays empty.
         If conta > 0 Then
@@ -60,17 +63,15 @@ Partial Public Class SchedaCliente
 
             sqlDatiP.Read()
 
+            Dim hRiga As Single = fnt2.GetHeight(e.Graphics)
             e.Graphics.DrawString(sqlDatiP(1), fnt2, Brushes.Black, 10, 10)
-            e.Graphics.DrawString("Via " & sqlDatiP(2) & "N° " & sqlDatiP(3), fnt2, Brushes.Black, 10, 10)
-            e.Graphics.DrawString(sqlDatiP(4) & " - " & sqlDatiP(5), fnt2, Brushes.Black, 10, 10)
+            e.Graphics.DrawString("Via " & sqlDatiP(2) & "N° " & sqlDatiP(3), fnt2, Brushes.Black, 10, 10 + hRiga)
+            e.Graphics.DrawString(sqlDatiP(4) & " - " & sqlDatiP(5), fnt2, Brushes.Black, 10, 10 + 2 * hRiga)
             PIVAazienda = sqlDatiP(5).ToString
-            e.Graphics.DrawString("Cod.F. " & sqlDatiP(7), fnt2, Brushes.Black, 10, 10)
-            e.Graphics.DrawString("P.Iva  " & sqlDatiP(8), fnt2, Brushes.Black, 10, 10)
+            e.Graphics.DrawString("Cod.F. " & sqlDatiP(7), fnt2, Brushes.Black, 10, 10 + 3 * hRiga)
+            e.Graphics.DrawString("P.Iva  " & sqlDatiP(8), fnt2, Brushes.Black, 10, 10 + 4 * hRiga)
 
         End If
-
-        'prendo dal picturebox con immagine modello privacy
-        e.Graphics.DrawImage(ArcImg.PictureBox4.Image, 0, 0, 800, 1000)
 
         e.Graphics.DrawString("Sig. " & Me.TextBox2.Text & " " & Me.TextBox1.Text, fnt2, Brushes.Black, 540, 120)
         e.Graphics.DrawString("Egr. Sig. " & Me.TextBox2.Text & " " & Me.TextBox1.Text, fnt2, Brushes.Black, 60, 210)
@@ -403,13 +404,13 @@ Partial Public Class SchedaCliente
 
             rd2.Close()
 
-            ' These boxes are only refreshed when at least one row matched. With no rows, they
-            ' keep the values from the previous search.
-            Me.TextBox13.Text = Principale.ControlloDecimali(TOTcontanti)
-            Me.TextBox8.Text = Principale.ControlloDecimali(TOTAssegni)
-            Me.TextBox7.Text = Principale.ControlloDecimali(TOTCarta)
-            Me.TextBox17.Text = Principale.ControlloDecimali(TOTcontanti + TOTAssegni + TOTCarta)
         End If
+
+        ' These boxes are refreshed on every search. With no rows, they show zero.
+        Me.TextBox13.Text = Principale.ControlloDecimali(TOTcontanti)
+        Me.TextBox8.Text = Principale.ControlloDecimali(TOTAssegni)
+        Me.TextBox7.Text = Principale.ControlloDecimali(TOTCarta)
+        Me.TextBox17.Text = Principale.ControlloDecimali(TOTcontanti + TOTAssegni + TOTCarta)
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()

@@ -803,4 +803,32 @@ Public Class UtentiTest
         Assert.DoesNotContain(m, Function(t) t.StartsWith("Compleanni di oggi"))
     End Sub
 
+    <Fact>
+    Public Sub SchedaCliente_RicercaSenzaVendite_TotaliAZero()
+        Pronto()
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,CodiceFiscale,DataNascita,Sesso,ResCitta,ResVia,ResN,ResCap,ResStato,DomCitta,DomVia,DomN,DomCap,DomStato,Piva,Mail1,Mail2,Tel1,Tel2,Fax1,Fax2,Cell1,Cell2,Nota1,Nota2,Nota3,Nota4,Data,ResProvincia,DomProvincia) " &
+               "VALUES ('','Viola','Rita','','1980-05-24 00:00:00','','','','','','','','','','','','','','','','','','','','','','','','','2026-01-10 00:00:00','','')")
+        Dim idc = Conta("SELECT MAX(ID) FROM Anagrafica")
+        Esegui("INSERT INTO StatCli (IDCliente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeCli,IDDipendente,NomeDip,PrezzoListino,MultiBC) VALUES " &
+               "(" & idc & ",'800','Shampoo',8,'" & Date.Today.ToString("yyyy-MM-dd") & " 00:00:00','1899-12-30 10:00:00',2,'S','Contanti',1,'Viola Rita',1,'OP',8,'')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Viola").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Ui(Sub()
+               Dim f = My.Forms.SchedaCliente
+               f.Button13.PerformClick()
+               Assert.Equal("16,00", f.TextBox17.Text)
+               ' A period without sales: no rows and no amounts of the search before.
+               f.DateTimePicker8.Value = New Date(2000, 1, 1)
+               f.DateTimePicker7.Value = New Date(2000, 1, 31)
+               f.Button13.PerformClick()
+               Assert.Equal({"0,00", "0,00"}, {f.TextBox13.Text, f.TextBox17.Text})
+               f.Close()
+           End Sub)
+        Ui(Sub() My.Forms.AnagraficaClienti.Close())
+    End Sub
+
 End Class
