@@ -91,7 +91,7 @@ Partial Public Class SchedaCliente
         ' The string is turned into a date by the current culture, so it relies on a day-first
         ' date format to mean the first of the month.
         DateTimePicker2.Value = "01/" & Date.Today.Month & "/" & Date.Today.Year
-        DateTimePicker3.Value = Date.Today.AddMonths(1).AddDays(0 - Date.DaysInMonth(Date.Today.Year, Date.Today.Month)).Date
+        DateTimePicker3.Value = New Date(Date.Today.Year, Date.Today.Month, Date.DaysInMonth(Date.Today.Year, Date.Today.Month))
 
 
         ' Each helper opens the shared connection if it is closed and closes it again before
