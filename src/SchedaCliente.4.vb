@@ -191,7 +191,7 @@ Partial Public Class SchedaCliente
 
         Dim objCommand As OleDbCommand
 
-        Dim objReader As OleDbDataReader
+        Dim objReader As OleDbDataReader = Nothing
 
         Dim stringa1 As String = ""
         ''''Acquisizione delle vendite riguardanti il nuovo cliente:
@@ -207,6 +207,7 @@ Partial Public Class SchedaCliente
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Try
 
 
         If Principale.TextBox1.Text = "Amministratore" Then
@@ -354,7 +355,7 @@ Partial Public Class SchedaCliente
                     objafrodisiacicommand.Parameters.AddWithValue("@Codice", objReader(4).ToString)
                     objafrodisiacoreader = objafrodisiacicommand.ExecuteReader()
                     objafrodisiacoreader.Read()
-                    If objReader(6) = "" Then
+                    If objReader(6).ToString = "" Then
                         DataGridView1.Item(1, i).Value = objafrodisiacoreader(0).ToString
                         DataGridView1.Item(5, i).Value = objReader(8) * (objafrodisiacoreader(1) - (objafrodisiacoreader(1) / 100 * objReader(11)) + (objafrodisiacoreader(1) / 100 * objReader(11) / 100 * objReader(10)))
 
@@ -401,7 +402,7 @@ Partial Public Class SchedaCliente
 
                 objoperatorecommand = New OleDbCommand(sqlcommand, Me.objConnection)
                 ' Column 5 must hold an integer operator ID, or Integer.Parse throws and the fill
-                ' stops with the connection still open.
+                ' stops.
                 objoperatorecommand.Parameters.AddWithValue("@ID", Integer.Parse(objReader(5).ToString))
                 objoperatorereader = objoperatorecommand.ExecuteReader()
                 objoperatorereader.Read()
@@ -425,12 +426,17 @@ Partial Public Class SchedaCliente
             Next
             objReader.Close()
         End If
+        Finally
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then
+            objReader.Close()
+        End If
         ''''''''''''''''''''''''''''''''''''''''''''''Fine acquisizione vendite''''''''''''''''''''''''''''''''''''''''''''''''''''''
         If objConnection.State = ConnectionState.Open Then
 
             objConnection.Close()
 
         End If
+        End Try
 
     End Sub
 
