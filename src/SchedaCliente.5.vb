@@ -27,26 +27,28 @@ Partial Public Class SchedaCliente
         Dim objdataadapter As OleDbDataAdapter
         Dim objselectcommand As OleDbCommand
         Dim i As Integer = 0
-        TextBox26.Text = TextBox26.Text.Replace("'", "''")
+        Dim testonote As String = TextBox26.Text
         Dim j As Integer
         For j = 0 To 3
-            If (TextBox26.Text.Length - (250 * j)) > 250 Then
-                note(j) = TextBox26.Text.Substring(250 * j, 250)
+            If (testonote.Length - (250 * j)) > 250 Then
+                note(j) = testonote.Substring(250 * j, 250)
             Else
-                note(j) = TextBox26.Text.Substring(250 * j, (TextBox26.Text.Length - (250 * j)))
+                note(j) = testonote.Substring(250 * j, (testonote.Length - (250 * j)))
                 Exit For
             End If
         Next
-        TextBox26.Text = TextBox26.Text.Replace("''", "'")
+        For j = 0 To 3
+            note(j) = note(j).Replace("'", "''")
+        Next
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
-        TextBox16.Text = TextBox16.Text.Replace("'", "''")
-        TextBox15.Text = TextBox15.Text.Replace("'", "''")
-        TextBox14.Text = TextBox14.Text.Replace("'", "''")
-        TextBox11.Text = TextBox11.Text.Replace("'", "''")
-        TextBox10.Text = TextBox10.Text.Replace("'", "''")
-        TextBox4.Text = TextBox4.Text.Replace("'", "''")
+        Dim campo16 As String = TextBox16.Text.Replace("'", "''")
+        Dim campo15 As String = TextBox15.Text.Replace("'", "''")
+        Dim campo14 As String = TextBox14.Text.Replace("'", "''")
+        Dim campo11 As String = TextBox11.Text.Replace("'", "''")
+        Dim campo10 As String = TextBox10.Text.Replace("'", "''")
+        Dim campo4 As String = TextBox4.Text.Replace("'", "''")
 
         Dim dataappuntamento As Date
         dataappuntamento = DateTimePicker4.Value.Date
@@ -60,17 +62,12 @@ Partial Public Class SchedaCliente
         scadenzoradate = scadenzadata.Month.ToString + "/" + scadenzadata.Day.ToString + "/" + scadenzadata.Year.ToString
         Dim sql As String
         sql = "INSERT INTO Scadenzario (Data,Orario,Campo1,Campo2,Campo3,Nota1,Nota2,Nota3,Nota4,Datainserimento,Campo4,Campo5,Campo6,Cliente) VALUES (#" _
-        & scadenzoradate & "#," & orario & ",'" & TextBox16.Text & "','" & TextBox15.Text & "','" & TextBox14.Text & "','" & note(0) _
-        & "','" & note(1) & "','" & note(2) & "','" & note(3) & "',#" & oradate & "#,'" & TextBox11.Text & "','" & TextBox10.Text _
-        & "','" & TextBox4.Text & "','" & ID & "')"
+        & scadenzoradate & "#,?,'" & campo16 & "','" & campo15 & "','" & campo14 & "','" & note(0) _
+        & "','" & note(1) & "','" & note(2) & "','" & note(3) & "',#" & oradate & "#,'" & campo11 & "','" & campo10 _
+        & "','" & campo4 & "','" & ID & "')"
         objselectcommand = New OleDbCommand(sql, objConnection)
+        objselectcommand.Parameters.AddWithValue("?", CInt(orario))
         objdataadapter = objselectcommand.ExecuteScalar
-        TextBox16.Text = TextBox16.Text.Replace("''", "'")
-        TextBox15.Text = TextBox15.Text.Replace("''", "'")
-        TextBox14.Text = TextBox14.Text.Replace("''", "'")
-        TextBox11.Text = TextBox11.Text.Replace("''", "'")
-        TextBox10.Text = TextBox10.Text.Replace("''", "'")
-        TextBox4.Text = TextBox4.Text.Replace("''", "'")
         If objConnection.State = ConnectionState.Open Then 'Se il database è aperto lo chiude
             objConnection.Close()
         End If
@@ -98,6 +95,9 @@ Partial Public Class SchedaCliente
 ErrorHandler:
         'Ispeziona il valore della proprietà Number dell'oggetto Err.
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
 
             MsgBox("Unexpected error " + Err.Number.ToString() + " in Form " + Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -130,17 +130,19 @@ ErrorHandler:
         Dim objdataadapter As OleDbDataAdapter
         Dim objselectcommand As OleDbCommand
         Dim i As Integer = 0
-        TextBox26.Text = TextBox26.Text.Replace("'", "''")
+        Dim testonote As String = TextBox26.Text
         Dim j As Integer
         For j = 0 To 3
-            If (TextBox26.Text.Length - (250 * j)) > 250 Then
-                note(j) = TextBox26.Text.Substring(250 * j, 250)
+            If (testonote.Length - (250 * j)) > 250 Then
+                note(j) = testonote.Substring(250 * j, 250)
             Else
-                note(j) = TextBox26.Text.Substring(250 * j, (TextBox26.Text.Length - (250 * j)))
+                note(j) = testonote.Substring(250 * j, (testonote.Length - (250 * j)))
                 Exit For
             End If
         Next
-        TextBox26.Text = TextBox26.Text.Replace("''", "'")
+        For j = 0 To 3
+            note(j) = note(j).Replace("'", "''")
+        Next
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -157,12 +159,12 @@ ErrorHandler:
             data = Date.Today.Month.ToString + "/" + Date.Today.Day.ToString + "/" + Date.Today.Year.ToString
             datafatto = data.ToString
         End If
-        TextBox16.Text = TextBox16.Text.Replace("'", "''")
-        TextBox15.Text = TextBox15.Text.Replace("'", "''")
-        TextBox14.Text = TextBox14.Text.Replace("'", "''")
-        TextBox11.Text = TextBox11.Text.Replace("'", "''")
-        TextBox10.Text = TextBox10.Text.Replace("'", "''")
-        TextBox4.Text = TextBox4.Text.Replace("'", "''")
+        Dim campo16 As String = TextBox16.Text.Replace("'", "''")
+        Dim campo15 As String = TextBox15.Text.Replace("'", "''")
+        Dim campo14 As String = TextBox14.Text.Replace("'", "''")
+        Dim campo11 As String = TextBox11.Text.Replace("'", "''")
+        Dim campo10 As String = TextBox10.Text.Replace("'", "''")
+        Dim campo4 As String = TextBox4.Text.Replace("'", "''")
 
         Dim dataappuntamento As Date
         dataappuntamento = DateTimePicker4.Value.Date
@@ -176,17 +178,12 @@ ErrorHandler:
         scadenzoradate = scadenzadata.Month.ToString + "/" + scadenzadata.Day.ToString + "/" + scadenzadata.Year.ToString
         Dim sql As String
         sql = "INSERT INTO Scadenzario (Data,Orario,Campo1,Campo2,Campo3,Nota1,Nota2,Nota3,Nota4,Datainserimento,Campo4,Campo5,Campo6,Fatto,Datafatto,Cliente) VALUES (#" _
-        & scadenzoradate & "#," & orario & ",'" & TextBox16.Text & "','" & TextBox15.Text & "','" & TextBox14.Text & "','" & note(0) _
-        & "','" & note(1) & "','" & note(2) & "','" & note(3) & "',#" & oradate & "#,'" & TextBox11.Text & "','" & TextBox10.Text _
-        & "','" & TextBox4.Text & "','" & fatto & "',#" & datafatto & "#,'" & ID & "')"
+        & scadenzoradate & "#,?,'" & campo16 & "','" & campo15 & "','" & campo14 & "','" & note(0) _
+        & "','" & note(1) & "','" & note(2) & "','" & note(3) & "',#" & oradate & "#,'" & campo11 & "','" & campo10 _
+        & "','" & campo4 & "','" & fatto & "',#" & datafatto & "#,'" & ID & "')"
         objselectcommand = New OleDbCommand(sql, objConnection)
+        objselectcommand.Parameters.AddWithValue("?", CInt(orario))
         objdataadapter = objselectcommand.ExecuteScalar
-        TextBox16.Text = TextBox16.Text.Replace("''", "'")
-        TextBox15.Text = TextBox15.Text.Replace("''", "'")
-        TextBox14.Text = TextBox14.Text.Replace("''", "'")
-        TextBox11.Text = TextBox11.Text.Replace("''", "'")
-        TextBox10.Text = TextBox10.Text.Replace("''", "'")
-        TextBox4.Text = TextBox4.Text.Replace("''", "'")
         If objConnection.State = ConnectionState.Open Then 'Se il database è aperto lo chiude
             objConnection.Close()
         End If
@@ -216,6 +213,9 @@ ErrorHandler:
 ErrorHandler:
         'Ispeziona il valore della proprietà Number dell'oggetto Err.
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
 
             MsgBox("Unexpected error " + Err.Number.ToString() + " in Form " + Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
 

@@ -370,4 +370,53 @@ Public Class MerceLocaleTest
         Esegui("DELETE FROM TessereFidelity WHERE IDCliente='" & idc & "'")
     End Sub
 
+    <Fact>
+    Public Sub SchedaCliente_ApostrofiNelleNoteENelCognome()
+        NuoviDatabase()
+        Pronto()
+        Dim idc = Cliente("D''Angelo", "Rita")
+        Esegui("INSERT INTO StatCli (IDCliente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeCli,IDDipendente,NomeDip,PrezzoListino,MultiBC) VALUES " &
+               "(" & idc & ",'800','Shampoo',8,'" & Date.Today.ToString("yyyy-MM-dd") & " 00:00:00','1899-12-30 10:00:00',1,'S','Contanti',1,'D''Angelo Rita',1,'OP',8,'')")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.AnagraficaClienti
+               a.Button4.PerformClick()
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "D'Angelo").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Messaggi()
+        ' An apostrophe as the 250th character of a note: the note is cut into 250-character parts.
+        Ui(Sub()
+               Dim f = My.Forms.SchedaCliente
+               f.Button5.PerformClick()
+               f.TextBox16.Text = "Taglio"
+               f.ComboBox2.SelectedIndex = 10
+               f.TextBox26.Text = New String("a"c, 249) & "'b"
+               f.Button9.PerformClick()
+           End Sub)
+        Assert.Equal(New String("a"c, 249) & "'|b", Valore("SELECT Nota1||'|'||Nota2 FROM Scadenzario WHERE Cliente=" & idc))
+        Dim giorno = Ui(Function()
+                            Dim f = My.Forms.SchedaCliente
+                            Clic(f, f.DataGridView4, 0)
+                            f.TextBox26.Text = New String("c"c, 249) & "'d"
+                            f.DateTimePicker5.Value = New Date(2027, 1, 15)
+                            f.Button8.PerformClick()
+                            Return CStr(New Date(2027, 1, 15))
+                        End Function)
+        Assert.Equal(New String("c"c, 249) & "'|d", Valore("SELECT Nota1||'|'||Nota2 FROM Scadenzario WHERE Cliente=" & idc))
+        ' The log of the change names the appointment's day.
+        Assert.EndsWith(" Del " & giorno & " Ore:10:00", CStr(Valore("SELECT Testo FROM Operazioni WHERE Testo LIKE 'Modificato il contatto:%'")))
+        ' A price change of a sale: the log names the customer as written.
+        Ui(Sub()
+               Dim f = My.Forms.SchedaCliente
+               f.Button13.PerformClick()
+               Clic(f, f.DataGridView3, 0)
+               f.TextBox20.Text = "9,00"
+               f.Button14.PerformClick()
+           End Sub)
+        Assert.Contains(" D'Angelo Rita IN Q.tà", CStr(Valore("SELECT Testo FROM Operazioni WHERE Testo LIKE 'Modificata operazione Vendita Cli:%'")))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.SchedaCliente.Close())
+    End Sub
+
 End Class
