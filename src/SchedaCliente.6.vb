@@ -32,13 +32,13 @@ Partial Public Class SchedaCliente
         Dim objcmd As OleDbCommand
         Dim objDa As OleDbDataAdapter
         Dim query As String
-        TextBox26.Text = TextBox26.Text.Replace("'", "''")
+        Dim escapati As Boolean = False
         Dim i As Integer
         For i = 0 To 3
             If TextBox26.Text.Length - (250 * i) > 250 Then
-                txt(i) = TextBox26.Text.Substring(250 * i, 250)
+                txt(i) = TextBox26.Text.Substring(250 * i, 250).Replace("'", "''")
             Else
-                txt(i) = TextBox26.Text.Substring(250 * i, TextBox26.Text.Length - (250 * i))
+                txt(i) = TextBox26.Text.Substring(250 * i, TextBox26.Text.Length - (250 * i)).Replace("'", "''")
                 Exit For
             End If
         Next
@@ -46,13 +46,12 @@ Partial Public Class SchedaCliente
 
 
 
-        TextBox26.Text = TextBox26.Text.Replace("''", "'")
-
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
 
 
+        escapati = True
         TextBox16.Text = TextBox16.Text.Replace("'", "''")
         TextBox15.Text = TextBox15.Text.Replace("'", "''")
         TextBox14.Text = TextBox14.Text.Replace("'", "''")
@@ -79,7 +78,7 @@ Partial Public Class SchedaCliente
             query = "UPDATE Scadenzario SET "
             query = query &
                          "Data=#" & dataevento &
-                         "#,Orario=" & oraaggiornamento &
+                         "#,Orario=?" &
                          ",Campo1='" & TextBox16.Text & "'" &
                          ",Campo2='" & TextBox15.Text & "'" &
                          ",Campo3='" & TextBox14.Text & "'" & ","
@@ -100,6 +99,7 @@ Partial Public Class SchedaCliente
             comando = query
 
             objcmd = New OleDbCommand(comando, objConnection)
+            objcmd.Parameters.AddWithValue("?", CInt(oraaggiornamento))
             objDa = objcmd.ExecuteScalar
 
         Else
@@ -108,7 +108,7 @@ Partial Public Class SchedaCliente
             query = "UPDATE Scadenzario SET "
             query = query &
                          "Data=#" & dataevento &
-                         "#,Orario=" & oraaggiornamento &
+                         "#,Orario=?" &
                          ",Campo1='" & TextBox16.Text & "'" &
                          ",Campo2='" & TextBox15.Text & "'" &
                          ",Campo3='" & TextBox14.Text & "'" & ","
@@ -127,6 +127,7 @@ Partial Public Class SchedaCliente
             comando = query
 
             objcmd = New OleDbCommand(comando, objConnection)
+            objcmd.Parameters.AddWithValue("?", CInt(oraaggiornamento))
             objDa = objcmd.ExecuteScalar
 
         End If
@@ -136,6 +137,7 @@ Partial Public Class SchedaCliente
         TextBox11.Text = TextBox11.Text.Replace("''", "'")
         TextBox10.Text = TextBox10.Text.Replace("''", "'")
         TextBox4.Text = TextBox4.Text.Replace("''", "'")
+        escapati = False
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -160,7 +162,7 @@ Partial Public Class SchedaCliente
           Now.Hour & ":" &
           Now.Minute & "','" &
         "Modificato il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & _
-        DateTimePicker2.Value.Date & " Ore:" & ComboBox2.Text.Replace("'", "''") & "','" & utente & "');"
+        DateTimePicker5.Value.Date & " Ore:" & ComboBox2.Text.Replace("'", "''") & "','" & utente & "');"
         comando = query
 
         objcmd = New OleDbCommand(comando, objConnection)
@@ -177,6 +179,14 @@ Partial Public Class SchedaCliente
         MsgBox("Il Contatto è stato modificato.")
 errore:
         If Err.Number Then
+            If escapati Then
+                TextBox16.Text = TextBox16.Text.Replace("''", "'")
+                TextBox15.Text = TextBox15.Text.Replace("''", "'")
+                TextBox14.Text = TextBox14.Text.Replace("''", "'")
+                TextBox11.Text = TextBox11.Text.Replace("''", "'")
+                TextBox10.Text = TextBox10.Text.Replace("''", "'")
+                TextBox4.Text = TextBox4.Text.Replace("''", "'")
+            End If
             MsgBox(("Unexpected error" & Err.Number.ToString) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim logFile As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
@@ -385,6 +395,8 @@ errore:
         End If
 errore:
         If Err.Number Then
+            If objreader IsNot Nothing AndAlso Not objreader.IsClosed Then objreader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox(("Unexpected error" & Err.Number.ToString) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim logFile As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
@@ -402,6 +414,9 @@ errore:
     'RICERCA PACCHETTO.
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
+        Dim objreader As OleDbDataReader = Nothing
+        Dim objreader2 As OleDbDataReader = Nothing
+        Try
 
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -412,7 +427,6 @@ errore:
         query = "SELECT * FROM Pacchetti WHERE ID =" & ComboBox4.SelectedItem
         Dim objCommand As OleDbCommand
         objCommand = New OleDbCommand(query, objConnection)
-        Dim objreader As OleDbDataReader
         objreader = objCommand.ExecuteReader
         objreader.Read()
         Dim messaggio As String
@@ -425,7 +439,6 @@ errore:
                 query = "SELECT * FROM ServiziOLD WHERE ID =" & objreader(5 + (k * 2))
                 Dim objCommand2 As OleDbCommand
                 objCommand2 = New OleDbCommand(query, objConnection)
-                Dim objreader2 As OleDbDataReader
                 objreader2 = objCommand2.ExecuteReader
                 objreader2.Read()
                 messaggio = messaggio & " - " & objreader2(2).ToString()
@@ -448,7 +461,6 @@ errore:
                 query = "SELECT * FROM Merce WHERE ID =" & objreader(15 + (k * 2))
                 Dim objCommand2 As OleDbCommand
                 objCommand2 = New OleDbCommand(query, objConnection)
-                Dim objreader2 As OleDbDataReader
                 objreader2 = objCommand2.ExecuteReader
                 objreader2.Read()
                 messaggio = messaggio & " - " & objreader2(3).ToString()
@@ -473,5 +485,12 @@ errore:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Catch ex As Exception
+            MsgBox("Unexpected error in Form " & Me.Name.ToString & vbCrLf & ex.Message)
+        Finally
+            If objreader2 IsNot Nothing AndAlso Not objreader2.IsClosed Then objreader2.Close()
+            If objreader IsNot Nothing AndAlso Not objreader.IsClosed Then objreader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
     End Sub
 End Class
