@@ -195,7 +195,7 @@ Partial Public Class SchedaCliente
         TextBox13.Text = TextBox13.Text.Replace("'", "''")
 
         ' Ora is not padded either: 9 hours and 5 minutes is stored as "9:5".
-        strTempSQL2 = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" + Now.Date + "','" + Now.Hour.ToString + ":" + Now.Minute.ToString + "','Modificata operazione Vendita Cli: " + TextBox18.Text.Replace("'", "''") + " " + TextBox1.Text.Replace("'", "''") + " " + TextBox2.Text.Replace("'", "''") + " IN Q.tà " + qta.ToString + " P.zzo Un" + prz.ToString + " Mod Pag " + ModTerminal + "','" + nomeUt + "')"
+        strTempSQL2 = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" + Now.Date + "','" + Now.Hour.ToString + ":" + Now.Minute.ToString + "','Modificata operazione Vendita Cli: " + TextBox18.Text.Replace("'", "''") + " " + TextBox1.Text + " " + TextBox2.Text.Replace("'", "''") + " IN Q.tà " + qta.ToString + " P.zzo Un" + prz.ToString + " Mod Pag " + ModTerminal + "','" + nomeUt + "')"
         objCommand = New OleDbCommand(strTempSQL2, objConnection)
         daTable = objCommand.ExecuteScalar
 
@@ -346,8 +346,8 @@ Partial Public Class SchedaCliente
             NumPagParziale = NumPagParziale + 1
         End If
 
-        If objConnection.State = ConnectionState.Closed Then
-            objConnection.Open()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
 L0:
         ' Execution also reaches L0 when nothing failed, so Err.Number tells the two cases apart.
@@ -357,6 +357,10 @@ L0:
             My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour.ToString() & ":" & Date.Now.Minute.ToString & " - Error Number: " & CStr(Err.Number) & " Line:" & CStr(Err.Erl) & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf, True)
         Else
         End If
+        FontVB8Norm.Dispose()
+        FontVB9Bold.Dispose()
+        FontVB8NB.Dispose()
+        FontVB10Bold.Dispose()
     End Sub
 
     Private Sub Button41_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button41.Click
@@ -368,7 +372,7 @@ L0:
 
                 Dim cmd As String
                 Dim ris2
-                cmd = Application.StartupPath & "/Sms_Pub.exe " + "Singolo=" + ID.ToString + "|"
+                cmd = """" & Application.StartupPath & "/Sms_Pub.exe"" " + "Singolo=" + ID.ToString + "|"
                 ris2 = Shell(cmd, AppWinStyle.NormalFocus)
 
             Else
