@@ -46,10 +46,10 @@ Public Class SchedaDipendente
 
         data2 = objDataReader.Item(5)
         ' This builds a month-first string, for example 4/3/1990 for 3 April 1990. TryParse reads
-        ' it with the current culture, and when it does not parse, the stored value is used
+        ' it with the invariant culture, and when it does not parse, the stored value is used
         ' unchanged.
         data3 = data2.Month & "/" & data2.Day & "/" & data2.Year
-        If Date.TryParse(data3, data) Then
+        If Date.TryParse(data3, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, data) Then
             DateTimePicker1.Value = data
         Else
             DateTimePicker1.Value = data2
@@ -82,6 +82,8 @@ Err_verificadata:
             ' Appends one line per error, for example "7/3/2024 Ora:9:5 - Error Number: ...".
             ' Minutes are not zero-padded.
             File.AppendAllText(Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 
         Else
@@ -297,8 +299,11 @@ Err_verificadata:
                 SelectSQL = "SELECT Campo1 FROM Merce WHERE ID=" & prodotti(x) & ""
                 objCommand2 = New OleDbCommand(SelectSQL, objConnection)
                 objDataReader2 = objCommand2.ExecuteReader()
-                objDataReader2.Read()
-                descrizione(x) = objDataReader2.Item(0).ToString
+                If objDataReader2.Read() Then
+                    descrizione(x) = objDataReader2.Item(0).ToString
+                Else
+                    descrizione(x) = "Prodotto rimosso"
+                End If
                 objDataReader2.Close()
                 SelectSQL = "SELECT SUM(QTA) FROM StatisticheClienti WHERE ((IDOperatore='" & ID & "' AND IDProdotto='" & prodotti(x) & "') AND (DATA>#" & DataString1 & "# AND DATA<#" & DataSTring2 & "#))"
                 objCommand3 = New OleDbCommand(SelectSQL, objConnection)
@@ -425,14 +430,16 @@ Err_verificadata:
 
             Next
             objDataReader.Close()
-            ' The totals are written only when at least one row matched. Otherwise the boxes keep
-            ' their previous contents.
-            TextBox1.Text = TOTcontanti
-            TextBox8.Text = TOTAssegni
-            TextBox7.Text = TOTCarta
-            ' The overall takings are the sum of the three method totals, for example 50 + 20 + 30
-            ' = 100.
-            TextBox17.Text = TOTcontanti + TOTAssegni + TOTCarta
+        End If
+        ' The totals are written after every search, so a search with no rows shows zero.
+        TextBox1.Text = TOTcontanti
+        TextBox8.Text = TOTAssegni
+        TextBox7.Text = TOTCarta
+        ' The overall takings are the sum of the three method totals, for example 50 + 20 + 30
+        ' = 100.
+        TextBox17.Text = TOTcontanti + TOTAssegni + TOTCarta
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
 
     End Sub
