@@ -274,15 +274,18 @@ Partial Public Class SchedaLavoro
                     IdServ = I
                 End If
             Next
-            ' This lookup has no existence check, unlike those for operators and services.
+            ' A product deleted from Merce shows "Prodotto rimosso." instead of failing on an empty read.
             sql = "SELECT Campo1,MultiBC FROM Merce WHERE ID=?"
             Dim cmd1 As New OleDbCommand(sql, objConnection)
             cmd1.Parameters.AddWithValue("?", vetID(IdServ))
             Dim reader1 As OleDbDataReader = cmd1.ExecuteReader
-            reader1.Read()
+            If reader1.Read() Then
             ' Removes the Campo1 text from MultiBC so it is not shown twice. With Campo1 "Gel",
             ' MultiBC "Gel 200" and a sum of 3, the result is "Gel  200 N°3".
             TextBox5.Text = reader1(0).ToString & " " & reader1(1).ToString.Replace(reader1(0).ToString, "") & " N°" & Max
+            Else
+                TextBox5.Text = "Prodotto rimosso."
+            End If
             reader1.Close()
             reader0.Close()
         Else
@@ -431,7 +434,7 @@ Partial Public Class SchedaLavoro
                 Dim Utente As String = Principale.TextBox6.Text
                 Dim sql1 As Object = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "',?,?);"
                 Dim cmd1 = New OleDbCommand(CStr(sql1), objConnection)
-                cmd1.Parameters.AddWithValue("?", "Messo in lavorazione il cliente " & TextBox8.Text & " Servizio: " & ComboBox1.SelectedText & " Prodotto: " & ComboBox2.SelectedText & " Operatore: " & ComboBox3.SelectedText)
+                cmd1.Parameters.AddWithValue("?", "Messo in lavorazione il cliente " & TextBox8.Text & " Servizio: " & ComboBox1.Text & " Prodotto: " & ComboBox2.Text & " Operatore: " & ComboBox3.Text)
                 cmd1.Parameters.AddWithValue("?", Utente)
                 Dim reader1 As OleDbDataAdapter = cmd1.ExecuteScalar
                 If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -454,17 +457,18 @@ Partial Public Class SchedaLavoro
         Dim cmd2 = New OleDbCommand(CStr(sql1), objConnection)
         Dim reader2 As OleDbDataAdapter = cmd2.ExecuteScalar
         ' Online sync happens only when ModuloROL is 1. The local insert and update above have
-        ' already run whatever the outcome. With no connection the form closes after the message.
+        ' already run whatever the outcome. With no connection the form closes once the current
+        ' handler ends.
         ' An empty IDRete skips the sync without any message.
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 If IDRete <> "" Then
                     sincronizzaScarico()
                 End If
             Else
                 MsgBox("Nessuna connessione Internet!" & vbCr & "La merce sarà caricata solamente in locale.", MsgBoxStyle.Critical)
-                Me.Close()
+                Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf Me.Close))
             End If
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
