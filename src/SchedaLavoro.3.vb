@@ -63,15 +63,15 @@ Partial Public Class SchedaLavoro
         DataAdaptercarico = Commandcarico.ExecuteScalar
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            ' Without a qualifying connection the form is closed. The local load has already been
-            ' written, as the message says.
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            ' Without a qualifying connection the form is closed once the current handler ends. The
+            ' local load has already been written, as the message says.
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 If IDRete <> "" Then
                     sincronizzaCarico()
                 End If
             Else
                 MsgBox("Nessuna connessione Internet!" & vbCr & "La merce sarà caricata solamente in locale.", MsgBoxStyle.Critical)
-                Me.Close()
+                Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf Me.Close))
             End If
         End If
         If objConnection.State = ConnectionState.Open Then
