@@ -245,8 +245,8 @@ Partial Public Class SchedaLavoro
                 myCmd2.Parameters.AddWithValue("@CampoA2", codint)
                 odr2 = myCmd2.ExecuteReader
 
-                odr2.Read()
-                Deposito = odr2(0)
+                ' With no stock row the product has none in stock: Deposito stays 0.
+                If odr2.Read() Then Deposito = odr2(0)
                 TextBox13.Text = Deposito.ToString
                 ' Fewer than 4 units left turns the label red.
                 If Deposito < 4 Then
@@ -263,7 +263,7 @@ Partial Public Class SchedaLavoro
     End Sub
 
     Private Sub TextBox13_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox13.TextChanged
-        ' "--" marks no product or no stock row and is skipped, because Int cannot parse it.
+        ' "--" marks no product or one gone from Merce and is skipped, because Int cannot parse it.
         If TextBox13.Text <> "--" Then
             If Int(TextBox13.Text) = 0 Then
                 Button7.Visible = True
