@@ -51,9 +51,9 @@ Partial Public Class SchedaLavoro
 
         ' controllo/aapertura database
         If objConnection.State = ConnectionState.Closed Then
-            ' The connection is opened only if it is closed and is closed again at the end. No
-            ' transaction wraps these steps, so a failing command stops the method with the
-            ' earlier deletes and inserts already applied and the connection still open.
+            ' The connection is opened only if it is closed and is closed again at the end. Only
+            ' the replacement of an existing sheet runs in a transaction; on a new date a failing
+            ' command stops the method with earlier inserts applied and the connection still open.
             objConnection.Open()
         End If
 
@@ -88,53 +88,55 @@ Partial Public Class SchedaLavoro
             ' quindi la ho strutturata in maniera tale da permettere questa operazione
 
             ' cancellazione scheda
+            Dim Trans As OleDbTransaction = objConnection.BeginTransaction()
+            Try
             StrSql = "DELETE * FROM SchedeLavoro WHERE ID=" & IDSL & ""
             ' IDSL is kept in a variable, so the content tables below can still be cleared by
             ' SchedaLavoro after the head row is gone. All six deletes must run before the
             ' reinsert, because the new head row gets a different ID.
-            Dim c1 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c1 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y1 As OleDbDataAdapter
             y1 = c1.ExecuteScalar
 
             ' cancellazione contenuto attesa cliente
             StrSql = "DELETE * FROM ContenutoLavoroAttesa WHERE SchedaLavoro=" & IDSL
-            Dim c2 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c2 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y2 As OleDbDataAdapter
             y2 = c2.ExecuteScalar
 
             ' cancellazione contenuto lavoro in lavorazione
             StrSql = "DELETE * FROM ContenutoLavoroLavorazione WHERE SchedaLavoro=" & IDSL
-            Dim c3 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c3 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y3 As OleDbDataAdapter
             y3 = c3.ExecuteScalar
 
             ' cancellazione contenuto resoconto
             StrSql = "DELETE * FROM ContenutoLavoroResoconto WHERE SchedaLavoro=" & IDSL
-            Dim c4 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c4 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y4 As OleDbDataAdapter
             y4 = c4.ExecuteScalar
 
             ' cancellazione contenuto lavoro resoconto servizi
             StrSql = "DELETE * FROM ContenutoLavoroResocontoServizi WHERE SchedaLavoro=" & IDSL
-            Dim c5 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c5 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y5 As OleDbDataAdapter
             y5 = c5.ExecuteScalar
 
             ' cancellazione contenuto lavoro resoconto prodotti
             StrSql = "DELETE * FROM ContenutoLavoroResocontoProdotti WHERE SchedaLavoro=" & IDSL
-            Dim c6 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c6 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y6 As OleDbDataAdapter
             y6 = c6.ExecuteScalar
 
             ' reinserimento della parte base della scheda
             StrSql = "INSERT INTO SchedeLavoro (Data,FondoCassa,Incasso,Contanti,Carta,Assegni) VALUES ('" & DataSql & "','" & FondoCassa & "','" & Incasso & "','" & Contanti & "','" & Carta & "','" & Assegni & "')"
-            Dim c7 As New OleDb.OleDbCommand(StrSql, objConnection)
+            Dim c7 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
             Dim y7 As OleDbDataAdapter
             y7 = c7.ExecuteScalar
 
             ' inserimento dell'ID della scheda inserita precedentemente
             StrSql = "SELECT ID FROM SchedeLavoro WHERE Data='" & DataSql & "'"
-            Dim com1 As New OleDbCommand(StrSql, objConnection)
+            Dim com1 As New OleDbCommand(StrSql, objConnection, Trans)
             Dim r1 As OleDbDataReader
             r1 = com1.ExecuteReader
             r1.Read()
@@ -148,7 +150,7 @@ Partial Public Class SchedaLavoro
                 ' costruzione dell'istruzione da inviare a SQL
                 StrSql = "INSERT INTO ContenutoLavoroAttesa (SchedaLavoro,IDCliente) VALUES (" & IDSL & ",?)"
                 ' ottengo i dati
-                Dim c8 As New OleDb.OleDbCommand(StrSql, objConnection)
+                Dim c8 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                 ' Column 0 of the waiting list holds the customer ID. IDSL is placed directly in
                 ' the text, and only the customer ID is a parameter.
                 c8.Parameters.AddWithValue("?", DataGridView3.Item(0, conta4).Value)
@@ -165,7 +167,7 @@ Partial Public Class SchedaLavoro
                 ' costruzione dell'istruzione da inviare a SQL
                 StrSql = "INSERT INTO ContenutoLavoroLavorazione (SchedaLavoro,IDCliente,IDServizio,IDProdotto,IDOperatore) VALUES (" & IDSL & ",?,?,?,?)"
                         ' ottengo i dati
-                        Dim c10 As New OleDb.OleDbCommand(StrSql, objConnection)
+                        Dim c10 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                         ' OleDb binds "?" placeholders by position, not by name. Grid columns 0,
                         ' 2, 4 and 6 therefore land in IDCliente, IDServizio, IDProdotto and
                         ' IDOperatore in that order, and reordering these calls would swap the
@@ -186,7 +188,7 @@ Partial Public Class SchedaLavoro
                 ' costruzione dell'istruzione da inviare a SQL
                 StrSql = "INSERT INTO ContenutoLavoroResoconto (SchedaLavoro,IDCliente,IVA,SCONTO) VALUES (" & IDSL & "," & ClienteServito & "," & IVA & "," & SCONTO & ")"
                 ' ottengo i dati
-                Dim c9 As New OleDb.OleDbCommand(StrSql, objConnection)
+                Dim c9 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                 Dim y9 As OleDbDataAdapter
                 y9 = c9.ExecuteScalar
 
@@ -204,7 +206,7 @@ Partial Public Class SchedaLavoro
                         ' costruzione dell'istruzione da inviare a SQL
                         StrSql = "INSERT INTO ContenutoLavoroResocontoServizi (SchedaLavoro,IDServizio,Checkx,Prezzo) VALUES (" & IDSL & ",?,'" & Checkx & "',?)"
                         ' ottengo i dati
-                        Dim c17 As New OleDb.OleDbCommand(StrSql, objConnection)
+                        Dim c17 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                         ' Column 0 holds the service ID and column 3 its price. The placeholders
                         ' take them in that order.
                         c17.Parameters.AddWithValue("?", DataGridView5.Item(0, conta6).Value)
@@ -215,7 +217,7 @@ Partial Public Class SchedaLavoro
                         ' azzero il campo temp della tabella conto ABBControls
                         StrSql = "UPDATE ABBControlS SET TEMP=0 WHERE IDCliente=" & ClienteServito & " AND IDServizio=?"
                         ' ottengo i dati
-                        Dim c15 As New OleDb.OleDbCommand(StrSql, objConnection)
+                        Dim c15 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                         c15.Parameters.AddWithValue("?", DataGridView5.Item(0, conta6).Value)
                         Dim y15 As OleDbDataAdapter
                         y15 = c15.ExecuteScalar
@@ -237,7 +239,7 @@ Partial Public Class SchedaLavoro
                         ' costruzione dell'istruzione da inviare a SQL
                         StrSql = "INSERT INTO ContenutoLavoroResocontoProdotti (SchedaLavoro,IDProdotto,Checkx,Prezzo) VALUES (" & IDSL & ",?,'" & Checkx & "',?)"
                         ' ottengo i dati
-                        Dim c16 As New OleDb.OleDbCommand(StrSql, objConnection)
+                        Dim c16 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                         ' Column 0 holds the product ID and column 3 its price. The placeholders
                         ' take them in that order.
                         c16.Parameters.AddWithValue("?", DataGridView6.Item(0, conta7).Value)
@@ -248,7 +250,7 @@ Partial Public Class SchedaLavoro
                         ' azzero il campo temp della tabella conto ABBControls
                         StrSql = "UPDATE ABBControlP SET TEMP=0 WHERE IDCliente=" & ClienteServito & " AND IDServizio=?"
                         ' ottengo i dati
-                        Dim c14 As New OleDb.OleDbCommand(StrSql, objConnection)
+                        Dim c14 As New OleDb.OleDbCommand(StrSql, objConnection, Trans)
                         c14.Parameters.AddWithValue("?", DataGridView6.Item(0, conta7).Value)
                         Dim y14 As OleDbDataAdapter
                         y14 = c14.ExecuteScalar
@@ -257,6 +259,12 @@ Partial Public Class SchedaLavoro
                 End If
 
             End If
+
+            Trans.Commit()
+            Catch
+            Trans.Rollback()
+            Throw
+            End Try
 
             ' se la scheda non esiste inserisco semplicemente i dati della scheda base e nuovamente leggo l'ID del medesima
         Else
@@ -333,10 +341,11 @@ Partial Public Class SchedaLavoro
                             Checkx = "NO"
                         End If
                         ' costruzione dell'istruzione da inviare a SQL
-                        StrSql = "INSERT INTO ContenutoLavoroResocontoServizi (SchedaLavoro,IDServizio,Checkx) VALUES (" & IDSL & ",?,'" & Checkx & "')"
+                        StrSql = "INSERT INTO ContenutoLavoroResocontoServizi (SchedaLavoro,IDServizio,Checkx,Prezzo) VALUES (" & IDSL & ",?,'" & Checkx & "',?)"
                         ' ottengo i dati
                         Dim c5 As New OleDb.OleDbCommand(StrSql, objConnection)
                         c5.Parameters.AddWithValue("?", DataGridView5.Item(0, conta3).Value)
+                        c5.Parameters.AddWithValue("?", DataGridView5.Item(3, conta3).Value)
                         Dim y5 As OleDbDataAdapter
                         y5 = c5.ExecuteScalar
                     Next
@@ -354,10 +363,11 @@ Partial Public Class SchedaLavoro
                             Checkx = "NO"
                         End If
                         ' costruzione dell'istruzione da inviare a SQL
-                        StrSql = "INSERT INTO ContenutoLavoroResocontoProdotti (SchedaLavoro,IDProdotto,Checkx) VALUES (" & IDSL & ",?,'" & Checkx & "')"
+                        StrSql = "INSERT INTO ContenutoLavoroResocontoProdotti (SchedaLavoro,IDProdotto,Checkx,Prezzo) VALUES (" & IDSL & ",?,'" & Checkx & "',?)"
                         ' ottengo i dati
                         Dim c6 As New OleDb.OleDbCommand(StrSql, objConnection)
                         c6.Parameters.AddWithValue("?", DataGridView6.Item(0, conta4).Value)
+                        c6.Parameters.AddWithValue("?", DataGridView6.Item(3, conta4).Value)
                         Dim y6 As OleDbDataAdapter
                         y6 = c6.ExecuteScalar
                     Next
