@@ -375,7 +375,7 @@ Partial Public Class SchedaLavoro
 
     Private Sub DataGridView2_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView2.CellClick
 
-        If DataGridView2.CurrentRow.Index <> DataGridView2.RowCount Then
+        If DataGridView2.CurrentRow IsNot Nothing AndAlso DataGridView2.CurrentRow.Cells(1).Value IsNot Nothing Then
 
             TextBox1.Text = DataGridView2.CurrentRow.Cells(1).Value.ToString()
             ' Column 0 holds the customer ID that Button1 uses both for the duplicate check and
