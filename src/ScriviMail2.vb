@@ -217,14 +217,15 @@ Public Class ScriviMail2
         TextBox3.Text = ""
     End Sub
     ''' <summary>
-    ''' IsBusy prevents a second send while one is still running. The form closes right after the
-    ''' worker starts.
+    ''' IsBusy prevents a second send while one is still running. The form is hidden, the worker
+    ''' starts once the message is closed, so that its outcome is not shown under it, and the form
+    ''' closes when the worker completes.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If BackgroundWorker1.IsBusy = False Then
-            BackgroundWorker1.RunWorkerAsync()
+            Me.Hide()
             MsgBox("Inoltro mail..." & vbCr & "Attendere il messaggio di completamento.", MsgBoxStyle.Information)
-            Me.Close()
+            BackgroundWorker1.RunWorkerAsync()
         Else
             MsgBox("Invio mail già in esecuzione...", MsgBoxStyle.Information)
         End If
@@ -239,10 +240,10 @@ Public Class ScriviMail2
         End If
         Call ConnessioneInternet()
         ' Sending happens before logging. If Send throws, the Operazioni row is never written, so
-        ' the log only records sends that reached the server. Only these three combined state
-        ' values count as online. Any other value with Connessione True gets the local-network
+        ' the log only records sends that reached the server. A connection through modem or LAN
+        ' counts as online. Any other value with Connessione True gets the local-network
         ' message.
-        If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+        If Connessione = True And (StatoInternet And 3) <> 0 Then
             Call invia_messaggio()
             MsgBox("L'e-mail è stata inoltrata al server.", MsgBoxStyle.Information)
 
@@ -253,8 +254,8 @@ Public Class ScriviMail2
             Dim comando As OleDbCommand
             Dim Adapter As OleDbDataAdapter
             Operazione = Principale.TextBox6.Text
-            TextBox1.Text = TextBox1.Text.Replace("'", "''")
-            TextBox2.Text = TextBox2.Text.Replace("'", "''")
+            Me.Invoke(New MethodInvoker(Sub() TextBox1.Text = TextBox1.Text.Replace("'", "''")))
+            Me.Invoke(New MethodInvoker(Sub() TextBox2.Text = TextBox2.Text.Replace("'", "''")))
 
 
             Dim cmdString = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?);"
@@ -266,13 +267,13 @@ Public Class ScriviMail2
             comando.Parameters.AddWithValue("@Testo", "Inviata Mail a " & TextBox4.Text)
             comando.Parameters.AddWithValue("@Utente", Operazione)
             Adapter = comando.ExecuteScalar()
-            TextBox1.Text = TextBox1.Text.Replace("''", "'")
-            TextBox2.Text = TextBox2.Text.Replace("''", "'")
+            Me.Invoke(New MethodInvoker(Sub() TextBox1.Text = TextBox1.Text.Replace("''", "'")))
+            Me.Invoke(New MethodInvoker(Sub() TextBox2.Text = TextBox2.Text.Replace("''", "'")))
 
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If
-            Me.Close()
+            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
         Else
             If Connessione = True And StatoInternet <> 81 And StatoInternet <> 18 Then
                 MsgBox("Impossibile inoltrare l'e-mail al server." & vbCr & _
@@ -342,7 +343,12 @@ Public Class ScriviMail2
         End If
         ' No port or credentials are set here, so SmtpClient uses its defaults for this host.
         Dim Client As New SmtpClient(SMTP)
-        Client.Send(Mail)
+        Try
+            Client.Send(Mail)
+        Finally
+            Client.Dispose()
+            Mail.Dispose()
+        End Try
 
     End Sub
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
@@ -409,6 +415,13 @@ Public Class ScriviMail2
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Call InvioAsync()
+    End Sub
+
+    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MsgBox("Errore durante l'invio della mail." & vbCr & e.Error.Message, MsgBoxStyle.Critical)
+        End If
+        If Not Me.IsDisposed Then Me.Close()
     End Sub
 
 End Class

@@ -670,6 +670,50 @@ Public Class AnagraficheTest
         Assert.Empty(Messaggi())
     End Sub
 
+    <Fact>
+    Public Sub ScriviMail2_MailAlFornitoreEOperazione()
+        Pronto()
+        Esegui("INSERT OR REPLACE INTO SMTP (ID,SMTP) VALUES (0,'127.0.0.1')")
+        Esegui("INSERT OR REPLACE INTO DatiMail (ID,Mail,Nome) VALUES (0,'negozio@example.org','Negozio')")
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,Mail1) VALUES ('Carta srl','Neri','Ada','carta@example.org')")
+        Dim id = Valore("SELECT max(ID) FROM Fornitori")
+        Dim registro = "SELECT count(*) FROM Operazioni WHERE Testo='Inviata Mail a carta@example.org'"
+        Dim prima = CLng(Valore(registro))
+        Try
+            ' With no server on 127.0.0.1:25 the failed send is reported and nothing is logged.
+            Messaggi()
+            InviaAlFornitore(id)
+            Assert.Contains(Messaggi(), Function(m) m.StartsWith("Errore durante l'invio della mail."))
+            Assert.Equal(prima, Valore(registro))
+            Using server = Smtp.Avvia()
+                InviaAlFornitore(id)
+                Assert.Contains("Ordine di carta", server.Posta())
+            End Using
+            Assert.Contains("L'e-mail è stata inoltrata al server.", Messaggi())
+            Assert.Equal(prima + 1, Valore(registro))
+        Finally
+            Esegui("DELETE FROM SMTP WHERE ID=0")
+            Esegui("DELETE FROM DatiMail WHERE ID=0")
+        End Try
+    End Sub
+
+    ' ScriviMail2 for the order of supplier id: it hides while its worker sends and closes when the worker ends.
+    Private Shared Sub InviaAlFornitore(id As Object)
+        Dim f = Ui(Function()
+                       My.Forms.VisualOrdinazione.TextBox1.Text = CStr(id)
+                       Dim m = My.Forms.ScriviMail2
+                       m.MdiParent = My.Forms.Principale
+                       m.Show()
+                       m.TextBox6.Text = "Ordine di carta"
+                       m.Button1.PerformClick()
+                       Return m
+                   End Function)
+        Dim limite = Date.Now.AddSeconds(60)
+        Do While Not Ui(Function() f.IsDisposed) AndAlso Date.Now < limite
+            Threading.Thread.Sleep(200)
+        Loop
+    End Sub
+
 End Class
 
 ''' <summary>A Debian exim4 on 127.0.0.1:25 for one test, delivering every message into one file.</summary>
