@@ -326,9 +326,9 @@ Public Class ScriviMailM
 
                 ConnessioneInternet()
 
-                ' Only these three flag values proceed to sending. Any other connected state falls
-                ' to the local-network message further down.
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+                ' A connection through modem or LAN proceeds to sending. Any other connected
+                ' state falls to the local-network message further down.
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
 #Region "CLIENTI"
 
                     If CheckBox2.Checked = True Then
@@ -594,8 +594,10 @@ Public Class ScriviMailM
 
                     Dim allegatoChiaro As String = Principale.TextBox6.Text
 
-                    TextBox1.Text = TextBox1.Text.Replace("'", "''")
-                    TextBox2.Text = TextBox2.Text.Replace("'", "''")
+                    Me.Invoke(New MethodInvoker(Sub()
+                                                    TextBox1.Text = TextBox1.Text.Replace("'", "''")
+                                                    TextBox2.Text = TextBox2.Text.Replace("'", "''")
+                                                End Sub))
 
                     ' Logs one Operazioni row per run. The time has no zero padding (9:05 is
                     ' written "9:5"). OleDb binds "?" by position, so the parameter name is
@@ -605,8 +607,10 @@ Public Class ScriviMailM
                     commando5.Parameters.AddWithValue("@Utente", allegatoChiaro)
                     datareader5 = commando5.ExecuteScalar
 
-                    TextBox1.Text = TextBox1.Text.Replace("''", "'")
-                    TextBox2.Text = TextBox2.Text.Replace("''", "'")
+                    Me.Invoke(New MethodInvoker(Sub()
+                                                    TextBox1.Text = TextBox1.Text.Replace("''", "'")
+                                                    TextBox2.Text = TextBox2.Text.Replace("''", "'")
+                                                End Sub))
 
                     If objConnection.State = ConnectionState.Open Then
                         objConnection.Close()
@@ -643,46 +647,49 @@ Public Class ScriviMailM
     End Sub
 
     ''' <summary>
-    ''' Builds and sends one message. Only the Send call is inside the Try, so only send failures
-    ''' are counted.
+    ''' Builds and sends one message. Building and sending are inside the Try, so an invalid
+    ''' address is counted as a failure like a failed send.
     ''' </summary>
     Private Sub invia_messaggio(ByVal indirizzoDestinatario, ByVal indirizzoMittente, ByVal fileAllegato, ByVal mailOggetto, ByVal mailCorpo)
 
         Dim e_mail As New MailMessage()
-        e_mail.From = New MailAddress(indirizzoMittente)
-        e_mail.To.Add(indirizzoDestinatario)
-        ' Any other text leaves the MailMessage default of Normal. KeyPress blocks typing, so the
-        ' text comes from the list.
-        Select Case ComboBox1.Text
-            Case "Alta"
-                e_mail.Priority = MailPriority.High
-            Case "Normale"
-                e_mail.Priority = MailPriority.Normal
-            Case "Bassa"
-                e_mail.Priority = MailPriority.Low
-        End Select
-
-        e_mail.Subject = mailOggetto
-        e_mail.Body = mailCorpo
-
-        Dim allegato As System.Net.Mail.Attachment
-        If Not (fileAllegato = "") Then
-            ' An empty path or a file that no longer exists sends the message without an
-            ' attachment and without notice. A new Attachment is created for every recipient.
-            If IO.File.Exists(fileAllegato) Then
-                allegato = New System.Net.Mail.Attachment(fileAllegato)
-                e_mail.Attachments.Add(allegato)
-            End If
-        End If
-
         ' A new client per message, with the host from caricaSMTP and the default port.
         Dim clientSmtp As New SmtpClient(SMTP)
         Try
+            e_mail.From = New MailAddress(indirizzoMittente)
+            e_mail.To.Add(indirizzoDestinatario)
+            ' Any other text leaves the MailMessage default of Normal. KeyPress blocks typing, so the
+            ' text comes from the list.
+            Select Case ComboBox1.Text
+                Case "Alta"
+                    e_mail.Priority = MailPriority.High
+                Case "Normale"
+                    e_mail.Priority = MailPriority.Normal
+                Case "Bassa"
+                    e_mail.Priority = MailPriority.Low
+            End Select
+
+            e_mail.Subject = mailOggetto
+            e_mail.Body = mailCorpo
+
+            Dim allegato As System.Net.Mail.Attachment
+            If Not (fileAllegato = "") Then
+                ' An empty path or a file that no longer exists sends the message without an
+                ' attachment and without notice. A new Attachment is created for every recipient.
+                If IO.File.Exists(fileAllegato) Then
+                    allegato = New System.Net.Mail.Attachment(fileAllegato)
+                    e_mail.Attachments.Add(allegato)
+                End If
+            End If
+
             clientSmtp.Send(e_mail)
         Catch ex As Exception
             ImpossibileMail = ImpossibileMail + 1
             ' Each failed address is appended as " address;" for the summary message.
             DestimatariImpossibili = DestimatariImpossibili & " " & indirizzoDestinatario & ";"
+        Finally
+            e_mail.Dispose()
+            clientSmtp.Dispose()
         End Try
 
     End Sub
