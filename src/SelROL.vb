@@ -64,7 +64,7 @@ Public Class SelROL
         Try
 
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
 
             Else
                 MsgBox("Nessuna connessione Internet!", vbCritical)
@@ -144,6 +144,13 @@ Public Class SelROL
             Dim textFile As String = Application.StartupPath + "\Error.log"
             System.IO.File.AppendAllText(textFile, DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " + "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description + vbCrLf)
             Exit Sub
+        Finally
+            If objConnection2.State <> ConnectionState.Closed Then
+                objConnection2.Close()
+            End If
+            If objConnection.State <> ConnectionState.Closed Then
+                objConnection.Close()
+            End If
         End Try
 
         MsgBox("Collegamento Avvenuto.")
