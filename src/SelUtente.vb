@@ -54,6 +54,7 @@ Public Class SelUtente
             UsernameTextBox.Text = ""
             PasswordTextBox.Text = ""
             Principale.TextBox1.Text = ""
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
             Dim strSQL As String
             strSQL = "SELECT * FROM Utente WHERE Nome=? AND Password=?"
@@ -188,6 +189,8 @@ Public Class SelUtente
         End If
         Exit Sub
 ErrorHandler:
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
 "Contattare il Fornitore del Software per segnalare l'errore.")
         Dim LogError As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
