@@ -67,19 +67,26 @@ Public Class SituazionePagamenti
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' CInt rounds a decimal entry and throws when the value is outside the Integer range.
+        ' CInt rounds a decimal entry. A value outside the Integer range changes nothing.
         If TextIDBoll.Text <> "0" And IsNumeric(TextBox2.Text) And TextBox2.Text <> TextBox1.Text Then
+            Dim NewNum As Integer
+            Try
+                NewNum = CInt(TextBox2.Text)
+            Catch ex As OverflowException
+                Exit Sub
+            End Try
             ' The check covers every slip, not only paid ones or the chosen year. Check and update
             ' are separate statements.
-            If Verifica(CInt(TextBox2.Text)) Then
+            If Verifica(NewNum) Then
                 If MsgBox("Modificare il pagamento (Boll." & TextBox3.Text & ") N°" & TextBox1.Text & " in N°" & TextBox2.Text & " ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    Modifica(CInt(TextIDBoll.Text), CInt(TextBox2.Text))
+                    Modifica(CInt(TextIDBoll.Text), NewNum)
                     CaricaPagamenti()
                 End If
                 ' Verifica leaves the connection open, so it is closed here, also when the user
                 ' answers No.
                 If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Else
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
                 MsgBox("Il numero inserito risulta essere già assegnato ad un altro pagamento.", MsgBoxStyle.Information)
             End If
         End If

@@ -324,6 +324,14 @@ Public Class AnagraficheTest
                My.Forms.SituazionePagamenti.Button1.PerformClick()
            End Sub)
         Assert.Equal(9L, Valore("SELECT NumPag FROM Bollettini WHERE CODBAR='B2'"))
+        ' A number beyond the Integer range changes nothing.
+        Ui(Sub()
+               Dim f = My.Forms.SituazionePagamenti
+               Clic(f, f.DataGridView6, 1)
+               f.TextBox2.Text = "99999999999"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal(9L, Valore("SELECT NumPag FROM Bollettini WHERE CODBAR='B2'"))
     End Sub
 
     <Fact>
