@@ -160,12 +160,15 @@ Partial Public Class TessereMaster
         ' Conto elementi da visualizzare
         Dim SQL As String = "SELECT Count(*) FROM TessereFidelity INNER JOIN Anagrafica ON Cint(TessereFidelity.IDCliente)=Anagrafica.ID WHERE 1 " & Filtro
         Dim cmd As New OleDbCommand(SQL, objConnection)
-        Dim rd As OleDbDataReader
+        Dim rd As OleDbDataReader = Nothing
+        Dim rd2 As OleDbDataReader = Nothing
+        Dim elementiTrovati As Integer = 0
+        Try
         rd = cmd.ExecuteReader()
 
         ' Leggo
         rd.Read()
-        Dim elementiTrovati As Integer = CInt(rd(0))
+        elementiTrovati = CInt(rd(0))
         rd.Close()
 
 
@@ -176,7 +179,6 @@ Partial Public Class TessereMaster
             SQL = "SELECT * FROM TessereFidelity INNER JOIN Anagrafica ON Cint(TessereFidelity.IDCliente)=Anagrafica.ID WHERE 1 " & Filtro
 
             Dim cmd2 As New OleDbCommand(SQL, objConnection)
-            Dim rd2 As OleDbDataReader
             rd2 = cmd2.ExecuteReader()
 
             ' Scorro recordset
@@ -188,7 +190,7 @@ Partial Public Class TessereMaster
                 ' reordering a column in TessereFidelity shifts every index used here. Column 20
                 ' is prefixed with a trailing space only when it is not empty, e.g. "A B C" or
                 ' just "B C".
-                If rd2(20) <> "" Then Origine = Origine & rd2(20) & " "
+                If rd2(20).ToString() <> "" Then Origine = Origine & rd2(20) & " "
                 Origine = Origine & rd2(21) & " " & rd2(22)
 
                 ' Aggiungo riga nel datagrid
@@ -218,10 +220,15 @@ Partial Public Class TessereMaster
 
         End If
 
+        Finally
+        If rd IsNot Nothing AndAlso Not rd.IsClosed Then rd.Close()
+        If rd2 IsNot Nothing AndAlso Not rd2.IsClosed Then rd2.Close()
+
         ' Chiudo db
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
 
 
         ' The message is shown on every search, including when the count is 0.
