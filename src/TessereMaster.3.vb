@@ -225,7 +225,7 @@ Partial Public Class TessereMaster
                 ' Columns 20 to 22 of the joined row make up the displayed name. Column 20 is
                 ' added with its trailing space only when it is not empty, so the name never
                 ' starts with a space.
-                If iDbread2(20) <> "" Then
+                If iDbread2(20).ToString() <> "" Then
                     GuestName = GuestName & iDbread2(20) & " "
                 End If
                 GuestName = GuestName & iDbread2(21) & " " & iDbread2(22)
@@ -249,6 +249,9 @@ Partial Public Class TessereMaster
     Private Sub DataGridView5_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView5.CellClick
         ' Order matters here. RiempiDettaglioTesseraMasterPunti fills TextBox62 from the selected
         ' row, and CaricaPuntiMaster then reads that box as the master ID.
+        If DataGridView5.CurrentRow Is Nothing Then
+            Exit Sub
+        End If
         RiempiDettaglioTesseraMasterPunti()
         CaricaPuntiMaster()
         RiempiTessereAssegnate()
@@ -268,21 +271,23 @@ Partial Public Class TessereMaster
         Dim iCmd As New OleDbCommand(sql, objConnection)
         iCmd.Parameters.AddWithValue("?", CInt(DataGridView5.Item(2, DataGridView5.CurrentRow.Index).Value))
         iDbread = iCmd.ExecuteReader
-        iDbread.Read()
+        Try
+            iDbread.Read()
 
-        ' These are fixed column positions of Anagrafica. Changing the table's column order
-        ' changes what each box shows.
-        TextBox68.Text = iDbread(2)
-        TextBox67.Text = iDbread(3)
-        TextBox66.Text = iDbread(4)
-        TextBox65.Text = iDbread(20)
-        TextBox64.Text = iDbread(24)
-        TextBox63.Text = iDbread(18)
-
-        iDbread.Close()
-        If objConnection.State = ConnectionState.Open Then
-            objConnection.Close()
-        End If
+            ' These are fixed column positions of Anagrafica. Changing the table's column order
+            ' changes what each box shows.
+            TextBox68.Text = iDbread(2)
+            TextBox67.Text = iDbread(3)
+            TextBox66.Text = iDbread(4)
+            TextBox65.Text = iDbread(20)
+            TextBox64.Text = iDbread(24)
+            TextBox63.Text = iDbread(18)
+        Finally
+            iDbread.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+        End Try
     End Sub
 
 
