@@ -17,7 +17,6 @@ Partial Public Class TessereMaster
             TextBox69.ForeColor = Color.Blue
         ElseIf Int(TextBox69.Text) < 0 Then
             TextBox69.ForeColor = Color.Red
-            TextBox69.Text = "+" & TextBox69.Text
         Else
             TextBox69.ForeColor = Color.Black
         End If
@@ -27,7 +26,6 @@ Partial Public Class TessereMaster
             TextBox70.ForeColor = Color.Blue
         ElseIf Int(TextBox70.Text) < 0 Then
             TextBox70.ForeColor = Color.Red
-            TextBox70.Text = "+" & TextBox70.Text
         Else
             TextBox70.ForeColor = Color.Black
         End If
@@ -37,7 +35,6 @@ Partial Public Class TessereMaster
             TextBox71.ForeColor = Color.Blue
         ElseIf Int(TextBox71.Text) < 0 Then
             TextBox71.ForeColor = Color.Red
-            TextBox71.Text = "+" & TextBox71.Text
         Else
             TextBox71.ForeColor = Color.Black
         End If
@@ -48,7 +45,6 @@ Partial Public Class TessereMaster
             TextBox72.ForeColor = Color.Blue
         ElseIf Int(TextBox72.Text) < 0 Then
             TextBox72.ForeColor = Color.Red
-            TextBox72.Text = "+" & TextBox72.Text
         Else
             TextBox72.ForeColor = Color.Black
         End If
@@ -58,7 +54,6 @@ Partial Public Class TessereMaster
             TextBox73.ForeColor = Color.Blue
         ElseIf Int(TextBox73.Text) < 0 Then
             TextBox73.ForeColor = Color.Red
-            TextBox73.Text = "+" & TextBox73.Text
         Else
             TextBox73.ForeColor = Color.Black
         End If
@@ -68,7 +63,6 @@ Partial Public Class TessereMaster
             TextBox74.ForeColor = Color.Blue
         ElseIf Int(TextBox74.Text) < 0 Then
             TextBox74.ForeColor = Color.Red
-            TextBox74.Text = "+" & TextBox74.Text
         Else
             TextBox74.ForeColor = Color.Black
         End If
@@ -79,7 +73,6 @@ Partial Public Class TessereMaster
             TextBox75.ForeColor = Color.Blue
         ElseIf Int(TextBox75.Text) < 0 Then
             TextBox75.ForeColor = Color.Red
-            TextBox75.Text = "+" & TextBox75.Text
         Else
             TextBox75.ForeColor = Color.Black
         End If
@@ -89,7 +82,6 @@ Partial Public Class TessereMaster
             TextBox76.ForeColor = Color.Blue
         ElseIf Int(TextBox76.Text) < 0 Then
             TextBox76.ForeColor = Color.Red
-            TextBox76.Text = "+" & TextBox76.Text
         Else
             TextBox76.ForeColor = Color.Black
         End If
@@ -99,7 +91,6 @@ Partial Public Class TessereMaster
             TextBox77.ForeColor = Color.Blue
         ElseIf Int(TextBox77.Text) < 0 Then
             TextBox77.ForeColor = Color.Red
-            TextBox77.Text = "+" & TextBox77.Text
         Else
             TextBox77.ForeColor = Color.Black
         End If
@@ -109,7 +100,6 @@ Partial Public Class TessereMaster
             TextBox78.ForeColor = Color.Blue
         ElseIf Int(TextBox78.Text) < 0 Then
             TextBox78.ForeColor = Color.Red
-            TextBox78.Text = "+" & TextBox78.Text
         Else
             TextBox78.ForeColor = Color.Black
         End If
@@ -151,7 +141,7 @@ Partial Public Class TessereMaster
             objConnection.Open()
         End If
         ' If a CDbl or CInt conversion or the update throws, the Catch ends the save with no
-        ' confirmation and no error shown. The connection is still closed after it.
+        ' confirmation and shows the error message. The connection is still closed after it.
         Try
             Dim Stringa As Object
             Stringa = "UPDATE " & _
@@ -188,6 +178,7 @@ Partial Public Class TessereMaster
             objRecordset = objOLEDBCommand.ExecuteScalar()
             MsgBox("I Dati sono stati salvati.", MsgBoxStyle.Information)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -240,7 +231,7 @@ Partial Public Class TessereMaster
                     Stato = ""
                     ' Item(20) is added only when not blank, so the name text has no leading
                     ' space.
-                    If objRecordset2.Item(20) <> "" Then Stato = Stato & objRecordset2.Item(20) & " "
+                    If objRecordset2.Item(20).ToString() <> "" Then Stato = Stato & objRecordset2.Item(20) & " "
                     Stato = Stato & objRecordset2.Item(21) & " " & objRecordset2.Item(22)
                     ' Single quotes in surname and name are doubled so they stay inside the SQL
                     ' string literals.
