@@ -93,9 +93,13 @@ Partial Public Class Vendita
             NumPagParziale = NumPagParziale + 1
         End If
 
-        If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 SeErr:
+        If printFont IsNot Nothing Then printFont.Dispose()
+        If summaryFont IsNot Nothing Then summaryFont.Dispose()
+        If tab1 IsNot Nothing Then tab1.Dispose()
+        If titleFont IsNot Nothing Then titleFont.Dispose()
         ' The error number and Err.Erl are appended to Error.log in the startup folder.
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -156,6 +160,8 @@ SeErr:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 SeErr:
+        If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim scriviError As String = Application.StartupPath & "\Error.log"
@@ -235,13 +241,13 @@ SeErr:
     ''' raises an error inside Try and returns False.
     ''' </summary>
     Public Function IVAOK(ByVal CodInt As String)
+        Dim objDataReader As OleDb.OleDbDataReader = Nothing
         Try
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
             Dim strSql As String = "SELECT IVAConsigliata FROM Materiale WHERE CodInterno=?"
             Dim objCmd As OleDb.OleDbCommand
             objCmd = New OleDb.OleDbCommand(strSql, objConnection)
             objCmd.Parameters.AddWithValue("?", CodInt)
-            Dim objDataReader As OleDb.OleDbDataReader
             objDataReader = objCmd.ExecuteReader
             objDataReader.Read()
             Dim result As String
@@ -254,6 +260,8 @@ SeErr:
                 Return False
             End If
         Catch ex As Exception
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Return False
         End Try
     End Function
@@ -298,10 +306,10 @@ SeErr:
     Private Sub TextBox14_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox14.TextChanged
         Dim CAR As New Object
         Dim CAR1 As New Object
-        ' An empty field counts as 0.
+        ' An empty or non-numeric field counts as 0.
         CAR = TextBox13.Text : CAR1 = TextBox14.Text
-        If TextBox13.Text = "" Then CAR = "0"
-        If TextBox14.Text = "" Then CAR1 = "0"
+        If Not IsNumeric(TextBox13.Text) Then CAR = "0"
+        If Not IsNumeric(TextBox14.Text) Then CAR1 = "0"
         ' Only the whole parts are compared, because Int drops the decimals. VenditaOK is 0 and
         ' Label15 is shown when TextBox13 exceeds TextBox14. Otherwise VenditaOK is 1.
         If Int(CAR) > Int(CAR1) Then Label15.Visible = True : VenditaOK = 0 Else Label15.Visible = False : VenditaOK = 1
