@@ -18,6 +18,7 @@ Partial Public Class Vendita
     ''' row matches.
     ''' </summary>
     Private Sub riempicampidamerce3()
+        On Error GoTo Chiusura
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -146,6 +147,7 @@ Partial Public Class Vendita
             End If
 
         End If
+Chiusura:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -216,9 +218,11 @@ Partial Public Class Vendita
         If TextBox19.Text = "" Or RxIvaCor = False Then
             ' Button code 4 shows Yes and No buttons.
             If MsgBox("Attenzione! Non è stata indicata l'iva al momento del carico merce oppure iva non coerente con i valori del sistema." & vbCrLf & "Si vuole aggiornamre il valore % dell'iva adesso?", 4) = vbYes Then
-                ' "22" is only the default offered. Cancel returns an empty string, and that empty
-                ' value is what gets stored.
-                TextBox19.Text = InputBox("IVA % ", "Aggiornamento iva", "22")
+                ' "22" is only the default offered. Cancel returns an empty string, and then
+                ' nothing is stored.
+                Dim NuovaIva As String = InputBox("IVA % ", "Aggiornamento iva", "22")
+                If NuovaIva <> "" Then
+                TextBox19.Text = NuovaIva
                 'CONTROLLO IVA SIMILE
                 Select Case TextBox19.Text
                     Case Principale.IVA1.Text
@@ -235,8 +239,10 @@ Partial Public Class Vendita
                 strSQL = "UPDATE Materiale SET IVACONSIGLIATA='" & TextBox19.Text.Replace("'", "''") & "' WHERE Merce=" & objReader.Item(0)
                 Dim objcom As New OleDbCommand(strSQL, objConnection)
                 Dim objr As OleDbDataReader = objcom.ExecuteReader
+                objr.Close()
                 If RxIvaCor = False Then
                     MsgBox("L'iva inserita non è tra i valori a sistema.", vbInformation)
+                End If
                 End If
 
 
@@ -309,12 +315,13 @@ Partial Public Class Vendita
         strSQL = "SELECT * FROM TipologieMerce WHERE Tipologia='" & TextBox12.Text.Replace("'", "''") & "'"
         objcom = New OleDbCommand(strSQL, objConnection)
         Dim objr As OleDbDataReader = objcom.ExecuteReader
-        objr.Read()
-        ' Columns 2 to 5 of TipologieMerce feed the four labels in that order.
-        Tipologia = objr(2)
-        LE = objr(3)
-        IG = objr(4)
-        IR = objr(5)
+        If objr.Read() Then
+            ' Columns 2 to 5 of TipologieMerce feed the four labels in that order.
+            Tipologia = objr(2).ToString
+            LE = objr(3).ToString
+            IG = objr(4).ToString
+            IR = objr(5).ToString
+        End If
         objr.Close()
         Label5.Text = Tipologia
         Label6.Text = LE

@@ -793,4 +793,21 @@ Public Class MerceTest
         Assert.Equal(CStr(giacenza), Ui(Function() CStr(My.Forms.zInventarioMagazzini.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = PENNA).Cells(1).Value)))
     End Sub
 
+    <Fact>
+    Public Sub Vendita_CategoriaSenzaTipologia()
+        ' An article whose category has no TipologieMerce row loads with empty category labels.
+        Magazzino()
+        Esegui("UPDATE Merce SET Campo10='Senza tipologia' WHERE CODBAR='" & QUADERNO & "'")
+        Try
+            Ui(Sub() My.Forms.Principale.ToolStripMenuItem11.PerformClick())
+            Messaggi()
+            Ui(Sub() My.Forms.Vendita.TextBox1.Text = QUADERNO)
+            Assert.Equal({"Quaderno A4", "Senza tipologia", ""}, Ui(Function() {My.Forms.Vendita.TextBox3.Text, My.Forms.Vendita.TextBox12.Text, My.Forms.Vendita.Label5.Text}))
+            Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Finally
+            Esegui("UPDATE Merce SET Campo10='' WHERE CODBAR='" & QUADERNO & "'")
+            Ui(Sub() My.Forms.Vendita.Close())
+        End Try
+    End Sub
+
 End Class
