@@ -207,6 +207,12 @@ Partial Public Class Vendita
 errorhandler:
         If Err.Number = Nothing Then
         Else
+            If Lettore IsNot Nothing AndAlso Not Lettore.IsClosed Then
+                Lettore.Close()
+            End If
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogPath As String = Application.StartupPath & "\Error.log"
             ' Hour and minute are not zero-padded, so 9:07 is written as "9:7".
