@@ -116,6 +116,10 @@ Partial Public Class VisualDDT
 ' A successful run also reaches this label, with Err.Number at 0, so nothing is shown or logged.
 Err_:
         If (Err.Number <> 0) Then
+            If MyReader4 IsNot Nothing AndAlso Not MyReader4.IsClosed Then MyReader4.Close()
+            If MyReader2 IsNot Nothing AndAlso Not MyReader2.IsClosed Then MyReader2.Close()
+            If MyReader5 IsNot Nothing AndAlso Not MyReader5.IsClosed Then MyReader5.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim strFile As String = Application.StartupPath & "\Error.log"        ' Full path of the text file 
             ' AppendAllText creates Error.log if it is missing and otherwise adds one line per
