@@ -64,7 +64,9 @@ Partial Public Class VisualDDT
         ' With a logo file the header shrinks to 7pt below the 200x100 logo, starting at y=111.
         ' Without one it starts at y=20 in 11pt bold with 25 px spacing.
         If File.Exists(Logo5) Then
-            e.Graphics.DrawImage(Drawing.Image.FromFile(Logo5), 40, 10, 200, 100)
+            Dim logoImg As Drawing.Image = Drawing.Image.FromFile(Logo5)
+            e.Graphics.DrawImage(logoImg, 40, 10, 200, 100)
+            logoImg.Dispose()
             NomeDitta5 = reader5(1).ToString
             e.Graphics.DrawString(NomeDitta5, f6F7, Brushes.Black, 40, 111)
             TipoDitta5 = reader5(2).ToString & "   N° " & reader5(3).ToString()
@@ -458,6 +460,15 @@ Partial Public Class VisualDDT
 ERR_PrintPage:
 
         If Err.Number Then
+            If reader5 IsNot Nothing AndAlso Not reader5.IsClosed Then reader5.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            e.HasMorePages = False
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = DataGridView1.Rows.Count
+            NumPagine = Int(1 + ((DataGridView1.Rows.Count) / 20 - 0.01))
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             'obbligo scrittura su file delle segnalazioni di errore
             Dim strLOG As String
