@@ -332,10 +332,8 @@ ErrorHandler:
 
         prezzototale = CDbl(TextBox14.Text)
 
-        prezzoriga = CDbl(TextBox12.Text)
+        prezzoriga = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
 
-        ' Here TextBox14 is compared with the unit price alone, not with quantity times price as
-        ' in the text-box handlers.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
             ComboBox3.Text <> "" And prezzototale <= prezzoriga Then
             Button5.Enabled = True
@@ -353,7 +351,7 @@ ErrorHandler:
 
         prezzototale = CDbl(TextBox14.Text)
 
-        prezzoriga = CDbl(TextBox12.Text)
+        prezzoriga = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
             ComboBox3.Text <> "" And prezzototale <= prezzoriga Then
@@ -390,8 +388,9 @@ ErrorHandler:
 
         ' inserisciriga must run first, because aggiornatotali reads the last row of
         ' DataGridView1.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
     ''' <summary>
@@ -451,7 +450,9 @@ ErrorHandler:
     ''' </summary>
     Private Sub inserisciriga()
         On Error GoTo ErrorHandler
+        Dim aggiunta As Boolean = False
         DataGridView1.Rows.Add(1)
+        aggiunta = True
 
 
         Dim virgola
@@ -492,6 +493,7 @@ ErrorHandler:
         'in caso di errore
 ErrorHandler:
         If Err.Number <> 0 Then
+            If aggiunta Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString() & " / " & Date.Now.Month.ToString() & " / " & Date.Now.Year.ToString() & _
