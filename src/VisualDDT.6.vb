@@ -194,12 +194,12 @@ Routine_Error:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim drmese2 As OleDb.OleDbDataReader = Nothing
         Try
             Dim add1, add2 As Object
             Dim CMMESE2 As OleDb.OleDbCommand
             add1 = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
             CMMESE2 = New OleDb.OleDbCommand(add1, objConnection)
-            Dim drmese2 As OleDb.OleDbDataReader
             drmese2 = CMMESE2.ExecuteReader()
             drmese2.Read()
             DataGridView2.Rows(0).Cells(1).Value = drmese2.Item(0) & "%"
@@ -210,6 +210,7 @@ Routine_Error:
             drmese2.Close()
 
         Catch ex As Exception
+            If drmese2 IsNot Nothing AndAlso Not drmese2.IsClosed Then drmese2.Close()
             ' These cells are overwritten even if some were filled before the exception.
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
@@ -450,6 +451,12 @@ Routine_Error:
 
 Routine_Error:
         If Err.Number <> 0 Then
+            For Each drAperto As OleDb.OleDbDataReader In New OleDb.OleDbDataReader() {DR3, DR4, DR5, DR6, DR7, DR8, DR9, DR10, DR11, DR12}
+                If drAperto IsNot Nothing AndAlso Not drAperto.IsClosed Then drAperto.Close()
+            Next
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Errore As String
             Errore = Application.StartupPath & "\Error.log"
