@@ -38,7 +38,7 @@ Partial Public Class VisualDDT
         reader.Read()
         Nrighe = reader.Item(0)
         'creo un certo numero di righe per la gestione della F5
-        DataGridView1.Rows.Add(Nrighe)
+        If Nrighe > 0 Then DataGridView1.Rows.Add(Nrighe)
         ' The four rows match posizioneRiga: Esente, 4, 10 and 20 in that order. DataGridView3 has
         ' a single row for the grand totals.
         DataGridView2.Rows.Add(4)
@@ -109,7 +109,7 @@ Partial Public Class VisualDDT
             Else
                 ' Text other than the four listed cases keeps the rate from the previous line.
                 Select Case DataGridView1.Rows(i).Cells(6).Value.ToString
-                    Case "Esente"
+                    Case "Esente", "0"
                         AliquotaIvaSenzaSconto = 0
                     Case "4"
                         AliquotaIvaSenzaSconto = 4
@@ -163,6 +163,8 @@ gestore_errori:
         ' shown or logged.
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            If REindice IsNot Nothing Then REindice.Close()
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             Dim LogErrore As String = Application.StartupPath & "\Error.log"
             ' The date is written as day/month/year and the time as hour:minute, with no zero
             ' padding.
@@ -289,6 +291,7 @@ gestore_errori:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 gestore_errori:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogErrore As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(LogErrore, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)

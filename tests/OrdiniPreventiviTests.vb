@@ -593,4 +593,27 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.zDelPreventivo.Close())
     End Sub
 
+    <Fact>
+    Public Sub VisualOrdinazione_RicaricaDatiDelFornitoreScelto()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        Messaggi()
+        ' Ricarica dati fornitore fills the supplier fields from the supplier picked in the list.
+        Ui(Sub()
+               Dim f = My.Forms.VisualOrdinazione
+               ClicLista(f, f.DataGridView4, 0)
+               f.ComboBox11.SelectedIndex = f.ComboBox11.FindStringExact("Ferramenta Bianchi srl")
+               f.TextBox20.Text = ""
+               f.CheckBox1.Checked = Not f.CheckBox1.Checked
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({"Ferramenta Bianchi srl", CStr(Valore("SELECT ID FROM Fornitori WHERE Cognome='Bianchi'"))},
+                     Ui(Function() {My.Forms.VisualOrdinazione.TextBox20.Text, My.Forms.VisualOrdinazione.TextBox6.Text}))
+        Ui(Sub() My.Forms.VisualOrdinazione.Close())
+    End Sub
+
 End Class

@@ -422,4 +422,23 @@ Public Class RicevuteDDTTest
         Assert.Equal("Anna", Server("SELECT Nome FROM ClienteRicevutaFiscale WHERE Fattura=" & ids(1)))
     End Sub
 
+    <Fact>
+    Public Sub ListaDDT_RigaEsenteDopoIl20EDDTSenzaRighe()
+        Pronto()
+        Archivi()
+        Dim id = Ddt(1, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}, New Object() {3, "Manuale", 10, 0}})
+        Esegui("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,20)")
+        Ddt(2, {"", "Spedito", "Paolo"}, New Object()() {})
+        Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub() DallaLista(My.Forms.VisualDDT, 1))
+        ' The exempt line takes no VAT from the line before it: 2 x 45 + 20% = 108; 3 x 10 = 30.
+        Assert.Equal({108.0, 30.0}, Ui(Function() Colonna(My.Forms.VisualDDT, "DataGridView1", 8)))
+        ' A DDT without lines opens empty.
+        Ui(Sub() DallaLista(My.Forms.VisualDDT, 2))
+        Assert.Equal(0, Ui(Function() My.Forms.VisualDDT.DataGridView1.Rows.Count))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.VisualDDT.Close())
+    End Sub
+
 End Class
