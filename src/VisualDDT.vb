@@ -437,6 +437,9 @@ Riepiloghi:
         MyFilee = Application.StartupPath & "\Error.log"
         File.AppendAllText(MyFilee, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
+        If datareader IsNot Nothing AndAlso Not datareader.IsClosed Then datareader.Close()
+        If (objConnection.State = ConnectionState.Open) Then objConnection.Close()
+
     End Sub
 
 End Class
