@@ -83,7 +83,7 @@ Partial Public Class VisualFattura
         End If
 
         str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "<Anagrafica>" & vbCrLf
-        str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & Spazio & "<Denominazione>" & TextBox19.Text + " " + TextBox21.Text & "</Denominazione>" & vbCrLf
+        str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & Spazio & "<Denominazione>" & System.Security.SecurityElement.Escape(TextBox19.Text + " " + TextBox21.Text) & "</Denominazione>" & vbCrLf
         str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "</Anagrafica>" & vbCrLf
         str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & "</DatiAnagrafici>" & vbCrLf
 
@@ -133,7 +133,7 @@ Partial Public Class VisualFattura
             str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & "<DettaglioLinee>" & vbCrLf
             ' Lines are numbered from 1, matching NumLinea in the scratch table.
             str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "<NumeroLinea>" & Int(i + 1).ToString & "</NumeroLinea>" & vbCrLf
-            str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "<Descrizione>" & DataGridView1.Item(3, i).Value & "</Descrizione>" & vbCrLf
+            str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "<Descrizione>" & System.Security.SecurityElement.Escape(Convert.ToString(DataGridView1.Item(3, i).Value)) & "</Descrizione>" & vbCrLf
             ' XML decimals use a dot, so a comma from the grid is swapped.
             str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "<Quantita>" & DataGridView1.Item(1, i).Value.Replace(",", ".") & "</Quantita>" & vbCrLf
             str_XML_FPR12 = str_XML_FPR12 & Spazio & Spazio & Spazio & Spazio & Spazio & "<UnitaMisura>" & DataGridView1.Item(0, i).Value & "</UnitaMisura>" & vbCrLf
@@ -170,6 +170,7 @@ Partial Public Class VisualFattura
             If objConnectionAccess.State = ConnectionState.Closed Then
                 objConnectionAccess.Open()
             End If
+            Try
             'rimuovo dati dalla tabella di appoggio
             Dim str As String = "DELETE * FROM DatiRiepilogoLinee"
             Dim sqlcommand As New OleDbCommand(str, objConnectionAccess)
@@ -322,10 +323,12 @@ Partial Public Class VisualFattura
                 Next
                 rdr1.Close()
             End If
+            Finally
             If objConnectionAccess.State = ConnectionState.Open Then
                 objConnectionAccess.Close()
 
             End If
+            End Try
 
         End If
 
