@@ -38,6 +38,7 @@ Partial Public Class VisualFattura
             objConnection.Open()
         End If
         Dim sql As String
+        Dim objReader2 As OleDbDataReader = Nothing
         sql = "SELECT count(*) FROM Anagrafica"
         Dim objCommand As New OleDbCommand(sql, objConnection)
         Dim objReader As OleDbDataReader = objCommand.ExecuteReader()
@@ -48,7 +49,7 @@ Partial Public Class VisualFattura
             ReDim CLIENTE(0 To NumeroClienti - 1)
             sql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             Dim objCommand2 As New OleDbCommand(sql, objConnection)
-            Dim objReader2 As OleDbDataReader = objCommand2.ExecuteReader()
+            objReader2 = objCommand2.ExecuteReader()
             ' Reads exactly the counted number of rows. CLIENTE must have at least NumeroClienti
             ' slots.
             For i As Integer = 0 To NumeroClienti - 1
@@ -73,6 +74,8 @@ Partial Public Class VisualFattura
         End If
 ' Also reached after a normal run. Err.Number is then 0 and nothing is shown or logged.
 Err_Report:
+        If objReader2 IsNot Nothing Then objReader2.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", 0)
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -138,6 +141,9 @@ Err_Report:
             objConnection.Close()
         End If
 Err_Report:
+        If objReader2 IsNot Nothing Then objReader2.Close()
+        If objReader3 IsNot Nothing Then objReader3.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", 0)
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
