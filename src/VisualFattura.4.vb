@@ -291,10 +291,9 @@ errHandler:
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
-        ' Unlike the text handlers, this compares the discount against the unit price alone,
-        ' without the quantity.
-        Dim cifra As Double = TextBox14.Text
-        Dim ctotale As Double = TextBox12.Text
+        ' Same check as in the text handlers: the discount is compared against price × quantity.
+        Dim cifra As Double = TextBox14.Text * 1
+        Dim ctotale As Double = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" _
             And (cifra > ctotale) = False Then
             Button5.Enabled = True
@@ -307,10 +306,9 @@ errHandler:
 
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
-        ' Same check as in ComboBox2_SelectedIndexChanged: the discount is compared against the
-        ' unit price alone.
-        Dim cifra As Double = TextBox14.Text
-        Dim ctotale As Double = TextBox12.Text
+        ' Same check as in the text handlers: the discount is compared against price × quantity.
+        Dim cifra As Double = TextBox14.Text * 1
+        Dim ctotale As Double = TextBox12.Text * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" _
             And (cifra > ctotale) = False Then
