@@ -182,10 +182,10 @@ Errori:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim codiceA As System.Data.OleDb.OleDbDataReader = Nothing
         Try
             Dim sqlA As String
             Dim comandoA As System.Data.OleDb.OleDbCommand
-            Dim codiceA As System.Data.OleDb.OleDbDataReader
             ' IDF is an Integer, so only digits are concatenated into the SQL.
             sqlA = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
             comandoA = New OleDb.OleDbCommand(sqlA, objConnection)
@@ -200,6 +200,9 @@ Errori:
             Call riempiiva(codiceA.Item(0), codiceA.Item(1), codiceA.Item(2), codiceA.Item(3))
             codiceA.Close()
         Catch ex As Exception
+            If codiceA IsNot Nothing AndAlso Not codiceA.IsClosed Then
+                codiceA.Close()
+            End If
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
@@ -358,6 +361,13 @@ Errori:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim ERRORE As String = Application.StartupPath + "\Error.log"
             File.AppendAllText(ERRORE, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number.ToString & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If codice7 IsNot Nothing AndAlso Not codice7.IsClosed Then codice7.Close()
+            If codice1 IsNot Nothing AndAlso Not codice1.IsClosed Then codice1.Close()
+            If codice2 IsNot Nothing AndAlso Not codice2.IsClosed Then codice2.Close()
+            If codice3 IsNot Nothing AndAlso Not codice3.IsClosed Then codice3.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
         Else
         End If
     End Sub
