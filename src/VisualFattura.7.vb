@@ -85,9 +85,9 @@ Partial Public Class VisualFattura
 
                 DataGridView1.Rows(i).Cells(7).Value = dbrd(7)
                 redoprezzo = (dbrd(4) * dbrd(5) - dbrd(7)) + ((dbrd(4) * dbrd(5) - dbrd(7)) * dbrd(6))
-                ' Int drops the fraction, so only a column 7 value whose integer part is not zero
-                ' takes this branch. Smaller amounts go to the Else path.
-                If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+                ' Any non-zero column 7 value takes this branch. Only a zero discount goes to the
+                ' Else path.
+                If DataGridView1.Rows(i).Cells(7).Value <> 0 Then
                     'ESISTE SCONTO COMMERCIALE
                     Dim Prezzounitario As Double = iniprezzo
                     Dim ScontoEuro As Double = DataGridView1.Rows(i).Cells(7).Value
@@ -163,6 +163,9 @@ Partial Public Class VisualFattura
 ' Successful runs fall through this label too. Err.Number is 0 then, so nothing is shown or
 ' logged.
 GestioneErrore:
+        If dbrd1 IsNot Nothing AndAlso Not dbrd1.IsClosed Then dbrd1.Close()
+        If dbrd IsNot Nothing AndAlso Not dbrd.IsClosed Then dbrd.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath + "\Error.log", Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -518,7 +521,7 @@ GestioneErrore:
                     DbRdCliente2.Read()
                     ' Field 1 is shown when field 12 is "R" or fields 2 and 3 are both blank.
                     ' Otherwise fields 2 and 3 are shown, joined by a space.
-                    If DbRdCliente2(12) = "R" Or (DbRdCliente2(2).ToString = "" And DbRdCliente2(3).ToString = "") Then
+                    If DbRdCliente2(12).ToString = "R" Or (DbRdCliente2(2).ToString = "" And DbRdCliente2(3).ToString = "") Then
                         DataGridView4.Rows(i).Cells(4).Value = DbRdCliente2(1).ToString
                     Else
                         DataGridView4.Rows(i).Cells(4).Value = DbRdCliente2(2).ToString + " " + DbRdCliente2(3).ToString

@@ -698,4 +698,17 @@ Public Class FattureTest
         Assert.Equal(50.0, CDbl(Server("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id)))
     End Sub
 
+    ' Lista Fatture: a line of 3 at 10,00 with 22% VAT and a discount of 0,50 totals (30 - 0,50) * 1,22
+    ' = 35,99; the discount comes off the line once, not off each VAT-inclusive unit price.
+    <Fact>
+    Public Sub ListaFatture_RigaConScontoSottoUnEuro()
+        Pronto()
+        Archivi()
+        Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}})
+        Esegui("UPDATE ContenutoFattura SET Sconto=0.5 WHERE Fattura=" & id)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
+        Ui(Sub() ScegliNellaLista(My.Forms.VisualFattura, 0))
+        Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.VisualFattura.DataGridView1.Rows(0).Cells(8).Value)))
+    End Sub
+
 End Class
