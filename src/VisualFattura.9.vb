@@ -131,7 +131,9 @@ Partial Public Class VisualFattura
         ' bold at 25-unit steps.
         If File.Exists(ImmaginiAz) Then
 
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(ImmaginiAz), 40, 10, 200, 100)
+            Dim logo As System.Drawing.Image = System.Drawing.Image.FromFile(ImmaginiAz)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             sql = dbImmagini(1).ToString
             e.Graphics.DrawString(sql, FontInstitution, Brushes.Black, 40, 111)
             sql = dbImmagini(2).ToString & "   N° " & dbImmagini(3).ToString
@@ -270,7 +272,7 @@ Partial Public Class VisualFattura
             ' not drawn again.
             If RIGHEfatte - 1 < NumeroRighe - 1 Then
                 'DESCRITTIVO
-                If DataGridView1.Rows(RigaI).Cells(1).Value <> "0" Then
+                If DataGridView1.Rows(i).Cells(1).Value <> "0" Then
                     ' Each row sits 25 units below the one before, and the offset starts again at
                     ' 280 on every page. Row 23 on page 2 sits at 280 + 575 - 500 = 355, the
                     ' fourth slot.
@@ -293,7 +295,7 @@ Partial Public Class VisualFattura
                 End If
 
                 'MBASE UNITARIO CON SCONTO ABBUONO
-                If DataGridView1.Rows(RigaI).Cells(4).Value <> "0,00" Then
+                If DataGridView1.Rows(i).Cells(4).Value <> "0,00" Then
                     e.Graphics.DrawString(DataGridView1.Rows(i).Cells(4).Value & Risultato, FontIntest, Brushes.Black, 580 - (Int(DataGridView1.Rows(i).Cells(4).Value.ToString.Length) * 5) + numdecim, 280 + (i * 25 - (NumPagParziale - 1) * 20 * 25))
                 End If
 
@@ -306,7 +308,7 @@ Partial Public Class VisualFattura
                 End If
 
                 'MBASE COMPLESSIVO
-                If DataGridView1.Rows(RigaI).Cells(5).Value <> "0,00" Then
+                If DataGridView1.Rows(i).Cells(5).Value <> "0,00" Then
                     e.Graphics.DrawString(DataGridView1.Rows(i).Cells(5).Value & Risultato, FontIntest, Brushes.Black, 700 - (Int(DataGridView1.Rows(i).Cells(5).Value.ToString.Length) * 5) + numdecim, 280 + (i * 25 - (NumPagParziale - 1) * 20 * 25))
                 End If
 
@@ -714,6 +716,9 @@ Partial Public Class VisualFattura
 ' This is also reached after a normal page. Err.Number is then 0, so nothing is shown or logged.
 errore:
         If Err.Number <> 0 Then
+            If dbIntest IsNot Nothing AndAlso Not dbIntest.IsClosed Then dbIntest.Close()
+            If dbImmagini IsNot Nothing AndAlso Not dbImmagini.IsClosed Then dbImmagini.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
             ' An error skips the rest of the page. If it happens before HasMorePages is set to
             ' True, printing ends with this page.
