@@ -89,9 +89,9 @@ Partial Public Class VisualFattura
 
         Call controllomoduloPLUS() 'nasconde la combomboox grande con le 4 lettere A, B, C e D se il modulo Plus è disattivato
 
-        ' The string literal is converted to a Date with the current culture's format, so the
-        ' day/month order follows the system settings.
-        If Date.Today > "31/12/2018" Then
+        ' The date is built from its year, month and day, so it does not depend on the system
+        ' settings.
+        If Date.Today > New Date(2018, 12, 31) Then
             Button2.Visible = True
         Else
             Button2.Visible = False
@@ -183,6 +183,7 @@ ErrorHandler:
         Dim prova As String
         Dim iva As String
 
+        Try
         If objConnection.State = ConnectionState.Closed Then
             Call objConnection.Open()
         End If
@@ -210,10 +211,13 @@ ErrorHandler:
 
         End If
 
-
-        If objConnection.State = ConnectionState.Open Then
-            Call objConnection.Close()
-        End If
+        Finally
+            If objreader2 IsNot Nothing Then objreader2.Close()
+            If objReader IsNot Nothing Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then
+                Call objConnection.Close()
+            End If
+        End Try
 
     End Sub
 
@@ -282,6 +286,10 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
+        If objReader IsNot Nothing Then objReader.Close()
+        If objConnection.State = ConnectionState.Open Then
+            Call objConnection.Close()
+        End If
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         'writing error to error log
         IO.File.AppendAllText(Application.StartupPath & "\" & "Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description + vbNewLine)
