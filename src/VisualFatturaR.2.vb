@@ -152,6 +152,12 @@ Error_Handler:
         Exit Sub
 
 Error_Handler:
+        If oleDbDataReader1 IsNot Nothing AndAlso Not oleDbDataReader1.IsClosed Then oleDbDataReader1.Close()
+        If oleDbDataReader2 IsNot Nothing AndAlso Not oleDbDataReader2.IsClosed Then oleDbDataReader2.Close()
+        If oleDbDataReader3 IsNot Nothing AndAlso Not oleDbDataReader3.IsClosed Then oleDbDataReader3.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -182,6 +188,7 @@ Error_Handler:
                     PrintPreviewDialog1.Document.PrinterSettings.PrinterName = My.Forms.Principale.TextBox8.Text
                 End If
                 PrintPreviewDialog1.ShowDialog() 'show dialog
+                PrintPreviewDialog1.Dispose()
             Else 'Quando TextBox11.MaxLength = 125(o maggiore di 36) applico la vecchia formattazione dei prodotti
                 ' These counters are reset before every preview, so each preview starts again from
                 ' the first row.
@@ -219,6 +226,7 @@ Error_Handler:
                     PrintPreviewDialog1.Document.PrinterSettings.PrinterName = My.Forms.Principale.TextBox8.Text
                 End If
                 PrintPreviewDialog1.ShowDialog() 'show dialog
+                PrintPreviewDialog1.Dispose()
             End If
         End If
 
