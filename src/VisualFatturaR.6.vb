@@ -281,7 +281,7 @@ Err_:
             DateTimePicker1.Value = DATEPAG
         Else
             CheckBox4.Checked = False
-            DateTimePicker1.Value = DATEPAG
+            If DATEPAG <> "" Then DateTimePicker1.Value = DATEPAG
         End If
 
 
@@ -366,6 +366,11 @@ Err_:
             'creazione del file testo contenente il codice errore
             Dim currDir As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(currDir, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+
+            If lettoreremail IsNot Nothing AndAlso Not lettoreremail.IsClosed Then lettoreremail.Close()
+            If lettoreusr IsNot Nothing AndAlso Not lettoreusr.IsClosed Then lettoreusr.Close()
+            If lettoreusr2 IsNot Nothing AndAlso Not lettoreusr2.IsClosed Then lettoreusr2.Close()
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         End If
 
     End Sub
@@ -476,9 +481,9 @@ Err_:
                 prezzo = ((((sqlguardausr(4) * sqlguardausr(5)) - sqlguardausr(7)) + (((sqlguardausr(4) * sqlguardausr(5)) - sqlguardausr(7)) * sqlguardausr(6))))
 
 
-                ' Int floors the discount, so a discount below 1, such as 0.50, takes the Else
-                ' branch, where it is subtracted per unit before multiplying by quantity.
-                If Int(DataGridView1.Rows(y).Cells(7).Value) <> 0 Then
+                ' Any nonzero discount, including one below 1 such as 0.50, takes this branch,
+                ' where it is taken off the line once.
+                If CDbl(DataGridView1.Rows(y).Cells(7).Value) <> 0 Then
 
 
                     Xprezzo = prezzo2
