@@ -176,6 +176,15 @@ MyErrorHandler:
         ' AppendAllText creates Error.log in the program folder if it does not exist yet.
         filename = Application.StartupPath & "\Error.log"
         System.IO.File.AppendAllText(filename, Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString + " - Descrizione Tecnica: " + Err.Description & vbNewLine)
+        If giacenzaSQLReader IsNot Nothing AndAlso Not giacenzaSQLReader.IsClosed Then
+            giacenzaSQLReader.Close()
+        End If
+        If giacenzaSQLReader1 IsNot Nothing AndAlso Not giacenzaSQLReader1.IsClosed Then
+            giacenzaSQLReader1.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
 
     Private Sub ComboBox8_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox8.SelectedIndexChanged
@@ -284,7 +293,7 @@ MyErrorHandler:
                 myreaderANNO1.Read()
                 ' If column 12 is "R", or columns 2 and 3 are both empty, column 1 is shown.
                 ' Otherwise columns 2 and 3 are shown joined by a space.
-                If myreaderANNO1(12) = "R" Or (myreaderANNO1(2).ToString() = "" And myreaderANNO1(3).ToString() = "")
+                If myreaderANNO1(12).ToString() = "R" Or (myreaderANNO1(2).ToString() = "" And myreaderANNO1(3).ToString() = "")
                     DataGridView4.Rows.Item(i).Cells(5).Value = myreaderANNO1(1).ToString()
                 Else
                     DataGridView4.Rows.Item(i).Cells(5).Value = myreaderANNO1(2).ToString() & " " & myreaderANNO1(3).ToString()
@@ -303,6 +312,10 @@ MyErrorHandler:
 
         Exit Sub
 MyErrorHandler:
+        ' Closing the shared connection also releases any reader still open on it.
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Name.ToString + vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
         Dim filename As String
         filename = Application.StartupPath & "\Error.log"
