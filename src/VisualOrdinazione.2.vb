@@ -82,7 +82,7 @@ Err_Handler:
         Dim cmd, cmdRic, cmdrr As OleDbCommand
         Dim TestoQuery As String
         Dim reader, readerRic, readerrr As OleDbDataReader
-        TestoQuery = "SELECT * FROM Fornitori WHERE ID=" + CLIENTE(ComboBox1.SelectedIndex).ToString + ""
+        TestoQuery = "SELECT * FROM Fornitori WHERE ID=" + CLIENTE(ComboBox11.SelectedIndex).ToString + ""
         cmd = New OleDbCommand(TestoQuery, objConnection)
         reader = cmd.ExecuteReader
         reader.Read()
@@ -98,7 +98,7 @@ Err_Handler:
         TextBox18.Text = reader.Item(11).ToString
         TextBox8.Text = reader.Item(17).ToString
         TextBox9.Text = reader.Item(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox11.SelectedIndex)
         TextBox22.Text = reader.Item(31).ToString
         reader.Close()
         Dim lnR As Integer
@@ -111,7 +111,7 @@ Err_Handler:
         readerRic = cmdRic.ExecuteReader
         readerRic.Read()
         ' If no order matches Numero and Anno, reading Item fails and control jumps to
-        ' Err_Handler. The connection is then left open.
+        ' Err_Handler, which closes the open readers and the connection.
         lnR = readerRic.Item(0)
         readerRic.Close()
 
@@ -135,6 +135,10 @@ Err_Handler:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " + Err.Description & vbCrLf)
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If readerRic IsNot Nothing AndAlso Not readerRic.IsClosed Then readerRic.Close()
+            If readerrr IsNot Nothing AndAlso Not readerrr.IsClosed Then readerrr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
 
         End If
