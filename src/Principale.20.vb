@@ -72,13 +72,13 @@ Partial Public Class Principale
                 ' A second connection is needed because conn still holds reader2 open, and
                 ' Connector/NET allows only one open reader per connection.
                 Dim conn2 As New MySqlConnection(mioDBInfo)
+              Try
                 conn2.Open()
                 For i = 0 To cnt2 - 1
                     reader2.Read()
-                    ' Giorno, Mese and Anno are joined with slashes, and VB converts that string
-                    ' to Date using the current culture's day and month order.
-                    corrispond = reader2.Item(1) & "/" & reader2.Item(2) & "/" & reader2.Item(3)
-                    dataLimite = "17/09/2011"
+                    ' Giorno, Mese and Anno build the Date whatever the current culture.
+                    corrispond = New Date(CInt(reader2.Item(3)), CInt(reader2.Item(2)), CInt(reader2.Item(1)))
+                    dataLimite = New Date(2011, 9, 17)
                     ' Each invoice gets one IvaFatture row keyed by IDFattura. Invoices before the
                     ' limit date get IVA4 = 20, and later ones get 21. IVA1 to IVA3 are always 0,
                     ' 4 and 10.
@@ -91,11 +91,24 @@ Partial Public Class Principale
                     cmd5.Parameters.AddWithValue("@idFattura", reader2.Item(0))
                     Dim result5 As MySqlDataAdapter = cmd5.ExecuteScalar
                 Next
+              Catch
+                ' A fill that stops partway drops both new tables, so the next start runs this
+                ' branch again.
+                reader2.Close()
+                Dim cmdDrop As New MySqlCommand("drop table IvaFatture, OpzioniIva", conn)
+                cmdDrop.ExecuteNonQuery()
+                Throw
+              Finally
                 conn2.Close()
                 reader2.Close()
+              End Try
             End If
 
 
+            If conn.State = ConnectionState.Open Then
+                conn.Close()
+            End If
+        Finally
             If conn.State = ConnectionState.Open Then
                 conn.Close()
             End If
@@ -389,18 +402,17 @@ Partial Public Class Principale
             ' The user is asked only once, when the options table is first created. The answer is
             ' stored as SI or NO in Stato1 of the AvvisoCompleanni row.
             If MsgBox("Vuoi che TORVALIO Ottica, ad ogni suo avvio, ti avvisi dei compleanni dei tuoi clienti?", vbYesNo) = vbYes Then
-                ' All three date columns get today's date as text, so its format follows the
-                ' current culture.
-                cmdtext = "INSERT INTO TORVALIOOpzioni (Descrizione,Stato1,Stato2,Stato3,Valore1,Valore2,Valore3,Valore4,Data1,Data2,Data3,Note1) VALUES ('AvvisoCompleanni','SI','','',0,0,'0','0','" + Date.Today.Date.ToString + "','" + Date.Today.Date.ToString + "','" + Date.Today.Date.ToString + "',' ')"
+                ' All three date columns get today's date as text, written as year-month-day.
+                cmdtext = "INSERT INTO TORVALIOOpzioni (Descrizione,Stato1,Stato2,Stato3,Valore1,Valore2,Valore3,Valore4,Data1,Data2,Data3,Note1) VALUES ('AvvisoCompleanni','SI','','',0,0,'0','0','" + Date.Today.Date.ToString("yyyy-MM-dd") + "','" + Date.Today.Date.ToString("yyyy-MM-dd") + "','" + Date.Today.Date.ToString("yyyy-MM-dd") + "',' ')"
             Else
-                cmdtext = "INSERT INTO TORVALIOOpzioni (Descrizione,Stato1,Stato2,Stato3,Valore1,Valore2,Valore3,Valore4,Data1,Data2,Data3,Note1) VALUES ('AvvisoCompleanni','NO','','',0,0,'0','0','" + Date.Today.Date.ToString + "','" + Date.Today.Date.ToString + "','" + Date.Today.Date.ToString + "',' ')"
+                cmdtext = "INSERT INTO TORVALIOOpzioni (Descrizione,Stato1,Stato2,Stato3,Valore1,Valore2,Valore3,Valore4,Data1,Data2,Data3,Note1) VALUES ('AvvisoCompleanni','NO','','',0,0,'0','0','" + Date.Today.Date.ToString("yyyy-MM-dd") + "','" + Date.Today.Date.ToString("yyyy-MM-dd") + "','" + Date.Today.Date.ToString("yyyy-MM-dd") + "',' ')"
             End If
             Dim cmd3 As New MySqlCommand(cmdtext, conn)
             Dim result3 As MySqlDataAdapter = cmd3.ExecuteScalar
 
             ' The AutoSaveDB option starts with Stato1 set to Giorno. Its other values are zero or
             ' blank like the row above.
-            cmdtext = "INSERT INTO TORVALIOOpzioni (Descrizione,Stato1,Stato2,Stato3,Valore1,Valore2,Valore3,Valore4,Data1,Data2,Data3,Note1) VALUES ('AutoSaveDB','" + "Giorno" + "','','',0,0,'0','0','" + Date.Today.Date.ToString + "','" + Date.Today.Date.ToString + "','" + Date.Today.Date.ToString + "',' ')"
+            cmdtext = "INSERT INTO TORVALIOOpzioni (Descrizione,Stato1,Stato2,Stato3,Valore1,Valore2,Valore3,Valore4,Data1,Data2,Data3,Note1) VALUES ('AutoSaveDB','" + "Giorno" + "','','',0,0,'0','0','" + Date.Today.Date.ToString("yyyy-MM-dd") + "','" + Date.Today.Date.ToString("yyyy-MM-dd") + "','" + Date.Today.Date.ToString("yyyy-MM-dd") + "',' ')"
             Dim cmd4 As New MySqlCommand(cmdtext, conn)
             Dim result4 As MySqlDataAdapter = cmd4.ExecuteScalar
 
