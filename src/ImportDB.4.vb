@@ -242,8 +242,7 @@ Partial Public Class ImportDB
             If cn.State = ConnectionState.Closed Then cn.Open()
 
             ' The probe looks only at Ritirata, while both RitirataSINO and Ritirata are added
-            ' below. The two columns are expected to be either both present or both absent. If
-            ' only RitirataSINO exists, the first ALTER raises before Ritirata is added.
+            ' below. If only RitirataSINO exists, its ALTER is skipped and Ritirata is added.
             sSQL = "SELECT count(Ritirata) FROM MercePrenotata"
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
             Dim rd1 As MySql.Data.MySqlClient.MySqlDataReader = cmd.ExecuteReader()
@@ -260,7 +259,17 @@ Partial Public Class ImportDB
             If cn.State = ConnectionState.Closed Then cn.Open()
             sSQL = "alter table MercePrenotata add column RitirataSINO text default 'NO'"
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
-            Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter = cmd.ExecuteScalar()
+            Dim rd1 As MySql.Data.MySqlClient.MySqlDataAdapter
+            Dim SINOPresente As Boolean = True
+            Try
+                Dim cmdProva As New MySql.Data.MySqlClient.MySqlCommand("SELECT count(RitirataSINO) FROM MercePrenotata", cn)
+                cmdProva.ExecuteScalar()
+            Catch exSINO As Exception
+                SINOPresente = False
+            End Try
+            If Not SINOPresente Then
+                rd1 = cmd.ExecuteScalar()
+            End If
 
             sSQL = "alter table MercePrenotata add column Ritirata date"
             Dim cmd3 As New MySql.Data.MySqlClient.MySqlCommand(sSQL, cn)
