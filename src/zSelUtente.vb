@@ -87,6 +87,7 @@ Public Class zSelUtente
             UsernameTextBox.Text = ""
             PasswordTextBox.Text = ""
             Principale.TextBox1.Text = ""
+            objConnection.Close()
 
             Exit Sub
         End If
@@ -208,6 +209,7 @@ Public Class zSelUtente
         Me.Close()
         Exit Sub
 Errore:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -291,6 +293,7 @@ Errore:
         Dim NumRighe As Integer
         Dim ris As Date
         Dim Avviso As String = "Compleanni di oggi " & Date.Now.ToString.Substring(0, 10) & " :" & vbCr & vbCr
+        Dim lunghezzaIntestazione As Integer = Avviso.Length
         Dim Giorno As Integer
         Dim Mese As Integer
 
@@ -313,8 +316,8 @@ Errore:
                 drfield.Read()
                 x = CDate(drfield(5))
                 If Date.TryParse((x.Month.ToString & "/" & x.Day.ToString & "/" & x.Year.ToString), ris) Then
-                    Giorno = x.Month
-                    Mese = x.Day
+                    Mese = x.Month
+                    Giorno = x.Day
                 Else
                     Mese = x.Month
                     Giorno = x.Day
@@ -327,8 +330,9 @@ Errore:
                     End If
                 End If
             Next
+            Dim conNomi As Boolean = Avviso.Length > lunghezzaIntestazione
             Avviso = Avviso & vbCr & "Tanti Auguri anche da TORVALIO!"
-            If Avviso.Length > 62 Then
+            If conNomi Then
                 MsgBox(Avviso, MsgBoxStyle.Information, "Avviso Compleanni")
             End If
             drfield.Close()
