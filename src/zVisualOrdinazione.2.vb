@@ -109,7 +109,7 @@ errorhandler:
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         ' SELECT * is read by column position below, so reordering the Fornitori columns shifts
         ' every field. Index 31 needs at least 32 columns.
-        strSQL = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strSQL = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox11.SelectedIndex) & ""
         objCommand = New MySql.Data.MySqlClient.MySqlCommand(strSQL, objConnection)
         objReader = objCommand.ExecuteReader
         objReader.Read()
@@ -123,7 +123,7 @@ errorhandler:
         TextBox18.Text = objReader(11).ToString
         TextBox8.Text = objReader(17).ToString
         TextBox9.Text = objReader(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox11.SelectedIndex)
         TextBox22.Text = objReader(31).ToString
         objReader.Close()
 
@@ -156,6 +156,7 @@ errorhandler:
         If Err.Number Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + ChrW(13) + ChrW(10) + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath + "\Error.log", Now.Day.ToString + "/" + Now.Month.ToString + "/" + Now.Year.ToString + " Ora:" & Now.Hour & ":" & Now.Minute & " - " + "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " & Err.Description & Chr(13) & Chr(10))
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
         End If
     End Sub
