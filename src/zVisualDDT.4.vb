@@ -542,7 +542,7 @@ Err_Testo:
         Dim prezzototale As Double
         Dim prezzoriga As Double
         prezzototale = CDbl(TextBox14.Text)
-        prezzoriga = CDbl(TextBox12.Text)
+        prezzoriga = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
             ComboBox3.Text <> "" And prezzototale <= prezzoriga Then
             Button5.Enabled = True
@@ -568,8 +568,9 @@ Err_Testo:
         Else
             Button6.Enabled = False
         End If
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
 
     ''' <summary>
@@ -606,7 +607,9 @@ ErrorHandler:
     ''' </summary>
     Private Sub inserisciriga()
         On Error GoTo ErrorHandler
+        Dim aggiunta As Boolean = False
         DataGridView1.Rows.Add(1)
+        aggiunta = True
         Dim virgola As String
         With DataGridView1.Rows(DataGridView1.Rows.Count - 1)
             If UBound(Split(TextBox12.Text, ",")) = 1 Then virgola = "" Else virgola = ",00"
@@ -631,6 +634,7 @@ ErrorHandler:
         End With
         Exit Sub
 ErrorHandler:
+        If aggiunta Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
     End Sub
