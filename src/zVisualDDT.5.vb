@@ -219,7 +219,7 @@ Err_Form:
     ''' <summary>
     ''' Loads the note chosen in ComboBox1 (year) and ComboBox7 (number). The order is: clear the
     ''' fields, then header fields, VAT, day, customer, rows, Table02 extras and date. The
-    ''' connection is closed only if every step succeeds.
+    ''' connection is closed at the end, or by the error handler.
     ''' </summary>
     Private Sub riempifattura()
         On Error GoTo Err_Form
@@ -441,6 +441,7 @@ Err_Form:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Err_Form:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & (Err.Number).ToString & " in Form " & Me.Name.ToString & _
                    vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim ErrLog As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
