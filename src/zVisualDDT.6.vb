@@ -68,7 +68,7 @@ Partial Public Class zVisualDDT
         x = CType(objReader100(0), Integer)
 
         'in base al numero delle righe del documento aggiungo le righe alle griglie
-        DataGridView1.Rows.Add(x)
+        If x > 0 Then DataGridView1.Rows.Add(x)
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
         ' This reader must be closed before the next command runs on the same connection.
@@ -131,7 +131,7 @@ Partial Public Class zVisualDDT
                 DataGridView1.Rows(RigaPrimoDDT).Cells(8).Value = Totale
             Else
                 Select Case DataGridView1.Rows(RigaPrimoDDT).Cells(6).Value.ToString
-                    Case "Esente"
+                    Case "Esente", "0"
                         IvaRiga = 0
                     Case "4"
                         IvaRiga = 4
@@ -187,6 +187,7 @@ Partial Public Class zVisualDDT
 ' application folder.
 ERR_ACTIONPERFORMED:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & ControlChars.CrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim aStrFilePath As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(aStrFilePath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & ControlChars.CrLf)
@@ -352,6 +353,8 @@ ERR_ACTIONPERFORMED:
         Exit Sub
 ERR_ACTIONPERFORMED:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
+            If objConnectionbis.State <> ConnectionState.Closed Then objConnectionbis.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & ControlChars.CrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim aStrFilePath As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(aStrFilePath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & ControlChars.CrLf)
