@@ -107,7 +107,7 @@ Partial Public Class zDelDDT
                 Else
                     Dim Aliquota As String = DataGridView1.Rows(i).Cells(6).Value.ToString()
                     Select Case Aliquota
-                        Case "Esente"
+                        Case "Esente", "0"
                             x = 0
                         Case "4"
                             x = 4
