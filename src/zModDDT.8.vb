@@ -117,7 +117,7 @@ Partial Public Class zModDDT
                     Dim NOTSCONT As String = DataGridView1.Rows(riga).Cells(6).Value.ToString
                     Dim x As Integer
                     Select Case NOTSCONT
-                        Case "Esente"
+                        Case "Esente", "0"
                             x = 0
                         Case "4"
                             x = 4
