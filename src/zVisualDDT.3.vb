@@ -53,7 +53,9 @@ Partial Public Class zVisualDDT
         ' With a logo, the header is drawn in small type under the image. Without one, the same
         ' fields are drawn in large bold type in the logo area.
         If File.Exists(Usces) Then ' Check file esistence before create graphic
-            e.Graphics.DrawImage(Image.FromFile(Usces), 40, 10, 200, 100) 'Stampo solo il logo + intestazione
+            Dim Logo As Image = Image.FromFile(Usces)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100) 'Stampo solo il logo + intestazione
+            Logo.Dispose()
 
 
             Dim Immagine2 As String
@@ -441,13 +443,21 @@ Partial Public Class zVisualDDT
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' An error jumps past this close and leaves the connection open. The open-if-closed check
-        ' at the start handles that on the next page.
+        ' An error jumps past this close; the handler below closes the reader and the connection.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 ' A successful page also falls through to this label. Err.Number is zero then, so nothing is shown
 ' or logged.
 Err_Handler:
         If Err.Number Then
+            If Seconda2 IsNot Nothing AndAlso Not Seconda2.IsClosed Then Seconda2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            e.HasMorePages = False
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = DataGridView1.Rows.Count
+            NumPagine = Int(1 + ((DataGridView1.Rows.Count / 20) - 0.01))
+            RIGHEfatte = 0
             ' Add to Error Log
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Name.ToString + vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sLogFile As String
