@@ -49,7 +49,9 @@ Partial Public Class VisualOrdinazione
         ' With a logo, the letterhead goes under it in 7-point bold, 10 units apart from y 111.
         ' Without one, it starts at y 20 in 11-point bold, 25 units apart.
         If IO.File.Exists(Volla) Then
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(Volla), 40, 10, 200, 100)
+            Dim logo As System.Drawing.Image = System.Drawing.Image.FromFile(Volla)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             appres = reader(1).ToString ' tabella datiordinazione
             e.Graphics.DrawString(appres, ArialFont07B, Brushes.Black, 40, 111)
             appres = reader(2).ToString & "   N° " & reader(3).ToString ' tabella datiordinazione
@@ -518,6 +520,15 @@ Partial Public Class VisualOrdinazione
 ' Normal flow also reaches this label; Err.Number is 0 then and the method just exits.
 L0:
         If Err.Number = 0 Then Exit Sub
+        If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        e.HasMorePages = False
+        STARTC = 0
+        ENDC = 0
+        NumPagParziale = 1
+        NumeroRighe = DataGridView1.Rows.Count
+        NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
+        RIGHEfatte = 0
 
         Dim appErrMsg As String
 
