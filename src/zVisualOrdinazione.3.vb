@@ -52,7 +52,9 @@ Partial Public Class zVisualOrdinazione
         If IO.File.Exists(loga) Then
             ' When the logo exists, the header moves below it in a small bold font. Without a
             ' logo, the header starts at the top in a larger font.
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(loga), 40, 10, 200, 100)
+            Dim logo As System.Drawing.Image = System.Drawing.Image.FromFile(loga)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             testo = Rs.Item(1).ToString ' rag soc
             e.Graphics.DrawString(testo, tipoSTDB, Brushes.Black, 40, 111)
             testo = Rs.Item(2).ToString & "   N° " & Rs.Item(3).ToString 'via num
@@ -571,8 +573,8 @@ Partial Public Class zVisualOrdinazione
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' The connection is closed only when the code gets this far. A jump to saltoEsr leaves it
-        ' in whatever state it was in.
+        ' A jump to saltoEsr skips this close; the handler there closes the reader and the
+        ' connection.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -580,6 +582,15 @@ saltoEsr:
         ' Err.Number is 0 when the code reaches here by falling through normally, so nothing is
         ' reported in that case.
         If Err.Number <> 0 Then
+            If Rs IsNot Nothing AndAlso Not Rs.IsClosed Then Rs.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            e.HasMorePages = False
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = DataGridView1.Rows.Count
+            NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
 
 
