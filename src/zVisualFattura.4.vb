@@ -188,20 +188,17 @@ errr:
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
             ComboBox3.Text <> "" And impDocQtyu <= impDocPqu Then Button5.Enabled = True Else Button5.Enabled = False
     End Sub
-    ''' <summary>
-    ''' Here TextBox14 is compared with TextBox12 alone, without TextBox10.
-    ''' </summary>
     Private Sub ComboBox2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim impDocQtyu As Double = CDbl(TextBox14.Text)
-        Dim impDocPqu As Double = CDbl(TextBox12.Text)
+        Dim impDocPqu As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
             ComboBox3.Text <> "" And impDocQtyu <= impDocPqu Then Button5.Enabled = True Else Button5.Enabled = False
     End Sub
     Private Sub ComboBox3_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim impDocQtyu As Double = CDbl(TextBox14.Text)
-        Dim impDocPqu As Double = CDbl(TextBox12.Text)
+        Dim impDocPqu As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And _
             ComboBox3.Text <> "" And impDocQtyu <= impDocPqu Then Button5.Enabled = True Else Button5.Enabled = False
         ' Esente shows ComboBox6, TextBox13 and their labels. Other rates hide them only while
