@@ -289,7 +289,7 @@ Err_Control:
         On Error GoTo Err_Control
 
         Dim d As Double = TextBox14.Text
-        Dim u As Double = TextBox12.Text
+        Dim u As Double = TextBox12.Text * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (d <= u) Then
             Button5.Enabled = True
@@ -304,7 +304,7 @@ Err_Control:
         On Error GoTo Err_Control
 
         Dim d As Double = TextBox14.Text
-        Dim u As Double = TextBox12.Text
+        Dim u As Double = TextBox12.Text * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (d <= u) Then
             Button5.Enabled = True
