@@ -295,7 +295,7 @@ ERRORE:
         Dim Prezzo As Double, PrezzoPagato As Double, Totale As Double, Quantita As Double
         Prezzo = TextBox14.Text
         Quantita = TextBox10.Text
-        PrezzoPagato = TextBox12.Text
+        PrezzoPagato = TextBox12.Text * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Prezzo <= PrezzoPagato Then
             Button5.Enabled = True
         Else
@@ -308,7 +308,7 @@ ERRORE:
         Dim Prezzo As Double, PrezzoPagato As Double, Totale As Double, Quantita As Double
         Prezzo = TextBox14.Text
         Quantita = TextBox10.Text
-        PrezzoPagato = TextBox12.Text
+        PrezzoPagato = TextBox12.Text * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And Prezzo <= PrezzoPagato Then
             Button5.Enabled = True
         Else
