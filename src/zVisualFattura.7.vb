@@ -370,7 +370,7 @@ error_:
                 Dim A As Double
                 Dim B As Double
                 Dim costoconsconto As Object
-                If (Int(DataGridView1.Rows(riga).Cells(7).Value)) <> 0 Then
+                If DataGridView1.Rows(riga).Cells(7).Value <> 0 Then
 
                     scon = prezzo_Unitario
                     valoreSCONTO = DataGridView1.Rows(riga).Cells(7).Value
@@ -387,7 +387,7 @@ error_:
                 Else
                     Dim aliq1 As Integer
                     aliq1 = aliq2 * 100
-                    ' Int truncates the discount, so discounts below 1 also come here. Rounding is
+                    ' Only a zero discount comes here. Rounding is
                     ' applied to the unit price with VAT before multiplying by quantity. Example:
                     ' price 10, rate 22, qty 2 gives 12.20 * 2 = 24.4.
                     DataGridView1.Rows(riga).Cells(8).Value = Math.Round(((prezzo_Unitario + prezzo_Unitario * (aliq1 / 100)) - DataGridView1.Rows(riga).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(riga).Cells(1).Value
