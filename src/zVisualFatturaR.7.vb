@@ -251,9 +251,9 @@ L0:
 
                 DataGridView1.Rows(i).Cells(7).Value = objReader2.Item(7)
                 aliquota = (objReader2.Item(4) * objReader2.Item(5) - objReader2.Item(7)) + ((objReader2.Item(4) * objReader2.Item(5) - objReader2.Item(7)) * objReader2.Item(6))
-                ' Int truncates, so a discount below 1, such as 0,50, takes the per-unit branch
-                ' below.
-                If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+                ' Any nonzero discount, including one below 1 such as 0,50, takes this branch,
+                ' where it is taken off the line once.
+                If DataGridView1.Rows(i).Cells(7).Value <> 0 Then
 
                     Dim prezzocampo As Double
                     prezzocampo = (equivalente)
