@@ -306,7 +306,7 @@ canaglia:
           oReaderbis1.Read()
           ' Type 'R', or both name fields empty, shows the single name in column 1. Otherwise the
           ' grid shows column 2 and column 3 joined by a space.
-          If oReaderbis1.Item(12) = "R" Or (oReaderbis1.Item(2).ToString = "" And oReaderbis1.Item(3).ToString = "") Then
+          If oReaderbis1.Item(12).ToString = "R" Or (oReaderbis1.Item(2).ToString = "" And oReaderbis1.Item(3).ToString = "") Then
             DataGridView4.Rows(ibis).Cells(4).Value = oReaderbis1.Item(1).ToString()
           Else
             DataGridView4.Rows(ibis).Cells(4).Value = oReaderbis1.Item(2).ToString() & " " & oReaderbis1.Item(3).ToString()
