@@ -206,7 +206,7 @@ Err_:
                 ' With column 12 equal to "R", or columns 2 and 3 both empty, column 1 is shown
                 ' alone; otherwise columns 2 and 3 are joined with a space, so "A" and "B" show as
                 ' "A B".
-                If myReader2bis(12) = "R" Or (myReader2bis(2).ToString = "" And myReader2bis(3).ToString = "") Then
+                If myReader2bis(12).ToString = "R" Or (myReader2bis(2).ToString = "" And myReader2bis(3).ToString = "") Then
                     DataGridView4.Rows(i).Cells(5).Value = myReader2bis(1).ToString
                 Else
                     DataGridView4.Rows(i).Cells(5).Value = myReader2bis(2).ToString & " " & myReader2bis(3).ToString
