@@ -73,7 +73,9 @@ Partial Public Class zVisualFattura
 
         If (System.IO.File.Exists(NomeLogo)) Then
 
-            e.Graphics.DrawImage(Image.FromFile(NomeLogo), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(NomeLogo)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
             Spazio1 = MyreaderM.Item(1).ToString
             e.Graphics.DrawString(Spazio1, font6, Brushes.Black, 40, 111)
 
