@@ -104,7 +104,9 @@ Partial Public Class zVisualFattura
         ' With a logo, the seller data goes under it in 7 pt, 10 apart from y 111. Without one, it
         ' is printed in 11 pt bold, 25 apart from y 20.
         If System.IO.File.Exists(PathBrand) = True Then
-            e.Graphics.DrawImage(Image.FromFile(PathBrand), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(PathBrand)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
             Testo = objReader2(1).ToString
             e.Graphics.DrawString(Testo, stdFont7b, System.Drawing.Brushes.Black, 40, 111)
             Testo = objReader2(2).ToString & "   N° " & objReader2(3).ToString
