@@ -74,7 +74,9 @@ Partial Class VisualFattura
         Dim PathImg As String = reader.Item(10)
 
         If File.Exists(PathImg) = True Then
-            e.Graphics.DrawImage(Image.FromFile(PathImg), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(PathImg)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
 
             Logo = reader.Item(1).ToString
             e.Graphics.DrawString(Logo, font6, Brushes.Black, 40, 111)
@@ -363,13 +365,14 @@ Partial Class VisualFattura
                     ' relies on a comma decimal separator. With no comma, the whole text is kept.
                     CellaStr = If(CStr(FIVA1_Amm).IndexOf(",") < 0, CStr(FIVA1_Amm), CStr(FIVA1_Amm).ToString.Substring(0, CStr(FIVA1_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(FIVA1_Amm, ",")) = 1 Then
-                        If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
+                        If FIVA1_Amm.ToString.LastIndexOf(",") = (FIVA1_Amm.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf CellaStr.LastIndexOf(",") = (CellaStr.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -389,13 +392,14 @@ Partial Class VisualFattura
 
                     CellaStr = If(CStr(FIVA2_Amm).IndexOf(",") < 0, CStr(FIVA2_Amm), CStr(FIVA2_Amm).ToString.Substring(0, CStr(FIVA2_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(FIVA2_Amm, ",")) = 1 Then
-                        If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
+                        If FIVA2_Amm.ToString.LastIndexOf(",") = (FIVA2_Amm.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf CellaStr.LastIndexOf(",") = (CellaStr.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -416,13 +420,14 @@ Partial Class VisualFattura
 
                     StrmFIVA1_Amm = If(OffsetIVA2.ToString.IndexOf(",") < 0, OffsetIVA2.ToString, OffsetIVA2.ToString.Substring(0, OffsetIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(OffsetIVA2, ",")) = 1 Then
-                        If StrmFIVA1_Amm.LastIndexOf(",") = (StrmFIVA1_Amm.Length - 2) Then
+                        If OffsetIVA2.ToString.LastIndexOf(",") = (OffsetIVA2.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf StrmFIVA1_Amm.LastIndexOf(",") = (StrmFIVA1_Amm.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -434,13 +439,14 @@ Partial Class VisualFattura
 
                     CellaStr = If(FIVA3_Amm.ToString.IndexOf(",") < 0, FIVA3_Amm.ToString, (FIVA3_Amm).ToString.Substring(0, (FIVA3_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(FIVA3_Amm, ",")) = 1 Then
-                        If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
+                        If FIVA3_Amm.ToString.LastIndexOf(",") = (FIVA3_Amm.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf CellaStr.LastIndexOf(",") = (CellaStr.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -456,13 +462,14 @@ Partial Class VisualFattura
 
                     StrmFIVA1_Amm = If(OffsetIVA3.ToString.IndexOf(",") < 0, OffsetIVA3.ToString, OffsetIVA3.ToString.Substring(0, OffsetIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(OffsetIVA3, ",")) = 1 Then
-                        If StrmFIVA1_Amm.LastIndexOf(",") = (StrmFIVA1_Amm.Length - 2) Then
+                        If OffsetIVA3.ToString.LastIndexOf(",") = (OffsetIVA3.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf StrmFIVA1_Amm.LastIndexOf(",") = (StrmFIVA1_Amm.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -474,13 +481,14 @@ Partial Class VisualFattura
 
                     CellaStr = If(FIVA4_Amm.ToString.IndexOf(",") < 0, FIVA4_Amm.ToString, (FIVA4_Amm).ToString.Substring(0, (FIVA4_Amm).ToString.IndexOf(",") + 2))
                     If UBound(Strings.Split(CellaStr, ",")) = 1 Then
-                        If CellaStr.LastIndexOf(",") = (CellaStr.Length - 2) Then
+                        If FIVA4_Amm.ToString.LastIndexOf(",") = (FIVA4_Amm.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf CellaStr.LastIndexOf(",") = (CellaStr.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -497,13 +505,14 @@ Partial Class VisualFattura
                     StrmFIVA3_Amm = If(OffsetIVA4.ToString.IndexOf(",") < 0, OffsetIVA4.ToString, OffsetIVA4.ToString.Substring(0, OffsetIVA4.ToString.IndexOf(",") + 2))
 
                     If UBound(Strings.Split(OffsetIVA4, ",")) = 1 Then
-                        If StrmFIVA3_Amm.LastIndexOf(",") = (StrmFIVA3_Amm.Length - 2) Then
+                        If OffsetIVA4.ToString.LastIndexOf(",") = (OffsetIVA4.ToString.Length - 2) Then
                             Append = 10
                             Logo = "0"
                         ElseIf StrmFIVA3_Amm.LastIndexOf(",") = (StrmFIVA3_Amm.Length - 1) Then
                             Append = 20
                             Logo = "00"
                         Else
+                            Append = 10
                             Logo = ""
                         End If
                     Else
@@ -524,13 +533,14 @@ Partial Class VisualFattura
 
             StrmTotOffsetIVA = If(CStr(TotOffsetIVA).IndexOf(",") < 0, CStr(TotOffsetIVA), CStr(TotOffsetIVA).ToString.Substring(0, CStr(TotOffsetIVA).ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(TotOffsetIVA, ",")) = 1 Then
-                If StrmTotOffsetIVA.LastIndexOf(",") = (StrmTotOffsetIVA.Length - 2) Then
+                If TotOffsetIVA.ToString.LastIndexOf(",") = (TotOffsetIVA.ToString.Length - 2) Then
                     Append = 10
                     Logo = "0"
                 ElseIf StrmTotOffsetIVA.LastIndexOf(",") = (StrmTotOffsetIVA.Length - 1) Then
                     Append = 20
                     Logo = "00"
                 Else
+                    Append = 10
                     Logo = ""
                 End If
             Else
@@ -546,13 +556,14 @@ Partial Class VisualFattura
             StrmTotNonSoggettoIVA = If(CStr(TotNonSoggettoIVA).IndexOf(",") < 0, CStr(TotNonSoggettoIVA), CStr(TotNonSoggettoIVA).ToString.Substring(0, CStr(TotNonSoggettoIVA).ToString.IndexOf(",") + 2))
 
             If UBound(Strings.Split(TotNonSoggettoIVA, ",")) = 1 Then
-                If StrmTotNonSoggettoIVA.LastIndexOf(",") = (StrmTotNonSoggettoIVA.Length - 2) Then
+                If TotNonSoggettoIVA.ToString.LastIndexOf(",") = (TotNonSoggettoIVA.ToString.Length - 2) Then
                     Append = 10
                     Logo = "0"
                 ElseIf StrmTotNonSoggettoIVA.LastIndexOf(",") = (StrmTotNonSoggettoIVA.Length - 1) Then
                     Append = 20
                     Logo = "00"
                 Else
+                    Append = 10
                     Logo = ""
                 End If
             Else
@@ -570,13 +581,14 @@ Partial Class VisualFattura
 
             StrmVAR_TOT_IVA = If(VAR_TOT_IVA.ToString.IndexOf(",") < 0, VAR_TOT_IVA.ToString, VAR_TOT_IVA.ToString.Substring(0, VAR_TOT_IVA.ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(VAR_TOT_IVA, ",")) = 1 Then
-                If StrmVAR_TOT_IVA.LastIndexOf(",") = (StrmVAR_TOT_IVA.Length - 2) Then
+                If VAR_TOT_IVA.ToString.LastIndexOf(",") = (VAR_TOT_IVA.ToString.Length - 2) Then
                     Append = 10
                     Logo = "0"
                 ElseIf StrmVAR_TOT_IVA.LastIndexOf(",") = (StrmVAR_TOT_IVA.Length - 1) Then
                     Append = 20
                     Logo = "00"
                 Else
+                    Append = 10
                     Logo = ""
                 End If
             Else
@@ -591,13 +603,14 @@ Partial Class VisualFattura
 
             StrmTotOffsetIVA = If(TOTALE_FATTURA.ToString.IndexOf(",") < 0, TOTALE_FATTURA.ToString, TOTALE_FATTURA.ToString.Substring(0, TOTALE_FATTURA.ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(TOTALE_FATTURA, ",")) = 1 Then
-                If StrmTotOffsetIVA.LastIndexOf(",") = (StrmTotOffsetIVA.Length - 2) Then
+                If TOTALE_FATTURA.ToString.LastIndexOf(",") = (TOTALE_FATTURA.ToString.Length - 2) Then
                     Append = 10
                     Logo = "0"
                 ElseIf StrmTotOffsetIVA.LastIndexOf(",") = (StrmTotOffsetIVA.Length - 1) Then
                     Append = 20
                     Logo = "00"
                 Else
+                    Append = 10
                     Logo = ""
                 End If
             Else
@@ -698,8 +711,8 @@ Partial Class VisualFattura
             NumPagParziale = NumPagParziale + 1
 
         End If
-        ' The failed path does not pass here, so the check at the top reopens the connection only
-        ' when it is closed.
+        ' The failed path does not pass here; it closes the readers and the connection after
+        ' logging.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -710,6 +723,9 @@ failed:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If reader2 IsNot Nothing AndAlso Not reader2.IsClosed Then reader2.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
 
     End Sub
