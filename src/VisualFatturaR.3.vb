@@ -600,8 +600,8 @@ Partial Public Class VisualFatturaR
         End If
 
         ' The connection is closed after every page and reopened at the start of the next one. An
-        ' error jumps past this close, and the state check at the top handles a connection left
-        ' open.
+        ' error jumps past this close, and the readers and the connection are then closed after
+        ' GestErr.
         If objConnection.State = ConnectionState.Open Then
             'Chiudo la connessione al DB
             objConnection.Close()
@@ -615,6 +615,15 @@ GestErr:
             ' day/month/year.
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+        If Not LetturaFattura Is Nothing AndAlso Not LetturaFattura.IsClosed Then LetturaFattura.Close()
+        If Not LetturaIntestazione Is Nothing AndAlso Not LetturaIntestazione.IsClosed Then LetturaIntestazione.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        Fonte8.Dispose()
+        Fonte10.Dispose()
+        Fonte11.Dispose()
+        Fonte_10.Dispose()
+        Fonte_16.Dispose()
+        Fonte7.Dispose()
 
     End Sub
 
