@@ -558,6 +558,9 @@ Partial Public Class VisualFatturaR
 ' Normal execution also falls through to this label. Err.Number is 0 then, so nothing is shown or
 ' logged.
 L0:     If Err.Number <> 0 Then
+            If NR2 IsNot Nothing AndAlso Not NR2.IsClosed Then NR2.Close()
+            If NR IsNot Nothing AndAlso Not NR.IsClosed Then NR.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -570,6 +573,12 @@ L0:     If Err.Number <> 0 Then
             'continua pure
 
         End If
+        ff8.Dispose()
+        ff9.Dispose()
+        ff10.Dispose()
+        ff10Gr.Dispose()
+        ff16Gr.Dispose()
+        ff7Gr.Dispose()
 
 
     End Sub
