@@ -38,25 +38,26 @@ Partial Public Class zSchedaCliente
         reader.Read()
         num = reader(0)
         reader.Close()
+        e.Graphics.DrawImage(ArcImg.PictureBox4.Image, 0, 0, 800, 1000)
+
         If num > 0 Then
             str = "SELECT * FROM DatiFatture"
             Dim anagOlddati As New MySqlCommand(str, objConnection)
             Dim rd As MySqlDataReader = anagOlddati.ExecuteReader
             rd.Read()
 
+            Dim hRiga As Single = stampafont.GetHeight(e.Graphics)
             e.Graphics.DrawString(rd(1), stampafont, Brushes.Black, 10, 10)  'nome
-            e.Graphics.DrawString("Via " & rd(2) & "N° " & rd(3), stampafont, Brushes.Black, 10, 10) 'indirizzo
-            e.Graphics.DrawString(rd(4) & " - " & rd(5), stampafont, Brushes.Black, 10, 10)  'città
+            e.Graphics.DrawString("Via " & rd(2) & "N° " & rd(3), stampafont, Brushes.Black, 10, 10 + hRiga) 'indirizzo
+            e.Graphics.DrawString(rd(4) & " - " & rd(5), stampafont, Brushes.Black, 10, 10 + 2 * hRiga)  'città
             ' Column 5 is printed after the city line and is kept as the place written before
             ' the date. With no DatiFatture row it stays empty and only the date is printed.
             chifa = rd(5).ToString
 
-            e.Graphics.DrawString("Cod.F. " & rd(7), stampafont, Brushes.Black, 10, 10)
-            e.Graphics.DrawString("P.Iva  " & rd(8), stampafont, Brushes.Black, 10, 10)
+            e.Graphics.DrawString("Cod.F. " & rd(7), stampafont, Brushes.Black, 10, 10 + 3 * hRiga)
+            e.Graphics.DrawString("P.Iva  " & rd(8), stampafont, Brushes.Black, 10, 10 + 4 * hRiga)
             rd.Close()
         End If
-
-        e.Graphics.DrawImage(ArcImg.PictureBox4.Image, 0, 0, 800, 1000)
 
         e.Graphics.DrawString("Sig. " & TextBox2.Text & " " & TextBox1.Text, stampafont, Brushes.Black, 540, 120)
         e.Graphics.DrawString("Egr. Sig. " & TextBox2.Text & " " & TextBox1.Text, stampafont, Brushes.Black, 60, 210)
@@ -319,8 +320,7 @@ Partial Public Class zSchedaCliente
         reader.Close()
 
 
-        ' When nothing matches, the grid stays empty and the total boxes keep their previous
-        ' text.
+        ' When nothing matches, the grid stays empty and the total boxes show zero.
         If num > 0 Then
             ' Rows are created up front from the count and then filled by index, so the loop
             ' must not read more than num rows.
@@ -362,13 +362,13 @@ Partial Public Class zSchedaCliente
                 End Select
             Next
             reader2.Close()
-            TextBox13.Text = CStr(TOTcontanti)
-            TextBox8.Text = CStr(TOTAssegni)
-            TextBox7.Text = CStr(TOTCarta)
-            ' The overall total is the sum of the three payment totals, not of every row in
-            ' the grid.
-            TextBox17.Text = CStr(TOTcontanti + TOTAssegni + TOTCarta)
         End If
+        TextBox13.Text = CStr(TOTcontanti)
+        TextBox8.Text = CStr(TOTAssegni)
+        TextBox7.Text = CStr(TOTCarta)
+        ' The overall total is the sum of the three payment totals, not of every row in
+        ' the grid.
+        TextBox17.Text = CStr(TOTcontanti + TOTAssegni + TOTCarta)
 
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -397,7 +397,7 @@ Partial Public Class zSchedaCliente
         TextBox35.Text = ID
 
         DateTimePicker2.Value = "01/" & Date.Today.Month & "/" & Date.Today.Year
-        DateTimePicker3.Value = Date.Today.AddMonths(1).AddDays(0 - Date.DaysInMonth(Date.Today.Year, Date.Today.Month)).Date
+        DateTimePicker3.Value = New Date(Date.Today.Year, Date.Today.Month, Date.DaysInMonth(Date.Today.Year, Date.Today.Month))
 
         riempicampianagrafica()
         cotrolloprivacy()
