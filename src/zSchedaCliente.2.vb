@@ -267,6 +267,7 @@ Partial Public Class zSchedaCliente
         Dim stringaMySql_5 As String
         Dim intervento As String = ""
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Try
         ' Users other than "Amministratore" see only rows with Checkx = 'NO'.
         If Principale.TextBox1.Text = "Amministratore" Then
             intervento = ""
@@ -370,7 +371,7 @@ Partial Public Class zSchedaCliente
                     Dim objCommand_5 As MySqlCommand = New MySqlCommand(stringaMySql_5, objConnection)
                     Dim objReader_5 As MySqlDataReader = objCommand_5.ExecuteReader()
                     objReader_5.Read()
-                    If objReader(6) = "" Then
+                    If objReader(6).ToString = "" Then
                         DataGridView1.Item(1, I).Value = objReader_5(0).ToString
                         ' Same formula as for services, with CampoV2 as the price.
                         DataGridView1.Item(5, I).Value = objReader(8) * (objReader_5(1) - (objReader_5(1) / 100 * objReader(11)) + ((objReader_5(1) / 100 * objReader(11)) / 100 * objReader(10)))
@@ -417,7 +418,10 @@ Partial Public Class zSchedaCliente
             Next
             objReader.Close()
         End If
+        Finally
+        ' Closing the connection also closes a reader an error left open.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
 
     End Sub
 
