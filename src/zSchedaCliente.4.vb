@@ -136,7 +136,7 @@ Partial Public Class zSchedaCliente
         ' The hour and minute are not zero-padded, so 9:05 is passed as "9:5".
         elimina1 = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Principale.DataMySql(Now.Date, "D") & "','" & Principale.DataMySql((Now.Hour & ":" & Now.Minute), "") & "',@testo,@utente);"
         Dim objCommand4 As New MySqlCommand(elimina1, objConnection)
-        objCommand4.Parameters.AddWithValue("@testo", "Modificato il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & DateTimePicker2.Value.Date & " Ore:" & ComboBox2.Text)
+        objCommand4.Parameters.AddWithValue("@testo", "Modificato il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & DateTimePicker5.Value.Date & " Ore:" & ComboBox2.Text)
         objCommand4.Parameters.AddWithValue("@utente", campo)
         Dim objReader4 As MySqlDataAdapter
         objReader4 = objCommand4.ExecuteScalar()
