@@ -263,9 +263,13 @@ ERR1:
             NumPagParziale = NumPagParziale + 1
         End If
 
-        If objConnection.State = ConnectionState.Closed Then
-            objConnection.Open()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
+        fontRIGHE.Dispose()
+        FontTitoli.Dispose()
+        fontPrezzi.Dispose()
+        fontTIT.Dispose()
 
         Exit Sub
 ERR1:
@@ -285,7 +289,7 @@ ERR1:
             If Principale.ControllaFileSMS = True Then
                 ' The client ID goes to the SMS program as "Singolo=<ID>|", and Shell returns
                 ' without waiting for it to finish.
-                CMD = Application.StartupPath & "/Sms_Pub.exe" & " Singolo=" & ID & "|"
+                CMD = """" & Application.StartupPath & "/Sms_Pub.exe""" & " Singolo=" & ID & "|"
                 Shell(CMD, AppWinStyle.NormalFocus, False)
 
             Else
