@@ -149,6 +149,9 @@ Partial Public Class zNoleggio
         If TextBox16.Text <> 0 Then
             ComboBox5.Text = TextBox16.Text
             CheckBox3.Checked = True
+        Else
+            ComboBox5.Text = ""
+            CheckBox3.Checked = False
         End If
 
         TextBox4.Text = DataGridView3.Item(3, DataGridView3.CurrentRow.Index).Value '- IdProdotto
@@ -164,26 +167,38 @@ Partial Public Class zNoleggio
         Dim ReadMysqlQuery As MySqlDataReader
         ReadMysqlQuery = mySqlQuery.ExecuteReader
         ' The values below come from the first row returned for this ID.
-        ReadMysqlQuery.Read()
+        Dim PathImg As String = ""
+        Try
+            ReadMysqlQuery.Read()
 
-        Dim IdProdotto As String = CType(ReadMysqlQuery(1), String)
-        Dim Prezzo As String = CType(ReadMysqlQuery(2), String)
-        Dim Descrizione As String = CType(ReadMysqlQuery(3), String)
-        Dim OVER As String = CType(ReadMysqlQuery(4), String)
-        Dim DataOVER As String = CType(ReadMysqlQuery(5), String)
-        Dim Cod As String = CType(ReadMysqlQuery(6), String)
-        Dim PathImg As String = CType(ReadMysqlQuery(7), String)
-        Dim ReparIDProdotto As Integer = CType(ReadMysqlQuery(8), Integer)
-        ' The reader must be closed before the next ExecuteReader on the same connection.
-        ' Connector/NET allows only one open reader per connection.
-        ReadMysqlQuery.Close()
+            Dim IdProdotto As String = CType(ReadMysqlQuery(1), String)
+            Dim Prezzo As String = CType(ReadMysqlQuery(2), String)
+            Dim Descrizione As String = CType(ReadMysqlQuery(3), String)
+            Dim OVER As String = CType(ReadMysqlQuery(4), String)
+            Dim DataOVER As String = CType(ReadMysqlQuery(5), String)
+            Dim Cod As String = CType(ReadMysqlQuery(6), String)
+            PathImg = CType(ReadMysqlQuery(7), String)
+            Dim ReparIDProdotto As Integer = CType(ReadMysqlQuery(8), Integer)
+        Finally
+            ' The reader must be closed before the next ExecuteReader on the same connection.
+            ' Connector/NET allows only one open reader per connection.
+            ReadMysqlQuery.Close()
+        End Try
 
+        Dim vecchiaImg As Image = PictureBoxImg.Image
         If File.Exists(PathImg) Then
-            ' Image.FromFile keeps the file locked until the image is disposed.
-            PictureBoxImg.Image = Image.FromFile(PathImg)
+            ' The image is copied from a stream, so the file is not kept locked.
+            Using fs As New FileStream(PathImg, FileMode.Open, FileAccess.Read)
+                Using img As Image = Image.FromStream(fs)
+                    PictureBoxImg.Image = New Bitmap(img)
+                End Using
+            End Using
         Else
             ' A missing image file falls back to the shared no-photo picture.
             PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+        End If
+        If vecchiaImg IsNot Nothing AndAlso vecchiaImg IsNot PictureBoxImg.Image AndAlso vecchiaImg IsNot ArcImg.PictureBoxNoFoto.Image Then
+            vecchiaImg.Dispose()
         End If
 
         TextBox8.Text = DataGridView3.Item(4, DataGridView3.CurrentRow.Index).Value '- Id Cliente
@@ -193,13 +208,16 @@ Partial Public Class zNoleggio
         mySqlQuery2.Parameters.AddWithValue("@ID", TextBox8.Text)
         Dim ReadMysqlQuery2 As MySqlDataReader
         ReadMysqlQuery2 = mySqlQuery2.ExecuteReader
-        ReadMysqlQuery2.Read()
+        Try
+            ReadMysqlQuery2.Read()
 
-        TextBox2.Text = ReadMysqlQuery2(1) & " " & ReadMysqlQuery2(2) & " " & ReadMysqlQuery2(3)
-        TextBox1.Text = CType(ReadMysqlQuery2(4), String)
-        TextBox11.Text = CType(ReadMysqlQuery2(17), String)
-        ' Closing here lets the next selection run its queries on the still-open connection.
-        ReadMysqlQuery2.Close()
+            TextBox2.Text = ReadMysqlQuery2(1) & " " & ReadMysqlQuery2(2) & " " & ReadMysqlQuery2(3)
+            TextBox1.Text = CType(ReadMysqlQuery2(4), String)
+            TextBox11.Text = CType(ReadMysqlQuery2(17), String)
+        Finally
+            ' Closing here lets the next selection run its queries on the still-open connection.
+            ReadMysqlQuery2.Close()
+        End Try
     End Sub
 
     ' Bottone per Modificare Noleggio con invio import nel database
