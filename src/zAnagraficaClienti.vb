@@ -824,7 +824,7 @@ L0:
                 Next
                 ' The list is passed to Sms_Pub.exe in the startup folder as Singolo=<ids>. Shell
                 ' returns at once without waiting for that program.
-                FileName = Application.StartupPath & "/Sms_Pub.exe Singolo=" & elencoId
+                FileName = """" & Application.StartupPath & "/Sms_Pub.exe"" Singolo=" & elencoId
                 AandB = Shell(FileName, AppWinStyle.NormalFocus)
             Else
                 ' When Principale.ControllaFileSMS is False, TextBoxSMS is set to "0", which
