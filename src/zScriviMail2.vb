@@ -204,11 +204,13 @@ Public Class zScriviMail2
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' IsBusy allows only one send at a time. The form closes right after the worker starts.
+        ' IsBusy allows only one send at a time. The form is hidden, the worker starts once the
+        ' message is closed, so that its outcome is not shown under it, and the form closes when
+        ' the worker completes.
         If Not BackgroundWorker1.IsBusy Then
-            BackgroundWorker1.RunWorkerAsync()
+            Me.Hide()
             MsgBox("Inoltro mail..." & vbCr & "Attendere il messaggio di completamento.", 64)
-            Me.Close()
+            BackgroundWorker1.RunWorkerAsync()
         Else
             MsgBox("Invio mail già in esecuzione...", 64)
         End If
@@ -219,9 +221,9 @@ Public Class zScriviMail2
             MsgBox("La mail specificata per il mittente" & vbCr & "non è conforme al formato degli indirizzi di posta elettronica." & vbCr & "Impossibile procedere!", 48)
         Else
             ConnessioneInternet()
-            ' Only these four exact state values count as online. Any other value falls through to
-            ' the error messages, even when the call returned True.
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            ' A connection through modem or LAN counts as online. Any other value falls
+            ' through to the error messages, even when the call returned True.
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 invia_messaggio()
                 MsgBox("L'e-mail è stata inoltrata al server.", 64)
                 If objConnection.State = ConnectionState.Closed Then objConnection.Open()
@@ -229,8 +231,8 @@ Public Class zScriviMail2
                 Dim a As String
 
                 a = Principale.TextBox6.Text
-                TextBox1.Text = TextBox1.Text.Replace("'", "''")
-                TextBox2.Text = TextBox2.Text.Replace("'", "''")
+                Me.Invoke(New MethodInvoker(Sub() TextBox1.Text = TextBox1.Text.Replace("'", "''")))
+                Me.Invoke(New MethodInvoker(Sub() TextBox2.Text = TextBox2.Text.Replace("'", "''")))
 
                 ' Data and Ora are both built from today's date. The time parts are not
                 ' zero-padded, so 9:05:03 is written as "9:5:3".
@@ -239,10 +241,10 @@ Public Class zScriviMail2
                 cmdt.Parameters.AddWithValue("@Testo", "Inviata Mail a " & TextBox4.Text)
                 cmdt.Parameters.AddWithValue("@Utente", a)
                 Dim sqlDR2 As MySqlClient.MySqlDataAdapter = cmdt.ExecuteScalar
-                TextBox1.Text = TextBox1.Text.Replace("''", "'")
-                TextBox2.Text = TextBox2.Text.Replace("''", "'")
+                Me.Invoke(New MethodInvoker(Sub() TextBox1.Text = TextBox1.Text.Replace("''", "'")))
+                Me.Invoke(New MethodInvoker(Sub() TextBox2.Text = TextBox2.Text.Replace("''", "'")))
                 If objConnection.State = ConnectionState.Open Then objConnection.Close()
-                Me.Close()
+                Me.Invoke(New MethodInvoker(AddressOf Me.Close))
             ElseIf Connessione = True And StatoInternet <> 81 And StatoInternet <> 18 Then
                 MsgBox("Impossibile inoltrare l'e-mail al server." & vbCr & "Il computer è collegato ad una rete locale" & vbCr & "ma non ha acesso ad Internet." & vbCr & vbCr & "Stato Rete: " & StatoInternet, 16)
             Else
@@ -308,7 +310,12 @@ Public Class zScriviMail2
 
         ' Only the host is set, so the client uses port 25 and sends no credentials.
         Dim client As New email.SmtpClient(SMTP)
-        client.Send(Mail)
+        Try
+            client.Send(Mail)
+        Finally
+            client.Dispose()
+            Mail.Dispose()
+        End Try
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
@@ -367,6 +374,13 @@ Public Class zScriviMail2
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         InvioAsync()
+    End Sub
+
+    Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MsgBox("Errore durante l'invio della mail." & vbCr & e.Error.Message, 16)
+        End If
+        If Not Me.IsDisposed Then Me.Close()
     End Sub
 
 End Class
