@@ -176,6 +176,7 @@ Partial Public Class zVendita
 ' The normal path also reaches this label. Err.Number is then 0, so nothing is shown or logged.
 errorsubmagazzini:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & vbNewLine & _
  "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Fp As String = Application.StartupPath & "\Error.log"
