@@ -15,14 +15,14 @@ Partial Public Class zVendita
         Dim a, b
         a = TextBox13.Text
         b = TextBox14.Text
-        If TextBox13.Text = "" Then
+        If Not IsNumeric(TextBox13.Text) Then
             a = "0"
         End If
-        If TextBox14.Text = "" Then
+        If Not IsNumeric(TextBox14.Text) Then
             b = "0"
         End If
         ' Int keeps only the whole part, so a total of 12.80 and a payment of 12.30 both compare
-        ' as 12 and the sale is allowed. Empty boxes count as 0.
+        ' as 12 and the sale is allowed. Empty or non-numeric boxes count as 0.
         If Int(a) > Int(b) Then
             ' When TextBox13 exceeds TextBox14, the sale is blocked through VenditaOK = 0 and
             ' Label15 is shown.
@@ -312,6 +312,7 @@ Errore:
         Dim objCommand3 As MySqlCommand
         Dim objReader3 As MySqlDataReader
 
+        On Error GoTo Errore
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -453,12 +454,11 @@ Errore:
                 objReader.Close()
             End If
         End If
+' Any error jumps here. The normal path also reaches this label, with Err.Number 0.
+Errore:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-' No On Error is set in this method, so this block is reached only by falling through after the
-' connection is closed.
-Errore:
         If Err.Number <> Nothing Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sFileName As String = Application.StartupPath & "\Error.log"
