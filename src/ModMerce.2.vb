@@ -162,7 +162,7 @@ err_codice:
         If ModuloROL = 1 Then
 
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
 
                 If IDRete <> "" Then sincronizza()
 
