@@ -277,9 +277,8 @@ error_handler:
             '''''Condizione Connessione
             ConnessioneInternet()
 
-            ' A connection alone is not enough; only these three connection-state values start the
-            ' worker.
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82) Then
+            ' A connection alone is not enough; only a modem or LAN connection starts the worker.
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 ' The IsBusy check keeps a second call from starting the worker while it is still
                 ' running.
                 If BackgroundWorker1.IsBusy <> True Then
