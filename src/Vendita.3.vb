@@ -88,7 +88,7 @@ Partial Public Class Vendita
 
         If ModuloROL = 1 Then
             Call ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 If Not IDRete = "" Then
                     Call sincronizza()
                 End If
