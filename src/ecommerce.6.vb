@@ -137,7 +137,7 @@ Partial Public Class ecommerce
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            If Principale.TextBoxInternetCheck.Text = "1" And Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Principale.TextBoxInternetCheck.Text = "1" And Connessione = True And (StatoInternet And 3) <> 0 Then
                 If IDRete = "" Then
                 Else
                     sincronizzacarico(CodBarTemp, QtaDaVendere, NomeOnline, QtaOnline, IdentificativoTemp)
@@ -242,7 +242,7 @@ errh:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            If Principale.TextBoxInternetCheck.Text = "1" And Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Principale.TextBoxInternetCheck.Text = "1" And Connessione = True And (StatoInternet And 3) <> 0 Then
                 If IDRete <> "" Then sincronizzacarico(CodBarTemp, -QtaDaVendere, NomeOnline, QtaOnline, IdentificativoTemp)
             Else
                 MsgBox("Nessuna connessione Internet!" & ControlChars.Cr & "La merce sarà scaricata solamente in locale.", MsgBoxStyle.Critical)
