@@ -65,7 +65,7 @@ Partial Public Class zCaricoMerceConFattura
         ComboBox1.Text = ComboBox1.Text.Replace("''", "'")
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 If IDRete <> "" Then
                     sincronizza()
                 End If
