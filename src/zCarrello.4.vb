@@ -70,10 +70,10 @@ Partial Public Class zCarrello
             'INSERIMENTO MERCE In ROL
             ConnessioneInternet()
             ' The shared stock is updated only when the API call returns True and the flags word
-            ' equals exactly one of these four values. Any other value shows the message, closes
+            ' has the modem or LAN bit. Any other value shows the message, closes
             ' the form and exits, so the Operazioni log line is not written, although the
             ' Movimenti row is already stored.
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 'Produzione
                 If IDRete <> "" Then
                     sincronizza(ii)
