@@ -285,9 +285,9 @@ Partial Public Class zSchedaDipendente
         ' Network sync runs only when ModuloROL is 1.
         If ModuloROL = 1 Then
             ConnessioneInternet()
-            ' Only these exact flag values pass, so any other value, including 84 listed below,
+            ' Only a modem or LAN flag passes, so any other value, including 84 listed below,
             ' shows the no-connection message.
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
                 'le connessioni a internet da me utilizzate
                 'Connessione tramite LAN = 81
                 'Connessione tramite Wireless = 18
