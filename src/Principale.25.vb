@@ -104,6 +104,7 @@ Partial Public Class Principale
                 ' fills the only ? in the statement.
                 comEntrato.Parameters.AddWithValue("@Utente", nomee)
                 Dim eseguiEntrato As OleDbDataAdapter = comEntrato.ExecuteScalar
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
                 If con0.State = ConnectionState.Open Then con0.Close()
                 Exit Sub
             ElseIf num1 > 1 Then
@@ -120,6 +121,7 @@ Partial Public Class Principale
                 SelUtente.MdiParent = Me
                 SelUtente.Show()
             End If
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
             ' Connect Timeout is in seconds, so an unreachable server makes Open fail after about
             ' 30 seconds.
