@@ -206,7 +206,7 @@ Partial Public Class Principale
 
 
             ConnessioneInternet()
-            If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+            If Connessione = True And (StatoInternet And 3) <> 0 Then
 
 
                 If BackgroundWorker8.IsBusy = False Then
@@ -227,7 +227,7 @@ Partial Public Class Principale
         objConnection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & TextBox5.Text & ";Persist Security Info=False")
 
         ConnessioneInternet()
-        If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+        If Connessione = True And (StatoInternet And 3) <> 0 Then
 
             'CONTROLLO FILE
             Dim address As String = "http://www.downloads.example/public/Software/Assistenza.txt"
@@ -319,7 +319,7 @@ Partial Public Class Principale
 
                 'CONTROLLA CHE L'UTENTE SIA ONLINE
                 ConnessioneInternet()
-                If Connessione = True And (StatoInternet = 81 Or StatoInternet = 18 Or StatoInternet = 82 Or StatoInternet = 86) Then
+                If Connessione = True And (StatoInternet And 3) <> 0 Then
                     'E' ONLINE
                     'se non sta gia' scaricando fa un thread per eseguire gli aggiornamenti
                     If BackgroundWorker2.IsBusy = False Then
