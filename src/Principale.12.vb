@@ -392,6 +392,8 @@ Partial Public Class Principale
             End If
         Catch ex As Exception
 
+        Finally
+            conTab.Dispose()
         End Try
     End Sub
 
@@ -440,14 +442,10 @@ Partial Public Class Principale
                 ' exactly that many rows.
                 For i As Integer = 0 To cons - 1
                     RDRTest.Read()
-                    ' The date is built from the separate Giorno, Mese and Anno fields as
-                    ' day/month/year text. VB converts it to a Date using the current culture. A
-                    ' culture that reads month first would swap day and month, or throw when the
-                    ' day is over 12.
-                    Dim DataT As Date = RDRTest(1) & "/" & RDRTest(2) & "/" & RDRTest(3)
-                    Dim DataC As Object = "17/09/2011"
-                    ' DataC is text, so the comparison is late-bound and converts it to a Date the
-                    ' same way as DataT.
+                    ' The date is built from the separate Giorno, Mese and Anno fields as day,
+                    ' month and year, independent of the current culture.
+                    Dim DataT As Date = New Date(CInt(RDRTest(3)), CInt(RDRTest(2)), CInt(RDRTest(1)))
+                    Dim DataC As Object = New Date(2011, 9, 17)
                     If DataT < DataC Then
                         ' Before the cut-off the fourth rate is 20. From the cut-off day on it is
                         ' 21. A quote dated the day before the cut-off gets 0, 4, 10, 20, and one
@@ -510,10 +508,9 @@ Partial Public Class Principale
                 Dim RDRTest As OleDbDataReader = CMDTest.ExecuteReader
                 For i As Integer = 0 To cons - 1
                     RDRTest.Read()
-                    ' The date is built from day, month and year as text and converted using the
-                    ' current culture, as in the quotes routine.
-                    Dim DataT As Date = RDRTest(1) & "/" & RDRTest(2) & "/" & RDRTest(3)
-                    Dim DataC As Object = "17/09/2011"
+                    ' The date is built from day, month and year, as in the quotes routine.
+                    Dim DataT As Date = New Date(CInt(RDRTest(3)), CInt(RDRTest(2)), CInt(RDRTest(1)))
+                    Dim DataC As Object = New Date(2011, 9, 17)
                     ' Orders dated before the cut-off get 20 as the fourth rate. Those on or after
                     ' it get 21.
                     If DataT < DataC Then
