@@ -301,9 +301,9 @@ Partial Public Class Principale
             Lettore.Close()
 
             If Risultato > 0 Then
-                ' The values come from the first row returned, with no filter or ordering. Read is
-                ' expected to find a row because the count above was positive.
-                Query = "SELECT Piva,CF FROM DatiFatture"
+                ' The values come from the first row the count above took in. Read is expected to
+                ' find a row because that count was positive.
+                Query = "SELECT Piva,CF FROM DatiFatture WHERE Piva<>'-' OR CF<>'-'"
                 Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
                 Lettore = Comando.ExecuteReader()
                 Lettore.Read()
