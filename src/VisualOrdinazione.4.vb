@@ -74,7 +74,7 @@ Partial Public Class VisualOrdinazione
             Next
             myreader2.Close()
         End If
-        ' The connection is closed here only on success; the error path exits without closing it.
+        ' The connection is closed here on success; the error path closes it as well.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -94,6 +94,10 @@ errHandler:
                                             " - Error Number: " & Err.Number & _
                                             " Line:" & Err.Erl & " in Form " & Me.Name.ToString & _
                                             " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        If Not myreader Is Nothing Then myreader.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         Exit Sub
     End Sub
     ''' <summary>
@@ -140,6 +144,10 @@ errHandler:
                                             " - Error Number: " & Err.Number & _
                                             " Line:" & Err.Erl & " in Form " & Me.Name.ToString & _
                                             " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        If Not myreader Is Nothing Then myreader.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         Exit Sub
     End Sub
     Private Sub TextBox10_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox10.KeyPress
@@ -275,9 +283,8 @@ errHandler:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim prezzoacquisto As Double = CDbl(TextBox14.Text)
-        Dim prezzovendita As Double = CDbl(TextBox12.Text)
+        Dim prezzovendita As Double = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
 
-        ' Here the comparison uses the unit price without multiplying by quantity.
         If TextBox10.Text <> "" And
                 TextBox11.Text <> "" And
                 TextBox12.Text <> "" And
@@ -294,7 +301,7 @@ errHandler:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim prezzoacquisto As Double = CDbl(TextBox14.Text)
-        Dim prezzovendita As Double = CDbl(TextBox12.Text)
+        Dim prezzovendita As Double = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And
                 TextBox11.Text <> "" And
                 TextBox12.Text <> "" And
@@ -334,8 +341,9 @@ errHandler:
         End If
         ' The row must be inserted before totals are updated, because aggiornatotali reads only
         ' the last row of DataGridView1 and adds it into the summary grids.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
     ''' <summary>
     ''' This adds the last order line to its VAT-rate row in DataGridView2 and to the grand totals
@@ -391,6 +399,7 @@ errHandler:
     ''' </summary>
     Private Sub inserisciriga()
         On Error GoTo errHandler
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         Dim sporli
         ' A price with no comma gets ",00" appended for display, so "12" is shown as "12,00" while
@@ -442,6 +451,9 @@ errHandler:
                                             " - Error Number: " & Err.Number & _
                                             " Line:" & Err.Erl & " in Form " & Me.Name.ToString & _
                                             " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        If DataGridView1.Rows.Count > righe Then
+            DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
+        End If
         Exit Sub
     End Sub
 End Class
