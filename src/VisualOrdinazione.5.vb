@@ -148,6 +148,10 @@ Err_display:
         End If
 Err_display:
         If Err.Number <> 0 Then
+            If objreader IsNot Nothing Then objreader.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
@@ -200,7 +204,7 @@ Err_display:
         sqlcmd = New OleDbCommand(strsql, objConnection)
         sqlcmd.Parameters.AddWithValue("Numero", ComboBox7.Text)
         sqlcmd.Parameters.AddWithValue("Mese", ComboBox9.Text)
-        sqlcmd.Parameters.AddWithValue("Anno", ComboBox9.Text)
+        sqlcmd.Parameters.AddWithValue("Anno", ComboBox1.Text)
         sqlcmd.Parameters.AddWithValue("Pagamento", ComboBox4.Text)
         sqlcmd.Parameters.AddWithValue("ST", TextBox15.Text)
         sqlcmd.Parameters.AddWithValue("SIN", TextBox16.Text)
@@ -240,12 +244,12 @@ Err_display:
         sqlcmdAZIENDA.Parameters.AddWithValue("Logo", LogoAZIENDA)
         Dim sqldaAZIENDA As OleDbDataAdapter = sqlcmdAZIENDA.ExecuteScalar()
         '-----query che aggiorna i dati del cliente nella tabella ClienteOrdinazione------
-        strsql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        strsql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox11.SelectedIndex) & ""
         Dim sqlcommandCliente2 As New OleDbCommand(strsql, objConnection)
         Dim sqlreaderCliente2 As OleDbDataReader = sqlcommandCliente2.ExecuteReader
         sqlreaderCliente2.Read()
         If sqlreaderCliente2(0) = 1 Then
-            strsql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            strsql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox11.SelectedIndex) & ""
             Dim sqlcommandCliente As New OleDbCommand(strsql, objConnection)
             Dim sqlreaderCliente As OleDbDataReader = sqlcommandCliente.ExecuteReader
             sqlreaderCliente.Read()
@@ -293,7 +297,7 @@ Err_display:
             End If
             strsql = "UPDATE ClienteOrdinazione SET (Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=?) WHERE Fattura=" & NUMEROR & ""
             Dim sqlcmdCliente As New OleDbCommand(strsql, objConnection)
-            sqlcmdCliente.Parameters.AddWithValue("Nome", ComboBox1.Text)
+            sqlcmdCliente.Parameters.AddWithValue("Nome", ComboBox8.Text)
             sqlcmdCliente.Parameters.AddWithValue("Via", TextBox8.Text)
             sqlcmdCliente.Parameters.AddWithValue("N", TextBox3.Text)
             sqlcmdCliente.Parameters.AddWithValue("CAP", TextBox4.Text)
@@ -375,7 +379,7 @@ Err_display:
         Dim objcommand2 As OleDbCommand
         Dim objdadapter2 As OleDbDataAdapter
         objcommand2 = New OleDbCommand(strsql, objConnection)
-        objcommand2.Parameters.AddWithValue("Testo", "Eliminata l'ordinazione N°" & ComboBox7.Text & " del " & ComboBox1.Text)
+        objcommand2.Parameters.AddWithValue("Testo", "Modificata l'ordinazione N°" & ComboBox7.Text & " del " & ComboBox1.Text)
         objcommand2.Parameters.AddWithValue("Utente", Memo)
         objdadapter2 = objcommand2.ExecuteScalar()
         If objConnection.State = ConnectionState.Open Then
@@ -388,6 +392,9 @@ Err_display:
         End If
 Err_display:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If

@@ -616,4 +616,28 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.VisualOrdinazione.Close())
     End Sub
 
+    <Fact>
+    Public Sub VisualOrdinazione_ModificaMantieneAnnoEPrezzi()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.VisualOrdinazione
+               ClicLista(f, f.DataGridView4, 0)
+               f.Button6.PerformClick()
+               f.Close()
+           End Sub)
+        Assert.Equal("Ordinazione modificata", String.Join("|", Messaggi()))
+        ' Saving the order unchanged keeps its year, its prices and discounts, and logs a change.
+        Dim id = Valore("SELECT ID FROM Ordinazioni WHERE Numero=1")
+        Assert.Equal(Date.Today.Year & "|" & Date.Today.Month, Valore("SELECT Anno||'|'||Mese FROM Ordinazioni WHERE ID=" & id))
+        Assert.Equal("Vite 10mm|0.50|0.00,Trapano|50.00|10.00",
+                     Valore("SELECT group_concat(Descrizione||'|'||printf('%.2f',PrezzoUni)||'|'||printf('%.2f',Sconto)) FROM (SELECT * FROM ContenutoOrdinazione WHERE Fattura=" & id & " ORDER BY ID)"))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM Operazioni WHERE Testo='Modificata l''ordinazione N°1 del " & Date.Today.Year & "'"))
+    End Sub
+
 End Class
