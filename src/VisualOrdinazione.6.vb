@@ -199,10 +199,10 @@ err_Form:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim dataRB As OleDb.OleDbDataReader = Nothing
         Try
             Dim sqlB
             Dim cmdB As OleDb.OleDbCommand
-            Dim dataRB As OleDb.OleDbDataReader
             sqlB = "SELECT iva1,iva2,iva3,iva4 FROM IvaOrdinazioni WHERE IDfattura=" & IDF & ""
             cmdB = New OleDbCommand(sqlB, objConnection)
             dataRB = cmdB.ExecuteReader
@@ -215,6 +215,7 @@ err_Form:
             riempiiva(dataRB(0), dataRB(1), dataRB(2), dataRB(3))
             dataRB.Close()
         Catch ex As Exception
+            If Not dataRB Is Nothing AndAlso Not dataRB.IsClosed Then dataRB.Close()
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
@@ -425,6 +426,10 @@ err_Form:
 
 err_Form:
         If Err.Number <> 0 Then
+            If Not dataRA2 Is Nothing AndAlso Not dataRA2.IsClosed Then dataRA2.Close()
+            If Not dataRA3 Is Nothing AndAlso Not dataRA3.IsClosed Then dataRA3.Close()
+            If Not dataRA Is Nothing AndAlso Not dataRA.IsClosed Then dataRA.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" _
             & Err.Number.ToString() & " in Form " & Me.Name.ToString() & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore." _
             )
