@@ -96,7 +96,7 @@ Partial Public Class VisualOrdinazione
             DataGridView1.Rows(cont).Cells(7).Value = ResultRigheLetturaDati(7)
             prezzoscontato = ((ResultRigheLetturaDati(4) * ResultRigheLetturaDati(5)) - ResultRigheLetturaDati(7)) + ((ResultRigheLetturaDati(4) * ResultRigheLetturaDati(5)) - ResultRigheLetturaDati(7)) * ResultRigheLetturaDati(6)
 
-            If Int(DataGridView1.Rows(cont).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(cont).Cells(7).Value <> 0 Then
                 Dim prezzoNetto As Double = prezzopienocalcolosconto
                 Dim AffittoIntero As Double = DataGridView1.Rows(cont).Cells(7).Value
                 Dim quantita As Double = DataGridView1.Rows(cont).Cells(1).Value
@@ -160,6 +160,9 @@ Partial Public Class VisualOrdinazione
 
         Exit Sub
 err_Renamed:
+        If ResultFatturaLetturaDati IsNot Nothing AndAlso Not ResultFatturaLetturaDati.IsClosed Then ResultFatturaLetturaDati.Close()
+        If ResultRigheLetturaDati IsNot Nothing AndAlso Not ResultRigheLetturaDati.IsClosed Then ResultRigheLetturaDati.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date parts and minutes are not zero-padded, so 9:05 is written as "9:5" in the log.
@@ -390,14 +393,15 @@ Err_Renamed:
                 Dim ricerca As New OleDbCommand(select_Renamed, objConnection)
                 Dim rcliente As OleDbDataReader
                 rcliente = ricerca.ExecuteReader()
-                rcliente.Read()
                 ' When type "R" is set, or both name fields are empty, field 1 is shown. Otherwise
                 ' fields 2 and 3 are joined with a space. An order with no ClienteOrdinazione row
-                ' fails on this read and goes to the error handler.
-                If rcliente(12) = "R" Or (rcliente(2).ToString = "" And rcliente(3).ToString = "") Then
-                    DataGridView4.Rows(cont).Cells(4).Value = rcliente(1).ToString
-                Else
-                    DataGridView4.Rows(cont).Cells(4).Value = rcliente(2).ToString & " " & rcliente(3).ToString
+                ' leaves the client cell empty.
+                If rcliente.Read() Then
+                    If rcliente(12) = "R" Or (rcliente(2).ToString = "" And rcliente(3).ToString = "") Then
+                        DataGridView4.Rows(cont).Cells(4).Value = rcliente(1).ToString
+                    Else
+                        DataGridView4.Rows(cont).Cells(4).Value = rcliente(2).ToString & " " & rcliente(3).ToString
+                    End If
                 End If
                 rcliente.Close()
             Next

@@ -640,4 +640,29 @@ Public Class OrdiniPreventiviTest
         Assert.Equal(1L, Valore("SELECT count(*) FROM Operazioni WHERE Testo='Modificata l''ordinazione N°1 del " & Date.Today.Year & "'"))
     End Sub
 
+    <Fact>
+    Public Sub VisualOrdinazione_ScontoSottoUnoTolto_UnaVolta()
+        Pronto()
+        DatiLocali()
+        Ui(Sub() My.Forms.Principale.NuovaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.InsOrdinazione
+               f.ComboBox1.SelectedIndex = f.ComboBox1.FindStringExact("Ferramenta Bianchi srl (Bianchi Luca)")
+               f.ComboBox4.SelectedIndex = f.ComboBox4.FindStringExact("Bonifico 30 gg")
+               f.TextBox23.Text = "30 giorni"
+               Riga(f, "TRAP01", "2", "0,50")
+               f.Button6.PerformClick()
+               f.Close()
+           End Sub)
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        ' 2 drills at 50,00 with 0,50 off the line, VAT 10%: (100 - 0,50) * 1,1 = 109,45.
+        Assert.Equal(109.45, Ui(Function()
+                                    Dim f = My.Forms.VisualOrdinazione
+                                    ClicLista(f, f.DataGridView4, 0)
+                                    Dim t = CDbl(f.DataGridView1.Rows(0).Cells(8).Value)
+                                    f.Close()
+                                    Return t
+                                End Function))
+    End Sub
+
 End Class
