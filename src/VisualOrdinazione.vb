@@ -101,8 +101,9 @@ err_errore:
     End Sub
 
     Private Sub filtroanno()
-        ' There is no handler here, so an error jumps to the caller's handler and skips the Close
-        ' at the end.
+        ' There is no handler here, so an error jumps to the caller's handler; the connection is
+        ' still closed on the way out.
+        Try
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         Dim countSP As OleDb.OleDbCommand
         ' The count is read first so the loop below calls Read exactly that many times. Read's
@@ -133,7 +134,9 @@ err_errore:
             ComboBox10.SelectedIndex = 0
         End If
 
+        Finally
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -164,9 +167,9 @@ err_errore:
                 ARTIVA = dtrdSimp(0).ToString
                 ComboBox6.Items.Add(ARTIVA)
             Next
-            dtrdSimp.Close()
 
         End If
+        dtrdSimp.Close()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 
@@ -220,6 +223,8 @@ err_errore:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 L0:
         If Err.Number Then
+            If rd IsNot Nothing Then rd.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim fs As String = Application.StartupPath & "\Error.log"
