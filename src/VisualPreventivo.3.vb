@@ -44,7 +44,9 @@ Partial Public Class VisualPreventivo
         ' With a logo on disk, the text goes in small print below the 200x100 image, 10 apart from
         ' y 111. Without one, it is drawn larger from y 20, 25 apart.
         If System.IO.File.Exists(strLoc) Then
-            e.Graphics.DrawImage(Image.FromFile(strLoc), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(strLoc)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             stringa = READERC(1).ToString
             e.Graphics.DrawString(stringa, f6, Brushes.Black, 40, 111)
             stringa = READERC(2).ToString & "   N° " & READERC(3).ToString
@@ -611,11 +613,25 @@ Partial Public Class VisualPreventivo
 L0:
         ' Reports and logs the error to Error.log beside the executable, with day/month/year and
         ' hour:minute. Exit Sub leaves HasMorePages as it stood, so printing stops unless it was
-        ' already set to True. The paging counters keep their current values.
+        ' already set to True. The paging counters are reset so the next job starts from page 1.
+        f1.Dispose()
+        f2.Dispose()
+        f3.Dispose()
+        f4.Dispose()
+        f5.Dispose()
+        f6.Dispose()
         If Err.Number <> 0 Then
+            If READERC IsNot Nothing AndAlso Not READERC.IsClosed Then READERC.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim logFile As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(logFile, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = DataGridView1.Rows.Count
+            NumPagine = Int(1 + ((DataGridView1.Rows.Count) / 20 - 0.01))
+            RIGHEfatte = 0
             Exit Sub
         End If
     End Sub
