@@ -275,7 +275,7 @@ L0:     If Err.Number <> 0 Then
         Dim v2 As Double
         Dim p2 As Double
         v2 = TextBox14.Text
-        p2 = TextBox12.Text
+        p2 = TextBox12.Text * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And v2 <= p2 Then
             Button5.Enabled = True
         Else
@@ -288,7 +288,7 @@ L0:     If Err.Number <> 0 Then
         Dim v2 As Double
         Dim p2 As Double
         v2 = TextBox14.Text
-        p2 = TextBox12.Text
+        p2 = TextBox12.Text * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And v2 <= p2 Then
             Button5.Enabled = True
         Else
@@ -323,8 +323,9 @@ L0:     If Err.Number <> 0 Then
             Button6.Enabled = False
         End If
         ' Order matters: the row must exist before the totals read it.
+        Dim nrighe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > nrighe Then aggiornatotali()
     End Sub
     Private Sub aggiornatotali()
 
@@ -373,6 +374,7 @@ L0:     If Err.Number <> 0 Then
     Private Sub inserisciriga()
 
         On Error GoTo L0
+        Dim nprima As Integer = DataGridView1.Rows.Count
         ' Adds one row. Every following line writes to the last row, Count − 1.
         DataGridView1.Rows.Add(1)
         Dim peco
@@ -414,6 +416,7 @@ L0:     If Err.Number <> 0 Then
         ' rate 20 that is 15 + 3 = 18.
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = a1 + (a1 * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100))
 L0:     If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > nprima Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " + Me.Name.ToString + ChrW(13) + ChrW(10) + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathstr As String
             pathstr = System.Windows.Forms.Application.StartupPath
