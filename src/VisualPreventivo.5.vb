@@ -58,11 +58,17 @@ Partial Public Class VisualPreventivo
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-' An error skips the Close above. Because each method opens the connection only when it is closed,
-' the next call reuses a connection that was left open.
+' An error skips the Close above, so the handler below closes the reader and the connection
+' before reporting.
 errore:
         If Err.Number = 0 Then
             Exit Sub
+        End If
+        If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+            reader.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
         End If
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         ' Minutes are not zero-padded, so 9:05 is logged as 9:5. No source lines are numbered, so
@@ -124,6 +130,12 @@ errore:
         If Err.Number = 0 Then
             Exit Sub
         End If
+        If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+            reader.Close()
+        End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", _
         DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & _
@@ -149,7 +161,9 @@ errore:
     End Sub
     Private Sub ComboBox7_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox7.SelectedIndexChanged
 
-        caricadatifattura()
+        If ComboBox7.SelectedIndex >= 0 Then
+            caricadatifattura()
+        End If
 
     End Sub
     Private Sub caricadatifattura()
@@ -175,10 +189,10 @@ errore:
 
         ' Any failure, including a missing IvaPreventivi row that makes Item throw after Read
         ' returns False, falls back to FIVA1-FIVA4.
+        Dim reader As OleDbDataReader = Nothing
         Try
             Dim strsql
             Dim Comando As OleDbCommand
-            Dim reader As OleDbDataReader
             strsql = "SELECT iva1,iva2,iva3,iva4 FROM IvaPreventivi WHERE IDfattura=" & IDF & ""
             Comando = New OleDbCommand(strsql, objConnection)
             reader = Comando.ExecuteReader
@@ -193,6 +207,9 @@ errore:
             reader.Close()
 
         Catch ex As Exception
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then
+                reader.Close()
+            End If
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
