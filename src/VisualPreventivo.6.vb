@@ -41,9 +41,9 @@ Partial Public Class VisualPreventivo
         CMDNCOUNT = cmdcount.ExecuteReader
         CMDNCOUNT.Read()
         i = CMDNCOUNT.Item(0)
-        ' Rows.Add raises for a count of 0, so a quote with no lines ends in the error handler.
+        ' Rows.Add raises for a count of 0, so DataGridView1 gets rows only when the quote has lines.
         ' DataGridView2 gets one row per FIVA rate and DataGridView3 one totals row.
-        DataGridView1.Rows.Add(i)
+        If i > 0 Then DataGridView1.Rows.Add(i)
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
         CMDNCOUNT.Close()
@@ -84,9 +84,9 @@ Partial Public Class VisualPreventivo
             DataGridView1.Rows(intq).Cells(7).Value = CMDREADER.Item(7)
             'traccio estrema 
             iva_preservita = ((CMDREADER.Item(4) * CMDREADER.Item(5)) - CMDREADER.Item(7)) + (((CMDREADER.Item(4) * CMDREADER.Item(5)) - CMDREADER.Item(7)) * CMDREADER.Item(6))
-            ' Int truncates, so a Cells(7) amount between 0 and 1 (for example 0.5) takes the Else
-            ' branch, where it is subtracted per unit and not once.
-            If Int(DataGridView1.Rows(intq).Cells(7).Value) <> 0 Then
+            ' Any nonzero Cells(7) amount, including one between 0 and 1, takes this branch, where
+            ' it is subtracted once.
+            If DataGridView1.Rows(intq).Cells(7).Value <> 0 Then
                 variazion = iva_prev
                 impXqta = DataGridView1.Rows(intq).Cells(7).Value
                 imponibile_x_qta = DataGridView1.Rows(intq).Cells(1).Value
@@ -314,6 +314,8 @@ ERR_RIEMPICAMPICLIENTE:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description + vbCrLf)
+            If Not CMDREADER Is Nothing AndAlso Not CMDREADER.IsClosed Then CMDREADER.Close()
+            If (objConnection.State = ConnectionState.Open) Then objConnection.Close()
         Else
             Exit Sub
         End If

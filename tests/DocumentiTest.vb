@@ -506,4 +506,50 @@ Public Class DocumentiTest
         Assert.Equal("Toner", Server("SELECT group_concat(Descrizione) FROM ContenutoDDT WHERE Fattura=" & idDdt))
     End Sub
 
+    ' Lista Preventivi: a line with 0,50 off keeps the discount off the whole line; a line typed with
+    ' the VAT rate chosen last can be added; a quantity of only a comma leaves no half line; a quote
+    ' without lines opens empty.
+    <Fact>
+    Public Sub ListaPreventivi_ScontoSottoUnoIvaSceltaPerUltimaEPreventivoVuoto()
+        Avviato()
+        For Each t In {"Preventivi", "IntestazionePreventivi", "IvaPreventivi", "ClientePreventivo", "ContenutoPreventivo", "Misura", "Pagamento"}
+            Esegui("DELETE FROM " & t)
+        Next
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
+        Dim id = Preventivo(False)
+        Esegui("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Tassello','pz',3,10,0.22,0.5,'',10)")
+        Dim oggi = Date.Today
+        Esegui("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (2," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id2 = Valore("SELECT ID FROM Preventivi WHERE Numero=2")
+        Esegui("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id2 & ",0,4,10,22)")
+        Esegui("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Intestazione) VALUES (" & id2 & ",'Bar Centrale snc','Gialli','Marco','Asti','R')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Dim stato = Ui(Function()
+                           Dim f = My.Forms.VisualPreventivo
+                           ClicLista(f, f.DataGridView4)
+                           ' (3 x 10 - 0,50) + 22% = 35,99.
+                           Dim tassello = CStr(f.DataGridView1.Rows(1).Cells(8).Value)
+                           ' Quantity 2 at 10 allows a discount of 15 when the rate is picked last.
+                           Voce(f.ComboBox2, "pz")
+                           f.TextBox10.Text = "2"
+                           f.TextBox11.Text = "Tassello"
+                           f.TextBox12.Text = "10"
+                           f.TextBox14.Text = "15"
+                           Voce(f.ComboBox3, "4")
+                           Dim aggiungi = f.Button5.Enabled
+                           ' A quantity of only a comma: the line is refused whole.
+                           f.TextBox14.Text = "0"
+                           f.TextBox10.Text = ","
+                           f.Button5.PerformClick()
+                           Return {tassello, aggiungi.ToString(), f.DataGridView1.Rows.Count.ToString()}
+                       End Function)
+        Assert.Equal({"35,99", "True", "2"}, stato)
+        Messaggi()
+        Ui(Sub() Clic(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4, 1, "DataGridView4_MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(0, Ui(Function() My.Forms.VisualPreventivo.DataGridView1.Rows.Count))
+        Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
 End Class
