@@ -11,7 +11,7 @@ Partial Public Class VisualPreventivo
         On Error GoTo errore_connessione
         Dim objCommand As OleDbCommand
         Dim objCommand5 As OleDbCommand
-        Dim objReader, objReader6 As OleDbDataReader
+        Dim objReader, objReader6, objReader8 As OleDbDataReader
         Dim Numrows, Count, Numrows4, Numrows5 As Integer
         Dim SQLstring As Object
 
@@ -32,7 +32,7 @@ Partial Public Class VisualPreventivo
             DataGridView4.Rows.Add(Numrows)
             SQLstring = "SELECT * FROM Preventivi ORDER BY Anno,Numero"
             Dim objCommand7 As New OleDbCommand(SQLstring, objConnection)
-            Dim objReader8 As OleDbDataReader = objCommand7.ExecuteReader()
+            objReader8 = objCommand7.ExecuteReader()
 
             ' Reads exactly as many rows as the earlier count returned, and never checks what Read
             ' returns. The count and this query must therefore see the same table.
@@ -150,6 +150,9 @@ errore_connessione:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbNewLine + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(System.Windows.Forms.Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" + CStr(DateTime.Now.Hour) + ":" + CStr(DateTime.Now.Minute) + " - Error Number: " + CStr(Err.Number) + " Line:" + CStr(Err.Erl) + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description & vbNewLine)
+            If objReader6 IsNot Nothing AndAlso Not objReader6.IsClosed Then objReader6.Close()
+            If objReader8 IsNot Nothing AndAlso Not objReader8.IsClosed Then objReader8.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
         End If
     End Sub
