@@ -228,6 +228,9 @@ Closing:
         End If
 Catch1:
         If Err.Number <> 0 Then
+            If GruppoReader IsNot Nothing AndAlso Not GruppoReader.IsClosed Then GruppoReader.Close()
+            If GrupporeaderCommand IsNot Nothing AndAlso Not GrupporeaderCommand.IsClosed Then GrupporeaderCommand.Close()
+            If objConnection IsNot Nothing AndAlso objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim CamminoDB As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(CamminoDB, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
