@@ -95,9 +95,7 @@ Partial Public Class VisualRicevutaFiscale
                 End If
                 DataGridView1.Rows(count2).Cells(7).Value = read3.Item(7)
                 quantity = ((read3.Item(4) * read3.Item(5)) - read3.Item(7)) + ((((read3.Item(4) * read3.Item(5)) - read3.Item(7))) * read3.Item(6))
-                ' Int truncates, so a discount amount below 1, such as 0.50, takes the Else branch
-                ' just like a zero discount.
-                If Int(DataGridView1.Rows(count2).Cells(7).Value) <> 0 Then
+                If CDbl(DataGridView1.Rows(count2).Cells(7).Value) <> 0 Then
                     importo_netto = prezzo_unitario
                     totale_lordo = DataGridView1.Rows(count2).Cells(7).Value
                     quantity = DataGridView1.Rows(count2).Cells(1).Value
@@ -158,6 +156,9 @@ Partial Public Class VisualRicevutaFiscale
 ' log line for real errors only.
 ErrorHandler:
         If Err.Number <> 0 Then
+            If read1 IsNot Nothing AndAlso Not read1.IsClosed Then read1.Close()
+            If read IsNot Nothing AndAlso Not read.IsClosed Then read.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The log is appended next to the executable, one line per error.
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & (DateTime.Now.Hour & ":" & DateTime.Now.Minute) & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -328,6 +329,9 @@ ErrorHandler:
         End If
 ErrorHandler:
         If Err.Number <> 0 Then
+            If r1 IsNot Nothing AndAlso Not r1.IsClosed Then r1.Close()
+            If read3 IsNot Nothing AndAlso Not read3.IsClosed Then read3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & (DateTime.Now.Hour & ":" & DateTime.Now.Minute) & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If

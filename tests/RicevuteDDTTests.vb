@@ -441,4 +441,17 @@ Public Class RicevuteDDTTest
         Ui(Sub() My.Forms.VisualDDT.Close())
     End Sub
 
+    ' Lista Ricevute: a line of 2 at 10,00 with 22% VAT and a discount of 0,50 totals (20 - 0,50) * 1,22
+    ' = 23,79; the discount comes off the line once, not off each VAT-inclusive unit price.
+    <Fact>
+    Public Sub ListaRicevute_RigaConScontoSottoUnEuro()
+        Pronto()
+        Archivi()
+        Dim id = Ricevuta(1, "Ricevuto", "Primo", {New Object() {2, "Quaderno", 10, 22}})
+        Esegui("UPDATE ContenutoRicevutaFiscale SET Sconto=0.5 WHERE Fattura=" & id)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
+        Ui(Sub() DallaLista(My.Forms.VisualRicevutaFiscale, 1))
+        Assert.Equal(23.79, Ui(Function() Colonna(My.Forms.VisualRicevutaFiscale, "DataGridView1", 8)(0)))
+    End Sub
+
 End Class
