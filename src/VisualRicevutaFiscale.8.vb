@@ -66,7 +66,9 @@ Partial Public Class VisualRicevutaFiscale
         ' With a logo the header goes below it in a small bold font, 10 px apart. Without one it
         ' goes at the top in a larger font, 25 px apart.
         If IO.File.Exists(LogoAz) Then
-            e.Graphics.DrawImage(Image.FromFile(LogoAz), 40, 10, 200, 100)
+            Dim LogoImg As Image = Image.FromFile(LogoAz)
+            e.Graphics.DrawImage(LogoImg, 40, 10, 200, 100)
+            LogoImg.Dispose()
 
             X = oleDBLocalDataReader(1).ToString
             e.Graphics.DrawString(X, BOLD, Brushes.Black, 40, 111)
@@ -466,9 +468,9 @@ Partial Public Class VisualRicevutaFiscale
 
             e.Graphics.DrawString(TOTAL & arg2, FontBig, Brushes.Black, 90 - Int(STRTOTIVA.ToString.Length * 5) + arg, 807)
 
-            ' Multiplying by 1 forces the text fields to numbers. Empty or non-numeric text raises
-            ' an error and goes to the handler, so nothing after this line on the page is drawn.
-            TOTIVA = TOTAL - TOTCON + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            ' Multiplying by 1 forces the text fields to numbers. Empty text counts as 0; non-numeric
+            ' text raises an error and goes to the handler, so nothing after this line is drawn.
+            TOTIVA = TOTAL - TOTCON + If(TextBox15.Text = "", "0", TextBox15.Text) * 1 + If(TextBox16.Text = "", "0", TextBox16.Text) * 1 + If(TextBox17.Text = "", "0", TextBox17.Text) * 1
             STR = If(TOTIVA.ToString.IndexOf(",") < 0, TOTIVA.ToString, TOTIVA.ToString.Substring(0, TOTIVA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTIVA, ",")) = 1 Then
@@ -605,10 +607,17 @@ Partial Public Class VisualRicevutaFiscale
             objConnection.Close()
         End If
 
-' Reached also on success, where Err.Number is 0 and nothing is done.
+' Reached also on success, where Err.Number is 0 and no error is reported.
 errore_frmricevutafiscale:
 
         If Err.Number <> 0 Then
+
+            If oleDBLocalDataReader IsNot Nothing AndAlso Not oleDBLocalDataReader.IsClosed Then
+                oleDBLocalDataReader.Close()
+            End If
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
 
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + _
                        vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -626,6 +635,12 @@ errore_frmricevutafiscale:
 
         End If
 
+        Font.Dispose()
+        FontBig.Dispose()
+        FontVeryBig.Dispose()
+        FontBigI.Dispose()
+        FontBigX.Dispose()
+        BOLD.Dispose()
 
     End Sub
 
