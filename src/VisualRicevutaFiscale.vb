@@ -250,6 +250,7 @@ Errore_sqlfunction:
     Private Sub riempicomboclienti()
         On Error GoTo Errore_sqlfunction
         ComboBox8.Items.Clear()
+        Dim sdrro2 As OleDbDataReader = Nothing
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -263,7 +264,7 @@ Errore_sqlfunction:
         If numcliente > 0 Then
             strsql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
             Dim cmd2 As OleDbCommand = New OleDbCommand(strsql, objConnection)
-            Dim sdrro2 As OleDbDataReader = cmd2.ExecuteReader()
+            sdrro2 = cmd2.ExecuteReader()
             For i = 0 To numcliente - 1
                 sdrro2.Read()
                 ' Company name plus person gives "Shop A (Surname Name)". A person alone gives
@@ -288,6 +289,8 @@ Errore_sqlfunction:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Errore_sqlfunction:
         If Err.Number <> 0 Then
+            If sdrro2 IsNot Nothing AndAlso Not sdrro2.IsClosed Then sdrro2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                     "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", _
