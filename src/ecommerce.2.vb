@@ -25,6 +25,7 @@ Partial Public Class ecommerce
         ' The connection string is assembled from the four settings boxes, with a 5-second connect
         ' timeout.
         Dim mySqlConnLiveShop As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & TextBoxDBHost.Text & ";Database=" & TextBoxDBName.Text & ";User=" & TextBoxDBUser.Text & ";Password=" & TextBoxDBPass.Text & ";Connect Timeout=5;")
+        Try
         If mySqlConnLiveShop.State = ConnectionState.Closed Then mySqlConnLiveShop.Open()
 
         Dim commandSELECTCAT As MySql.Data.MySqlClient.MySqlCommand
@@ -78,7 +79,7 @@ Partial Public Class ecommerce
                     strSQL = strSQL & "product_alias=@nome,product_page_title=@nome,"
                     strSQL = strSQL & "product_name=@nome,product_description=@descrizione,product_meta_description=@descrizione,product_quantity=(product_quantity+@quantita),"
                     strSQL = strSQL & "product_sort_price=@prezzo,product_weight=@peso,product_weight_unit=@unita,product_tax_id=@tax_id,product_manufacturer_id=" & idSONCAT & ","
-                    strSQL = strSQL & "product_category_id=@categoria,product_multibc=''"
+                    strSQL = strSQL & "product_category_id=@categoria,product_multibc=@product_multibc"
                     strSQL = strSQL & " WHERE product_code=@product_code AND product_multibc=@product_multibc"
                     mySqlCommand = New MySql.Data.MySqlClient.MySqlCommand(strSQL, mySqlConnLiveShop)
                     mySqlCommand.Parameters.AddWithValue("@nome", TextBoxNomeProdotto.Text)
@@ -199,8 +200,11 @@ Partial Public Class ecommerce
 
         End Select
 
-        ' Closes the shop connection on the normal path only.
+        Finally
+        ' Closes the shop connection on every path.
         If mySqlConnLiveShop.State = ConnectionState.Open Then mySqlConnLiveShop.Close()
+        mySqlConnLiveShop.Dispose()
+        End Try
 
 
     End Sub
@@ -245,7 +249,7 @@ Partial Public Class ecommerce
         Dim strSQL As String
         ' The new source quantity comes from the grid cell, not from the stored value, and
         ' overwrites CampoN1. For example, 10 in the grid with 3 to move stores 7.
-        strSQL = "UPDATE Table20 SET CampoN1=" & pluto - NumericUpDown1.Value * 1 & ""
+        strSQL = "UPDATE Table20 SET CampoN1=" & (pluto - NumericUpDown1.Value * 1).ToString(System.Globalization.CultureInfo.InvariantCulture) & ""
         ' OleDb binds ? placeholders by position, so parameters must be added in the order the
         ' placeholders appear. Their names are ignored.
         strSQL = strSQL & " WHERE CODICE=? AND CampoN2=?"
@@ -266,6 +270,7 @@ Partial Public Class ecommerce
         oCmd.Parameters.AddWithValue("@CampoN2", ComboBoxIDMag.Text)
         oCmd.Parameters.AddWithValue("@CODICE", pippo.ToString)
         oDR = oCmd.ExecuteReader()
+        Try
         oDR.Read()
         Dim strSQL2 As String
         strSQL2 = "SELECT Count(*) FROM Table20 WHERE CampoN2=? AND CODICE=?"
@@ -347,8 +352,10 @@ Partial Public Class ecommerce
                 mySqlDataAdapter4 = mySqlCommand4.ExecuteScalar
         End Select
 
+        Finally
         oDR.Close()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
 
 
         SpostaLaMerce()

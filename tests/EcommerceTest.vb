@@ -289,4 +289,19 @@ Public Class EcommerceTest
         Assert.Equal("3.0 Magazzino>ecommerce", Movimento(PENNA, "SPOSTAMENTO"))
     End Sub
 
+    ' Published again with No to "Aggiornare solo la quantità?", a product with an identifier
+    ' keeps it: the shop still has one product, with the new price and the pieces added.
+    <Fact>
+    Public Sub Ecommerce_AggiornaTuttoUnProdottoConIdentificativo()
+        Collegato()
+        Esegui("UPDATE Merce SET MultiBC='BLU'")
+        Esegui("UPDATE Table20 SET MultiBC='BLU'")
+        Ui(Sub() My.Forms.ecommerce.Button8.PerformClick())
+        Pubblica(0, 3, 3D)
+        Messaggi()
+        Pubblica(0, 2, 4D)
+        Assert.Contains("Prodotto Aggiornato.", Messaggi())
+        Assert.Equal("1|5|BLU|3.27900", Negozio("SELECT concat_ws('|',count(*),max(product_quantity),max(product_multibc),max(product_sort_price)) FROM hikashop_product"))
+    End Sub
+
 End Class
