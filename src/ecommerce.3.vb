@@ -128,13 +128,13 @@ Errore:
         'Connessione a MySQL
         Dim connection As New MySqlConnection(StringaConnessione)
 
+        Try
         If connection.State = ConnectionState.Closed Then connection.Open()
 
-        ' The new stock is the grid's column 1 minus NumericUpDown2, not the value stored in the
-        ' database. For example, 10 in the grid and 3 moved writes product_quantity=7, whatever
-        ' the row holds now.
-        Dim StringSQL = "UPDATE `" & TextBoxIkaShopTab.Text.Replace("`", "``") & "hikashop_product` SET product_quantity=" & _
-                        DataGridViewOnline.Item(1, DataGridViewOnline.CurrentRow.Index).Value - NumericUpDown2.Value & _
+        ' The new stock is the value stored in the database minus NumericUpDown2. For example,
+        ' 10 stored and 3 moved writes product_quantity=7.
+        Dim StringSQL = "UPDATE `" & TextBoxIkaShopTab.Text.Replace("`", "``") & "hikashop_product` SET product_quantity=product_quantity-" & _
+                        NumericUpDown2.Value & _
                         " WHERE product_code=@codice AND product_multibc=@multibc"
         Dim command As New MySqlCommand(StringSQL, connection)
         ' Both codice and multibc must match. If no row matches, nothing is updated, yet the
@@ -147,6 +147,11 @@ Errore:
         da = command.ExecuteScalar
 
         If connection.State = ConnectionState.Open Then connection.Close()
+        Catch ex As Exception
+            If connection.State = ConnectionState.Open Then connection.Close()
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Exit Sub
+        End Try
 
         MsgBox("Quantità rimossa.", MsgBoxStyle.Information)
     End Sub
@@ -165,6 +170,8 @@ Errore:
 
 
             If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+            Dim tr As OleDbTransaction = objConnection.BeginTransaction()
+            Try
 
             'Scalo QUANTITA DEL PRODOTTO dal MAGAZZINO PRINCIPALE
             Dim strSQL As String = "UPDATE Table20 SET CampoN1=CampoN1-" & NumericUpDown2.Value & ""
@@ -176,7 +183,7 @@ Errore:
             strSQL = "UPDATE Table20 SET CampoN1=CampoN1-" & NumericUpDown2.Value & " WHERE CODICE='" & _
                         myID & "' AND CampoN2=" & Val(TextBoxIDmagazzino.Text) & ""
 
-            command = New OleDbCommand(strSQL, objConnection)
+            command = New OleDbCommand(strSQL, objConnection, tr)
 
             da = command.ExecuteScalar
 
@@ -185,7 +192,7 @@ Errore:
             ' dtrDati.Item call throws.
             strSQL = "SELECT * FROM Table20 WHERE CampoN2=" & Val(TextBoxIDmagazzino.Text) & " AND CODICE='" & myID & "'"
 
-            Dim objcmd As New OleDbCommand(strSQL, objConnection)
+            Dim objcmd As New OleDbCommand(strSQL, objConnection, tr)
             Dim dtrDati As OleDbDataReader
             dtrDati = objcmd.ExecuteReader()
 
@@ -203,7 +210,7 @@ Errore:
             ' and inserting a new one.
             strSQL = "SELECT Count(*) FROM Table20 WHERE CampoN2=" & Val(ComboBoxIDMag.Text) & " AND CODICE='" & _
             myID & "'"
-            Dim objcmd1 As New OleDbCommand(strSQL, objConnection)
+            Dim objcmd1 As New OleDbCommand(strSQL, objConnection, tr)
             Dim dtrDati1 As OleDbDataReader
             dtrDati1 = objcmd1.ExecuteReader()
             dtrDati1.Read()
@@ -218,7 +225,7 @@ Errore:
                 strSQL = "SELECT * FROM Table20 WHERE CampoN2=" & Val(ComboBoxIDMag.Text) & " AND CODICE='" & _
                                 myID & "'"
 
-                Dim objcmd2 As New OleDbCommand(strSQL, objConnection)
+                Dim objcmd2 As New OleDbCommand(strSQL, objConnection, tr)
                 Dim dtrDati2 As OleDbDataReader
                 dtrDati2 = objcmd2.ExecuteReader()
                 dtrDati2.Read()
@@ -239,7 +246,7 @@ Errore:
                 ' CampoN2 keeps the target warehouse id.
                 strSQL += "CampoN1=CampoN1+'" & NumericUpDown2.Value & "',CampoN2=" & Val(ComboBoxIDMag.Text) & ""
                 strSQL += " WHERE CODICE='" & myID & "' AND CampoN2=" & Val(ComboBoxIDMag.Text) & ""
-                command = New OleDbCommand(strSQL, objConnection)
+                command = New OleDbCommand(strSQL, objConnection, tr)
                 da = command.ExecuteScalar
 
                 dtrDati2.Close()
@@ -261,7 +268,7 @@ Errore:
                 strSQL += "'" & dtrDati.Item(38).ToString.Replace("'", "''") & "','" & NumericUpDown2.Value & "'," & Val(ComboBoxIDMag.Text) & ","
                 strSQL += "'" & dtrDati.Item(46).ToString.Replace("'", "''") & "')"
 
-                Dim objcmd3 As New OleDbCommand(strSQL, objConnection)
+                Dim objcmd3 As New OleDbCommand(strSQL, objConnection, tr)
 
                 Dim da3 As OleDbDataAdapter
 
@@ -269,6 +276,11 @@ Errore:
 
             End If
             dtrDati.Close()
+            tr.Commit()
+            Catch
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
+                Throw
+            End Try
 
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
@@ -443,5 +455,6 @@ Errore:
             DataGridViewMagazzino.Columns(12).HeaderText = DataGridViewMagazzino.Columns(12).HeaderText.ToString.TrimEnd("/")
 
         End If
+        con.Close()
     End Sub
 End Class

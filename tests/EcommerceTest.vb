@@ -304,4 +304,16 @@ Public Class EcommerceTest
         Assert.Equal("1|5|BLU|3.27900", Negozio("SELECT concat_ws('|',count(*),max(product_quantity),max(product_multibc),max(product_sort_price)) FROM hikashop_product"))
     End Sub
 
+    ' One piece sold online after the grid was loaded: taking one back leaves the shop's stock
+    ' less one, not the grid's.
+    <Fact>
+    Public Sub Ecommerce_RitiroDopoUnaVenditaOnline()
+        Collegato()
+        Pubblica(0, 3, 3D)
+        Negozio("UPDATE hikashop_product SET product_quantity=2")
+        Ritira(PENNA, 1)
+        Assert.Contains("Quantità rimossa.", Messaggi())
+        Assert.Equal(1, Negozio("SELECT product_quantity FROM hikashop_product"))
+    End Sub
+
 End Class
