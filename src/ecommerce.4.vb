@@ -32,9 +32,13 @@ Partial Public Class ecommerce
         objCommand1.Parameters.AddWithValue("@CODBAR", Convert.ToString(barcode))
         objCommand1.Parameters.AddWithValue("@MultiBC", Convert.ToString(Identificativo))
         rs1 = objCommand1.ExecuteReader
-        ' A row must match both barcode and MultiBC; with no match, reading column 12 throws and
-        ' the close at the end is skipped.
-        rs1.Read()
+        ' A row must match both barcode and MultiBC; with no match, the reader and the connection
+        ' are closed and an exception is thrown.
+        If Not rs1.Read() Then
+            rs1.Close()
+            objConnection.Close()
+            Throw New InvalidOperationException("No data exists for the row/column.")
+        End If
         Tipologia = rs1(12)
 
         strSQL = "SELECT * FROM TipologieMerce " & _
@@ -176,7 +180,11 @@ Partial Public Class ecommerce
         objCommandMy = New MySql.Data.MySqlClient.MySqlCommand(strSQL, mysqlconn)
         objCommandMy.Parameters.AddWithValue("@codbar", codbar.ToString)
         myreader = objCommandMy.ExecuteReader
-        myreader.Read()
+        If Not myreader.Read() Then
+            myreader.Close()
+            mysqlconn.Close()
+            Throw New InvalidOperationException("No data exists for the row/column.")
+        End If
         ' Returns column 3 of the first product with this code; with no match, the read throws.
         idCategoria = myreader(3)
         myreader.Close()
@@ -450,11 +458,13 @@ Partial Public Class ecommerce
         myreader2.Read()
         ' Strips "IVA " and "%" from the category name, e.g. "IVA 22%" becomes "22" and then 22;
         ' Int drops any fraction.
-        IvaPercentuale = Int(myreader2(3).ToString.Replace("IVA ", "").Replace("%", "")) 'legge la percentuale dell'Iva
+        IvaPercentuale = myreader2(3).ToString.Replace("IVA ", "").Replace("%", "") 'legge la percentuale dell'Iva
         myreader2.Close()
 
         If IsNumeric(IvaPercentuale) = False Then
             IvaPercentuale = 0
+        Else
+            IvaPercentuale = Int(IvaPercentuale)
         End If
 
         If mysqlconn.State = ConnectionState.Open Then
