@@ -104,7 +104,7 @@ Errore:
         Dim sql0 As String
         Dim idp As Integer
 
-        Dim ds As MySqlConnection = New MySqlConnection("Data Source=" & TextBoxDBHost.Text & ";Database=" & TextBoxDBName.Text & ";User=" & TextBoxDBUser.Text & ";Password=" & TextBoxDBPass.Text & ";Connect Timeout=5;")
+        Using ds As MySqlConnection = New MySqlConnection("Data Source=" & TextBoxDBHost.Text & ";Database=" & TextBoxDBName.Text & ";User=" & TextBoxDBUser.Text & ";Password=" & TextBoxDBPass.Text & ";Connect Timeout=5;")
 
 
         If ds.State = ConnectionState.Closed Then
@@ -137,7 +137,11 @@ Errore:
         cmd0.Parameters.AddWithValue("@codice", TextBox6.Text)
         cmd0.Parameters.AddWithValue("@multibc", TextBoxIdentificativoOnLine.Text)
         reader = cmd0.ExecuteReader
-        reader.Read()
+        If Not reader.Read() Then
+            reader.Close()
+            MsgBox("Prodotto non trovato online.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         idp = CInt(reader(0))
         reader.Close()
 
@@ -150,6 +154,7 @@ Errore:
         cmd3 = New MySqlCommand(sql0, ds)
         cmd3.Parameters.AddWithValue("@categoria", ComboBoxCategoriaID2.Text)
         da3 = cmd3.ExecuteScalar()
+        End Using
 
 
         Label16.Text = "Q.tà : "
@@ -284,7 +289,6 @@ Codice:
 
         If Quantita2 = 1 Then
             Codice = Codice + 1
-            Ripeti = 0
             Ripeti = Ripeti + 1
             If Ripeti > 10 Then
                 Exit Function
@@ -369,6 +373,10 @@ Errore:
         Nome = DataGridViewOnline.Item(4, DataGridViewOnline.CurrentRow.Index).Value
         IMMAGINE = DataGridViewOnline.Item(3, DataGridViewOnline.CurrentRow.Index).Value
         CODINT = RicavaCodInt()
+        If String.IsNullOrEmpty(CODINT) Then
+            Ritornatore = False
+            GoTo Fine
+        End If
 
         Dim QTA As Integer = NumericUpDown2.Value
         OrePerc = 22
