@@ -53,6 +53,9 @@ Partial Public Class ecommerce
         If NumImmagini > 0 Then
 
         End If
+        If MyConnection.State = ConnectionState.Open Then
+            MyConnection.Close()
+        End If
     End Sub
 
     Private Sub ComboBoxNomeImmagine_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBoxNomeImmagine.KeyPress
@@ -151,8 +154,8 @@ Partial Public Class ecommerce
             readersOnline.Close()
             ' Selects a starting entry so the ID combo follows through the SelectedIndexChanged
             ' handlers.
-            ComboBoxCategoriaNome1.SelectedIndex = ComboBoxCategoriaNome1.SelectionStart
-            ComboBoxCatFiltroNome.SelectedIndex = ComboBoxCatFiltroNome.SelectionStart
+            ComboBoxCategoriaNome1.SelectedIndex = 0
+            ComboBoxCatFiltroNome.SelectedIndex = 0
         End If
         If MyConnection.State = ConnectionState.Open Then
             MyConnection.Close()
@@ -212,7 +215,7 @@ Partial Public Class ecommerce
                 ComboBoxForFiltroID.Items.Add(readersOnline(0))
             Next
             readersOnline.Close()
-            ComboBoxForFiltroNome.SelectedIndex = ComboBoxForFiltroNome.SelectionStart
+            ComboBoxForFiltroNome.SelectedIndex = 0
         End If
         If MyConnection.State = ConnectionState.Open Then
             MyConnection.Close()
@@ -463,6 +466,9 @@ Partial Public Class ecommerce
 
             Next
             readerMerce.Close()
+        End If
+        If MyConnection.State = ConnectionState.Open Then
+            MyConnection.Close()
         End If
     End Sub
 
