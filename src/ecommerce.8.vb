@@ -54,6 +54,7 @@ Partial Public Class ecommerce
         pos_n = 0
         actfid = 0
 
+        Try
         If ConnessioneCreata.State = ConnectionState.Closed Then ConnessioneCreata.Open()
         If ConnessioneCreata2.State = ConnectionState.Closed Then ConnessioneCreata2.Open()
 
@@ -162,6 +163,10 @@ Partial Public Class ecommerce
         SqlSQLBase = "UPDATE " & TextBoxIkaShopTab.Text & "hikashop_category SET category_left=" & right_n & ", category_right=" & pos_n & " WHERE  category_type='manufacturer' and category_name='Brands' "
         Comando2 = New MySqlCommand(SqlSQLBase, ConnessioneCreata2)
         adapter2 = Comando2.ExecuteScalar()
+        Finally
+            ConnessioneCreata.Dispose()
+            ConnessioneCreata2.Dispose()
+        End Try
 
 
     End Sub
