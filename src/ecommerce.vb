@@ -141,6 +141,7 @@ Partial Public Class ecommerce
             Next
             TipoReader.Close()
         End If
+        If objConnOnline.State = ConnectionState.Open Then objConnOnline.Close()
 
     End Sub
 
@@ -174,6 +175,7 @@ Partial Public Class ecommerce
         '### NUOVO PER PHPTOMYSQL
 
         Dim objConnOnline As MySqlConnection = New MySqlConnection("Data Source=" & TextBoxDBHost.Text & ";Database=" & TextBoxDBName.Text & ";User=" & TextBoxDBUser.Text & ";Password=" & TextBoxDBPass.Text & ";Connect Timeout=5;")
+        Try
         If objConnOnline.State = ConnectionState.Closed Then objConnOnline.Open()
         SQLOnline = "SELECT * FROM " & TextBoxIkaShopTab.Text & "hikashop_category" & " WHERE category_id=@id"
         CmdOnline = New MySqlCommand(SQLOnline, objConnOnline)
@@ -183,13 +185,19 @@ Partial Public Class ecommerce
         OnlineReader.Read()
         ' The rate is read from the name in column 3 of the tax category, with "IVA " and "%"
         ' removed. For example, "IVA 22%" becomes 22.
-        IVA = Int(OnlineReader.Item(3).ToString.Replace("IVA ", "").Replace("%", ""))
+        IVA = OnlineReader.Item(3).ToString.Replace("IVA ", "").Replace("%", "")
         OnlineReader.Close()
         If IsNumeric(IVA) = False Then
             IVA = 0
+        Else
+            IVA = Int(IVA)
         End If
         If objConnOnline.State = ConnectionState.Open Then objConnOnline.Close()
         Return IVA
+        Finally
+            If OnlineReader IsNot Nothing Then OnlineReader.Close()
+            objConnOnline.Close()
+        End Try
     End Function
 
     Private Sub CaricaMagazzinoOnLine()
@@ -393,6 +401,9 @@ Partial Public Class ecommerce
 Ritorna:
         Exit Sub
 ERR:
+        If Datareader81 IsNot Nothing Then Datareader81.Close()
+        If Datareader82 IsNot Nothing Then Datareader82.Close()
+        If objConnection IsNot Nothing AndAlso objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         Dim logfile As String = (Application.StartupPath & "\Error.log")
         File.AppendAllText(logfile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
