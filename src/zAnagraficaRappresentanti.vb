@@ -58,7 +58,7 @@ Public Class zAnagraficaRappresentanti
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
         Dim mySqlCMD As MySqlCommand
-        Dim myReader As MySqlDataReader
+        Dim myReader As MySqlDataReader = Nothing
         Dim miocount As Integer
         Dim miovalore, miovariabile, miovariabileLIKE As String
         Dim i As Integer
@@ -130,6 +130,8 @@ Public Class zAnagraficaRappresentanti
         Exit Sub
 ' Any error is shown to the user and appended to Error.log in the program folder.
 errore:
+        If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim objFile As IO.StreamWriter
