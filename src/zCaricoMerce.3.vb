@@ -174,7 +174,7 @@ errore:
         objCommand.Parameters.AddWithValue("@Note4", If(Note(3), ""))
         ' "* 1" forces a numeric conversion of each box, so "3" and "2" store "5" rather than
         ' "32". A blank or non-numeric box raises a conversion error.
-        objCommand.Parameters.AddWithValue("@CampoN1", CStr(((TextBox13.Text * 1) + (TextBox14.Text * 1)) * 1))
+        objCommand.Parameters.AddWithValue("@CampoN1", ((TextBox13.Text * 1) + (TextBox14.Text * 1)) * 1)
         objCommand.Parameters.AddWithValue("@CampoN2", CodMag)
         objCommand.Parameters.AddWithValue("@MultiBC", TextBox17.Text)
     End Sub
@@ -256,8 +256,8 @@ errore:
                 Controllo = objReader2(0)
                 objReader2.Close()
 
-                ' Only a count of exactly 1 is treated as taken.
-                If Controllo = 1 Then
+                ' Any count above zero is treated as taken.
+                If Controllo > 0 Then
                     newCampoK = newCampoK + 1
                     ' Resetting Ciclo keeps the loop going for as long as each candidate is taken,
                     ' so the 0 To 10 range does not cap the attempts. Each retry tries the next
@@ -349,7 +349,7 @@ Errore:
                 Controllo = objReader2(0)
                 objReader2.Close()
 
-                If Controllo = 1 Then
+                If Controllo > 0 Then
                     newCampoK = newCampoK + 1
                     Ciclo = 0
                 Else

@@ -810,4 +810,42 @@ Public Class MerceTest
         End Try
     End Sub
 
+    <Fact>
+    Public Sub zCaricoMerce_InvioSulCodiceInterno_RiempieSenzaErrori()
+        ModoServer()
+        If CLng(Server("SELECT count(*) FROM Merce WHERE CODINT='SENZABC'")) = 0 Then
+            Server("INSERT INTO Merce (CODBAR,CODINT,Campo1,FornitoreNome,FornitoreID,MultiBC) VALUES (NULL,'SENZABC','Senza codice','Non definito',-1,'Senza codice')")
+        End If
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Messaggi()
+        ' Enter on an internal code brings the article's barcode and then its data; for an article
+        ' stored without a barcode the barcode box stays empty.
+        For Each p In {({"PEN1", PENNA}), ({"SENZABC", ""})}
+            Ui(Sub()
+                   Dim f = My.Forms.zCaricoMerce
+                   f.TextBox1.Text = ""
+                   f.TextBox2.Text = p(0)
+                   f.GetType().GetMethod("TextBox2_KeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {f.TextBox2, New KeyPressEventArgs(ChrW(13))})
+               End Sub)
+            Assert.Equal(p(1), Ui(Function() My.Forms.zCaricoMerce.TextBox1.Text))
+        Next
+        Assert.Empty(Messaggi())
+        Ui(Sub() My.Forms.zCaricoMerce.Close())
+    End Sub
+
+    <Fact>
+    Public Sub zCaricoMerce_CodiceInternoGiaDoppio_NeProponeUnoLibero()
+        ModoServer()
+        Server("DELETE FROM Merce WHERE CODINT LIKE 'DOPPIO%'")
+        Server("INSERT INTO Merce (CODBAR,CODINT,Campo1,FornitoreNome,FornitoreID,MultiBC) VALUES ('8001234568153','DOPPIO','Doppio','Non definito',-1,'Doppio'),('8001234568160','DOPPIO-X','Doppio','Non definito',-1,'Doppio'),('8001234568177','DOPPIO-X','Doppio','Non definito',-1,'Doppio')")
+        ' Two articles already share the code that the form proposes next.
+        Dim dopo = CLng(Server("SELECT max(ID) FROM Merce")) + 1
+        Server("UPDATE Merce SET CODINT='DOPPIO(" & dopo & ")' WHERE CODINT='DOPPIO-X'")
+        zCarica("8001234568184", "DOPPIO", "Nuovo", "2,00", 1)
+        Messaggi()
+        Assert.Equal("DOPPIO(" & (dopo + 1) & ")", CStr(Server("SELECT CODINT FROM Merce WHERE CODBAR='8001234568184'")))
+        Ui(Sub() My.Forms.zCaricoMerce.Close())
+    End Sub
+
 End Class
