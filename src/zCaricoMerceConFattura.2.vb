@@ -54,10 +54,12 @@ Partial Public Class zCaricoMerceConFattura
         If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
         Exit Sub
 ' Shows the error and appends a line to Error.log in the startup folder. Connections opened above
-' are not closed on this path.
+' are then closed on this path.
 DbError2:
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
     End Sub
     Private Sub riempicampi()
         On Error GoTo DbError2
@@ -69,12 +71,12 @@ DbError2:
         Dim rs As OleDb.OleDbDataReader = cerca.ExecuteReader
         rs.Read()
         TextBox3.Text = rs.Item(3).ToString
-        TextBox4.Text = rs.Item(10)
+        TextBox4.Text = rs.Item(10).ToString
         TextBox5.Text = rs.Item(4).ToString
         TextBox6.Text = rs.Item(6).ToString
         TextBox7.Text = rs.Item(2).ToString
         TextBox8.Text = rs.Item(9).ToString
-        TextBox9.Text = rs.Item(11)
+        TextBox9.Text = rs.Item(11).ToString
         TextBox10.Text = rs.Item(5).ToString
         TextBox11.Text = rs.Item(7).ToString
         TextBox12.Text = rs.Item(8).ToString
@@ -243,8 +245,9 @@ DbError2:
                 objSQL2.Parameters.AddWithValue("@codint", TextBox2.Text)
                 Dim objDR2 As MySqlDataReader = objSQL2.ExecuteReader
                 objDR2.Read()
-                TextBox1.Text = objDR2.Item(0)
+                Dim codbar As String = objDR2.Item(0).ToString
                 objDR2.Close()
+                TextBox1.Text = codbar
             Else
                 canc()
             End If
@@ -273,6 +276,7 @@ DbError2:
 DbError2:
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
     End Sub
 
     Private Sub riempicampi2()
@@ -293,11 +297,16 @@ DbError2:
         TextBox10.Text = rs.Item(10).ToString
         TextBox11.Text = rs.Item(11).ToString
         TextBox12.Text = rs.Item(12).ToString
+        ComboBox2.SelectedIndex = -1
         ComboBox2.SelectedItem = rs.Item(17).ToString
         TextBoxImg.Text = rs.Item(19).ToString
-        ' Load raises an error when the path is empty or the file is missing. Execution then jumps
-        ' to DbError2 before TextBox26, TextBox1 and the fallback unit are set.
-        PictureBoxImg.Load(TextBoxImg.Text)
+        ' The placeholder picture is used when the path is empty or the file does not exist,
+        ' so Load is never called on a missing file.
+        If TextBoxImg.Text <> "" AndAlso IO.File.Exists(TextBoxImg.Text) Then
+            PictureBoxImg.Load(TextBoxImg.Text)
+        Else
+            PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
+        End If
         TextBox26.Text = rs.Item(13).ToString & rs.Item(14).ToString & rs.Item(15).ToString & rs.Item(16).ToString
         TextBox1.Text = rs.Item(1).ToString
         If ComboBox2.Text = "" Then
