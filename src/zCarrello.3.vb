@@ -89,7 +89,7 @@ Partial Public Class zCarrello
 
         sql = "SELECT count(*) FROM Carrelli WHERE IDCliente=@IDCliente AND Concluso=0"
         objCmd1 = New MySqlCommand(sql, objConnection)
-        objCmd1.Parameters.AddWithValue("@IDCliente", ComboBox2.Items(ComboBox2.SelectedIndex))
+        objCmd1.Parameters.AddWithValue("@IDCliente", U1)
         rdr1 = objCmd1.ExecuteReader()
         rdr1.Read()
         U4 = rdr1(0)
@@ -100,7 +100,7 @@ Partial Public Class zCarrello
         If U4 > 0 Then
             sql = "SELECT IDCarrello FROM Carrelli WHERE IDCliente=@IDCliente AND Concluso=0"
             objCmd1 = New MySqlCommand(sql, objConnection)
-            objCmd1.Parameters.AddWithValue("@IDCliente", ComboBox2.Items(ComboBox2.SelectedIndex))
+            objCmd1.Parameters.AddWithValue("@IDCliente", U1)
             rdr1 = objCmd1.ExecuteReader()
             rdr1.Read()
             U5 = rdr1(0)
@@ -278,6 +278,9 @@ Partial Public Class zCarrello
 ERR_SUB_ERR:
 
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             'errore su file
             Dim fileName As String = Application.StartupPath & "\Error.log"
@@ -408,6 +411,10 @@ ERR_SUB_ERR:
                 objCmd.Parameters.AddWithValue("@IDCarrello", U5)
                 objCmd.Parameters.AddWithValue("@IDCliente", ComboBox2.Items(ComboBox2.SelectedIndex))
                 objDataAdapter = objCmd.ExecuteScalar
+
+                If objConnection.State = ConnectionState.Open Then
+                    objConnection.Close()
+                End If
 
                 CaricaCarrello()
 
