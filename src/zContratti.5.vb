@@ -56,6 +56,7 @@ Partial Public Class zContratti
         Dim objCommand As New MySqlCommand(strSQL, objConnection)
         Dim objDataReader As MySqlDataReader
         objDataReader = objCommand.ExecuteReader()
+        Try
         objDataReader.Read()
         ' Columns are read by ordinal position, so adding or reordering columns in Contratti
         ' shifts every value below.
@@ -75,6 +76,11 @@ Partial Public Class zContratti
         Periodo = objDataReader.Item(14)
         Pagamento = objDataReader.Item(15)
         Condizione = objDataReader.Item(16)
+        Catch
+            objDataReader.Close()
+            objConnection.Close()
+            Throw
+        End Try
         objDataReader.Close()
 
         strSQL = "SELECT * FROM  ContrattiTipologia WHERE ID=" & IDTipologia
@@ -159,7 +165,7 @@ Partial Public Class zContratti
         Dim objCommand4 As New MySqlCommand(strSQL, objConnection)
         Dim objDataReader4 As MySqlDataReader
         objDataReader4 = objCommand4.ExecuteReader()
-        objDataReader4.Read()
+        If objDataReader4.Read() Then
         TextBox20.Text = objDataReader4.Item(2).ToString
         TextBox19.Text = objDataReader4.Item(3).ToString
         TextBox21.Text = objDataReader4.Item(4).ToString
@@ -177,13 +183,14 @@ Partial Public Class zContratti
         PIVACli = objDataReader4.Item(9).ToString
 
         TextBox22.Text = objDataReader4.Item(12).ToString
+        End If
         objDataReader4.Close()
 
         strSQL = "SELECT * FROM ContrattiIntestazione WHERE IDContratto=" & Numero
         Dim objCommand3 As New MySqlCommand(strSQL, objConnection)
         Dim objDataReader3 As MySqlDataReader
         objDataReader3 = objCommand3.ExecuteReader()
-        objDataReader3.Read()
+        If objDataReader3.Read() Then
         TextBox6.Text = objDataReader3.Item(2).ToString
         TextBox7.Text = objDataReader3.Item(3).ToString
         TextBox8.Text = objDataReader3.Item(4).ToString
@@ -198,12 +205,18 @@ Partial Public Class zContratti
                 ' Image.FromFile keeps the logo file locked until the image is disposed. If the
                 ' path is empty or missing, PictureBox1, TextBox38 and Logo keep whatever the
                 ' previous contract left in them.
+                If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
                 PictureBox1.Image = Image.FromFile(objDataReader3.Item(10))
                 Logo = objDataReader3.Item(10)
             End If
         End If
+        End If
         objDataReader3.Close()
 
+        TextBox31.Text = ""
+        TextBox29.Text = ""
+        TextBox30.Text = ""
+        TextBox28.Text = ""
         If IDFattura <> 0 And IDFattura.ToString <> "" Then
             strSQL = "SELECT * FROM Fatture WHERE ID=" & IDFattura
             Dim objCommand5 As New MySqlCommand(strSQL, objConnection)
@@ -295,7 +308,7 @@ Partial Public Class zContratti
             ' Only the first row whose column 1 matches TextBox37 is started, so duplicate names
             ' open just the first one.
             If TextBox37.Text = DataGridView6.Item(1, Riga).Value Then
-                Process.Start(DataGridView6.Item(3, Riga).Value, "open")
+                Process.Start(New ProcessStartInfo(DataGridView6.Item(3, Riga).Value.ToString) With {.UseShellExecute = True, .Verb = "open"})
                 Exit Sub
             End If
         Next
@@ -380,6 +393,7 @@ Partial Public Class zContratti
     Private Sub Button15_Click(sender As Object, e As System.EventArgs) Handles Button15.Click
 
         ' A new dialog is built on each click, bound to the same PrintDocument1.
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New PrintPreviewDialog()
         PrintPreviewDialog1.Document = PrintDocument1
         ' When Principale.TextBox8 is empty, the document keeps the system default printer.
