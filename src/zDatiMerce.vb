@@ -111,7 +111,7 @@ Public Class zDatiMerce
             If objConnection.State = ConnectionState.Closed Then
                 objConnection.Open()
             End If
-            strQuery = "INSERT INTO Table04 (CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6) VALUES (@CampoA1,@CampoA2,@CampoA3,@CampoA4,@CampoA5,@CampoA6)"
+            strQuery = "INSERT INTO Table04 (ID,CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6) VALUES (1,@CampoA1,@CampoA2,@CampoA3,@CampoA4,@CampoA5,@CampoA6)"
             Dim DbCommand = New MySql.Data.MySqlClient.MySqlCommand(strQuery, objConnection)
             DbCommand.Parameters.AddWithValue("@CampoA1", TextBox1.Text)
             DbCommand.Parameters.AddWithValue("@CampoA2", TextBox2.Text)

@@ -722,6 +722,54 @@ Public Class AnagraficheTest
         Loop
     End Sub
 
+    <Fact>
+    Public Sub zAnagraficaClienti_Compleanni_ClienteSenzaData_PerTessera()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita) VALUES ('','NatoA','Ada','1980-03-05'),('','SenzaData','Bea',NULL)")
+        Server("INSERT INTO TessereFidelity (Codice,IDCliente) SELECT 'TS1', ID FROM Anagrafica WHERE Cognome='NatoA'")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Dim cognomi = Function() Ui(Function() My.Forms.zAnagraficaClienti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray())
+        ' A customer with no birth date is passed over; the one born on 5 March is listed on 5 March.
+        Ui(Sub()
+               Dim f = My.Forms.zAnagraficaClienti
+               f.RadioButton2.Checked = True
+               f.TextBox1.Text = ""
+               f.DateTimePicker1.Value = New Date(2026, 3, 5)
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"NatoA"}, cognomi())
+        ' By card, the owner born on 5 March is listed on 5 March too.
+        Ui(Sub()
+               Dim f = My.Forms.zAnagraficaClienti
+               f.RadioButton1.Checked = True
+               f.TextBox1.Text = "TS1"
+               f.Button7.PerformClick()
+           End Sub)
+        Assert.Equal({"NatoA"}, cognomi())
+    End Sub
+
+    <Fact>
+    Public Sub zDatiMerce_SalvaERileggeLeEtichette()
+        Pronto()
+        AvviaServer()
+        ' No row 1, and the counter of Table04 already past 1.
+        Server("INSERT INTO Table04 (ID,CampoA1) VALUES (7,'x')")
+        Server("DELETE FROM Table04")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem5.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zDatiMerce
+               f.TextBox1.Text = "Colore"
+               f.Button1.PerformClick()
+               f.Close()
+           End Sub)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem5.PerformClick())
+        Assert.Equal("Colore", Ui(Function() My.Forms.zDatiMerce.TextBox1.Text))
+        ' Saving again updates that row instead of adding another.
+        Ui(Sub() My.Forms.zDatiMerce.Button1.PerformClick())
+        Assert.Equal(1L, Convert.ToInt64(Server("SELECT count(*) FROM Table04")))
+    End Sub
+
 End Class
 
 ''' <summary>A Debian exim4 on 127.0.0.1:25 for one test, delivering every message into one file.</summary>
