@@ -128,6 +128,7 @@ err_:
             NumPagine = Int(1 + ((DataGridView1.Rows.Count / 20) - 0.01))
         End If
 
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New System.Windows.Forms.PrintPreviewDialog
 
         PrintPreviewDialog1.Document = PrintDocument1
