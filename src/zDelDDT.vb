@@ -191,6 +191,7 @@ chiudiapp:
 
 chiudiapp:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", 0)
 
             Dim FILELOG As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
@@ -240,6 +241,7 @@ chiudiapp:
 
 chiudiapp:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", 0)
 
             Dim FILELOG As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
@@ -311,9 +313,12 @@ chiudiapp:
 
 
 ' Normal flow also falls into this label, where Err.Number is 0 and the Sub exits. The error path
-' jumps past the Close above, so the next fill finds the connection still open and reuses it.
+' jumps past the Close above, so the connection and any open reader are closed here instead.
 chiudiapp:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", 0)
 
             Dim FILELOG As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
