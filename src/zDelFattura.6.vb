@@ -213,10 +213,10 @@ Avviso_Errori:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim dbReader As MySqlDataReader = Nothing
         Try
             Dim stSQL = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
             Dim cmd As New MySqlCommand(stSQL, objConnection)
-            Dim dbReader As MySqlDataReader
             dbReader = cmd.ExecuteReader
 
             dbReader.Read()
@@ -230,6 +230,7 @@ Avviso_Errori:
             riempiiva(dbReader(0), dbReader(1), dbReader(2), dbReader(3))
             dbReader.Close()
         Catch ex As Exception
+            If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
 
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
@@ -451,6 +452,10 @@ Avviso_Errori:
 
             System.IO.File.AppendAllText(file, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & CStr(Err.Number) & " Line:" & CStr(Err.Erl) & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
+            If dbReaderF IsNot Nothing AndAlso Not dbReaderF.IsClosed Then dbReaderF.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             Exit Sub
 
         End If
