@@ -83,7 +83,7 @@ Partial Public Class zDelFattura
                 'cella con prezzo senza iva scontato
                 prezzo = objReader7(4) * objReader7(5) - objReader7(7) + (objReader7(4) * objReader7(5) - objReader7(7)) * objReader7(6)
                 'cella con totale senza iva
-                If Int(DataGridView1.Rows(x).Cells(7).Value) <> 0 Then
+                If DataGridView1.Rows(x).Cells(7).Value <> 0 Then
                     Dim prezzo10 As Double
                     Dim prezzo20 As Double
                     Dim prezzo30 As Double
@@ -153,6 +153,7 @@ Partial Public Class zDelFattura
 Err_:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Dim comments As String = Application.StartupPath & "\Error.log"
             ' The date is written as day/month/year without zero padding, and each entry is one
             ' appended line.
@@ -273,12 +274,13 @@ Err_:
         Dim objCommand As New MySqlCommand
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         objCommand.Connection = objConnection
-        ' Unlike the lookup in riempirighefattura, this one does not filter by Numerazione. Only
+        ' Like the lookup in riempirighefattura, this one also filters by Numerazione. Only
         ' the first row read is used.
-        Dim selectSQL As String = "SELECT ID FROM Fatture WHERE (Numero=@Numero AND Anno=@Anno)"
+        Dim selectSQL As String = "SELECT ID FROM Fatture WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione)"
         Dim objCommand9 As New MySqlCommand(selectSQL, objConnection)
         objCommand9.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         objCommand9.Parameters.AddWithValue("@Anno", ComboBox1.Text)
+        objCommand9.Parameters.AddWithValue("@Numerazione", ComboBox10.Text)
         Dim objReader9 As MySqlDataReader
         objReader9 = objCommand9.ExecuteReader()
         objReader9.Read()

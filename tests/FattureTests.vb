@@ -711,4 +711,39 @@ Public Class FattureTest
         Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.VisualFattura.DataGridView1.Rows(0).Cells(8).Value)))
     End Sub
 
+    ' Cancella Fattura: a line of 3 at 10,00 with 22% VAT and a discount of 0,50 totals
+    ' (30 - 0,50) * 1,22 = 35,99, not (12,20 - 0,50) * 3 = 35,10.
+    <Fact>
+    Public Sub CancellaFattura_RigaConScontoSottoUnEuro()
+        Pronto()
+        Archivi()
+        Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}})
+        Esegui("UPDATE ContenutoFattura SET Sconto=0.5 WHERE Fattura=" & id)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.DelFattura, Date.Today.Year, Date.Today.Month, 1))
+        Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.DelFattura.DataGridView1.Rows(0).Cells(8).Value)))
+    End Sub
+
+    ' Server mode: the same line, and the customer of the invoice in the chosen series, though
+    ' another series has an invoice with the same number and year.
+    <Fact>
+    Public Sub zCancellaFattura_RigaConScontoSottoUnEuroNellaSuaSerie()
+        Pronto()
+        AvviaServer()
+        Dim oggi = Date.Today
+        For Each x In {New String() {"B", "Secondo"}, New String() {" ", "Primo"}}
+            Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','" & x(0) & "',0,'NO')")
+            Dim id = Server("SELECT max(ID) FROM Fatture")
+            Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+            Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','" & x(1) & "','','','','Milano','','','','','CN')")
+            Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Cavo HDMI','PZ',3,10,0.22,0.5,'',10)")
+        Next
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.zDelFattura, oggi.Year, oggi.Month, 1))
+        Assert.Equal("Primo", Ui(Function() My.Forms.zDelFattura.TextBox21.Text))
+        Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.zDelFattura.DataGridView1.Rows(0).Cells(8).Value)))
+    End Sub
+
 End Class
