@@ -242,6 +242,8 @@ Partial Public Class zDelFattura
 ' This block logs to Error.log in the program folder. Day, month, hour and minute are written
 ' without zero padding.
 errorhandler:   If Err.Number <> Nothing Then
+            If Reader IsNot Nothing AndAlso Not Reader.IsClosed Then Reader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -293,6 +295,9 @@ errorhandler:   If Err.Number <> Nothing Then
             objConnection.Close()
         End If
 errorhandler:   If Err.Number <> Nothing Then
+            If reader1 IsNot Nothing AndAlso Not reader1.IsClosed Then reader1.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -365,6 +370,9 @@ errorhandler:   If Err.Number <> Nothing Then
             objConnection.Close()
         End If
 errorhandler:   If Err.Number <> Nothing Then
+            If reader1 IsNot Nothing AndAlso Not reader1.IsClosed Then reader1.Close()
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(path, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
