@@ -96,7 +96,7 @@ Partial Public Class Principale
         If File.Exists(Application.StartupPath + "\Manuale.pdf") = False Then
             MsgBox("Manuale non disponibile!", MsgBoxStyle.Critical)
         Else
-            System.Diagnostics.Process.Start(Application.StartupPath + "\Manuale.pdf", "open")
+            System.Diagnostics.Process.Start(Application.StartupPath + "\Manuale.pdf")
         End If
     End Sub
 
