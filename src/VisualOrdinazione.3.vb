@@ -501,9 +501,9 @@ Partial Public Class VisualOrdinazione
             NumPagParziale = 1
             NumeroRighe = DataGridView1.Rows.Count
             ' The 0.01 stops an exact multiple of twenty from adding an extra page. For example,
-            ' 40 rows gives Int(1 + 2 - 0.01) = 2 and 41 rows gives Int(3.04) = 3; zero rows gives
-            ' 0.
-            NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01)) ' 3,2 int=3 e 3 si ha il numero totale di pagine
+            ' 40 rows gives Int(1 + 2 - 0.01) = 2 and 41 rows gives Int(3.04) = 3; zero rows still
+            ' gives one page.
+            NumPagine = Math.Max(1, Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))) ' 3,2 int=3 e 3 si ha il numero totale di pagine
             RIGHEfatte = 0
 
         Else
@@ -517,8 +517,15 @@ Partial Public Class VisualOrdinazione
         ' completes.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
-' Normal flow also reaches this label; Err.Number is 0 then and the method just exits.
+' Normal flow also reaches this label; the page fonts are released, and with Err.Number 0 the
+' method exits.
 L0:
+        ArialFont08.Dispose()
+        ArialFont10.Dispose()
+        ArialFont11.Dispose()
+        ArialFont12.Dispose()
+        ArialFont14B.Dispose()
+        ArialFont07B.Dispose()
         If Err.Number = 0 Then Exit Sub
         If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
@@ -527,7 +534,7 @@ L0:
         ENDC = 0
         NumPagParziale = 1
         NumeroRighe = DataGridView1.Rows.Count
-        NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
+        NumPagine = Math.Max(1, Int(1 + (DataGridView1.Rows.Count / 20 - 0.01)))
         RIGHEfatte = 0
 
         Dim appErrMsg As String
