@@ -334,13 +334,13 @@ Err_Form:
     End Sub
     Private Sub RiempicomboIVA(IDF As Integer)
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        Dim rows As MySql.Data.MySqlClient.MySqlDataReader = Nothing
         Try
             Dim QueryString As Object
             QueryString = "SELECT iva1,iva2,iva3,iva4 FROM IvaOrdinazioni WHERE IDfattura=" & IDF & ""
 
 
             Dim comm As MySql.Data.MySqlClient.MySqlCommand = New MySql.Data.MySqlClient.MySqlCommand(QueryString, objConnection)
-            Dim rows As MySql.Data.MySqlClient.MySqlDataReader
 
             rows = comm.ExecuteReader
             rows.Read()
@@ -353,6 +353,7 @@ Err_Form:
             riempiiva(rows(0), rows(1), rows(2), rows(3))
             rows.Close()
         Catch ex As Exception
+            If rows IsNot Nothing AndAlso Not rows.IsClosed Then rows.Close()
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
