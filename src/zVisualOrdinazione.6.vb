@@ -44,7 +44,7 @@ Partial Public Class zVisualOrdinazione
         command.Parameters.AddWithValue("@numero", ComboBox7.Text)
         command.Parameters.AddWithValue("@giorno", GIORNO)
         command.Parameters.AddWithValue("@mese", ComboBox9.Text)
-        command.Parameters.AddWithValue("@anno", ComboBox9.Text)
+        command.Parameters.AddWithValue("@anno", ComboBox1.Text)
         command.Parameters.AddWithValue("@pagamento", ComboBox4.Text)
         command.Parameters.AddWithValue("@st", TextBox15.Text)
         command.Parameters.AddWithValue("@sin", TextBox16.Text)
@@ -187,7 +187,7 @@ Partial Public Class zVisualOrdinazione
                                  "Intestazione=@intestazione" & _
                                  ") WHERE Fattura=" & Fattura & ""
             Dim command3 As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
-            command3.Parameters.AddWithValue("@nome", ComboBox1.Text)
+            command3.Parameters.AddWithValue("@nome", ComboBox8.Text)
             command3.Parameters.AddWithValue("@via", TextBox8.Text)
             command3.Parameters.AddWithValue("@n", TextBox3.Text)
             command3.Parameters.AddWithValue("@cap", TextBox4.Text)
@@ -247,7 +247,7 @@ Partial Public Class zVisualOrdinazione
         ' Hour, minute and second are joined without zero padding. For example, 9:05:03 becomes
         ' "9:5:3".
         comando22.Parameters.AddWithValue("@ora", Principale.DataMySql(Now.Date, "D") & " " & Now.Hour & ":" & Now.Minute & ":" & Now.Second)
-        comando22.Parameters.AddWithValue("@testo", "Eliminata l'ordinazione N°" & ComboBox7.Text & " del " & ComboBox1.Text)
+        comando22.Parameters.AddWithValue("@testo", "Modificata l'ordinazione N°" & ComboBox7.Text & " del " & ComboBox1.Text)
         comando22.Parameters.AddWithValue("@utente", texto)
         Dim myRead As MySql.Data.MySqlClient.MySqlDataAdapter = comando22.ExecuteScalar()
 
