@@ -44,8 +44,7 @@ Partial Public Class zVisualOrdinazione
     Private Sub riempiMisura()
         On Error GoTo L0
         ComboBox2.Items.Clear()
-        ' Open only when closed. An error jumps to L0, past the Close below, and can leave the
-        ' connection open.
+        ' Open only when closed. An error jumps to L0, past the Close below; L0 closes it then.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -79,6 +78,7 @@ Partial Public Class zVisualOrdinazione
 ' This is reached on success too, so the block below acts only when Err.Number is non-zero.
 L0:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore." _
                      )
             'Write into file.
@@ -120,6 +120,7 @@ L0:
         End If
 L0:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore." _
                      )
             'Write into file.
@@ -271,7 +272,7 @@ L0:
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
         Dim TOTFESTRA As Double = TextBox14.Text
-        Dim QUANTITATOTALE As Double = TextBox12.Text
+        Dim QUANTITATOTALE As Double = CDbl(TextBox12.Text) * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And TOTFESTRA <= QUANTITATOTALE Then
             Button5.Enabled = True
@@ -283,9 +284,7 @@ L0:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim TOTFESTRA As Double = TextBox14.Text
-        ' Here the limit is TextBox12 alone, without the quantity factor used in the text-box
-        ' handlers.
-        Dim QUANTITATOTALE As Double = TextBox12.Text
+        Dim QUANTITATOTALE As Double = CDbl(TextBox12.Text) * 1 * TextBox10.Text
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And TOTFESTRA <= QUANTITATOTALE Then
             Button5.Enabled = True
@@ -318,10 +317,11 @@ L0:
             Button6.Enabled = False
         End If
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
         ' aggiornatotali reads the last row of DataGridView1, so it has to run after the line is
         ' inserted.
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
     Private Sub aggiornatotali()
