@@ -562,8 +562,8 @@ Partial Public Class zVisualOrdinazione
             NumPagParziale = 1
             NumeroRighe = DataGridView1.Rows.Count
             ' The 0.01 stops an exact multiple of 20 from adding an empty page. 40 rows give
-            ' Int(2.99) = 2 pages, 41 give Int(3.04) = 3, and 0 rows give 0.
-            NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
+            ' Int(2.99) = 2 pages, 41 give Int(3.04) = 3, and 0 rows still give 1.
+            NumPagine = Math.Max(1, Int(1 + (DataGridView1.Rows.Count / 20 - 0.01)))
             RIGHEfatte = 0
 
         Else
@@ -579,6 +579,12 @@ Partial Public Class zVisualOrdinazione
             objConnection.Close()
         End If
 saltoEsr:
+        tipoSTD.Dispose()
+        tipoMedio.Dispose()
+        tipoGrande.Dispose()
+        tipoCliente.Dispose()
+        tipoCQiva.Dispose()
+        tipoSTDB.Dispose()
         ' Err.Number is 0 when the code reaches here by falling through normally, so nothing is
         ' reported in that case.
         If Err.Number <> 0 Then
@@ -589,7 +595,7 @@ saltoEsr:
             ENDC = 0
             NumPagParziale = 1
             NumeroRighe = DataGridView1.Rows.Count
-            NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
+            NumPagine = Math.Max(1, Int(1 + (DataGridView1.Rows.Count / 20 - 0.01)))
             RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
 
