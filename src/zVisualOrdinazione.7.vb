@@ -45,11 +45,12 @@ Partial Public Class zVisualOrdinazione
 
         ' If the rates cannot be read, including when no row exists for this order, the default
         ' rates FIVA1 to FIVA4 are shown and used instead.
+        Dim Reader0 As MySqlDataReader = Nothing
         Try
             'Cerchiamo l'IVA della Fattura.
             Dim strSQL = "SELECT iva1,iva2,iva3,iva4 FROM IvaOrdinazioni WHERE IDfattura=" & IDF & ""
             Dim cmd0 As MySqlCommand = New MySqlCommand(strSQL, objConnection)
-            Dim Reader0 As MySqlDataReader = cmd0.ExecuteReader()
+            Reader0 = cmd0.ExecuteReader()
             '//////////////////////////////////////////
             Reader0.Read()
 
@@ -62,6 +63,7 @@ Partial Public Class zVisualOrdinazione
 
 
         Catch ex As Exception
+            If Reader0 IsNot Nothing AndAlso Not Reader0.IsClosed Then Reader0.Close()
 
             'Fattura senza IVA IMPONIBILE = STAMPA CON le aliquote IVA predefinite
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
@@ -385,7 +387,7 @@ FINE:
 
             'tolto il 26/7/2012  e dato un nuovo calcolo.....
 
-            If Int(DataGridView1.Rows(I0).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(I0).Cells(7).Value <> 0 Then
 
                 Prezzo = VALOdec
                 scontoeuro = DataGridView1.Rows(I0).Cells(7).Value
