@@ -352,9 +352,7 @@ RIEMPIFATTURA_Error:
                 'prezzo scontato
 
                 riempirighefatturaTest = riempirighefatturard01.Item(4) * riempirighefatturard01.Item(5) - riempirighefatturard01.Item(7) + (((riempirighefatturard01.Item(4) * riempirighefatturard01.Item(5) - riempirighefatturard01.Item(7)) * riempirighefatturard01.Item(6)))       'CRYSTAL
-                ' Int truncates, so a discount below 1, such as 0,50, takes the Else branch and is
-                ' subtracted per unit there instead of once per line.
-                If Int(DataGridView1.Rows(riempirighefatturaRigaArray).Cells(7).Value) <> 0 Then
+                If DataGridView1.Rows(riempirighefatturaRigaArray).Cells(7).Value <> 0 Then
                     riempirighefatturaPrezzo = riempirighefatturaSQL02
                     riempirighefatturaScontoo = DataGridView1.Rows(riempirighefatturaRigaArray).Cells(7).Value
                     riempirighefatturaRigaImponibile = DataGridView1.Rows(riempirighefatturaRigaArray).Cells(1).Value
