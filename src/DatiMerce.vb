@@ -123,7 +123,7 @@ Public Class DatiMerce
                 objConnection.Open()
             End If
 
-            idItem = "INSERT INTO Table04 (CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6) VALUES ('" & Me.TextBox1.Text.Replace("'", "''") & "','" & Me.TextBox2.Text.Replace("'", "''") & "','" & Me.TextBox3.Text.Replace("'", "''") & "','" & Me.TextBox4.Text.Replace("'", "''") & "','" & Me.TextBox5.Text.Replace("'", "''") & "','" & Me.TextBox6.Text.Replace("'", "''") & "')"
+            idItem = "INSERT INTO Table04 (ID,CampoA1,CampoA2,CampoA3,CampoA4,CampoA5,CampoA6) VALUES (1,'" & Me.TextBox1.Text.Replace("'", "''") & "','" & Me.TextBox2.Text.Replace("'", "''") & "','" & Me.TextBox3.Text.Replace("'", "''") & "','" & Me.TextBox4.Text.Replace("'", "''") & "','" & Me.TextBox5.Text.Replace("'", "''") & "','" & Me.TextBox6.Text.Replace("'", "''") & "')"
 
             Dim Cmd2 As OleDbCommand = New OleDbCommand(idItem, objConnection)
             Dim dtrRes2 As OleDbDataAdapter = Cmd2.ExecuteScalar
