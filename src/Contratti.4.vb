@@ -136,7 +136,7 @@ Partial Public Class Contratti
         queryContratto = "SELECT * FROM ContrattiCliente WHERE IDContratto=" & Id
         Dim cmd4 As New OleDb.OleDbCommand(queryContratto, objConnection)
         Dim reader7 As OleDb.OleDbDataReader = cmd4.ExecuteReader
-        reader7.Read()
+        If reader7.Read() Then
         TextBox20.Text = reader7(2).ToString()
         TextBox19.Text = reader7(3).ToString()
         TextBox21.Text = reader7(4).ToString()
@@ -154,12 +154,13 @@ Partial Public Class Contratti
         CFCli = reader7(10).ToString()
         PIVACli = reader7(9).ToString()
         TextBox22.Text = reader7(12).ToString()
+        End If
 
         reader7.Close()
         queryContratto = "SELECT * FROM ContrattiIntestazione WHERE IDContratto=" & Id
         Dim cmd6 As New OleDb.OleDbCommand(queryContratto, objConnection)
         Dim reader9 As OleDb.OleDbDataReader = cmd6.ExecuteReader
-        reader9.Read()
+        If reader9.Read() Then
         TextBox6.Text = reader9(2).ToString()
         TextBox7.Text = reader9(3).ToString()
         TextBox8.Text = reader9(4).ToString()
@@ -174,13 +175,19 @@ Partial Public Class Contratti
         If reader9(10) <> "" Then
             If System.IO.File.Exists(reader9(10)) Then
                 TextBox38.Text = reader9(10)
+                If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
                 PictureBox1.Image = Image.FromFile(reader9(10))
                 Logo = reader9(10)
             End If
         End If
+        End If
 
         reader9.Close()
 
+        TextBox31.Text = ""
+        TextBox29.Text = ""
+        TextBox30.Text = ""
+        TextBox28.Text = ""
         ' An ID of 0 means no invoice is linked.
         If (IDFatture <> 0 And IDFatture.ToString <> "") Then
             queryContratto = "SELECT * FROM Fatture WHERE ID=" & IDFatture
@@ -249,7 +256,7 @@ Partial Public Class Contratti
         ' duplicate names, only the first one is reached.
         For i As Integer = 0 To DataGridView6.RowCount - 1
             If TextBox37.Text = DataGridView6(1, i).Value Then
-                System.Diagnostics.Process.Start(DataGridView6(3, i).Value, "open")
+                System.Diagnostics.Process.Start(New ProcessStartInfo(DataGridView6(3, i).Value.ToString) With {.UseShellExecute = True, .Verb = "open"})
                 Exit Sub
             End If
         Next
@@ -335,6 +342,7 @@ Partial Public Class Contratti
 
         ' A new dialog is created on every click. It reuses PrintDocument1, so any PrinterName set
         ' here stays on that document for later prints.
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New PrintPreviewDialog()
         PrintPreviewDialog1.Document = PrintDocument1
         ' When Principale.TextBox8 is empty, the printer setting is left as it is, normally the
