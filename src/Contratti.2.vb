@@ -308,7 +308,7 @@ Partial Public Class Contratti
             ' opened.
             If TextBox26.Text = DataGridView3(1, i).Value Then
 
-                Process.Start(DataGridView3(3, i).Value, "open")
+                Process.Start(New ProcessStartInfo(DataGridView3(3, i).Value.ToString) With {.UseShellExecute = True, .Verb = "open"})
                 Exit For
 
             End If
