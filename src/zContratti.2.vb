@@ -304,7 +304,7 @@ Partial Public Class zContratti
         For i As Integer = 0 To DataGridView3.RowCount - 1
             ' The match is on the attachment number in column 1, the value shown in TextBox26.
             If TextBox26.Text = DataGridView3.Item(1, i).Value Then
-                System.Diagnostics.Process.Start(DataGridView3.Item(3, i).Value, "open")
+                System.Diagnostics.Process.Start(New ProcessStartInfo(DataGridView3.Item(3, i).Value.ToString) With {.UseShellExecute = True, .Verb = "open"})
                 Exit For
             End If
         Next
