@@ -203,6 +203,9 @@ Public Class zAnagraficaClienti
 
 L0:
         If Err.Number <> 0 Then
+            ' Closing the connections also closes a reader left open on them.
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
+            If objConnection2.State <> ConnectionState.Closed Then objConnection2.Close()
             MsgBox("Unexpected error" & Str$(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\Error.log"
             ' Date and time parts are not zero-padded. For example, day 5 of month 3 at 9:05 is
@@ -535,8 +538,8 @@ L0:
             Dim i As Integer
             For i = 0 To MyConta - 1 Step 1
                 objDataset.Read()
-                ' Column 5 must convert to Date. A NULL there throws, and no On Error is active in
-                ' this method.
+                ' Column 5 must convert to Date. A customer with no birth date (NULL) is skipped.
+                If IsDBNull(objDataset(5)) Then Continue For
                 DataCliente = objDataset(5)
                 ' Which branch runs depends on the thread culture's date order, not on the stored
                 ' value; the comparison below uses the date's own month and day either way.
@@ -742,6 +745,10 @@ L0:
                 objCommand2.Parameters.AddWithValue("@id", objDataset(0))
                 objDataset2 = objCommand2.ExecuteReader()
                 objDataset2.Read()
+                If IsDBNull(objDataset2(5)) Then
+                    objDataset2.Close()
+                    Continue For
+                End If
                 DataCliente = objDataset2(5)
                 If Date.TryParse(DataCliente.Month.ToString() & "/" & DataCliente.Day.ToString() & "/" & DataCliente.Year.ToString(), DataVerifica) Then
                     MeseCliente = DataCliente.Month
@@ -751,7 +758,7 @@ L0:
                     GiornoCliente = DataCliente.Month
                     MeseCliente = DataCliente.Day
                 End If
-                If DataPicker.Month = GiornoCliente And DataPicker.Day = MeseCliente Then
+                If DataPicker.Month = DataCliente.Month And DataPicker.Day = DataCliente.Day Then
                     DataGridView1.Rows.Add(1)
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(0).Value = objDataset2(0) 'id
                     DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(1).Value = objDataset2(1).ToString() 'ragione
