@@ -569,6 +569,7 @@ L0:
 
             For Counter As Integer = 0 To Result - 1
                 mySqlRead1.Read()
+                If IsDBNull(mySqlRead1.Item(5)) Then Continue For
                 dataD = mySqlRead1.Item(5)
 
                 ' TryParse reads the M/D/YYYY string using the current culture's date order.
@@ -739,6 +740,10 @@ L0:
                 mySqlCommand2 = New OleDbCommand(Testo2, objConnection)
                 mySqlRead2 = mySqlCommand2.ExecuteReader
                 mySqlRead2.Read()
+                If IsDBNull(mySqlRead2.Item(5)) Then
+                    mySqlRead2.Close()
+                    Continue For
+                End If
 
                 dataD = mySqlRead2.Item(5)
 
@@ -750,7 +755,7 @@ L0:
                     Mese = dataD.Day
                 End If
 
-                If dataP.Month = Giorno And dataP.Day = Mese Then
+                If dataP.Month = dataD.Month And dataP.Day = dataD.Day Then
 
                     DataGridView1.Rows.Add(1)
 
