@@ -123,6 +123,7 @@ ChiudiConnessione:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Try
         'VERIFICO SE ESISTONO RECORD NELLO STORICO
         DbMySQL = "SELECT count(*) FROM StoricoListaVendite"
         objCommand = New MySqlCommand(DbMySQL, objConnection)
@@ -167,9 +168,11 @@ ChiudiConnessione:
             objCommand.Parameters.AddWithValue("@ModPag", "" & DataGridView1.Item(9, i).Value)
             objDataSet = objCommand.ExecuteScalar
         Next
-        If objConnection.State = ConnectionState.Open Then
-            objConnection.Close()
-        End If
+        Finally
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+        End Try
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Call CaricaCarrello()
