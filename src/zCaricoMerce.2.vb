@@ -116,6 +116,7 @@ Err_ricercalistino2:
             TextBox10.Text = objReader3.Item(10).ToString
             TextBox11.Text = objReader3.Item(11).ToString
             TextBox12.Text = objReader3.Item(12).ToString
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = objReader3.Item(17).ToString
             TextBox26.Text = objReader3.Item(13).ToString & objReader3.Item(14).ToString & objReader3.Item(15).ToString & objReader3.Item(16).ToString
             TextBox1.Text = objReader3.Item(1).ToString
@@ -138,6 +139,7 @@ Err_riempicampi2:
             Dim FILE_NAME As String = Application.StartupPath & "\Error.log"
             Dim MsgErrore() As String = {Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbNewLine}
             File.AppendAllText(FILE_NAME, (String.Concat(MsgErrore)))
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Resume Exit_Err_riempicampi2
         Else
             GoTo Exit_Err_riempicampi2
@@ -286,6 +288,7 @@ Err_riempiCombo:
             Dim FILE_NAME As String = Application.StartupPath & "\Error.log"
             Dim MsgErrore() As String = {Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbNewLine}
             File.AppendAllText(FILE_NAME, (String.Concat(MsgErrore)))
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Resume Exit_Err_riempiCombo
         Else
             GoTo Exit_Err_riempiCombo
