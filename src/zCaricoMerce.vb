@@ -135,6 +135,7 @@ Partial Public Class zCaricoMerce
         If TextBox1.Text.Length = 13 Then
 
             For i = 1 To 13
+                If TextBox1.Text(i - 1) < "0"c Or TextBox1.Text(i - 1) > "9"c Then Return 0
                 dispari(i) = Int(TextBox1.Text(i - 1).ToString)
             Next
 
@@ -240,6 +241,8 @@ Partial Public Class zCaricoMerce
 ' Normal flow also falls through this label. Err.Number is 0 then, so nothing is shown or logged.
 err:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts are not zero-padded, so 9:07 is logged as "9:7".
             AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString() + "/" + Date.Now.Month.ToString() + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -309,14 +312,12 @@ err:
         objReaderAS.Read()
 
         TextBox3.Text = objReaderAS(3).ToString()                             'Marca
-        ' Unlike the other columns, columns 10 and 11 are assigned without ToString, so a null
-        ' value there ends in the error handler.
-        TextBox4.Text = objReaderAS(10)                                    'MAterià in plastica
+        TextBox4.Text = objReaderAS(10).ToString()                                    'MAterià in plastica
         TextBox5.Text = objReaderAS(4).ToString()                             'Materiale
         TextBox6.Text = objReaderAS(6).ToString()                            'Nota prodotto
         TextBox7.Text = objReaderAS(2).ToString()                            'Nome prodotto
         TextBox8.Text = objReaderAS(9).ToString()                            'Note
-        TextBox9.Text = objReaderAS(11)                                     'Garanzia in mesi
+        TextBox9.Text = objReaderAS(11).ToString()                                     'Garanzia in mesi
         TextBox10.Text = objReaderAS(5).ToString()                              'DimensioniProd
         TextBox11.Text = objReaderAS(7).ToString()                              'Colore Prodotto
         TextBox12.Text = objReaderAS(8).ToString()                              'Volume in Litri
@@ -474,6 +475,7 @@ err:
 
             End If
 
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = objReaderAS(17).ToString()                   'Combo2 Marchio
             ' If the stored brand matches no list item the combo text stays empty, and the raw
             ' value is then written as free text.
@@ -580,6 +582,7 @@ err:
 
             End If
 
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = objReaderAS(17).ToString()                   'Combo2 Marchio
             If ComboBox2.Text = "" Then ComboBox2.Text = objReaderAS(17).ToString()
             TextBox26.Text = objReaderAS(13).ToString() & objReaderAS(14).ToString() & objReaderAS(15).ToString() & objReaderAS(16).ToString() 'RESPONSABILE
@@ -640,8 +643,9 @@ err:
                 Dim orea As MySqlDataReader
                 orea = ocmd.ExecuteReader()
                 orea.Read()
-                TextBox1.Text = orea(0)
+                Dim codbar As String = orea(0).ToString()
                 orea.Close()
+                TextBox1.Text = codbar
             Else
                 canc()
             End If
