@@ -141,6 +141,7 @@ End If
         End If
 Exit Sub
 AhiAhi:
+If objConnection.State = ConnectionState.Open Then objConnection.Close()
 If Err.Number <> 0 Then
 MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & _
 Me.Name.ToString() & vbCrLf & vbCrLf & _
@@ -364,10 +365,9 @@ End If
             objConnection.Open()
         End If
 
-        ' The file is named after TextBox1, and the extension is taken from the last three
-        ' characters of the picked file. For example, "C:\foto\a.jpg" gives
-        ' PercorsoDati\Item\<code>.jpg, while a ".jpeg" file gives ".peg".
-        Dim path As String = Principale.PercorsoDati & "\Item\" & TextBox1.Text & "." & TextBoxImg.Text.Substring(TextBoxImg.Text.Length - 3, 3)
+        ' The file is named after TextBox1 and keeps the extension of the picked file. For
+        ' example, "C:\foto\a.jpeg" gives PercorsoDati\Item\<code>.jpeg.
+        Dim path As String = Principale.PercorsoDati & "\Item\" & TextBox1.Text & IO.Path.GetExtension(TextBoxImg.Text)
         ' The copy is skipped when the picture already sits at its target path, so a file is never
         ' copied onto itself. When it does copy, it overwrites any earlier picture for the same
         ' code.
@@ -398,7 +398,7 @@ End If
             MsgBox("E' necessario inserire un'aliquota iva di riferimento valida.", vbExclamation)
             Exit Sub
         End If
-        If Int(TextBox13.Text) > 0 Then
+        If TextBox13.Text <> "" AndAlso Int(TextBox13.Text) > 0 Then
             Dim inputimp As MsgBoxResult
             ' A missing product type only triggers a warning. If it is already filled, the flow
             ' continues as if the user had answered yes.
