@@ -431,9 +431,8 @@ routineERR:
             objConnection.Open()
         End If
         If TextBoxImg.Text = "" Then Exit Sub
-        ' The extension is the last three characters of the chosen path: "x.png" gives "png", but
-        ' "x.jpeg" gives "peg". Paths shorter than three characters make Substring throw.
-        Dim newpath As String = Principale.PercorsoDati & "\Item\" & TextBox1.Text & "." & TextBoxImg.Text.Substring(TextBoxImg.Text.Length - 3, 3)
+        ' The copy keeps the extension of the chosen path: "x.png" gives ".png", "x.jpeg" ".jpeg".
+        Dim newpath As String = Principale.PercorsoDati & "\Item\" & TextBox1.Text & Path.GetExtension(TextBoxImg.Text)
         If Not TextBoxImg.Text = newpath Then
             ' Overwrite is on, so a second load with the same code replaces the earlier image
             ' file.
@@ -465,8 +464,8 @@ routineERR:
             Exit Sub
         End If
 
-        ' Int on non-numeric text raises an error; this relies on TextBox13 holding a number.
-        If Int(TextBox13.Text) > 0 Then
+        ' A blank quantity counts as no quantity.
+        If TextBox13.Text <> "" AndAlso Int(TextBox13.Text) > 0 Then
             If TextBox12.Text = "" AndAlso MsgBox("Attenzione. Si consiglia di selezionare una TIPOLOGIA di merce prima di procedere." & vbCr & "Procedere ugualmente?", vbYesNo) <> vbYes Then
                 Exit Sub
             End If
