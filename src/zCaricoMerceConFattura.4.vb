@@ -22,7 +22,7 @@ Partial Public Class zCaricoMerceConFattura
             End If
         Next
 
-        Try
+        On Error GoTo errore
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
         Dim CODICE As Integer
@@ -87,7 +87,7 @@ Partial Public Class zCaricoMerceConFattura
             ' The "* 1" turns each box's text into a number, so "5" and "3" give CampoN1 = 8
             ' rather than the string "53". An empty or non-numeric box raises a conversion error.
             ' The other two branches compute the same sum.
-            sqlquery &= "CampoN1='" & (TextBox13.Text * 1 + TextBox14.Text * 1) * 1 & "',CampoN2=" & R & ""
+            sqlquery &= "CampoN1='" & ((TextBox13.Text * 1 + TextBox14.Text * 1) * 1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "',CampoN2=" & R & ""
 
             ' The same @campoa1 and @multibc values serve both the SET and the WHERE, so the
             ' matched key is written back unchanged. Every matching row is updated.
@@ -125,7 +125,7 @@ Partial Public Class zCaricoMerceConFattura
 
 
                 sqlquery &= "Note1=@note1,Note2=@note2,Note3=@note3,Note4=@note4,"
-                sqlquery &= "CampoN1='" & (TextBox13.Text * 1 + TextBox14.Text * 1) * 1 & "',CampoN2=" & R & ""
+                sqlquery &= "CampoN1='" & ((TextBox13.Text * 1 + TextBox14.Text * 1) * 1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "',CampoN2=" & R & ""
 
                 ' Here the row is found by internal code, so its barcode is overwritten with the
                 ' one on screen.
@@ -149,7 +149,7 @@ Partial Public Class zCaricoMerceConFattura
                 sqlquery &= "@campov1,@campov2,"
 
 
-                sqlquery &= "@note1,@note2,@note3,@note4,'" & (TextBox13.Text * 1 + TextBox14.Text * 1) * 1 & "'," & R & ",@multibc"
+                sqlquery &= "@note1,@note2,@note3,@note4,'" & ((TextBox13.Text * 1 + TextBox14.Text * 1) * 1).ToString(System.Globalization.CultureInfo.InvariantCulture) & "'," & R & ",@multibc"
 
                 sqlquery &= ")"
 
@@ -161,10 +161,9 @@ Partial Public Class zCaricoMerceConFattura
             End If
         End If
 
-        Finally
-        ' Also on an error, so that no reader stays open on the shared connection.
+' Also on an error, so that no reader stays open on the shared connection.
+errore:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
-        End Try
 
 
         If Err().Number <> 0 Then
@@ -257,7 +256,7 @@ Partial Public Class zCaricoMerceConFattura
                 readerx.Close()
 
 
-                If ESISTE = 1 Then
+                If ESISTE > 0 Then
                     IDm = IDm + 1
                 Else
                     Exit For
@@ -333,7 +332,7 @@ errore:
                 readerx.Close()
 
 
-                If ESISTE = 1 Then
+                If ESISTE > 0 Then
                     IDm = IDm + 1
                 Else
                     Exit For
