@@ -103,6 +103,8 @@ gestioneErrori:
 
         'QUI SALVO IN FattureR
         Dim numerof As Integer = numerofattura()
+        ' numerofattura gives 0 only after an error it has already shown: nothing is saved.
+        If numerof = 0 Then GoTo gestioneErrori
         gg = DateTimePicker2.Value.Day
         mm = DateTimePicker2.Value.Month
         aaa = DateTimePicker2.Value.Year
