@@ -189,6 +189,7 @@ Partial Public Class zCaricoMerceConFattura
             Else
                 PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
             End If
+            Me.ComboBox2.SelectedIndex = -1
             Me.ComboBox2.SelectedItem = [objReader2].Item(17).ToString() 'SelectPrezzo   " IMPO A,PUA,PUB,PUC,PUD,PVR,CMCU,SCOA,SCOB,SCOC,SCOD,Promo,fCMPP"
             ' If the selection leaves the box empty, the stored text is written directly so it
             ' still shows.
