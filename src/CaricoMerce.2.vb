@@ -278,14 +278,12 @@ EXT:
         rd = cmd.ExecuteReader
         rd.Read()
         TextBox3.Text = rd(3).ToString
-        ' Columns 10 and 11 are assigned without ToString, so a null there raises an error that is
-        ' handled at EXT.
-        TextBox4.Text = rd(10)
+        TextBox4.Text = rd(10).ToString
         TextBox5.Text = rd(4).ToString
         TextBox6.Text = rd(6).ToString
         TextBox7.Text = rd(2).ToString
         TextBox8.Text = rd(9).ToString
-        TextBox9.Text = rd(11)
+        TextBox9.Text = rd(11).ToString
         TextBox10.Text = rd(5).ToString
         TextBox11.Text = rd(7).ToString
         TextBox12.Text = rd(8).ToString
@@ -404,6 +402,7 @@ EXT:
             Else
                 PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
             End If
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = rd1(17).ToString
             ' If selecting the item leaves the text empty, the value is written as text so it
             ' still shows.
@@ -494,6 +493,7 @@ EXT:
             Else
                 PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
             End If
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = rd1(17).ToString
             If ComboBox2.Text = "" Then
                 ComboBox2.Text = rd1(17).ToString
@@ -553,7 +553,7 @@ EXT:
                 Dim rd1 As OleDbDataReader
                 rd1 = cmd1.ExecuteReader
                 rd1.Read()
-                TextBox1.Text = rd1(0)
+                TextBox1.Text = rd1(0).ToString
                 rd1.Close()
             Else
                 canc()
