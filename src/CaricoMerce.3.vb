@@ -90,6 +90,7 @@ Exit_Err:
             TextBox10.Text = objReader2(10).ToString
             TextBox11.Text = objReader2(11).ToString
             TextBox12.Text = objReader2(12).ToString
+            ComboBox2.SelectedIndex = -1
             ComboBox2.SelectedItem = objReader2(17).ToString
             TextBox26.Text = objReader2(13).ToString + objReader2(14).ToString + objReader2(15).ToString + objReader2(16).ToString
             ' Column 1 overwrites whatever barcode was typed with the one stored for this internal
