@@ -165,6 +165,7 @@ Partial Public Class CaricoMerceConFattura
             Else
                 Me.PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
             End If
+            Me.ComboBox2.SelectedIndex = -1
             Me.ComboBox2.SelectedItem = objDataReader2.Item(17).ToString
             ' SelectedItem leaves the text empty when the stored value is not in the list. Setting
             ' Text directly still shows that value.
