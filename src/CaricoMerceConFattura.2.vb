@@ -157,14 +157,12 @@ errorhandler:
         ObjReader2 = command.ExecuteReader()
         ObjReader2.Read()
         TextBox3.Text = ObjReader2(3).ToString
-        ' Columns 10 and 11 are assigned without ToString, so a null in either ends in the error
-        ' handler. The fields filled before that point keep their new values.
-        TextBox4.Text = ObjReader2(10)
+        TextBox4.Text = ObjReader2(10).ToString
         TextBox5.Text = ObjReader2(4).ToString
         TextBox6.Text = ObjReader2(6).ToString
         TextBox7.Text = ObjReader2(2).ToString
         TextBox8.Text = ObjReader2(9).ToString
-        TextBox9.Text = ObjReader2(11)
+        TextBox9.Text = ObjReader2(11).ToString
         TextBox10.Text = ObjReader2(5).ToString
         TextBox11.Text = ObjReader2(7).ToString
         TextBox12.Text = ObjReader2(8).ToString
@@ -422,7 +420,7 @@ errorhandler:
                 Dim ObjReader3 As OleDbDataReader
                 ObjReader3 = command3.ExecuteReader()
                 ObjReader3.Read()
-                TextBox1.Text = ObjReader3(0)
+                TextBox1.Text = ObjReader3(0).ToString
                 ObjReader3.Close()
             Else
                 canc()
@@ -520,6 +518,7 @@ errorhandler:
         TextBox10.Text = ObjReader3(10).ToString
         TextBox11.Text = ObjReader3(11).ToString
         TextBox12.Text = ObjReader3(12).ToString
+        ComboBox2.SelectedIndex = -1
         ComboBox2.SelectedItem = ObjReader3(17).ToString
         TextBoxImg.Text = ObjReader3(19).ToString
 
