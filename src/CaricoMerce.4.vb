@@ -206,7 +206,7 @@ ErrorHandler:
                 adapter3.Read()
                 contatoreQuantiCodInt2 = adapter3(0)
                 adapter3.Close()
-                If contatoreQuantiCodInt2 = 1 Then
+                If contatoreQuantiCodInt2 > 0 Then
                     ultimoId = ultimoId + 1
                     contatore = 0
                 Else
@@ -282,7 +282,7 @@ ErrorHandler:
                 adapter3.Read()
                 contatoreQuantiCodInt2 = adapter3(0)
                 adapter3.Close()
-                If contatoreQuantiCodInt2 = 1 Then
+                If contatoreQuantiCodInt2 > 0 Then
                     ultimoId = ultimoId + 1
                     contatore = 0
                 Else
