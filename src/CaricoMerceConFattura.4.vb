@@ -202,7 +202,7 @@ Partial Public Class CaricoMerceConFattura
                 objDataAdapter3.Read()
                 appoggio3 = objDataAdapter3.Item(0)
                 objDataAdapter3.Close()
-                If appoggio3 = 1 Then
+                If appoggio3 > 0 Then
                     appoggio2b = appoggio2b + 1
                     indiceref = 0
                 Else
@@ -303,7 +303,7 @@ GestioneErrori:
                 objDataAdapter3.Read()
                 appoggio3 = objDataAdapter3.Item(0)
                 objDataAdapter3.Close()
-                If appoggio3 = 1 Then
+                If appoggio3 > 0 Then
                     appoggio2b = appoggio2b + 1
                     indiceref = 0
                 Else
