@@ -125,11 +125,12 @@ errore:
 
     ''' <summary>
     ''' ARTIVA becomes 1 and the exempt fields are shown as soon as any line has a rate of 0.
-    ''' Otherwise the state left is the one set for the last row checked, and an empty grid leaves
-    ''' the state unchanged.
+    ''' Otherwise the state left is the one set for the last row checked, and an empty grid sets
+    ''' ARTIVA to 0 and enables ComboBox6.
     ''' </summary>
     Private Sub controlloartiva()
         Dim riga As Integer
+        If DataGridView1.RowCount = 0 Then ARTIVA = 0 : ComboBox6.Enabled = True
         For riga = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Rows(riga).Cells(6).Value = "0" Then
                 ARTIVA = 1

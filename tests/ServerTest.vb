@@ -309,4 +309,34 @@ Public Class ServerTest
         Assert.Equal("Neri Ugo" & vbNewLine & "Via Roma N°3 CAP 40100" & vbNewLine & "Bologna (BO)", Ui(Function() My.Forms.zLettere.TextBox4.Text))
     End Sub
 
+    ' Cancella DDT (zDelDDT) on a DDT whose only line is exempt: once a right click removes it, no
+    ' exempt line is left and the exemption combo is enabled again.
+    <Fact>
+    Public Sub zCancellaDDT_TolteLeRigheEsentiEsenzioneLibera()
+        ModoServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO DDT (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,nota01) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','')")
+        Server("INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES ((SELECT max(ID) FROM DDT),'Libro','PZ',1,10,0,0,'')")
+        Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
+        Messaggi()
+        Dim premi = Sub(tasto As MouseButtons)
+                        Dim f = My.Forms.zDelDDT
+                        f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(1)
+                        f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                            Invoke(f, {f.DataGridView1, New MouseEventArgs(tasto, 1, 0, 0, 0)})
+                    End Sub
+        Ui(Sub()
+               Voce(My.Forms.zDelDDT.ComboBox1, oggi.Year)
+               Voce(My.Forms.zDelDDT.ComboBox9, oggi.Month)
+               premi(MouseButtons.Left)
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.False(Ui(Function() My.Forms.zDelDDT.ComboBox6.Enabled))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() premi(MouseButtons.Right))
+        Assert.Equal(0, Ui(Function() My.Forms.zDelDDT.DataGridView1.Rows.Count))
+        Assert.True(Ui(Function() My.Forms.zDelDDT.ComboBox6.Enabled))
+        Ui(Sub() My.Forms.zDelDDT.Close())
+    End Sub
+
 End Class
