@@ -30,6 +30,7 @@ Partial Class zDelDDT
         Dim IDfatture As Integer
         Dim descrizione, un, qtà, prezzo, sconto, aliquota, totale, righe As String, iva1, CODICE As String
         Dim ssql As String
+        On Error GoTo errorHandler
         objCommand1 = New MySqlCommand
 
         ' The connection is opened only when closed. The methods here close it when they finish,
@@ -253,8 +254,8 @@ Partial Class zDelDDT
             CODICE = DataGridView1.Rows(i).Cells(2).Value
 
             ' Rate text is mapped to a fraction: "4" gives 0.04, "10" gives 0.1, "20" gives 0.2
-            ' and "Esente" gives 0. Any other text leaves iva unchanged, so the row gets the
-            ' previous row's rate, or 0 on the first row.
+            ' and "Esente" gives 0. Any other text gives 0 as well.
+            iva = 0
             If giornaliero = "4" Then iva = 0.04
             If giornaliero = "10" Then iva = 0.1
             If giornaliero = "20" Then iva = 0.2
@@ -296,6 +297,7 @@ Partial Class zDelDDT
         End If
 
         DataReader4.Close()
+errorHandler:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
