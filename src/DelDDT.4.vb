@@ -167,10 +167,12 @@ Gestore:
 
     Private Sub controlloartiva()
         Dim I As Integer
+        If DataGridView1.RowCount = 0 Then ARTIVA = 0 : ComboBox6.Enabled = True
         For I = 0 To DataGridView1.RowCount - 1
             ' Exempt rows hold 0 in cell 6. The first one found sets ARTIVA to 1, shows the exempt
             ' fields and stops. Otherwise the last row leaves ARTIVA at 0 and the fields hidden.
-            ' With an empty grid the loop does not run and the previous state stays.
+            ' With an empty grid the loop does not run; the line above sets ARTIVA to 0 and
+            ' enables ComboBox6.
             If DataGridView1.Rows(I).Cells(6).Value = "0" Then
                 ARTIVA = 1
                 ComboBox6.Enabled = False
