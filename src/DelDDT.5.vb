@@ -261,8 +261,8 @@ Partial Public Class DelDDT
             sconto = DataGridView1.Rows(r).Cells(7).Value
             coddes = DataGridView1.Rows(r).Cells(2).Value
             lstCodice = Replace(lstCodice, "'", "''")
-            ' ivas is declared outside the loop and never reset. A code other than 4, 10, 20 or
-            ' Esente keeps the rate of the previous row, or 0 on the first row.
+            ' A code other than 4, 10, 20 or Esente gives 0 as well.
+            ivas = 0
             If codice = "4" Then
                 ivas = 0.04
             End If
