@@ -446,7 +446,7 @@ err_Renamed:
                 'controlla se ha una cifra successiva alla virgola e se non la trova moltiplica x 10 per eliminarla.
 
                 'carica prezzo munito di decimali.
-                If Int(DataGridView1.Rows(riga).Cells(7).Value) <> 0 Then
+                If DataGridView1.Rows(riga).Cells(7).Value <> 0 Then
                     IMPORTONETTO = PREZZO
                     RIGASCONTO = DataGridView1.Rows(riga).Cells(7).Value
                     detrazione = DataGridView1.Rows(riga).Cells(1).Value
@@ -456,7 +456,7 @@ err_Renamed:
                     SCO = Math.Round((((IMPORTONETTO * detrazione) - RIGASCONTO)), 2, MidpointRounding.AwayFromZero)
                     detr = Math.Round((((SCO * aliquota) / 100)), 2, MidpointRounding.AwayFromZero)
 
-                    IVA = Math.Round((((IMPORTONETTO + ((IMPORTONETTO - ((RIGASCONTO / detrazione)) * aliquota) / 100)) * detrazione) - RIGASCONTO), 2, MidpointRounding.AwayFromZero)
+                    IVA = Math.Round((((IMPORTONETTO + (((IMPORTONETTO - (RIGASCONTO / detrazione)) * aliquota) / 100)) * detrazione) - RIGASCONTO), 2, MidpointRounding.AwayFromZero)
                     'carica imponibile
                     DataGridView1.Rows(riga).Cells(8).Value = IVA
                 Else
