@@ -230,13 +230,14 @@ Partial Public Class DelFattura
 
         myComm.Connection = objConnection
 
-        strsql = "SELECT ID FROM Fatture WHERE (Numero=? AND Anno=?)"
+        strsql = "SELECT ID FROM Fatture WHERE (Numero=? AND Anno=? AND Numerazione=?)"
 
         objcommand = New OleDbCommand(strsql, objConnection)
         ' OLE DB binds "?" by position, not by name, so Numero (ComboBox7) must be added before
         ' Anno (ComboBox1). Non-numeric text makes CInt fail and jumps to detector.
         objcommand.Parameters.AddWithValue("?", CInt(ComboBox7.Text))
         objcommand.Parameters.AddWithValue("?", CInt(ComboBox1.Text))
+        objcommand.Parameters.AddWithValue("?", ComboBox10.Text)
         objreader2 = objcommand.ExecuteReader
         objreader2.Read()
         ' If no invoice matches, Read returns False and reading column 0 raises an error, handled
