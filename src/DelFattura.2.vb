@@ -64,11 +64,12 @@ Partial Public Class DelFattura
         TextBox22.Text = drit.Item(31).ToString
         drit.Close()
         ' OleDb binds ? placeholders by position, so the parameters must be added in this order:
-        ' Numero, then Anno.
-        sSQLit = "SELECT ID FROM Fatture WHERE (Numero=? AND Anno=?)"
+        ' Numero, then Anno, then Numerazione.
+        sSQLit = "SELECT ID FROM Fatture WHERE (Numero=? AND Anno=? AND Numerazione=?)"
         cmdid = New OleDbCommand(sSQLit, objConnection)
         cmdid.Parameters.AddWithValue("?", CDbl(ComboBox7.Text))
         cmdid.Parameters.AddWithValue("?", CDbl(ComboBox1.Text))
+        cmdid.Parameters.AddWithValue("?", ComboBox10.Text)
         drid = cmdid.ExecuteReader()
         drid.Read()
         IDFATT = CInt(drid.Item(0))
