@@ -75,10 +75,11 @@ Partial Public Class zDelFattura
 
         'Estrapolo Codice Fattura
 
-        strSQL = "SELECT ID FROM Fatture WHERE (Numero=@Numero AND Anno=@Anno)"
+        strSQL = "SELECT ID FROM Fatture WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione)"
         objCommand2 = New MySqlCommand(strSQL, objConnectionbis)
         objCommand2.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         objCommand2.Parameters.AddWithValue("@Anno", ComboBox1.Text)
+        objCommand2.Parameters.AddWithValue("@Numerazione", ComboBox10.Text)
         objReader2 = objCommand2.ExecuteReader()
         objReader2.Read()
         CodiceInt = objReader2.Item(0)
