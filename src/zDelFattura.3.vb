@@ -807,9 +807,20 @@ Errore:
             If Result4 IsNot Nothing AndAlso Not Result4.IsClosed Then Result4.Close()
             If Result3 IsNot Nothing AndAlso Not Result3.IsClosed Then Result3.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
         Else
 
         End If
+        font.Dispose()
+        font1.Dispose()
+        font2.Dispose()
+        font3.Dispose()
+        font4.Dispose()
+        font5.Dispose()
 
     End Sub
 
