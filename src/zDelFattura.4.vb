@@ -95,6 +95,7 @@ Partial Public Class zDelFattura
 ' error, a message is shown and a dated line is appended to Error.log next to the executable.
 ErrorHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Dim ErrorMessage As String = "Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore."
             MsgBox(ErrorMessage)
             Dim path = Application.StartupPath & "\Error.log"
@@ -136,6 +137,7 @@ ErrorHandler:
 
 ErrorHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Dim ErrorMessage As String = "Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore."
             MsgBox(ErrorMessage)
             Dim path = Application.StartupPath & "\Error.log"
