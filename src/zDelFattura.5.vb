@@ -92,12 +92,17 @@ ErrHandl:
     End Sub
     ''' <summary>
     ''' ARTIVA is set to 1 and the extra controls are shown as soon as any line has "0" in column 6;
-    ''' otherwise it ends at 0. With no lines the loop does not run, so ARTIVA and the controls keep
-    ''' their previous state.
+    ''' otherwise it ends at 0, also with no lines, and the controls are hidden.
     ''' </summary>
     Private Sub controlloartiva()
 
         Dim i As Integer = 0
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
 
         For i = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Rows(i).Cells(6).Value = "0" Then
