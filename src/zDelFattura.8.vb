@@ -33,8 +33,9 @@ Partial Public Class zDelFattura
         ' The form background is drawn first over the whole 800x1200 page so all later text
         ' overlays it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
-        ' From here any error jumps to ErroreImmagine. The rest of the page, the page counters
-        ' and HasMorePages are then skipped; ErroreImmagine closes the readers and the connection.
+        ' From here any error jumps to ErroreImmagine. The rest of the page and HasMorePages are
+        ' then skipped; ErroreImmagine closes the readers and the connection and resets the page
+        ' counters.
         On Error GoTo ErroreImmagine
         sqlSelect = "SELECT ID FROM Fatture WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione =@Numerazione)"
 
@@ -656,7 +657,17 @@ ErroreImmagine:
             If MyDataReader12 IsNot Nothing AndAlso Not MyDataReader12.IsClosed Then MyDataReader12.Close()
             If MyDataReader IsNot Nothing AndAlso Not MyDataReader.IsClosed Then MyDataReader.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
         End If
+        NormalFont.Dispose()
+        NormalFont2.Dispose()
+        MediumFont.Dispose()
+        MediumFont1.Dispose()
+        BigFont.Dispose()
+        SmallFont.Dispose()
 
     End Sub
 
