@@ -94,11 +94,16 @@ salta:
     ''' <summary>
     ''' The first line whose cell 6 equals "0" sets ARTIVA to 1, shows ComboBox6 locked with
     ''' TextBox13 and both labels, and stops the scan. Otherwise each row checked sets ARTIVA back
-    ''' to 0 and hides those controls. With no lines the loop does not run and the previous state
-    ''' stays.
+    ''' to 0 and hides those controls. With no lines ARTIVA is 0 and those controls are hidden.
     ''' </summary>
     Private Sub controlloartiva()
         Dim i As Integer
+        ARTIVA = 0
+        ComboBox6.Enabled = 1
+        ComboBox6.Visible = 0
+        TextBox13.Visible = 0
+        Label17.Visible = 0
+        Label18.Visible = 0
         For i = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Rows(i).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -217,6 +222,7 @@ salta:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 salta:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf &
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sPathname As String = System.Windows.Forms.Application.StartupPath & "\" & "Error.log"
