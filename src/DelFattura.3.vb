@@ -809,7 +809,18 @@ exiting:
             If (objConnection.State = ConnectionState.Open) Then
                 objConnection.Close()
             End If
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
         End If
+        printFont.Dispose()
+        printFontNote.Dispose()
+        printFontBanca.Dispose()
+        printFontConsegna.Dispose()
+        PrintFontRagSoc.Dispose()
+        PrintFontIndirizzo.Dispose()
     End Sub
 
 
