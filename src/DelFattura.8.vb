@@ -42,8 +42,8 @@ Partial Public Class DelFattura
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
 
-        ' From here on, any error jumps to Fine. The remaining drawing and the page counters are
-        ' then skipped; Fine closes the readers and the connection and reports the error.
+        ' From here on, any error jumps to Fine. The remaining drawing is then skipped; Fine
+        ' closes the readers and the connection, reports the error and resets the page counters.
         On Error GoTo Fine
 
         Dim COMMAND As String
@@ -708,8 +708,18 @@ Fine:
 
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", System.DateTime.Now.Day.ToString & "/" & System.DateTime.Now.Month.ToString & "/" & System.DateTime.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
 
         End If
+        Kfont.Dispose()
+        Lfont.Dispose()
+        Mfont.Dispose()
+        Nfont.Dispose()
+        Ofont.Dispose()
+        smallfont.Dispose()
 
     End Sub
 
