@@ -94,12 +94,17 @@ Gestione:
 
     ''' <summary>
     ''' ARTIVA ends at 1 if any line's column 6 equals "0", since the loop stops there; otherwise it
-    ''' ends at 0. With no lines the loop does nothing, and ARTIVA and the controls keep their
-    ''' previous state.
+    ''' ends at 0, also with no lines, and the controls are hidden.
     ''' </summary>
     Private Sub controlloartiva()
         Dim iii As Integer
         iii = 0
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For iii = 0 To DataGridView1.RowCount - 1
 
             If DataGridView1.Rows(iii).Cells(6).Value = "0" Then
