@@ -70,8 +70,14 @@ err_:
 
     Private Sub controlloartiva()
         ' A single line whose cell 6 is "0" sets ARTIVA to 1 and stops the scan. Otherwise the
-        ' last line checked leaves ARTIVA at 0. On an empty grid the loop does not run and the
-        ' previous state stays.
+        ' last line checked leaves ARTIVA at 0. On an empty grid ARTIVA is 0 and the controls are
+        ' hidden.
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For I = 0 To (DataGridView1.RowCount() - 1)
             If DataGridView1.Rows(I).Cells(6).Value = "0" Then
                 ARTIVA = 1
