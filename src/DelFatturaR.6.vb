@@ -284,7 +284,7 @@ errorHandler:
         Dim art As Integer
         Dim numiva As Integer
 
-        Query = "SELECT ID FROM FattureR WHERE (Numero=? AND Anno=?)"
+        Query = "SELECT ID FROM FattureR WHERE (Numero=? AND Anno=? AND Numerazione='')"
         objCommand6 = New OleDb.OleDbCommand(Query, objConnection)
         objCommand6.Parameters.AddWithValue("@Numero", CDbl(ComboBox7.Text))
         objCommand6.Parameters.AddWithValue("@Anno", CDbl(ComboBox1.Text))
@@ -342,9 +342,8 @@ errorHandler:
             DataGridView1.Rows(n).Cells(7).Value = myreader(7)
             daoperazione = ((myreader(4) * myreader(5)) - myreader(7)) + (((myreader(4) * myreader(5)) - myreader(7)) * (myreader(6)))
 
-            ' Int floors, so an amount discount from 0 up to but not including 1 (e.g. 0.50) takes
-            ' the Else branch, where it is taken off each unit instead of the whole line.
-            If Int(DataGridView1.Rows(n).Cells(7).Value) <> 0 Then
+            ' Any non-zero amount discount, 0.50 too, is taken off the whole line here.
+            If DataGridView1.Rows(n).Cells(7).Value <> 0 Then
 
                 scontoeuro = DataGridView1.Rows(n).Cells(7).Value
                 quantita = DataGridView1.Rows(n).Cells(1).Value
