@@ -316,7 +316,7 @@ Err_Handler:
         Dim dtrReader2 As MySqlDataReader
         Dim Numeroesito As Integer
         Dim ID As Integer
-        memoStr = "SELECT ID FROM FattureR WHERE (Numero=@Numero AND Anno=@Anno)"
+        memoStr = "SELECT ID FROM FattureR WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione='')"
         commRef2 = New MySqlCommand(memoStr, objConnection)
         commRef2.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         commRef2.Parameters.AddWithValue("@Anno", ComboBox1.Text)
@@ -369,14 +369,12 @@ Err_Handler:
                 DataGridView1.Rows(i).Cells(6).Value = dtrReader1(6) * 100
                 SCONTO = dtrReader1(6)
             End If
-            ' Cell 7 picks the branch below through Int, which truncates toward negative infinity.
-            ' So 0.50 gives 0 and takes the normal branch, while -0.50 gives -1 and takes the
-            ' other one.
+            ' Any non-zero cell 7, 0.50 too, takes the discount branch below.
             DataGridView1.Rows(i).Cells(7).Value = dtrReader1(7)
             impig = ((dtrReader1(4) * dtrReader1(5)) - dtrReader1(7)) + (((dtrReader1(4) * dtrReader1(5)) - dtrReader1(7)) * dtrReader1(6))
             'Prezzo Scontato
 
-            If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(i).Cells(7).Value <> 0 Then
                 'sotto scontista
                 S = NET
                 V = DataGridView1.Rows(i).Cells(7).Value
