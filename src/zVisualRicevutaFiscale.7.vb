@@ -290,8 +290,7 @@ Err_Renamed:
                 End If
                 DataGridView1.Rows(RIGA).Cells(7).Value = myReaderI(7) 'SCONTO VALORE
                 PUNITARIO1 = (myReaderI(4) * myReaderI(5)) - myReaderI(7) + ((((myReaderI(4) * myReaderI(5)) - myReaderI(7)) * myReaderI(6))) 'Totale
-                ' Int truncates, so a value discount under 1, such as 0.50, takes the Else branch.
-                If Int(DataGridView1.Rows(RIGA).Cells(7).Value) <> 0 Then 'SCONTO VALORE
+                If CDbl(DataGridView1.Rows(RIGA).Cells(7).Value) <> 0 Then 'SCONTO VALORE
                     SCONTO1 = PUNITARIO2
                     Dim SCO As Double = DataGridView1.Rows(RIGA).Cells(7).Value
                     Dim Q As Double = DataGridView1.Rows(RIGA).Cells(1).Value
@@ -309,9 +308,9 @@ Err_Renamed:
 
                 Else
                     ' The Integer conversion rounds a fractional percentage to a whole number. In
-                    ' this branch the percentage applies to the full price, the value discount is
-                    ' per unit, and the result is rounded before the quantity multiplies it. With
-                    ' price 10, 22%, discount 1 and quantity 3 the amount is 11.20 × 3 = 33.6.
+                    ' this branch there is no value discount, the percentage applies to the full
+                    ' price, and the result is rounded before the quantity multiplies it. With
+                    ' price 10, 22% and quantity 3 the amount is 12.20 × 3 = 36.6.
                     SCONTO2 = SCONTO * 100 'Sconto
                     DataGridView1.Rows(RIGA).Cells(8).Value = Math.Round(((PUNITARIO2) + (PUNITARIO2 * (SCONTO2 / 100))) - (DataGridView1.Rows(RIGA).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(RIGA).Cells(1).Value 'Importo
                 End If
