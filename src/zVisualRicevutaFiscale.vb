@@ -324,6 +324,8 @@ Errore:
         End If
         Exit Sub
 Errore:
+        If dbReader1 IsNot Nothing AndAlso Not dbReader1.IsClosed Then dbReader1.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Dim errorstring As String = "Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine _
     & "Contattare il Fornitore del Software per segnalare l'errore."
         MsgBox(errorstring, vbOKOnly)
