@@ -59,7 +59,9 @@ Partial Public Class VisualRicevutaFiscale
         ' When the logo file exists, the seller lines shrink to 7 pt under the logo, spaced 10
         ' pixels apart. Without it they use 11 pt, spaced 25 pixels apart from the top.
         If IO.File.Exists(ConfrontoLogo) Then
-            e.Graphics.DrawImage(Bitmap.FromFile(ConfrontoLogo), 40, 10, 200, 100)
+            Dim Logo As Image = Bitmap.FromFile(ConfrontoLogo)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100)
+            Logo.Dispose()
             a = LeggiDati(1).ToString
             e.Graphics.DrawString(a, FontRegimeVenditore, Brushes.Black, 40, 111)
             a = LeggiDati(2).ToString & "   N° " & LeggiDati(3).ToString
@@ -612,7 +614,15 @@ ErrorHandler:  ' Error-handling routine.
             ' Each error adds one line to Error.log beside the executable, with the date as
             ' day/month/year.
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If LeggiDati IsNot Nothing AndAlso Not LeggiDati.IsClosed Then LeggiDati.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
+        FontNumeriPiccolo.Dispose()
+        FontNumeriMedio.Dispose()
+        FontDatiVenditoreStretto.Dispose()
+        FontDatiVenditoreLargo.Dispose()
+        FontNumeroDelForm.Dispose()
+        FontRegimeVenditore.Dispose()
     End Sub
 
 End Class
