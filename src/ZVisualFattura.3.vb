@@ -6,8 +6,9 @@ Partial Public Class zVisualFattura
 
     ''' <summary>
     ''' Runs once for each printed page. STARTC, ENDC, NumPagParziale, NumPagine, NumeroRighe, RigaI
-    ''' and RIGHEfatte keep their values between calls, and they are reset only when the last page
-    ''' ends, so the next print starts from the first row.
+    ''' and RIGHEfatte keep their values between calls. They are reset when the last page ends, and
+    ''' STARTC, ENDC, NumPagParziale, RigaI and RIGHEfatte also when a page fails, so the next print
+    ''' starts from the first row.
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(sender As System.Object, e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         ' Until the next On Error, a failure while drawing the letterhead is ignored so the rest
@@ -693,18 +694,32 @@ Partial Public Class zVisualFattura
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' The connection is closed only when the page finishes without error.
+        ' On a normal finish the connection is closed here; after an error it is closed at L0.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 L0:
         ' Every error is shown to the user and then appended to Error.log in the program's startup
         ' folder.
         If Err.Number <> 0 Then
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
+            If objReader3 IsNot Nothing AndAlso Not objReader3.IsClosed Then objReader3.Close()
+            If objReader2 IsNot Nothing AndAlso Not objReader2.IsClosed Then objReader2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim WritePath = System.Windows.Forms.Application.StartupPath & "\" & "Error.log"
             ' The day, month, hour and minute are written without zero padding.
             System.IO.File.AppendAllText(WritePath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+        stdFont.Dispose()
+        stdFont10.Dispose()
+        stdFont11b.Dispose()
+        stdFont10n.Dispose()
+        stdFont16.Dispose()
+        stdFont7b.Dispose()
 
 
     End Sub
