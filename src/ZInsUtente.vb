@@ -155,7 +155,9 @@ Err_Renamed:
         If objConnection2.State = ConnectionState.Open Then
             objConnection2.Close()
         End If
-        If count2 <> 0 Then
+        ' Only the server's first active account, an administrator, becomes this machine's user.
+        Dim primo As Boolean = ComboBox1.Text = "Amministratore" AndAlso CInt(New MySqlCommand("SELECT count(*) FROM Utente WHERE Attivo='SI'", objConnection).ExecuteScalar()) = 1
+        If count2 <> 0 AndAlso Not primo Then
             If objConnection.State = ConnectionState.Closed Then
                 objConnection.Open()
             End If
@@ -167,7 +169,7 @@ Err_Renamed:
             objcmd0.Parameters.AddWithValue("@Utente", percorso)
             Dim rowsAffected0 As MySqlDataAdapter = objcmd0.ExecuteScalar()
         End If
-        If ComboBox1.Text = "Amministratore" Then
+        If primo Then
             sSQL = "SELECT * FROM Utente WHERE (Nome=@Nome AND Password=@Password)"
             Dim objcmd5 As New MySqlCommand(sSQL, objConnection)
             objcmd5.Parameters.AddWithValue("@Nome", TextBox1.Text)
@@ -178,13 +180,6 @@ Err_Renamed:
             objDR5.Close()
 
             If objConnection2.State = ConnectionState.Closed Then objConnection2.Open()
-            'Nuova macchina, nessun utente
-            sSQL = "SELECT * FROM Utente WHERE (ID=1)"
-            Dim objcmd41 As New MySqlCommand(sSQL, objConnection)
-            Dim objDR41 As MySqlDataReader = objcmd41.ExecuteReader()
-            objDR41.Read()
-            Dim idr As Integer = CInt(objDR41.Item(0))
-            objDR41.Close()
             If count2 > 0 Then
                 sSQL = "UPDATE Utente2 SET NOME=? WHERE ID=1"
             Else

@@ -454,4 +454,24 @@ Public Class RicevuteDDTTest
         Assert.Equal(23.79, Ui(Function() Colonna(My.Forms.VisualRicevutaFiscale, "DataGridView1", 8)(0)))
     End Sub
 
+    ' zInsUtente: another administrator added by the logged-in one leaves the session and this
+    ' machine's user as they are, and the addition is logged once.
+    <Fact>
+    Public Sub zInsUtente_AltroAmministratoreLasciaLaSessione()
+        ModoServer()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem49.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zInsUtente
+               f.TextBox1.Text = "Anna"
+               f.TextBox3.Text = "zpass4"
+               f.TextBox4.Text = "zpass4"
+               f.ComboBox1.Text = "Amministratore"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Empty(Messaggi())
+        Assert.Equal("Mario", Ui(Function() My.Forms.Principale.TextBox6.Text))
+        Assert.Equal("Mario", Valore("SELECT group_concat(NOME) FROM Utente2"))
+        Assert.Equal(1L, CLng(Server("SELECT count(*) FROM Operazioni WHERE Testo='Aggiunto l''Utente: Anna con il ruolo di Amministratore'")))
+    End Sub
+
 End Class
