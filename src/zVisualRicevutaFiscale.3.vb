@@ -39,7 +39,9 @@ Partial Public Class zVisualRicevutaFiscale
         ' When the logo file exists, the header goes in 7 pt text below the logo. Otherwise it is
         ' printed larger, starting at the top.
         If File.Exists(img) Then
-            e.Graphics.DrawImage(Image.FromFile(img), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(img)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
             wStr = rDs.Item(1).ToString
             e.Graphics.DrawString(wStr, MyFont, Brushes.Black, 40, CSng(111))
             wStr = rDs.Item(2).ToString & "   N° " & rDs.Item(3).ToString
@@ -532,7 +534,7 @@ Partial Public Class zVisualRicevutaFiscale
             e.HasMorePages = True
             NumPagParziale = NumPagParziale + 1
         End If
-        ' The connection is closed only when the page finishes without error.
+        ' On a normal finish the connection is closed here; after an error it is closed at L0.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 L0:
         ' The normal path also falls through to L0, so only a set error number gets shown and
@@ -540,6 +542,14 @@ L0:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If rDs IsNot Nothing AndAlso Not rDs.IsClosed Then rDs.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
+        Fnt10.Dispose()
+        Fnt11.Dispose()
+        Fnt12.Dispose()
+        Fnt14.Dispose()
+        Fnt20.Dispose()
+        MyFont.Dispose()
     End Sub
 End Class
