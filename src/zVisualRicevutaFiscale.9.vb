@@ -43,7 +43,7 @@ Partial Public Class zVisualRicevutaFiscale
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
         ' From here on, any error jumps to errorHandler. The rest of the page is then not drawn,
-        ' the connection is not closed here, and HasMorePages keeps its default of False, so
+        ' the connection is closed there, and HasMorePages keeps its default of False, so
         ' printing stops.
         On Error GoTo errorHandler
         Dim StrQuery3 As String = "Select * FROM DatiFatture"
@@ -63,7 +63,9 @@ Partial Public Class zVisualRicevutaFiscale
         ' With a logo, the company lines go under the image in 7 pt, 10 units apart (111 to 151).
         ' Without one, they take its place in 11 pt bold, 25 units apart (20 to 120).
         If System.IO.File.Exists(Logo) = True Then
-            e.Graphics.DrawImage(Image.FromFile(Logo), 40, 10, 200, 100)
+            Dim ImgLogo As Image = Image.FromFile(Logo)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
             rowCells0 = Dbread3.Item(1).ToString
             e.Graphics.DrawString(rowCells0, fontPiccola, Brushes.Black, 40 + 0 * 20, 111)
             rowCells0 = Dbread3.Item(2).ToString & "   N° " & Dbread3.Item(3).ToString
@@ -416,9 +418,9 @@ Partial Public Class zVisualRicevutaFiscale
             End If
             e.Graphics.DrawString(TOTALENONIMPONIBILE & og1, font10, Brushes.Black, 90 - CInt(TotaleImport7.ToString.Length) * 5 + og, 795 + 12)
 
-            ' Multiplying by 1 turns the text boxes into numbers. An empty or non-numeric box
-            ' raises an error and goes to errorHandler.
-            Totalegeneralerighe = TOTALENONIMPONIBILE - TotaleEsenti + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            ' Multiplying by 1 turns the text boxes into numbers. An empty box counts as 0; a
+            ' non-numeric one raises an error and goes to errorHandler.
+            Totalegeneralerighe = TOTALENONIMPONIBILE - TotaleEsenti + If(TextBox15.Text = "", "0", TextBox15.Text) * 1 + If(TextBox16.Text = "", "0", TextBox16.Text) * 1 + If(TextBox17.Text = "", "0", TextBox17.Text) * 1
             TotaleFinale2 = If(Totalegeneralerighe.ToString.IndexOf(",") < 0, Totalegeneralerighe.ToString, Totalegeneralerighe.ToString.Substring(0, Totalegeneralerighe.ToString.IndexOf(",") + 2))
             If UBound(Split(Totalegeneralerighe, ",")) = 1 Then
                 If Totalegeneralerighe.ToString.LastIndexOf(",") = Totalegeneralerighe.ToString.Length - 2 Then
@@ -538,11 +540,12 @@ Partial Public Class zVisualRicevutaFiscale
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-        Exit Sub
 errorHandler:
         ' Shows the error number to the user and adds one line to Error.log in the program's
         ' startup folder. AppendAllText creates the file if it doesn't exist.
         If Err.Number <> 0 Then
+            If Dbread3 IsNot Nothing AndAlso Not Dbread3.IsClosed Then Dbread3.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim path As String
@@ -552,5 +555,11 @@ errorHandler:
             System.IO.File.AppendAllText(path, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Else
         End If
+        font9.Dispose()
+        font10.Dispose()
+        font11.Dispose()
+        font12.Dispose()
+        font16.Dispose()
+        fontPiccola.Dispose()
     End Sub
 End Class
