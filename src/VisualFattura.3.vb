@@ -40,8 +40,8 @@ Partial Class VisualFattura
         ' The page background is drawn first so that all the text lands on top of it.
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
         ' Errors before this point are ignored. Any On Error statement also clears Err, so they
-        ' are never logged. From here on, any error jumps to failed and skips everything after it,
-        ' including the page state updates. HasMorePages then keeps its default False and printing
+        ' are never logged. From here on, any error jumps to failed and skips everything after it;
+        ' failed resets the page state. HasMorePages then keeps its default False and printing
         ' stops.
         On Error GoTo failed
 
@@ -726,7 +726,18 @@ failed:
             If reader2 IsNot Nothing AndAlso Not reader2.IsClosed Then reader2.Close()
             If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
         End If
+        font.Dispose()
+        font2.Dispose()
+        font3.Dispose()
+        font4.Dispose()
+        font5.Dispose()
+        font6.Dispose()
 
     End Sub
 
