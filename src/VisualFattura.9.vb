@@ -8,7 +8,7 @@ Partial Public Class VisualFattura
     ''' <summary>
     ''' Runs once per printed page. The page window lives in form-level fields (STARTC, ENDC,
     ''' NumPagParziale, NumPagine, RIGHEfatte, NumeroRighe), so they must be set before printing
-    ''' starts. The last page resets them for the next run.
+    ''' starts. The last page, or an error, resets them for the next run.
     ''' </summary>
     Private Sub PrintDocument2_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument2.PrintPage
 
@@ -719,6 +719,10 @@ errore:
             If dbIntest IsNot Nothing AndAlso Not dbIntest.IsClosed Then dbIntest.Close()
             If dbImmagini IsNot Nothing AndAlso Not dbImmagini.IsClosed Then dbImmagini.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
 
             ' An error skips the rest of the page. If it happens before HasMorePages is set to
             ' True, printing ends with this page.
@@ -726,6 +730,12 @@ errore:
             Dim newline As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(newline, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+        FontNome.Dispose()
+        FontIntest.Dispose()
+        FontIntestGrass.Dispose()
+        FontRighe.Dispose()
+        FontSoc.Dispose()
+        FontInstitution.Dispose()
 
     End Sub
 
