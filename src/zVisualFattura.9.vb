@@ -774,6 +774,13 @@ L0:
         ' Err.Number is nonzero only when an error jumped here. On success, execution falls
         ' through to L0 with Err.Number at 0, and nothing is shown or logged.
         If Err.Number <> 0 Then
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            If MyreaderD IsNot Nothing AndAlso Not MyreaderD.IsClosed Then MyreaderD.Close()
+            If MyreaderM IsNot Nothing AndAlso Not MyreaderM.IsClosed Then MyreaderM.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The error log sits in the application's startup folder and is appended to on every
             ' error. Hour and minute are written without zero-padding.
@@ -801,6 +808,12 @@ L0:
 
         Else
         End If
+        font1.Dispose()
+        font2.Dispose()
+        font3.Dispose()
+        font4.Dispose()
+        font5.Dispose()
+        font6.Dispose()
 
 
     End Sub
