@@ -282,9 +282,8 @@ ERR_riempiPagamento:
     End Sub
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error Resume Next
-        ' Here TextBox14 is compared with TextBox12 alone, without the TextBox10 factor.
         Dim prezzo1 As Double = TextBox14.Text
-        Dim prezzo2 As Double = TextBox12.Text
+        Dim prezzo2 As Double = TextBox12.Text * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And prezzo1 <= prezzo2 Then
             Button5.Enabled = True
         Else
@@ -295,7 +294,7 @@ ERR_riempiPagamento:
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         On Error Resume Next
         Dim prezzo1 As Double = TextBox14.Text
-        Dim prezzo2 As Double = TextBox12.Text
+        Dim prezzo2 As Double = TextBox12.Text * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And prezzo1 <= prezzo2 Then
             Button5.Enabled = True
         Else
@@ -328,8 +327,9 @@ ERR_riempiPagamento:
 
         ' The line must be inserted before the totals update, because aggiornatotali reads the
         ' last row of DataGridView1.
+        Dim nrighe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > nrighe Then aggiornatotali()
     End Sub
 
     Private Sub aggiornatotali()
