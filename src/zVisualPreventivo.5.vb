@@ -10,6 +10,7 @@ Partial Public Class zVisualPreventivo
         ' On success, control falls through to errore with Err.Number 0, so nothing is shown or
         ' logged.
         On Error GoTo errore
+        Dim nprima As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         'Imposta i valori del nuovo record di fattura attivando la visualizzazione del test con la ,00
         Dim valoreprovv
@@ -59,6 +60,7 @@ Partial Public Class zVisualPreventivo
 
 errore:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > nprima Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             ' Scrive sul file degli errori
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & ControlChars.CrLf & _
        "Contattare il Fornitore del Software per segnalare l'errore.")
