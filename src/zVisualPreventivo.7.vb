@@ -29,10 +29,11 @@ Partial Public Class zVisualPreventivo
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim reader As MySql.Data.MySqlClient.MySqlDataReader = Nothing
         Try
             Dim query As String = "SELECT iva1,iva2,iva3,iva4 FROM IvaPreventivi WHERE IDfattura=" & IDF & ""
             Dim cmd = New MySql.Data.MySqlClient.MySqlCommand(query, objConnection)
-            Dim reader = cmd.ExecuteReader
+            reader = cmd.ExecuteReader
 
             reader.Read()
 
@@ -43,6 +44,7 @@ Partial Public Class zVisualPreventivo
             riempiiva(reader(0), reader(1), reader(2), reader(3))
             reader.Close()
         Catch ex As Exception
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
@@ -260,10 +262,9 @@ manage:
         MySqlReaderSelect.Read()
 
         NumerodeldaRegistrare = CInt(MySqlReaderSelect(0))
-        ' Rows.Add(count) throws when count is below 1. A quote with no lines therefore ends in
-        ' the error handler before the summary rows below are added. Rows are filled from index 0,
-        ' so DataGridView1 must be empty on entry.
-        DataGridView1.Rows.Add(NumerodeldaRegistrare)
+        ' Rows.Add(count) throws when count is below 1, so a quote with no lines adds none. Rows
+        ' are filled from index 0, so DataGridView1 must be empty on entry.
+        If NumerodeldaRegistrare > 0 Then DataGridView1.Rows.Add(NumerodeldaRegistrare)
         ' DataGridView2 gets one row per rate slot. DataGridView3 gets one row of overall totals,
         ' with discounts in cell 0 and the grand total in cell 1.
         DataGridView2.Rows.Add(4)
@@ -318,8 +319,8 @@ manage:
             DataGridView1.Rows(c).Cells(7).Value = (MySqlReaderSelect2(7))
             ImpestoReale = ((MySqlReaderSelect2(4) * MySqlReaderSelect2(5)) - MySqlReaderSelect2(7)) + ((((MySqlReaderSelect2(4) * MySqlReaderSelect2(5)) - MySqlReaderSelect2(7)) * MySqlReaderSelect2(6)))
 
-            ' Int truncates, so a discount below 1, such as 0.50, takes the Else branch.
-            If ((Int(DataGridView1.Rows(c).Cells(7).Value)) <> 0) Then
+            ' Any nonzero discount, including one below 1 such as 0.50, takes this branch.
+            If DataGridView1.Rows(c).Cells(7).Value <> 0 Then
 
 
                 imponibile = sconnorm0
@@ -344,9 +345,8 @@ manage:
 
 
                 Dim totrigheivato0 As Integer = (perciva * 100)
-                ' In this branch the discount comes off each unit after VAT, and the result is
-                ' multiplied by the quantity. For example, price 10, VAT 22, discount 0.50 and
-                ' quantity 3 give (12.20 - 0.50) × 3 = 35.10.
+                ' Reached with no discount: the unit price with VAT times the quantity. For
+                ' example, price 10, VAT 22 and quantity 3 give 12.20 × 3 = 36.60.
                 DataGridView1.Rows(c).Cells(8).Value = Math.Round((imporeale + imporeale * (totrigheivato0 / 100)) - DataGridView1.Rows(c).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(c).Cells(1).Value
 
 
