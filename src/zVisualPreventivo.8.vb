@@ -56,6 +56,8 @@ Partial Public Class zVisualPreventivo
 
 Error_Renamed:
         If Err.Number <> 0 Then
+            If pippo IsNot Nothing AndAlso Not pippo.IsClosed Then pippo.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per " & "segnalare l'errore.")
             ' The timestamp is not zero-padded, so 9:05 is logged as 9:5.
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -206,6 +208,9 @@ Error_Renamed:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Error_Renamed:
         If Err.Number <> 0 Then
+            If pippo IsNot Nothing AndAlso Not pippo.IsClosed Then pippo.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per " & "segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
