@@ -50,7 +50,9 @@ Partial Public Class zVisualPreventivo
         ' at the top of the page.
         Dim PathLogo As String = rd(10)
         If System.IO.File.Exists(PathLogo) = True Then
-            e.Graphics.DrawImage(System.Drawing.Image.FromFile(PathLogo), 40, 10, 200, 100)
+            Dim logo As System.Drawing.Image = System.Drawing.Image.FromFile(PathLogo)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             '###########################################################
             Dim Rag_Soc As String = rd(1).ToString
             e.Graphics.DrawString(Rag_Soc, DC, System.Drawing.Brushes.Black, 40, 111) '- Emittente
@@ -579,12 +581,27 @@ Partial Public Class zVisualPreventivo
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Subend:
         ' On error, the number is shown in a message and a line with date, time, error number,
-        ' line and description is appended to Error.log in the startup folder.
+        ' line and description is appended to Error.log in the startup folder, and the paging
+        ' state is reset so the next print starts again from page 1.
+        G.Dispose()
+        GT.Dispose()
+        Ditta.Dispose()
+        PF.Dispose()
+        Mitt.Dispose()
+        DC.Dispose()
         If Err.Number <> 0 Then
+            If rd IsNot Nothing AndAlso Not rd.IsClosed Then rd.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim pathErrlog As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(pathErrlog, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            NumeroRighe = DataGridView1.Rows.Count
+            NumPagine = Int(1 + ((DataGridView1.Rows.Count / 20) - 0.01))
+            RIGHEfatte = 0
             Exit Sub
         Else
             Exit Sub
