@@ -366,7 +366,7 @@ Avviso:
             DataGridView1.Rows.Item(indice).Cells(7).Value = dbreadD.Item(7)
             PreUNtot = (dbreadD.Item(4) * dbreadD.Item(5) - dbreadD.Item(7)) + ((dbreadD.Item(4) * dbreadD.Item(5) - dbreadD.Item(7)) * dbreadD.Item(6))
             ' Calcolo Prezzo unitario fattura
-            If Int(DataGridView1.Rows.Item(indice).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows.Item(indice).Cells(7).Value <> 0 Then
                 PrezzoCalcolato = PrezzoUnitario
                 RiduzPrezzo = DataGridView1.Rows.Item(indice).Cells(7).Value
                 Dim PrezzoFull As Double = DataGridView1.Rows.Item(indice).Cells(1).Value

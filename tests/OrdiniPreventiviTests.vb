@@ -665,4 +665,24 @@ Public Class OrdiniPreventiviTest
                                 End Function))
     End Sub
 
+    ' Cancella Ordinazione: 2 drills at 50,00 with 0,50 off the line, VAT 10%, total
+    ' (100 - 0,50) * 1,1 = 109,45, not (55 - 0,50) * 2 = 109,00.
+    <Fact>
+    Public Sub DelOrdinazione_ScontoSottoUnoTolto_UnaVolta()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Esegui("UPDATE ContenutoOrdinazione SET Sconto=0.5 WHERE CODICE='TRAP01'")
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Assert.Equal(109.45, Ui(Function()
+                                    Dim f = My.Forms.DelOrdinazione
+                                    Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+                                    Dim t = CDbl(f.DataGridView1.Rows(1).Cells(8).Value)
+                                    f.Close()
+                                    Return t
+                                End Function))
+    End Sub
+
 End Class
