@@ -406,9 +406,7 @@ Err_Handler:
 
             '-------------------Righe X la colonna 8 INIZIO
             charge = objDataReader2(4) * objDataReader2(5) - objDataReader2(7) + ((objDataReader2(4) * objDataReader2(5)) - objDataReader2(7)) * objDataReader2(6)
-            ' Int truncates, so a value in column 7 below 1, such as 0.5, counts as zero and takes
-            ' the Else branch.
-            If Int(DataGridView1.Rows(N).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(N).Cells(7).Value <> 0 Then
                 Dim x As Double
                 Dim y As Double
                 Dim z As Double
