@@ -406,7 +406,7 @@ err:
 
                 IMPORTO = (((dariga(4) * dariga(5)) - dariga(7)) + (((dariga(4) * dariga(5)) - dariga(7)) * dariga(6)))
 
-                If Int(DataGridView1.Rows(x).Cells(7).Value) <> 0 Then
+                If DataGridView1.Rows(x).Cells(7).Value <> 0 Then
 
                     ' Assigning to an Integer rounds to a whole percent, with halves going to the
                     ' even number, so a discount of 0.125 becomes 12 and 0.375 becomes 38.
