@@ -76,9 +76,9 @@ Partial Public Class VisualDDT
             DataGridView1.Rows(i).Cells(7).Value = reader7.Item(7)
 
             Arrotonda = ((reader7.Item(4) * reader7.Item(5)) - (reader7.Item(7))) + ((reader7.Item(4) * reader7.Item(5)) - (reader7.Item(7))) * reader7.Item(6)
-            ' Lines whose discount truncates to a nonzero integer take the spread-discount
-            ' formula. The others take the per-unit formula.
-            If Int(DataGridView1.Rows(i).Cells(7).Value) <> 0 Then
+            ' Lines with a discount take the spread-discount formula. The others take the per-unit
+            ' formula.
+            If DataGridView1.Rows(i).Cells(7).Value <> 0 Then
                 Dim prezzo As Double = DataGridView1.Rows(i).Cells(4).Value
                 Dim sconto As Double = DataGridView1.Rows(i).Cells(7).Value
                 Dim quantita As Double = DataGridView1.Rows(i).Cells(1).Value
@@ -119,9 +119,7 @@ Partial Public Class VisualDDT
                         AliquotaIvaSenzaSconto = 20
                 End Select
                 ' Unit gross is rounded first and then multiplied by quantity. For example, price
-                ' 12.35 at 20 gives 14.82 per unit and 44.46 for 3 units. A discount that Int
-                ' truncates to zero, such as 0.50, also lands here and is taken off each unit
-                ' before the multiplication.
+                ' 12.35 at 20 gives 14.82 per unit and 44.46 for 3 units.
                 DataGridView1.Rows(i).Cells(8).Value = Math.Round((DataGridView1.Rows(i).Cells(4).Value + (DataGridView1.Rows(i).Cells(4).Value * (AliquotaIvaSenzaSconto / 100)) - DataGridView1.Rows(i).Cells(7).Value), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(i).Cells(1).Value
             End If
 
