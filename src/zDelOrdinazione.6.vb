@@ -394,9 +394,7 @@ errore:
             prezzoorig = da(4) * da(5) - da(7) + (da(4) * da(5) - da(7)) * da(6)
 
 
-            ' Int floors, so an amount between 0 and 1 takes the second branch, where it is
-            ' subtracted from the unit price before the quantity is applied.
-            If Int(DataGridView1.Rows(h).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(h).Cells(7).Value <> 0 Then
                 Dim prezzounitario As Double = prezzosenzasconto
                 Dim audio As Double = DataGridView1.Rows(h).Cells(7).Value
                 Dim audio2 As Double = DataGridView1.Rows(h).Cells(1).Value

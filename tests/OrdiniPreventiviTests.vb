@@ -685,4 +685,20 @@ Public Class OrdiniPreventiviTest
                                 End Function))
     End Sub
 
+    ' Server mode: the same line of 2 drills with 0,50 off totals 109,45 in zDelOrdinazione.
+    <Fact>
+    Public Sub zDelOrdinazione_ScontoSottoUnoTolto_UnaVolta()
+        ModoServer()
+        Dim id = OrdinazioneServer()
+        Server("UPDATE ContenutoOrdinazione SET Sconto=0.5 WHERE CODICE='TRAP01' AND Fattura=" & id)
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Assert.Equal(109.45, Ui(Function()
+                                    Dim f = My.Forms.zDelOrdinazione
+                                    Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+                                    Dim t = CDbl(f.DataGridView1.Rows(1).Cells(8).Value)
+                                    f.Close()
+                                    Return t
+                                End Function))
+    End Sub
+
 End Class
