@@ -359,11 +359,10 @@ Err_Handler:
             DataGridView1.Rows(J).Cells(7).Value = dbc02.Item(7)
 
             arrotondamento = ((dbc02.Item(4) * dbc02.Item(5)) - dbc02.Item(7) + ((dbc02.Item(4) * dbc02.Item(5)) - dbc02.Item(7)) * dbc02.Item(6))
-            ' A discount amount of 1 or more is applied once to the line total, while one under 1
-            ' truncates to 0 and falls to the other branch, where it is taken off each unit.
+            ' A discount amount is applied once to the line total.
             ' Example: price 10, qty 3, amount 2, discount 10 gives (10 + (10 - 2/3) * 10/100) * 3
             ' - 2 = 30.8.
-            If Int(DataGridView1.Rows(J).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(J).Cells(7).Value <> 0 Then
                 prezzonetto = arrotondamento2
                 Dim RETP As Double = DataGridView1.Rows(J).Cells(7).Value
                 Dim REQTY As Double = DataGridView1.Rows(J).Cells(1).Value
@@ -377,8 +376,7 @@ Err_Handler:
                 imponibilesenzaextr = Math.Round(((prezzonetto + (prezzonetto - RETP / REQTY) * SAP / 100) * REQTY - RETP), 2, MidpointRounding.AwayFromZero)
                 DataGridView1.Rows(J).Cells(8).Value = imponibilesenzaextr
             Else
-                ' Example: price 10, discount 10, amount 0.4, qty 3 gives Round(10 + 1 - 0.4) * 3
-                ' = 31.8.
+                ' Example: price 10, discount 10, qty 3 gives Round(10 + 1) * 3 = 33.
                 Sconto = sconto1 * 100
                 With DataGridView1.Rows(J).Cells(8)
                     .Value = Math.Round(arrotondamento2 + (arrotondamento2 * (Sconto / 100)) - DataGridView1.Rows(J).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(J).Cells(1).Value
