@@ -401,9 +401,7 @@ errore:
                 ' qui faccio lo sconto
                 imp = (dareader1(4) * dareader1(5) - dareader1(7)) + ((dareader1(4) * dareader1(5) - dareader1(7)) * dareader1(6)) '  qui faccio lo sconto sul canone
 
-                ' Int floors the value, so any cell 7 amount from 0 up to but not including 1
-                ' takes the branch without the deduction split. For example, 0.5 becomes 0.
-                If Int(DataGridView1.Rows(bb).Cells(7).Value) <> 0 Then ' qua lo faccio in tale modo per eliminare la % dell iva ed aggiungerla incluso sconto.
+                If DataGridView1.Rows(bb).Cells(7).Value <> 0 Then ' qua lo faccio in tale modo per eliminare la % dell iva ed aggiungerla incluso sconto.
                     Dim CanoneIVA As Double = prezzo
                     Dim ImportoIVA, CanoneLordo As Double
                     Dim ivaSCO As Double
