@@ -106,7 +106,7 @@ Partial Public Class zVisualDDT
             End If
             DataGridView1.Rows(RigaPrimoDDT).Cells(7).Value = objReader10(7)
             TotImp = CType(objReader10(4) * objReader10(5) - objReader10(7) + (objReader10(4) * objReader10(5) - objReader10(7)) * objReader10(6), Double)
-            If Int(DataGridView1.Rows(RigaPrimoDDT).Cells(7).Value) <> 0 Then
+            If DataGridView1.Rows(RigaPrimoDDT).Cells(7).Value <> 0 Then
                 Impon = DataGridView1.Rows(RigaPrimoDDT).Cells(4).Value
                 SconTr = DataGridView1.Rows(RigaPrimoDDT).Cells(7).Value
                 TotRiga = DataGridView1.Rows(RigaPrimoDDT).Cells(1).Value
