@@ -70,9 +70,7 @@ Partial Public Class CaricoMerceConFattura
 
         Dim RigaCaricoTOTALE As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
 
-        ' Only the integer part of the discount is tested, so a discount below 1, such as 0,50,
-        ' takes the per-unit formula in the Else branch.
-        If Int(TextBox28.Text) <> 0 Then
+        If CDbl(TextBox28.Text) <> 0 Then
             Dim Img As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             Dim tlx As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             Dim qta As Double = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -89,9 +87,8 @@ Partial Public Class CaricoMerceConFattura
         Else
             Double.TryParse(Me.TextBox29.Text, RigaCaricoNETTO)
             RigaCaricoNETTO = Math.Round(RigaCaricoNETTO, 3, MidpointRounding.AwayFromZero).ToString & TestV
-            ' In this branch the discount comes off each unit before the quantity is applied, and
-            ' VAT is on the full 3-decimal price. Net 10, VAT 22, discount 0,5 and quantity 2 give
-            ' (10 + 2,2 − 0,5) × 2 = 23,4.
+            ' Only a line without discount comes here; VAT is on the full 3-decimal price. Net 10,
+            ' VAT 22 and quantity 2 give (10 + 2,2) × 2 = 24,4.
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = Math.Round((Math.Round((RigaCaricoNETTO + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value * (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)) - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value), 2, MidpointRounding.AwayFromZero)) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
 
         End If
@@ -209,7 +206,7 @@ L0:
 
         Dim RigaCaricoTOTALE As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-        If Int(TextBox28.Text) <> 0 Then
+        If CDbl(TextBox28.Text) <> 0 Then
             Dim Img As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             Dim tlx As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             Dim qta As Double = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value

@@ -848,4 +848,35 @@ Public Class MerceTest
         Ui(Sub() My.Forms.zCaricoMerce.Close())
     End Sub
 
+    <Fact>
+    Public Sub CaricoMerceConFattura_ScontoSottoUnEuro_RigaScontataUnaVolta()
+        Pronto()
+        If CLng(Valore("SELECT count(*) FROM Misura")) = 0 Then Esegui("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.TextBox1.Text = "8001234569044"
+               f.TextBox3.Text = "Goniometro"
+               f.TextBox4.Text = "10,00"
+               f.TextBox9.Text = "20,00"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "2"
+               f.Button1.PerformClick()
+               f.ComboBox6.SelectedItem = "22"
+               f.TextBox28.Text = "0,50"
+               f.Button7.PerformClick()
+           End Sub)
+        Messaggi()
+        ' (2 x 10 - 0,50) + 22% = 23,79; then the row modified with 0,40: (20 - 0,40) + 22% = 23,91.
+        Assert.Equal(23.79, Ui(Function() CDbl(My.Forms.CaricoMerceConFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               Clic(f, f.DataGridView1, 0)
+               f.TextBox28.Text = "0,40"
+               f.Button10.PerformClick()
+           End Sub)
+        Assert.Equal(23.91, Ui(Function() CDbl(My.Forms.CaricoMerceConFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+    End Sub
 End Class
