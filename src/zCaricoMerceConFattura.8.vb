@@ -84,7 +84,7 @@ Partial Public Class zCaricoMerceConFattura
         ' Example with a discount: price 10, quantity 2, discount 2, VAT 22. VAT is taken on the
         ' discounted unit price (10 - 2/2 = 9), giving 1,98. The result is (10 + 1,98) * 2 - 2 =
         ' 21,96.
-        If Int(Me.TextBox28.Text) <> 0 Then
+        If CDbl(Me.TextBox28.Text) <> 0 Then
             tradarimettere = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             imp = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             qta = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -244,7 +244,7 @@ TastoSinistro:
         PrezzoofferteT1 = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
 
-        If Int(Me.TextBox28.Text) <> 0 Then
+        If CDbl(Me.TextBox28.Text) <> 0 Then
             tradarimettere = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(9).Value
             imp = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
             qta = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
