@@ -879,4 +879,26 @@ Public Class MerceTest
         Assert.Equal(23.91, Ui(Function() CDbl(My.Forms.CaricoMerceConFattura.DataGridView1.Rows(0).Cells(8).Value)))
         Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
     End Sub
+
+    <Fact>
+    Public Sub InsFatturaR_ScontoSottoUnEuro_RigaComeLeAltreScontate()
+        Pronto()
+        If CLng(Valore("SELECT count(*) FROM Misura WHERE Nome='PZ'")) = 0 Then Esegui("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        ' The form opens only with the company data of the invoice heading.
+        If CLng(Valore("SELECT count(*) FROM DatiFatture")) = 0 Then Esegui("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Ui(Sub() My.Forms.InsFatturaR.Close())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem16.PerformClick())
+        Messaggi()
+        ' (3 x 0,99 - 0,50) + 22% = 3,01; then the row modified with 0,60: (2,97 - 0,60) + 22% = 2,89.
+        Ui(Sub() RigaDocumento(My.Forms.InsFatturaR, "PZ", "3", "Gomma", "0,99", "22", "0,50"))
+        Assert.Equal(3.01, Ui(Function() CDbl(My.Forms.InsFatturaR.DataGridView1.Rows(0).Cells(8).Value)))
+        Ui(Sub()
+               Dim f = My.Forms.InsFatturaR
+               Clic(f, f.DataGridView1, 0)
+               f.TextBox14.Text = "0,60"
+               f.Button10.PerformClick()
+           End Sub)
+        Assert.Equal(2.89, Ui(Function() CDbl(My.Forms.InsFatturaR.DataGridView1.Rows(0).Cells(8).Value)))
+        Ui(Sub() My.Forms.InsFatturaR.Close())
+    End Sub
 End Class
