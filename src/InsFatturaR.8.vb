@@ -324,8 +324,7 @@ Partial Public Class InsFatturaR
         diffe2 = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
 
 
-        ' Int drops the fraction, so a discount under 1, such as 0,50, takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             soldo = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value
             sconto2 = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
             acq = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value
