@@ -1632,8 +1632,7 @@ errore:
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value
         Dim totimpo As Double
         totimpo = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
-        ' Int truncates, so a discount below 1 (such as 0,50) takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             impstamp = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(9).Value
             impframm = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value
             impscont = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(1).Value
@@ -2807,8 +2806,7 @@ Eout:
         diffe2 = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(5).Value - DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
 
 
-        ' Int drops the fraction, so a discount under 1, such as 0,50, takes the Else branch.
-        If Int(TextBox14.Text) <> 0 Then
+        If CDbl(TextBox14.Text) <> 0 Then
             soldo = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value
             sconto2 = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value
             acq = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value
