@@ -80,8 +80,8 @@ Partial Public Class zDelFatturaR
         TextBox22.Text = Rserver1.Item(31).ToString
         Rserver1.Close()
 
-        ' The invoice is found by number and year, and only the first matching ID is used.
-        Sserver = "SELECT ID FROM FattureR WHERE (Numero=@Numero AND Anno=@Anno)"
+        ' The invoice is found by number and year among those without a series, as they are listed.
+        Sserver = "SELECT ID FROM FattureR WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione='')"
         Cserver3 = New MySqlCommand(Sserver, objConnectionbis)
         Cserver3.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         Cserver3.Parameters.AddWithValue("@Anno", ComboBox1.Text)
