@@ -141,7 +141,7 @@ Partial Public Class zDelFatturaR
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         Dim sqlCmd As String
         objCommand.Connection = objConnection
-        sqlCmd = "SELECT ID FROM FattureR WHERE (Numero=@Numero AND Anno=@Anno)"
+        sqlCmd = "SELECT ID FROM FattureR WHERE (Numero=@Numero AND Anno=@Anno AND Numerazione='')"
         cmdreader2 = New MySqlCommand(sqlCmd, objConnection)
         cmdreader2.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         cmdreader2.Parameters.AddWithValue("@Anno", ComboBox1.Text)
