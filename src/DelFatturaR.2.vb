@@ -70,7 +70,7 @@ Partial Public Class DelFatturaR
         End If
         myReadere.Close()
 
-        Dim Comandoole2 = New OleDbCommand("SELECT ID FROM FattureR WHERE (Numero=? AND Anno=?)", objConnection)
+        Dim Comandoole2 = New OleDbCommand("SELECT ID FROM FattureR WHERE (Numero=? AND Anno=? AND Numerazione='')", objConnection)
         Comandoole2.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         Comandoole2.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         Dim myReader2 As OleDbDataReader = Comandoole2.ExecuteReader()
