@@ -136,7 +136,7 @@ Partial Public Class DelFatturaR
         Dim sql As String
         ' OleDb binds ? placeholders by position, not by name, so the parameters below must be
         ' added in the order Numero, then Anno.
-        sql = "SELECT ID FROM FattureR WHERE (Numero=? AND Anno=?)"
+        sql = "SELECT ID FROM FattureR WHERE (Numero=? AND Anno=? AND Numerazione='')"
         cmdFattura = New OleDbCommand(sql, objConnection)
         cmdFattura.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         cmdFattura.Parameters.AddWithValue("@Anno", ComboBox1.Text)

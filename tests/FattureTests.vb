@@ -598,6 +598,10 @@ Public Class FattureTest
     Public Sub CancellaFatturaRicevuta_TogliFatturaRigheEProtocollo()
         Pronto()
         Archivi()
+        ' A received invoice of series B with the same number and year comes first and stays.
+        Dim serie = FatturaR(1, "B-1", {New Object() {1, "Carta", 5, 22}})
+        Esegui("UPDATE FattureR SET Numerazione='B' WHERE ID=" & serie)
+        Esegui("UPDATE ClienteFatturaR SET RagSociale='Serie B Srl' WHERE Fattura=" & serie)
         Dim id = FatturaR(1, "F-55", {New Object() {1, "Toner", 35, 22}})
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
         Ui(Sub() Scegli(My.Forms.DelFatturaR, Date.Today.Year, Date.Today.Month, 1))
@@ -611,6 +615,7 @@ Public Class FattureTest
         Assert.Equal(0L, Valore("SELECT count(*) FROM FattureR WHERE ID=" & id))
         Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoFatturaR WHERE Fattura=" & id))
         Assert.Equal(0L, Valore("SELECT count(*) FROM Protocollo WHERE Provenienza='FattureRicevute' AND IDProvenienza=" & id))
+        Assert.Equal(1L, Valore("SELECT count(*) FROM FattureR WHERE ID=" & serie))
     End Sub
 
     ' An invoice with no register row is still deleted and the deletion logged; a click on an
