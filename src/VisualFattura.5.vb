@@ -254,12 +254,13 @@ Err_:
 
         Dim myReader As OleDbDataReader
 
-        ' The invoice is found by number and year. A non-numeric text makes CInt fail, and a
+        ' The invoice is found by number, year and series. A non-numeric text makes CInt fail, and a
         ' missing row makes reading field 0 fail. Both end in the handler before any update runs.
-        sExe1 = "SELECT ID FROM Fatture WHERE Numero=? AND Anno=?"
+        sExe1 = "SELECT ID FROM Fatture WHERE Numero=? AND Anno=? AND Numerazione=?"
         myCommand = New OleDbCommand(sExe1, objConnection)
         myCommand.Parameters.AddWithValue("@Numero", CInt(ComboBox7.Text))
         myCommand.Parameters.AddWithValue("@Anno", CInt(ComboBox1.Text))
+        myCommand.Parameters.AddWithValue("@Numerazione", ComboBox11.Text)
         myReader = myCommand.ExecuteReader
         myReader.Read()
         Dim ID As Integer

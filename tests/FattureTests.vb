@@ -380,6 +380,10 @@ Public Class FattureTest
     Public Sub ListaFatture_MostraLaFatturaELaSalvaNelSuoAnno()
         Pronto()
         Archivi()
+        ' An invoice of series B with the same number and year comes first and keeps its month.
+        Dim serie = Fattura(1, "Fatturato", "Primo", {New Object() {1, "Libro", 12.35, 4}})
+        Dim altroMese = Date.Today.Month Mod 12 + 1
+        Esegui("UPDATE Fatture SET Numerazione='B', Mese=" & altroMese & " WHERE ID=" & serie)
         Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
         Ui(Sub()
@@ -395,6 +399,7 @@ Public Class FattureTest
         Ui(Sub() My.Forms.VisualFattura.Button6.PerformClick())
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
         Assert.Equal(CLng(Date.Today.Month), Valore("SELECT Mese FROM Fatture WHERE ID=" & id))
+        Assert.Equal(CLng(altroMese), Valore("SELECT Mese FROM Fatture WHERE ID=" & serie))
     End Sub
 
     ' A click on row riga of Lista Fatture's list (DataGridView4), which loads that invoice.
