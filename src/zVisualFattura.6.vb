@@ -36,10 +36,11 @@ Partial Public Class zVisualFattura
         Dim MeseOggi As Integer = Oggi.Month
         Dim AnnoOggi As Integer = Oggi.Year
 
-        sqlString1 = "SELECT ID FROM Fatture WHERE Numero=@Numero AND Anno=@Anno"
+        sqlString1 = "SELECT ID FROM Fatture WHERE Numero=@Numero AND Anno=@Anno AND Numerazione=@Numerazione"
         mycommand1 = New MySqlCommand(sqlString1, objConnection)
         mycommand1.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         mycommand1.Parameters.AddWithValue("@Anno", ComboBox1.Text)
+        mycommand1.Parameters.AddWithValue("@Numerazione", ComboBox11.Text)
         myReader1 = mycommand1.ExecuteReader()
         ' If no invoice matches this number and year, Read returns False and reading Item(0)
         ' raises an error, so nothing is written.
