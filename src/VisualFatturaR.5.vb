@@ -168,7 +168,7 @@ errore:
         Dim sqlstring As String
         Dim sqlagg As OleDbCommand
         Dim objDataSetQ As OleDb.OleDbDataAdapter
-        sqlstring = "SELECT ID FROM FattureR WHERE Numero=? AND Anno=?"
+        sqlstring = "SELECT ID FROM FattureR WHERE Numero=? AND Anno=? AND Numerazione=''"
         Dim modifica As New OleDbCommand(sqlstring, objConnection)
         modifica.Parameters.AddWithValue("?", ComboBox7.Text)
         modifica.Parameters.AddWithValue("?", ComboBox1.Text)
