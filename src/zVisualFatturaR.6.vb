@@ -38,7 +38,7 @@ Partial Public Class zVisualFatturaR
         Dim anno As Integer = data.Year
 
         Dim Testo As String
-        Testo = "SELECT ID FROM FattureR WHERE Numero=@Numero AND Anno=@Anno"
+        Testo = "SELECT ID FROM FattureR WHERE Numero=@Numero AND Anno=@Anno AND Numerazione=''"
 
         myComm3 = New MySqlCommand(Testo, objConnection)
         myComm3.Parameters.AddWithValue("@Numero", ComboBox7.Text)
