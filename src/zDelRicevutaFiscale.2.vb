@@ -35,6 +35,7 @@ Partial Public Class zDelRicevutaFiscale
                 NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
             End If
 
+            If Me.PrintPreviewDialog1 IsNot Nothing Then Me.PrintPreviewDialog1.Dispose()
             Me.PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument2
 
@@ -76,6 +77,7 @@ Partial Public Class zDelRicevutaFiscale
                 NumPagine = Int(1 + (NumeroRighe / RigheAssegnatePerPagina - 0.01))
             End If
 
+            If Me.PrintPreviewDialog1 IsNot Nothing Then Me.PrintPreviewDialog1.Dispose()
             Me.PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument1
 
