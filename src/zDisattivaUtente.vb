@@ -54,11 +54,11 @@ Public Class zDisattivaUtente
         Dim objReaderJ As MySqlDataReader
         objReaderJ = objCommandJ.ExecuteReader()
 
-        ' Reads exactly as many rows as the count returned, so both queries must keep the same
+        ' Reads at most as many rows as the count returned, so both queries must keep the same
         ' WHERE clause.
         For i = 0 To variabile - 1
 
-            objReaderJ.Read()
+            If Not objReaderJ.Read() Then Exit For
 
             ' Relies on the column order of Utente: 0 is the ID, and 4 is shown as the role.
             ListBox1.Items.Add(objReaderJ.Item(1) & " " & objReaderJ.Item(2) & "    Ruolo : " & objReaderJ.Item(4) & " ")
@@ -85,6 +85,9 @@ Public Class zDisattivaUtente
 ' Reached both after normal completion and after an error; only a nonzero Err.Number means
 ' failure.
 L0:
+        If objReaderJ1 IsNot Nothing AndAlso Not objReaderJ1.IsClosed Then objReaderJ1.Close()
+        If objReaderJ IsNot Nothing AndAlso Not objReaderJ.IsClosed Then objReaderJ.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 
         If Err.Number <> 0 Then
@@ -154,6 +157,8 @@ L0:
         riempilista()
 
 L0:
+        If objReaderJ3 IsNot Nothing AndAlso Not objReaderJ3.IsClosed Then objReaderJ3.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 
         If Err.Number <> 0 Then
