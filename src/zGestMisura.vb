@@ -67,6 +67,9 @@ L0:
         ' Every step above falls through to this label on success too, so this block runs only
         ' when Err.Number is not 0.
         If Err.Number <> 0 Then
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+            objConnection.Close()
 
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
