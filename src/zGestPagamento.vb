@@ -68,6 +68,8 @@ Public Class zGestPagamento
 ' A failure jumps here past the Close call, so the connection may stay open; every method
 ' therefore opens it only when its State is Closed.
 Error_Handler:
+        If objdatareadercount IsNot Nothing AndAlso Not objdatareadercount.IsClosed Then objdatareadercount.Close()
+        If objdatareader IsNot Nothing AndAlso Not objdatareader.IsClosed Then objdatareader.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Date and time parts aren't zero-padded, so 9:07 is logged as 9:7.
