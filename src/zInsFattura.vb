@@ -220,10 +220,10 @@ Errore:
 
         Dim sqltext As String
         Dim anno As Integer
+        Dim objReaderA As MySqlDataReader = Nothing
         anno = System.DateTime.Now.Date.Year
         If NewNum = 0 Then
             Dim cmdDB As MySqlCommand
-            Dim objReaderA As MySqlDataReader
             Dim NUMEROULT As Integer
             'Aggiunto condizione su Numerazione - puo accadere che se sono in Plus le abbia impostate OK 02/07/2012
 
@@ -265,6 +265,7 @@ Errore:
         Exit Sub
 
 Errore:
+        If objReaderA IsNot Nothing AndAlso Not objReaderA.IsClosed Then objReaderA.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
@@ -277,6 +278,7 @@ Errore:
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         Dim conteggio, riga As Integer
         Dim sqlTEXT As String
+        Dim objReader As MySqlDataReader = Nothing
         sqlTEXT = "SELECT count(*) FROM Materiale"
         Dim cmdDB As New MySqlCommand(sqlTEXT, objConnection)
         Dim objReaderA As MySqlDataReader = cmdDB.ExecuteReader
@@ -287,7 +289,7 @@ Errore:
         If conteggio > 0 Then
             sqlTEXT = "SELECT CodInterno FROM Materiale"
             Dim cmd As New MySqlCommand(sqlTEXT, objConnection)
-            Dim objReader As MySqlDataReader = cmd.ExecuteReader
+            objReader = cmd.ExecuteReader
 
             For riga = 0 To conteggio - 1
                 objReader.Read()
@@ -302,6 +304,8 @@ Errore:
         Exit Sub
 
 Errore:
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateAndTime.Day(Now).ToString & "/" & Month(Now).ToString & "/" & Year(Now).ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 
