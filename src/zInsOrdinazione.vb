@@ -264,6 +264,10 @@ err_Renamed:
 
         Exit Sub
 err_Renamed:
+        If Not DataReader Is Nothing AndAlso Not DataReader.IsClosed Then DataReader.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
 
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " + Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         Call IO.File.AppendAllText(Application.StartupPath + "\Error.log", Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " + Err.Number.ToString + " Line:" + Err.Erl.ToString + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
@@ -319,6 +323,11 @@ err_Renamed:
 
         Exit Sub
 errr_Renamed:
+        If Not DataReaderC Is Nothing AndAlso Not DataReaderC.IsClosed Then DataReaderC.Close()
+        If Not DataReader Is Nothing AndAlso Not DataReader.IsClosed Then DataReader.Close()
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
 
         MsgBox("Unexpected error" & Str(Err.Number) & " in Form " + Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         Call IO.File.AppendAllText(Application.StartupPath + "\Error.log", Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " + Err.Number.ToString + " Line:" + Err.Erl.ToString + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
