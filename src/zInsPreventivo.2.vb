@@ -77,6 +77,8 @@ Partial Public Class zInsPreventivo
 ' A normal run also reaches this label. Err.Number is then 0 and nothing happens.
 Err_:
         If (Err.Number) Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The date is written day/month/year without zero padding and appended to Error.log in
             ' the startup folder.
@@ -99,6 +101,7 @@ Err_:
             ' 20 rows gives Int(1.99) = 1, 21 gives Int(2.04) = 2, 40 gives Int(2.99) = 2.
             NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
         End If
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New PrintPreviewDialog()
         Me.PrintPreviewDialog1.Document = Me.PrintDocument1
         ' An empty printer name keeps the default printer.
