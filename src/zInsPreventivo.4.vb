@@ -305,7 +305,7 @@ errorHandler:
         End If
         ' Button9 is enabled only for a discount above 0 and below 100.01, so 100,00 is the
         ' highest accepted value and 0 is rejected.
-        If TextBox14.Text > 0 And TextBox14.Text < 100.01 Then
+        If scontotot > 0 And scontotot < 100.01 Then
             Button9.Enabled = True
         Else
             Button9.Enabled = False
@@ -316,10 +316,9 @@ errorHandler:
         On Error Resume Next
         Dim scontotot As Double
         Dim prezzotot As Double
-        ' Here the discount is compared with the unit price alone, not with price times quantity
-        ' as in the TextBox handlers.
+        ' Here the discount is compared with price times quantity, as in the TextBox handlers.
         scontotot = TextBox14.Text
-        prezzotot = TextBox12.Text
+        prezzotot = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And scontotot <= prezzotot Then
             Button5.Enabled = True
         Else
@@ -332,7 +331,7 @@ errorHandler:
         Dim scontotot As Double
         Dim prezzotot As Double
         scontotot = TextBox14.Text
-        prezzotot = TextBox12.Text
+        prezzotot = TextBox12.Text * 1 * TextBox10.Text
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And scontotot <= prezzotot Then
             Button5.Enabled = True
         Else
