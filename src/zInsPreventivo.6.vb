@@ -97,6 +97,8 @@ Partial Public Class zInsPreventivo
 
 ' The normal path also falls through here; Err.Number is non-zero only when an error jumped in.
 ExitHere:
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
