@@ -312,6 +312,12 @@ ErrorHandler:
         End If
 ErrorHandler:
         If Err.Number <> 0 Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then
+                objDataReader.Close()
+            End If
+            If objConnection IsNot Nothing AndAlso objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
 
             File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
