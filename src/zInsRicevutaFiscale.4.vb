@@ -398,7 +398,10 @@ PROC_ERR:
 
         ' The order matters: the line must exist before the totals are computed, and the padding
         ' is applied to both the new row and the totals afterwards.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
+        ' A line that inserisciriga could not fill is taken out again, and nothing is totalled.
+        If DataGridView1.Rows.Count = righe Then Exit Sub
         aggiornatotali()
         sistemadecimali()
         ' Button10 is hidden once the first line has been added.

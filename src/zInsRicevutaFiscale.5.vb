@@ -91,13 +91,15 @@ errore:
     End Sub
 
     ''' <summary>
-    ''' Adds a row and fills it from the entry fields. The row is added before any parsing, so a
-    ''' later failure leaves it partly filled.
+    ''' Adds a row and fills it from the entry fields. The row is added before any parsing and is
+    ''' removed again if a later step fails.
     ''' </summary>
     Private Sub inserisciriga()
         On Error GoTo errore
 
+        Dim rigaaggiunta As Boolean = False
         DataGridView1.Rows.Add(1)
+        rigaaggiunta = True
 
         Dim a As Object
         ' Exactly one comma means decimals were typed; otherwise ",00" is appended to the rounded
@@ -172,6 +174,7 @@ errore:
         End If
 errore:
         If Err.Number <> 0 Then
+            If rigaaggiunta Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String = Application.StartupPath & "\" & "Error.log"
             File.AppendAllText(percorso, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbNewLine)
