@@ -276,6 +276,7 @@ err_:
         dr1.Close()
         If Counts > 0 Then
             sql = "SELECT ID,RagioneSociale,Cognome,Nome FROM Anagrafica ORDER BY RagioneSociale, Cognome, Nome"
+            ReDim CLIENTE(Counts - 1)
             Dim cmd As New MySqlCommand(sql, objConnection)
             Dim dr As MySqlDataReader = cmd.ExecuteReader()
             ' Exactly as many rows are read as the count query returned just before.
@@ -297,6 +298,7 @@ err_:
         If objConnection.State = 1 Then objConnection.Close()
 err_:
         If Err.Number Then
+            If objConnection.State = 1 Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim logFile As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
