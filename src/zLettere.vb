@@ -73,6 +73,7 @@ Public Class zLettere
             Loop
             If CrGiaAcapoManualmente = 1 Then
                 TestoSalvato = TestoSalvato & TestoComposto
+                MaxSalvato = TestoSalvato
             Else
                 ' MaxSalvato is only a candidate line with the new word. It becomes the saved line
                 ' in the Else branch below when it still fits.
@@ -201,7 +202,9 @@ Public Class zLettere
                 ' drawn in larger bold text instead.
                 logoazienda = reader(10)
                 If IO.File.Exists(logoazienda) Then
-                    e.Graphics.DrawImage(Image.FromFile(logoazienda), 90, 50, 200, 100)
+                    Dim logoImmagine As Image = Image.FromFile(logoazienda)
+                    e.Graphics.DrawImage(logoImmagine, 90, 50, 200, 100)
+                    logoImmagine.Dispose()
 
                     scritto = reader(1).ToString
                     e.Graphics.DrawString(scritto, Carattere7, Brushes.Black, 90, 151)
@@ -310,6 +313,7 @@ Public Class zLettere
 ' L0 is also reached on normal completion. In that case Err.Number is 0 and nothing is reported.
 L0:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath + "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
@@ -321,6 +325,7 @@ L0:
     ''' </summary>
     Private Sub Lettere_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Call controlloDS()
+        If Me.IsDisposed Then Exit Sub
         Call RiempiDestinatario()
 
     End Sub
@@ -358,7 +363,7 @@ L0:
             End If
         Else
             MsgBox("I dati del cliente sono stati rimossi dal Database!!!", MsgBoxStyle.Critical)
-            TextBox2.Text = " " & vbCr & " " & vbCr & " " & vbCr
+            TextBox4.Text = " " & vbCr & " " & vbCr & " " & vbCr
         End If
 
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
