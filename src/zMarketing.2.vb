@@ -197,6 +197,9 @@ Partial Public Class zMarketing
         If objConnectioncin.State = ConnectionState.Open Then
             objConnectioncin.Close()
         End If
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
     End Sub
 
     ''' <summary>
@@ -454,6 +457,12 @@ Partial Public Class zMarketing
 ' error number, Erl and description.
 GestErr:
         If Err.Number <> 0 Then
+            If objDR IsNot Nothing AndAlso Not objDR.IsClosed Then
+                objDR.Close()
+            End If
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String
             path = Application.StartupPath & "\Error.log"
