@@ -78,6 +78,7 @@ Partial Public Class zMarketing
             Dim reader2 As MySqlDataReader = command2.ExecuteReader
             reader2.Read()
             Dim temp1 As Integer = reader2(0)
+            reader2.Close()
             If temp1 > 0 Then
 
                 If Trov = "*Tutti*" Then
@@ -246,8 +247,7 @@ Partial Public Class zMarketing
                 If objConnectionbis.State = ConnectionState.Closed Then
                     objConnectionbis.Open()
                 End If
-                ' Names are stored at positions 1 to temp6 in read order, not at the CampoN2 value
-                ' itself.
+                ' Names are stored at the CampoN2 value itself, growing the array when needed.
                 ReDim NomeMagazzino(temp6)
                 For px As Integer = 1 To temp6
                     reader8.Read()
@@ -255,7 +255,9 @@ Partial Public Class zMarketing
                     Dim command21 As New MySqlCommand(query, objConnectionbis)
                     Dim reader21 As MySqlDataReader = command21.ExecuteReader
                     reader21.Read()
-                    NomeMagazzino(px) = reader21(0)
+                    Dim idMag As Integer = reader8(0)
+                    If NomeMagazzino.Length <= idMag Then ReDim Preserve NomeMagazzino(idMag)
+                    NomeMagazzino(idMag) = reader21(0)
                     reader21.Close()
                 Next
                 reader8.Close()
@@ -283,7 +285,7 @@ Partial Public Class zMarketing
         If temp1 > 0 Then
 
             query = "SELECT CODICE,CampoA1,CampoA3,CampoN1,CampoV1,CampoV2,CampoN2 FROM Table20 WHERE CAMPOA6=@categoria ORDER BY CampoA6"
-            Dim command01 As New MySqlCommand(query, objConnection)
+            Dim command01 As New MySqlCommand(query, objConnectiontris)
             command01.Parameters.AddWithValue("@categoria", ComboBox2.Text)
             Dim reader01 As MySqlDataReader = command01.ExecuteReader
 
