@@ -150,7 +150,7 @@ Partial Public Class zMarketing
 
         ' The band width is a power of ten taken from the digit count of maxv2/10. For example,
         ' maxv2 = 250 gives "25", two digits, so abs2 = 10^2/10 = 10.
-        maxstring2 = (maxv2 / 10).ToString
+        maxstring2 = Int(maxv2 / 10).ToString
 
         abs2 = 10 ^ (maxstring2.Replace(",", "").Length) / 10
 
@@ -305,6 +305,9 @@ Partial Public Class zMarketing
 
 
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+        If objConnectionbis.State = ConnectionState.Closed Then objConnectionbis.Open()
+        If objConnectiontris.State = ConnectionState.Closed Then objConnectiontris.Open()
+        Try
 
         sSQL = "SELECT Count(*) FROM Table20"
         cmdDb = New MySqlCommand(sSQL, objConnection)
@@ -343,7 +346,7 @@ Partial Public Class zMarketing
 
 
                 sSQL = "SELECT Count(*) FROM (SELECT Distinct(CampoA10) FROM Table20 WHERE CampoA11=@a11) as T1"
-                Dim mycmd4 As New MySqlCommand(sSQL, objConnection)
+                Dim mycmd4 As New MySqlCommand(sSQL, objConnectionbis)
                 mycmd4.Parameters.AddWithValue("@a11", rdr3(0).ToString)
 
 
@@ -354,12 +357,13 @@ Partial Public Class zMarketing
 
 
                 Dim incr3 As Integer = rdr5(0)
+                rdr5.Close()
 
                 If incr3 > 0 Then
 
 
                     sSQL = "SELECT CampoA10 FROM (SELECT Distinct(CampoA10) FROM Table20 WHERE CampoA11=@a11) as T1 ORDER BY CampoA10"
-                    Dim mycmd3 As New MySqlCommand(sSQL, objConnection)
+                    Dim mycmd3 As New MySqlCommand(sSQL, objConnectionbis)
                     mycmd3.Parameters.AddWithValue("@a11", rdr3(0).ToString)
 
                     Dim rdr4 As MySqlDataReader
@@ -370,7 +374,7 @@ Partial Public Class zMarketing
 
                         sSQL = "SELECT SUM(CampoV1*CampoN1),SUM(CampoV2*CampoN1),SUM(CampoN1) FROM Table20 WHERE CampoA11=@a11" _
                                 & " AND CampoA10=@a10"
-                        Dim mycmd As New MySqlCommand(sSQL, objConnection)
+                        Dim mycmd As New MySqlCommand(sSQL, objConnectiontris)
                         mycmd.Parameters.AddWithValue("@a11", rdr3(0).ToString)
                         mycmd.Parameters.AddWithValue("@a10", rdr4(0).ToString)
 
@@ -421,7 +425,7 @@ Partial Public Class zMarketing
                         rdr.Close()
 
                     Next
-                    rdr4.Read()
+                    rdr4.Close()
                 End If
 
             Next
@@ -433,6 +437,11 @@ Partial Public Class zMarketing
             TextBox6.Text = "€ " & tot3
         End If
 
+        Finally
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
+            If objConnectiontris.State = ConnectionState.Open Then objConnectiontris.Close()
+        End Try
     End Sub
 
 End Class
