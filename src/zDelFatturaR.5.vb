@@ -130,13 +130,12 @@ Err_Handler:
             Call objConnection.Open()
         End If
         'riempi iva
-
+        Dim dtrReader1 As MySqlDataReader = Nothing
         Try
 
             ' IDF is an Integer, so only digits are joined into the SQL text.
             Dim NumFiveCommand1 As Object = "SELECT iva1,iva2,iva3,iva4 FROM IvaFattureR WHERE IDfattura=" & IDF & ""
             Dim commRef1 As New MySqlCommand(NumFiveCommand1, objConnection)
-            Dim dtrReader1 As MySqlDataReader
             dtrReader1 = commRef1.ExecuteReader
             dtrReader1.Read()
 
@@ -147,6 +146,7 @@ Err_Handler:
             Call riempiiva(dtrReader1(0), dtrReader1(1), dtrReader1(2), dtrReader1(3))
             dtrReader1.Close()
         Catch ex As Exception
+            If dtrReader1 IsNot Nothing AndAlso Not dtrReader1.IsClosed Then dtrReader1.Close()
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
@@ -291,6 +291,8 @@ Err_Handler:
 
 Err_Handler:
         If Err.Number <> 0 Then
+            If dtrReader IsNot Nothing AndAlso Not dtrReader.IsClosed Then dtrReader.Close()
+            If objConnection.State = ConnectionState.Open Then Call objConnection.Close()
             Call MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString + vbNewLine + vbNewLine + _
                        "Contattare il Fornitore del Software per segnalare l'errore.", Microsoft.VisualBasic.MsgBoxStyle.OkOnly) ' Show message.
 
@@ -329,7 +331,7 @@ Err_Handler:
         dtrReader = commRef.ExecuteReader()
         dtrReader.Read()
         Numeroesito = dtrReader(0)
-        DataGridView1.Rows.Add(Numeroesito)
+        If Numeroesito > 0 Then DataGridView1.Rows.Add(Numeroesito)
         ' Four rows, one per rate slot, which RIGA below indexes as 0 to 3. DataGridView3 gets a
         ' single totals row.
         DataGridView2.Rows.Add(4)

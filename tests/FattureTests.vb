@@ -756,4 +756,27 @@ Public Class FattureTest
         Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.zDelFattura.DataGridView1.Rows(0).Cells(8).Value)))
     End Sub
 
+    ' A received invoice without lines loads with no error box, in the local file and on the
+    ' server, there also without its VAT-rates row (the default rates are shown).
+    <Fact>
+    Public Sub CancellaFatturaRicevuta_FatturaSenzaRighe()
+        Pronto()
+        Archivi()
+        FatturaR(1, "F-57", {})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.DelFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.DelFatturaR.TextBox20.Text))
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','F-57')")
+        Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & Server("SELECT max(ID) FROM FattureR") & ",'Ingrosso Fatture Spa','','','','','','Bergamo','','','','','R')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.zDelFatturaR, oggi.Year, oggi.Month, 1))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.zDelFatturaR.TextBox20.Text))
+    End Sub
+
 End Class
