@@ -299,9 +299,8 @@ errorHandler:
         myreader2 = objCommand2.ExecuteReader
         myreader2.Read()
         sc = myreader2(0)
-        ' Rows.Add with a count below 1 throws, so an invoice without lines ends in the handler
-        ' before DataGridView2 and DataGridView3 get their rows.
-        DataGridView1.Rows.Add(sc)
+        ' Rows.Add with a count below 1 throws, so an invoice without lines adds none.
+        If sc > 0 Then DataGridView1.Rows.Add(sc)
         ' One row per rate, in the order FIVA1 to FIVA4 that numiva uses below. DataGridView3
         ' holds the single grand-total row.
         DataGridView2.Rows.Add(4)
