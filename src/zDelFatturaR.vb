@@ -383,6 +383,8 @@ ErrorHandler:
         ' Normal completion also falls through to this label; Err.Number is then 0, so nothing is
         ' shown or logged.
         If Err.Number <> 0 Then
+            If Rd IsNot Nothing AndAlso Not Rd.IsClosed Then Rd.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
