@@ -37,8 +37,8 @@ Partial Public Class zDelFatturaR
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
 
         ' From here any runtime error jumps to CheckIntestazione and skips the rest of the
-        ' drawing and the page bookkeeping; CheckIntestazione closes what is still open.
-        ' HasMorePages then keeps whatever value it already had.
+        ' drawing and the page bookkeeping; CheckIntestazione closes what is still open and
+        ' resets the page state. HasMorePages then keeps whatever value it already had.
         On Error GoTo CheckIntestazione
         Dim sSQL As String
         Dim PrimaRiga As String
@@ -427,7 +427,7 @@ Partial Public Class zDelFatturaR
             e.Graphics.DrawString(TotImpo & Decim, FontNoBold, Brushes.Black, 90 - Int(DecimResto.ToString.Length) * 5 + decimalqta, 807)
 
             'Totale documento
-            TotaleDocumento = TotImpo - OMAGTOT + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            TotaleDocumento = TotImpo - OMAGTOT + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             DecimResto3 = If(TotaleDocumento.ToString.IndexOf(",") < 0, TotaleDocumento.ToString, TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleDocumento, ","), 1) = 1 Then
                 If TotaleDocumento.ToString.LastIndexOf(",") = TotaleDocumento.ToString.Length - 2 Then
@@ -561,6 +561,10 @@ CheckIntestazione:
         ' The normal path falls through to this label with Err.Number at zero, so only a jump from
         ' a failed step shows the message and writes the log.
         If Err.Number <> 0 Then
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String
             percorso = Application.StartupPath & "\Error.log"
