@@ -414,9 +414,9 @@ Partial Public Class DelFatturaR
             e.Graphics.DrawString(Totale & Psc2, font10, Brushes.Black, 90 - Int(TotaleImpS.ToString.Length) * 5 + Blank, 807) 'totoale fattura
 
 
-            ' Multiplying by 1 forces the three text fields to numbers. Non-numeric or empty text
+            ' Multiplying by 1 forces the three text fields to numbers. Non-numeric text
             ' raises and goes to the handler.
-            TotaleFatturaNC = (Totale - TotaleFatturaNC1) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            TotaleFatturaNC = (Totale - TotaleFatturaNC1) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             TotaleScontatoNC2 = If(TotaleFatturaNC.ToString.IndexOf(",") < 0, TotaleFatturaNC.ToString, TotaleFatturaNC.ToString.Substring(0, TotaleFatturaNC.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFatturaNC, ",")) = 1 Then
                 If TotaleFatturaNC.ToString.LastIndexOf(",") = TotaleFatturaNC.ToString.Length - 2 Then
@@ -531,6 +531,10 @@ ERR_Renamed:
         ' If the system generates an error, 
         ' an error message is displayed.
         If Err.Number <> 0 Then
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             ' The message is shown first, then one line is appended to Error.log in the startup
             ' folder. The date and time are written without zero padding.
             MsgBox("Unexpected error" & Err.Number.ToString() &
