@@ -436,10 +436,10 @@ Partial Public Class zDelRicevutaFiscale
             e.Graphics.DrawString(Totali & StrSql1, Carattere10, Brushes.Black, 90 - Int(Totali3.ToString.Length) * 5 + BOLLO, 807)
 
             Dim TOT6 As Double
-            ' Multiplying by 1 converts each charge box through the current culture. An empty or
+            ' Multiplying by 1 converts each charge box through the current culture. A
             ' non-numeric box raises an error and jumps to the handler. Example: 150 - 50 + 5 + 0
             ' + 2 = 107.
-            TOT6 = Totali - TOT5 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            TOT6 = Totali - TOT5 + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             Totali5 = If(TOT6.ToString.IndexOf(",") < 0, TOT6.ToString, TOT6.ToString.Substring(0, (TOT6.ToString.IndexOf(",") + 2)))
 
             If UBound(Split(TOT6, ",")) = 1 Then
@@ -573,5 +573,11 @@ lblError:
             ' Erl and description.
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+        Carattere7.Dispose()
+        Carattere10.Dispose()
+        Carattere11.Dispose()
+        Carattere2.Dispose()
+        Carattere3.Dispose()
+        Carattere4.Dispose()
     End Sub
 End Class
