@@ -482,9 +482,9 @@ Partial Public Class DelRicevutaFiscale
             End If
             e.Graphics.DrawString(TOTDOC & PuntElim, f10, Brushes.Black, 90 - (Int(PuntoElimI.ToString.Length) * 5) + Allineamento, 807)
 
-            ' The "* 1" turns each box's text into a number. An empty or non-numeric box raises an
+            ' The "* 1" turns each box's text into a number. A non-numeric box raises an
             ' error, which jumps to label11 and stops the last page at this point.
-            Dim RESTO As Double = (TOTDOC - TOTIVA) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            Dim RESTO As Double = (TOTDOC - TOTIVA) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             PuntoElimL = If(RESTO.ToString.IndexOf(",") < 0, RESTO.ToString, RESTO.ToString.Substring(0, RESTO.ToString.IndexOf(",") + 2))
             If Split(RESTO, ",").GetUpperBound(0) = 1 Then '1= presenza decimali
                 If RESTO.ToString.LastIndexOf(",") = RESTO.ToString.Length - 2 Then 'verifica presenza 1 decimale
@@ -626,7 +626,12 @@ label11:
             ' written without zero padding, for example 5/3/2024 Ora:9:7.
             File.AppendAllText(Application.StartupPath & "\" & "Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
-
+        f8.Dispose()
+        f10.Dispose()
+        f11.Dispose()
+        f12.Dispose()
+        f16.Dispose()
+        fitalic.Dispose()
     End Sub
 
 
