@@ -30,6 +30,7 @@ Partial Public Class DelRicevutaFiscale
                 NumPagine = CInt(Int(1 + (DataGridView1.Rows.Count / 20 - 0.01)))
             End If
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument2
             ' An empty name keeps the document's default printer.
@@ -69,6 +70,7 @@ Partial Public Class DelRicevutaFiscale
                 NumPagine = CInt(Int(1 + (NumeroRighe / RigheAssegnatePerPagina - 0.01)))
             End If
 
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument1
             If My.Forms.Principale.TextBox8.Text <> "" Then
