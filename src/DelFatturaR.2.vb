@@ -148,6 +148,7 @@ Fine:
                 ' / 20 never has a fraction below 0.05.
                 NumPagine = Int(1 + ((DataGridView1.Rows.Count / 20) - 0.01))
             End If
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument2
             ' A blank setting keeps the default printer.
@@ -182,6 +183,7 @@ Fine:
                 ' = 2 pages.
                 NumPagine = Int(1 + ((NumeroRighe / RigheAssegnatePerPagina) - 0.01))
             End If
+            If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
             PrintPreviewDialog1 = New PrintPreviewDialog()
             PrintPreviewDialog1.Document = PrintDocument1
             If Principale.TextBox8.Text <> "" Then
