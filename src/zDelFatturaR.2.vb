@@ -158,6 +158,7 @@ L0:
                     ' Int(1 + 1 - 0.01) = 1 page, 21 rows give Int(2.04) = 2, and 40 rows give 2.
                     NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
                 End If
+                If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
                 PrintPreviewDialog1 = New PrintPreviewDialog
                 PrintPreviewDialog1.Document = PrintDocument2
                 ' An empty setting leaves the system default printer in place.
@@ -194,6 +195,7 @@ L0:
 
                     NumPagine = Int(1 + (NumeroRighe / RigheAssegnatePerPagina - 0.01))
                 End If
+                If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
                 PrintPreviewDialog1 = New PrintPreviewDialog
                 PrintPreviewDialog1.Document = PrintDocument1
                 If Principale.TextBox8.Text <> "" Then
