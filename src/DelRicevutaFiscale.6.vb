@@ -352,7 +352,7 @@ Err_Handler:
         objDataReader.Read()
         CONTAMINUTI = objDataReader(0) 'RowCount
         'creo le righe per la griglia totlae
-        DataGridView1.Rows.Add(CONTAMINUTI)
+        If CONTAMINUTI > 0 Then DataGridView1.Rows.Add(CONTAMINUTI)
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
         objDataReader.Close()

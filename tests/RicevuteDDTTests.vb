@@ -474,4 +474,17 @@ Public Class RicevuteDDTTest
         Assert.Equal(1L, CLng(Server("SELECT count(*) FROM Operazioni WHERE Testo='Aggiunto l''Utente: Anna con il ruolo di Amministratore'")))
     End Sub
 
+    ' Cancella Ricevuta: a receipt without lines loads with its customer and no error box.
+    <Fact>
+    Public Sub CancellaRicevuta_SenzaRighe()
+        Pronto()
+        Archivi()
+        Ricevuta(1, "Ricevuto", "Primo", {})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.DelRicevutaFiscale, 1))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Ricevuto", Ui(Function() My.Forms.DelRicevutaFiscale.TextBox19.Text))
+    End Sub
+
 End Class
