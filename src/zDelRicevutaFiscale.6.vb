@@ -321,7 +321,7 @@ Err_Handler:
         quantirighefattura = dbc02.Item(0)
         ' One grid row per stored line, four VAT rows and one totals row are appended before
         ' filling.
-        DataGridView1.Rows.Add(quantirighefattura)
+        If quantirighefattura > 0 Then DataGridView1.Rows.Add(quantirighefattura)
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
         dbc02.Close()
