@@ -475,10 +475,10 @@ Partial Public Class zDelRicevutaFiscale
             End If
             e.Graphics.DrawString((STRINGA2) & Vir, font, Brushes.Black, 90 - Int(STRINGA5.ToString.Length) * 5 + Decimali, 807)
 
-            ' TextBox*1 forces numeric conversion of the three discount boxes. An empty or
+            ' TextBox*1 forces numeric conversion of the three discount boxes. A
             ' non-numeric box raises an error that jumps to L0, so the remaining totals are not
             ' drawn.
-            TOTNETTO = STRINGA2 - TimpMerce + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            TOTNETTO = STRINGA2 - TimpMerce + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             STRINGA4 = TagliaDecimali(TOTNETTO.ToString)
             If UBound(Split(TOTNETTO, ",")) = 1 Then
@@ -627,6 +627,10 @@ L0:
         font2.Dispose()
         font3.Dispose()
         If Err.Number <> 0 Then
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Else
