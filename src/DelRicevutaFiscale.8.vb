@@ -401,9 +401,9 @@ Partial Public Class DelRicevutaFiscale
                 Zeri = ",00"
             End If
             e.Graphics.DrawString(TotImponibili & Zeri, PrintDestinatario, Brushes.Black, (90 - (Int(Importo1.ToString.Length * 5)) + Scarto), 807)
-            ' Multiplying by 1 converts the text boxes to numbers. Empty or non-numeric text
+            ' Multiplying by 1 converts the text boxes to numbers. Non-numeric text
             ' raises an error and jumps to L0. Example: 122 - 22 + 5 + 0 + 0 = 105.
-            ImponibiliMerci = TotImponibili - TotIva + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ImponibiliMerci = TotImponibili - TotIva + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             Importo2 = TagliaDecimali(ImponibiliMerci.ToString)
             If UBound(Split(ImponibiliMerci, ",")) = 1 Then
                 If Importo2.LastIndexOf(",") = Importo2.Length - 2 Then
@@ -531,6 +531,10 @@ L0:
         PrintDitta.Dispose()
 
         If Err.Number <> 0 Then
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
                    "Contattare il Fornitore del Software per segnalare l'errore.")
             ' AppendAllText creates Error.log if it is missing. Day, month, hour and minute are
