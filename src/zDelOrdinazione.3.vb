@@ -405,10 +405,10 @@ Partial Class zDelOrdinazione
             End If
             e.Graphics.DrawString(TotaleF & tipo_carat, titleFont1, Brushes.Black, 90 - (Int(ARROT.ToString.Length) * 5) + Offset1, 807)
 
-            ' Multiplying Text by 1 converts it to a number with the current culture. Empty or
-            ' non-numeric text throws and goes to uscita. For example, 500 - 50 + 10 + 0 + 5 =
+            ' Multiplying Text by 1 converts it to a number with the current culture.
+            ' Non-numeric text throws and goes to uscita. For example, 500 - 50 + 10 + 0 + 5 =
             ' 465.
-            FINALE = TotaleF - TOTALE_IMPOSTA + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            FINALE = TotaleF - TOTALE_IMPOSTA + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             ARROTD = If(FINALE.ToString.IndexOf(",") < 0, FINALE.ToString, FINALE.ToString.Substring(0, FINALE.ToString.IndexOf(",") + 2))
             If UBound(Split(FINALE, ",")) = 1 Then
                 If FINALE.ToString.LastIndexOf(",") = FINALE.ToString.Length - 2 Then
@@ -528,8 +528,6 @@ Partial Class zDelOrdinazione
         ' The connection is closed only when the page finishes without an error.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
-        Exit Sub
-
 uscita:
         If Err.Number <> 0 Then
             If Dbread4 IsNot Nothing AndAlso Not Dbread4.IsClosed Then Dbread4.Close()
@@ -539,6 +537,12 @@ uscita:
             ' The date and time are built from unpadded parts, so 9:07 is logged as "9:7".
             System.IO.File.AppendAllText(file_err, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If
+        titleFont.Dispose()
+        titleFont1.Dispose()
+        titleFont2.Dispose()
+        titleFont3.Dispose()
+        titleFont6.Dispose()
+        titleFont8.Dispose()
     End Sub
 #End Region
 
