@@ -79,10 +79,15 @@ errHandler:
     End Sub
     ''' <summary>
     ''' The first line whose Cells(6) is "0" sets ARTIVA to 1, shows the extra controls and ends the
-    ''' scan. Otherwise the last row checked leaves ARTIVA at 0. With no rows the loop body never
-    ''' runs, so ARTIVA and the controls keep their previous state.
+    ''' scan. Otherwise, and with no rows, ARTIVA stays 0 and the extra controls stay hidden.
     ''' </summary>
     Private Sub controlloartiva()
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For rowindexer As Integer = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Rows(rowindexer).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -191,6 +196,8 @@ errHandler:
         End If
 errHandler:
         If Err.Number <> 0 Then
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & _
                 vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path As String = Application.StartupPath & "\" & "Error.log"
