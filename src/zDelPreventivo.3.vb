@@ -93,7 +93,13 @@ errore:
         Dim r As Integer
         ' It stops at the first line whose column 6 is "0", so a single such line sets ARTIVA to
         ' 1. Only when no line matches does the last pass leave ARTIVA at 0. With no lines, ARTIVA
-        ' and the controls stay as they were.
+        ' stays 0 and the controls stay hidden.
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For r = 0 To Me.DataGridView1.RowCount - 1
             If Me.DataGridView1.Rows(r).Cells(6).Value = "0" Then
                 ''controllo se è rilevazione ai fini IVA
