@@ -240,13 +240,14 @@ Partial Public Class zDelPreventivo
                     ' current culture writing doubles with a comma decimal separator. The
                     ' truncated string above is used only to size the x shift.
                     If UBound(Split(DTotI1IVA, ",")) = 1 Then
-                        If DTotI1a.LastIndexOf(",") = DTotI1a.Length() - 2 Then
+                        If DTotI1IVA.ToString().LastIndexOf(",") = DTotI1IVA.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf DTotI1a.LastIndexOf(",") = DTotI1a.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -264,13 +265,14 @@ Partial Public Class zDelPreventivo
                     ' calcolo i decimali per iva 2 -----------------------------------------------------------------------------------
                     DTotI2a = DTotI2IVA.ToString().Substring(0, DTotI2IVA.ToString().IndexOf(",") + 2)
                     If UBound(Split(DTotI2IVA, ",")) = 1 Then
-                        If DTotI2a.LastIndexOf(",") = DTotI2a.Length() - 2 Then
+                        If DTotI2IVA.ToString().LastIndexOf(",") = DTotI2IVA.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf DTotI2a.LastIndexOf(",") = DTotI2a.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -285,13 +287,14 @@ Partial Public Class zDelPreventivo
                     TvalI2 = Math.Round(TvalI2, 2, MidpointRounding.AwayFromZero)
                     TtvIX = TvalI2.ToString().Substring(0, TvalI2.ToString().IndexOf(",") + 2)
                     If UBound(Split(TvalI2, ",")) = 1 Then
-                        If TtvIX.LastIndexOf(",") = TtvIX.Length() - 2 Then
+                        If TvalI2.ToString().LastIndexOf(",") = TvalI2.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf TtvIX.LastIndexOf(",") = TtvIX.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -305,13 +308,14 @@ Partial Public Class zDelPreventivo
                     ' calcolo i decimali per iva 3 -----------------------------------------------------------------------------------
                     DTotI3a = DTotI3IVA.ToString().Substring(0, DTotI3IVA.ToString().IndexOf(",") + 2)
                     If UBound(Split(DTotI3IVA, ",")) = 1 Then
-                        If DTotI3a.LastIndexOf(",") = DTotI3a.Length() - 2 Then
+                        If DTotI3IVA.ToString().LastIndexOf(",") = DTotI3IVA.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf DTotI3a.LastIndexOf(",") = DTotI3a.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -324,13 +328,14 @@ Partial Public Class zDelPreventivo
                     TvalI3 = Math.Round(TvalI3, 2, MidpointRounding.AwayFromZero)
                     TtvIX = TvalI3.ToString().Substring(0, TvalI3.ToString().IndexOf(",") + 2)
                     If UBound(Split(TvalI3, ",")) = 1 Then
-                        If TtvIX.LastIndexOf(",") = TtvIX.Length() - 2 Then
+                        If TvalI3.ToString().LastIndexOf(",") = TvalI3.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf TtvIX.LastIndexOf(",") = TtvIX.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -342,13 +347,14 @@ Partial Public Class zDelPreventivo
                     ' calcolo i decimali per iva 4-----------------------------------------------------------------------------------
                     TTTotI4a = DTotI4IVA.ToString().Substring(0, DTotI4IVA.ToString().IndexOf(",") + 2)
                     If UBound(Split(TTTotI4a, ",")) = 1 Then
-                        If TTTotI4a.LastIndexOf(",") = TTTotI4a.Length() - 2 Then
+                        If DTotI4IVA.ToString().LastIndexOf(",") = DTotI4IVA.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf TTTotI4a.LastIndexOf(",") = TTTotI4a.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -361,13 +367,14 @@ Partial Public Class zDelPreventivo
                     TvalI4 = Math.Round(TvalI4, 2, MidpointRounding.AwayFromZero)
                     TtvIX = TvalI4.ToString().Substring(0, TvalI4.ToString().IndexOf(",") + 2)
                     If UBound(Split(TvalI4, ",")) = 1 Then
-                        If TtvIX.LastIndexOf(",") = TtvIX.Length() - 2 Then
+                        If TvalI4.ToString().LastIndexOf(",") = TvalI4.ToString().Length() - 2 Then
                             spazio = 10
                             f = "0"
                         ElseIf TtvIX.LastIndexOf(",") = TtvIX.Length() - 1 Then
                             spazio = 20
                             f = "00"
                         Else
+                            spazio = 10
                             f = ""
                         End If
                     Else
@@ -389,13 +396,14 @@ Partial Public Class zDelPreventivo
             Tot = TotI1 + TotI2 + TotI3 + TotI4
             TotGeneraIVA1 = Tot.ToString().Substring(0, Tot.ToString().IndexOf(",") + 2)
             If UBound(Split(Tot, ",")) = 1 Then
-                If TotGeneraIVA1.LastIndexOf(",") = TotGeneraIVA1.Length() - 2 Then
+                If Tot.ToString().LastIndexOf(",") = Tot.ToString().Length() - 2 Then
                     spazio = 10
                     f = "0"
                 ElseIf TotGeneraIVA1.LastIndexOf(",") = TotGeneraIVA1.Length() - 1 Then
                     spazio = 20
                     f = "00"
                 Else
+                    spazio = 10
                     f = ""
                 End If
             Else
@@ -408,13 +416,14 @@ Partial Public Class zDelPreventivo
             TotGen = DTotI1IVA + DTotI2IVA + DTotI3IVA + DTotI4IVA   ' totale generale iva inclusa
             TotGeneraIVA = TotGen.ToString().Substring(0, TotGen.ToString().IndexOf(",") + 2)
             If UBound(Split(TotGen, ",")) = 1 Then
-                If TotGeneraIVA.LastIndexOf(",") = TotGeneraIVA.Length() - 2 Then
+                If TotGen.ToString().LastIndexOf(",") = TotGen.ToString().Length() - 2 Then
                     spazio = 10
                     f = "0"
                 ElseIf TotGeneraIVA.LastIndexOf(",") = TotGeneraIVA.Length() - 1 Then
                     spazio = 20
                     f = "00"
                 Else
+                    spazio = 10
                     f = ""
                 End If
             Else
@@ -424,18 +433,19 @@ Partial Public Class zDelPreventivo
             e.Graphics.DrawString(TotGen & f, Fonttesto1, Brushes.Black, 90 - (Int(TotGeneraIVA.ToString().Length) * 5) + spazio, 807)    '(iva inclusa)
 
 
-            ' Multiplying each text field by 1 forces a numeric conversion of its text. An empty
-            ' or non-numeric field raises an error, and the totals on this page are not finished.
-            ScI1 = (TotGen - Tot) + ((TextBox15.Text) * 1) + ((TextBox16.Text) * 1) + ((TextBox17.Text) * 1)
+            ' Multiplying each text field by 1 forces a numeric conversion of its text. A
+            ' non-numeric field raises an error, and the totals on this page are not finished.
+            ScI1 = (TotGen - Tot) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             TTotGeneraIVA1 = ScI1.ToString().Substring(0, ScI1.ToString().IndexOf(",") + 2)
             If UBound(Split(ScI1, ",")) = 1 Then
-                If TTotGeneraIVA1.LastIndexOf(",") = TTotGeneraIVA1.Length() - 2 Then
+                If ScI1.ToString().LastIndexOf(",") = ScI1.ToString().Length() - 2 Then
                     spazio = 10
                     f = "0"
                 ElseIf TTotGeneraIVA1.LastIndexOf(",") = TTotGeneraIVA1.Length() - 1 Then
                     spazio = 20
                     f = "00"
                 Else
+                    spazio = 10
                     f = ""
                 End If
             Else
@@ -448,13 +458,14 @@ Partial Public Class zDelPreventivo
             TotIVA = DTotI1 + TvalI2 + TvalI3 + TvalI4
             TTotGeneraIVA = TotIVA.ToString().Substring(0, TotIVA.ToString().IndexOf(",") + 2)
             If UBound(Split(TotIVA, ",")) = 1 Then
-                If TTotGeneraIVA.LastIndexOf(",") = TTotGeneraIVA.Length() - 2 Then
+                If TotIVA.ToString().LastIndexOf(",") = TotIVA.ToString().Length() - 2 Then
                     spazio = 10
                     f = "0"
                 ElseIf TTotGeneraIVA.LastIndexOf(",") = TTotGeneraIVA.Length() - 1 Then
                     spazio = 20
                     f = "00"
                 Else
+                    spazio = 10
                     f = ""
                 End If
             Else
