@@ -236,13 +236,14 @@ Partial Public Class DelOrdinazione
                     ' depend on the current culture writing a comma as the decimal separator.
                     Temp = CStr(TotFIVA1.ToString.Substring(0, TotFIVA1.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotFIVA1, ",")) = 1 Then
-                        If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                        If TotFIVA1.ToString.LastIndexOf(",") = TotFIVA1.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -260,13 +261,14 @@ Partial Public Class DelOrdinazione
 
                     Temp = CStr(TotFIVA2.ToString.Substring(0, TotFIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotFIVA2, ",")) = 1 Then
-                        If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                        If TotFIVA2.ToString.LastIndexOf(",") = TotFIVA2.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -282,13 +284,14 @@ Partial Public Class DelOrdinazione
                     TotScta = System.Math.Round(TotScta, 2, System.MidpointRounding.AwayFromZero)
                     Dim TempScta = CStr(TotScta.ToString.Substring(0, TotScta.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotScta, ",")) = 1 Then
-                        If TempScta.LastIndexOf(",") = TempScta.Length - 2 Then
+                        If TotScta.ToString.LastIndexOf(",") = TotScta.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf TempScta.LastIndexOf(",") = TempScta.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -299,13 +302,14 @@ Partial Public Class DelOrdinazione
 
                     Temp = CStr(TotFIVA3.ToString.Substring(0, TotFIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotFIVA3, ",")) = 1 Then
-                        If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                        If TotFIVA3.ToString.LastIndexOf(",") = TotFIVA3.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -318,13 +322,14 @@ Partial Public Class DelOrdinazione
                     TotIva = System.Math.Round(TotIva, 2, System.MidpointRounding.AwayFromZero)
                     Dim TempIva = CStr(TotIva.ToString.Substring(0, TotIva.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotIva, ",")) = 1 Then
-                        If TempIva.LastIndexOf(",") = TempIva.Length - 2 Then
+                        If TotIva.ToString.LastIndexOf(",") = TotIva.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf TempIva.LastIndexOf(",") = TempIva.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -335,13 +340,14 @@ Partial Public Class DelOrdinazione
 
                     Temp = CStr(TotFIVA4.ToString.Substring(0, TotFIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(Temp, ",")) = 1 Then
-                        If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                        If TotFIVA4.ToString.LastIndexOf(",") = TotFIVA4.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -354,13 +360,14 @@ Partial Public Class DelOrdinazione
                     Reso = System.Math.Round(Reso, 2, System.MidpointRounding.AwayFromZero)
                     Dim TempReso = CStr(Reso.ToString.Substring(0, Reso.ToString.IndexOf(",") + 2))
                     If UBound(Split(Reso, ",")) = 1 Then
-                        If TempReso.LastIndexOf(",") = TempReso.Length - 2 Then
+                        If Reso.ToString.LastIndexOf(",") = Reso.ToString.Length - 2 Then
                             Scta = 10
                             Test2 = "0"
                         ElseIf TempReso.LastIndexOf(",") = TempReso.Length - 1 Then
                             Scta = 20
                             Test2 = "00"
                         Else
+                            Scta = 10
                             Test2 = ""
                         End If
                     Else
@@ -379,13 +386,14 @@ Partial Public Class DelOrdinazione
             ' whose rate matched FIVA1 to FIVA4.
             Temp = CStr(TotTot.ToString.Substring(0, TotTot.ToString.IndexOf(",") + 2))
             If UBound(Split(TotTot, ",")) = 1 Then
-                If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                If TotTot.ToString.LastIndexOf(",") = TotTot.ToString.Length - 2 Then
                     Scta = 10
                     Test2 = "0"
                 ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                     Scta = 20
                     Test2 = "00"
                 Else
+                    Scta = 10
                     Test2 = ""
                 End If
             Else
@@ -400,13 +408,14 @@ Partial Public Class DelOrdinazione
             Imponibile = TotFIVA1 + TotFIVA2 + TotFIVA3 + TotFIVA4
             Temp = CStr(Imponibile.ToString.Substring(0, Imponibile.ToString.IndexOf(",") + 2))
             If UBound(Split(Imponibile, ",")) = 1 Then
-                If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                If Imponibile.ToString.LastIndexOf(",") = Imponibile.ToString.Length - 2 Then
                     Scta = 10
                     Test2 = "0"
                 ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                     Scta = 20
                     Test2 = "00"
                 Else
+                    Scta = 10
                     Test2 = ""
                 End If
             Else
@@ -418,18 +427,19 @@ Partial Public Class DelOrdinazione
             ' Totale con sconti e maggiorazioni
             Dim TotParz As Double
             ' Each text box is turned into a number by multiplying by 1 under the current culture.
-            ' An empty or non-numeric box raises an error and jumps to L0, so nothing below it
+            ' A non-numeric box raises an error and jumps to L0, so nothing below it
             ' prints.
-            TotParz = Imponibile - TotTot + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            TotParz = Imponibile - TotTot + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             Test3 = CStr(TotParz.ToString.Substring(0, TotParz.ToString.IndexOf(",") + 2))
             If UBound(Split(TotParz, ",")) = 1 Then
-                If Test3.LastIndexOf(",") = Test3.Length - 2 Then
+                If TotParz.ToString.LastIndexOf(",") = TotParz.ToString.Length - 2 Then
                     Scta = 10
                     Test2 = "0"
                 ElseIf Test3.LastIndexOf(",") = Test3.Length - 1 Then
                     Scta = 20
                     Test2 = "00"
                 Else
+                    Scta = 10
                     Test2 = ""
                 End If
             Else
@@ -442,13 +452,14 @@ Partial Public Class DelOrdinazione
             TotImpSc = IvaFIVA1 + TotScta + TotIva + Reso
             Temp = CStr(TotImpSc.ToString.Substring(0, TotImpSc.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImpSc, ",")) = 1 Then
-                If Temp.LastIndexOf(",") = Temp.Length - 2 Then
+                If TotImpSc.ToString.LastIndexOf(",") = TotImpSc.ToString.Length - 2 Then
                     Scta = 10
                     Test2 = "0"
                 ElseIf Temp.LastIndexOf(",") = Temp.Length - 1 Then
                     Scta = 20
                     Test2 = "00"
                 Else
+                    Scta = 10
                     Test2 = ""
                 End If
             Else
@@ -542,6 +553,12 @@ Partial Public Class DelOrdinazione
 L0:
         ' Normal execution also falls through into this label. Err.Number is 0 then, so only a
         ' real error reaches the message box and the log.
+        myfontIntest.Dispose()
+        myfontArt.Dispose()
+        myfontTot.Dispose()
+        myfontRagSoc.Dispose()
+        myfontTitolo.Dispose()
+        myfontScta.Dispose()
         If Err.Number = 0 Then
             Exit Sub
         End If
