@@ -91,10 +91,15 @@ Message:
 
     ''' <summary>
     ''' The loop stops at the first line whose cell 6 is "0", so ARTIVA is 1 if any line has it.
-    ''' Otherwise each pass resets it to 0. With no lines the loop never runs, and ARTIVA and the
-    ''' controls keep their previous state.
+    ''' Otherwise, and with no lines, ARTIVA stays 0 and the controls stay hidden.
     ''' </summary>
     Private Sub controlloartiva()
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
 
         For i As Integer = 0 To DataGridView1.RowCount - 1
 
