@@ -102,12 +102,17 @@ L0:
 
     ''' <summary>
     ''' The loop stops at the first row whose cell 6 is "0", leaving ARTIVA at 1 and the extra
-    ''' fields shown. Otherwise the last row leaves them hidden. With no rows the loop body never
-    ''' runs, so the previous state stays.
+    ''' fields shown. Otherwise, and with no rows, they stay hidden.
     ''' </summary>
     Private Sub controlloartiva()
         ''controllo se ce una riga senza iva, se unica la passo in automatico alla casella di testo se no prendo quella con il combobox
         Dim i As Integer
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For i = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Rows(i).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -401,12 +406,12 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' It is TextBox12, not the clicked box, that is emptied when it shows "0,00".
+    ''' The clicked box is emptied when it shows "0,00".
     ''' </summary>
     Private Sub TextBox15_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox15.MouseClick
         ''cancello eventuali 0,00
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox15.Text = "0,00" Then
+            TextBox15.Text = ""
         End If
     End Sub
 
@@ -418,8 +423,8 @@ L0:
 
     Private Sub TextBox16_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox16.MouseClick
         ''cancello eventuali 0,00
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox16.Text = "0,00" Then
+            TextBox16.Text = ""
         End If
     End Sub
 
@@ -431,8 +436,8 @@ L0:
 
     Private Sub TextBox17_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TextBox17.MouseClick
         ''cancello eventuali 0,00
-        If TextBox12.Text = "0,00" Then
-            TextBox12.Text = ""
+        If TextBox17.Text = "0,00" Then
+            TextBox17.Text = ""
         End If
     End Sub
 
