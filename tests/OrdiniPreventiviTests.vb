@@ -701,4 +701,44 @@ Public Class OrdiniPreventiviTest
                                 End Function))
     End Sub
 
+    ' Cancella Preventivo: once the only exempt line is deleted the exemption fields hide again, and
+    ' a click into a cost box empties that box, not the price of the line being typed.
+    <Fact>
+    Public Sub DelPreventivo_UltimaRigaEsenteTolta_ClicSuUnCosto()
+        Pronto()
+        DatiLocali()
+        PreventivoLocale()
+        Esegui("DELETE FROM ContenutoPreventivo WHERE CODICE='TRAP01'")
+        Esegui("UPDATE ContenutoPreventivo SET AliquotaIVA=0 WHERE CODICE='VITE10'")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
+        Dim premi = Sub(f As DelPreventivo, b As MouseButtons)
+                        f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                            Invoke(f, {f.DataGridView1, New MouseEventArgs(b, 1, 5, 5, 0)})
+                    End Sub
+        Ui(Sub()
+               Dim f = My.Forms.DelPreventivo
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(0)
+               premi(f, MouseButtons.Left)
+               Assert.True(f.ComboBox6.Visible)
+           End Sub)
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.DelPreventivo
+               premi(f, MouseButtons.Right)
+               Assert.Equal(0, f.DataGridView1.Rows.Count)
+               Assert.False(f.ComboBox6.Visible)
+               Assert.False(f.TextBox13.Visible)
+               For Each t In {f.TextBox15, f.TextBox16, f.TextBox17}
+                   f.TextBox12.Text = "2,50"
+                   t.Text = "0,00"
+                   f.GetType().GetMethod(t.Name & "_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {t, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                   Assert.Equal("", t.Text)
+                   Assert.Equal("2,50", f.TextBox12.Text)
+               Next
+               f.Close()
+           End Sub)
+    End Sub
+
 End Class
