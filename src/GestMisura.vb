@@ -72,6 +72,9 @@ Err_Handler:
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Day, month, hour and minute are not zero-padded, so 9:07 is written as "9:7".
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If datareader1 IsNot Nothing AndAlso Not datareader1.IsClosed Then datareader1.Close()
+            If datareader IsNot Nothing AndAlso Not datareader.IsClosed Then datareader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             Exit Sub
         Else
         End If
