@@ -100,11 +100,9 @@ Partial Public Class Marketing
             Mcf = massimo 'massimo campo 10
         Catch ex As Exception
         End Try
-        Dim stringamassimo As String = (Mcf / 10).ToString
-        ' Band width: strip the comma from Mcf/10, take its length L, and compute 10^(L-1)*2L. For
-        ' example, Mcf 250 gives "25", so L is 2 and fine is 10*4 = 40. Mcf 255 gives "25,5",
-        ' stripped to "255", so L is 3 and fine is 100*6 = 600. Only a comma separator is removed,
-        ' so with a point separator the point counts towards L.
+        Dim stringamassimo As String = Int(Mcf / 10).ToString
+        ' Band width: take the digit count L of the whole part of Mcf/10 and compute 10^(L-1)*2L.
+        ' For example, Mcf 250 or 255 gives "25", so L is 2 and fine is 10*4 = 40.
         fine = (10 ^ stringamassimo.Replace(",", "").Length / 10) * (stringamassimo.Replace(",", "").Length * 2)
         step2 = Int(fine)
         emme = step2 / 9
