@@ -445,6 +445,9 @@ Partial Public Class Marketing
 errHandler:
         If Err.Number = 0 Then
         ElseIf Err.Number <> 0 Then
+            If Lettore IsNot Nothing AndAlso Not Lettore.IsClosed Then Lettore.Close()
+            If Lettore1 IsNot Nothing AndAlso Not Lettore1.IsClosed Then Lettore1.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' The log entry is appended to Error.log in the startup folder. The date and time
             ' parts are not zero-padded, for example "5/3/2024 Ora:9:7".
