@@ -307,6 +307,20 @@ Public Class ServerTest
         Assert.True(Ui(Function() My.Forms.zLettere.Visible))
         Assert.Equal(CStr(id), Ui(Function() My.Forms.zLettere.TextBox1.Text))
         Assert.Equal("Neri Ugo" & vbNewLine & "Via Roma N°3 CAP 40100" & vbNewLine & "Bologna (BO)", Ui(Function() My.Forms.zLettere.TextBox4.Text))
+        ' A text ending with a line break keeps its last words in the rows that Anteprima prints.
+        Assert.Equal({"Gentile cliente,", "grazie per l'acquisto."}, Ui(Function()
+                                                                             Dim l = My.Forms.zLettere
+                                                                             l.TextBox3.Text = "Gentile cliente," & vbCrLf & "grazie per l'acquisto." & vbCrLf
+                                                                             l.GetType().GetMethod("PreparaRighe", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(l, Nothing)
+                                                                             Return l.DataGridView3.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                                                                         End Function))
+        ' A customer removed meanwhile: the blank recipient lines go to the recipient, the subject stays empty.
+        Ui(Sub() My.Forms.zLettere.Close())
+        Server("DELETE FROM Anagrafica WHERE ID=" & id)
+        Ui(Sub() My.Forms.zSchedaCliente.Button20.PerformClick())
+        Assert.Contains("I dati del cliente sono stati rimossi dal Database!!!", Messaggi())
+        Assert.Equal("", Ui(Function() My.Forms.zLettere.TextBox2.Text))
+        Assert.NotEqual("", Ui(Function() My.Forms.zLettere.TextBox4.Text))
     End Sub
 
     ' Cancella DDT (zDelDDT) on a DDT whose only line is exempt: once a right click removes it, no
@@ -337,6 +351,36 @@ Public Class ServerTest
         Assert.Equal(0, Ui(Function() My.Forms.zDelDDT.DataGridView1.Rows.Count))
         Assert.True(Ui(Function() My.Forms.zDelDDT.ComboBox6.Enabled))
         Ui(Sub() My.Forms.zDelDDT.Close())
+    End Sub
+
+    ' Statistiche vendite (zMarketing) with two goods of one category, one in warehouse 3: price
+    ' bands follow a top price with decimals, each line of the category names its warehouse, and the
+    ' stock between two dates is computed.
+    <Fact>
+    Public Sub zMarketing_CategoriaInDueMagazziniEFasceDiPrezzo()
+        ModoServer()
+        Server("INSERT INTO Magazzino (ID,Nome) VALUES (2,'Secondo'),(3,'Deposito')")
+        Carica("8001234567989", "PE10", "Penna", 4)
+        Carica("8001234567996", "MA20", "Matita", 6)
+        ' Their rows of Table20: Penna at 3,00 in the main warehouse, Matita at 9,50 in warehouse 3.
+        Server("INSERT INTO Table20 (CODICE,CampoA1,CampoA3,CampoA6,CampoA11,CampoV1,CampoV2,CampoN1,CampoN2) SELECT ID,CODBAR,'Penna','Cancelleria','','1,50','3,00',4,1 FROM Merce WHERE CODBAR='8001234567989'")
+        Server("INSERT INTO Table20 (CODICE,CampoA1,CampoA3,CampoA6,CampoA11,CampoV1,CampoV2,CampoN1,CampoN2) SELECT ID,CODBAR,'Matita','Cancelleria','','1,50','9,50',6,3 FROM Merce WHERE CODBAR='8001234567996'")
+        Ui(Sub() My.Forms.Principale.StatisticheVenditeToolStripMenuItem.PerformClick())
+        Messaggi()
+        ' A top price of 9,50 gives bands of 1, one for each product.
+        Ui(Sub() Voce(My.Forms.zMarketing.ComboBox1, "*Tutti*"))
+        Assert.Equal({"3 - 3 4", "9 - 9 6"}, Ui(Function() My.Forms.zMarketing.DataGridView4.Rows.Cast(Of DataGridViewRow)().
+                                                   Where(Function(r) CDbl(r.Cells(3).Value) > 0).Select(Function(r) CStr(r.Cells(1).Value) & " " & CStr(r.Cells(3).Value)).ToArray()))
+        Dim righe = Function() Ui(Function() My.Forms.zMarketing.DataGridView3.Rows.Cast(Of DataGridViewRow)().
+                                      Select(Function(r) CStr(r.Cells(2).Value) & " " & CStr(r.Cells(4).Value) & " " & CStr(r.Cells(5).Value)).OrderBy(Function(x) x).ToArray())
+        Ui(Sub() Voce(My.Forms.zMarketing.ComboBox2, "Cancelleria"))
+        Assert.Equal({"Matita 6 Deposito", "Penna 4 Magazzino"}, righe())
+        Ui(Sub()
+               My.Forms.zMarketing.DateTimePicker2.Value = Date.Today.AddDays(1)
+               My.Forms.zMarketing.CheckBox1.Checked = True
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal({"Matita 6 Deposito", "Penna 4 Magazzino"}, righe())
     End Sub
 
 End Class
