@@ -3,8 +3,12 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zInsDDT
     Inherits Form
 
+    ' Set by emettifattura: True only when the note was saved.
+    Private Emesso As Boolean
+
     Private Sub emettifattura()
         On Error GoTo errore
+        Emesso = False
 
         Dim Conta, Numero As Integer
         Dim ALQ As Double
@@ -308,12 +312,14 @@ Partial Public Class zInsDDT
 
         ' Reached only on success, so after an error Immediata keeps the value the caller set.
         Immediata = 0
+        Emesso = True
 
         Exit Sub
 ' Any error skips the remaining inserts, and rows already inserted before it are not undone here.
 errore:
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
         File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        If Me.objConnection.State = ConnectionState.Open Then objConnection.Close()
 
     End Sub
 
@@ -375,14 +381,16 @@ errore:
         ' And binds tighter than Or, so the check needs at least one row, a payment choice, and
         ' either TextBox20 or both TextBox19 and TextBox21 filled.
         If DataGridView1.RowCount > 0 And (TextBox20.Text <> "" Or TextBox19.Text <> "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
-            ' emettifattura handles its own errors and returns normally, so the confirmation,
-            ' print offer and form reset still follow a failed save.
+            ' emettifattura handles its own errors and returns normally; the confirmation, print
+            ' offer and form reset follow only a save that went through.
             emettifattura()
-            MsgBox("DDT emesso")
-            richiedistampa()
-            cancellatutto()
-            riempicomboclienti()
-            numerofattura()
+            If Emesso Then
+                MsgBox("DDT emesso")
+                richiedistampa()
+                cancellatutto()
+                riempicomboclienti()
+                numerofattura()
+            End If
 
         Else
             MsgBox("Dati insufficienti per emettere il DDT!!!", MsgBoxStyle.Critical)
