@@ -155,7 +155,7 @@ MyErrorHandler:
 
         ' Only a right click deletes, and only when there are lines.
         If e.Button = Windows.Forms.MouseButtons.Right And DataGridView1.Rows.Count > 0 Then
-            If MsgBox("Eliminare la riga selezionata? " & vbCrLf & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            If MsgBox("Eliminare la riga selezionata? " & vbCrLf & "Descrizione: " & DataGridView1.CurrentRow.Cells(3).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Dim i As Integer
                 Dim intPosit As Integer = 0
                 Dim PercentualeIVA As Integer
@@ -212,9 +212,14 @@ MyErrorHandler:
 
     Private Sub controlloartiva()
         Dim i As Integer = 0
-        ' ARTIVA ends as 1 if any line holds rate 0; otherwise the last line checked leaves it at
-        ' 0. With no lines the loop body never runs, and ARTIVA and the controls keep their
-        ' previous state.
+        ' ARTIVA ends as 1 if any line holds rate 0; otherwise, and with no lines, it is 0 and
+        ' the exemption controls are hidden.
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = 0
+        TextBox13.Visible = 0
+        Label17.Visible = 0
+        Label18.Visible = 0
         For indice As Integer = i To DataGridView1.RowCount - 1
             ' Cell 6 may hold the Integer 0 stored for exempt lines. The late-bound comparison
             ' with "0" is numeric, so that value matches too.
@@ -324,6 +329,7 @@ MyErrorHandler:
 
 MyErrorHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitori del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\" & "Error.log", (DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf))
         End If
@@ -331,6 +337,8 @@ MyErrorHandler:
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         emettifattura()
+        ' A failed save has shown its error; nothing below follows it.
+        If Not Emesso Then Exit Sub
         MsgBox("DDT emesso")
 
         richiedistampa()
