@@ -3,6 +3,9 @@ Partial Public Class zInsDDT
 
     Friend WithEvents Button2 As System.Windows.Forms.Button
 
+    ' Set by modificariga when the row could not be changed.
+    Private rigaErrore As Boolean
+
 
 
 #Region " START "
@@ -32,6 +35,7 @@ Partial Public Class zInsDDT
         End If
 
         modificariga()
+        If rigaErrore Then Exit Sub
 
         ' Called only after modificariga has rewritten the row.
         aggiornatotali(DataGridView1.CurrentRow.Index)
@@ -47,7 +51,11 @@ Partial Public Class zInsDDT
     Private Sub modificariga()
 
         Dim aliquotaIVA As Integer
+        rigaErrore = False
         On Error GoTo ERR01
+        ' Quantity and discount are converted before anything changes, so text that is not a
+        ' number stops here and leaves the row and the totals as they were.
+        Dim quantitaRiga As Double = TextBox10.Text, scontoRiga As Double = TextBox14.Text
         ' The line's old amounts come off the totals of its old rate before the line changes;
         ' aggiornatotali then adds the changed line.
         Dim vecchia As Integer = 0
@@ -165,6 +173,7 @@ ERR01:
         ' This block is reached on success too. Err.Number is then 0, so nothing is shown or
         ' logged.
         If Err.Number <> Nothing Then
+            rigaErrore = True
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             ' An exception while writing the log is not handled by this method.
             IO.File.AppendAllText(String.Concat(Application.StartupPath, "\Error.log"), Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
