@@ -326,9 +326,9 @@ Partial Public Class zInsDDT
                 decimali2 = ",00"
             End If
             e.Graphics.DrawString(SommaTotali & decimali2, NormalFont, Brushes.Black, 90 - Int(TotaleESE.ToString.Length) * 5 + decimali, 807)
-            ' Multiplying by 1 converts the text boxes to numbers. Empty or non-numeric text
-            ' raises an error and jumps to Errore1, so the remaining totals are not printed.
-            TotaleTotale = SommaTotali - IMPONIBILETOTALE + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ' An empty box counts as 0. Non-numeric text raises an error and jumps to Errore1, so
+            ' the remaining totals are not printed.
+            TotaleTotale = SommaTotali - IMPONIBILETOTALE + (If(TextBox15.Text.Trim() = "", 0, CDbl(TextBox15.Text)) * 1) + (If(TextBox16.Text.Trim() = "", 0, CDbl(TextBox16.Text)) * 1) + (If(TextBox17.Text.Trim() = "", 0, CDbl(TextBox17.Text)) * 1)
             TotaleImpo = If(TotaleTotale.ToString.IndexOf(",") < 0, TotaleTotale.ToString, TotaleTotale.ToString.Substring(0, TotaleTotale.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleTotale, ",")) = 1 Then
                 decimali = 20
