@@ -381,7 +381,7 @@ Partial Public Class zModDDT
 
             'STAMPA TOTALE 
 
-            TOT = ((TI) - posdue + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
+            TOT = ((TI) - posdue + (If(TextBox15.Text.Trim() = "", 0, CDbl(TextBox15.Text)) * 1) + (If(TextBox16.Text.Trim() = "", 0, CDbl(TextBox16.Text)) * 1) + (If(TextBox17.Text.Trim() = "", 0, CDbl(TextBox17.Text)) * 1))
 
             ImportoTO = If(TOT.ToString.IndexOf(",") < 0, TOT.ToString, TOT.ToString.Substring(0, TOT.ToString.IndexOf(",") + 2))
             If UBound(Split(TOT, ",")) = 1 Then
