@@ -4,6 +4,8 @@ Partial Public Class zModDDT
     Inherits System.Windows.Forms.Form
 
     Private GIORNO As Integer
+    ' Set by emettifattura: True only when the note was saved.
+    Private Salvato As Boolean
 
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents CheckBox2 As System.Windows.Forms.CheckBox
@@ -66,6 +68,10 @@ Partial Public Class zModDDT
         Dim CODICE As String
         Dim CliFornitore As Integer
         Dim intesta As String
+        Dim transazione As MySqlTransaction = Nothing
+
+        Salvato = False
+        On Error GoTo GestioneErrore
 
         cmd = New MySqlCommand
         ' Opens only when closed. Every later command reuses this one connection.
@@ -283,9 +289,11 @@ Partial Public Class zModDDT
 
         'Prodotti
         strSQL = "DELETE FROM ContenutoDDT WHERE Fattura=@Fattura"
-        ' Lines are replaced, not merged: all of them are deleted, then the grid is reinserted. No
-        ' transaction wraps this, so an exception partway leaves only the rows inserted so far.
+        ' Lines are replaced, not merged: all of them are deleted, then the grid is reinserted. A
+        ' transaction wraps this, so an exception partway rolls back and keeps the saved lines.
+        transazione = objConnection.BeginTransaction()
         cmd = New MySqlCommand(strSQL, objConnection)
+        cmd.Transaction = transazione
         cmd.Parameters.AddWithValue("@Fattura", FATTURA)
         objAdapter = cmd.ExecuteScalar()
 
@@ -330,6 +338,7 @@ Partial Public Class zModDDT
 
             strSQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto,@Codice)"
             cmd1 = New MySqlCommand(strSQL, objConnection)
+            cmd1.Transaction = transazione
             cmd1.Parameters.AddWithValue("@Fattura", FATTURA)
             cmd1.Parameters.AddWithValue("@Descrizione", PRODOTTO)
             cmd1.Parameters.AddWithValue("@Un", CODICE)
@@ -341,6 +350,8 @@ Partial Public Class zModDDT
             objAdapter1 = cmd1.ExecuteScalar()
 
         Next
+        transazione.Commit()
+        transazione = Nothing
 
         'Gestisce Laterale
         '1) Inizia controllando se esiste
@@ -413,9 +424,13 @@ Partial Public Class zModDDT
         cmd.Parameters.AddWithValue("@Testo", "Modificata la Fattura N°" & ComboBox7.Text & " del " & ComboBox1.Text)
         cmd.Parameters.AddWithValue("@Utente", Utente)
         objAdapter = cmd.ExecuteScalar()
+        Salvato = True
 
         ' Closing here leaves the connection closed for the next call, which reopens it at the
-        ' top.
+        ' top. An error jumps here too: the lines' transaction is rolled back and closing the
+        ' connection closes any open reader.
+GestioneErrore:
+        If transazione IsNot Nothing Then transazione.Rollback()
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
