@@ -119,7 +119,7 @@ errorHandler:
         ComboBox5.SelectedItem = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value.ToString()
         TextBox11.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value.ToString()
         TextBox12.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value.ToString()
-        ComboBox3.SelectedItem = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value)
+        ComboBox3.SelectedItem = If(Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value) = "0", "Esente", Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value))
         TextBox14.Text = Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value)
         Button2.Visible = True
 
@@ -128,7 +128,7 @@ errorHandler:
     Private Sub DataGridView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseDown
         On Error GoTo errorHandler
         If e.Button = Windows.Forms.MouseButtons.Right And DataGridView1.Rows.Count > 0 Then
-            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(3).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Dim kiva As Integer = 0
                 Dim rigaimpostaestera As Integer
                 Dim Percimposta As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
@@ -315,6 +315,8 @@ errorHandler:
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         emettifattura()
+        ' A failed save has shown its error; nothing below follows it.
+        If Not Salvato Then Exit Sub
         MsgBox("DDT modificato")
         NumerazioniDateContabilità.ricerca()
 
