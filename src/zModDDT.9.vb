@@ -7,12 +7,18 @@ Partial Public Class zModDDT
     Inherits System.Windows.Forms.Form
 
     Private ARTIVA As Object
+    ' Set by modificariga when the row could not be changed.
+    Private rigaErrore As Boolean
 
 
     Private Sub modificariga()
         ' On success execution falls through into ErrorHandler, so the Err.Number check there
         ' keeps the message and log for real errors only.
+        rigaErrore = False
         On Error GoTo ErrorHandler
+        ' Quantity and discount are converted before anything changes, so text that is not a
+        ' number stops here and leaves the row and the totals as they were.
+        Dim quantitaRiga As Double = TextBox10.Text, scontoRiga As Double = TextBox14.Text
         ' The line's old amounts come off the totals of its old rate before the line changes;
         ' aggiornatotali then adds the changed line.
         Dim vecchia As Integer = 0
@@ -89,6 +95,7 @@ Partial Public Class zModDDT
 
 ErrorHandler:
         If Err.Number <> 0 Then
+            rigaErrore = True
             MsgBox("Unexpected error" & Err.Number & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathFile As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(pathFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
