@@ -392,6 +392,7 @@ errore:
 
 
         modificariga()
+        If rigaErrore Then Exit Sub
         aggiornatotali(DataGridView1.CurrentRow.Index)
         Button2.Visible = False
 
