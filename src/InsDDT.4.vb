@@ -134,7 +134,7 @@ errorHandler:
     Private Sub DataGridView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseDown
         On Error GoTo errorHandler
         If e.Button = MouseButtons.Right And DataGridView1.Rows.Count > 0 Then
-            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(3).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
                 'Calcolo IVA
                 Dim IV, IVA, x As Integer
@@ -197,11 +197,16 @@ errorHandler:
     End Sub
     ''' <summary>
     ''' Sets ARTIVA and the exemption fields from the grid. The first row with VAT 0 shows them and
-    ''' stops the scan; if there is none, they are hidden. With an empty grid the loop does not run
-    ''' and the previous state is kept.
+    ''' stops the scan; if there is none, or no row at all, they are hidden.
     ''' </summary>
     Private Sub controlloartiva()
         Dim b As Integer = 0
+        ARTIVA = 0
+        ComboBox6.Enabled = True
+        ComboBox6.Visible = False
+        TextBox13.Visible = False
+        Label17.Visible = False
+        Label18.Visible = False
         For b = 0 To DataGridView1.RowCount - 1
             If DataGridView1.Rows(b).Cells(6).Value = "0" Then
                 ARTIVA = 1
@@ -323,6 +328,8 @@ errorHandler:
     ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         emettifattura()
+        ' A failed save has shown its error; nothing below follows it.
+        If Not Emesso Then Exit Sub
         MsgBox("DDT emesso")
         richiedistampa()
         cancellatutto()
