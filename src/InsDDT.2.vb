@@ -429,7 +429,7 @@ Partial Public Class InsDDT
 
 
             'QUI SOTTO SCRIVE LO SCORPORA SCONTI CHE FA SOLO COSI' PRIMA SCONTI DA PIE' DI PAGINA QUI SOTTO E GLI ENTONITI IVA
-            valortotaleimp = totaleivaperiva - valore_totiva + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            valortotaleimp = totaleivaperiva - valore_totiva + (If(TextBox15.Text.Trim() = "", 0, CDbl(TextBox15.Text)) * 1) + (If(TextBox16.Text.Trim() = "", 0, CDbl(TextBox16.Text)) * 1) + (If(TextBox17.Text.Trim() = "", 0, CDbl(TextBox17.Text)) * 1)
 
             valortotaleimp_str = If(valortotaleimp.ToString.IndexOf(",") < 0, valortotaleimp.ToString, valortotaleimp.ToString.Substring(0, valortotaleimp.ToString.IndexOf(",") + 2))
 
