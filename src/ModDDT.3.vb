@@ -376,9 +376,9 @@ Partial Public Class ModDDT
                 LineaStringa = ",00"
             End If
             e.Graphics.DrawString(TotaleImponibili & LineaStringa, myfont1, Brushes.Black, 90 - (Int(TotaleImponibiliSTRINGA.ToString.Length) * 5) + d, 807)
-            ' The three extra charges are read with CDbl under the current culture. A blank or
-            ' non-numeric box raises an error, and the handler at herr ends the page there.
-            TotaleDocumento = TotaleImponibili - TotImponibile + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            ' The three extra charges are read with CDbl under the current culture; a blank box
+            ' counts as 0. A non-numeric box raises an error, and the handler at herr ends the page there.
+            TotaleDocumento = TotaleImponibili - TotImponibile + (If(TextBox15.Text.Trim() = "", 0, CDbl(TextBox15.Text)) * 1) + (If(TextBox16.Text.Trim() = "", 0, CDbl(TextBox16.Text)) * 1) + (If(TextBox17.Text.Trim() = "", 0, CDbl(TextBox17.Text)) * 1)
 
 
             TotaleDocumentoSTRINGA = If(TotaleDocumento.ToString.IndexOf(",") < 0, TotaleDocumento.ToString, TotaleDocumento.ToString.Substring(0, TotaleDocumento.ToString.IndexOf(",") + 2))
