@@ -4,6 +4,9 @@ Imports System.IO
 Partial Public Class ModDDT
    Inherits Form
 
+   ' Set by emettifattura: True only when the note was saved.
+   Private Salvato As Boolean
+
    Private Sub emettifattura()
       Dim SC As Double
       Dim SCP As String
@@ -208,6 +211,9 @@ Partial Public Class ModDDT
       '------------------------------------------------------------------------------------------
       'INFORMAZIONI FATTURA
       Dim cmd As New OleDbCommand
+      Dim transazione As OleDbTransaction = Nothing
+      Salvato = False
+      On Error GoTo GestioneErrore
       If objConnection.State = ConnectionState.Closed Then
          objConnection.Open()
       End If
@@ -415,7 +421,10 @@ Partial Public Class ModDDT
 
       '----------------ELIMINO I DATI GIA' PRESENTI-----------------------
       strdata = ("DELETE FROM ContenutoDDT WHERE Fattura=" & idTesta & "")
+      ' A transaction wraps the lines, so an error partway rolls back and keeps the saved lines.
+      transazione = objConnection.BeginTransaction()
       comDDT = New OleDbCommand(strdata, objConnection)
+      comDDT.Transaction = transazione
       dataAdapterContenuto = comDDT.ExecuteScalar()
       'INFORMAZIONI TABELLA CONTENUTODDT
       '-----------------------------------------------------------------------------------------------------------------------------
@@ -453,8 +462,11 @@ Partial Public Class ModDDT
          Descrizione02 = Descrizione02.Replace("'", "''")
          strdata = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & idTesta & ",'" & Descrizione01 & "','" & Descrizione02 & "','" & Descrizione03 & "','" & Descrizione05 & "','" & aliquotaIVA & "','" & SCONTO & "','" & Q & "')"
          comcontenuto = New OleDbCommand(strdata, objConnection)
+         comcontenuto.Transaction = transazione
          dataAdapterContenuto = comcontenuto.ExecuteScalar()
       Next
+      transazione.Commit()
+      transazione = Nothing
       '20/05
 
       '-------------------------------VERIFICO SE IL REPARTO È STATO GIA' INSERITO NELLA TABELLA TABLE02 ----------------------------------'
@@ -535,6 +547,9 @@ Partial Public Class ModDDT
          objConnection.Close()
       End If
       readfatt.Close()
+      Salvato = True
+GestioneErrore:
+      If transazione IsNot Nothing Then transazione.Rollback()
       If objConnection.State = ConnectionState.Open Then
          objConnection.Close()
       End If
