@@ -119,7 +119,7 @@ Err_:
         ComboBox5.SelectedItem = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(2).Value.ToString
         TextBox11.Text = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(3).Value.ToString
         TextBox12.Text = Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value.ToString
-        ComboBox3.SelectedItem = Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value)
+        ComboBox3.SelectedItem = If(Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value) = "0", "Esente", Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value))
         TextBox14.Text = Convert.ToString(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(7).Value)
         Button2.Visible = True
     End Sub
@@ -128,7 +128,7 @@ Err_:
     Private Sub DataGridView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseDown
         On Error GoTo errore
         If e.Button = System.Windows.Forms.MouseButtons.Right And Me.DataGridView1.Rows.Count > 0 Then
-            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & Me.DataGridView1.CurrentRow.Cells(2).Value, vbYesNo) = vbYes Then
+            If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & Me.DataGridView1.CurrentRow.Cells(3).Value, vbYesNo) = vbYes Then
                 Dim variva As Integer = 0
                 Dim intvar As Integer
                 Dim iva As String
@@ -319,6 +319,8 @@ Err_:
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         emettifattura()
+        ' A failed save has shown its error; nothing below follows it.
+        If Not Salvato Then Exit Sub
         MsgBox("DDT modificato")
     End Sub
 
