@@ -6,10 +6,17 @@ Partial Public Class ModDDT
 
 #Region "Modificare"
 
+    ' Set by modificariga when the row could not be changed.
+    Private rigaErrore As Boolean
+
     Private Sub modificariga()
 
-        ' A conversion error jumps to the handler and leaves the cells already written changed.
+        ' A conversion error jumps to the handler.
+        rigaErrore = False
         On Error GoTo ERR_Handler
+        ' Quantity and discount are converted before anything changes, so text that is not a
+        ' number stops here and leaves the row and the totals as they were.
+        Dim quantitaRiga As Double = TextBox10.Text, scontoRiga As Double = TextBox14.Text
 
         ' The line's old amounts come off the totals of its old rate before the line changes;
         ' aggiornatotali then adds the changed line.
@@ -94,6 +101,7 @@ Partial Public Class ModDDT
 ' Also reached on success, so the error number decides whether anything is reported.
 ERR_Handler:
         If Err.Number <> 0 Then
+            rigaErrore = True
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath + "\Error.log", (Date.Now.Day.ToString) + "/" + (Date.Now.Month.ToString) + "/" + (Date.Now.Year.ToString) + " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
         Else
