@@ -333,6 +333,7 @@ Err_Form_Activate:
         End If
         ' The row is modified before the totals are recomputed, so the totals include the change.
         modificariga()
+        If rigaErrore Then Exit Sub
         aggiornatotali(DataGridView1.CurrentRow.Index)
         Button2.Visible = False
     End Sub
