@@ -552,4 +552,42 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.VisualPreventivo.Close())
     End Sub
 
+    ' Modifica DDT on the server (zModDDT) with an exempt line and a 20% line: the exempt line picked
+    ' after the other shows Esente and stays exempt through "Modifica Riga"; a quantity left empty
+    ' leaves the line as it was; the delete prompt names the line's description; the save keeps the
+    ' unit, the rates and the lines.
+    <Fact>
+    Public Sub zModificaDDT_RigaEsenteQuantitaVuotaESalvataggio()
+        Avviato()
+        AvviaServer()
+        ArchiviDDT(True)
+        Dim id = Ddt(True, 1, {New Object() {2, "Manuale", 12, 0}, New Object() {2, "Toner", 45, 20}})
+        Ui(Function() Mese(My.Forms.Principale.ModificaToolStripMenuItem, "zModDDT"))
+        Messaggi()
+        Dim f = Ui(Function() My.Forms.zModDDT)
+        Ui(Sub()
+               Clic(f, f.DataGridView1, 1, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 1))
+               Clic(f, f.DataGridView1, 0, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 0))
+               Assert.Equal("Esente", f.ComboBox3.Text)
+               f.TextBox10.Text = "3"
+               f.Button2.PerformClick()
+               ' 3 x 12 exempt = 36; 2 x 45 + 20% = 108.
+               Assert.Equal({36.0, 108.0}, Numeri(f.DataGridView1, 8))
+               Clic(f, f.DataGridView1, 1, "DataGridView1_CellClick", New DataGridViewCellEventArgs(3, 1))
+               f.TextBox10.Text = ""
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.Contains(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal({"3", "2"}, Ui(Function() Celle(f.DataGridView1, 1)))
+        Assert.Equal(144.0, Ui(Function() Numeri(f.DataGridView3, 1)(0)))
+        Risposte(MsgBoxResult.No)
+        Ui(Sub() Clic(f, f.DataGridView1, 0, "DataGridView1_MouseDown", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+        Assert.Contains(Messaggi(), Function(x) x.EndsWith("Descrizione: Manuale"))
+        Ui(Sub() f.Button6.PerformClick())
+        Dim m = Messaggi()
+        Assert.Contains("DDT modificato", m)
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal("Manuale:PZ:3:0,Toner:PZ:2:20", CStr(Server("SELECT group_concat(concat(Descrizione,':',Un,':',Quantità,':',CAST(AliquotaIVA*100 AS SIGNED)) ORDER BY ID) FROM ContenutoDDT WHERE Fattura=" & id)))
+    End Sub
+
 End Class
