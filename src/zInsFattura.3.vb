@@ -461,9 +461,9 @@ Partial Public Class zInsFattura
                 CarS = 00 : CarD = ",00"
             End If
             e.Graphics.DrawString(Arrot & CarD, FontInd, Brushes.Black, 90 - (Int(BeginLine.ToString.Length) * 5) + CarS, 807)
-            ' CDbl of an empty or non-numeric TextBox15, 16 or 17 throws, and the totals for this
+            ' CDbl of a non-numeric TextBox15, 16 or 17 throws, and the totals for this
             ' page stop at L0.
-            PercFine = (Arrot - TotPagato) + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            PercFine = (Arrot - TotPagato) + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
             BeginLine = If(PercFine.ToString.IndexOf(",") < 0, PercFine.ToString, PercFine.ToString.Substring(0, PercFine.ToString.IndexOf(",") + 2))
             If UBound(Split(CStr(PercFine), ",")) = 1 Then
                 If PercFine.ToString.LastIndexOf(",") = PercFine.ToString.Length - 2 Then
@@ -579,7 +579,9 @@ L0:
             System.IO.File.AppendAllText(Filesalvadati, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
             If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
         End If
+        FontMont.Dispose() : FontNorm.Dispose() : FontInd.Dispose() : FontInt.Dispose() : FontTit.Dispose() : FontAgen.Dispose()
 
     End Sub
 #End Region
