@@ -278,13 +278,6 @@ Partial Public Class zInsFattura
 
         End If
 
-
-        e.Graphics.DrawString(Stringa, _
-                                     xFont10, _
-                                     Brushes.Black, _
-                                     210 - Stringa.Length * 5, _
-                                     175)
-
         Stringa = TextBox2.Text
         e.Graphics.DrawString(Stringa, _
                                      xFont10, _
@@ -800,9 +793,9 @@ Partial Public Class zInsFattura
                                                 90 - Int(ZCALCOLATOZ2.ToString.Length) * 5 + iAdddecimal, _
                                                 807)
             ' Net total minus deductions plus the three amounts in TextBox15-17. For example, 1000
-            ' - 100 + 20 + 5 + 0,5 = 925,5. CDbl of an empty or non-numeric box fails and jumps to
+            ' - 100 + 20 + 5 + 0,5 = 925,5. CDbl of a non-numeric box fails and jumps to
             ' L0.
-            OBJ1 = CDbl(OBJ - Iva0TOT + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
+            OBJ1 = CDbl(OBJ - Iva0TOT + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text)))
             STRINGA6 = If(OBJ1.ToString.IndexOf(",") < 0, OBJ1.ToString, OBJ1.ToString.Substring(0, OBJ1.ToString.IndexOf(",") + 2))
 
 
@@ -995,6 +988,7 @@ L0:     If Err.Number <> 0 Then
             Messaggio = Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & _
                     Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf
             File.AppendAllText(sPercorsoServer, Messaggio)
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
         End If
         If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
