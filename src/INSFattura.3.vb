@@ -510,10 +510,10 @@ Partial Public Class InsFattura
 
             Dim PagamentoConta2 As Double
 
-            ' Multiplying by 1 forces the three text boxes to numbers. An empty or non-numeric box
+            ' Multiplying by 1 forces the three text boxes to numbers. A non-numeric box
             ' raises an error and jumps to L0. The result is the taxable total minus the Cells(7)
             ' total plus the three charges.
-            PagamentoConta2 = PagamentoConta - TotaleIvad + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            PagamentoConta2 = PagamentoConta - TotaleIvad + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             ValoreSconto = If(PagamentoConta2.ToString.IndexOf(",") < 0, PagamentoConta2.ToString, PagamentoConta2.ToString.Substring(0, PagamentoConta2.ToString.IndexOf(",") + 2))
             If UBound(Split(PagamentoConta2, ",")) = 1 Then
@@ -653,8 +653,10 @@ L0:
             IO.File.AppendAllText(ErrorFilePath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & CStr(Err.Number) & " Line:" & CStr(Err.Erl) & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
             If drDati IsNot Nothing AndAlso Not drDati.IsClosed Then drDati.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
         Else
         End If
+        testoFont.Dispose() : infoFont.Dispose() : infoBoldFont.Dispose() : header10Font.Dispose() : headerFont.Dispose() : testo11Font.Dispose()
 
     End Sub
 
