@@ -570,9 +570,9 @@ Partial Public Class InsFattura
             e.Graphics.DrawString(TOTIMP & d, font10, Brushes.Black, 90 - (Int(p1.ToString.Length) * 5) + c, 807)
 
 
-            ' Multiplying by 1 turns the text boxes into numbers. An empty or non-numeric box
+            ' Multiplying by 1 turns the text boxes into numbers. A non-numeric box
             ' raises an error and jumps to L0, so nothing after this line is drawn.
-            totsconto = TOTIMP - TOTIV + (TextBox15.Text) * 1 + (TextBox16.Text) * 1 + (TextBox17.Text) * 1
+            totsconto = TOTIMP - TOTIV + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             p13 = If(totsconto.ToString.IndexOf(",") < 0, totsconto.ToString, totsconto.ToString.Substring(0, totsconto.ToString.IndexOf(",") + 2))
 
@@ -732,6 +732,7 @@ L0:
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) & Chr(10) & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
         End If
         If DrSelect IsNot Nothing AndAlso Not DrSelect.IsClosed Then DrSelect.Close()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
