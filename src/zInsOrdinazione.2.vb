@@ -159,6 +159,7 @@ gestErr: If Err.Number <> 0 Then
             NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
         End If
 
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New PrintPreviewDialog
         PrintPreviewDialog1.Document = PrintDocument1
         ' An empty TextBox8 leaves the printer already set on PrintDocument1.
