@@ -412,9 +412,9 @@ Partial Public Class zInsOrdinazione
                 Padding = ",00"
             End If
             e.Graphics.DrawString(Compos & Padding, FontData, Brushes.Black, 90 - Int(DescIVA1.ToString.Length) * 5 + i, 807)
-            ' Multiplying by 1 forces the three extra-charge boxes to numbers. Empty or
-            ' non-numeric text raises an error and goes to Myerror.
-            Totali = (Compos - SconTot4) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ' Multiplying by 1 forces the three extra-charge boxes to numbers. An empty box counts
+            ' as zero; non-numeric text raises an error and goes to Myerror.
+            Totali = (Compos - SconTot4) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             DescIVA2 = If(Totali.ToString.IndexOf(",") < 0, Totali.ToString, Totali.ToString.Substring(0, (Totali.ToString.IndexOf(",") + 2)))
             If UBound(Split(Totali, ",")) = 1 Then
