@@ -490,7 +490,7 @@ Partial Public Class InsOrdinazione
 
             e.Graphics.DrawString(VAR & DecString, FontTesto, Brushes.Black, 90 - (CInt(StringaTotale.ToString.Length)) * 5 + A, 807)
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-            TotaleRigaFINALE = VAR - TotaleRiga_NoIva + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
+            TotaleRigaFINALE = VAR - TotaleRiga_NoIva + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
 
             StringaTotaleFINALE = If(TotaleRigaFINALE.ToString.IndexOf(",") < 0, TotaleRigaFINALE.ToString, (TotaleRigaFINALE).ToString.Substring(0, TotaleRigaFINALE.ToString.IndexOf(",") + 2))
 
