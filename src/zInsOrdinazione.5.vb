@@ -242,21 +242,20 @@ Swart:
                 Dim ivaC As Integer
                 Dim _ivint As Integer = 0
 
-                ' Buckets here come from the fixed texts "Esente", "4", "10" and "20", not from
-                ' the IVA1..IVA4 fields used when totals were added. An unmatched rate, such as
-                ' "0", subtracts from the first row.
+                ' Buckets here come from the IVA1..IVA4 fields, as when totals were added. An
+                ' unmatched rate subtracts from the first row.
                 Select Case DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
-                    Case "Esente"
+                    Case Principale.IVA1.Text
                         _ivint = 0
                         ivaC = 0
 
-                    Case "4"
+                    Case Principale.IVA2.Text
                         _ivint = 1
                         ivaC = 4
-                    Case "10"
+                    Case Principale.IVA3.Text
                         _ivint = 2
                         ivaC = 10
-                    Case "20"
+                    Case Principale.IVA4.Text
                         _ivint = 3
                         ivaC = 20
 
