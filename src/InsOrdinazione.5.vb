@@ -197,19 +197,19 @@ ERRORE:
         ' Right-click deletes the current line, after confirmation.
         If e.Button = Windows.Forms.MouseButtons.Right And DataGridView1.Rows.Count > 0 Then
             If MsgBox("Eliminare la riga selezionata? " & vbCrLf & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, vbYesNo) = vbYes Then
-                ' Maps the row's VAT text to a bracket row in DataGridView2. Any other value,
-                ' including the 0 stored for exempt lines, falls to row 0.
+                ' Maps the row's VAT text to a bracket row in DataGridView2 through the IVA1..IVA4
+                ' fields, as when totals were added. Any other value falls to row 0.
                 Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
-                    Case "Esente"
+                    Case Principale.IVA1.Text
                         PosizioneIVA = 0
                         NumeroIVA = 0
-                    Case "4"
+                    Case Principale.IVA2.Text
                         PosizioneIVA = 1
                         NumeroIVA = 4
-                    Case "10"
+                    Case Principale.IVA3.Text
                         PosizioneIVA = 2
                         NumeroIVA = 10
-                    Case "20"
+                    Case Principale.IVA4.Text
                         PosizioneIVA = 3
                         NumeroIVA = 20
                 End Select
