@@ -215,6 +215,7 @@ err1:
 
         ' (TEST) viene stampato il Print Preview
 
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New PrintPreviewDialog()
         ' The document must be attached before its PrinterSettings are reached through it.
         PrintPreviewDialog1.Document = PrintDocument1
