@@ -741,4 +741,85 @@ Public Class OrdiniPreventiviTest
            End Sub)
     End Sub
 
+    ' Nuova Ordinazione: deleting the 22% line (right click, Yes) takes its amounts off the 22% row
+    ' of the VAT summary, where they were added, and leaves the 0% row as it was; the page prints
+    ' with an extra-charge box left empty.
+    <Fact>
+    Public Sub InsOrdinazione_EliminaRiga_TogliDallaSuaAliquota_StampaConCostoVuoto()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.InsOrdinazione
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(0)
+               f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+               Assert.Equal({"Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal({"0,00", "0,00", "100,00", "0,00"}, Celle(f.DataGridView2, 0))
+               Assert.Equal({"0,00", "0,00", "99,00", "0,00"}, Celle(f.DataGridView2, 3))
+           End Sub)
+        ' The order's one page printed with the packing box left empty (a click empties "0,00").
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.InsOrdinazione
+               f.TextBox16.Text = ""
+               For Each campo In {"NumPagine", "NumeroRighe"}
+                   f.GetType().GetField(campo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, 1)
+               Next
+               Using b As New Drawing.Bitmap(850, 1100), g = Drawing.Graphics.FromImage(b)
+                   f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {f.PrintDocument1, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 850, 1100), New Drawing.Rectangle(0, 0, 850, 1100), Nothing)})
+               End Using
+               f.Close()
+           End Sub)
+        Assert.Empty(Messaggi())
+    End Sub
+
+    ' Server mode, zInsOrdinazione: the same deletion of the 22% line; a click on the third
+    ' extra-charge box holding "0,00" empties that box and leaves the price box as it is, and the
+    ' page prints with that box empty.
+    <Fact>
+    Public Sub zInsOrdinazione_EliminaRiga_TogliDallaSuaAliquota_ClicSulTerzoCosto_StampaConCostoVuoto()
+        ModoServer()
+        Ui(Sub() My.Forms.Principale.NuovaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zInsOrdinazione
+               For Each r In {({"VITE10", "100", "0,00"}), ({"TRAP01", "2", "10"})}
+                   f.ComboBox5.SelectedIndex = f.ComboBox5.FindStringExact(r(0))
+                   f.ComboBox2.SelectedIndex = f.ComboBox2.FindStringExact("pz")
+                   f.TextBox10.Text = r(1)
+                   f.TextBox14.Text = r(2)
+                   f.Button5.PerformClick()
+               Next
+               Assert.Equal({"0,00", "0,00", "100,00", "50,00"}, Celle(f.DataGridView2, 0))
+           End Sub)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zInsOrdinazione
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(0)
+               f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+               Assert.Equal({"Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal({"0,00", "0,00", "100,00", "0,00"}, Celle(f.DataGridView2, 0))
+               Assert.Equal({"0,00", "0,00", "99,00", "0,00"}, Celle(f.DataGridView2, 3))
+               f.TextBox12.Text = "0,00"
+               f.TextBox17.Text = "0,00"
+               f.GetType().GetMethod("TextBox17_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.TextBox17, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+               Assert.Equal({"", "0,00"}, {f.TextBox17.Text, f.TextBox12.Text})
+               ' The order's one page printed with that box left empty.
+               For Each campo In {"NumPagine", "NumeroRighe"}
+                   f.GetType().GetField(campo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, 1)
+               Next
+               Using b As New Drawing.Bitmap(850, 1100), g = Drawing.Graphics.FromImage(b)
+                   f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {f.PrintDocument1, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 850, 1100), New Drawing.Rectangle(0, 0, 850, 1100), Nothing)})
+               End Using
+               f.Close()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
 End Class
