@@ -43,7 +43,9 @@ Partial Public Class zInsPreventivo
         ' pt from y 111. When it does not, the header is printed larger in 11 pt bold from y 20.
         Dim stalogo As String = READER.Item(10)
         If System.IO.File.Exists(stalogo) = True Then
-            e.Graphics.DrawImage(Image.FromFile(stalogo), 40, 10, 200, 100)
+            Dim logo As Image = Image.FromFile(stalogo)
+            e.Graphics.DrawImage(logo, 40, 10, 200, 100)
+            logo.Dispose()
             DatiAzienda = READER.Item(1).ToString
             e.Graphics.DrawString(DatiAzienda, font6, Brushes.Black, 40, 111)
             DatiAzienda = READER.Item(2).ToString + "   N° " + READER.Item(3).ToString
@@ -383,9 +385,9 @@ Partial Public Class zInsPreventivo
                 spazio = ",00"
             End If
             e.Graphics.DrawString(TotIva & spazio, font4, Brushes.Black, (90 - (Int(Imponibile.ToString.Length) * 5) + aspazio), 807)
-            ' Multiplying by 1 forces the charge text boxes to numbers. An empty or non-numeric
+            ' Multiplying by 1 forces the charge text boxes to numbers. A non-numeric
             ' box raises an error and jumps to gesterr. Example: 300 - 20 + 10 + 5 + 0 = 295.
-            TotDoc = TotIva - TotaleScontoPercentuale + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            TotDoc = TotIva - TotaleScontoPercentuale + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             TotDocvisual = If(TotDoc.ToString.IndexOf(",") < 0, TotDoc.ToString, TotDoc.ToString.Substring(0, TotDoc.ToString.IndexOf(",") + 2))
             If UBound(Split(TotDoc, ",")) = 1 Then
                 If TotDoc.ToString.LastIndexOf(",") = TotDoc.ToString.Length - 2 Then
@@ -486,8 +488,8 @@ Partial Public Class zInsPreventivo
             NumeroRighe = DataGridView1.Rows.Count
             ' Page count is rows/20 rounded up, so 20 rows give Int(1,99) = 1 page and 21 rows
             ' give Int(2,04) = 2 pages. The 0,01 stops an exact multiple of 20 from adding an
-            ' empty page. With zero rows the result is Int(0,99) = 0.
-            NumPagine = CInt(Int(1 + ((DataGridView1.Rows.Count) / 20 - 0.01)))
+            ' empty page. With zero rows the result is raised to 1 page.
+            NumPagine = Math.Max(1, CInt(Int(1 + ((DataGridView1.Rows.Count) / 20 - 0.01))))
             RIGHEfatte = 0
         Else
             ' Setting this makes the print engine call this handler again for the next page.
@@ -503,6 +505,12 @@ gesterr:
         ' Err.Number is zero when a page finishes normally, so the message and log entry appear
         ' only after an error.
         If Err.Number <> 0 Then
+            If READER IsNot Nothing AndAlso Not READER.IsClosed Then READER.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " + Me.Name.ToString + vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim LogFile As String = Application.StartupPath & "\Error.log"
             Dim strError As String
@@ -513,6 +521,12 @@ gesterr:
         Else
 
         End If
+        font1.Dispose()
+        font2.Dispose()
+        font3.Dispose()
+        font4.Dispose()
+        font5.Dispose()
+        font6.Dispose()
     End Sub
 
 End Class
