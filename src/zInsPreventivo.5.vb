@@ -238,12 +238,12 @@ err:
                 Dim RIGA As Integer = 0
                 Dim IVA As Integer
 
-                ' Only "Esente", "4", "10" and "20" are matched. Any other rate leaves RIGA at 0.
+                ' The rate row is chosen as in aggiornatotali. Any other rate leaves RIGA at 0.
                 Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString ' IVA
-                    Case Is = "Esente" : RIGA = 0 : IVA = 0
-                    Case Is = "4" : RIGA = 1 : IVA = 4
-                    Case Is = "10" : RIGA = 2 : IVA = 10
-                    Case Is = "20" : RIGA = 3 : IVA = 20
+                    Case Is = Principale.IVA1.Text : RIGA = 0 : IVA = 0
+                    Case Is = Principale.IVA2.Text : RIGA = 1 : IVA = 4
+                    Case Is = Principale.IVA3.Text : RIGA = 2 : IVA = 10
+                    Case Is = Principale.IVA4.Text : RIGA = 3 : IVA = 20
                 End Select
 
                 ' The subtractions must come before RemoveAt, because afterwards CurrentRow points
