@@ -194,7 +194,7 @@ Partial Public Class zInsPreventivo
             Else
                 vendita = "CN"
                 ' With Immediata = 1, a filled TextBox20 gives "R" even when RadioButton1 is
-                ' unchecked. The branch below has no such override.
+                ' unchecked. The branch below applies it too, unless Cognome e Nome was chosen.
                 If Immediata = 1 And Not TextBox20.Text = "" Then
                     vendita = "R"
                 End If
@@ -229,6 +229,9 @@ Partial Public Class zInsPreventivo
             If RadioButton1.Checked = True Then
                 vendita = "R"
             Else : vendita = "CN"
+                If Immediata = 1 And Not TextBox20.Text = "" And Not (RadioButton2.Visible And RadioButton2.Checked) Then
+                    vendita = "R"
+                End If
             End If
             testoSQL = "INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (@Fattura,@RagSociale,@Cognome,@Nome,@Via,@N,@CAP,@Citta,@Piva,@CF,@Stato,@Provincia,@Intestazione)"
             cmd5 = New MySqlCommand(testoSQL, objConnection)
@@ -283,10 +286,12 @@ Partial Public Class zInsPreventivo
 
         Next
 
-        ' The note is keyed by the highest ID in Preventivi, not by the ID read after the first
+        ' The note is keyed by this quote's ID, looked up by Numero and Anno as after the first
         ' insert.
-        SQLx = "SELECT max(ID) FROM Preventivi"
+        SQLx = "SELECT ID FROM Preventivi WHERE Numero=@Numero AND Anno=@Anno"
         cmd = New MySqlCommand(SQLx, objConnection)
+        cmd.Parameters.AddWithValue("@Numero", TextBox1.Text)
+        cmd.Parameters.AddWithValue("@Anno", Anno)
         da2 = cmd.ExecuteReader()
         da2.Read() ' Read the query results/fields into memory
         Fattura = da2.Item(0)
@@ -393,14 +398,16 @@ errore:
         ' And binds tighter than Or here. The quote needs grid rows, a payment choice, and either
         ' TextBox20 or both TextBox19 and TextBox21 filled.
         If DataGridView1.RowCount > 0 And (Not TextBox20.Text = "" Or Not TextBox19.Text = "" And TextBox21.Text <> "") And ComboBox4.Text <> "" Then
-            ' emettifattura traps its own errors, so the message, print request and reset below
-            ' run even when saving stopped partway.
+            ' emettifattura traps its own errors and leaves Immediata at 1 after one, so the
+            ' message, print request and reset below run only when saving completed.
             emettifattura()
-            MsgBox("Preventivo emesso")
-            richiedistampa()
-            cancellatutto()
-            riempicomboclienti()
-            numerofattura()
+            If Immediata = 0 Then
+                MsgBox("Preventivo emesso")
+                richiedistampa()
+                cancellatutto()
+                riempicomboclienti()
+                numerofattura()
+            End If
         Else
             MsgBox("Dati insufficienti per emettere il Preventivo!!!", MsgBoxStyle.Critical)
         End If
