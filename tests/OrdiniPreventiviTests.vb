@@ -822,4 +822,42 @@ Public Class OrdiniPreventiviTest
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
+    ' zInsPreventivo: a line with a discount up to price x quantity can be added with the VAT rate
+    ' picked last, deleting a 22% line takes its amounts off the 22% row, and a quote issued for a
+    ' company typed by hand keeps the company name as its heading.
+    <Fact>
+    Public Sub zInsPreventivo_RigaIvaScontoEIntestazione()
+        ModoServer()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem22.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zInsPreventivo
+               f.TextBox11.Text = "Tasselli"
+               Voce(f.ComboBox2, "pz")
+               f.TextBox10.Text = "3"
+               f.TextBox12.Text = "10,00"
+               f.TextBox14.Text = "25"
+               Voce(f.ComboBox3, "10")
+               Assert.True(f.Button5.Enabled)
+               f.Button5.PerformClick()
+               RigaDocumento(f, "pz", "10", "Viti", "0,50", "22", "0,00")
+               f.DataGridView1.CurrentCell = f.DataGridView1.Rows(1).Cells(0)
+           End Sub)
+        Messaggi()
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zInsPreventivo
+               f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView1, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+               Assert.Equal({0.0, 0.0, 30.0, 0.0}, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CDbl(r.Cells(0).Value)).ToArray())
+               f.TextBox20.Text = "Bar Centrale snc"
+               Voce(f.ComboBox4, "Bonifico 30 gg")
+               f.Button2.PerformClick()
+           End Sub)
+        Dim m = Messaggi()
+        Assert.Contains("Preventivo emesso", m)
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal("Bar Centrale snc|R", CStr(Server("SELECT concat(RagSociale,'|',Intestazione) FROM ClientePreventivo")))
+        Ui(Sub() My.Forms.zInsPreventivo.Close())
+    End Sub
+
 End Class
