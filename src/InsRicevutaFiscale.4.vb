@@ -345,7 +345,10 @@ fineriempipagamento:
         End If
         ' The order matters: sistemadecimali reads the last line and the totals grids, so it has
         ' to run after the line is inserted and the totals are recomputed.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
+        ' A line that inserisciriga could not fill is taken out again, and nothing is totalled.
+        If DataGridView1.Rows.Count = righe Then Exit Sub
         aggiornatotali()
         sistemadecimali()
         ' Button10 is hidden once the first line has been inserted.

@@ -125,9 +125,11 @@ Err_aggiornatotaliMOD:
     Private Sub inserisciriga()
         On Error GoTo Err_inserisciriga
 
-        ' Every later step addresses this row as Rows.Count - 1. An error part way leaves it in
-        ' the grid, partly filled.
+        ' Every later step addresses this row as Rows.Count - 1. An error part way takes it out
+        ' of the grid again.
+        Dim rigaaggiunta As Boolean = False
         DataGridView1.Rows.Add(1)
+        rigaaggiunta = True
 
         Dim U = Split(TextBox12.Text, ",")
         Dim lunghezza_arr As Integer
@@ -225,6 +227,7 @@ Err_aggiornatotaliMOD:
 
 Err_inserisciriga:
         If Err.Number Then
+            If rigaaggiunta Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) & Chr(10) & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim strPAR_PATH As String
