@@ -134,6 +134,7 @@ Errore:
             End If
 
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         Else
             ' These counters start from zero on every preview, so a second preview does not
             ' continue from the first one's values.
@@ -177,6 +178,7 @@ Errore:
             End If
 
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
 
     End Sub
