@@ -130,6 +130,7 @@ Gestione_Errore:
             If My.Forms.Principale.TextBox8.Text <> "" Then PrintPreviewDialog1.Document.PrinterSettings.PrinterName = My.Forms.Principale.TextBox8.Text
 
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
 
         Else
             ' Only this branch resets these counters, and it does so before every preview of
@@ -176,6 +177,7 @@ Gestione_Errore:
             If My.Forms.Principale.TextBox8.Text <> "" Then PrintPreviewDialog1.Document.PrinterSettings.PrinterName = My.Forms.Principale.TextBox8.Text
 
             PrintPreviewDialog1.ShowDialog()
+            PrintPreviewDialog1.Dispose()
         End If
     End Sub
 
