@@ -195,8 +195,8 @@ Partial Public Class zInsRicevutaFiscale
                 rettifica = "R"
             Else
                 rettifica = "CN"
-                ' Only in this branch does a company name typed on an Immediata receipt switch the
-                ' type to "R" even when RadioButton1 is unchecked.
+                ' A company name typed on an Immediata receipt switches the type to "R" even when
+                ' RadioButton1 is unchecked.
                 If Immediata = 1 And TextBox20.Text <> "" Then rettifica = "R"
             End If
             '********************************************************************************
@@ -228,6 +228,9 @@ Partial Public Class zInsRicevutaFiscale
                 rettifica = "R"
             Else
                 rettifica = "CN"
+                ' A company name typed on an Immediata receipt, with no heading choice shown,
+                ' switches the type to "R" here too.
+                If Immediata = 1 And TextBox20.Text <> "" And Not RadioButton1.Visible Then rettifica = "R"
             End If
             '********************************************************************************
             comcmd4 = New MySqlCommand("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (@Fattura,@RagSociale,@Cognome,@Nome,@Via,@N,@CAP,@Citta,@Piva,@CF,@Stato,@Provincia,@Intestazione)", objConnection)
@@ -298,11 +301,8 @@ Partial Public Class zInsRicevutaFiscale
 
         '********************************************************************************
 
-        comcmd10 = New MySqlCommand("SELECT max(ID) FROM RicevuteFiscali", objConnection)
-        Dim comdata3 As MySqlDataReader = comcmd10.ExecuteReader
-        comdata3.Read()
-        Dim invtab4 As Integer = comdata3.Item(0)
-        comdata3.Close()
+        ' The receipt saved above, not the newest one on the server, which may be another client's.
+        Dim invtab4 As Integer = invtab
         native = TextBox23.Text
         cmd = New MySqlCommand("INSERT INTO Table01 (CampoA7,CampoA8) VALUES (@CampoA7,@CampoA8)", objConnection)
         cmd.Parameters.AddWithValue("@CampoA7", invtab4.ToString)
