@@ -213,6 +213,7 @@ Partial Public Class InsRicevutaFiscale
                 tipocliente = "R"
             Else
                 tipocliente = "CN"
+                If Immediata = 1 And TextBox20.Text <> "" And Not RadioButton1.Visible Then tipocliente = "R"
             End If
 
             query = "INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & IDR & ",'" & TextBox20.Text & "','" & TextBox19.Text & "','" & TextBox21.Text & "','" & TextBox4.Text & "','" & TextBox5.Text & "','" & TextBox7.Text & "','" & TextBox3.Text & "','" & TextBox8.Text & "','" & TextBox9.Text & "','" & TextBox18.Text & "','" & TextBox22.Text & "','" & tipocliente & "')"
