@@ -487,4 +487,45 @@ Public Class RicevuteDDTTest
         Assert.Equal("Ricevuto", Ui(Function() My.Forms.DelRicevutaFiscale.TextBox19.Text))
     End Sub
 
+    ' Inserisci Riga with a discount that cannot be read (",") keeps no half-filled line and totals
+    ' nothing; a receipt to a company name typed by hand, with no heading choice shown, is saved
+    ' with the company heading (R).
+    Private Shared Sub ScontoIlleggibileEDittaDigitata(f As Form, sulServer As Boolean)
+        Ui(Sub() RigaDocumento(f, "PZ", "1", "Matita", "10", "22", ","))
+        Assert.Single(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(0, Ui(Function() CType(C(f, "DataGridView1"), DataGridView).Rows.Count))
+        Ui(Sub() RigaDocumento(f, "PZ", "2", "Penna", "2,50", "22", "0,00"))
+        ' 2 x 2,50 + 22% = 6,10, the refused line counted nowhere.
+        Assert.Equal(6.1, Ui(Function() Colonna(f, "DataGridView3", 1)(0)))
+        Ui(Sub()
+               C(f, "TextBox20").Text = "Bar Centrale snc"
+               Voce(C(f, "ComboBox4"), "Contanti")
+               C(f, "Button2").PerformClick()
+           End Sub)
+        Assert.Contains("Rivevuta Fiscale emessa", Messaggi())
+        Dim sql = "SELECT Intestazione FROM ClienteRicevutaFiscale WHERE RagSociale='Bar Centrale snc'"
+        Assert.Equal("R", If(sulServer, Server(sql), Valore(sql)))
+    End Sub
+
+    <Fact>
+    Public Sub Ricevuta_ScontoIlleggibileEDittaDigitata()
+        Pronto()
+        Archivi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem7.PerformClick())
+        Messaggi()
+        ScontoIlleggibileEDittaDigitata(Ui(Function() CType(My.Forms.InsRicevutaFiscale, Form)), False)
+    End Sub
+
+    <Fact>
+    Public Sub zRicevuta_ScontoIlleggibileEDittaDigitata()
+        ModoServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Server("DELETE FROM Misura")
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Server("INSERT INTO Pagamento (Nome) VALUES ('Contanti')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem7.PerformClick())
+        Messaggi()
+        ScontoIlleggibileEDittaDigitata(Ui(Function() CType(My.Forms.zInsRicevutaFiscale, Form)), True)
+    End Sub
+
 End Class
