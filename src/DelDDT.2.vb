@@ -373,9 +373,9 @@ Partial Public Class DelDDT
             e.Graphics.DrawString(SpeseT & Controllo, TitoloSotto, Brushes.Black, 90 - Int(TotaleSpeseF.ToString.Length) * 5 + DecimaliSpazio, 807)
 
 
-            ' Multiplying by 1 turns the extra-charge text boxes into numbers. Blank or
-            ' non-numeric text raises an error, which jumps to L0 and leaves the totals unprinted.
-            NETTO = SpeseT - Pagato + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ' Multiplying by 1 turns the extra-charge text boxes into numbers.
+            ' Non-numeric text raises an error, which jumps to L0 and leaves the totals unprinted.
+            NETTO = SpeseT - Pagato + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             TotaleNetto = If(NETTO.ToString.IndexOf(",") < 0, NETTO.ToString, NETTO.ToString.Substring(0, NETTO.ToString.IndexOf(",") + 2))
             If UBound(Split(NETTO, ",")) = 1 Then
                 DecimaliSpazio = 20
