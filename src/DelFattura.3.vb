@@ -631,7 +631,7 @@ Partial Public Class DelFattura
 
             ' Multiplying by 1 makes VB convert the text to a number. Text that does not convert
             ' raises an error, and the page stops at exiting.
-            Totintero = SuTotLordo - SUNTOTALE + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1) 'SCONTO - RIVALUTAZIONE
+            Totintero = SuTotLordo - SUNTOTALE + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1) 'SCONTO - RIVALUTAZIONE
 
 
             STRINGA8 = If(Totintero.ToString.IndexOf(",") < 0, Totintero.ToString, Totintero.ToString.Substring(0, Totintero.ToString.IndexOf(",") + 2))
