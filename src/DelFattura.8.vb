@@ -548,9 +548,9 @@ Partial Public Class DelFattura
             e.Graphics.DrawString(SUBTOTALE & QI, Lfont, Brushes.Black, 90 - Int((SUBARR.ToString.Length) * 5) + SPAZIO, 807)
 
 
-            ' CDbl raises an error on an empty or non-numeric payment box. That error jumps to
+            ' CDbl raises an error on a non-numeric payment box. That error jumps to
             ' Fine, so the rest of the totals are not drawn.
-            RITENUTE = SUBTOTALE - TOTImp + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
+            RITENUTE = SUBTOTALE - TOTImp + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
 
             RIT = If(RITENUTE.ToString.IndexOf(",") < 0, RITENUTE.ToString, RITENUTE.ToString.Substring(0, RITENUTE.ToString.IndexOf(",") + 2))
 
