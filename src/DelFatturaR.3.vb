@@ -589,7 +589,7 @@ Partial Public Class DelFatturaR
             ' The total is the difference between the two sums plus the three extra charges. For
             ' example, 122 - 100 + 5 + 0 + 0 = 27. Text that is not numeric in TextBox15 to
             ' TextBox17 raises an error and goes to L0.
-            STAGROSSOP3 = SOMMAIMPORTI - IMPONIBILE + CType(TextBox15.Text, Double) * 1 + CType(TextBox16.Text, Double) * 1 + CType(TextBox17.Text, Double) * 1
+            STAGROSSOP3 = SOMMAIMPORTI - IMPONIBILE + If(TextBox15.Text.Trim = "", 0, CType(TextBox15.Text, Double)) + If(TextBox16.Text.Trim = "", 0, CType(TextBox16.Text, Double)) + If(TextBox17.Text.Trim = "", 0, CType(TextBox17.Text, Double))
 
 
             STATOTALE = If(STAGROSSOP3.ToString.IndexOf(",") < 0, STAGROSSOP3.ToString, STAGROSSOP3.ToString.Substring(0, STAGROSSOP3.ToString.IndexOf(",") + 2))
