@@ -462,10 +462,10 @@ Partial Public Class DelPreventivo
                 stringa = ",00"
             End If
             e.Graphics.DrawString(Totale & stringa, f2, Brushes.Black, 90 - Int(aa8.ToString.Length) * 5 + n, 807) 'Imponibile
-            ' Multiplying by 1 turns the text of the three extra-charge boxes into numbers. An
-            ' empty or non-numeric box raises an error and jumps to Errore. For example, 1000 -
+            ' Multiplying by 1 turns the text of the three extra-charge boxes into numbers. A
+            ' non-numeric box raises an error and jumps to Errore. For example, 1000 -
             ' 100 + 10 + 5 + 0 = 915.
-            Netto = Totale - TotDocumento + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            Netto = Totale - TotDocumento + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
 
             Dim aa9 = If(Netto.ToString.IndexOf(",") < 0, Netto.ToString, Netto.ToString.Substring(0, Netto.ToString.IndexOf(",") + 2))
