@@ -471,9 +471,9 @@ Partial Public Class InsRicevutaFiscale
             End If
             e.Graphics.DrawString(varramo14 & varprg2, myFont2, Brushes.Black, 90 - Int(VETT_STR2_1.ToString.Length) * 5 + varprg1, 807)
 
-            ' "* 1" turns the text boxes into numbers. Empty or non-numeric text raises an error,
+            ' "* 1" turns the text boxes into numbers. Non-numeric text raises an error,
             ' which ends the page through L0.
-            Dim varramo15 As Double = (varramo14 - varramo9) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            Dim varramo15 As Double = (varramo14 - varramo9) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             VETT_STR2_2 = If(varramo15.ToString.IndexOf(",") < 0, varramo15.ToString, varramo15.ToString.Substring(0, varramo15.ToString.IndexOf(",") + 2))
             If UBound(Split(varramo15, ",")) = 1 Then
                 If varramo15.ToString.LastIndexOf(",") = varramo15.ToString.Length - 2 Then
