@@ -467,9 +467,9 @@ Partial Public Class InsRicevutaFiscale
             End If
             e.Graphics.DrawString(dbliva & lngContaComp, fnt4, Brushes.Black, 90 - Int(stmpiva.ToString.Length) * 5 + lngContaNeg, 807)
 
-            ' Multiplying by 1 forces the text boxes to convert to numbers. An empty or
+            ' Multiplying by 1 forces the text boxes to convert to numbers. A
             ' non-numeric box raises an error and jumps to L0, leaving the totals unprinted.
-            dblimponibiletot = dbliva - dblimponibile + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            dblimponibiletot = dbliva - dblimponibile + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             stmpimponibiletot = If(dblimponibiletot.ToString.IndexOf(",") < 0, dblimponibiletot.ToString, dblimponibiletot.ToString.Substring(0, dblimponibiletot.ToString.IndexOf(",") + 2))
             If UBound(Split(dblimponibiletot, ",")) = 1 Then
