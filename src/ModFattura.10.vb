@@ -464,7 +464,7 @@ Partial Public Class ModFattura
 
             ' Multiplying by 1 converts the withholding text to a number using the current
             ' culture. Non-numeric text raises an error and goes to the handler.
-            TotImp3 = TotImp - TotImpT + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            TotImp3 = TotImp - TotImpT + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             TotImpPB = If(TotImp3.ToString.IndexOf(",") < 0, TotImp3.ToString, TotImp3.ToString.Substring(0, TotImp3.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImp3, ",")) = 1 Then
                 If TotImp3.ToString.LastIndexOf(",") = TotImp3.ToString.Length - 2 Then
