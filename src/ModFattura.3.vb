@@ -560,9 +560,9 @@ Partial Public Class ModFattura
 
             e.Graphics.DrawString(TotaleRighe & mask, FontNomeCliente, Brushes.Black, 90 - (Int(s3.ToString.Length) * 5) + m, 807)
 
-            ' Multiplying by 1 makes Visual Basic convert each text box to a number. An empty or
+            ' Multiplying by 1 makes Visual Basic convert each text box to a number. A
             ' non-numeric box raises a conversion error, and the page jumps to err1.
-            DISPARI = TotaleRighe - PREZZOTOtale + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            DISPARI = TotaleRighe - PREZZOTOtale + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             imponibiledisc = If(DISPARI.ToString.IndexOf(",") < 0, DISPARI.ToString, DISPARI.ToString.Substring(0, (DISPARI.ToString.IndexOf(",") + 2)))
             If UBound(Split(DISPARI, ",")) = 1 Then
