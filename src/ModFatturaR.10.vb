@@ -486,9 +486,9 @@ Partial Public Class ModFatturaR
             e.Graphics.DrawString(TotaleFatt & puntitot, Font4, Brushes.Black, 90 - Int(StrTF.ToString.Length) * 5 + SpazioPunti, 807)
 
             ' The payment amount is the cell 5 total minus the cell 7 total, plus TextBox15-17.
-            ' The "* 1" forces each text into a number, and empty or non-numeric text jumps to L0.
+            ' The "* 1" forces each text into a number, and non-numeric text jumps to L0.
             ' For example 500 - 100 + 10 + 0 + 5 = 415.
-            ImponibilePagamento = TotaleFatt - TotaleNet + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            ImponibilePagamento = TotaleFatt - TotaleNet + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             StrImPag = If(ImponibilePagamento.ToString.IndexOf(",") < 0, ImponibilePagamento.ToString, ImponibilePagamento.ToString.Substring(0, ImponibilePagamento.ToString.IndexOf(",") + 2))
 
