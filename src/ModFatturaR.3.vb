@@ -447,9 +447,9 @@ Partial Public Class ModFatturaR
             End If
             e.Graphics.DrawString((TotaleFattura) & x, myFont2, Brushes.Black, 90 - Int(TotaleFatturaStr.ToString.Length) * 5 + contatore, 807)
 
-            ' Multiplying by 1 turns the text of the three boxes into numbers; empty or
+            ' Multiplying by 1 turns the text of the three boxes into numbers;
             ' non-numeric text raises an error and jumps to L0.
-            Dim FISCALE As Double = TotaleFattura - TotaleIva + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            Dim FISCALE As Double = TotaleFattura - TotaleIva + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             FISCALEstr = If(FISCALE.ToString.IndexOf(",") < 0, FISCALE.ToString, FISCALE.ToString.Substring(0, FISCALE.ToString.IndexOf(",") + 2))
             If UBound(Split(FISCALE, ",")) = 1 Then
                 If FISCALE.ToString.LastIndexOf(",") = FISCALE.ToString.Length - 2 Then
