@@ -370,7 +370,7 @@ Partial Public Class VisualDDT
             e.Graphics.DrawString(RTOT1 & STRING1, f3, Brushes.Black, 90 - Int(RTOTDOC1.ToString.Length * 5) + COORD, 807) 'prezzoimponibile
 
             '*********************************************************
-            Dim RTOTIMPOSTA As Double = RTOT1 - RTOTDOC + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            Dim RTOTIMPOSTA As Double = RTOT1 - RTOTDOC + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             PREZZOIMPOSTA = If(RTOTIMPOSTA.ToString.IndexOf(",") < 0, RTOTIMPOSTA.ToString, RTOTIMPOSTA.ToString.Substring(0, RTOTIMPOSTA.ToString.IndexOf(",") + 2))
             If UBound(Split(RTOTIMPOSTA, ",")) = 1 Then
                 COORD = 20
