@@ -575,9 +575,9 @@ Partial Class VisualFattura
 
 
             Dim VAR_TOT_IVA As Double
-            ' CDbl throws on an empty or non-numeric box, which sends control to failed. Example:
+            ' CDbl throws on a non-numeric box, which sends control to failed. Example:
             ' 1000 - 50 + 10 + 0 + 5 = 965.
-            VAR_TOT_IVA = TotNonSoggettoIVA - TotOffsetIVA + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            VAR_TOT_IVA = TotNonSoggettoIVA - TotOffsetIVA + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
 
             StrmVAR_TOT_IVA = If(VAR_TOT_IVA.ToString.IndexOf(",") < 0, VAR_TOT_IVA.ToString, VAR_TOT_IVA.ToString.Substring(0, VAR_TOT_IVA.ToString.IndexOf(",") + 2))
             If UBound(Strings.Split(VAR_TOT_IVA, ",")) = 1 Then
