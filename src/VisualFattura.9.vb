@@ -582,7 +582,7 @@ Partial Public Class VisualFattura
 
             ' Multiplying each text box by 1 turns its text into a number. Text that does not
             ' convert raises an error and jumps to errore.
-            Rit = TotaleMbase - ImponibileTotale + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            Rit = TotaleMbase - ImponibileTotale + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             STRRIT = If(Rit.ToString.IndexOf(",") < 0, Rit.ToString, Rit.ToString.Substring(0, Rit.ToString.IndexOf(",") + 2))
 
             If UBound(Split(Rit, ",")) = 1 Then
