@@ -472,7 +472,7 @@ Partial Public Class VisualFatturaR
 
             ' Multiplying by 1 converts the text boxes to numbers. Non-numeric text raises an
             ' error and goes to GestErr.
-            Raf1 = CDbl(Imponib - SuImponib + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1))
+            Raf1 = CDbl(Imponib - SuImponib + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1))
             RF1 = If(Raf1.ToString.IndexOf(",") < 0, Raf1.ToString, Raf1.ToString.Substring(0, Raf1.ToString.IndexOf(",") + 2))
             If UBound(Split(Raf1, ",")) = 1 Then
                 If Raf1.ToString.LastIndexOf(",") = Raf1.ToString.Length - 2 Then
