@@ -427,10 +427,10 @@ Partial Public Class VisualFatturaR
 
             'stampo l'imponibile 
             Dim Imponibile As Double
-            ' Multiplying by 1 forces each extra-charge text box to a number. An empty or
+            ' Multiplying by 1 forces each extra-charge text box to a number. A
             ' non-numeric box raises an error and jumps to L0 before the rest of the summary is
             ' drawn.
-            Imponibile = (FIVA5 - TotaleDocumento) + CDbl(TextBox15.Text * 1) + CDbl(TextBox16.Text * 1) + CDbl(TextBox17.Text * 1)
+            Imponibile = (FIVA5 - TotaleDocumento) + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text * 1)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text * 1)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text * 1))
 
 
             va3 = If(Imponibile.ToString.IndexOf(",") < 0, Imponibile.ToString, Imponibile.ToString.Substring(0, Imponibile.ToString.IndexOf(",") + 2))
