@@ -396,9 +396,9 @@ Partial Public Class VisualOrdinazione
 
             e.Graphics.DrawString(IIII & descr, ArialFont10, Brushes.Black, 90 - Int(OutDeci.ToString.Length) * 5 + SPAZIO, 807)
 
-            ' Multiplying by 1 forces the three charge boxes to numbers. Empty or non-numeric text
+            ' Multiplying by 1 forces the three charge boxes to numbers. Non-numeric text
             ' raises an error, which jumps to L0.
-            ImponibileI14 = (IIII - PREVtot) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ImponibileI14 = (IIII - PREVtot) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             ImponibileI14Text = If(ImponibileI14.ToString.IndexOf(",") < 0, ImponibileI14.ToString, ImponibileI14.ToString.Substring(0, ImponibileI14.ToString.IndexOf(",") + 2))
             If UBound(Split(ImponibileI14, ",")) = 1 Then
                 If ImponibileI14.ToString.LastIndexOf(",") = ImponibileI14.ToString.Length - 2 Then
