@@ -472,9 +472,9 @@ Partial Public Class VisualPreventivo
 
 
             Dim totsco As Double
-            ' Multiplying the TextBox15-17 text by 1 forces numeric conversion. An empty or
+            ' Multiplying the TextBox15-17 text by 1 forces numeric conversion. A
             ' non-numeric box raises and the page ends in L0.
-            totsco = (totben - totnet + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1))
+            totsco = (totben - totnet + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1))
             SBnet = If(totsco.ToString.IndexOf(",") < 0, totsco.ToString, totsco.ToString.Substring(0, totsco.ToString.IndexOf(",") + 2))
 
             If UBound(Split(totsco, ",", -1), 1) = 1 Then
