@@ -473,9 +473,9 @@ Partial Public Class VisualRicevutaFiscale
             End If
             e.Graphics.DrawString(TotaleFinale & EuroCent, FontNumeriMedio, Brushes.Black, 90 - Int(Tot0ne.ToString.Length) * 5 + PiccoloBordo, 767 + 40)
 
-            ' Multiplying by 1 forces a numeric conversion of the text boxes. An empty or
+            ' Multiplying by 1 forces a numeric conversion of the text boxes. A
             ' non-numeric box raises an error and jumps to ErrorHandler.
-            ValoreContanti = TotaleFinale - ImpVend1 + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            ValoreContanti = TotaleFinale - ImpVend1 + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             StrContanti = If(ValoreContanti.ToString.IndexOf(",") < 0, ValoreContanti.ToString, ValoreContanti.ToString.Substring(0, ValoreContanti.ToString.IndexOf(",") + 2))
             If UBound(Split(ValoreContanti, ",")) = 1 Then
                 If StrContanti.LastIndexOf(",") = (StrContanti.Length - 2) Then
