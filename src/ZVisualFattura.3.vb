@@ -563,8 +563,8 @@ Partial Public Class zVisualFattura
 
             ' Net total is the taxable amount, less discounts, plus the three charges in TextBox15
             ' to TextBox17. For example, 1000 - 50 + 10 + 0 + 5 = 965. CDbl reads the charges in
-            ' the current culture, and an empty box raises an error that jumps to L0.
-            TOTNET = TOTFat - IMPSCO + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text * 1) + CDbl(TextBox17.Text * 1)
+            ' the current culture, and a non-numeric box raises an error that jumps to L0.
+            TOTNET = TOTFat - IMPSCO + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text * 1)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text * 1))
             STTOTNET = If(TOTNET.ToString.IndexOf(",") < 0, TOTNET.ToString, TOTNET.ToString.Substring(0, TOTNET.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTNET, ",")) = 1 Then
                 If TOTNET.ToString.LastIndexOf(",") = TOTNET.ToString.Length - 2 Then
