@@ -351,7 +351,7 @@ Partial Public Class zDelDDT
             End If
             e.Graphics.DrawString(prz & app2, font12, Brushes.Black, 90 - Int(STAMPAESENTE2.ToString.Length) * 5 + app, 807) '2
             ''''''
-            tot = prz - Subtotale + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            tot = prz - Subtotale + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             somma = If(tot.ToString.IndexOf(",") < 0, tot.ToString, tot.ToString.Substring(0, tot.ToString.IndexOf(",") + 2))
 
