@@ -649,9 +649,9 @@ Partial Public Class zDelFattura
 
             e.Graphics.DrawString(appInp1 & d_App, font1, Brushes.Black, (90 - (Int(Arrot3.ToString.Length) * 5)) + da, 807)
 
-            ' TextBox * 1 converts the box text to a number using the current culture. An empty or
+            ' TextBox * 1 converts the box text to a number using the current culture. A
             ' non-numeric box raises an error and jumps to Errore, so nothing below it is drawn.
-            TOT_ESE = (appInp1 - TOT_INPONIB) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            TOT_ESE = (appInp1 - TOT_INPONIB) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
 
             Arrot4 = If(TOT_ESE.ToString.IndexOf(",") < 0, TOT_ESE.ToString, TOT_ESE.ToString.Substring(0, TOT_ESE.ToString.IndexOf(",") + 2))
 
