@@ -511,7 +511,7 @@ Partial Public Class zDelFattura
             ' Each of the three extra-charge boxes must hold a number or CDbl raises and the
             ' handler runs. With amounts 500, transport 20 and charges 10, 0 and 5, the total is
             ' 495.
-            TOTALEFATTURA = SOMMA - VTrasp + CDbl(TextBox15.Text) * 1 + CDbl(TextBox16.Text) * 1 + CDbl(TextBox17.Text) * 1
+            TOTALEFATTURA = SOMMA - VTrasp + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
             TOTALEFATTURAS = If(TOTALEFATTURA.ToString.IndexOf(",") < 0, TOTALEFATTURA.ToString, TOTALEFATTURA.ToString.Substring(0, TOTALEFATTURA.ToString.IndexOf(",") + 2))
 
             If UBound(Split(TOTALEFATTURA, ",")) = 1 Then
