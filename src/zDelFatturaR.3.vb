@@ -504,7 +504,7 @@ Partial Public Class zDelFatturaR
             e.Graphics.DrawString(TTimpono & scale, FontMedium, Brushes.Black, 90 - Int(Sgn2.ToString.Length * 5) + test, 807)
 
             'Totale fattura'
-            TTimpbil = TTimpono - TotImposta + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            TTimpbil = TTimpono - TotImposta + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
             ' TTimpbil, set just above, is taxable total - VAT total + transport + loading +
             ' insurance. For example 122 - 22 + 10 + 0 + 0 = 110. CDbl raises on an empty or
             ' non-numeric box, which ends at PrintError.
