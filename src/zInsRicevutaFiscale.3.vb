@@ -479,9 +479,9 @@ Partial Public Class zInsRicevutaFiscale
 
             ''''''''''''''''''''''''''riga caratteristiche pagamento
             Dim ResoDouble As Double
-            ' CDbl fails on an empty or non-numeric payment box. That jumps to Eccezione, and the
+            ' CDbl fails on a non-numeric payment box. That jumps to Eccezione, and the
             ' page ends without the rest of the totals.
-            ResoDouble = ImportoTotaleDbl - TotaleFatturatoLordo + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            ResoDouble = ImportoTotaleDbl - TotaleFatturatoLordo + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
             ResoString = If(ResoDouble.ToString.IndexOf(",") < 0, ResoDouble.ToString, ResoDouble.ToString.Substring(0, ResoDouble.ToString.IndexOf(",") + 2))
 
             If UBound(Split(ResoDouble, ",")) = 1 Then
