@@ -471,9 +471,9 @@ Partial Public Class zInsRicevutaFiscale
             End If
             e.Graphics.DrawString(TotaleIva & Decimali, font10, Brushes.Black, 90 - Int(TotaleReale2.ToString.Length) * 5 + CarattereSC, 807)
 
-            ' Multiplying by 1 converts the three text boxes to numbers. An empty or non-numeric
+            ' Multiplying by 1 converts the three text boxes to numbers. A non-numeric
             ' box raises an error and ends the page at L0.
-            somma = TotaleIva - Totale21 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            somma = TotaleIva - Totale21 + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             NetAPagare = If(somma.ToString.IndexOf(",") < 0, somma.ToString, somma.ToString.Substring(0, somma.ToString.IndexOf(",") + 2))
 
             If UBound(Split(somma, ",")) = 1 Then
