@@ -475,10 +475,10 @@ Partial Public Class zModFattura
             e.Graphics.DrawString(vvtot & Float, font12, Brushes.Black, 90 - (Int(vdrilltemp.ToString.Length) * 5) + Scost, 807)
 
             Dim vtot As Double
-            ' Multiplying the text by 1 forces a numeric conversion, so an empty or non-numeric
+            ' Multiplying the text by 1 forces a numeric conversion, so a non-numeric
             ' box jumps to L0. Total = amount sum - cell 7 sum + TextBox15 + TextBox16 +
             ' TextBox17.
-            vtot = vvtot - vdrill + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            vtot = vvtot - vdrill + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             vdrilltemp2 = If(vtot.ToString.IndexOf(",") < 0, vtot.ToString, vtot.ToString.Substring(0, vtot.ToString.IndexOf(",") + 2))
             If UBound(Split(vtot, ",")) = 1 Then
                 If vtot.ToString.LastIndexOf(",") = vtot.ToString.Length - 2 Then
