@@ -536,7 +536,7 @@ Partial Public Class zModFattura
             Dim ValorTot As Double
             ' Multiplying the expense boxes by 1 converts their text by the current culture. Text
             ' that is not numeric raises an error that goes to the handler.
-            ValorTot = iva - ImposRid + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ValorTot = iva - ImposRid + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             StringaValorTot = If(ValorTot.ToString.IndexOf(",") < 0, ValorTot.ToString, ValorTot.ToString.Substring(0, ValorTot.ToString.IndexOf(",") + 2))
             If UBound(Split(ValorTot, ",")) = 1 Then
                 If ValorTot.ToString.LastIndexOf(",") = ValorTot.ToString.Length - 2 Then
