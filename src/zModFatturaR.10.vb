@@ -458,9 +458,9 @@ Partial Public Class zModFatturaR
             ' totale ivata
             e.Graphics.DrawString(TotIvata & STDatabollo, arialfontgrassa12, Brushes.Black, 90 - Int(TotImposta.ToString.Length) * 5 + RigaImpedisci, 807)
 
-            ' The three discount boxes are parsed with CDbl, so an empty or non-numeric box raises
+            ' The three discount boxes are parsed with CDbl, so a non-numeric box raises
             ' an error and control goes to L0. Example: 150 - 50 + 5 + 0 + 0 = 105.
-            RitEN = TotIvata - TotImp + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            RitEN = TotIvata - TotImp + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
 
             'dentro il blocco SE
             '************************************************************
