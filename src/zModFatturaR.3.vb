@@ -451,8 +451,8 @@ Partial Public Class zModFatturaR
             e.Graphics.DrawString(TOTIMPONIBILE & lineawect, fnt10, Brushes.Black, 90 - (Int(PTOTIMPONIBILE.ToString.Length) * 5) + decade, 807)
 
             ' Multiplying by 1 turns the text-box contents into numbers using the current culture.
-            ' An empty box raises a conversion error and goes to the handler.
-            TOTNETTO = TOTIMPONIBILE - TOTTOT + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            ' A non-numeric box raises a conversion error and goes to the handler.
+            TOTNETTO = TOTIMPONIBILE - TOTTOT + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             PTOTNETTO = If(TOTNETTO.ToString.IndexOf(",") < 0, TOTNETTO.ToString, TOTNETTO.ToString.Substring(0, TOTNETTO.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTNETTO, ",")) = 1 Then
                 If TOTNETTO.ToString.LastIndexOf(",") = TOTNETTO.ToString.Length - 2 Then
