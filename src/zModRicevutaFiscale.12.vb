@@ -353,10 +353,10 @@ Partial Public Class zModRicevutaFiscale
             End If
             e.Graphics.DrawString(TotaleImponibili & PuntoZero, Font11, Brushes.Black, 90 - Int(TOTALEDOCUMENTOSTRINGA.ToString.Length) * 5 + Indenta, 755 + 52)
 
-            ' Text * 1 turns the three extra charges into numbers. An empty or non-numeric box
+            ' Text * 1 turns the three extra charges into numbers. A non-numeric box
             ' raises an error and jumps to LastLine, so the totals after this point are not
             ' printed.
-            Dim TotaleImponibile As Double = TotaleImponibili - TotaleDocumento + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            Dim TotaleImponibile As Double = TotaleImponibili - TotaleDocumento + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             TOTALEDOCUMENTOBASE = If(TotaleImponibile.ToString.IndexOf(",") < 0, TotaleImponibile.ToString, TotaleImponibile.ToString.Substring(0, TotaleImponibile.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleImponibile, ",")) = 1 Then
                 If TotaleImponibile.ToString.LastIndexOf(",") = TotaleImponibile.ToString.Length - 2 Then
