@@ -478,10 +478,10 @@ Partial Public Class zModRicevutaFiscale
             e.Graphics.DrawString(STRGTADDFIVA1 & SpazioStr, Font10, Brushes.Black, 90 - Int(STRTOTADDFIVA1.ToString.Length) * 5 + SpazioInt, 807) '''''' TOT IVA 
 
             Dim TOTPA As Double
-            ' Multiplying by 1 forces the textbox text to a number. An empty or non-numeric
+            ' Multiplying by 1 forces the textbox text to a number. A non-numeric
             ' expenses, discount or stamp duty field raises an error and goes to L0. All three are
             ' added to the total.
-            TOTPA = STRGTADDFIVA1 - TotImponibileComunitario2 + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            TOTPA = STRGTADDFIVA1 - TotImponibileComunitario2 + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             STRA = If(TOTPA.ToString.IndexOf(",") < 0, TOTPA.ToString, TOTPA.ToString.Substring(0, TOTPA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTPA, ",")) = 1 Then
                 LL = STRA.LastIndexOf(",")
