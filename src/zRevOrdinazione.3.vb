@@ -434,7 +434,7 @@ Partial Public Class zRevOrdinazione
             e.Graphics.DrawString(totiv & str, fnt1, Brushes.Black, (90 - Int((str1.ToString).Length) * 5) + valore, 807)
 
             'sul tot iva calcola lo sconto
-            sconto = totiv - totAliquote + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1 'totale sconto
+            sconto = totiv - totAliquote + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1) 'totale sconto
 
             ' sconto is the VAT-inclusive total minus the taxable total, plus the three discount
             ' boxes. The boxes are converted to numbers with the current culture, and text that is
