@@ -350,10 +350,10 @@ Partial Public Class zVisualDDT
             e.Graphics.DrawString(SommaTotaleImponibile.ToString & nSpazio, Font2, Brushes.Black, 90 - (Int((SommaTotaleImponibilePulito.ToString).Length) * 5) + Spazio, 807)
 
             Dim TotaleDocSenzaIVA As Double
-            ' Multiplying by 1 forces each text box to a number. Empty or non-numeric text raises
+            ' Multiplying by 1 forces each text box to a number. Non-numeric text raises
             ' an error and jumps to Err_Handler, so nothing of the totals after this point is
             ' printed.
-            TotaleDocSenzaIVA = CType((SommaTotaleImponibile - SommaTotaleIVA) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1), Double)
+            TotaleDocSenzaIVA = CType((SommaTotaleImponibile - SommaTotaleIVA) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1), Double)
 
             Dim TotaleDocSenzaIVAPulito
             TotaleDocSenzaIVAPulito = TotaleDocSenzaIVA.ToString.Substring(0, TotaleImponibileUnico.ToString.IndexOf(",") + 2)
