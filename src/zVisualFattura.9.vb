@@ -613,9 +613,9 @@ Partial Public Class zVisualFattura
             e.Graphics.DrawString((TotaleC & NomeLogo), font2, Brushes.Black, 90 - (Int(CType(SpazioIvaB.ToString.Length, Integer)) * 5) + OkStampaRighe, 807)
 
             Dim TotaleDoc As Double
-            ' The three expense boxes are converted with CType under the current culture. An empty
-            ' or non-numeric box raises and jumps to L0.
-            TotaleDoc = TotaleC - TotaleImposta + (CType(TextBox15.Text, Double) * 1) + (CType(TextBox16.Text, Double) * 1) + (CType(TextBox17.Text, Double) * 1)
+            ' The three expense boxes are converted with CType under the current culture. A
+            ' non-numeric box raises and jumps to L0.
+            TotaleDoc = TotaleC - TotaleImposta + If(TextBox15.Text.Trim = "", 0, CType(TextBox15.Text, Double)) + If(TextBox16.Text.Trim = "", 0, CType(TextBox16.Text, Double)) + If(TextBox17.Text.Trim = "", 0, CType(TextBox17.Text, Double))
 
 
             SpazioIva = If(TotaleDoc.ToString.IndexOf(",") < 0, TotaleDoc.ToString, TotaleDoc.ToString.Substring(0, TotaleDoc.ToString.IndexOf(",") + 2))
