@@ -472,9 +472,9 @@ Partial Public Class zVisualFatturaR
             End If
             e.Graphics.DrawString(SommasIVA & Temp2, fontPerson, Brushes.Black, 90 - (Int(strImponibile.ToString.Length) * 5) + Temp, 807)
             ' The net amount is the taxable total minus VAT, plus the three charges. Example: 1000
-            ' - 220 + 10 + 5 + 0 = 795. CDbl reads the boxes in the current culture, and empty or
+            ' - 220 + 10 + 5 + 0 = 795. CDbl reads the boxes in the current culture, and
             ' non-numeric text goes to the handler.
-            ValoreRigaIVA = (SommasIVA - IVATOT) + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1)
+            ValoreRigaIVA = (SommasIVA - IVATOT) + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text))
 
             stringa2 = If(ValoreRigaIVA.ToString.IndexOf(",") < 0, ValoreRigaIVA.ToString, ValoreRigaIVA.ToString.Substring(0, ValoreRigaIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(ValoreRigaIVA, ",")) = 1 Then     'Controlla se ha i Decimali
