@@ -468,10 +468,10 @@ Partial Public Class zVisualFatturaR
             End If
             e.Graphics.DrawString(TOTIVA & decimali, fontFornitore, Brushes.Black, 90 - (Int(STRINGIMIFINALE.ToString.Length) * 5) + spaziatura, 807)
 
-            ' Each box becomes a number through "* 1" under the current culture. An empty or
+            ' Each box becomes a number through "* 1" under the current culture. A
             ' non-numeric box raises an error that jumps to L0, and the remaining totals are not
             ' printed.
-            totDaPagare = TOTIVA - TOTFATT + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            totDaPagare = TOTIVA - TOTFATT + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             STRINGIMIFINALE = If(totDaPagare.ToString.IndexOf(",") < 0, totDaPagare.ToString, totDaPagare.ToString.Substring(0, totDaPagare.ToString.IndexOf(",") + 2))
             If UBound(Split(totDaPagare, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
