@@ -449,10 +449,10 @@ Partial Public Class zVisualOrdinazione
             e.Graphics.DrawString(finale & spazioc, tipoMedio, Brushes.Black, 90 - Int(Fvalor.ToString.Length) * 5 + spazio, 807)
 
             Dim totaledocumento As Double
-            ' Multiplying by 1 makes VB convert each text box to a number. An empty or non-numeric
+            ' Multiplying by 1 makes VB convert each text box to a number. A non-numeric
             ' box raises an error, which jumps to saltoEsr. Everything after this is then skipped,
             ' including the counter reset and the connection close.
-            totaledocumento = (finale - FIVAtot) + (TextBox15.Text * 1) + (TextBox16.Text * 1) + (TextBox17.Text * 1)
+            totaledocumento = (finale - FIVAtot) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             Fvalora = If(totaledocumento.ToString.IndexOf(",") < 0, totaledocumento.ToString, totaledocumento.ToString.Substring(0, totaledocumento.ToString.IndexOf(",") + 2))
             If (UBound(Split(totaledocumento, ","))) = 1 Then
                 If totaledocumento.ToString.LastIndexOf(",") = totaledocumento.ToString.Length - 2 Then
