@@ -446,9 +446,9 @@ Partial Public Class zVisualPreventivo
             End If
             e.Graphics.DrawString(Som & Sep, GT, System.Drawing.Brushes.Black, 90 - Int(str2.ToString.Length) * 5 + PERC, 807) ' TOTALE IMPONIBILE
 
-            ' Multiplying by 1 forces the three text boxes into numbers. An empty or non-numeric
+            ' Multiplying by 1 forces the three text boxes into numbers. A non-numeric
             ' box raises an error, and the code jumps to Subend with the page part drawn.
-            nettoPag = Som - totaleP + TextBox15.Text * 1 + TextBox16.Text * 1 + TextBox17.Text * 1
+            nettoPag = Som - totaleP + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             str1 = If(nettoPag.ToString.IndexOf(",") < 0, nettoPag.ToString, nettoPag.ToString.Substring(0, nettoPag.ToString.IndexOf(",") + 2))
             If UBound(Split(nettoPag, ",")) = 1 Then
                 If nettoPag.ToString.LastIndexOf(",") = nettoPag.ToString.Length - 2 Then
