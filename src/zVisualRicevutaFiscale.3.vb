@@ -415,8 +415,8 @@ Partial Public Class zVisualRicevutaFiscale
             e.Graphics.DrawString(TotP1 & VIRGOLA, Fnt11, Brushes.Black, CSng(90 - Int(wStr11.ToString.Length) * 5 + SpazioX), CSng(807))
             Dim DaPagare As Double
             ' Example: TotP1 122, TotScritto 22, TextBox15 5, TextBox16 0, TextBox17 0 gives 105.
-            ' CDbl fails on a blank or non-numeric box, and control then goes to L0.
-            DaPagare = CDbl(TotP1 - TotScritto + (CDbl(TextBox15.Text) * 1) + (CDbl(TextBox16.Text) * 1) + (CDbl(TextBox17.Text) * 1))
+            ' CDbl fails on a non-numeric box, and control then goes to L0.
+            DaPagare = CDbl(TotP1 - TotScritto + If(TextBox15.Text.Trim = "", 0, CDbl(TextBox15.Text)) + If(TextBox16.Text.Trim = "", 0, CDbl(TextBox16.Text)) + If(TextBox17.Text.Trim = "", 0, CDbl(TextBox17.Text)))
             wStr17 = If(DaPagare.ToString.IndexOf(",") < 0, DaPagare.ToString, DaPagare.ToString.Substring(0, (DaPagare.ToString.IndexOf(",") + 2)))
             If UBound(Split(DaPagare, ",")) = 1 Then
                 If DaPagare.ToString.LastIndexOf(",") = DaPagare.ToString.Length - 2 Then
