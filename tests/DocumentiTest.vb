@@ -590,4 +590,42 @@ Public Class DocumentiTest
         Assert.Equal("Manuale:PZ:3:0,Toner:PZ:2:20", CStr(Server("SELECT group_concat(concat(Descrizione,':',Un,':',Quantità,':',CAST(AliquotaIVA*100 AS SIGNED)) ORDER BY ID) FROM ContenutoDDT WHERE Fattura=" & id)))
     End Sub
 
+    ' An extra-charge box emptied by a click (its "0,00" goes) and left empty counts as 0 when the
+    ' page prints: Emetti Fattura with no lines, and Cancella DDT on a DDT of 2 x 45 + 20%.
+    <Fact>
+    Public Sub EmettiFatturaECancellaDDT_StampaConUnCostoVuoto()
+        Avviato()
+        ArchiviDDT(False)
+        Ddt(False, 1, {New Object() {2, "Toner", 45, 20}})
+        ' No logo, as the company data form saves it.
+        Esegui("UPDATE DatiFatture SET Reg='',Logo=''")
+        Esegui("UPDATE DatiDDT SET Reg='',Logo=''")
+        Dim stampa = Sub(f As Form, casella As String, righe As Integer, documento As String)
+                         Dim t = f.GetType()
+                         f.Controls(casella).Text = "0,00"
+                         t.GetMethod(casella & "_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {f.Controls(casella), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+                         Assert.Equal("", f.Controls(casella).Text)
+                         t.GetField("NumPagine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, 1)
+                         t.GetField("NumeroRighe", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, righe)
+                         Using b As New Drawing.Bitmap(850, 1100), g = Drawing.Graphics.FromImage(b)
+                             t.GetMethod(documento & "_PrintPage", BindingFlags.Instance Or BindingFlags.NonPublic).
+                                 Invoke(f, {t.GetProperty(documento, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(f), New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 850, 1100), New Drawing.Rectangle(0, 0, 850, 1100), Nothing)})
+                         End Using
+                         f.Close()
+                     End Sub
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem12.PerformClick())
+        Messaggi()
+        Ui(Sub() stampa(My.Forms.InsFattura, "TextBox15", 0, If(My.Forms.InsFattura.TextBox11.MaxLength = 36, "PrintDocument2", "PrintDocument1")))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Voce(My.Forms.DelDDT.ComboBox1, Date.Today.Year)
+               Voce(My.Forms.DelDDT.ComboBox9, Date.Today.Month)
+               Assert.Equal({"Toner"}, Celle(My.Forms.DelDDT.DataGridView1, 3))
+           End Sub)
+        Messaggi()
+        Ui(Sub() stampa(My.Forms.DelDDT, "TextBox16", 1, "PrintDocument1"))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
 End Class
