@@ -231,6 +231,7 @@ Partial Public Class InsOrdinazione
                 condizionerecupero = "R"
             Else
                 condizionerecupero = "CN"
+                If Immediata = 1 And TextBox20.Text <> "" And Not RadioButton1.Visible Then condizionerecupero = "R"
             End If
 
             MySQLIMSDatiINSERT1 = "INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & IDFattura & ",'" & TextBox20.Text & "','" & TextBox19.Text & "','" & TextBox21.Text & "','" & TextBox4.Text & "','" & TextBox5.Text & "','" & TextBox7.Text & "','" & TextBox3.Text & "','" & TextBox8.Text & "','" & TextBox9.Text & "','" & TextBox18.Text & "','" & TextBox22.Text & "','" & condizionerecupero & "')"
