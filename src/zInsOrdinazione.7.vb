@@ -201,8 +201,8 @@ Partial Public Class zInsOrdinazione
             reader3b.Close()
 
             DETRAZ = ""
-            ' Only in this branch can the "CN" value be replaced: when Immediata is 1 and
-            ' TextBox20 has text, "R" is stored instead.
+            ' The "CN" value is replaced when Immediata is 1 and TextBox20 has text: "R" is stored
+            ' instead. The branch below does so only when no heading choice is shown.
             If RadioButton1.Checked = True Then
                 DETRAZ = "R"
             Else
@@ -240,6 +240,10 @@ Partial Public Class zInsOrdinazione
                 DETRAZ = "R"
             Else
                 DETRAZ = "CN"
+                ' A company name typed by hand, with no heading choice shown, gives "R" here too.
+                If Immediata = 1 And TextBox20.Text <> "" And Not RadioButton1.Visible Then
+                    DETRAZ = "R"
+                End If
             End If
 
             Query7 = "INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (@Fattura,@RagSociale,@Cognome,@Nome,@Via,@N,@CAP,@Citta,@Piva,@CF,@Stato,@Provincia,@Intestazione)"
