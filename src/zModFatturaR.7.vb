@@ -132,12 +132,12 @@ errore:
 
         ' If IvaFattureR has no row for this invoice, Read returns False and reading the first
         ' field throws. The Catch then fills the four rates from FIVA1..FIVA4.
+        Dim dareader3 As MySqlDataReader = Nothing
         Try
             Dim mycomand3 As MySqlCommand, strsql3 As Object
             ' IDF is an Integer, so only digits are added to the query text.
             strsql3 = "SELECT iva1,iva2,iva3,iva4 FROM IvaFattureR WHERE IDfattura=" & IDF & ""
             mycomand3 = New MySqlCommand(strsql3, objConnection)
-            Dim dareader3 As MySqlDataReader
             dareader3 = mycomand3.ExecuteReader
             dareader3.Read()
             ' DataGridView2 must already hold at least four rows here. The shown cell gets display
@@ -149,6 +149,9 @@ errore:
             riempiiva(dareader3(0), dareader3(1), dareader3(2), dareader3(3))
             dareader3.Close()
         Catch ex As Exception
+            If dareader3 IsNot Nothing AndAlso Not dareader3.IsClosed Then
+                dareader3.Close()
+            End If
             Me.DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             Me.DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             Me.DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
@@ -315,6 +318,9 @@ errore:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim sPath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(sPath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If objConnection.State <> ConnectionState.Closed Then
+                objConnection.Close()
+            End If
 
         End If
 
