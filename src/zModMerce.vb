@@ -73,7 +73,7 @@ Partial Public Class zModMerce
             myReader.Close()
 
             Dim differenza As Integer
-            differenza = Qt - Int(TextBox13.Text)
+            differenza = Qt - Int(Val(TextBox13.Text))
 
             ' Aggiorna il prodotto
             strSQL = "UPDATE `TAB" & IDRete & "` SET `Desc`=@Desc, Data=@Data WHERE `CodBar`=@CodBar AND `NomeLocale`=@NomeLocale AND `MultiBC`=@MultiBC"
@@ -134,7 +134,10 @@ Partial Public Class zModMerce
         OpenFileDialog1.Filter = "File (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            OpenFileDialog1.Dispose()
+            Return
+        End If
         ' TextBoxImg is set only after Load succeeds. A failed load shows the no-photo image but
         ' leaves the previous path in TextBoxImg.
         Try
