@@ -7,6 +7,9 @@ Imports System.IO
 Partial Public Class zModRicevutaFiscale
     Inherits System.Windows.Forms.Form
 
+    ' Set by modificariga when the row could not be changed.
+    Private rigaErrore As Boolean
+
     ''' <summary>
     ''' Moves every line whose rate is above 19 into the FIVA4 bracket. Its old amounts come out of
     ''' row 3 and DataGridView3, its rate and total are recomputed, the new amounts go back in, and
@@ -81,10 +84,10 @@ Partial Public Class zModRicevutaFiscale
                         DataGridView1.Rows(C).Cells(8).Value() = Totale
                     Else
                         ' The unit price with VAT is rounded before it is multiplied by the
-                        ' quantity, and the product is not rounded again. Example at a rate of 10:
-                        ' 3.33 becomes 3.663, rounds to 3.66, and times 3 gives 10.98 rather than
-                        ' 10.99.
-                        DataGridView1.Rows(C).Cells(8).Value() = Math.Round((DataGridView1.Rows(C).Cells(4).Value() + (DataGridView1.Rows(C).Cells(4).Value() * (DataGridView1.Rows(C).Cells(6).Value() / 100))) - DataGridView1.Rows(C).Cells(7).Value(), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(C).Cells(1).Value()
+                        ' quantity, and the product is rounded to cents again. Example at a rate
+                        ' of 10: 3.33 becomes 3.663, rounds to 3.66, and times 3 gives 10.98
+                        ' rather than 10.99.
+                        DataGridView1.Rows(C).Cells(8).Value() = Math.Round(Math.Round((DataGridView1.Rows(C).Cells(4).Value() + (DataGridView1.Rows(C).Cells(4).Value() * (DataGridView1.Rows(C).Cells(6).Value() / 100))) - DataGridView1.Rows(C).Cells(7).Value(), 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(C).Cells(1).Value(), 2, MidpointRounding.AwayFromZero)
                     End If
 
 
@@ -257,6 +260,7 @@ errore:
 
         ' The totals are added before sistemadecimaliMOD turns the cells into padded text.
         modificariga()
+        If rigaErrore Then Exit Sub
         aggiornatotaliMOD()
         sistemadecimaliMOD()
         ' aggiornatotaliMOD only adds, so a second click would count the current row again; hiding
