@@ -35,7 +35,7 @@ Partial Public Class zModRicevutaFiscale
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
 
     Private Sub riempidaticlienti()
-        ' Any failure jumps to Error_, skipping the remaining steps and the Close below.
+        ' Any failure jumps to Error_, skipping the remaining steps; Error_ closes the connection.
         On Error GoTo Error_
         If objConnectionbis.State = ConnectionState.Closed Then objConnectionbis.Open()
         Dim objCommand As MySqlCommand
@@ -118,6 +118,10 @@ Error_:
                                           " - Error Number: " & Err.Number & " Line:" & Err.Erl & _
                                           " in Form " & Me.Name.ToString & _
                                           " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If objDataReader IsNot Nothing AndAlso Not objDataReader.IsClosed Then objDataReader.Close()
+            If objDataReader1 IsNot Nothing AndAlso Not objDataReader1.IsClosed Then objDataReader1.Close()
+            If objDataReader2 IsNot Nothing AndAlso Not objDataReader2.IsClosed Then objDataReader2.Close()
+            If objConnectionbis IsNot Nothing AndAlso objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         End If
     End Sub
 
