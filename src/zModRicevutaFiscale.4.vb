@@ -81,7 +81,7 @@ Partial Public Class zModRicevutaFiscale
         objReader = objCommand.ExecuteReader()
         objReader.Read()
 
-        ' The count is read first so the loop below calls Read exactly that many times; numrecord
+        ' The count is read first so the loop below calls Read at most that many times; numrecord
         ' 0 skips the second query.
         Dim numrecord As Integer = objReader.Item(0)
 
@@ -99,7 +99,7 @@ Partial Public Class zModRicevutaFiscale
 
             'inserimento dei valori nelle Combo 
             For i = 0 To numrecord - 1
-                objReader2.Read()
+                If Not objReader2.Read() Then Exit For
                 ComboBox2.Items.Add(objReader2.Item(0))
             Next
 
@@ -114,6 +114,11 @@ Partial Public Class zModRicevutaFiscale
 ' A normal run also falls through to this label with Err.Number 0, so nothing is shown or logged.
 Errore:
         If Err.Number Then
+            'Chiude la connessione e il lettore aperto
+            If objConnection IsNot Nothing AndAlso objConnection.State <> ConnectionState.Closed Then
+                objConnection.Close()
+            End If
+
             'Messaggio di Errore
             MsgBox("Unexpected error" & vbCrLf & Err.Number.ToString & _
                 " in Form " & _
@@ -181,7 +186,7 @@ Errore:
 
             'inserimento dei valori nelle Combo 
             For i = 0 To numrecord - 1
-                objReader2.Read()
+                If Not objReader2.Read() Then Exit For
                 ComboBox4.Items.Add(objReader2.Item(0))
             Next
 
@@ -195,6 +200,11 @@ Errore:
         End If
 Errore:
         If Err.Number Then
+            'Chiude la connessione e il lettore aperto
+            If objConnection IsNot Nothing AndAlso objConnection.State <> ConnectionState.Closed Then
+                objConnection.Close()
+            End If
+
             'Messaggio di Errore
             MsgBox("Unexpected error" & vbCrLf & Err.Number.ToString & _
                 " in Form " & _
@@ -362,7 +372,7 @@ Errore:
         Dim val2 As Double = 1 * TextBox14.Text
         Dim val8 As Double = 1 * CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
 
-        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And val2 <= val8 Then
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And IsNumeric(TextBox14.Text) And ComboBox2.Text <> "" And ComboBox3.Text <> "" And val2 <= val8 Then
             Button5.Enabled() = True
         Else
             Button5.Enabled() = False
@@ -374,10 +384,8 @@ Errore:
 
         Dim val2 As Double
         Dim val8 As Double
-        ' Here the amount is compared with the unit price alone, not with price times quantity as
-        ' in the TextChanged handlers.
         val2 = CDbl(TextBox14.Text)
-        val8 = CDbl(TextBox12.Text)
+        val8 = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And val2 <= val8 Then
             Button5.Enabled() = True
@@ -392,7 +400,7 @@ Errore:
         Dim val2 As Double
         Dim val8 As Double
         val2 = CDbl(TextBox14.Text)
-        val8 = CDbl(TextBox12.Text)
+        val8 = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
 
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And val2 <= val8 Then
             Button5.Enabled() = True
