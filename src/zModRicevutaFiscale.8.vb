@@ -93,9 +93,9 @@ Partial Public Class zModRicevutaFiscale
                 DataGridView1.Rows(ok).Cells(7).Value = (lettorerighe(7))
                 imponibile = lettorerighe(4) * lettorerighe(5) - lettorerighe(7) + ((lettorerighe(4) * lettorerighe(5)) - lettorerighe(7)) * lettorerighe(6)
 
-                ' Int keeps only the whole part, so only a discount of 1 or more takes this
-                ' branch. A smaller one goes to the Else branch, where it is subtracted per unit.
-                If (Int(DataGridView1.Rows(ok).Cells(7).Value)) <> 0 Then
+                ' Any non-zero discount takes this branch and is taken off the line once. A zero
+                ' discount goes to the Else branch.
+                If DataGridView1.Rows(ok).Cells(7).Value <> 0 Then
                     prezzounitario = impo
                     scontotot = DataGridView1.Rows(ok).Cells(7).Value
                     imponibilescontato = DataGridView1.Rows(ok).Cells(1).Value
@@ -113,7 +113,7 @@ Partial Public Class zModRicevutaFiscale
                     percentuale = (imponibiltotale * 100)
                     ' The gross unit price is rounded before it is multiplied by quantity. A price
                     ' of 2.50 at 22 gives 3.05, and times 3 that is 9.15.
-                    DataGridView1.Rows(ok).Cells(8).Value = Math.Round(impo + (impo * (percentuale / 100)) - DataGridView1.Rows(ok).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(ok).Cells(1).Value
+                    DataGridView1.Rows(ok).Cells(8).Value = Math.Round(Math.Round(impo + (impo * (percentuale / 100)) - DataGridView1.Rows(ok).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(ok).Cells(1).Value, 2, MidpointRounding.AwayFromZero)
                 End If
 
                 indice2 = 0
@@ -161,6 +161,9 @@ Errore:
             Dim messaggio As String = Application.StartupPath & "\Error.log"
 
             File.AppendAllText(messaggio, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If lettore IsNot Nothing AndAlso Not lettore.IsClosed Then lettore.Close()
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         End If
     End Sub
     ''' <summary>
@@ -372,6 +375,9 @@ Errore:
             Dim messaggio As String = Application.StartupPath & "\Error.log"
 
             File.AppendAllText(messaggio, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
+            If lettore IsNot Nothing AndAlso Not lettore.IsClosed Then lettore.Close()
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         End If
     End Sub
 
@@ -434,7 +440,8 @@ Errore:
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim imponibileriga As Double = TextBox12.Text
+        Dim imponibileriga As Double
+        If Not Double.TryParse(TextBox12.Text, imponibileriga) Then Exit Sub
         Dim fivariga As Integer
         Dim stringfivariga As String = ComboBox3.Text
 
