@@ -65,9 +65,9 @@ Partial Public Class zModRicevutaFiscale
                         DataGridView1.Rows(idx).Cells(8).Value = TOTLOR
                     Else
                         ' Without a discount, the unit gross is rounded to cents before it is
-                        ' multiplied by the quantity, and the product is not rounded again.
+                        ' multiplied by the quantity, and the product is rounded to cents again.
                         ' Example at a 20 rate: net 10 and qty 3 give 12.00 * 3 = 36.
-                        DataGridView1.Rows(idx).Cells(8).Value = Math.Round((DataGridView1.Rows(idx).Cells(4).Value + (DataGridView1.Rows(idx).Cells(4).Value * (DataGridView1.Rows(idx).Cells(6).Value / 100))) - DataGridView1.Rows(idx).Cells(7).Value, 2, System.MidpointRounding.AwayFromZero) * DataGridView1.Rows(idx).Cells(1).Value
+                        DataGridView1.Rows(idx).Cells(8).Value = Math.Round(Math.Round((DataGridView1.Rows(idx).Cells(4).Value + (DataGridView1.Rows(idx).Cells(4).Value * (DataGridView1.Rows(idx).Cells(6).Value / 100))) - DataGridView1.Rows(idx).Cells(7).Value, 2, System.MidpointRounding.AwayFromZero) * DataGridView1.Rows(idx).Cells(1).Value, 2, System.MidpointRounding.AwayFromZero)
                     End If
 
                     DataGridView2.Rows(Mposizione).Cells(0).Value = (DataGridView2.Rows(Mposizione).Cells(0).Value + DataGridView1.Rows(idx).Cells(5).Value) * 1
