@@ -74,6 +74,9 @@ Partial Public Class zModRicevutaFiscale
 
         Exit Sub
 errore:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'Scrive l'errore in un log che successivamente sarà utilizzato per risolvere i problemi
@@ -147,10 +150,10 @@ errore:
         Command = New MySql.Data.MySqlClient.MySqlCommand(SQL, objConnection)
         DataRd = Command.ExecuteReader
         If NUMERO > 0 Then
-            ' Exactly NUMERO rows are read, so the second query must return the same rows that the
-            ' count query counted.
+            ' At most NUMERO rows are read; reading stops early if the second query returns fewer
+            ' rows than the count query counted.
             For w As Integer = 0 To NUMERO - 1
-                DataRd.Read()
+                If Not DataRd.Read() Then Exit For
                 NASER = DataRd(0).ToString
                 ComboBox6.Items.Add(NASER)
             Next
@@ -197,9 +200,9 @@ errore:
             SQL = "SELECT Anno FROM (SELECT DISTINCT Anno FROM RicevuteFiscali) as T1"
             Command = New MySql.Data.MySqlClient.MySqlCommand(SQL, objConnection)
             DataRd = Command.ExecuteReader
-            ' Reads exactly as many rows as the distinct-year count returned.
+            ' Reads at most as many rows as the distinct-year count returned.
             For W As Integer = 0 To NUMERO - 1
-                DataRd.Read()
+                If Not DataRd.Read() Then Exit For
                 ComboBox1.Items.Add(DataRd(0))
             Next
 
@@ -215,6 +218,9 @@ errore:
 ' The entry is appended to Error.log in the program folder. The day, month, hour and minute are
 ' not zero-padded, so 9:07 is written as 9:7.
 errore:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'Scrive l'errore in un log che successivamente sarà utilizzato per risolvere i problemi
@@ -248,7 +254,7 @@ errore:
             Command = New MySql.Data.MySqlClient.MySqlCommand(SQL, objConnection)
             DataRd = Command.ExecuteReader
             For W As Integer = 0 To NUMERO - 1
-                DataRd.Read()
+                If Not DataRd.Read() Then Exit For
                 ComboBox5.Items.Add(DataRd(0))
             Next
             DataRd.Close()
@@ -258,6 +264,9 @@ errore:
         End If
         Exit Sub
 errore:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'Scrive l'errore in un log che successivamente sarà utilizzato per risolvere i problemi
@@ -309,7 +318,7 @@ errore:
             Command = New MySql.Data.MySqlClient.MySqlCommand(SQL, objConnection)
             DataRd = Command.ExecuteReader
             For i = 0 To NUMERO - 1
-                DataRd.Read()
+                If Not DataRd.Read() Then Exit For
                 ' With a company name and a surname, the item is "Company (Surname Name)". With
                 ' only a surname, it is "Surname Name". Otherwise the company name alone is used,
                 ' which is an empty item when both are blank.
@@ -333,6 +342,9 @@ errore:
         End If
         Exit Sub
 errore:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'Scrive l'errore in un log che successivamente sarà utilizzato per risolvere i problemi
