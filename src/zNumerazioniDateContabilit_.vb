@@ -98,6 +98,7 @@ Public Class zNumerazioniDateContabilità
 
 
         DataGridView4.Rows.Clear()
+        IDM = 0
 
         Dim Condizioneanno As String
         If objConnection.State = ConnectionState.Closed Then
