@@ -64,8 +64,8 @@ Public Class zProtocollo
             End If
             Dim oDr98 As MySql.Data.MySqlClient.MySqlDataReader = cmd98.ExecuteReader()
             For i = 0 To Righe - 1 Step 1
+                If Not oDr98.Read() Then Exit For
                 DataGridView5.Rows.Add(1)
-                oDr98.Read()
                 ' Reader fields are taken by position and must stay in the grid's column order:
                 ' ID, number, description, two hidden origin columns, note.
                 DataGridView5.Item(0, i).Value = oDr98(0)
