@@ -24,12 +24,22 @@ Partial Public Class zRevOrdinazione
 
                     tposiz = FIVA4
 
+                    Dim vCod As Integer = 0
+                    Select Case DataGridView1.Rows(i).Cells(6).Value.ToString
+                        Case FIVA2
+                            vCod = 1
+                        Case FIVA3
+                            vCod = 2
+                        Case FIVA4
+                            vCod = 3
+                    End Select
+
                     ' The row's old amounts are subtracted from the totals before cell 8 is
                     ' recalculated, and the new ones are added back afterwards. Swapping these
                     ' steps would subtract the new value and leave the old one counted.
-                    DataGridView2.Rows(Codice).Cells(0).Value = Math.Round(DataGridView2.Rows(Codice).Cells(0).Value - DataGridView1.Rows(i).Cells(5).Value, 2, MidpointRounding.AwayFromZero)
-                    DataGridView2.Rows(Codice).Cells(2).Value = Math.Round(DataGridView2.Rows(Codice).Cells(2).Value - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero)
-                    DataGridView2.Rows(Codice).Cells(3).Value = Math.Round(DataGridView2.Rows(Codice).Cells(3).Value - DataGridView1.Rows(i).Cells(8).Value, 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(vCod).Cells(0).Value = Math.Round(DataGridView2.Rows(vCod).Cells(0).Value - DataGridView1.Rows(i).Cells(5).Value, 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(vCod).Cells(2).Value = Math.Round(DataGridView2.Rows(vCod).Cells(2).Value - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero)
+                    DataGridView2.Rows(vCod).Cells(3).Value = Math.Round(DataGridView2.Rows(vCod).Cells(3).Value - DataGridView1.Rows(i).Cells(8).Value, 2, MidpointRounding.AwayFromZero)
 
                     DataGridView3.Rows(0).Cells(0).Value = Math.Round(DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero)
                     DataGridView3.Rows(0).Cells(1).Value = Math.Round(DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(i).Cells(8).Value, 2, MidpointRounding.AwayFromZero)
@@ -60,7 +70,7 @@ Partial Public Class zRevOrdinazione
                         ' price 10, rate 22 and qty 3: 12,2 * 3 = 36,6.
                         DataGridView1.Rows(i).Cells(8).Value = Math.Round(DataGridView1.Rows(i).Cells(4).Value + (DataGridView1.Rows(i).Cells(4).Value * (DataGridView1.Rows(i).Cells(6).Value / 100)) - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero) * DataGridView1.Rows(i).Cells(1).Value
                     End If
-                    DataGridView2.Rows(Codice).Cells(0).Value = (DataGridView2.Rows(Codice).Cells(0).Value + DataGridView1.Rows(i).Cells(5).Value) * 1
+                    DataGridView2.Rows(Codice).Cells(0).Value = DataGridView2.Rows(Codice).Cells(0).Value + (DataGridView1.Rows(i).Cells(5).Value * 1)
                     DataGridView2.Rows(Codice).Cells(2).Value = DataGridView2.Rows(Codice).Cells(2).Value + (DataGridView1.Rows(i).Cells(7).Value * 1)
                     DataGridView2.Rows(Codice).Cells(3).Value = (DataGridView2.Rows(Codice).Cells(3).Value + DataGridView1.Rows(i).Cells(8).Value) * 1
 
@@ -262,7 +272,7 @@ MODrighe_Error:
 
         ' This only adds. Any old contribution of this row must already have been removed, or the
         ' totals count it twice.
-        DataGridView2.Rows(Codice).Cells(0).Value = (DataGridView2.Rows(Codice).Cells(0).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value) * 1
+        DataGridView2.Rows(Codice).Cells(0).Value = DataGridView2.Rows(Codice).Cells(0).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value * 1)
         DataGridView2.Rows(Codice).Cells(2).Value = DataGridView2.Rows(Codice).Cells(2).Value + (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value * 1)
         DataGridView2.Rows(Codice).Cells(3).Value = (DataGridView2.Rows(Codice).Cells(3).Value + DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value) * 1
 
