@@ -107,6 +107,12 @@ Err_Handler:
             System.IO.File.AppendAllText(SaveDirectoryLOG, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() _
               & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
             '-------------------------------------------------------------------------------------------
+            If rd1 IsNot Nothing AndAlso Not rd1.IsClosed Then rd1.Close()
+            If rd2 IsNot Nothing AndAlso Not rd2.IsClosed Then rd2.Close()
+            If rd3 IsNot Nothing AndAlso Not rd3.IsClosed Then rd3.Close()
+            If objConnectionbis IsNot Nothing AndAlso objConnectionbis.State = ConnectionState.Open Then
+                objConnectionbis.Close()
+            End If
             Exit Sub
         End If
     End Sub
@@ -123,6 +129,7 @@ Err_Handler:
             NumPagine = Int(1 + (DataGridView1.Rows.Count / 20 - 0.01))
         End If
         ' A new dialog is created on each click, but PrintDocument1 is shared.
+        If PrintPreviewDialog1 IsNot Nothing Then PrintPreviewDialog1.Dispose()
         PrintPreviewDialog1 = New PrintPreviewDialog
         PrintPreviewDialog1.Document = PrintDocument1
         ' A non-empty printer name replaces the default printer. When it is empty, the system
