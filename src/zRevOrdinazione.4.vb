@@ -106,6 +106,9 @@ Fine:
             ' Appends to Error.log in the application folder. The date is built as day/month/year
             ' and the time as hour:minute, without zero padding.
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If (objConnection.State <> ConnectionState.Closed) Then
+                objConnection.Close()
+            End If
         End If
 
     End Sub
@@ -150,6 +153,9 @@ Fine:
         Else
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If (objConnection.State <> ConnectionState.Closed) Then
+                objConnection.Close()
+            End If
         End If
 
     End Sub
@@ -312,9 +318,7 @@ Fine:
         On Error Resume Next
         Dim numCumulo As Double = CDbl(TextBox14.Text)
         Dim denoTotale As Double = CDbl(TextBox12.Text)
-        ' Unlike the TextChanged handlers, this compares TextBox14 with TextBox12 alone, without
-        ' multiplying by the quantity in TextBox10.
-        Dim diffCumuloTotale As Double = (numCumulo - denoTotale)
+        Dim diffCumuloTotale As Double = (numCumulo - denoTotale * CDbl(TextBox10.Text))
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And diffCumuloTotale <= 0 Then
             Button5.Enabled = True
         Else
@@ -326,7 +330,7 @@ Fine:
         On Error Resume Next
         Dim numCumulo As Double = CDbl(TextBox14.Text)
         Dim denoTotale As Double = CDbl(TextBox12.Text)
-        Dim diffCumuloTotale As Double = (numCumulo - denoTotale)
+        Dim diffCumuloTotale As Double = (numCumulo - denoTotale * CDbl(TextBox10.Text))
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And diffCumuloTotale <= 0 Then
             Button5.Enabled = True
         Else
