@@ -77,9 +77,12 @@ Partial Public Class zRevOrdinazione
         reader7 = command.ExecuteReader
         ' If no order has this number and year, Read returns False and Item(0) throws, so the
         ' order must already exist before this runs.
-        reader7.Read()
-        id1 = reader7.Item(0)
-        reader7.Close()
+        Try
+            reader7.Read()
+            id1 = reader7.Item(0)
+        Finally
+            reader7.Close()
+        End Try
         ' An empty box keeps the GIORNO value from the previous call. Text that is not a whole
         ' number throws when converted to Integer.
         If TextBox1.Text <> "" Then
