@@ -80,6 +80,9 @@ err_:
         ' The label is also reached on success, but Err.Number is zero then, so nothing is shown
         ' or logged.
         If Err.Number <> Nothing Then
+            If rs1 IsNot Nothing AndAlso Not rs1.IsClosed Then rs1.Close()
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim ErrLogFile As String = Application.StartupPath & "\Error.log"
 
@@ -253,13 +256,23 @@ err_:
                     idx2 = 2
                     valore4 = FIVA3
 
+                    Dim vCod As Integer = 0
+                    Select Case DataGridView1.Rows(i).Cells(6).Value.ToString
+                        Case FIVA2
+                            vCod = 1
+                        Case FIVA3
+                            vCod = 2
+                        Case FIVA4
+                            vCod = 3
+                    End Select
+
                     ' The row's old cell 5, 7 and 8 amounts are taken out of the totals here, and
                     ' the recalculated ones are added back further down. This keeps the totals
                     ' right when a row is rewritten more than once. It must run before cell 8 is
                     ' overwritten.
-                    Me.DataGridView2.Rows(idx2).Cells(0).Value = Math.Round(DataGridView2.Rows(idx2).Cells(0).Value - DataGridView1.Rows(i).Cells(5).Value, 2, MidpointRounding.AwayFromZero)
-                    Me.DataGridView2.Rows(idx2).Cells(2).Value = Math.Round(DataGridView2.Rows(idx2).Cells(2).Value - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero)
-                    Me.DataGridView2.Rows(idx2).Cells(3).Value = Math.Round(DataGridView2.Rows(idx2).Cells(3).Value - DataGridView1.Rows(i).Cells(8).Value, 2, MidpointRounding.AwayFromZero)
+                    Me.DataGridView2.Rows(vCod).Cells(0).Value = Math.Round(DataGridView2.Rows(vCod).Cells(0).Value - DataGridView1.Rows(i).Cells(5).Value, 2, MidpointRounding.AwayFromZero)
+                    Me.DataGridView2.Rows(vCod).Cells(2).Value = Math.Round(DataGridView2.Rows(vCod).Cells(2).Value - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero)
+                    Me.DataGridView2.Rows(vCod).Cells(3).Value = Math.Round(DataGridView2.Rows(vCod).Cells(3).Value - DataGridView1.Rows(i).Cells(8).Value, 2, MidpointRounding.AwayFromZero)
                     Me.DataGridView3.Rows(0).Cells(0).Value = Math.Round(DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(i).Cells(7).Value, 2, MidpointRounding.AwayFromZero)
                     Me.DataGridView3.Rows(0).Cells(1).Value = Math.Round(DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(i).Cells(8).Value, 2, MidpointRounding.AwayFromZero)
 
@@ -304,7 +317,7 @@ err_:
                     End If
 
 
-                    DataGridView2.Rows(idx2).Cells(0).Value = (DataGridView2.Rows(idx2).Cells(0).Value + DataGridView1.Rows(i).Cells(5).Value) * 1
+                    DataGridView2.Rows(idx2).Cells(0).Value = DataGridView2.Rows(idx2).Cells(0).Value + (DataGridView1.Rows(i).Cells(5).Value * 1)
                     ' Multiplying by 1 makes the operand a Double, so + adds numbers instead of
                     ' joining strings. Once the padding below has run, the cells hold strings.
                     DataGridView2.Rows(idx2).Cells(2).Value = DataGridView2.Rows(idx2).Cells(2).Value + (DataGridView1.Rows(i).Cells(7).Value * 1)
