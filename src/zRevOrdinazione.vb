@@ -85,6 +85,7 @@ Partial Public Class zRevOrdinazione
         TextBox17.Text = "0,00"
         Exit Sub
 ErrHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Not (Err.Number = 0) Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) + Chr(10) &
                    "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -160,8 +161,8 @@ ErrHandler:
     Private Sub riempianni()
         On Error GoTo ErrHandler
         Dim sqlCommand As New MySqlCommand
-        ' The connection is opened only when it is Closed. This lets it reuse a connection that an
-        ' earlier step left open after an error.
+        ' The connection is opened only when it is Closed. This lets it reuse a connection that is
+        ' already open.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -198,6 +199,7 @@ ErrHandler:
         End If
         Exit Sub
 ErrHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Not (Err.Number = 0) Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) + Chr(10) &
                    "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -240,6 +242,7 @@ ErrHandler:
         End If
         Exit Sub
 ErrHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Not (Err.Number = 0) Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) + Chr(10) &
                    "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -303,13 +306,14 @@ ErrHandler:
             Next
             objDR2.Close()
         End If
-        ' This close is skipped when an error occurs, and the connection then stays open for the
-        ' next fill.
+        ' This close is skipped when an error occurs, and the handler then closes the connection
+        ' instead.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
         Exit Sub
 ErrHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Not (Err.Number = 0) Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & Chr(13) + Chr(10) &
                    "Contattare il Fornitore del Software per segnalare l'errore.")
