@@ -4,7 +4,7 @@ Imports System.IO
 Public Class zRiattivaUtente
     ''' <summary>
     ''' Holds the user ID for each list row: memo(i) belongs to ListBox1 item i, so the list must be
-    ''' filled in the same order. Slots run 0 to 500.
+    ''' filled in the same order. Slots run 0 to 500, or more when the list holds more rows.
     ''' </summary>
     Dim memo(500) As Integer
     Dim objConnectionLOC As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
@@ -33,6 +33,7 @@ Public Class zRiattivaUtente
         mydatareader = mycommand.ExecuteReader
         mydatareader.Read()
         Dim conto As Integer = mydatareader.Item(0)
+        ReDim memo(Math.Max(conto - 1, 500))
         mydatareader.Close()
         qry = "SELECT * FROM Utente WHERE Ruolo <> 'Amministratore' AND Attivo='NO'"
         mycommand = New MySqlCommand(qry, objConnection)
@@ -59,6 +60,8 @@ Public Class zRiattivaUtente
 ' logged.
 Gestore3:
         If Err.Number <> 0 Then
+            If mydatareader IsNot Nothing AndAlso Not mydatareader.IsClosed Then mydatareader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathFileErrori As String
@@ -111,6 +114,8 @@ Gestore3:
         Call riempilista()
 Gestore3:
         If Err.Number <> 0 Then
+            If mydatareader IsNot Nothing AndAlso Not mydatareader.IsClosed Then mydatareader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
             "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim pathFileErrori As String
