@@ -86,7 +86,7 @@ Partial Public Class zSchedaCliente
         mycmd2.Parameters.AddWithValue("@Data", Principale.DataMySql(Now.Date, "D"))
         ' Hour and minute are not zero-padded, so 9:05 is written as "9:5".
         mycmd2.Parameters.AddWithValue("@Ora", Principale.DataMySql(CStr(Now.Hour & ":" & Now.Minute), ""))
-        mycmd2.Parameters.AddWithValue("@Testo", "Inserito il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & CStr(DateTimePicker2.Value.Date) & " Ore:" & ComboBox2.Text)
+        mycmd2.Parameters.AddWithValue("@Testo", "Inserito il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & CStr(DateTimePicker5.Value.Date) & " Ore:" & ComboBox2.Text)
         mycmd2.Parameters.AddWithValue("@Utente", operatore)
         Data2 = mycmd2.ExecuteScalar
 
@@ -192,7 +192,7 @@ Label1:
         mycmd2 = New MySqlCommand(Description2, objConnection)
         mycmd2.Parameters.AddWithValue("@Data", Principale.DataMySql(Now.Date, "D"))
         mycmd2.Parameters.AddWithValue("@Ora", Principale.DataMySql(CStr(Now.Hour & ":" & Now.Minute), ""))
-        mycmd2.Parameters.AddWithValue("@Testo", "Duplicato il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & CStr(DateTimePicker2.Value.Date) & " Ore:" & ComboBox2.Text)
+        mycmd2.Parameters.AddWithValue("@Testo", "Duplicato il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & CStr(DateTimePicker5.Value.Date) & " Ore:" & ComboBox2.Text)
         mycmd2.Parameters.AddWithValue("@Utente", operatore)
         Data2 = mycmd2.ExecuteScalar
         If objConnection.State = 1 Then objConnection.Close()
