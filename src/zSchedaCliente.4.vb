@@ -339,6 +339,10 @@ err_elimina:
 err_appuntamento:
 
         If Err.Number <> 0 Then
+            If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then
+                Call objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim nomeFile As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(nomeFile, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -363,13 +367,16 @@ err_appuntamento:
         Dim objReader As MySqlDataReader
         objReader = objCommand.ExecuteReader
         objReader.Read()
+        Dim riga(objReader.FieldCount - 1) As Object
+        objReader.GetValues(riga)
+        objReader.Close()
 
         Dim info As String
 
         ' Pacchetti is read by position: 25 is the package type, 1 the code, 2 the description, 4
         ' the duration in months, 26 the price and 27 the discount.
-        info = objReader.Item(25).ToString() & " Codice " & objReader.Item(1).ToString() & vbCr & vbCr
-        info = info & "Descrizione : " & objReader.Item(2).ToString() & vbCr & vbCr
+        info = riga(25).ToString() & " Codice " & riga(1).ToString() & vbCr & vbCr
+        info = info & "Descrizione : " & riga(2).ToString() & vbCr & vbCr
 
         info = info & "SERVIZI :" & vbCr
 
@@ -377,18 +384,18 @@ err_appuntamento:
         ' count in 6+2i, so slot 2 uses columns 9 and 10.
         For i = 0 To 4
             ' A null slot converts to "" and is skipped, so empty slots add no line.
-            If objReader.Item(5 + (i * 2)).ToString() <> "" Then
-                stringasql = "SELECT * FROM ServiziOLD WHERE ID =" & objReader.Item(5 + (i * 2))
+            If riga(5 + (i * 2)).ToString() <> "" Then
+                stringasql = "SELECT * FROM ServiziOLD WHERE ID =" & riga(5 + (i * 2)).ToString()
                 Dim objCommand2 As New MySqlCommand(stringasql, objConnection)
                 Dim objReader2 As MySqlDataReader
                 objReader2 = objCommand2.ExecuteReader
                 objReader2.Read()
                 info = info & " - " & objReader2.Item(2).ToString()
                 ' An ABBONAMENTO lists the package duration for each item instead of a count.
-                If objReader.Item(25).ToString() = "ABBONAMENTO" Then
-                    info = info & " Durata " & objReader.Item(4).ToString() & " mesi." & vbCr
+                If riga(25).ToString() = "ABBONAMENTO" Then
+                    info = info & " Durata " & riga(4).ToString() & " mesi." & vbCr
                 Else
-                    info = info & " N° " & objReader.Item(6 + (i * 2)).ToString() & vbCr
+                    info = info & " N° " & riga(6 + (i * 2)).ToString() & vbCr
                 End If
                 objReader2.Close()
             End If
@@ -401,18 +408,18 @@ err_appuntamento:
         ' There are five product slots. Slot i keeps the Merce ID in column 15+2i and its count in
         ' 16+2i, so slot 2 uses columns 19 and 20.
         For i = 0 To 4
-            If objReader.Item(15 + (i * 2)).ToString() <> "" Then
-                stringasql = "SELECT * FROM Merce WHERE ID =" & objReader.Item(15 + (i * 2))
+            If riga(15 + (i * 2)).ToString() <> "" Then
+                stringasql = "SELECT * FROM Merce WHERE ID =" & riga(15 + (i * 2)).ToString()
                 Dim objCommand2 As New MySqlCommand(stringasql, objConnection)
                 Dim objReader2 As MySqlDataReader
                 objReader2 = objCommand2.ExecuteReader
                 objReader2.Read()
                 ' The item name comes from column 3 in Merce, but from column 2 in ServiziOLD.
                 info = info & " - " & objReader2.Item(3).ToString()
-                If objReader.Item(25).ToString() = "ABBONAMENTO" Then
-                    info = info & " Durata " & objReader.Item(4).ToString() & " mesi." & vbCr
+                If riga(25).ToString() = "ABBONAMENTO" Then
+                    info = info & " Durata " & riga(4).ToString() & " mesi." & vbCr
                 Else
-                    info = info & " N° " & objReader.Item(16 + (i * 2)).ToString() & vbCr
+                    info = info & " N° " & riga(16 + (i * 2)).ToString() & vbCr
                 End If
                 objReader2.Close()
             End If
@@ -421,13 +428,13 @@ err_appuntamento:
         info = info & vbCr
 
         ' An ABBONAMENTO shows a fixed price. Any other package type shows a discount percentage.
-        If objReader.Item(25).ToString() = "ABBONAMENTO" Then
-            info = info & " Prezzo €" & objReader.Item(26).ToString() & vbCr
+        If riga(25).ToString() = "ABBONAMENTO" Then
+            info = info & " Prezzo €" & riga(26).ToString() & vbCr
         Else
-            info = info & " Sconto " & objReader.Item(27).ToString() & "%" & vbCr
+            info = info & " Sconto " & riga(27).ToString() & "%" & vbCr
         End If
 
-        MsgBox(info, MsgBoxStyle.Information, "Info " & objReader.Item(25).ToString())
+        MsgBox(info, MsgBoxStyle.Information, "Info " & riga(25).ToString())
 
         objReader.Close()
         If objConnection.State = ConnectionState.Open Then
