@@ -53,6 +53,21 @@ Partial Public Class zSchedaDipendente
             Dim QLB4 As Integer = (CostoTFpre * QtaTFpre) / 50
 
 
+            ' The edited price and quantity are read before any change; as in modificaStat, a
+            ' value that cannot be converted counts as zero.
+            Dim PrezzoNew As Double = 0
+            Dim QtaNew As Integer = 0
+            Try
+                PrezzoNew = TextBox33.Text
+            Catch ex As Exception
+                PrezzoNew = 0
+            End Try
+            Try
+                QtaNew = TextBox32.Text
+            Catch ex As Exception
+                QtaNew = 0
+            End Try
+
             ' The old sale's points are taken off first and the new ones added after, so the card
             ' ends up changed only by the difference.
             Dim Str100 As String = "UPDATE TessereFidelity SET PuntiA1=PuntiA1-" & QLB1 & _
@@ -65,10 +80,10 @@ Partial Public Class zSchedaDipendente
             Dim tessera100 As MySqlDataAdapter = cmd100.ExecuteScalar
 
             ' New points use the same formulas, applied to the edited price and quantity.
-            QLB1 = ((Int(TextBox33.Text) * Int(TextBox32.Text)) / 10)
-            QLB2 = (Int(TextBox32.Text))
-            QLB3 = (Int(TextBox33.Text) * Int(TextBox32.Text))
-            QLB4 = ((Int(TextBox33.Text) * Int(TextBox32.Text)) / 50)
+            QLB1 = ((PrezzoNew * QtaNew) / 10)
+            QLB2 = (QtaNew)
+            QLB3 = (PrezzoNew * QtaNew)
+            QLB4 = ((PrezzoNew * QtaNew) / 50)
 
             Dim Str101 As String = "UPDATE TessereFidelity SET PuntiA1=PuntiA1+" & QLB1 & _
                                                             ",PuntiA2=PuntiA2+" & QLB2 & _
