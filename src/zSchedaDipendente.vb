@@ -223,10 +223,9 @@ Partial Public Class zSchedaDipendente
             Dim cg As String = DataGridView3.Item(1, DataGridView3.CurrentRow.Index).Value.ToString.Substring(0, 2)
             Dim mm As String = DataGridView3.Item(1, DataGridView3.CurrentRow.Index).Value.ToString.Substring(3, 2)
             Dim aaaa As String = DataGridView3.Item(1, DataGridView3.CurrentRow.Index).Value.ToString.Substring(6, 4)
-            dt = mm & "/" & cg & "/" & aaaa
-            ' When the cell is not a date, dt ends up as today's date from DataMySql. The cell
+            dt = New Date(CInt(aaaa), CInt(mm), CInt(cg))
+            ' When the cell is not a date, dt is rebuilt from its day, month and year parts. The cell
             ' text must be at least 10 characters, or Substring throws and control jumps to EH.
-            dt = Principale.DataMySql(Date.Today.Date, "D")
         End If
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
 
@@ -268,13 +267,15 @@ Partial Public Class zSchedaDipendente
             qfinale = qd * -1
             ' Both warehouse columns get the same ID, since the movement stays within one
             ' warehouse.
-            SearchString = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & CODBAR & "','" & dt & "','SCARICO','" & qfinale & "','" & IDMagazzino & "','" & IDMagazzino & "')"
+            SearchString = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & CODBAR & "',@Data,'SCARICO','" & qfinale & "','" & IDMagazzino & "','" & IDMagazzino & "')"
             BusCommand2 = New MySqlCommand(SearchString, objConnection)
+            BusCommand2.Parameters.AddWithValue("@Data", dt)
             Dim BusDataAdapter2 As MySqlDataAdapter = BusCommand2.ExecuteScalar()
         Else
             qfinale = qd
-            SearchString = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & CODBAR & "','" & dt & "','CARICO','" & qfinale & "','" & IDMagazzino & "','" & IDMagazzino & "')"
+            SearchString = "INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) VALUES ('" & CODBAR & "',@Data,'CARICO','" & qfinale & "','" & IDMagazzino & "','" & IDMagazzino & "')"
             BusCommand2 = New MySqlCommand(SearchString, objConnection)
+            BusCommand2.Parameters.AddWithValue("@Data", dt)
             Dim BusDataAdapter2 As MySqlDataAdapter = BusCommand2.ExecuteScalar()
         End If
 
@@ -294,8 +295,7 @@ Partial Public Class zSchedaDipendente
                 'Connessione telefonica = 82
                 'Connessione tramite provider = 86
                 'Connessione senza provider (richiede password) = 84
-                If IDRete = "" Then Exit Sub
-                sincronizza()
+                If IDRete <> "" Then sincronizza()
             Else
                 MsgBox("Nessuna connessione Internet!" & Chr(13) & "La merce sarà caricata solamente in locale.", MsgBoxStyle.Critical)
                 ' Closing the form does not end this method; the log insert below still runs after
