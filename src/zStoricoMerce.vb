@@ -17,6 +17,7 @@ Public Class zStoricoMerce
     Private Sub storico()
         DataGridView1.Rows.Clear()
         'DATABASE
+        Try
         'controllo sulla connessione aperta
         If objConnection.State = 0 Then
             objConnection.Open()
@@ -26,7 +27,7 @@ Public Class zStoricoMerce
         Dim cmdSQL As MySqlCommand = New MySqlCommand(txtSQL, objConnection)
         Dim rdr1 As MySqlDataReader = cmdSQL.ExecuteReader
         rdr1.Read()
-        Dim totaleMagazzini As Integer = rdr1.Item(0)
+        Dim totaleMagazzini As Integer = If(IsDBNull(rdr1.Item(0)), 0, CInt(rdr1.Item(0)))
         rdr1.Close()
         ' Max(ID) is the upper bound, so the array holds Max(ID)+1 slots and a warehouse ID
         ' indexes it directly: Max(ID)=5 gives slots 0 to 5.
@@ -122,13 +123,13 @@ Public Class zStoricoMerce
                         If rdr113.Item(3).ToString = "CARICO" Then
                             ' For CARICO, column 5 is the receiving warehouse. For SCARICO, column
                             ' 6 is the source. SPOSTAMENTO goes from 5 to 6.
-                            testo = "Effettuato CARICO di n°" & rdr113.Item(4).ToString & " ''" & CODINT & "'' nel magazzino " & NomeMagazzino(rdr113.Item(5)).ToString.ToUpper
+                            testo = "Effettuato CARICO di n°" & rdr113.Item(4).ToString & " ''" & CODINT & "'' nel magazzino " & NomeMagazzinoDa(NomeMagazzino, rdr113.Item(5)).ToUpper
                         End If
                         If rdr113.Item(3).ToString = "SCARICO" Then
-                            testo = "Effettuato SCARICO di n°" & rdr113.Item(4).ToString & " ''" & CODINT & "'' dal magazzino " & NomeMagazzino(rdr113.Item(6)).ToString.ToUpper
+                            testo = "Effettuato SCARICO di n°" & rdr113.Item(4).ToString & " ''" & CODINT & "'' dal magazzino " & NomeMagazzinoDa(NomeMagazzino, rdr113.Item(6)).ToUpper
                         End If
                         If rdr113.Item(3).ToString = "SPOSTAMENTO" Then
-                            testo = "Effettuato SPOSTAMENTO di n°" & rdr113.Item(4).ToString & " ''" & CODINT & "'' dal magazzino " & NomeMagazzino(rdr113.Item(5)).ToString.ToUpper & " al magazzino " & NomeMagazzino(rdr113.Item(6)).ToString.ToUpper
+                            testo = "Effettuato SPOSTAMENTO di n°" & rdr113.Item(4).ToString & " ''" & CODINT & "'' dal magazzino " & NomeMagazzinoDa(NomeMagazzino, rdr113.Item(5)).ToUpper & " al magazzino " & NomeMagazzinoDa(NomeMagazzino, rdr113.Item(6)).ToUpper
                         End If
                         DataGridView1.Rows(j + righe).Cells(2).Value = testo
                     Next
@@ -139,5 +140,16 @@ Public Class zStoricoMerce
             Next
             rdr111.Close()
         End If
+        Finally
+            objConnection.Close()
+            objConnection2.Close()
+        End Try
     End Sub
+    Private Function NomeMagazzinoDa(nomi() As String, id As Object) As String
+        Dim n As Integer = CInt(id)
+        If n >= 0 AndAlso n < nomi.Length Then
+            Return nomi(n)
+        End If
+        Return "non più presente."
+    End Function
 End Class
