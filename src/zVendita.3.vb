@@ -52,8 +52,11 @@ Partial Public Class zVendita
         ' before this runs.
         objCommand.Parameters.AddWithValue("@MultiBC", Convert.ToString(DataGridView2.Item(2, DataGridView2.CurrentRow.Index).Value))
         objData = objCommand.ExecuteReader()
+        Try
 
-        objData.Read()
+        If Not objData.Read() Then
+            Exit Sub
+        End If
 
         TextBox3.Text = objData.Item(3).ToString
         TextBox4.Text = objData.Item(4).ToString
@@ -70,9 +73,9 @@ Partial Public Class zVendita
         objCommand2.Parameters.AddWithValue("@Merce", objData.Item(0))
         objData2 = objCommand2.ExecuteReader()
 
-        objData2.Read()
-
-        TextBox19.Text = objData2.Item(0).ToString
+        If objData2.Read() Then
+            TextBox19.Text = objData2.Item(0).ToString
+        End If
         objData2.Close()
 
         TextBox10.Text = objData.Item(10).ToString
@@ -103,7 +106,9 @@ Partial Public Class zVendita
             TextBox2.Text = objData.Item(2).ToString
         End If
 
-        objData.Close()
+        Finally
+            objData.Close()
+        End Try
 
     End Sub
 
