@@ -278,6 +278,8 @@ errorsubmagazzini:
         Dim MySqlreader, Mysql_creditoreader As MySqlDataReader
         Dim MySQLcommand, mysql_creditocommand As MySqlCommand
         Dim myAdapter As MySqlDataAdapter
+        ' Quick-sale rows are stored under the casual customer, so no card earns points.
+        If CheckBox2.Checked = True Then Exit Sub
         ' CLIENTE is indexed by the combo position, so a customer must be selected. An index of -1
         ' would be out of range.
         Dim Numeroclienteselezionato As Integer = CLIENTE(ComboBox3.SelectedIndex)
