@@ -99,7 +99,7 @@ errore:
             "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim NomeFile As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(NomeFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
-
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
         Exit Sub
     End Sub
