@@ -3,6 +3,8 @@ Imports MySql.Data.MySqlClient
 Partial Public Class zVisualDDT
     Inherits System.Windows.Forms.Form
 
+    Private DDTSalvato As Boolean
+
     Dim ARTIVA
 
     Private Sub cancellariga()
@@ -156,25 +158,26 @@ Err_Testo:
     End Sub
 
     ''' <summary>
-    ''' emettifattura handles its own errors, so this message appears once it returns in either
-    ''' case.
+    ''' emettifattura handles its own errors, so this message appears only when it completed the
+    ''' save.
     ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         emettifattura()
-        MsgBox("DDT modificato")
+        If DDTSalvato Then MsgBox("DDT modificato")
     End Sub
 
     ''' <summary>
     ''' Order of steps: find the note's ID by number and year, update the DDT header, copy the
     ''' company data into IntestazioneDDT, write the supplier data into ClienteDDT, rebuild every
-    ''' line in ContenutoDDT, then log the change. No transaction is opened, so each statement
-    ''' commits on its own. An error jumps to Err_Testo, and the steps already run stay in the
-    ''' database.
+    ''' line in ContenutoDDT, then log the change. Only the rebuild of ContenutoDDT runs in a
+    ''' transaction; the other statements commit on their own. An error jumps to Err_Testo, which
+    ''' rolls back the line rebuild, while the earlier steps stay in the database.
     ''' </summary>
     Private Sub emettifattura()
         'MODIFICA AL DATABASE IL DDT
         On Error GoTo Err_Testo
+        DDTSalvato = False
 
 
         Dim SQL As String
@@ -188,6 +191,7 @@ Err_Testo:
         Dim YE As Integer = DataDDT.Year
         Dim IDCMD As New MySqlCommand
         Dim READER As MySqlDataReader
+        Dim TRANS As MySqlTransaction = Nothing
 
         ' Open is called without a state check, so the connection must be closed when this method
         ' starts.
@@ -216,7 +220,7 @@ Err_Testo:
         CMD2.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         CMD2.Parameters.AddWithValue("@Giorno", CStr(GIORNO))
         CMD2.Parameters.AddWithValue("@Mese", ComboBox9.Text)
-        CMD2.Parameters.AddWithValue("@Anno", ComboBox9.Text)
+        CMD2.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         CMD2.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
         CMD2.Parameters.AddWithValue("@ST", TextBox15.Text)
         CMD2.Parameters.AddWithValue("@SIN", TextBox16.Text)
@@ -339,7 +343,7 @@ Err_Testo:
             If RadioButton1.Checked = True Then INT = "R" Else INT = "CN"
             SQL = "UPDATE ClienteDDT SET Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Città=@Citta,Piva=@Piva,CF=@CF,Stato=@Stato,Prov=@Prov,Intestazione=@Intestazione WHERE Fattura=@Fattura"
             Dim CMD9 As New MySqlCommand(SQL, objConnection)
-            CMD9.Parameters.AddWithValue("@Nome", ComboBox1.Text)
+            CMD9.Parameters.AddWithValue("@Nome", ComboBox8.Text)
             CMD9.Parameters.AddWithValue("@Via", TextBox8.Text)
             CMD9.Parameters.AddWithValue("@N", TextBox3.Text)
             CMD9.Parameters.AddWithValue("@CAP", TextBox4.Text)
@@ -355,8 +359,10 @@ Err_Testo:
         End If
 
         'CANCELLO IL CONTENUTO DEL DDT X INSERITLO NUOVAMENTE
+        TRANS = objConnection.BeginTransaction()
         SQL = "DELETE FROM ContenutoDDT WHERE Fattura=@Fattura"
         Dim CMDD As New MySqlCommand(SQL, objConnection)
+        CMDD.Transaction = TRANS
         CMDD.Parameters.AddWithValue("@Fattura", IDF)
         Dim REGADP5 As MySqlDataAdapter = CMDD.ExecuteScalar
 
@@ -382,6 +388,7 @@ Err_Testo:
             SCONTO = CStr(DataGridView1.Rows(j).Cells(7).Value)
 
             'DETERMINO L'IVA OGNI QUALVOLTA CALCOLO IL COSTO
+            ALIQUOTE = 0
             If ALIQUOTAORD = "4" Then ALIQUOTE = 0.04
             If ALIQUOTAORD = "10" Then ALIQUOTE = 0.1
             If ALIQUOTAORD = "20" Then ALIQUOTE = 0.2
@@ -390,6 +397,7 @@ Err_Testo:
             'MODIFICA PER il problema dell'arrotondamento
             SQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto)"
             Dim CMD8 As New MySqlCommand(SQL, objConnection)
+            CMD8.Transaction = TRANS
             CMD8.Parameters.AddWithValue("@Fattura", IDF)
             CMD8.Parameters.AddWithValue("@Descrizione", DESC)
             CMD8.Parameters.AddWithValue("@Un", UN)
@@ -399,6 +407,9 @@ Err_Testo:
             CMD8.Parameters.AddWithValue("@Sconto", SCONTO)
             REGADP9 = CMD8.ExecuteScalar
         Next
+        TRANS.Commit()
+        TRANS = Nothing
+        DDTSalvato = True
 
 
         'SCRITTURA OPERAZIONE DI MODIFICA
@@ -420,6 +431,8 @@ Err_Testo:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 Err_Testo:
         If Err.Number <> 0 Then
+            If TRANS IsNot Nothing Then TRANS.Rollback()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Err_report As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(Err_report, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & _
