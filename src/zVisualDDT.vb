@@ -118,6 +118,7 @@ gestione:
         Dim objCmd As MySqlCommand
         Dim objRdr As MySqlDataReader
         Dim Ritorno As Integer
+        Try
         SelectSql = "SELECT count(*) FROM (SELECT distinct(Anno) FROM DDT) as T1"
         objCmd = New MySqlCommand(SelectSql, objConnection)
         objRdr = objCmd.ExecuteReader
@@ -143,8 +144,11 @@ gestione:
             ComboBox10.SelectedIndex = 0
         End If
 
-        ' The connection is closed only on this path. An error above leaves it as it was.
-        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        Finally
+            ' The connection is closed on every path, also when an error above goes to the caller;
+            ' closing it also closes a reader left open.
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        End Try
     End Sub
 
     Private Sub riempicombofatture()
@@ -315,6 +319,8 @@ gestione:
 
 gestione:
         If Err.Number <> 0 Then
+            ' Closing the shared connection also closes a reader left open by the error.
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
             Exit Sub
