@@ -67,12 +67,14 @@ Partial Public Class zVisualFattura
             STRERRORE = Application.StartupPath & "\Error.log"
             ' Day, month, hour and minute are not zero-padded, so 9:07 is logged as "9:7".
             System.IO.File.AppendAllText(STRERRORE, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        Finally
+            conn.Dispose()
         End Try
     End Sub
     Private Sub VisualFattura_Shown(sender As System.Object, e As System.EventArgs) Handles MyBase.Shown
         Dim percFOL As Double
-        ' Non-numeric text fails this implicit conversion, and this handler has no Try.
-        percFOL = Principale.TextBoxFOL.Text
+        ' Empty or non-numeric text is treated as zero.
+        Double.TryParse(Principale.TextBoxFOL.Text, percFOL)
         ' Any nonzero percentage, negative included, triggers the unlock.
         If percFOL <> 0 Then
             SbloccaFattureOnline()
