@@ -87,6 +87,7 @@ Partial Public Class zModFattura
         End If
 Exit Sub
 gestioneErrore:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         'Cattura le condizioni di errore
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -135,6 +136,7 @@ gestioneErrore:
         End If
 Exit Sub
 gestioneErrore:
+        If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
         'Cattura le condizioni di errore
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
