@@ -779,4 +779,29 @@ Public Class FattureTest
         Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.zDelFatturaR.TextBox20.Text))
     End Sub
 
+    ' Server mode: an invoice whose exemption note row is missing fails to load with an error box,
+    ' and the next invoice chosen loads all the same.
+    <Fact>
+    Public Sub zModificaFattura_DopoUnErroreLaFatturaSeguenteSiCarica()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Fatturato','Primo','Milano')")
+        Dim oggi = Date.Today
+        For Each x In {New String() {"1", "", "Primo"}, New String() {"2", "Art. 15", "Secondo"}}
+            Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (" & x(0) & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'" & x(1) & "',' ',0,'NO')")
+            Dim id = Server("SELECT max(ID) FROM Fatture")
+            Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+            Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','" & x(2) & "','','','','Milano','','','','','CN')")
+            Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Cavo HDMI','PZ',1,10,0.22,0,'',10)")
+        Next
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Ui(Sub() Scegli(My.Forms.zModFattura, oggi.Year, oggi.Month, 1))
+        Messaggi()
+        Ui(Sub() Voce(My.Forms.zModFattura.ComboBox7, 2))
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() Voce(My.Forms.zModFattura.ComboBox7, 1))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Primo", Ui(Function() My.Forms.zModFattura.TextBox21.Text))
+    End Sub
+
 End Class
