@@ -244,6 +244,7 @@ ERR_ACTIONPERFORMED:
         Exit Sub
 ERR_ACTIONPERFORMED:
         If Err.Number <> 0 Then
+            If objConnection.State <> ConnectionState.Closed Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & ControlChars.CrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim aStrFilePath As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(aStrFilePath, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & ControlChars.CrLf)
