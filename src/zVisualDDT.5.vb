@@ -329,8 +329,7 @@ Err_Form:
 
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
         ' count(CampoA2) counts only rows whose CampoA2 is not NULL. If CampoA2 is NULL, this
-        ' block and the following ones for CampoA3, CampoA4, CampoA5 and Data01 are all skipped,
-        ' even when a Table02 row exists.
+        ' block is skipped, even when a Table02 row exists; the blocks after it count the row.
         SQLtext = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
         Dim IfExisteCampo02 As MySqlCommand
         IfExisteCampo02 = New MySqlCommand(SQLtext, objConnection)
@@ -352,7 +351,7 @@ Err_Form:
             TextBox23.Text = objRESelezionaCampo02.Item(0).ToString
             objRESelezionaCampo02.Close()
         End If
-        SQLtext = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
+        SQLtext = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
         Dim IfExisteCampo03 As MySqlCommand
         IfExisteCampo03 = New MySqlCommand(SQLtext, objConnection)
         Dim objReifExisteCampo03 As MySqlDataReader
@@ -371,7 +370,7 @@ Err_Form:
             TextBox26.Text = objRESelezionaCampo03.Item(0).ToString
             objRESelezionaCampo03.Close()
         End If
-        SQLtext = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
+        SQLtext = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
         Dim IfExisteCampo04 As MySqlCommand
         IfExisteCampo04 = New MySqlCommand(SQLtext, objConnection)
         Dim objReifExisteCampo04 As MySqlDataReader
@@ -390,7 +389,7 @@ Err_Form:
             TextBox25.Text = objRESelezionaCampo04.Item(0).ToString
             objRESelezionaCampo04.Close()
         End If
-        SQLtext = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
+        SQLtext = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
         Dim IfExisteCampo05 As MySqlCommand
         IfExisteCampo05 = New MySqlCommand(SQLtext, objConnection)
         Dim objReifExisteCampo05 As MySqlDataReader
@@ -409,7 +408,7 @@ Err_Form:
             TextBox24.Text = objRESelezionaCampo05.Item(0).ToString
             objRESelezionaCampo05.Close()
         End If
-        SQLtext = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
+        SQLtext = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDFatture & "'"
         Dim IfExisteCampo01 As MySqlCommand
         IfExisteCampo01 = New MySqlCommand(SQLtext, objConnection)
         Dim objReifExisteCampo01 As MySqlDataReader
