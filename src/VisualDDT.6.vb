@@ -341,8 +341,8 @@ Routine_Error:
 
 
         ' CampoA1 is matched as text, so IDF's string form must equal the stored value.
-        ' COUNT(CampoA2) skips nulls: a row with CampoA2 null counts 0, and then none of the
-        ' Table02 fields below are read.
+        ' COUNT(CampoA2) skips nulls: a row with CampoA2 null counts 0 and CampoA2 is not read;
+        ' the counts below count the row.
         add2 = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDF & "'"
         CM3 = New OleDb.OleDbCommand(add2, objConnection)
         DR5 = CM3.ExecuteReader()
@@ -360,8 +360,7 @@ Routine_Error:
         End If
 
 
-        ' This repeats the same count, so each later field also depends on CampoA2 being non-null.
-        add3 = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDF & "'"
+        add3 = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDF & "'"
         CM4 = New OleDb.OleDbCommand(add3, objConnection)
         DR6 = CM4.ExecuteReader()
         DR6.Read()
@@ -378,7 +377,7 @@ Routine_Error:
         End If
 
 
-        add7 = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDF & "'"
+        add7 = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDF & "'"
         CM7 = New OleDb.OleDbCommand(add7, objConnection)
         DR7 = CM7.ExecuteReader()
         DR7.Read()
@@ -395,7 +394,7 @@ Routine_Error:
         End If
 
 
-        add8 = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDF & "'"
+        add8 = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDF & "'"
         CM8 = New OleDb.OleDbCommand(add8, objConnection)
         DR8 = CM8.ExecuteReader()
         DR8.Read()
@@ -412,7 +411,7 @@ Routine_Error:
         End If
 
 
-        add9 = "SELECT count(CampoA2) FROM Table02 WHERE CampoA1='" & IDF & "'"
+        add9 = "SELECT count(*) FROM Table02 WHERE CampoA1='" & IDF & "'"
         CM9 = New OleDb.OleDbCommand(add9, objConnection)
         DR9 = CM9.ExecuteReader()
         DR9.Read()
