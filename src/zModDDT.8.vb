@@ -381,9 +381,9 @@ errore:
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' And binds tighter than Or, so the test reads: (Button3 enabled and ComboBox4 set) or
-        ' TextBox20 filled or (TextBox21 and TextBox19 both filled).
-        If Button3.Enabled = True And ComboBox4.Text <> "" Or (TextBox20.Text <> "" Or TextBox21.Text <> "" And TextBox19.Text <> "") Then
+        ' ComboBox4 must be set, and then one of: Button3 enabled, TextBox20 filled, or
+        ' (TextBox21 and TextBox19 both filled).
+        If ComboBox4.Text <> "" And (Button3.Enabled = True Or TextBox20.Text <> "" Or TextBox21.Text <> "" And TextBox19.Text <> "") Then
             Button6.Enabled = True
         Else : Button6.Enabled = False
         End If
