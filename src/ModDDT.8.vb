@@ -324,9 +324,9 @@ Err_Form_Activate:
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        ' And binds tighter than Or, so this reads (Button3 enabled And ComboBox4 filled) Or
-        ' TextBox20 filled Or (TextBox21 And TextBox19 filled).
-        If Button3.Enabled = True And ComboBox4.Text <> "" Or (TextBox20.Text <> "" Or TextBox21.Text <> "" And TextBox19.Text <> "") Then
+        ' ComboBox4 must be filled, and then one of: Button3 enabled, TextBox20 filled, or
+        ' (TextBox21 And TextBox19 filled).
+        If ComboBox4.Text <> "" And (Button3.Enabled = True Or TextBox20.Text <> "" Or TextBox21.Text <> "" And TextBox19.Text <> "") Then
             Button6.Enabled = True
         Else
             Button6.Enabled = False
