@@ -6,6 +6,8 @@ Partial Public Class VisualDDT
     Inherits System.Windows.Forms.Form
 
     Dim GIORNO As Integer
+    ' Set by emettifattura: True only when the note was saved.
+    Private DDTSalvato As Boolean
 
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
     Friend WithEvents ComboBox9 As System.Windows.Forms.ComboBox
@@ -191,13 +193,14 @@ generr:
     End Sub
 
     Private Sub Button6_Click(sender As System.Object, e As System.EventArgs) Handles Button6.Click
-        ' emettifattura handles its own errors and does not rethrow, so this message also appears
-        ' after a save that failed.
+        ' emettifattura handles its own errors and does not rethrow, so the message depends on
+        ' DDTSalvato.
         emettifattura()
-        MsgBox("DDT modificato")
+        If DDTSalvato Then MsgBox("DDT modificato")
     End Sub
     Private Sub emettifattura()
         On Error GoTo generr
+        DDTSalvato = False
         Dim cmd3 As New OleDbCommand
         Dim IDfattura As Integer
         Dim CNA As String
@@ -212,6 +215,7 @@ generr:
         Dim Mt As Integer
         Dim aT As Integer
         Dim iVa As Double
+        Dim transazione As OleDbTransaction = Nothing
 
         ' Open is called without checking the state, so the connection must be closed when this
         ' runs. Otherwise Open throws and control goes to generr.
@@ -240,7 +244,7 @@ generr:
         Dim dE As New OleDbCommand(strSQL, objConnection)
         dE.Parameters.AddWithValue("@Numero", ComboBox7.Text)
         dE.Parameters.AddWithValue("@Mese", ComboBox9.Text)
-        dE.Parameters.AddWithValue("@Anno", ComboBox9.Text)
+        dE.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         dE.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
         dE.Parameters.AddWithValue("@ST", TextBox15.Text)
         dE.Parameters.AddWithValue("@SIN", TextBox16.Text)
@@ -341,7 +345,7 @@ generr:
             End If
             strSQL = "UPDATE ClienteDDT SET (Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=?) WHERE Fattura=" & IDfattura & ""
             Dim fED As New OleDbCommand(strSQL, objConnection)
-            fED.Parameters.AddWithValue("@Nome", ComboBox1.Text)
+            fED.Parameters.AddWithValue("@Nome", ComboBox8.Text)
             fED.Parameters.AddWithValue("@Via", TextBox8.Text)
             fED.Parameters.AddWithValue("@N", TextBox3.Text)
             fED.Parameters.AddWithValue("@CAP", TextBox4.Text)
@@ -354,10 +358,12 @@ generr:
             Dim dSD As OleDbDataAdapter
             dSD = fED.ExecuteScalar
         End If
-        ' Every saved line is deleted and the grid is written back row by row. No transaction
-        ' wraps this, so an error after the delete leaves only the rows inserted so far.
+        ' Every saved line is deleted and the grid is written back row by row. A transaction
+        ' wraps this, so an error after the delete rolls back and keeps the saved lines.
+        transazione = objConnection.BeginTransaction()
         strSQL = "DELETE FROM ContenutoDDT WHERE Fattura=" & IDfattura & ""
         Dim cmD4 As New OleDbCommand(strSQL, objConnection)
+        cmD4.Transaction = transazione
         Dim daD4 As OleDbDataAdapter
         daD4 = cmD4.ExecuteScalar
 
@@ -376,9 +382,8 @@ generr:
             sconto = DataGridView1.Rows(riga).Cells(4).Value
             aliquota = DataGridView1.Rows(riga).Cells(6).Value
             idarticolo = DataGridView1.Rows(riga).Cells(7).Value
-            ' iVa is declared outside the loop and only these four codes set it. A row with any
-            ' other code keeps the rate of the row before it: rows "10" then "22" save 0.1 for
-            ' both. Before any match the rate is 0.
+            ' Only these four codes set iVa; any other code, such as "0", saves 0.
+            iVa = 0
             If aliquota = "4" Then
                 iVa = 0.04
             End If
@@ -398,6 +403,7 @@ generr:
             ' order the parameters are added, not by their names.
             strSQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & IDfattura & ",?,?,?,?,?,?)"
             Dim dA7 As New OleDbCommand(strSQL, objConnection)
+            dA7.Transaction = transazione
             ' If() turns an empty cell (Nothing) into "", so no null goes to the database.
             dA7.Parameters.AddWithValue("@Descrizione", If(descrizione, String.Empty))
             dA7.Parameters.AddWithValue("@Un", If(unitario, String.Empty))
@@ -409,6 +415,9 @@ generr:
             Dim dA8 As OleDbDataAdapter
             dA8 = dA7.ExecuteScalar
         Next
+        transazione.Commit()
+        transazione = Nothing
+        DDTSalvato = True
         'inserisce el righe in DB
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -443,6 +452,8 @@ generr:
         Exit Sub
 13:     'routine gestione errori generalizzata
 generr:
+        If transazione IsNot Nothing Then transazione.Rollback()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         'incolonna su un'unica stringa gli elementi della stringa array che contengono informazioni sull'errore
         Dim messaggio As String
 
