@@ -628,4 +628,33 @@ Public Class DocumentiTest
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
+    ' Lista DDT (VisualDDT or zVisualDDT): "Salva Modifiche" on a DDT opened from the list leaves
+    ' the DDT in its year.
+    Private Shared Sub ListaDDTSalvaNellAnno(server As Boolean)
+        ArchiviDDT(server)
+        Dim id = Ddt(server, 1, {New Object() {2, "Toner", 45, 20}})
+        Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
+        Dim f As Form = Ui(Function() If(server, CType(My.Forms.zVisualDDT, Form), My.Forms.VisualDDT))
+        Ui(Sub()
+               ClicLista(f, C(f, "DataGridView4"))
+               C(f, "Button6").PerformClick()
+           End Sub)
+        Messaggi()
+        Assert.Equal(CLng(Date.Today.Year), CLng(Db(server, "SELECT Anno FROM DDT WHERE ID=" & id)))
+        Ui(Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub ListaDDT_SalvaModificheTieneLAnno()
+        Avviato()
+        ListaDDTSalvaNellAnno(False)
+    End Sub
+
+    <Fact>
+    Public Sub zListaDDT_SalvaModificheTieneLAnno()
+        Avviato()
+        AvviaServer()
+        ListaDDTSalvaNellAnno(True)
+    End Sub
+
 End Class
