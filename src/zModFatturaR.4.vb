@@ -55,8 +55,8 @@ Partial Public Class zModFatturaR
         On Error GoTo errorHandler
         Dim NumRighe As Integer
         ComboBox2.Items.Clear()
-        ' The connection is opened only if it is closed and is closed again at the end. On error
-        ' the close steps are skipped.
+        ' The connection is opened only if it is closed and is closed again at the end, or in
+        ' errorHandler on error.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -87,6 +87,7 @@ Partial Public Class zModFatturaR
 ' success.
 errorHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() _
                        & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'creo il file di log nella cartella dell'applicazione
@@ -130,6 +131,7 @@ errorHandler:
         End If
 errorHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString() _
                        & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'creo il file di log nella cartella dell'applicazione
@@ -230,8 +232,8 @@ errorHandler:
         Else
             Button5.Enabled = False
         End If
-        ' The VAT button needs a price and a chosen rate other than "Esente".
-        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "Esente" Then
+        ' The VAT button needs a price and a chosen rate other than the exempt "0".
+        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "0" Then
             Button4.Enabled = True
         Else
             Button4.Enabled = False
@@ -263,7 +265,7 @@ errorHandler:
         On Error Resume Next
         Dim importoLordo As Double = CDbl(TextBox14.Text) * 1
         Dim importoNetto As Double = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
-        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (importoLordo <= importoNetto Or importoNetto < 0) Then
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And IsNumeric(TextBox14.Text) And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (importoLordo <= importoNetto Or importoNetto < 0) Then
             Button5.Enabled = True ' 9-5
         Else
             Button5.Enabled = False
@@ -295,7 +297,7 @@ errorHandler:
             Label17.Visible = False
             Label18.Visible = False
         End If
-        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "Esente" Then
+        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "0" Then
             Button4.Enabled = True  ' MESSO PER IL CALCOLO DELL'IVA
         Else
             Button4.Enabled = False
