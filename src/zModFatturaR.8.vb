@@ -191,6 +191,7 @@ Partial Public Class zModFatturaR
 ' Normal flow also falls into Handle; Err.Number is then 0 and nothing is shown or logged.
 Handle:
         If (Err.Number <> 0) Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & (Me.Name.ToString) & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             Dim path As String = System.Windows.Forms.Application.StartupPath & "\Error.log"
             ' Each error appends one line to Error.log beside the executable, with day/month/year,
