@@ -141,8 +141,8 @@ MyErr:
         Dim objCommand1 As New MySqlCommand(myASSFATTURA, objConnection)
         objCommand1.Parameters.AddWithValue("@artiva", myComboIntestazione)
         Dim objReader1 As MySqlDataReader = objCommand1.ExecuteReader()
-        objReader1.Read()
-        TextBox13.Text = objReader1.Item(0).ToString
+        ' A code with no ARTIVA row, or a cleared choice, leaves the text empty.
+        TextBox13.Text = If(objReader1.Read(), objReader1.Item(0).ToString, "")
         objReader1.Close()
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
