@@ -18,7 +18,8 @@ Partial Public Class zModFatturaR
     ''' <summary>
     ''' This saves the edited invoice in a fixed order. It finds the invoice ID, updates the invoice
     ''' row, refreshes the company header, refreshes the supplier block, rewrites the lines and logs
-    ''' the change. Each of these statements runs on its own.
+    ''' the change. Each of these statements runs on its own, except the line rewrite, which runs in
+    ''' one transaction.
     ''' </summary>
     Private Sub emettifattura()
         On Error GoTo scrivierrore
@@ -69,6 +70,7 @@ Partial Public Class zModFatturaR
         Dim cancfattura As MySqlDataAdapter
         Dim comandocanc As MySqlCommand
         Dim aliquota As String
+        Dim transazione As MySqlTransaction = Nothing
 
         RAGSOCDIT = ""
         NUMERODIT = ""
@@ -285,9 +287,11 @@ Partial Public Class zModFatturaR
         End If
 
         ' Lines are replaced, not matched. Every stored line of the invoice is deleted and the
-        ' grid is inserted again, so the grid must hold the complete invoice when this runs.
+        ' grid is inserted again, so the grid must hold the complete invoice when this runs. A
+        ' failure partway rolls back and keeps the stored lines.
         sql = "DELETE FROM ContenutoFatturaR WHERE Fattura=" & numfatt & ""
-        comandocanc = New MySqlCommand(sql, objConnection)
+        transazione = objConnection.BeginTransaction()
+        comandocanc = New MySqlCommand(sql, objConnection, transazione)
         cancfattura = comandocanc.ExecuteScalar()
 
         For i = 0 To DataGridView1.RowCount - 1
@@ -319,7 +323,7 @@ Partial Public Class zModFatturaR
             ' to CODICE, cell 9 to Prez3, and the text of cell 7 to Sconto. ToString is called on
             ' cells 1, 4, 7 and 9, so every row must have a value in each of them.
             sql = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & numfatt & ",@descrizione,@un,@quantita,@prezzouni,@aliquotaiva,@sconto,@codice,@prez3)"
-            comandomovimenti = New MySqlCommand(sql, objConnection)
+            comandomovimenti = New MySqlCommand(sql, objConnection, transazione)
             comandomovimenti.Parameters.AddWithValue("@descrizione", descalf)
             comandomovimenti.Parameters.AddWithValue("@un", UNI)
             comandomovimenti.Parameters.AddWithValue("@quantita", quant)
@@ -330,6 +334,8 @@ Partial Public Class zModFatturaR
             comandomovimenti.Parameters.AddWithValue("@prez3", PRE3)
             DescrizioneMovi = comandomovimenti.ExecuteScalar()
         Next
+        transazione.Commit()
+        transazione = Nothing
 
         ' The connection is reopened if it was closed, so the log row is written whatever state
         ' the earlier steps left it in.
@@ -353,6 +359,7 @@ Partial Public Class zModFatturaR
         Exit Sub
 
 scrivierrore:
+        If transazione IsNot Nothing Then transazione.Rollback()
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString + " in Form " + Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
