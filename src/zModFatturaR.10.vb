@@ -52,7 +52,7 @@ Partial Public Class zModFatturaR
         'stampa immagine del Modulo
         e.Graphics.DrawImage(ArcImg.PictureBox1.Image, 0, 0, 800, 1200)
         ' From here on, any error jumps to L0 and skips the rest of the page, including the
-        ' HasMorePages assignment and the connection close.
+        ' HasMorePages assignment. L0 then closes the connection and resets the paging state.
         On Error GoTo L0
 
         ''stampa INTESTAZIONE DELLA DITTA
@@ -620,6 +620,10 @@ L0:
             ' creates the file if it does not exist.
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
         End If
         arialfont.Dispose()
         arialfontgrassa12.Dispose()
