@@ -583,13 +583,19 @@ Partial Public Class zModFatturaR
         End If
 
 ' The normal path also falls through to this label. Err.Number 0 means nothing is shown or logged.
-' After an error, HasMorePages keeps its value and is not set to True by this method.
+' After an error, HasMorePages keeps its value and is not set to True by this method, and the
+' paging state is reset for the next print job.
 ErrorHandler:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Each error appends one line to Error.log in the application's startup folder.
             File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
         End If
         fnt8.Dispose()
         fnt10.Dispose()
