@@ -212,10 +212,10 @@ Flag1:
         Dim tAm, tIVA As Double
         tAm = TextBox14.Text
         tIVA = TextBox12.Text * TextBox10.Text
-        ' Button5 is enabled only when all six fields are non-empty and TextBox14 is not greater
-        ' than TextBox12 times TextBox10, or that product is negative. This check runs only when ComboBox2's
+        ' Button5 is enabled only when all six fields are non-empty, TextBox14 is numeric and not
+        ' greater than TextBox12 times TextBox10, or that product is negative. This check runs only when ComboBox2's
         ' selection changes.
-        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (Not tAm > tIVA Or tIVA < 0) Then
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And IsNumeric(TextBox14.Text) And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (Not tAm > tIVA Or tIVA < 0) Then
             Button5.Enabled = True
         Else
             Button5.Enabled = False
