@@ -301,8 +301,8 @@ fine:
             Button5.Enabled = False
         End If
 
-        ' Button4 needs a price and a rate other than "Esente".
-        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "Esente" Then
+        ' Button4 needs a price and a rate other than the exempt "0".
+        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "0" Then
             Button4.Enabled = True
         Else
             Button4.Enabled = False
@@ -349,7 +349,7 @@ fine:
         totperc = CDbl(TextBox14.Text) * 1
         scontare = CDbl(TextBox12.Text) * 1 * CDbl(TextBox10.Text)
 
-        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (totperc <= scontare Or scontare < 0) Then
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And IsNumeric(TextBox14.Text) And ComboBox2.Text <> "" And ComboBox3.Text <> "" And (totperc <= scontare Or scontare < 0) Then
             Button5.Enabled = True
         Else
             Button5.Enabled = False
@@ -393,7 +393,7 @@ fine:
             Label17.Visible = False
             Label18.Visible = False
         End If
-        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "Esente" Then
+        If TextBox12.Text <> "" And ComboBox3.Text <> "" And ComboBox3.Text <> "0" Then
             Button4.Enabled = True
         Else
             Button4.Enabled = False
