@@ -205,7 +205,7 @@ Errore:
         On Error Resume Next
         Dim spesatot As Double = CDbl(TextBox14.Text)
         Dim importotot As Double = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
-        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" Then
+        If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And IsNumeric(TextBox14.Text) And ComboBox2.Text <> "" And ComboBox3.Text <> "" Then
             ' Saving is allowed when the costs do not exceed the amount. A negative amount always
             ' passes.
             If spesatot <= importotot Or importotot < 0 Then
