@@ -171,8 +171,8 @@ errore: '******************** serve per catturare l'errore
         ' OleDb binds "?" parameters by position, so the name "@ARTIVA" has no effect.
         sqlcomand.Parameters.AddWithValue("@ARTIVA", ComboBox6.Text)
         sqlreader = sqlcomand.ExecuteReader
-        sqlreader.Read()
-        TextBox13.Text = sqlreader.Item(0).ToString 'Raggruppamento
+        ' A code with no ARTIVA row, or a cleared choice, leaves the text empty.
+        TextBox13.Text = If(sqlreader.Read(), sqlreader.Item(0).ToString, "") 'Raggruppamento
         sqlreader.Close()
         If objConnection.State = 1 Then
             objConnection.Close()
