@@ -632,6 +632,10 @@ L0:
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
         Else
 
         End If
