@@ -584,6 +584,11 @@ L0:
             If objConnection.State = ConnectionState.Open Then
                 objConnection.Close()
             End If
+            STARTC = 0
+            ENDC = 0
+            NumPagParziale = 1
+            RIGHEfatte = 0
+            RigaI = 0
             MsgBox("Unexpected error" & Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim mystring As String = System.Windows.Forms.Application.StartupPath() + "\Error.log"
             ' Each error appends one line to Error.log in the application folder, creating the
