@@ -901,4 +901,39 @@ Public Class MerceTest
         Assert.Equal(2.89, Ui(Function() CDbl(My.Forms.InsFatturaR.DataGridView1.Rows(0).Cells(8).Value)))
         Ui(Sub() My.Forms.InsFatturaR.Close())
     End Sub
+
+    <Fact>
+    Public Sub zModFatturaR_SenzaAliquoteESalvataggioFallito_RigheIntatte()
+        Pronto()
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome,ResCitta,Piva) VALUES ('Ingrosso Fatture Spa','','','Bergamo','09876543210')")
+        ' Invoice 1 has no VAT-rates row; the lines of invoice 2 have no Prez3, as Lista Fatture
+        ' Ricevute stores them, so its load stops halfway with the grid half filled.
+        For n = 1 To 2
+            Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','F-" & n & "')")
+            Dim id = Server("SELECT max(ID) FROM FattureR")
+            Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'Ingrosso Fatture Spa','','','','','','Bergamo','','','','','R')")
+            If n = 2 Then Server("INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+            Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Sedia','PZ',2,60,0.22,0,''," & If(n = 1, "60", "NULL") & ")," &
+                   "(" & id & ",'Tavolo','PZ',1,100,0.22,0,''," & If(n = 1, "100", "NULL") & ")")
+        Next
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem17.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zModFatturaR
+               Voce(f.ComboBox1, oggi.Year)
+               Voce(f.ComboBox9, oggi.Month)
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({"2 60,00", "1 100,00"}, Ui(Function() My.Forms.zModFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().
+                                                   Select(Function(r) r.Cells(1).Value & " " & r.Cells(4).Value).ToArray()))
+        Ui(Sub() Voce(My.Forms.zModFatturaR.ComboBox7, 2))
+        Messaggi()
+        ' Saving the half-filled grid fails, and the invoice keeps its stored lines.
+        Ui(Sub() My.Forms.zModFatturaR.Button6.PerformClick())
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(2L, CLng(Server("SELECT count(*) FROM ContenutoFatturaR c JOIN FattureR f ON f.ID=c.Fattura WHERE f.Numero=2")))
+        Ui(Sub() My.Forms.zModFatturaR.Close())
+    End Sub
 End Class
