@@ -8,6 +8,7 @@ Partial Public Class zModRicevutaFiscale
     'Informazioni per l'archivio aliquote
 
     Private Sub modificariga()
+        rigaErrore = False
         On Error GoTo ehm
         'Modificariga: serve x processare lo scorrimento e le operazioni sul documento DataGrid per modificare la riga selezionata 
         Dim TColo2 As Object
@@ -21,6 +22,9 @@ Partial Public Class zModRicevutaFiscale
         Dim varImponibile2, varImposta2 As Double
         'Aliquota imponibile
         Dim ALIcella = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+        ' Quantity and discount are converted before anything changes, so text that is not a
+        ' number stops here and leaves the row and the totals as they were.
+        Dim varChkQ As Double = TextBox10.Text, varChkS As Double = TextBox14.Text
         ' Cell 6 is compared as text with each rate, so "22" matches 22 but "22,0" does not. With
         ' no match, variab stays 0 and row 0 of DataGridView2 is adjusted.
         If ALIcella = CStr(FIVA1) Then
@@ -75,8 +79,7 @@ Partial Public Class zModRicevutaFiscale
         Else
             TColo2 = ",00"
         End If
-        ' Multiplying by 1 forces a numeric conversion, so non-numeric text raises an error and
-        ' jumps to ehm.
+        ' Multiplying by 1 forces a numeric conversion of the discount checked above.
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value = 1 * TextBox14.Text & TColo2
         ' Inseriamo le somme 
         DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value * (DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value)
@@ -112,6 +115,7 @@ ehm:
         ' ehm is also reached at the normal end of the method, so a zero Err.Number means nothing
         ' is shown or logged.
         If Err.Number <> 0 Then
+            rigaErrore = True
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Path As String = Application.StartupPath & "\Error.log"
             ' An error raised while writing the log is not caught by this handler and passes to
@@ -133,13 +137,16 @@ ehm:
         objCmdSelect3 = New MySql.Data.MySqlClient.MySqlCommand(CType(strSQLSelect3, String), objConnection)
         objCmdSelect3.Parameters.AddWithValue("@aliquota", Aliquota)
         objDR3 = objCmdSelect3.ExecuteReader
-        ' The result of Read is not checked, so the chosen rate must exist in ARTIVA; only the
-        ' first row's CONTENUTO is shown.
-        objDR3.Read()
-        TextBox13.Text = objDR3(0).ToString
-        objDR3.Close()
-        If objConnection.State = ConnectionState.Open Then
-            objConnection.Close()
-        End If
+        Try
+            ' The result of Read is not checked, so the chosen rate must exist in ARTIVA; only the
+            ' first row's CONTENUTO is shown.
+            objDR3.Read()
+            TextBox13.Text = objDR3(0).ToString
+        Finally
+            objDR3.Close()
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
+        End Try
     End Sub
 End Class
