@@ -24,6 +24,7 @@ Partial Public Class zModRicevutaFiscale
         Dim Prezzo3 As String = Nothing
 
         Dim compd As New MySqlCommand
+        Try
         'open the connction  
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -245,8 +246,12 @@ Partial Public Class zModRicevutaFiscale
 
         'PROcediamo con la cancellazione dei contenuti della Ric Fis modificata
 
+        ' The lines are deleted and inserted again in one transaction, so a failure midway keeps
+        ' the saved lines.
+        Dim trans As MySqlTransaction = objConnection.BeginTransaction()
         myVar = "DELETE FROM ContenutoRicevutaFiscale WHERE Fattura=" & IDspec & ""
         Dim commpp As New MySqlCommand(myVar, objConnection)
+        commpp.Transaction = trans
         Dim MyDati As MySqlDataAdapter = commpp.ExecuteScalar
         '********************************************************
         '*************EMISSIONE DEL DOCUMENTO
@@ -275,6 +280,7 @@ Partial Public Class zModRicevutaFiscale
 
             myVar = "INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & IDspec & ",@descrizione,@un,@quantita,@prezzouni,@aliquotaiva,@sconto,@codice,@prez3)"
             Dim comRic As New MySqlCommand(myVar, objConnection)
+            comRic.Transaction = trans
             comRic.Parameters.AddWithValue("@descrizione", Codice)
             comRic.Parameters.AddWithValue("@un", Descriz12)
             comRic.Parameters.AddWithValue("@quantita", Quantità)
@@ -286,6 +292,7 @@ Partial Public Class zModRicevutaFiscale
             Dim MyDatiRic As MySqlDataAdapter = comRic.ExecuteScalar
 
         Next
+        trans.Commit()
 
         '*************************Ripristino Sollecitazione Pagamento
         myVar = "SELECT count(CampoA8) FROM Table01 WHERE CampoA7=" & "'" & IDspec & "'"
@@ -383,9 +390,13 @@ Partial Public Class zModRicevutaFiscale
         '********************
 
         ''''''****'''****'''******'''
+        Finally
+        ' Also on an error: closing the connection closes an open reader and rolls back the
+        ' lines' transaction if it was not committed.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        End Try
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.") 'We tell the user what went wrong
             Dim FILE_NAME As String = Application.StartupPath & "\Error.log"
@@ -495,10 +506,10 @@ Partial Public Class zModRicevutaFiscale
             Dim Reader3 As MySqlDataReader
             Reader3 = Commando.ExecuteReader
 
-            ' Exactly Contatore rows are read. This relies on the second query returning as many
-            ' rows as the first one counted.
+            ' At most Contatore rows are read; reading stops early if the second query returns
+            ' fewer rows than the first one counted.
             For i As Integer = 0 To Contatore - 1
-                Reader3.Read()
+                If Not Reader3.Read() Then Exit For
                 ComboBox9.Items.Add(Reader3.Item(0))
             Next
             Reader3.Close()
@@ -518,7 +529,10 @@ Partial Public Class zModRicevutaFiscale
 ErrorHandler:
         ' Control also reaches this label after a normal run, because nothing exits before it.
         ' Err.Number is then zero and nothing is shown. An error jumps here past the Close above,
-        ' so the connection stays open in that case.
+        ' so the connection is closed here.
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.") 'We tell the user what went wrong
             Dim FILE_NAME As String = Application.StartupPath & "\Error.log"
