@@ -53,7 +53,9 @@ Partial Public Class zModRicevutaFiscale
         ' When the file is found, it is drawn as a logo at the top left. The header then shrinks
         ' to 7 point bold lines, 10 apart, below it.
         If System.IO.File.Exists(PuntoZero) Then
-            e.Graphics.DrawImage(System.Drawing.Bitmap.FromFile(PuntoZero), 40, 10, 200, 100)
+            Dim Logo As System.Drawing.Image = System.Drawing.Bitmap.FromFile(PuntoZero)
+            e.Graphics.DrawImage(Logo, 40, 10, 200, 100)
+            Logo.Dispose()
 
             line = myReader(1).ToString : e.Graphics.DrawString(line, Font7Bold, Brushes.Black, 40, 111)
             line = myReader(2).ToString & "   N° " & myReader(3).ToString : e.Graphics.DrawString(line, Font7Bold, Brushes.Black, 40, 111 + 10)
@@ -462,7 +464,15 @@ Partial Public Class zModRicevutaFiscale
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 LastLine:
+        Font8.Dispose()
+        Font10.Dispose()
+        Font11B.Dispose()
+        Font11.Dispose()
+        Font16.Dispose()
+        Font7Bold.Dispose()
         If Err.Number <> 0 Then
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             ' The message shows the error number and the form name. The same details, with the
             ' description, are appended to Error.log in the application folder.
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
