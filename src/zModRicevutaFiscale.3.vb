@@ -67,7 +67,9 @@ Partial Public Class zModRicevutaFiscale
         ' With a logo, the company lines are drawn small under the 200x100 image. Without one,
         ' they use 11 pt bold from the top of the page.
         If File.Exists(NomeImg) = True Then
-            e.Graphics.DrawImage(System.Drawing.Bitmap.FromFile(NomeImg), 40, 10, 200, 100)
+            Dim ImgLogo As System.Drawing.Image = System.Drawing.Bitmap.FromFile(NomeImg)
+            e.Graphics.DrawImage(ImgLogo, 40, 10, 200, 100)
+            ImgLogo.Dispose()
             Testo = drCustomers.Item(1).ToString  'NOME ASS
             e.Graphics.DrawString(Testo, Font7Bold, Brushes.Black, 40, 111)
             Testo = drCustomers.Item(2).ToString & "   N° " & drCustomers.Item(3).ToString 'INDIRIZZO - N°
@@ -272,14 +274,15 @@ Partial Public Class zModRicevutaFiscale
                 TotImponibileComunitario2 = TotImponibileComunitario2 + DataGridView1.Rows(ir).Cells(7).Value
                 If ir = DataGridView1.RowCount - 1 Then
                     ' CSTR2 is the total cut one digit after the comma. It only sets the width
-                    ' used for alignment. For example, 12,5 gives CSTR2 "12,5" and LL = Length-2,
-                    ' so "0" is added and 12,50 is printed.
+                    ' used for alignment; the one-decimal test reads the whole total, so 12,5 gets
+                    ' "0" and 12,50 is printed, while 12,34 is printed as it is.
                     CSTR2 = If(TOTFIVA1.ToString.IndexOf(",") < 0, TOTFIVA1.ToString, TOTFIVA1.ToString.Substring(0, TOTFIVA1.ToString.IndexOf(",") + 2))
-                    ' One decimal gets "0" (+10 px), a trailing comma gets "00" (+20 px), and no
-                    ' comma gets ",00". The same padding rule repeats for every amount below.
+                    ' One decimal gets "0" (+10 px), two get nothing (+10 px), a trailing comma
+                    ' gets "00" (+20 px), and no comma gets ",00". The same padding rule repeats
+                    ' for every amount below.
                     If UBound(Split(TOTFIVA1, ",")) = 1 Then
                         LL = CSTR2.LastIndexOf(",")
-                        If LL = CSTR2.Length - 2 Then
+                        If LL = TOTFIVA1.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -287,6 +290,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -306,7 +310,7 @@ Partial Public Class zModRicevutaFiscale
                     CSTRK2 = If(TOTFIVA2.ToString.IndexOf(",") < 0, TOTFIVA2.ToString, TOTFIVA2.ToString.Substring(0, TOTFIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTFIVA2, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
-                        If LL = CSTRK2.Length - 2 Then
+                        If LL = TOTFIVA2.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -314,6 +318,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -331,7 +336,7 @@ Partial Public Class zModRicevutaFiscale
                     CSTRK2 = If(CALCij2.ToString.IndexOf(",") < 0, CALCij2.ToString, CALCij2.ToString.Substring(0, CALCij2.ToString.IndexOf(",") + 2))
                     If UBound(Split(CALCij2, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
-                        If LL = CSTRK2.Length - 2 Then
+                        If LL = CALCij2.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -339,6 +344,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -351,7 +357,7 @@ Partial Public Class zModRicevutaFiscale
                     CSTRK2 = If(TOTFIVA3.ToString.IndexOf(",") < 0, TOTFIVA3.ToString, TOTFIVA3.ToString.Substring(0, TOTFIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TOTFIVA3, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
-                        If LL = CSTRK2.Length - 2 Then
+                        If LL = TOTFIVA3.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -359,6 +365,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -373,7 +380,7 @@ Partial Public Class zModRicevutaFiscale
                     CSTRK23 = If(CALCij23.ToString.IndexOf(",") < 0, CALCij23.ToString, CALCij23.ToString.Substring(0, CALCij23.ToString.IndexOf(",") + 2))
                     If UBound(Split(CALCij23, ",")) = 1 Then
                         LL = CSTRK23.LastIndexOf(",")
-                        If LL = CSTRK23.Length - 2 Then
+                        If LL = CALCij23.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -381,6 +388,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -393,7 +401,7 @@ Partial Public Class zModRicevutaFiscale
                     CSTRK2 = If(TOTFIVA4.ToString.IndexOf(",") < 0, TOTFIVA4.ToString, TOTFIVA4.ToString.Substring(0, TOTFIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(CSTRK2, ",")) = 1 Then
                         LL = CSTRK2.LastIndexOf(",")
-                        If LL = CSTRK2.Length - 2 Then
+                        If LL = TOTFIVA4.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -401,6 +409,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -415,7 +424,7 @@ Partial Public Class zModRicevutaFiscale
                     CSTRk24 = If(CALCij24.ToString.IndexOf(",") < 0, CALCij24.ToString, CALCij24.ToString.Substring(0, CALCij24.ToString.IndexOf(",") + 2))
                     If UBound(Split(CALCij24, ",")) = 1 Then
                         LL = CSTRk24.LastIndexOf(",")
-                        If LL = CSTRk24.Length - 2 Then
+                        If LL = CALCij24.ToString.Length - 2 Then
                             SpazioInt = 10
                             SpazioStr = "0"
                         Else
@@ -423,6 +432,7 @@ Partial Public Class zModRicevutaFiscale
                                 SpazioInt = 20
                                 SpazioStr = "00"
                             Else
+                                SpazioInt = 10
                                 SpazioStr = ""
                             End If
                         End If
@@ -439,7 +449,7 @@ Partial Public Class zModRicevutaFiscale
             STRTOTIMPFIVA1 = If(TotImponibileComunitario2.ToString.IndexOf(",") < 0, TotImponibileComunitario2.ToString, TotImponibileComunitario2.ToString.Substring(0, TotImponibileComunitario2.ToString.IndexOf(",") + 2))
             If UBound(Split(TotImponibileComunitario2, ",")) = 1 Then
                 LL = STRTOTIMPFIVA1.LastIndexOf(",")
-                If LL = STRTOTIMPFIVA1.Length - 2 Then
+                If LL = TotImponibileComunitario2.ToString.Length - 2 Then
                     SpazioInt = 10
                     SpazioStr = "0"
                 Else
@@ -447,6 +457,7 @@ Partial Public Class zModRicevutaFiscale
                         SpazioInt = 20
                         SpazioStr = "00"
                     Else
+                        SpazioInt = 10
                         SpazioStr = ""
                     End If
                 End If
@@ -460,7 +471,7 @@ Partial Public Class zModRicevutaFiscale
             STRTOTADDFIVA1 = If(STRGTADDFIVA1.ToString.IndexOf(",") < 0, STRGTADDFIVA1.ToString, STRGTADDFIVA1.ToString.Substring(0, STRGTADDFIVA1.ToString.IndexOf(",") + 2))
             If UBound(Split(STRGTADDFIVA1, ",")) = 1 Then
                 LL = STRTOTADDFIVA1.LastIndexOf(",")
-                If LL = STRTOTADDFIVA1.Length - 2 Then
+                If LL = STRGTADDFIVA1.ToString.Length - 2 Then
                     SpazioInt = 10
                     SpazioStr = "0"
                 Else
@@ -468,6 +479,7 @@ Partial Public Class zModRicevutaFiscale
                         SpazioInt = 20
                         SpazioStr = "00"
                     Else
+                        SpazioInt = 10
                         SpazioStr = ""
                     End If
                 End If
@@ -485,7 +497,7 @@ Partial Public Class zModRicevutaFiscale
             STRA = If(TOTPA.ToString.IndexOf(",") < 0, TOTPA.ToString, TOTPA.ToString.Substring(0, TOTPA.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTPA, ",")) = 1 Then
                 LL = STRA.LastIndexOf(",")
-                If LL = STRA.Length - 2 Then
+                If LL = TOTPA.ToString.Length - 2 Then
                     SpazioInt = 10
                     SpazioStr = "0"
                 Else
@@ -493,6 +505,7 @@ Partial Public Class zModRicevutaFiscale
                         SpazioInt = 20
                         SpazioStr = "00"
                     Else
+                        SpazioInt = 10
                         SpazioStr = ""
                     End If
                 End If
@@ -508,7 +521,7 @@ Partial Public Class zModRicevutaFiscale
             STRGTCALCOL2 = If(TOTCALCOL2.ToString.IndexOf(",") < 0, TOTCALCOL2.ToString, TOTCALCOL2.ToString.Substring(0, TOTCALCOL2.ToString.IndexOf(",") + 2))
             If UBound(Split(TOTCALCOL2, ",")) = 1 Then
                 LL = STRGTCALCOL2.LastIndexOf(",")
-                If LL = STRGTCALCOL2.Length - 2 Then
+                If LL = TOTCALCOL2.ToString.Length - 2 Then
                     SpazioInt = 10
                     SpazioStr = "0"
                 Else
@@ -516,6 +529,7 @@ Partial Public Class zModRicevutaFiscale
                         SpazioInt = 20
                         SpazioStr = "00"
                     Else
+                        SpazioInt = 10
                         SpazioStr = ""
                     End If
                 End If
@@ -615,14 +629,22 @@ Partial Public Class zModRicevutaFiscale
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' A page that ends by jumping to L0 skips this close.
+        ' A page that ends by jumping to L0 skips this close; it is closed after L0 instead.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
 
 L0:
         ' A normal page also reaches L0, but Err.Number is 0 then and nothing is reported.
+        Font8.Dispose()
+        Font10.Dispose()
+        Font11Bold.Dispose()
+        Font10Bold.Dispose()
+        Font16Bold.Dispose()
+        Font7Bold.Dispose()
         If Err.Number <> 0 Then
+            If drCustomers IsNot Nothing AndAlso Not drCustomers.IsClosed Then drCustomers.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
         "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Each error appends one line to Error.log in the program's folder.
