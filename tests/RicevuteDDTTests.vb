@@ -528,4 +528,46 @@ Public Class RicevuteDDTTest
         ScontoIlleggibileEDittaDigitata(Ui(Function() CType(My.Forms.zInsRicevutaFiscale, Form)), True)
     End Sub
 
+    ' zModRicevutaFiscale: a line of 2 at 10,00 with 22% VAT and a discount of 0,50 loads at 23,79, the
+    ' discount taken off the line once; a change with a discount that cannot be read (",") leaves the
+    ' line and the totals as they were; a discount of 7,00 on 2 x 3,50 allows Inserisci Riga once a
+    ' rate is picked.
+    <Fact>
+    Public Sub zModRicevuta_ScontoSottoUnEuroEScontoIlleggibile()
+        ModoServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Server("DELETE FROM Misura")
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Dim oggi = Date.Today
+        Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+        Dim id = Server("SELECT max(ID) FROM RicevuteFiscali")
+        Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneRicevutaFiscale (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Quaderno','PZ',2,10,0.22,0.5,'',10)")
+        Server("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem8.PerformClick())
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zModRicevutaFiscale
+               Scegli(f, 1)
+               Assert.Equal(23.79, Colonna(f, "DataGridView1", 8)(0))
+               Clic(f, 0)
+               f.TextBox10.Text = "5"
+               f.TextBox14.Text = ","
+               f.Button2.PerformClick()
+               Assert.Equal(2.0, Colonna(f, "DataGridView1", 1)(0))
+               Assert.Equal(23.79, Colonna(f, "DataGridView3", 1)(0))
+           End Sub)
+        Assert.Single(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub()
+               Dim f = My.Forms.zModRicevutaFiscale
+               f.TextBox10.Text = "2"
+               f.TextBox12.Text = "3,50"
+               f.TextBox14.Text = "7,00"
+               Voce(f.ComboBox3, "10")
+               Assert.True(f.Button5.Enabled)
+           End Sub)
+    End Sub
+
 End Class
