@@ -54,7 +54,9 @@ Partial Public Class zRevOrdinazione
         ' With a logo, the company lines go in a small font under it from y 111. Without one, they
         ' are printed larger from the top of the page.
         If System.IO.File.Exists(img) = True Then
-            e.Graphics.DrawImage(Image.FromFile(img), 40, 10, 200, 100)
+            Dim imgLogo As Image = Image.FromFile(img)
+            e.Graphics.DrawImage(imgLogo, 40, 10, 200, 100)
+            imgLogo.Dispose()
 
             VE = rdr(1).ToString
             e.Graphics.DrawString(VE, fntMedi, Brushes.Black, 40, 111)
@@ -282,9 +284,9 @@ Partial Public Class zRevOrdinazione
                     e.Graphics.DrawString(FIVA2 & "%", fnt1, Brushes.Black, 97, 895)
                     e.Graphics.DrawString(totIva2 & str, fnt1, Brushes.Black, (210 - Int((tolo0.ToString).Length) * 5) + valore, 895)
 
-                    ' The VAT for this rate is total minus taxable, divided by 100, times the
-                    ' rate. With a total of 122, a taxable amount of 100 and FIVA2 = 22, this
-                    ' gives 22 / 100 * 22 = 4,84.
+                    ' totIva2 sums cell 5 (quantity x price) and TotImponibile2 cell 7 (the
+                    ' discounts), so their difference is the taxable amount and the VAT is that
+                    ' times the rate / 100: 100 at FIVA2 = 22 gives 22.
                     IvaScorpor2 = ((totIva2 - TotImponibile2) / 100) * FIVA2
                     ' A half cent rounds away from zero, not to even: 2,125 becomes 2,13 rather
                     ' than 2,12.
@@ -579,6 +581,8 @@ Partial Public Class zRevOrdinazione
 errore:
         If Err.Number Then
             Dim FILEOUT As String = Application.StartupPath & "\Error.log"
+            If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then rdr.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
 
@@ -592,6 +596,8 @@ errore:
 
         Else
         End If
+        fnt.Dispose() : fnt1.Dispose() : fntd.Dispose()
+        fntp.Dispose() : fntGrandi.Dispose() : fntMedi.Dispose()
 
     End Sub
 
