@@ -361,6 +361,8 @@ L0:
         End If
 L0:
         If Err.Number Then
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            If (objConnection.State = ConnectionState.Open) Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim writer As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(writer, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
