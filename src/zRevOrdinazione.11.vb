@@ -203,8 +203,9 @@ fine:
         objCommand = New MySqlCommand(sSql, objConnection)
         objCommand.Parameters.AddWithValue("@ARTIVA", A)
         objDataReader = objCommand.ExecuteReader
-        objDataReader.Read()
-        TextBox13.Text = objDataReader(0).ToString
+        If objDataReader.Read() Then
+            TextBox13.Text = objDataReader(0).ToString
+        End If
         objDataReader.Close()
 
         ' The connection is always closed here, even if it was already open on entry.
