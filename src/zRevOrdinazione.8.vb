@@ -232,7 +232,7 @@ Partial Public Class zRevOrdinazione
         End If
 
         ' Only the normal path reaches this line. After a jump to the error label, the connection
-        ' stays as it was.
+        ' is closed there.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -246,6 +246,9 @@ RIEMPIFATTURA_Error:
             ' Erl is 0 unless statements carry numeric line labels. Day, month, hour and minute
             ' are not zero-padded, so 9:07 is logged as 9:7.
             File.AppendAllText(riempifatturaerrorFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
         Else
         End If
 
@@ -424,6 +427,9 @@ RIEMPIRIGHEFATTURA_Error:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim riempirighefatturaerrorFile As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(riempirighefatturaerrorFile, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
         Else
 
 
