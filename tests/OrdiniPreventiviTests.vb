@@ -860,4 +860,33 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.zInsPreventivo.Close())
     End Sub
 
+    ' zRevOrdinazione: a new day for an order with a line at an old rate (21%, in the first row of
+    ' the VAT summary) moves its lines from bracket to bracket; each row of the summary then holds
+    ' exactly the lines at its rate.
+    <Fact>
+    Public Sub zRevOrdinazione_NuovoGiorno_RiepilogoIvaSegueLeRighe()
+        ModoServer()
+        Dim id = OrdinazioneServer()
+        Server("UPDATE ContenutoOrdinazione SET AliquotaIVA=0.21 WHERE CODICE='VITE10' AND Fattura=" & id)
+        Ui(Sub() My.Forms.Principale.ModificaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zRevOrdinazione
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+               f.TextBox1.Text = ""
+           End Sub)
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zRevOrdinazione
+               f.TextBox1.Text = "5"
+               Dim attesi(3) As Double
+               For Each r As DataGridViewRow In f.DataGridView1.Rows
+                   attesi(Math.Max(0, Array.IndexOf({"0", "4", "10", "22"}, CStr(r.Cells(6).Value)))) += CDbl(r.Cells(8).Value)
+               Next
+               Assert.Equal(attesi.Select(Function(x) Math.Round(x, 2)).ToArray(),
+                            f.DataGridView2.Rows.Cast(Of DataGridViewRow)().Take(4).Select(Function(r) Math.Round(CDbl(r.Cells(3).Value), 2)).ToArray())
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zRevOrdinazione.Close())
+    End Sub
+
 End Class
