@@ -69,7 +69,7 @@ Partial Public Class ModMerce
             reader111.Read()
             gidaag = reader111(0)
             reader111.Close()
-            giac = gidaag + Int(TextBox13.Text)
+            giac = gidaag + Int(Val(TextBox13.Text))
             ' An existing row gets the quantity loaded added to its Qt, a new description and date.
             t = "UPDATE `TAB" & IDRete & "` SET `Qt`=@qt, `Desc`=@desc, Data=@data WHERE `CodBar`=@codbar AND `NomeLocale`=@nomelocale AND `MultiBC`=@multibc"
             Dim sqlComm3 As New MySql.Data.MySqlClient.MySqlCommand(t, objConnection3)
@@ -119,9 +119,12 @@ Partial Public Class ModMerce
         OpenFileDialog1.Filter = "File (*.*)|*.*"
         OpenFileDialog1.InitialDirectory = Application.StartupPath
         OpenFileDialog1.Multiselect = False
-        ' The dialog result is not checked. On cancel, or with a file that is not an image, Load
-        ' fails and the no-photo image is shown, leaving TextBoxImg unchanged.
-        OpenFileDialog1.ShowDialog()
+        ' With a file that is not an image, Load fails and the no-photo image is shown, leaving
+        ' TextBoxImg unchanged.
+        If OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            OpenFileDialog1.Dispose()
+            Return
+        End If
         Try
             PictureBoxImg.Load(OpenFileDialog1.FileName)
             TextBoxImg.Text = OpenFileDialog1.FileName
