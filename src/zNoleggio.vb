@@ -238,6 +238,7 @@ err_:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(System.Windows.Forms.Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         End If
     End Sub
 
@@ -277,7 +278,7 @@ err_:
             ' The loop reads exactly as many rows as the count query returned, so the WHERE clause
             ' here must stay the same as the one in the count query.
             For i = 0 To counter - 1
-                dr2.Read()
+                If Not dr2.Read() Then Exit For
                 DataGridView2.Rows.Add(1)
                 DataGridView2.Item(0, i).Value = dr2(0)
                 DataGridView2.Item(1, i).Value = dr2(1)
@@ -304,8 +305,7 @@ err_:
                     c3.Parameters.AddWithValue("@ID", dr2(8))
                     Dim dr3 As MySqlDataReader
                     dr3 = c3.ExecuteReader
-                    dr3.Read()
-                    DataGridView2.Item(8, i).Value = dr3(1)
+                    If dr3.Read() Then DataGridView2.Item(8, i).Value = dr3(1)
                     dr3.Close()
                     If objConnection2.State = ConnectionState.Open Then
                         objConnection2.Close()
