@@ -38,7 +38,7 @@ Partial Public Class zNoleggio
             'A seconda del numero di record inserisce i prodotti nella tendina
 
             For Conta = 0 To numrecord - 1
-                mrs.Read()
+                If Not mrs.Read() Then Exit For
                 ' Both lists get one entry per row in the same order, so index i in ComboBox2 and
                 ' ComboBox4 refers to the same product. Columns are read by position from SELECT
                 ' *, so they follow the table's column order.
@@ -74,6 +74,7 @@ errore:
             ' Each error appends one line to Error.log in the startup folder, and the file is
             ' created if it is absent.
             File.AppendAllText(curFile, (Date.Now.Day.ToString + "/" + Date.Now.Month.ToString + "/" + Date.Now.Year.ToString) + " Ora:" + CStr(Date.Now.Hour) + ":" + CStr(Date.Now.Minute) + " - " + "Error Number: " + CStr(Err.Number) + " Line:" + CStr(Err.Erl) + " in Form " + Me.Name.ToString + " - " + "Descrizione Tecnica: " + Err.Description + vbCrLf)
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
 
         End If
