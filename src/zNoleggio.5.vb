@@ -169,7 +169,7 @@ Partial Public Class zNoleggio
         ' The values below come from the first row returned for this ID.
         Dim PathImg As String = ""
         Try
-            ReadMysqlQuery.Read()
+            If Not ReadMysqlQuery.Read() Then Exit Try
 
             Dim IdProdotto As String = CType(ReadMysqlQuery(1), String)
             Dim Prezzo As String = CType(ReadMysqlQuery(2), String)
