@@ -131,13 +131,12 @@ Partial Public Class Noleggio
 
         Dim strSql As Object = "SELECT * FROM NoleggioProdottiPerStorico WHERE ID=?"
         Dim objCommand As New OleDbCommand(strSql, objConnection)
-        ' The product ID from column 3 must be numeric, or CInt throws. The query must return a
-        ' row, because Read's result is not checked before reading items.
+        ' The product ID from column 3 must be numeric, or CInt throws.
         objCommand.Parameters.AddWithValue("?", CInt(TextBox4.Text))
         Dim reader As OleDbDataReader = objCommand.ExecuteReader
         Dim foto As String = ""
         Try
-            reader.Read()
+            If Not reader.Read() Then Exit Try
             Dim nome As String = reader.Item(1)
             Dim console As String = reader.Item(2)
             Dim tipo As String = reader.Item(3)
