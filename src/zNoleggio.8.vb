@@ -242,7 +242,8 @@ Partial Public Class zNoleggio
                 comm = New MySqlCommand(strSql, objConnection)
                 da = comm.ExecuteScalar
             Catch ex As Exception
-
+                objConnection.Close()
+                objConnection.Open()
             End Try
 
         End If
