@@ -147,7 +147,7 @@ L1:
             ' order must match the grid's. The ninth column, IDPunto, is not shown directly but is
             ' replaced by the point name looked up below.
             For Indice As Integer = 0 To i - 1
-                MyData1.Read()
+                If Not MyData1.Read() Then Exit For
                 DataGridView1.Rows.Add(1)
                 DataGridView1.Item(0, Riga).Value = MyData1.Item(0) ' ID
                 DataGridView1.Item(1, Riga).Value = MyData1.Item(1) ' Identificativo
@@ -167,10 +167,9 @@ L1:
                 Dim myCommand2 As MySql.Data.MySqlClient.MySqlCommand = New MySql.Data.MySqlClient.MySqlCommand(myQuery, objConnection2)
                 myCommand2.Parameters.AddWithValue("@ID", MyData1.Item(8))
                 Dim MyData2 As MySql.Data.MySqlClient.MySqlDataReader = myCommand2.ExecuteReader
-                MyData2.Read()
                 ' SelezionaProdotto later selects ComboBox1 by this value, so it must match the
                 ' Denominazione text loaded by riempicomboPuntiNoleggio.
-                DataGridView1.Item(8, Riga).Value = MyData2.Item(1)
+                If MyData2.Read() Then DataGridView1.Item(8, Riga).Value = MyData2.Item(1)
                 MyData2.Close()
                 If objConnection2.State = ConnectionState.Open Then
                     objConnection2.Close()
@@ -191,6 +190,7 @@ L0:
 
         If Err.Number <> 0 Then
             If objConnection2.State = ConnectionState.Open Then objConnection2.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString() & ControlChars.NewLine & "Contattare il Fornitore del Software per segnalare l'errore.", vbOKOnly)
 
@@ -231,9 +231,9 @@ L1:
         TextBox3.Text = DataGridView1.Item(6, DataGridView1.CurrentRow.Index).Value ' Descrizione
         TextBoxImg.Text = DataGridView1.Item(7, DataGridView1.CurrentRow.Index).Value ' Immagine
         If System.IO.File.Exists(TextBoxImg.Text.ToString) = True Then
-            ' Image.FromFile keeps the file open while the image is in use. When the stored path
-            ' does not exist, the ArcImg placeholder is shown instead.
-            PictureBoxImg.Image = System.Drawing.Image.FromFile(TextBoxImg.Text.ToString)
+            ' The file is read into memory so it is not kept open while the image is in use. When
+            ' the stored path does not exist, the ArcImg placeholder is shown instead.
+            PictureBoxImg.Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(TextBoxImg.Text.ToString)))
         Else
             PictureBoxImg.Image = ArcImg.PictureBoxNoFoto.Image
         End If
