@@ -308,15 +308,13 @@ Errore:
                 If objReader2(8) = 0 Then
                     DataGridView2.Item(8, i).Value = "IN NOLEGGIO"
                 Else
-                    ' A point ID with no row in NoleggioPunti makes objReader3(1) fail; the error
-                    ' handler then ends the search with the grid filled only up to that product.
+                    ' A point ID with no row in NoleggioPunti leaves the point empty.
                     sql = "SELECT * FROM NoleggioPunti WHERE ID=?"
                     Dim objCommand3 As New OleDbCommand(sql, objConnection)
                     objCommand3.Parameters.AddWithValue("?", objReader2(8))
                     Dim objReader3 As OleDbDataReader
                     objReader3 = objCommand3.ExecuteReader()
-                    objReader3.Read()
-                    DataGridView2.Item(8, i).Value = objReader3(1)
+                    If objReader3.Read() Then DataGridView2.Item(8, i).Value = objReader3(1)
                     objReader3.Close()
                 End If
             Next i
