@@ -147,9 +147,8 @@ flaplist:
                 query = "SELECT * FROM NoleggioPunti WHERE ID=" & dr.Item(8)
                 Dim cmdA As New OleDbCommand(query, objConnection)
                 Dim drA As OleDbDataReader = cmdA.ExecuteReader
-                drA.Read()
                 ' Column 1 of NoleggioPunti is the name, the same column shown in ComboBox1.
-                DataGridView1.Item(8, j).Value = drA.Item(1)
+                If drA.Read() Then DataGridView1.Item(8, j).Value = drA.Item(1)
                 drA.Close()
 
             Next
