@@ -383,4 +383,34 @@ Public Class ServerTest
         Assert.Equal({"Matita 6 Deposito", "Penna 4 Magazzino"}, righe())
     End Sub
 
+    <Fact>
+    Public Sub zStoricoMerce_MovimentoDiUnMagazzinoCancellato()
+        ModoServer()
+        Carica("8001234567989", "CO12", "Colla", 4)
+        ' The goods left warehouse 7, which was then deleted.
+        Server("INSERT INTO Movimenti (Merce,Data,Tipologia,Quantita,Magazzino1,Magazzino2) SELECT ID,NOW(),'SPOSTAMENTO',4,7,1 FROM Merce WHERE CODBAR='8001234567989'")
+        Ui(Sub() My.Forms.Principale.StoricoMerceToolStripMenuItem.PerformClick())
+        Dim righe = Ui(Function()
+                           Dim f = My.Forms.zStoricoMerce
+                           f.TextBox1.Text = "8001234567989"
+                           f.Button1.PerformClick()
+                           Return f.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToList()
+                       End Function)
+        Assert.Contains("Effettuato SPOSTAMENTO di n°4 ''Colla'' dal magazzino NON PIÙ PRESENTE. al magazzino MAGAZZINO", righe)
+    End Sub
+
+    <Fact>
+    Public Sub zNoleggio_ProdottoDiUnPuntoCancellato()
+        ModoServer()
+        Server("INSERT INTO NoleggioPunti (ID,Denominazione,Telefono,Indirizzo) VALUES (5,'Punto Centro','051111','Via Roma 1')")
+        ' BICI01 stands at point 9, whose row is gone.
+        Server("INSERT INTO NoleggioProdotti (Identificativo,Targa,Modello,NSerie,Colore,Descrizione,Immagine,IDPunto) VALUES ('BICI01','','','','','Bicicletta','',9),('BICI02','','','','','Bicicletta','',5)")
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.ProdottiPerNoleggioToolStripMenuItem.PerformClick())
+        Assert.Equal("Punto Centro", Ui(Function() CStr(My.Forms.zNoleggioProdotti.DataGridView1.Item(8, 1).Value)))
+        Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
+        Assert.Equal("Punto Centro", Ui(Function() CStr(My.Forms.zNoleggio.DataGridView2.Item(8, 1).Value)))
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+    End Sub
+
 End Class
