@@ -80,7 +80,7 @@ Partial Public Class SchedaCliente
         TextBox1.Text = TextBox1.Text.Replace("'", "''")
         TextBox2.Text = TextBox2.Text.Replace("'", "''")
         TextBox3.Text = TextBox3.Text.Replace("'", "''")
-        sql1 = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Inserito il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & DateTimePicker2.Value.Date & " Ore:" & ComboBox2.Text & "','" & utente & "');"
+        sql1 = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Inserito il contatto: " & TextBox1.Text & " " & TextBox2.Text & " " & TextBox3.Text & " Del " & DateTimePicker5.Value.Date & " Ore:" & ComboBox2.Text & "','" & utente & "');"
         objselectcommand1 = New OleDbCommand(sql1, objConnection)
 
         objdataadapter1 = objselectcommand1.ExecuteScalar
@@ -198,7 +198,7 @@ ErrorHandler:
         TextBox3.Text = TextBox3.Text.Replace("'", "''")
 
         sql1 = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES ('" & Now.Date & "','" & Now.Hour & ":" & Now.Minute & "','Duplicato il contatto: " & TextBox1.Text & " " _
-        & TextBox2.Text & " " & TextBox3.Text & " Del " & DateTimePicker2.Value.Date & " Ore:" & ComboBox2.Text & "','" & utente & "');"
+        & TextBox2.Text & " " & TextBox3.Text & " Del " & DateTimePicker5.Value.Date & " Ore:" & ComboBox2.Text & "','" & utente & "');"
         objselectcommand1 = New OleDbCommand(sql1, objConnection)
         objdataadapter1 = objselectcommand1.ExecuteScalar
         TextBox1.Text = TextBox1.Text.Replace("''", "'")
