@@ -140,7 +140,11 @@ Partial Public Class zSchedaCliente
             str = "SELECT * FROM ABBControlS WHERE IDCliente=" & ID & " AND IDAbbonamento=@IDAbbonamento"
             Dim verif3 As New MySqlCommand(str, objConnection)
             verif3.Parameters.AddWithValue("@IDAbbonamento", DataGridView2.Item(0, DataGridView2.CurrentRow.Index).Value)
-            Dim reader3 As MySqlDataReader = verif3.ExecuteReader
+            Dim src3 As MySqlDataReader = verif3.ExecuteReader
+            Dim tab3 As New DataTable
+            tab3.Load(src3)
+            src3.Close()
+            Dim reader3 As DataTableReader = tab3.CreateDataReader
             ' Reads as many rows as the count query returned, so the count and the select must
             ' use the same filter.
             For t As Integer = 0 To (r - 1)
@@ -190,7 +194,11 @@ Partial Public Class zSchedaCliente
             str = "SELECT * FROM ABBControlP WHERE IDCliente=" & ID & " AND IDAbbonamento=@IDAbbonamento"
             Dim verifP3 As New MySqlCommand(str, objConnection)
             verifP3.Parameters.AddWithValue("@IDAbbonamento", DataGridView2.Item(0, DataGridView2.CurrentRow.Index).Value)
-            Dim readerP3 As MySqlDataReader = verifP3.ExecuteReader
+            Dim srcP3 As MySqlDataReader = verifP3.ExecuteReader
+            Dim tabP3 As New DataTable
+            tabP3.Load(srcP3)
+            srcP3.Close()
+            Dim readerP3 As DataTableReader = tabP3.CreateDataReader
             For t As Integer = 0 To (x - 1)
                 readerP3.Read()
                 ID_Pacchetto = readerP3(2)
@@ -273,7 +281,7 @@ Partial Public Class zSchedaCliente
     Private Sub DateTimePicker7_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker7.ValueChanged
         Dim data1 As DateTime = DateTimePicker7.Value
         Dim data2 As DateTime = DateTimePicker8.Value
-        If data1.Date > data2.Date Then
+        If data1.Date < data2.Date Then
             DateTimePicker7.Value = DateTimePicker8.Value
         End If
     End Sub
