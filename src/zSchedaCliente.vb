@@ -49,7 +49,11 @@ Partial Public Class zSchedaCliente
 
             strSQL = "SELECT * FROM Abbonamenti WHERE IDCliente='" & CType(ID, String) & "' ORDER BY DataInserimento DESC"
             Dim myCommand2 As MySqlCommand = New MySqlCommand(strSQL, objConnection)
-            Dim objReader2 As MySqlDataReader = myCommand2.ExecuteReader()
+            Dim src2 As MySqlDataReader = myCommand2.ExecuteReader()
+            Dim tab2 As New DataTable
+            tab2.Load(src2)
+            src2.Close()
+            Dim objReader2 As DataTableReader = tab2.CreateDataReader
             ' The loop reads exactly Conta rows, so this select must use the same WHERE clause as
             ' the count above.
             For N As Integer = 0 To Conta - 1
@@ -69,7 +73,11 @@ Partial Public Class zSchedaCliente
                     strSQL = "SELECT * FROM Pacchetti WHERE ID=@ID"
                     Dim myCommand4 As MySqlCommand = New MySqlCommand(strSQL, objConnection)
                     myCommand4.Parameters.AddWithValue("@ID", objReader2.Item(1))
-                    Dim objReader4 As MySqlDataReader = myCommand4.ExecuteReader()
+                    Dim src4 As MySqlDataReader = myCommand4.ExecuteReader()
+                    Dim tab4 As New DataTable
+                    tab4.Load(src4)
+                    src4.Close()
+                    Dim objReader4 As DataTableReader = tab4.CreateDataReader
                     objReader4.Read()
 
 
