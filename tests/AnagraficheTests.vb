@@ -770,6 +770,41 @@ Public Class AnagraficheTest
         Assert.Equal(1L, Convert.ToInt64(Server("SELECT count(*) FROM Table04")))
     End Sub
 
+    <Fact>
+    Public Sub zSchedaCliente_SituazioneDettagliataDellAbbonamento()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita) VALUES ('','Abbonata','Ada','1980-03-05')")
+        Dim idc = Server("SELECT ID FROM Anagrafica WHERE Cognome='Abbonata'").ToString()
+        Server("INSERT INTO ServiziOLD (ID,Codice,Descrizione,Prezzo) VALUES (1,'T1','Taglio',20)")
+        Server("INSERT INTO Merce (ID,CODBAR,CODINT,Campo1) VALUES (1,'800','SH1','Shampoo')")
+        Server("INSERT INTO Pacchetti (ID,Codice,Descrizione,Tipo,Durata,IDServizio1,NumeroS1,IDProdotto1,NumeroP1,Modo,Prezzo,Sconto) VALUES (1,'P1','Bellezza','DURATA',6,'1',0,'1',0,'ABBONAMENTO',99,0)")
+        Server("INSERT INTO Abbonamenti (ID,IDPacchetto,IDCliente,DataInserimento,Prezzo) VALUES (1,1," & idc & ",CURDATE(),99)")
+        Server("INSERT INTO ABBControlS (IDAbbonamento,IDPacchetto,IDServizio,IDCliente,Tipo,Data1,Data2,QTA,Modo,Sopnto,Usato,TEMP) VALUES (1,1,1," & idc & ",'DURATA','2026-01-01','2026-07-01',0,'ABBONAMENTO',0,0,0)")
+        Server("INSERT INTO ABBControlP (IDAbbonamento,IDPacchetto,IDProdotto,IDCliente,Tipo,Data1,Data2,QTA,Modo,Sopnto,Usato,TEMP) VALUES (1,1,1," & idc & ",'DURATA','2026-01-01','2026-07-01',0,'ABBONAMENTO',0,0,0)")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.zAnagraficaClienti
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Abbonata").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zSchedaCliente
+               f.DataGridView2.CurrentCell = f.DataGridView2.Rows(0).Cells(1)
+               f.Button12.PerformClick()
+           End Sub)
+        Dim m = Messaggi()
+        Assert.Contains(m, Function(x) x.Contains("Taglio fino al ") AndAlso x.Contains("Shampoo fino al ") AndAlso x.Contains("Prezzo €99"))
+        ' The purchases search runs from 1 January to 30 June.
+        Assert.Equal(New Date(2026, 6, 30), Ui(Function()
+                                                  Dim f = My.Forms.zSchedaCliente
+                                                  f.DateTimePicker8.Value = New Date(2026, 1, 1)
+                                                  f.DateTimePicker7.Value = New Date(2026, 6, 30)
+                                                  Return f.DateTimePicker7.Value.Date
+                                              End Function))
+    End Sub
+
 End Class
 
 ''' <summary>A Debian exim4 on 127.0.0.1:25 for one test, delivering every message into one file.</summary>
