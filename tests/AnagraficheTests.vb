@@ -805,6 +805,29 @@ Public Class AnagraficheTest
                                               End Function))
     End Sub
 
+    <Fact>
+    Public Sub zSchedaCliente_AppuntamentoRimossoNonBloccaGliAltri()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita) VALUES ('','Appuntata','Eva','1980-03-05')")
+        Dim idc = Server("SELECT ID FROM Anagrafica WHERE Cognome='Appuntata'").ToString()
+        Server("INSERT INTO Scadenzario (Data,Orario,Campo1,Datainserimento,Cliente) VALUES ('2026-12-20',10,'Taglio','2026-12-01'," & idc & "),('2026-12-21',11,'Piega','2026-12-02'," & idc & ")")
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.zAnagraficaClienti
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Appuntata").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        Messaggi()
+        ' Another user removes the first appointment while the card is open.
+        Server("DELETE FROM Scadenzario WHERE Campo1='Taglio'")
+        Ui(Sub() Clic(My.Forms.zSchedaCliente, My.Forms.zSchedaCliente.DataGridView4, 0))
+        Messaggi()
+        Ui(Sub() Clic(My.Forms.zSchedaCliente, My.Forms.zSchedaCliente.DataGridView4, 1))
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal("Piega", Ui(Function() My.Forms.zSchedaCliente.TextBox16.Text))
+    End Sub
+
 End Class
 
 ''' <summary>A Debian exim4 on 127.0.0.1:25 for one test, delivering every message into one file.</summary>
