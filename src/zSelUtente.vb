@@ -60,9 +60,10 @@ Public Class zSelUtente
         'Controlla se l'utente è presente e se si prende il nome e il ruolo
         '********************************************************************************************************************
 
-        SQL = "SELECT count(*) FROM Utente WHERE Nome=@Nome AND Password='" & PasswordCodificata.Replace("'", "''") & "' AND Attivo='SI'"
+        SQL = "SELECT count(*) FROM Utente WHERE Nome=@Nome AND Password=@Password AND Attivo='SI'"
         objCommand3 = New MySqlCommand(SQL, objConnection)
         objCommand3.Parameters.AddWithValue("@Nome", UsernameTextBox.Text)
+        objCommand3.Parameters.AddWithValue("@Password", PasswordCodificata)
         objReader3 = objCommand3.ExecuteReader
         objReader3.Read()
         NRighe = objReader3(0)
@@ -70,7 +71,7 @@ Public Class zSelUtente
         If NRighe = 0 Then
             Dim OraAdesso As Date = Date.Now
             Dim objWriterEsenzione As StreamWriter
-            If File.Exists("Ottica.log") = False Then
+            If File.Exists(Application.StartupPath & "\" & "Ottica.log") = False Then
                 objWriterEsenzione = File.CreateText(Application.StartupPath & "\" & "Ottica.log")
                 File.SetAttributes(Application.StartupPath & "\" & "Ottica.log", FileAttributes.Hidden)
                 objWriterEsenzione.WriteLine(OraAdesso & " Utente inserito : " & UsernameTextBox.Text)
@@ -92,9 +93,10 @@ Public Class zSelUtente
             Exit Sub
         End If
 
-        SQL = "SELECT * FROM Utente WHERE Nome=@Nome AND Password='" & PasswordCodificata.Replace("'", "''") & "'"
+        SQL = "SELECT * FROM Utente WHERE Nome=@Nome AND Password=@Password"
         objCommand3 = New MySqlCommand(SQL, objConnection)
         objCommand3.Parameters.AddWithValue("@Nome", UsernameTextBox.Text)
+        objCommand3.Parameters.AddWithValue("@Password", PasswordCodificata)
         objReader3 = objCommand3.ExecuteReader
         objReader3.Read()
 
@@ -247,7 +249,7 @@ Errore:
             If carattere = 8230 Then carattere = 133
             If carattere = 8224 Then carattere = 134
             If carattere = 8225 Then carattere = 135
-            If carattere = 710 Then carattere = 135
+            If carattere = 710 Then carattere = 136
             If carattere = 8240 Then carattere = 137
             If carattere = 352 Then carattere = 138
             If carattere = 8249 Then carattere = 139
