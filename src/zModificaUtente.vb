@@ -256,14 +256,13 @@ Err_riempiruolo:
 
         Dim UserMySQL As String
         UserMySQL = Principale.TextBox6.Text
-        UserMySQL = UserMySQL.Replace("'", "''")
 
         sqlModificaSQL = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (@Data,@Ora,@Testo,@Utente);"
         Dim cmdzC As New MySqlCommand(sqlModificaSQL, objConnection)
         cmdzC.Parameters.AddWithValue("@Data", Principale.DataMySql(Now.Date, "D"))
         cmdzC.Parameters.AddWithValue("@Ora", Principale.DataMySql(Now.Date, "D") & " " & Now.Hour & ":" & Now.Minute & ":" & Now.Second)
         cmdzC.Parameters.AddWithValue("@Testo", "Modificato l'Utente: " & ComboBox2.Text & " in " & TextBox1.Text & " con il ruolo di " & ComboBox1.Text)
-        cmdzC.Parameters.AddWithValue("@Utente", Utente)
+        cmdzC.Parameters.AddWithValue("@Utente", UserMySQL)
         Dim dataadaptcr As MySqlDataAdapter
         dataadaptcr = cmdzC.ExecuteScalar
 
@@ -312,7 +311,7 @@ Err_Button1_Click:
             If carattere = 8230 Then carattere = 133  '3 caratteri nell'angolo in basso
             If carattere = 8224 Then carattere = 134  'Segno + x la ripetizione comando (Ï)
             If carattere = 8225 Then carattere = 135  'Segno doppia +
-            If carattere = 710 Then carattere = 135  'Un ombrellino
+            If carattere = 710 Then carattere = 136  'Un ombrellino
             If carattere = 8240 Then carattere = 137  'Punto interrogativo invertito capovolto 180
             If carattere = 352 Then carattere = 138  'S accentata capovolta 180
             If carattere = 8249 Then carattere = 139  'Virgoletta singola tonda chiusa
