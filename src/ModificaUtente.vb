@@ -194,7 +194,6 @@ Error1:
 
         Dim TestoSql As String
         TestoSql = Principale.TextBox6.Text
-        TestoSql = TestoSql.Replace("'", "''")
 
 
         sql = "INSERT INTO Operazioni (Data,Ora,Testo,Utente) VALUES (?,?,?,?);"
@@ -202,7 +201,7 @@ Error1:
         objCommand3.Parameters.AddWithValue("@Data", CStr(Now.Date))
         objCommand3.Parameters.AddWithValue("@Ora", Now.Hour & ":" & Now.Minute)
         objCommand3.Parameters.AddWithValue("@Testo", "Modificato l'Utente: " & ComboBox2.Text & " in " & TextBox1.Text & " con il ruolo di " & ComboBox1.Text)
-        objCommand3.Parameters.AddWithValue("@Utente", NomeUtente)
+        objCommand3.Parameters.AddWithValue("@Utente", TestoSql)
         Dim objDataAdapter2 As OleDbDataAdapter = objCommand3.ExecuteScalar()
 
         If objConnection.State = ConnectionState.Open Then
