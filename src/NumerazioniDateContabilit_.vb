@@ -95,6 +95,7 @@ Public Class NumerazioniDateContabilità
 
     Sub ricerca()
         DataGridView4.Rows.Clear()
+        IDM = 0
 
         If objConnectionbis.State = ConnectionState.Closed Then
             objConnectionbis.Open()
