@@ -50,6 +50,9 @@ Partial Public Class Vendita
     ''' </summary>
     Private Sub CaricaTesseraFidelity()
 
+        ' Quick-sale rows are stored under the casual customer, so no card earns points.
+        If CheckBox2.Checked = True Then Exit Sub
+
         Dim IDCLIENTE As Integer = CLIENTE(ComboBox3.SelectedIndex) 'Lettura reale del suo ID nella tabella clienti
         ' Each method opens the connection only when it is closed and closes it at the end. An
         ' exception before the close leaves it open, and the next call's check then skips Open.
