@@ -831,4 +831,51 @@ Public Class UtentiTest
         Ui(Sub() My.Forms.AnagraficaClienti.Close())
     End Sub
 
+    <Fact>
+    Public Sub Server_PasswordConX_AccessoEModificaRegistrataAChiLaFa()
+        ModoServer(True)
+        ' A second administrator whose password has an X, a backslash once encoded.
+        Server("INSERT INTO Utente (Nome,Cognome,Password,Ruolo,Indirizzo,Telefono,Cellulare,Attivo) VALUES ('Paolo','-','" & Codificata("Xpass2").Replace("\", "\\") & "','Amministratore','-','-','-','SI')")
+        Avvia()
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zSelUtente
+               f.UsernameTextBox.Text = "Paolo"
+               f.PasswordTextBox.Text = "Xpass2"
+               f.OK.PerformClick()
+           End Sub)
+        Assert.Equal("Benvenuto Paolo", Messaggi().First())
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem50.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zModificaUtente
+               f.ComboBox2.Text = "Paolo"
+               f.TextBox9.Text = "Xpass2"
+               f.Button2.PerformClick()
+               f.TextBox6.Text = "0612345"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("Dati Modificati", Ui(Function() My.Forms.zModificaUtente.TextBox8.Text))
+        ' The log names the user at work, not the first administrator.
+        Assert.Equal("Paolo", Server("SELECT Utente FROM Operazioni WHERE Testo LIKE 'Modificato l''Utente: Paolo%'"))
+    End Sub
+
+    <Fact>
+    Public Sub Server_NumerazioniDate_CambioDaFattureADDT_NessunElementoSelezionato()
+        ModoServer()
+        Server("INSERT INTO Fatture (ID,Numero,Giorno,Mese,Anno) VALUES (1,1,5,3,2001)")
+        Server("INSERT INTO DDT (ID,Numero,Giorno,Mese,Anno) VALUES (1,7,20,4,2001)")
+        Ui(Sub() My.Forms.Principale.NumerazioniDateToolStripMenuItem.PerformClick())
+        Messaggi()
+        ' The invoice picked, then the delivery notes listed: no row of them is picked, so none is saved.
+        Ui(Sub()
+               Dim f = My.Forms.zNumerazioniDateContabilità
+               f.NumericUpDown1.Value = 2001
+               f.Button2.PerformClick()
+               Clic(f, f.DataGridView4, 0)
+               f.RadioButton2.Checked = True
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal({"Nessun elemento selezionato!"}, Messaggi().ToArray())
+    End Sub
+
 End Class
