@@ -12,7 +12,7 @@ Partial Public Class VisualDDT
 
     Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
 
-    Private CLIENTE() As Integer
+    Private CLIENTE(NumeroClienti() + 1) As Integer
     Private NumeroRighe As Integer
     Private NumPagine As Integer
 

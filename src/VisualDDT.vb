@@ -85,6 +85,7 @@ Partial Public Class VisualDDT
         filtroanno()
 
         riempiGRIGLIAfatture()
+        riempicomboclienti()
 
         TextBox12.Text = "0,00"
 

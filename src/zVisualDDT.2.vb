@@ -22,7 +22,7 @@ Partial Public Class zVisualDDT
 
 #Region "Variabili Private"
     Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
-    Private CLIENTE() As Integer
+    Private CLIENTE(NumeroClienti() + 1) As Integer
     Private NumeroRighe As Integer
     Private NumPagine As Integer
 #End Region

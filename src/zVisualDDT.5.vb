@@ -284,20 +284,22 @@ Err_Form:
         Dim SCrClien As MySqlDataReader
         SCrClien = SelezionaSocietaCliente.ExecuteReader
         SCrClien.Read()
+        ' The names are read and the reader closed before ComboBox8 changes, because its
+        ' SelectedIndexChanged handler runs riempidaticlienti on this same connection.
+        Dim RagSoc As String = SCrClien.Item(0).ToString, Cogn As String = SCrClien.Item(1).ToString, Nom As String = SCrClien.Item(2).ToString
+        SCrClien.Close()
         ' The text is built as "RagSociale (Cognome Nome)", as "Cognome Nome" when there is no
         ' RagSociale, or as RagSociale alone otherwise. SelectedItem matches items by equality, so
         ' this must match the format of the items in ComboBox8 exactly.
-        If SCrClien.Item(0).ToString <> "" And SCrClien.Item(1).ToString <> "" Then
-            ComboBox8.SelectedItem = SCrClien.Item(0).ToString & " (" & SCrClien.Item(1).ToString & " " & _
-                SCrClien.Item(2).ToString & ")"
+        If RagSoc <> "" And Cogn <> "" Then
+            ComboBox8.SelectedItem = RagSoc & " (" & Cogn & " " & Nom & ")"
         Else
-            If SCrClien.Item(0).ToString = "" And SCrClien.Item(1).ToString <> "" Then
-                ComboBox8.SelectedItem = SCrClien.Item(1).ToString & " " & SCrClien.Item(2).ToString
+            If RagSoc = "" And Cogn <> "" Then
+                ComboBox8.SelectedItem = Cogn & " " & Nom
             Else
-                ComboBox8.SelectedItem = SCrClien.Item(0).ToString
+                ComboBox8.SelectedItem = RagSoc
             End If
         End If
-        SCrClien.Close()
         ' Reopens only if an earlier step closed the connection, so every following query finds it
         ' open.
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()

@@ -70,6 +70,7 @@ Partial Public Class zVisualDDT
         ' the defaults below.
         filtroanno()
         riempiGRIGLIAfatture()
+        riempicomboclienti()
 
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"

@@ -639,7 +639,7 @@ Public Class DocumentiTest
                ClicLista(f, C(f, "DataGridView4"))
                C(f, "Button6").PerformClick()
            End Sub)
-        Messaggi()
+        Assert.Equal({"DDT modificato"}, Messaggi().ToArray())
         Assert.Equal(CLng(Date.Today.Year), CLng(Db(server, "SELECT Anno FROM DDT WHERE ID=" & id)))
         Ui(Sub() f.Close())
     End Sub
