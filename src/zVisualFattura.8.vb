@@ -169,6 +169,7 @@ canaglia:
     ' The label is also reached when no error occurred. This check keeps a normal run from showing
     ' the message and writing to the log.
     If Err.Number <> 0 Then
+      objConnection.Close()
       MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
       Dim ssPath As String = Application.StartupPath & "\Error.log"
       File.AppendAllText(ssPath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -342,6 +343,8 @@ canaglia:
 
 canaglia:
     If Err.Number <> 0 Then
+      objConnection.Close()
+      objConnectionbis.Close()
       MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
       Dim ssPath As String = Application.StartupPath & "\Error.log"
       File.AppendAllText(ssPath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
