@@ -178,6 +178,8 @@ Partial Public Class zVisualFatturaR
         End If
         Exit Sub
 1:
+        If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.", vbOKOnly)
         File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Exit Sub
