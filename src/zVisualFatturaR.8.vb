@@ -59,6 +59,9 @@ Partial Public Class zVisualFatturaR
 
         Exit Sub
 Err_:
+        If myReader2 IsNot Nothing AndAlso Not myReader2.IsClosed Then myReader2.Close()
+        If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Day, month, hour and minute are written without zero padding, so minute 7 is logged
@@ -233,6 +236,8 @@ Err_:
 
         Exit Sub
 Err_:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If objConnectionbis IsNot Nothing AndAlso objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
