@@ -257,7 +257,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(IVA1, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA1.ToString.Length = STRINGATOT.Length, "0", "")
                         Else
                             If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 1) Then
                                 spaziatura = 20
@@ -288,7 +288,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(IVA2, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA2.ToString.Length = STRINGATOT.Length, "0", "")
                         Else
                             If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 1) Then
                                 spaziatura = 20
@@ -315,7 +315,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(IVA2CALC, ",")) = 1 Then
                         If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA2CALC.ToString.Length = STRINGATOT2.Length, "0", "")
                         Else
                             If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 1) Then
                                 spaziatura = 20
@@ -336,7 +336,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(IVA3, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA3.ToString.Length = STRINGATOT.Length, "0", "")
                         Else
                             If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 1) Then
                                 spaziatura = 20
@@ -361,7 +361,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(IVA3CALC, ",")) = 1 Then
                         If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA3CALC.ToString.Length = STRINGATOT2.Length, "0", "")
                         Else
                             If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 1) Then
                                 spaziatura = 20
@@ -382,7 +382,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(STRINGATOT, ",")) = 1 Then
                         If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA4.ToString.Length = STRINGATOT.Length, "0", "")
                         Else
                             If STRINGATOT.LastIndexOf(",") = (STRINGATOT.Length - 1) Then
                                 spaziatura = 20
@@ -406,7 +406,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(IVA4CALC, ",")) = 1 Then
                         If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 2) Then
                             spaziatura = 10
-                            decimali = "0"
+                            decimali = If(IVA4CALC.ToString.Length = STRINGATOT2.Length, "0", "")
                         Else
                             If STRINGATOT2.LastIndexOf(",") = (STRINGATOT2.Length - 1) Then
                                 spaziatura = 20
@@ -433,7 +433,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(TOTFATT, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
-                    decimali = "0"
+                    decimali = If(TOTFATT.ToString.Length = STRINGIMIFINALE.Length, "0", "")
                 Else
                     If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 1) Then
                         spaziatura = 20
@@ -453,7 +453,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(TOTIVA, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
-                    decimali = "0"
+                    decimali = If(TOTIVA.ToString.Length = STRINGIMIFINALE.Length, "0", "")
                 Else
                     If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 1) Then
                         spaziatura = 20
@@ -476,7 +476,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(totDaPagare, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
-                    decimali = "0"
+                    decimali = If(totDaPagare.ToString.Length = STRINGIMIFINALE.Length, "0", "")
                 Else
                     If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 1) Then
                         spaziatura = 20
@@ -498,7 +498,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(TOTFINALE, ",")) = 1 Then
                 If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 2) Then
                     spaziatura = 10
-                    decimali = "0"
+                    decimali = If(TOTFINALE.ToString.Length = STRINGIMIFINALE.Length, "0", "")
                 Else
                     If STRINGIMIFINALE.LastIndexOf(",") = (STRINGIMIFINALE.Length - 1) Then
                         spaziatura = 20
@@ -615,6 +615,12 @@ Partial Public Class zVisualFatturaR
             NumPagParziale = NumPagParziale + 1
         End If
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        fontRiga.Dispose()
+        fontFornitore.Dispose()
+        fontcliente.Dispose()
+        fontPaese.Dispose()
+        fontTitolo.Dispose()
+        fontSmall.Dispose()
         Exit Sub
 L0:
         ' Err.Number is nonzero only when an error led here.
@@ -626,6 +632,21 @@ L0:
         Else
 
         End If
+        If Reader2 IsNot Nothing Then Reader2.Close()
+        If Reader IsNot Nothing Then Reader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        fontRiga.Dispose()
+        fontFornitore.Dispose()
+        fontcliente.Dispose()
+        fontPaese.Dispose()
+        fontTitolo.Dispose()
+        fontSmall.Dispose()
+        STARTC = 0
+        ENDC = 0
+        NumPagParziale = 1
+        NumeroRighe = Me.DataGridView1.Rows.Count
+        NumPagine = Int(1 + ((Me.DataGridView1.Rows.Count / 20) - 0.01))
+        RIGHEfatte = 0
     End Sub
 
     Private Sub PrintPreviewDialog1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.Load
