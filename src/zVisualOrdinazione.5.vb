@@ -172,7 +172,7 @@ Err_Renamed:
         mySQL = "SELECT * FROM Materiale WHERE CodInterno=@CodInterno"
         Dim objCommand As New MySqlCommand(mySQL, objConnection)
         objCommand.Parameters.AddWithValue("@CodInterno", preposto)
-        Dim objReader As MySqlDataReader
+        Dim objReader As MySqlDataReader = Nothing
 
         objReader = objCommand.ExecuteReader()
         ' When no product matches the code, reading Item raises an error that goes to the handler.
@@ -189,6 +189,8 @@ Err_Renamed:
 
 Err_Renamed:
         If Err.Number <> 0 Then
+            If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
