@@ -75,6 +75,11 @@ Partial Public Class zVisualOrdinazione
 
         Exit Sub
 errore:
+        ' riempiartiva and filtroanno have no handler, so their errors land here with the
+        ' connection and its reader still open.
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         ' The Else branch only exits, so the handler does nothing when no error is set.
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -166,8 +171,8 @@ errore:
                 St1 = READER1.Item(0).ToString
                 ComboBox6.Items.Add(St1)
             Next i
-            READER1.Close()
         End If
+        READER1.Close()
 
 
         If objConnection.State = ConnectionState.Open Then
@@ -236,6 +241,9 @@ errore:
 
         Exit Sub
 errore:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
@@ -285,6 +293,9 @@ errore:
 
         Exit Sub
 errore:
+        If objConnection.State = ConnectionState.Open Then
+            objConnection.Close()
+        End If
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description + vbCrLf)
