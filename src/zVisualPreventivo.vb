@@ -127,6 +127,9 @@ msgerror:
     ''' many.
     ''' </summary>
     Private Sub riempiartiva()
+
+        On Error GoTo msgerror
+
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -163,6 +166,13 @@ msgerror:
         ' so loaders can be called in any order.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
+        End If
+msgerror:
+        If Err.Number <> 0 Then
+            MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            Dim percorso As String = (Application.StartupPath & "\Error.log")
+            Call File.AppendAllText(percorso, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            chiudiconnessione(objReader, objReader2)
         End If
     End Sub
 
@@ -234,6 +244,7 @@ msgerror:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String = (Application.StartupPath & "\Error.log")
             Call File.AppendAllText(percorso, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            chiudiconnessione(objReader, objreader2)
         Else
 
         End If
@@ -286,6 +297,7 @@ msgerror:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String = (Application.StartupPath & "\Error.log")
             Call File.AppendAllText(percorso, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            chiudiconnessione(objReader, objreader1)
         Else
 
         End If
@@ -371,10 +383,18 @@ msgerror:
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim percorso As String = (Application.StartupPath & "\Error.log")
             Call File.AppendAllText(percorso, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & System.DateTime.Now.Hour & ":" & System.DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+            chiudiconnessione(objReader, objreader1)
         Else
 
         End If
 
+    End Sub
+
+    Private Sub chiudiconnessione(ByVal ParamArray lettori() As MySqlDataReader)
+        For Each lettore As MySqlDataReader In lettori
+            If lettore IsNot Nothing AndAlso Not lettore.IsClosed Then lettore.Close()
+        Next
+        If objConnection IsNot Nothing AndAlso objConnection.State <> ConnectionState.Closed Then objConnection.Close()
     End Sub
 
 End Class
