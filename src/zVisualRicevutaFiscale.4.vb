@@ -83,6 +83,7 @@ Partial Public Class zVisualRicevutaFiscale
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 Err_:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'LOG
@@ -127,6 +128,7 @@ Err_:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 Err_:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             'LOG
@@ -260,8 +262,8 @@ Err_:
         Dim suma As Double
         Dim suma1 As Double
         suma = CDbl(TextBox14.Text)
-        suma1 = CDbl(TextBox12.Text)
-        ' Here the cap is compared with the unit price alone, without the quantity.
+        suma1 = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
+        ' Here the cap is compared with the unit price times the quantity.
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And suma <= suma1 Then Button5.Enabled = True Else Button5.Enabled = False
     End Sub
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
@@ -269,7 +271,7 @@ Err_:
         Dim suma As Double
         Dim suma1 As Double
         suma = CDbl(TextBox14.Text)
-        suma1 = CDbl(TextBox12.Text)
+        suma1 = CDbl(TextBox12.Text) * CDbl(TextBox10.Text)
         If TextBox10.Text <> "" And TextBox11.Text <> "" And TextBox12.Text <> "" And TextBox14.Text <> "" And ComboBox2.Text <> "" And ComboBox3.Text <> "" And suma <= suma1 Then Button5.Enabled = True Else Button5.Enabled = False
         ' "Esente" shows the exemption fields; any other rate hides them only when ARTIVA is 0.
         If ComboBox3.Text = "Esente" Then
