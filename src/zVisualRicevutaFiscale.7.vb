@@ -135,17 +135,20 @@ Partial Public Class zVisualRicevutaFiscale
         selectCommand = New MySqlCommand(data, objConnection)
         Dim myReader1 As MySqlDataReader = selectCommand.ExecuteReader
         myReader1.Read()
+        ' The names are read and the reader closed before ComboBox8 changes, because its
+        ' SelectedIndexChanged handler runs riempidaticlienti on this same connection.
+        Dim RagSoc As String = myReader1(0).ToString, Cogn As String = myReader1(1).ToString, Nom As String = myReader1(2).ToString
+        myReader1.Close()
         ' Builds "RagSociale (Cognome Nome)", or "Cognome Nome" when there is no RagSociale, or
         ' RagSociale alone. The text must match a ComboBox8 entry exactly, spaces and parentheses
         ' included, to select it.
-        If myReader1(0).ToString <> "" And myReader1(1).ToString <> "" Then
-            ComboBox8.SelectedItem = "" & myReader1(0).ToString & " (" & myReader1(1).ToString & " " & myReader1(2).ToString & ")"
-        ElseIf myReader1(0).ToString = "" And myReader1(1).ToString <> "" Then
-            ComboBox8.SelectedItem = "" & myReader1(1).ToString & " " & myReader1(2).ToString & ""
+        If RagSoc <> "" And Cogn <> "" Then
+            ComboBox8.SelectedItem = "" & RagSoc & " (" & Cogn & " " & Nom & ")"
+        ElseIf RagSoc = "" And Cogn <> "" Then
+            ComboBox8.SelectedItem = "" & Cogn & " " & Nom & ""
         Else
-            ComboBox8.SelectedItem = myReader1(0).ToString
+            ComboBox8.SelectedItem = RagSoc
         End If
-        myReader1.Close()
 
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
@@ -201,6 +204,9 @@ Partial Public Class zVisualRicevutaFiscale
 Err_Renamed:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             Dim path2 As String = Application.StartupPath & "\Error.log"
             ' Minutes are not zero padded, so 9:07 is logged as 9:7. Erl() reports 0 unless
             ' statements carry numeric line labels. An error raised inside this handler is not
@@ -354,6 +360,9 @@ Err_Renamed:
 Err_Renamed:
         If Err.Number <> 0 Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             Dim path2 As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(path2, "" & Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else
