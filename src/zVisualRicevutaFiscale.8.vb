@@ -59,6 +59,9 @@ Partial Public Class zVisualRicevutaFiscale
 Exit Sub
 
 Chiudi:
+        If objReader3 IsNot Nothing AndAlso Not objReader3.IsClosed Then objReader3.Close()
+        If objReader1 IsNot Nothing AndAlso Not objReader1.IsClosed Then objReader1.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' Only a non-zero error number is shown and appended to Error.log in the program folder.
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
@@ -199,6 +202,9 @@ Chiudi:
         Exit Sub
 
 Chiudi:
+        If objReader3 IsNot Nothing AndAlso Not objReader3.IsClosed Then objReader3.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If objConnectionbis IsNot Nothing AndAlso objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         If Err.Number Then
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             IO.File.AppendAllText(Application.StartupPath & "\" & "Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbCrLf)
