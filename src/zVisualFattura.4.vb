@@ -63,6 +63,7 @@ Partial Public Class zVisualFattura
 ' This label is reached on success too. Err.Number is then 0 and nothing happens.
 errr:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & (Err.Number.ToString) & " in Form " & Me.Name.ToString & _
         vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Failures are shown to the user and appended to Error.log in the application's
@@ -99,6 +100,7 @@ errr:
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 errr:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & (Err.Number.ToString) & " in Form " & Me.Name.ToString & _
         vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString _
