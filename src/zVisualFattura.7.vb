@@ -56,6 +56,7 @@ Partial Public Class zVisualFattura
 ' Reached both on normal completion and after an error; Err.Number is 0 only in the first case.
 error_:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filePath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(filePath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -97,10 +98,10 @@ error_:
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
+        Dim drd9 As MySqlDataReader = Nothing
         Try
             Dim conto = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
             Dim sqlcmd9 = New MySqlCommand(conto, objConnection)
-            Dim drd9 As MySqlDataReader
             drd9 = sqlcmd9.ExecuteReader
             drd9.Read()
 
@@ -114,6 +115,8 @@ error_:
             riempiiva(drd9(0), drd9(1), drd9(2), drd9(3))
             drd9.Close()
         Catch ex As Exception
+            ' Only the reader is closed: riempifattura goes on using the connection.
+            If drd9 IsNot Nothing AndAlso Not drd9.IsClosed Then drd9.Close()
             DataGridView2.Rows(0).Cells(1).Value = FIVA1 & "%"
             DataGridView2.Rows(1).Cells(1).Value = FIVA2 & "%"
             DataGridView2.Rows(2).Cells(1).Value = FIVA3 & "%"
@@ -285,6 +288,7 @@ error_:
 
 error_:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filePath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(filePath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
@@ -435,6 +439,7 @@ error_:
 
 error_:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filePath As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(filePath, DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
