@@ -804,4 +804,42 @@ Public Class FattureTest
         Assert.Equal("Primo", Ui(Function() My.Forms.zModFattura.TextBox21.Text))
     End Sub
 
+    ' Server mode, Lista Fatture: an invoice without its VAT-rates row loads with no error box (the
+    ' default rates are used); after an invoice whose exemption note row is missing fails to load,
+    ' the first one loads again.
+    <Fact>
+    Public Sub zListaFatture_FatturaSenzaAliquoteEDopoUnErroreLaSeguenteSiCarica()
+        Pronto()
+        AvviaServer()
+        Dim oggi = Date.Today
+        For Each x In {New String() {"1", "", "Primo"}, New String() {"2", "Art. 15", "Secondo"}}
+            Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (" & x(0) & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'" & x(1) & "',' ',0,'NO')")
+            Dim id = Server("SELECT max(ID) FROM Fatture")
+            If x(0) = "2" Then Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+            Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','" & x(2) & "','','','','Milano','','','','','CN')")
+            Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Cavo HDMI','PZ',1,10,0.22,0,'',10)")
+        Next
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
+        Messaggi()
+        ' The list shows the newest number first: row 0 is invoice 2, row 1 invoice 1.
+        Dim scegli = Sub(riga As Integer)
+                         Ui(Sub()
+                                Dim f = My.Forms.zVisualFattura
+                                f.DataGridView4.CurrentCell = f.DataGridView4.Rows(riga).Cells(0)
+                                f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                                    Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+                            End Sub)
+                     End Sub
+        scegli(1)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Primo", Ui(Function() My.Forms.zVisualFattura.TextBox21.Text))
+        Assert.Equal("Cavo HDMI", Ui(Function() CStr(My.Forms.zVisualFattura.DataGridView1.Rows(0).Cells(3).Value)))
+        scegli(0)
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zVisualFattura.TextBox21.Text = "")
+        scegli(1)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal("Primo", Ui(Function() My.Forms.zVisualFattura.TextBox21.Text))
+    End Sub
+
 End Class
