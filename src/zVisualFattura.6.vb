@@ -287,6 +287,9 @@ Partial Public Class zVisualFattura
 Err_Handler:
 
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim RisultatoError As String
             RisultatoError = Application.StartupPath & "\Error.log"
@@ -430,12 +433,15 @@ Err_Handler:
 
 
 
-        ' Closed on the success path. An error skips this line and goes to Err_Handler.
+        ' Closed on the success path; after an error Err_Handler closes it.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
 Err_Handler:
 
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then
+                objConnection.Close()
+            End If
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim RisultatoError As String
             RisultatoError = Application.StartupPath & "\Error.log"
