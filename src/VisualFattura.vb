@@ -99,6 +99,7 @@ Partial Public Class VisualFattura
 
         Exit Sub
 ErrorHandler:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         ' The message shows the error number, and the same details are appended to Error.log in
         ' the program's startup folder, one line per error.
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
