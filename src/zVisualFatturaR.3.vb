@@ -292,7 +292,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(Imponibile1, ",")) = 1 Then
                         If strA.LastIndexOf(",") = (strA.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(Imponibile1.ToString.Length = strA.Length, "0", "")
                         ElseIf strA.LastIndexOf(",") = (strA.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -317,7 +317,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(Imponibile2, ",")) = 1 Then     'Controlla se ha i Decimali
                         If StringaA.LastIndexOf(",") = (StringaA.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(Imponibile2.ToString.Length = StringaA.Length, "0", "")
                         ElseIf StringaA.LastIndexOf(",") = (StringaA.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -341,7 +341,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(SconTo2, ",")) = 1 Then     'Controlla se ha i Decimali
                         If stringa1.LastIndexOf(",") = (stringa1.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(SconTo2.ToString.Length = stringa1.Length, "0", "")
                         ElseIf stringa1.LastIndexOf(",") = (stringa1.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -358,7 +358,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(Imponibile3, ",")) = 1 Then     'Controlla se ha i Decimali
                         If StringaA.LastIndexOf(",") = (StringaA.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(Imponibile3.ToString.Length = StringaA.Length, "0", "")
                         ElseIf StringaA.LastIndexOf(",") = (StringaA.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -378,7 +378,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(SConTo3, ",")) = 1 Then     'Controlla se ha i Decimali
                         If strA.LastIndexOf(",") = (strA.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(SConTo3.ToString.Length = strA.Length, "0", "")
                         ElseIf strA.LastIndexOf(",") = (strA.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -396,7 +396,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(StringaA, ",")) = 1 Then     'Controlla se ha i Decimali
                         If StringaA.LastIndexOf(",") = (StringaA.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(Imponibile4.ToString.Length = StringaA.Length, "0", "")
                         ElseIf StringaA.LastIndexOf(",") = (StringaA.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -417,7 +417,7 @@ Partial Public Class zVisualFatturaR
                     If UBound(Split(SConTo4, ",")) = 1 Then     'Controlla se ha i Decimali
                         If strA.LastIndexOf(",") = (strA.Length - 2) Then
                             Temp = 10
-                            Temp2 = "0"
+                            Temp2 = If(SConTo4.ToString.Length = strA.Length, "0", "")
                         ElseIf strA.LastIndexOf(",") = (strA.Length - 1) Then
                             Temp = 20
                             Temp2 = "00"
@@ -440,7 +440,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(IVATOT, ",")) = 1 Then     'Controlla se ha i Decimali
                 If StrSommaSconti.LastIndexOf(",") = (StrSommaSconti.Length - 2) Then
                     Temp = 10
-                    Temp2 = "0"
+                    Temp2 = If(IVATOT.ToString.Length = StrSommaSconti.Length, "0", "")
                 ElseIf StrSommaSconti.LastIndexOf(",") = (StrSommaSconti.Length - 1) Then
                     Temp = 20
                     Temp2 = "00"
@@ -459,7 +459,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(SommasIVA, ",")) = 1 Then     'Controlla se ha i Decimali
                 If strImponibile.LastIndexOf(",") = (strImponibile.Length - 2) Then
                     Temp = 10
-                    Temp2 = "0"
+                    Temp2 = If(SommasIVA.ToString.Length = strImponibile.Length, "0", "")
                 ElseIf strImponibile.LastIndexOf(",") = (strImponibile.Length - 1) Then
                     Temp = 20
                     Temp2 = "00"
@@ -480,7 +480,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(ValoreRigaIVA, ",")) = 1 Then     'Controlla se ha i Decimali
                 If stringa2.LastIndexOf(",") = (stringa2.Length - 2) Then
                     Temp = 10
-                    Temp2 = "0"
+                    Temp2 = If(ValoreRigaIVA.ToString.Length = stringa2.Length, "0", "")
                 ElseIf stringa2.LastIndexOf(",") = (stringa2.Length - 1) Then
                     Temp = 20
                     Temp2 = "00"
@@ -502,7 +502,7 @@ Partial Public Class zVisualFatturaR
             If UBound(Split(SommaSconti, ",")) = 1 Then     'Controlla se ha i Decimali
                 If StrSommaSconti.LastIndexOf(",") = (StrSommaSconti.Length - 2) Then
                     Temp = 10
-                    Temp2 = "0"
+                    Temp2 = If(SommaSconti.ToString.Length = StrSommaSconti.Length, "0", "")
                 ElseIf StrSommaSconti.LastIndexOf(",") = (StrSommaSconti.Length - 1) Then
                     Temp = 20
                     Temp2 = "00"
@@ -602,8 +602,8 @@ Partial Public Class zVisualFatturaR
             NumPagParziale = NumPagParziale + 1
         End If
 
-        ' This is reached only on the normal path. The handler below does not close the
-        ' connection.
+        ' This is reached only on the normal path. After an error the handler below closes the
+        ' readers and the connection and sets the paging back to the first page.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
@@ -611,12 +611,18 @@ Partial Public Class zVisualFatturaR
 ' The normal path also falls through here, but Err.Number is 0, so nothing is shown or logged.
 Gest_Err_Intest:
         If Err.Number <> 0 Then
+            If dtrF IsNot Nothing AndAlso Not dtrF.IsClosed Then dtrF.Close()
+            If Rs IsNot Nothing AndAlso Not Rs.IsClosed Then Rs.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim sFile = Application.StartupPath & "\Error.log"
             ' The error log is appended to next to the executable, one line per error.
             File.AppendAllText(sFile, Date.Now.Day.ToString() & "/" & Date.Now.Month.ToString() & "/" & Date.Now.Year.ToString() & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
+        fnt.Dispose() : fnt2.Dispose() : fnt3.Dispose()
+        fontFatti.Dispose() : fontPerson.Dispose() : font2.Dispose()
 
     End Sub
 
