@@ -610,6 +610,7 @@ Partial Public Class VisualFatturaR
 ' Normal flow also reaches here, with Err.Number 0, so nothing is shown or logged.
 GestErr:
         If Err.Number <> 0 Then
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0 : RigaI = 0
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Appends to Error.log in the application folder, with the date written
             ' day/month/year.
