@@ -561,6 +561,7 @@ L0:     If Err.Number <> 0 Then
             If NR2 IsNot Nothing AndAlso Not NR2.IsClosed Then NR2.Close()
             If NR IsNot Nothing AndAlso Not NR.IsClosed Then NR.Close()
             If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            STARTC = 0 : ENDC = 0 : NumPagParziale = 1 : RIGHEfatte = 0
 
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
