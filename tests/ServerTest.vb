@@ -413,4 +413,60 @@ Public Class ServerTest
         Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
     End Sub
 
+    ' Lista Fatture Ricevute (zVisualFatturaR) with invoice 1 stored without its supplier row: each
+    ' error box (the list, a click on invoice 1, a print with no invoice chosen) leaves the
+    ' connection free, so the list shows invoice 2 and a click on it opens it.
+    <Fact>
+    Public Sub zListaFattureRicevute_DopoUnErroreLaFatturaSeguenteSiApre()
+        ModoServer()
+        Dim oggi = Date.Today
+        For n = 1 To 2
+            Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (" & n & "," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','F-" & n & "')")
+            Dim id = Server("SELECT max(ID) FROM FattureR")
+            Server("INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+            Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Carta','PZ',2,5,0.22,0,'',5)")
+            If n = 2 Then Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'Ingrosso Fatture Spa','','','','','','Bergamo','','','','','R')")
+        Next
+        Dim clic = Sub(riga As Integer)
+                       Dim f = My.Forms.zVisualFatturaR
+                       f.DataGridView4.CurrentCell = f.DataGridView4.Rows(riga).Cells(0)
+                       f.GetType().GetMethod("DataGridView4_MouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                           Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+                   End Sub
+        Dim stampa = Sub(documento As String)
+                         Dim f = My.Forms.zVisualFatturaR
+                         Dim t = f.GetType()
+                         t.GetField("NumPagine", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, 1)
+                         t.GetField("NumeroRighe", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, 0)
+                         Using b As New Drawing.Bitmap(850, 1100), g = Drawing.Graphics.FromImage(b)
+                             t.GetMethod(documento & "_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                 Invoke(f, {t.GetProperty(documento, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(f), New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 850, 1100), New Drawing.Rectangle(0, 0, 850, 1100), Nothing)})
+                         End Using
+                     End Sub
+        ' After an error box, a click on invoice 2 opens it with no error.
+        Dim apreLaSeconda = Sub(passo As String)
+                                Assert.True(Messaggi().Any(Function(m) m.StartsWith("Unexpected error")), passo & ": nessun errore")
+                                Ui(Sub() clic(0))
+                                Dim dopo = Messaggi()
+                                Assert.False(dopo.Any(Function(m) m.StartsWith("Unexpected error")), passo & ": " & String.Join(" | ", dopo))
+                                Assert.Equal("F-2 Carta", Ui(Function() My.Forms.zVisualFatturaR.TextBox24.Text & " " & CStr(My.Forms.zVisualFatturaR.DataGridView1.Rows(0).Cells(3).Value)))
+                            End Sub
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem19.PerformClick())
+        ' Invoice 2 is listed whole before invoice 1 stops the list.
+        Assert.Equal("2 Ingrosso Fatture Spa", Ui(Function() CStr(My.Forms.zVisualFatturaR.DataGridView4.Rows(0).Cells(4).Value) & " " & CStr(My.Forms.zVisualFatturaR.DataGridView4.Rows(0).Cells(5).Value)))
+        apreLaSeconda("lista")
+        Ui(Sub() clic(1))
+        apreLaSeconda("fattura 1")
+        Ui(Sub() My.Forms.zVisualFatturaR.Close())
+        For Each d In {"PrintDocument1", "PrintDocument2"}
+            Dim documento = d
+            Ui(Sub() My.Forms.Principale.ToolStripMenuItem19.PerformClick())
+            Messaggi()
+            Ui(Sub() stampa(documento))
+            apreLaSeconda(documento)
+            Ui(Sub() My.Forms.zVisualFatturaR.Close())
+        Next
+    End Sub
+
 End Class
