@@ -69,6 +69,8 @@ Partial Public Class zVisualOrdinazione
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Exit Sub
 errorhandler:
+        If Not objReader Is Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         If Err.Number Then
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + ChrW(13) + ChrW(10) + "Contattare il Fornitore del Software per segnalare l'errore.")
             ' AppendAllText creates Error.log if it is missing. Time parts are not zero-padded, so
