@@ -450,8 +450,8 @@ Partial Public Class zVisualOrdinazione
 
             Dim totaledocumento As Double
             ' Multiplying by 1 makes VB convert each text box to a number. A non-numeric
-            ' box raises an error, which jumps to saltoEsr. Everything after this is then skipped,
-            ' including the counter reset and the connection close.
+            ' box raises an error, which jumps to saltoEsr; the handler there closes the connection
+            ' and resets the counters.
             totaledocumento = (finale - FIVAtot) + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             Fvalora = If(totaledocumento.ToString.IndexOf(",") < 0, totaledocumento.ToString, totaledocumento.ToString.Substring(0, totaledocumento.ToString.IndexOf(",") + 2))
             If (UBound(Split(totaledocumento, ","))) = 1 Then
