@@ -39,7 +39,7 @@ Partial Public Class zVisualOrdinazione
 
         ' Fattura is the ID of the order picked by number and year. Every later statement keys on
         ' it, so the header, letterhead, customer and line items all belong to that one order.
-        querystring = "UPDATE Ordinazioni SET (Numero=@numero,Giorno=@giorno,Mese=@mese,Anno=@anno,Pagamento=@pagamento,ST=@st,SIN=@sin,SIM=@sim) WHERE ID=" & Fattura & ""
+        querystring = "UPDATE Ordinazioni SET Numero=@numero,Giorno=@giorno,Mese=@mese,Anno=@anno,Pagamento=@pagamento,ST=@st,SIN=@sin,SIM=@sim WHERE ID=" & Fattura & ""
         Dim command As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
         command.Parameters.AddWithValue("@numero", ComboBox7.Text)
         command.Parameters.AddWithValue("@giorno", GIORNO)
@@ -74,7 +74,7 @@ Partial Public Class zVisualOrdinazione
         ' This reader must be closed before command2 runs, because Connector/NET allows only one
         ' open reader per connection.
         myReader.Close()
-        querystring = "UPDATE IntestazioneOrdinazione SET (" & _
+        querystring = "UPDATE IntestazioneOrdinazione SET " & _
                       "Nome=@nome," & _
                       "Via=@via," & _
                       "N=@n," & _
@@ -85,7 +85,7 @@ Partial Public Class zVisualOrdinazione
                       "CF=@cf," & _
                       "Reg=@reg," & _
                       "Logo=@logo" & _
-                      ") WHERE Fattura=" & Fattura & ""
+                      " WHERE Fattura=" & Fattura & ""
         Dim command2 As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
         command2.Parameters.AddWithValue("@nome", NOME)
         command2.Parameters.AddWithValue("@via", VIA)
@@ -103,14 +103,16 @@ Partial Public Class zVisualOrdinazione
         ' record is copied; otherwise the values shown on the form are used.
         querystring = "SELECT count(*) FROM Fornitori WHERE ID=@id"
         Dim comando1 As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
-        comando1.Parameters.AddWithValue("@id", CLIENTE(ComboBox1.SelectedIndex))
+        comando1.Parameters.AddWithValue("@id", CLIENTE(ComboBox11.SelectedIndex))
         Dim myReader3 As MySql.Data.MySqlClient.MySqlDataReader
         myReader3 = comando1.ExecuteReader()
         myReader3.Read()
-        If myReader3.Item(0) = 1 Then
+        Dim conta As Integer = myReader3.Item(0)
+        myReader3.Close()
+        If conta = 1 Then
             querystring = "SELECT * FROM Fornitori WHERE ID=@id"
             Dim command2x As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
-            command2x.Parameters.AddWithValue("@id", CLIENTE(ComboBox1.SelectedIndex))
+            command2x.Parameters.AddWithValue("@id", CLIENTE(ComboBox11.SelectedIndex))
             Dim myReaderx As MySql.Data.MySqlClient.MySqlDataReader
             myReaderx = command2x.ExecuteReader()
             myReaderx.Read()
@@ -136,7 +138,7 @@ Partial Public Class zVisualOrdinazione
                 INTE = "CN"
             End If
 
-            querystring = "UPDATE ClienteOrdinazione SET (" & _
+            querystring = "UPDATE ClienteOrdinazione SET " & _
                           "Nome=@nome," & _
                           "Via=@via," & _
                           "N=@n," & _
@@ -147,7 +149,7 @@ Partial Public Class zVisualOrdinazione
                           "Stato=@stato," & _
                           "Prov=@prov," & _
                           "Intestazione=@intestazione" & _
-                          ")  WHERE Fattura=" & Fattura & ""
+                          "  WHERE Fattura=" & Fattura & ""
 
             Dim command3 As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
             command3.Parameters.AddWithValue("@nome", NOME)
@@ -174,7 +176,7 @@ Partial Public Class zVisualOrdinazione
                 INTE = "CN"
             End If
 
-            querystring = "UPDATE ClienteOrdinazione SET (" & _
+            querystring = "UPDATE ClienteOrdinazione SET " & _
                                  "Nome=@nome," & _
                                  "Via=@via," & _
                                  "N=@n," & _
@@ -185,7 +187,7 @@ Partial Public Class zVisualOrdinazione
                                  "Stato=@stato," & _
                                  "Prov=@prov," & _
                                  "Intestazione=@intestazione" & _
-                                 ") WHERE Fattura=" & Fattura & ""
+                                 " WHERE Fattura=" & Fattura & ""
             Dim command3 As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
             command3.Parameters.AddWithValue("@nome", ComboBox8.Text)
             command3.Parameters.AddWithValue("@via", TextBox8.Text)
@@ -207,31 +209,30 @@ Partial Public Class zVisualOrdinazione
         Dim Response3 As MySql.Data.MySqlClient.MySqlDataAdapter = command4.ExecuteScalar()
 
         For i = 0 To DataGridView1.RowCount - 1
+            ' The names follow the grid as riempirighefattura fills it: cell 3 is the description,
+            ' 0 the unit, 1 the quantity, 2 the code, 4 the unit price, 6 the rate, 7 the discount.
+            ' Commas become dots, as in zInsOrdinazione, so that MySQL reads "0,50" as 0.5 and not 0.
             Dim estremi As String = DataGridView1.Rows(i).Cells(3).Value
             Dim descrizione As String = DataGridView1.Rows(i).Cells(0).Value
-            Dim prezzo As String = DataGridView1.Rows(i).Cells(1).Value
+            Dim prezzo As String = DataGridView1.Rows(i).Cells(1).Value.ToString.Replace(",", ".")
             Dim quantità As String = DataGridView1.Rows(i).Cells(2).Value
-            Dim totale As String = DataGridView1.Rows(i).Cells(4).Value
+            Dim totale As String = DataGridView1.Rows(i).Cells(4).Value.ToString.Replace(",", ".")
             Dim iva As String = DataGridView1.Rows(i).Cells(6).Value
-            Dim sconto As String = DataGridView1.Rows(i).Cells(7).Value
-            ' perc is declared outside the loop and never reset. A value other than these four
-            ' keeps the previous row's rate, or 0 on the first row. For example, "10" gives 0.1.
-            If iva = "4" Then perc = 0.04
-            If iva = "10" Then perc = 0.1
-            If iva = "20" Then perc = 0.2
-            If iva = "Esente" Then perc = 0
+            Dim sconto As String = DataGridView1.Rows(i).Cells(7).Value.ToString.Replace(",", ".")
+            ' The rate text becomes a fraction, e.g. "22" becomes 0.22 and "0" or "Esente" 0.
+            perc = Val(iva) / 100
 
-            querystring = "INSERT INTO ContenutoOrdinazione (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & _
-            "" & Fattura & ",@estremi,@descrizione,@prezzo,@totale,@perc,@sconto)"
+            ' Prez3 is the price that riempirighefattura reads back, so it is stored too.
+            querystring = "INSERT INTO ContenutoOrdinazione (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & _
+            "" & Fattura & ",@estremi,@descrizione,@prezzo,@totale,@perc,@sconto,@codice,@totale)"
             Dim command5 As New MySql.Data.MySqlClient.MySqlCommand(querystring, objConnection)
             command5.Parameters.AddWithValue("@estremi", estremi)
             command5.Parameters.AddWithValue("@descrizione", descrizione)
             command5.Parameters.AddWithValue("@prezzo", prezzo)
             command5.Parameters.AddWithValue("@totale", totale)
-            ' CStr formats with the current culture, so the decimal separator of 0.1 depends on
-            ' the machine's regional settings.
-            command5.Parameters.AddWithValue("@perc", CStr(perc))
+            command5.Parameters.AddWithValue("@perc", perc)
             command5.Parameters.AddWithValue("@sconto", sconto)
+            command5.Parameters.AddWithValue("@codice", quantità)
             Dim Response4 As MySql.Data.MySqlClient.MySqlDataAdapter = command5.ExecuteScalar()
         Next
         ' The connection is reopened only if it is closed, so the log insert can run on the same
@@ -254,7 +255,6 @@ Partial Public Class zVisualOrdinazione
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
-        myReader3.Close()
         '-----CHIUDO LA CONNESSIONE-----
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
@@ -265,6 +265,7 @@ Partial Public Class zVisualOrdinazione
 Err_:
         If Err.Number = 0 Then
         Else
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Err.Number.ToString + " in Form " + Me.Name.ToString + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim path = Application.StartupPath + "\Error.log"
             ' Day, month, hour and minute are written unpadded, and each entry ends with a line
