@@ -286,6 +286,9 @@ STOP_Macro:
             ' Day, month, hour and minute are not zero-padded. Err.Erl is 0 because no statement
             ' here carries a numeric line label.
             IO.File.AppendAllText(formPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " + Err.Number.ToString + " Line:" + Err.Erl.ToString + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description & vbNewLine)
+            ' Closing the connection also closes a reader the error left open, so the next
+            ' queries on it do not fail.
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
         End If
 FINE:
@@ -328,6 +331,7 @@ FINE:
         ReaderC.Read()
         Dim CONTAROW As Integer
         CONTAROW = ReaderC(0)
+        ReaderC.Close()
         ' Rows are created up front from the count, and the loop reads exactly that many records.
         ' Fewer records make Reader1(3) fail and jump to STOP_Macro. Rows.Add(0) throws, so an
         ' order with no lines also ends in the error handler.
@@ -335,7 +339,6 @@ FINE:
         ' Four VAT summary rows, one per rate, and one grand total row.
         DataGridView2.Rows.Add(4)
         DataGridView3.Rows.Add(1)
-        ReaderC.Close()
         '//////////////////////////////////////////
         sql = "SELECT * FROM ContenutoOrdinazione WHERE Fattura=" & FATTURA & ""
         Dim cmd1 As MySqlCommand = New MySqlCommand(sql, objConnection)
@@ -477,6 +480,9 @@ STOP_Macro:
             ''Scrittura su file txt)
             Dim formPath As String = Application.StartupPath
             IO.File.AppendAllText(formPath + "\Error.log", DateTime.Now.Day.ToString + "/" + DateTime.Now.Month.ToString + "/" + DateTime.Now.Year.ToString + " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " + Err.Number.ToString + " Line:" + Err.Erl.ToString + " in Form " + Me.Name.ToString + " - Descrizione Tecnica: " + Err.Description & vbNewLine)
+            ' Closing the connection also closes a reader the error left open, so the next
+            ' queries on it do not fail.
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
         Else
         End If
 FINE:
