@@ -66,6 +66,7 @@ Partial Public Class zVisualOrdinazione
         Exit Sub
 ErrorHandler:
         'This is the error handling section
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString + " in Form " & Me.Name.ToString + vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         ' One line per error is appended next to the executable. It is stamped day/month/year and
         ' hour:minute without zero padding.
@@ -180,6 +181,8 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         'This is the error handling section
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        If objConnectionbis.State = ConnectionState.Open Then objConnectionbis.Close()
         MsgBox("Unexpected error" & Err.Number.ToString + " in Form " & Me.Name.ToString + vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number() & " Line:" & Erl() & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description() & vbCrLf)
         Exit Sub
