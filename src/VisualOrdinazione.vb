@@ -90,6 +90,8 @@ Partial Public Class VisualOrdinazione
 ' remaining step, including the default amounts.
 err_errore:
         If Err.Number Then
+            ' riempiartiva has no handler, so its errors land here with the connection still open.
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
 
             Dim fs As String = Application.StartupPath & "\Error.log"
