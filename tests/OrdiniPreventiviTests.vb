@@ -889,4 +889,59 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.zRevOrdinazione.Close())
     End Sub
 
+    ' zVisualOrdinazione, Modifica: the order saved unchanged keeps its year, its supplier, its lines
+    ' (code, price, VAT rate, discount) and loads again with the same totals.
+    <Fact>
+    Public Sub zVisualOrdinazione_ModificaSalvaERicarica()
+        ModoServer()
+        Dim id = OrdinazioneServer()
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zVisualOrdinazione
+               ClicLista(f, f.DataGridView4, 0)
+           End Sub)
+        Messaggi()
+        Ui(Sub() My.Forms.zVisualOrdinazione.Button6.PerformClick())
+        Assert.Equal({"Ordinazione modificata"}, Messaggi().ToArray())
+        Assert.Equal(Date.Today.Year & "|" & Date.Today.Month, CStr(Server("SELECT concat(Anno,'|',Mese) FROM Ordinazioni WHERE ID=" & id)))
+        Assert.Equal("Ferramenta Bianchi srl|CN", CStr(Server("SELECT concat_ws('|',Nome,Intestazione) FROM ClienteOrdinazione WHERE Fattura=" & id)))
+        Assert.Equal("Vite 10mm|pz|VITE10|0.50|0.5000|0.2200|0.00,Trapano|pz|TRAP01|50.00|50.0000|0.1000|10.00",
+                     CStr(Server("SELECT group_concat(concat_ws('|',Descrizione,Un,CODICE,PrezzoUni,Prez3,AliquotaIVA,Sconto) ORDER BY ID) FROM ContenutoOrdinazione WHERE Fattura=" & id)))
+        Ui(Sub()
+               Dim f = My.Forms.zVisualOrdinazione
+               ClicLista(f, f.DataGridView4, 0)
+               Assert.Equal({"61,00", "99,00"}, Celle(f.DataGridView1, 8))
+               f.Close()
+           End Sub)
+        Assert.Empty(Messaggi())
+    End Sub
+
+    ' zVisualOrdinazione: opening an order without lines (an error while its lines are read) leaves
+    ' no reader open, so the next order opens with its lines and totals.
+    <Fact>
+    Public Sub zVisualOrdinazione_OrdinazioneSenzaRighe_LaSeguenteSiApre()
+        ModoServer()
+        OrdinazioneServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Ordinazioni (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Validita,Confermato) VALUES (2," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'','','SI')")
+        Dim id2 = CLng(Server("SELECT ID FROM Ordinazioni WHERE Numero=2"))
+        Server("INSERT INTO IvaOrdinazioni (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id2 & ",0,4,10,22)")
+        Server("INSERT INTO ClienteOrdinazione (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id2 &
+               ",'','Verdi','Anna','Milano','Corso Como','3','20100','09876543210','','Italia','MI','CN')")
+        Ui(Sub() My.Forms.Principale.ListaOrdinazioniToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zVisualOrdinazione
+               Assert.Equal("2", CStr(f.DataGridView4.Rows(0).Cells(3).Value))
+               ClicLista(f, f.DataGridView4, 0)
+           End Sub)
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zVisualOrdinazione
+               ClicLista(f, f.DataGridView4, 1)
+               Assert.Equal({"61,00", "99,00"}, Celle(f.DataGridView1, 8))
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zVisualOrdinazione.Close())
+    End Sub
+
 End Class
