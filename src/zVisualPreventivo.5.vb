@@ -198,6 +198,8 @@ errore:
 errore:
 
         If Err.Number <> 0 Then
+            If Readliscriz IsNot Nothing AndAlso Not Readliscriz.IsClosed Then Readliscriz.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             ' Scrive sul file degli errori
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & ControlChars.CrLf & _
        "Contattare il Fornitore del Software per segnalare l'errore.")
