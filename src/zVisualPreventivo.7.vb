@@ -54,8 +54,8 @@ Partial Public Class zVisualPreventivo
 
     End Sub
     Private Sub riempifattura()
-        ' Any error jumps to manage, which reports it and leaves. Later steps are skipped,
-        ' including closing the connection.
+        ' Any error jumps to manage, which closes the connection (and the reader open on it),
+        ' reports the error and leaves. Later steps are skipped.
         On Error GoTo manage
 
         cancellafattura()
@@ -222,6 +222,7 @@ manage:
         ' gives 0 unless the failing statement has a numeric line label. An error while writing
         ' the log is not handled here and passes to the caller.
         If Err.Number Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             ' Let's log the error
             File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
