@@ -136,10 +136,11 @@ Catch1:
 #End Region
 #Region "Riempimento Combo"
     ''' <summary>
-    ''' This sub has no error handler of its own, so a database error is raised to the caller, such
-    ''' as the Load handler.
+    ''' A database error is reported here, the readers and the connection are closed, and the
+    ''' caller (the Load handler) goes on with the other lists.
     ''' </summary>
     Private Sub riempiartiva()
+        On Error GoTo Catch1
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -174,6 +175,15 @@ Catch1:
         ' The connection closes here whether it was opened here or was already open.
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
+        End If
+Catch1:
+        If Err.Number <> 0 Then
+            If daCount1 IsNot Nothing AndAlso Not daCount1.IsClosed Then daCount1.Close()
+            If daCount IsNot Nothing AndAlso Not daCount.IsClosed Then daCount.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
+            Dim CamminoDB As String = Application.StartupPath & "\Error.log"
+            File.AppendAllText(CamminoDB, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
         End If
     End Sub
     ''' <summary>
@@ -351,6 +361,8 @@ Catch1:
         End If
 Catch1:
         If Err.Number <> 0 Then
+            If daCount IsNot Nothing AndAlso Not daCount.IsClosed Then daCount.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim CamminoDB As String = Application.StartupPath & "\Error.log"
             File.AppendAllText(CamminoDB, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
