@@ -384,6 +384,7 @@ errore:
         If Err.Number = 0 Then
             Exit Sub
         End If
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
         System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", _
         DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & _
