@@ -169,6 +169,26 @@ Public Class DocumentiTest
         Ui(Sub() My.Forms.zVisualPreventivo.Close())
     End Sub
 
+    ' Lista Preventivi on the server (zVisualPreventivo): a quote removed from another workstation
+    ' after the list was shown fails to open, and the next quote of the list still opens.
+    <Fact>
+    Public Sub zListaPreventivi_PreventivoRimossoNonBloccaIlSeguente()
+        Avviato()
+        AvviaServer()
+        Preventivo(True)
+        Dim oggi = Date.Today
+        Server("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (2," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Messaggi()
+        Server("DELETE FROM Preventivi WHERE Numero=2")
+        Ui(Sub() Clic(My.Forms.zVisualPreventivo, My.Forms.zVisualPreventivo.DataGridView4, 1, "DataGridView4_MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() ClicLista(My.Forms.zVisualPreventivo, My.Forms.zVisualPreventivo.DataGridView4))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({"Vite 10mm"}, Ui(Function() Celle(My.Forms.zVisualPreventivo.DataGridView1, 3)))
+        Ui(Sub() My.Forms.zVisualPreventivo.Close())
+    End Sub
+
     ' A DDT of this year to Spedito Paolo as InsDDT stores it (local) or zInsDDT (server); lines are
     ' (qty, description, price, VAT %).
     Private Shared Function Ddt(server As Boolean, n As Integer, righe As Object()()) As Object
