@@ -39,12 +39,12 @@ Partial Public Class zVisualRicevutaFiscale
         letturai.Close() 'Chiudo il Reader
 
         '----------------------------------------Aggiorno la RicevutaFiscali---------------------------------------------
-        Dim queryRic As String = "UPDATE RicevuteFiscali SET (Numero=@numero,Giorno=@giorno,Mese=@mese,Anno=@anno,Pagamento=@pagamento,ST=@st,SIN=@sin,SIM=@sim) WHERE ID=" & idinter & ""
+        Dim queryRic As String = "UPDATE RicevuteFiscali SET Numero=@numero,Giorno=@giorno,Mese=@mese,Anno=@anno,Pagamento=@pagamento,ST=@st,SIN=@sin,SIM=@sim WHERE ID=" & idinter & ""
         Dim cmdRic As New MySqlCommand(queryRic, objConnection)
         cmdRic.Parameters.AddWithValue("@numero", ComboBox7.Text)
         cmdRic.Parameters.AddWithValue("@giorno", CStr(GIORNO))
         cmdRic.Parameters.AddWithValue("@mese", ComboBox9.Text)
-        cmdRic.Parameters.AddWithValue("@anno", ComboBox9.Text)
+        cmdRic.Parameters.AddWithValue("@anno", ComboBox1.Text)
         cmdRic.Parameters.AddWithValue("@pagamento", ComboBox4.Text)
         cmdRic.Parameters.AddWithValue("@st", TextBox15.Text)
         cmdRic.Parameters.AddWithValue("@sin", TextBox16.Text)
@@ -83,7 +83,7 @@ Partial Public Class zVisualRicevutaFiscale
 
         lettura.Close() 'Chiudo il Reader
 
-        Dim query2 As String = "UPDATE IntestazioneRicevutaFiscale SET (Nome=@nome,Via=@via,N=@civico,CAP=@cap,Citta=@citta,Stato=@stato,Piva=@piva,CF=@cf,Reg=@reg,Logo=@logo) WHERE Fattura=" & idinter & ""
+        Dim query2 As String = "UPDATE IntestazioneRicevutaFiscale SET Nome=@nome,Via=@via,N=@civico,CAP=@cap,Citta=@citta,Stato=@stato,Piva=@piva,CF=@cf,Reg=@reg,Logo=@logo WHERE Fattura=" & idinter & ""
         Dim cmd4 As New MySqlCommand(query2, objConnection)
         cmd4.Parameters.AddWithValue("@nome", nome)
         cmd4.Parameters.AddWithValue("@via", via)
@@ -104,8 +104,10 @@ Partial Public Class zVisualRicevutaFiscale
         cmd1.Parameters.AddWithValue("@id", CStr(CLIENTE(ComboBox8.SelectedIndex)))
         Dim readerC As MySqlDataReader = cmd1.ExecuteReader 'reader della lista di clienti
         readerC.Read() 'primo record
+        Dim clienti As Integer = readerC(0)
+        readerC.Close() 'Chiudo il Reader
 
-        If readerC(0) = 1 Then
+        If clienti = 1 Then
 
             '----------------------------------------Aggiorno la CLIENTE------------------------------------------------
             Dim query4 As String = "SELECT * FROM Anagrafica WHERE ID=@id"
@@ -122,16 +124,19 @@ Partial Public Class zVisualRicevutaFiscale
             Dim forn1 As String
             Dim stato1 As String
 
-            ' Positional reads again. Prov is taken from column 31 and Stato from column 11, so
-            ' these depend on the exact Anagrafica layout.
+            ' Positional reads of the Anagrafica layout, as zInsRicevutaFiscale stores the customer:
+            ' 1 RagioneSociale, 2 Cognome, 3 Nome, 4 CodiceFiscale, 7 ResCitta, 8 ResVia, 9 ResN,
+            ' 10 ResCap, 11 ResStato, 17 Piva, 31 ResProvincia.
             lettura1.Read()    'primo record
-            nome1 = lettura1(1).ToString
-            via1 = lettura1(2).ToString
-            civico1 = lettura1(3).ToString
-            cap1 = lettura1(4).ToString
-            citta1 = lettura1(5).ToString
-            piva1 = lettura1(6).ToString
-            cf1 = lettura1(7).ToString
+            Dim ragsoc1 As String = lettura1(1).ToString
+            Dim cognome1 As String = lettura1(2).ToString
+            nome1 = lettura1(3).ToString
+            via1 = lettura1(8).ToString
+            civico1 = lettura1(9).ToString
+            cap1 = lettura1(10).ToString
+            citta1 = lettura1(7).ToString
+            piva1 = lettura1(17).ToString
+            cf1 = lettura1(4).ToString
             forn1 = lettura1(31).ToString
             stato1 = lettura1(11).ToString
 
@@ -146,8 +151,12 @@ Partial Public Class zVisualRicevutaFiscale
                 intestazioneR = "CN"
             End If
 
-            Dim query6 As String = "UPDATE ClienteRicevutaFiscale SET (Nome=@nome,Via=@via,N=@civico,CAP=@cap,Città=@citta,Piva=@piva,CF=@cf,Stato=@stato,Prov=@prov,Intestazione=@intestazione)  WHERE Fattura=" & idinter & ""
+            ' RagSociale and Cognome are written too, so the receipt keeps the customer picked in the
+            ' list and its reload selects that customer.
+            Dim query6 As String = "UPDATE ClienteRicevutaFiscale SET RagSociale=@ragsociale,Cognome=@cognome,Nome=@nome,Via=@via,N=@civico,CAP=@cap,Città=@citta,Piva=@piva,CF=@cf,Stato=@stato,Provincia=@prov,Intestazione=@intestazione  WHERE Fattura=" & idinter & ""
             Dim cmd6 As New MySqlCommand(query6, objConnection)
+            cmd6.Parameters.AddWithValue("@ragsociale", ragsoc1)
+            cmd6.Parameters.AddWithValue("@cognome", cognome1)
             cmd6.Parameters.AddWithValue("@nome", nome1)
             cmd6.Parameters.AddWithValue("@via", via1)
             cmd6.Parameters.AddWithValue("@civico", civico1)
@@ -172,7 +181,7 @@ Partial Public Class zVisualRicevutaFiscale
                 intestazioneR1 = "CN"
             End If
 
-            Dim query6 As String = "UPDATE ClienteRicevutaFiscale SET (Nome=@nome,Via=@via,N=@civico,CAP=@cap,Città=@citta,Piva=@piva,CF=@cf,Stato=@stato,Prov=@prov,Intestazione=@intestazione) WHERE Fattura=" & idinter & ""
+            Dim query6 As String = "UPDATE ClienteRicevutaFiscale SET Nome=@nome,Via=@via,N=@civico,CAP=@cap,Città=@citta,Piva=@piva,CF=@cf,Stato=@stato,Provincia=@prov,Intestazione=@intestazione WHERE Fattura=" & idinter & ""
             Dim cmd6 As New MySqlCommand(query6, objConnection)
             cmd6.Parameters.AddWithValue("@nome", ComboBox1.Text)
             cmd6.Parameters.AddWithValue("@via", TextBox8.Text)
@@ -194,49 +203,34 @@ Partial Public Class zVisualRicevutaFiscale
         Dim cmd7 As New MySqlCommand(query7, objConnection)
         Dim dr5 As MySqlDataAdapter = cmd7.ExecuteScalar
 
-        ' Holds the VAT rate as a fraction, for example "10" becomes 0.1 and "Esente" becomes 0.
-        ' It is declared outside the loop, so a rate other than 4, 10, 20 or Esente keeps the
-        ' previous row's value, or 0 on the first row.
+        ' Holds the VAT rate as a fraction, for example "22" becomes 0.22 and "0" or "Esente" 0.
         Dim somma As Double
 
         For z = 0 To DataGridView1.RowCount - 1 Step 1
 
-            ' Grid cells map as follows: 3 goes to Descrizione, 0 to Un, 1 to Quantità, 4 to
-            ' PrezzoUni, 6 to the rate and 7 to Sconto. Moving grid columns changes what is
-            ' stored.
+            ' Grid cells map as riempirighefattura fills them: 3 goes to Descrizione, 0 to Un, 1 to
+            ' Quantità, 2 to CODICE, 4 to PrezzoUni and Prez3 (the price the load reads back), 6
+            ' to the rate and 7 to Sconto. Commas become dots, as in zInsRicevutaFiscale, so that
+            ' MySQL reads "2,50" as 2.5 and not 2.
             Dim id1 As String = DataGridView1.Rows(z).Cells(3).Value
             Dim prezzo2 As String = DataGridView1.Rows(z).Cells(0).Value
             Dim qta As String = DataGridView1.Rows(z).Cells(1).Value
             Dim cod As String = DataGridView1.Rows(z).Cells(2).Value
-            Dim prezzo3 As String = DataGridView1.Rows(z).Cells(4).Value
+            Dim prezzo3 As String = DataGridView1.Rows(z).Cells(4).Value.ToString.Replace(",", ".")
             Dim aliquota1 As String = DataGridView1.Rows(z).Cells(6).Value
-            Dim sconto1 As String = DataGridView1.Rows(z).Cells(7).Value
+            Dim sconto1 As String = DataGridView1.Rows(z).Cells(7).Value.ToString.Replace(",", ".")
 
-            If aliquota1 = "4" Then
-                somma = 0.04
-            End If
+            somma = Val(aliquota1) / 100
 
-            If aliquota1 = "10" Then
-                somma = 0.1
-            End If
-
-            If aliquota1 = "20" Then
-                somma = 0.2
-            End If
-
-            If aliquota1 = "Esente" Then
-                somma = 0
-            End If
-
-            Dim query8 As String = "INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & idinter & ",@descrizione,@un,@quantita,@prezzouni,@aliquota,@sconto)"
+            Dim query8 As String = "INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & idinter & ",@descrizione,@un,@quantita,@prezzouni,@aliquota,@sconto,@codice,@prezzouni)"
             Dim cmd8 As New MySqlCommand(query8, objConnection)
             cmd8.Parameters.AddWithValue("@descrizione", id1)
             cmd8.Parameters.AddWithValue("@un", prezzo2)
             cmd8.Parameters.AddWithValue("@quantita", qta)
             cmd8.Parameters.AddWithValue("@prezzouni", prezzo3)
-            ' CStr formats with the current culture, so 0.1 may be written as "0,1".
-            cmd8.Parameters.AddWithValue("@aliquota", CStr(somma))
+            cmd8.Parameters.AddWithValue("@aliquota", somma)
             cmd8.Parameters.AddWithValue("@sconto", sconto1)
+            cmd8.Parameters.AddWithValue("@codice", cod)
             Dim dr7 As MySqlDataAdapter = cmd8.ExecuteScalar
 
         Next
@@ -254,13 +248,11 @@ Partial Public Class zVisualRicevutaFiscale
         Dim reader3 As MySqlDataAdapter = comandoo.ExecuteScalar
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
 
-        readerC.Close() 'Chiudo il Reader
-        If objConnection.State = ConnectionState.Open Then objConnection.Close()
-
 ErrHandler:
         ' The log line uses unpadded day/month/year and hour:minute, for example "3/7/2015
         ' Ora:9:5". Each failure appends one line to Error.log next to the executable.
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim w As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(w, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -364,6 +356,7 @@ ErrHandler:
 
 ErrHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim w As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(w, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
@@ -424,6 +417,7 @@ ErrHandler:
 
 ErrHandler:
         If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim w As String = Application.StartupPath & "\Error.log"
             IO.File.AppendAllText(w, Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
