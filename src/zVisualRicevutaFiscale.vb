@@ -44,7 +44,7 @@ Partial Public Class zVisualRicevutaFiscale
 #End Region
     Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This handler also catches errors from called procedures that have no handler of their
-        ' own, such as riempiartiva, so those are reported under this form's name.
+        ' own, so those are reported under this form's name.
         On Error GoTo Errore
         ' The four rows must exist before their cells are written. Row J holds the rate taken from
         ' IVA1 to IVA4 in the same order.
@@ -74,6 +74,7 @@ Partial Public Class zVisualRicevutaFiscale
         riempiartiva()
         filtroanno()
         riempiGRIGLIAfatture()
+        riempicomboclienti()
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"
         TextBox10.Text = "1"
@@ -129,10 +130,10 @@ Errore:
         End If
     End Sub
     ''' <summary>
-    ''' There is no error handler here, and ComboBox6 is not cleared first, so each call appends the
-    ''' rates again.
+    ''' ComboBox6 is not cleared first, so each call appends the rates again.
     ''' </summary>
     Private Sub riempiartiva()
+        On Error GoTo Errore
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If
@@ -165,6 +166,14 @@ Errore:
         If objConnection.State = ConnectionState.Open Then
             objConnection.Close()
         End If
+        Exit Sub
+Errore:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
+        Dim errorstring As String = "Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine _
+    & "Contattare il Fornitore del Software per segnalare l'errore."
+        MsgBox(errorstring, vbOKOnly)
+        File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & _
+                       Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
     End Sub
     ''' <summary>
     ''' This only delegates to riempianni.
