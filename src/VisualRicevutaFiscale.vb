@@ -60,6 +60,7 @@ Partial Public Class VisualRicevutaFiscale
         riempiartiva()
         filtroanno()
         riempiGRIGLIAfatture()
+        riempicomboclienti()
         TextBox12.Text = "0,00"
         TextBox14.Text = "0,00"
         TextBox10.Text = "1"
@@ -116,8 +117,7 @@ Errore_sqlfunction:
     End Sub
     'funzione che riempie l'iva segue la procedura REMPIIVA
     Private Sub riempiartiva()
-        ' This sub has no error handler of its own, so an error here goes to the handler in the
-        ' calling load routine.
+        On Error GoTo Errore_sqlfunction
         dim quanteiva as integer
         dim descitiva as string
         If objConnection.State = ConnectionState.Closed Then objConnection.Open()
@@ -149,7 +149,16 @@ Errore_sqlfunction:
         ' The connection is closed at the end, so each routine that fills a list opens it again
         ' for itself.
         If objConnection.State = ConnectionState.Open Then objConnection.Close()
-
+Errore_sqlfunction:
+        If Err.Number <> 0 Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
+            MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & _
+                    "Contattare il Fornitore del Software per segnalare l'errore.")
+            File.AppendAllText(Application.StartupPath & "\Error.log", _
+                    Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & _
+                    " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & _
+                    " - Descrizione Tecnica: " & Err.Description & vbCrLf)
+        End If
     End Sub
 
     Private Sub riempicombofatture()
