@@ -37,7 +37,7 @@ Partial Public Class VisualRicevutaFiscale
     Private RigaI As Integer
     Private RigheAssegnatePerPagina As Integer
     Private Sub riempidaticlienti()
-        ' Any failure below jumps to Errore. From there the connection is not closed.
+        ' Any failure below jumps to Errore, which closes the connection.
         On Error GoTo Errore
         ' Opens only when closed, because calling Open on an already open connection raises an
         ' error.
@@ -104,6 +104,7 @@ Partial Public Class VisualRicevutaFiscale
 ' Success also falls through here. Err.Number is then 0, so nothing is shown or logged.
 Errore:
         If Err.Number <> Nothing Then
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString _
                       & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim outputFileName As String
