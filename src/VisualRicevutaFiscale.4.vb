@@ -281,14 +281,18 @@ erroreSalvataggio:
             objReader = objCommand5.ExecuteReader()
             objReader.Read()
 
-            Dim Ditta As String = objReader.Item(1).ToString
-            Dim Last As String = objReader.Item(2).ToString
-            Dim Str As String = objReader.Item(3).ToString
-            Dim Cap As String = objReader.Item(4).ToString
-            Dim Citta As String = objReader.Item(5).ToString
-            Dim Piva As String = objReader.Item(6).ToString
-            Dim CF As String = objReader.Item(7).ToString
-            ' Prov is taken from column 31 and Stato from column 11, both by position.
+            ' Read by the position of the Anagrafica columns, as InsRicevutaFiscale stores the
+            ' customer: 1 RagioneSociale, 2 Cognome, 3 Nome, 4 CodiceFiscale, 7 ResCitta, 8 ResVia,
+            ' 9 ResN, 10 ResCap, 11 ResStato, 17 Piva, 31 ResProvincia.
+            Dim RagSoc As String = objReader.Item(1).ToString
+            Dim Cognome As String = objReader.Item(2).ToString
+            Dim Ditta As String = objReader.Item(3).ToString
+            Dim Last As String = objReader.Item(8).ToString
+            Dim Str As String = objReader.Item(9).ToString
+            Dim Cap As String = objReader.Item(10).ToString
+            Dim Citta As String = objReader.Item(7).ToString
+            Dim Piva As String = objReader.Item(17).ToString
+            Dim CF As String = objReader.Item(4).ToString
             Dim Prov As String = objReader.Item(31).ToString
             Dim Stato As String = objReader.Item(11).ToString
             objReader.Close()
@@ -303,8 +307,12 @@ erroreSalvataggio:
                 Intestazione1 = "CN"
             End If
 
-            strQuery3 = "UPDATE ClienteRicevutaFiscale SET (Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=?)  WHERE Fattura=" & RicevuteFiscaliID & ""
+            ' RagSociale and Cognome are written too, so the receipt keeps the customer picked in the
+            ' list and its reload selects that customer.
+            strQuery3 = "UPDATE ClienteRicevutaFiscale SET (RagSociale=?,Cognome=?,Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=?)  WHERE Fattura=" & RicevuteFiscaliID & ""
             objCommand5 = New OleDbCommand(strQuery3, objConnection)
+            objCommand5.Parameters.AddWithValue("@RagSociale", RagSoc)
+            objCommand5.Parameters.AddWithValue("@Cognome", Cognome)
             objCommand5.Parameters.AddWithValue("@Nome", Ditta)
             objCommand5.Parameters.AddWithValue("@Via", Last)
             objCommand5.Parameters.AddWithValue("@N", Str)
@@ -355,43 +363,29 @@ erroreSalvataggio:
 
         For y = 0 To Me.DataGridView1.RowCount - 1
             Dim TextBox22caso As String
-            ' A VB local declared without an initializer inside a loop keeps its value between
-            ' passes. A rate that matches none of the checks below reuses the previous row's rate,
-            ' or 0 on the first row. For example, rows "10" then "22" both store 0.1.
             Dim ivaind As Double
             Dim aliquotaiva As String
             Dim provv As String
             Dim Puni As String
             Dim Desc As String
             Dim Quant As String
-            Dim Sconto As String
+            Dim Codice As String
 
 
+            ' Cells as riempirighefattura fills them: 3 description, 0 unit, 1 quantity, 2 code,
+            ' 4 unit price (also stored as Prez3, the price the load reads back), 6 rate, 7 discount.
             Desc = CStr(Me.DataGridView1.Rows(y).Cells(3).Value)
             provv = CStr(Me.DataGridView1.Rows(y).Cells(0).Value)
             Quant = CStr(Me.DataGridView1.Rows(y).Cells(1).Value)
-            Puni = CStr(Me.DataGridView1.Rows(y).Cells(2).Value)
-            Sconto = CStr(Me.DataGridView1.Rows(y).Cells(4).Value)
+            Puni = CStr(Me.DataGridView1.Rows(y).Cells(4).Value)
+            Codice = CStr(Me.DataGridView1.Rows(y).Cells(2).Value)
             aliquotaiva = CStr(Me.DataGridView1.Rows(y).Cells(6).Value)
             TextBox22caso = CStr(Me.DataGridView1.Rows(y).Cells(7).Value)
 
-            If aliquotaiva = "4" Then
-                ivaind = 0.04
-            End If
+            ' The rate text becomes a fraction, e.g. "22" becomes 0.22 and "0" or "Esente" 0.
+            ivaind = Val(aliquotaiva) / 100
 
-            If aliquotaiva = "10" Then
-                ivaind = 0.1
-            End If
-
-            If aliquotaiva = "20" Then
-                ivaind = 0.2
-            End If
-
-            If aliquotaiva = "Esente" Then
-                ivaind = 0.0
-            End If
-
-            strQuery3 = "INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & RicevuteFiscaliID & ",?,?,?,?,?,?)"
+            strQuery3 = "INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & RicevuteFiscaliID & ",?,?,?,?,?,?,?,?)"
 
             objCommand5 = New OleDbCommand(strQuery3, objConnection)
             ' Empty grid cells come back as Nothing and are stored as empty text.
@@ -403,6 +397,8 @@ erroreSalvataggio:
             objCommand5.Parameters.AddWithValue("@AliquotaIVA", CStr(ivaind))
             ' Sconto takes the value from cell 7.
             objCommand5.Parameters.AddWithValue("@Sconto", If(TextBox22caso, ""))
+            objCommand5.Parameters.AddWithValue("@CODICE", If(Codice, ""))
+            objCommand5.Parameters.AddWithValue("@Prez3", If(Puni, ""))
             da = objCommand5.ExecuteScalar
 
         Next
@@ -435,6 +431,7 @@ erroreSalvataggio:
         Exit Sub
 
 erroreSalvataggio:
+        If objConnection.State = ConnectionState.Open Then objConnection.Close()
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
         Dim path As String = Application.StartupPath & "\Error.log"
         File.AppendAllText(path, Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - Error Number: " & Err.Number & " Line:" & Erl() & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
