@@ -76,6 +76,7 @@ CATCH_ERROR:
         ' 0, so nothing is shown or logged.
         If Err.Number = 0 Then
         Else
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim fileLog As String
             fileLog = Application.StartupPath & "\Error.log"
@@ -140,6 +141,7 @@ CATCH_ERROR:
 CATCH_ERROR:
         If Err.Number = 0 Then
         Else
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim fileLog As String
             fileLog = Application.StartupPath & "\Error.log"
@@ -370,6 +372,7 @@ Private Sub riempifattura()
 CATCH_ERROR:
             If Err.Number = 0 Then
             Else
+                If objConnection.State = ConnectionState.Open Then objConnection.Close()
                 MsgBox("Unexpected error" & Err.Number.ToString() & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
                 Dim fileLog As String
                 fileLog = Application.StartupPath & "\Error.log"
