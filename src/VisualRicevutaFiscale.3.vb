@@ -294,7 +294,7 @@ Partial Public Class VisualRicevutaFiscale
                     StrParz1 = If(ParzTot1.ToString.IndexOf(",") < 0, ParzTot1.ToString, ParzTot1.ToString.Substring(0, ParzTot1.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ParzTot1, ",")) = 1 Then
-                        If StrParz1.LastIndexOf(",") = (StrParz1.Length - 2) Then
+                        If ParzTot1.ToString.LastIndexOf(",") = (ParzTot1.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrParz1.LastIndexOf(",") = (StrParz1.Length - 1) Then
@@ -320,7 +320,7 @@ Partial Public Class VisualRicevutaFiscale
                     StrParz2 = If(ParzTot2.ToString.IndexOf(",") < 0, ParzTot2.ToString, ParzTot2.ToString.Substring(0, ParzTot2.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(ParzTot2, ",")) = 1 Then
-                        If StrParz2.LastIndexOf(",") = (StrParz2.Length - 2) Then
+                        If ParzTot2.ToString.LastIndexOf(",") = (ParzTot2.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrParz2.LastIndexOf(",") = (StrParz2.Length - 1) Then
@@ -341,7 +341,7 @@ Partial Public Class VisualRicevutaFiscale
                     TotoneIVA2 = Math.Round(TotoneIVA2, 2, MidpointRounding.AwayFromZero)
                     StrIVA2 = If(TotoneIVA2.ToString.IndexOf(",") < 0, TotoneIVA2.ToString, TotoneIVA2.ToString.Substring(0, TotoneIVA2.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotoneIVA2, ",")) = 1 Then
-                        If StrIVA2.LastIndexOf(",") = (StrIVA2.Length - 2) Then
+                        If TotoneIVA2.ToString.LastIndexOf(",") = (TotoneIVA2.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrIVA2.LastIndexOf(",") = (StrIVA2.Length - 1) Then
@@ -359,7 +359,7 @@ Partial Public Class VisualRicevutaFiscale
 
                     StrParz3 = If(ParzTot3.ToString.IndexOf(",") < 0, ParzTot3.ToString, ParzTot3.ToString.Substring(0, ParzTot3.ToString.IndexOf(",") + 2))
                     If UBound(Split(ParzTot3, ",")) = 1 Then
-                        If StrParz3.LastIndexOf(",") = (StrParz3.Length - 2) Then
+                        If ParzTot3.ToString.LastIndexOf(",") = (ParzTot3.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrParz3.LastIndexOf(",") = (StrParz3.Length - 1) Then
@@ -379,7 +379,7 @@ Partial Public Class VisualRicevutaFiscale
                     TotoneIVA3 = Math.Round(TotoneIVA3, 2, MidpointRounding.AwayFromZero)
                     StrIVA3 = If(TotoneIVA3.ToString.IndexOf(",") < 0, TotoneIVA3.ToString, TotoneIVA3.ToString.Substring(0, TotoneIVA3.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotoneIVA3, ",")) = 1 Then
-                        If StrIVA3.LastIndexOf(",") = (StrIVA3.Length - 2) Then
+                        If TotoneIVA3.ToString.LastIndexOf(",") = (TotoneIVA3.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrIVA3.LastIndexOf(",") = (StrIVA3.Length - 1) Then
@@ -397,7 +397,7 @@ Partial Public Class VisualRicevutaFiscale
                     StrParz4 = If(ParzTot4.ToString.IndexOf(",") < 0, ParzTot4.ToString, ParzTot4.ToString.Substring(0, ParzTot4.ToString.IndexOf(",") + 2))
 
                     If UBound(Split(StrParz4, ",")) = 1 Then
-                        If StrParz4.LastIndexOf(",") = (StrParz4.Length - 2) Then
+                        If ParzTot4.ToString.LastIndexOf(",") = (ParzTot4.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrParz4.LastIndexOf(",") = (StrParz4.Length - 1) Then
@@ -417,7 +417,7 @@ Partial Public Class VisualRicevutaFiscale
                     TotoneIVA4 = Math.Round(TotoneIVA4, 2, MidpointRounding.AwayFromZero)
                     StrIVA4 = If(TotoneIVA4.ToString.IndexOf(",") < 0, TotoneIVA4.ToString, TotoneIVA4.ToString.Substring(0, TotoneIVA4.ToString.IndexOf(",") + 2))
                     If UBound(Split(TotoneIVA4, ",")) = 1 Then
-                        If StrIVA4.LastIndexOf(",") = (StrIVA4.Length - 2) Then
+                        If TotoneIVA4.ToString.LastIndexOf(",") = (TotoneIVA4.ToString.Length - 2) Then
                             PiccoloBordo = 10
                             EuroCent = "0"
                         ElseIf StrIVA4.LastIndexOf(",") = (StrIVA4.Length - 1) Then
@@ -439,7 +439,7 @@ Partial Public Class VisualRicevutaFiscale
             StrImpVend = If(ImpVend1.ToString.IndexOf(",") < 0, ImpVend1.ToString, ImpVend1.ToString.Substring(0, ImpVend1.ToString.IndexOf(",") + 2))
 
             If UBound(Split(ImpVend1, ",")) = 1 Then
-                If StrImpVend.LastIndexOf(",") = (StrImpVend.Length - 2) Then
+                If ImpVend1.ToString.LastIndexOf(",") = (ImpVend1.ToString.Length - 2) Then
                     PiccoloBordo = 10
                     EuroCent = "0"
                 ElseIf StrImpVend.LastIndexOf(",") = (StrImpVend.Length - 1) Then
@@ -458,7 +458,7 @@ Partial Public Class VisualRicevutaFiscale
             TotaleFinale = ParzTot1 + ParzTot2 + ParzTot3 + ParzTot4
             Tot0ne = If(TotaleFinale.ToString.IndexOf(",") < 0, TotaleFinale.ToString, TotaleFinale.ToString.Substring(0, TotaleFinale.ToString.IndexOf(",") + 2))
             If UBound(Split(TotaleFinale, ",")) = 1 Then
-                If Tot0ne.LastIndexOf(",") = (Tot0ne.Length - 2) Then
+                If TotaleFinale.ToString.LastIndexOf(",") = (TotaleFinale.ToString.Length - 2) Then
                     PiccoloBordo = 10
                     EuroCent = "0"
                 ElseIf Tot0ne.LastIndexOf(",") = (Tot0ne.Length - 1) Then
@@ -478,7 +478,7 @@ Partial Public Class VisualRicevutaFiscale
             ValoreContanti = TotaleFinale - ImpVend1 + If(TextBox15.Text.Trim = "", 0, TextBox15.Text * 1) + If(TextBox16.Text.Trim = "", 0, TextBox16.Text * 1) + If(TextBox17.Text.Trim = "", 0, TextBox17.Text * 1)
             StrContanti = If(ValoreContanti.ToString.IndexOf(",") < 0, ValoreContanti.ToString, ValoreContanti.ToString.Substring(0, ValoreContanti.ToString.IndexOf(",") + 2))
             If UBound(Split(ValoreContanti, ",")) = 1 Then
-                If StrContanti.LastIndexOf(",") = (StrContanti.Length - 2) Then
+                If ValoreContanti.ToString.LastIndexOf(",") = (ValoreContanti.ToString.Length - 2) Then
                     PiccoloBordo = 10
                     EuroCent = "0"
                 ElseIf StrContanti.LastIndexOf(",") = (StrContanti.Length - 1) Then
@@ -496,7 +496,7 @@ Partial Public Class VisualRicevutaFiscale
             TotoneIVA = TotoneIVA1 + TotoneIVA2 + TotoneIVA3 + TotoneIVA4
             TotioneIVA = If(TotoneIVA.ToString.IndexOf(",") < 0, TotoneIVA.ToString, TotoneIVA.ToString.Substring(0, TotoneIVA.ToString.IndexOf(",") + 2))
             If UBound(Split(TotoneIVA, ",")) = 1 Then
-                If TotioneIVA.LastIndexOf(",") = (TotioneIVA.Length - 2) Then
+                If TotoneIVA.ToString.LastIndexOf(",") = (TotoneIVA.ToString.Length - 2) Then
                     PiccoloBordo = 10
                     EuroCent = "0"
                 ElseIf TotioneIVA.LastIndexOf(",") = (TotioneIVA.Length - 1) Then
