@@ -570,4 +570,50 @@ Public Class RicevuteDDTTest
            End Sub)
     End Sub
 
+    ' Lista Ricevute, "Salva Modifiche": the stamp typed on the receipt opened from the list is stored,
+    ' and again on a second save after the first one stopped on an error.
+    <Fact>
+    Public Sub ListaRicevute_SalvaModificheDueVolte()
+        Pronto()
+        Archivi()
+        Dim id = Ricevuta(1, "Ricevuto", "Primo", {New Object() {3, "Penna", 2.5, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
+        Ui(Sub() DallaLista(My.Forms.VisualRicevutaFiscale, 1))
+        For Each bollo In {2, 3}
+            Dim b = bollo
+            Ui(Sub()
+                   My.Forms.VisualRicevutaFiscale.TextBox15.Text = b & ",00"
+                   My.Forms.VisualRicevutaFiscale.Button6.PerformClick()
+               End Sub)
+            Assert.Equal(CDbl(b), CDbl(Valore("SELECT ST FROM RicevuteFiscali WHERE ID=" & id)))
+        Next
+    End Sub
+
+    ' zVisualRicevutaFiscale, "Salva Modifiche": the receipt opened from the list takes the stamp typed
+    ' and keeps its year, and a second save after one that stopped on an error is stored too.
+    <Fact>
+    Public Sub zListaRicevute_SalvaModificheDueVolte()
+        ModoServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Dim oggi = Date.Today
+        Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+        Dim id = Server("SELECT max(ID) FROM RicevuteFiscali")
+        Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneRicevutaFiscale (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
+        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Verdi','Luca','','','','','','','','','CN')")
+        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
+        Server("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
+        Ui(Sub() DallaLista(My.Forms.zVisualRicevutaFiscale, 1))
+        For Each bollo In {2, 3}
+            Dim b = bollo
+            Ui(Sub()
+                   My.Forms.zVisualRicevutaFiscale.TextBox15.Text = b & ",00"
+                   My.Forms.zVisualRicevutaFiscale.Button6.PerformClick()
+               End Sub)
+            Assert.Equal(CDbl(b), CDbl(Server("SELECT ST FROM RicevuteFiscali WHERE ID=" & id)))
+        Next
+        Assert.Equal(CLng(oggi.Year), CLng(Server("SELECT Anno FROM RicevuteFiscali WHERE ID=" & id)))
+    End Sub
+
 End Class
