@@ -313,6 +313,8 @@ errore:
         End If
 errore:
         If (Err.Number) Then
+            If READER IsNot Nothing AndAlso Not READER.IsClosed Then READER.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim myPath As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(myPath, DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description + vbCrLf)
@@ -452,6 +454,8 @@ errore:
         End If
 ERRORE:
         If (Err.Number) Then
+            If READERR IsNot Nothing AndAlso Not READERR.IsClosed Then READERR.Close()
+            If objConnection.State = ConnectionState.Open Then objConnection.Close()
             MsgBox("Unexpected error" + Str(Err.Number) + " in Form " + Me.Name.ToString() + vbCrLf + "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim myPath As String = Application.StartupPath & "\Error.log"
             System.IO.File.AppendAllText(myPath, DateTime.Now.Day.ToString() & "/" & DateTime.Now.Month.ToString() & "/" & DateTime.Now.Year.ToString() & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString() & " - Descrizione Tecnica: " & Err.Description + vbCrLf)
