@@ -944,4 +944,56 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.zVisualOrdinazione.Close())
     End Sub
 
+    ' zDelOrdinazione: deleting the only order leaves "Nessuna ordinazione emessa" in the year combo,
+    ' and then month, number and supplier can no longer be chosen.
+    <Fact>
+    Public Sub zDelOrdinazione_EliminaLUltima_NienteDaScegliere()
+        ModoServer()
+        OrdinazioneServer()
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zDelOrdinazione
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+           End Sub)
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zDelOrdinazione.Button6.PerformClick())
+        Assert.Equal(0L, CLng(Server("SELECT count(*) FROM Ordinazioni")))
+        Ui(Sub()
+               Dim f = My.Forms.zDelOrdinazione
+               Assert.Equal("Nessuna ordinazione emessa", f.ComboBox1.Text)
+               Assert.Equal({False, False, False}, {f.ComboBox9.Enabled, f.ComboBox7.Enabled, f.ComboBox8.Enabled})
+               f.Close()
+           End Sub)
+    End Sub
+
+    ' zDelOrdinazione: order 2 was deleted from another workstation after the list of numbers was
+    ' filled. Picking it shows the error once; order 1 then loads again.
+    <Fact>
+    Public Sub zDelOrdinazione_OrdinazioneSparita_LAltraSiCaricaAncora()
+        ModoServer()
+        OrdinazioneServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Ordinazioni (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Validita,Confermato) VALUES (2," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'','30 giorni','SI')")
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zDelOrdinazione
+               Scegli(f, f.ComboBox1, f.ComboBox9, f.ComboBox7, "1")
+           End Sub)
+        Server("DELETE FROM Ordinazioni WHERE Numero=2")
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.zDelOrdinazione
+               f.ComboBox7.SelectedIndex = f.ComboBox7.FindStringExact("2")
+           End Sub)
+        Assert.Equal(1, Messaggi().Where(Function(m) m.StartsWith("Unexpected error")).Count())
+        Ui(Sub()
+               Dim f = My.Forms.zDelOrdinazione
+               f.ComboBox7.SelectedIndex = f.ComboBox7.FindStringExact("1")
+               Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+               Assert.Equal("Ferramenta Bianchi srl", f.TextBox20.Text)
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zDelOrdinazione.Close())
+    End Sub
+
 End Class
