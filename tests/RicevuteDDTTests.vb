@@ -571,49 +571,64 @@ Public Class RicevuteDDTTest
     End Sub
 
     ' Lista Ricevute, "Salva Modifiche": the stamp typed on the receipt opened from the list is stored,
-    ' and again on a second save after the first one stopped on an error.
+    ' its line (22% VAT) and customer are kept, and the receipt opens again with the same total for a
+    ' second save.
     <Fact>
     Public Sub ListaRicevute_SalvaModificheDueVolte()
         Pronto()
         Archivi()
         Dim id = Ricevuta(1, "Ricevuto", "Primo", {New Object() {3, "Penna", 2.5, 22}})
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
-        Ui(Sub() DallaLista(My.Forms.VisualRicevutaFiscale, 1))
+        Messaggi()
         For Each bollo In {2, 3}
             Dim b = bollo
             Ui(Sub()
-                   My.Forms.VisualRicevutaFiscale.TextBox15.Text = b & ",00"
-                   My.Forms.VisualRicevutaFiscale.Button6.PerformClick()
+                   Dim f = My.Forms.VisualRicevutaFiscale
+                   DallaLista(f, 1)
+                   ' 3 x 2,50 + 22% = 9,15.
+                   Assert.Equal(9.15, Colonna(f, "DataGridView3", 1)(0))
+                   f.TextBox15.Text = b & ",00"
+                   f.Button6.PerformClick()
                End Sub)
+            Assert.Equal({"Ricevuta Fiscale modificata"}, Messaggi().ToArray())
             Assert.Equal(CDbl(b), CDbl(Valore("SELECT ST FROM RicevuteFiscali WHERE ID=" & id)))
         Next
+        Assert.Equal({"Penna", "3", "2.5", "0.22", "2.5"}, {"Descrizione", "Quantità", "PrezzoUni", "AliquotaIVA", "Prez3"}.Select(Function(c) Inv(Valore("SELECT " & c & " FROM ContenutoRicevutaFiscale WHERE Fattura=" & id))).ToArray())
+        Assert.Equal({"Ricevuto", "Primo", "Via Milano", "Milano"}, {"Cognome", "Nome", "Via", "Città"}.Select(Function(c) CStr(Valore("SELECT " & c & " FROM ClienteRicevutaFiscale WHERE Fattura=" & id))).ToArray())
     End Sub
 
-    ' zVisualRicevutaFiscale, "Salva Modifiche": the receipt opened from the list takes the stamp typed
-    ' and keeps its year, and a second save after one that stopped on an error is stored too.
+    ' zVisualRicevutaFiscale, "Salva Modifiche": the same on the server; the year, the line's code and
+    ' Prez3 (the price the receipt is opened with) are kept too.
     <Fact>
     Public Sub zListaRicevute_SalvaModificheDueVolte()
         ModoServer()
         Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Bottega Prova Srl','Via Roma','12','20100','Milano (MI)','Italia','01234567890','01234567890')")
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Verdi','Luca','Roma','Via Appia','1','00100')")
         Dim oggi = Date.Today
         Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
         Dim id = Server("SELECT max(ID) FROM RicevuteFiscali")
         Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
         Server("INSERT INTO IntestazioneRicevutaFiscale (Fattura,Nome) VALUES (" & id & ",'Bottega Prova Srl')")
-        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Verdi','Luca','','','','','','','','','CN')")
-        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
+        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Verdi','Luca','Via Appia','1','00100','Roma','','','','','CN')")
+        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','PZ',3,2.5,0.22,0,'PEN1',2.5)")
         Server("INSERT INTO Table01 (CampoA7,CampoA8) VALUES ('" & id & "','')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem10.PerformClick())
-        Ui(Sub() DallaLista(My.Forms.zVisualRicevutaFiscale, 1))
+        Messaggi()
         For Each bollo In {2, 3}
             Dim b = bollo
             Ui(Sub()
-                   My.Forms.zVisualRicevutaFiscale.TextBox15.Text = b & ",00"
-                   My.Forms.zVisualRicevutaFiscale.Button6.PerformClick()
+                   Dim f = My.Forms.zVisualRicevutaFiscale
+                   DallaLista(f, 1)
+                   Assert.Equal(9.15, Colonna(f, "DataGridView3", 1)(0))
+                   f.TextBox15.Text = b & ",00"
+                   f.Button6.PerformClick()
                End Sub)
+            Assert.Equal({"Ricevuta Fiscale modificata"}, Messaggi().ToArray())
             Assert.Equal(CDbl(b), CDbl(Server("SELECT ST FROM RicevuteFiscali WHERE ID=" & id)))
         Next
         Assert.Equal(CLng(oggi.Year), CLng(Server("SELECT Anno FROM RicevuteFiscali WHERE ID=" & id)))
+        Assert.Equal({"Penna", "3", "2.5", "0.22", "PEN1", "2.5"}, {"Descrizione", "Quantità", "PrezzoUni", "AliquotaIVA", "CODICE", "Prez3"}.Select(Function(c) Inv(Server("SELECT " & c & " FROM ContenutoRicevutaFiscale WHERE Fattura=" & id))).ToArray())
+        Assert.Equal({"Verdi", "Luca", "Via Appia", "Roma"}, {"Cognome", "Nome", "Via", "Città"}.Select(Function(c) CStr(Server("SELECT " & c & " FROM ClienteRicevutaFiscale WHERE Fattura=" & id))).ToArray())
     End Sub
 
 End Class
