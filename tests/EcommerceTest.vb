@@ -3,7 +3,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Ordinazioni > e-commerce on the online shop's database: the stand-in stubs/ecommerce/shop.sql in
-''' the database shop of the local MariaDB (issue 29).
+''' the database shop of the local MariaDB.
 ''' </summary>
 Public Class EcommerceTest
     Implements IDisposable

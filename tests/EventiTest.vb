@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Events of the salon day sheet (SchedaLavoro) and of the server-mode sale (zVendita) that the
-''' first commit left without a handler (issue 25).
+''' first commit left without a handler.
 ''' </summary>
 Public Class EventiTest
     Implements IDisposable

@@ -1,4 +1,4 @@
-''' <summary>Goods with invoice, cart, marketing, rentals, master cards and customers in local mode (issue 27).</summary>
+''' <summary>Goods with invoice, cart, marketing, rentals, master cards and customers in local mode.</summary>
 Public Class MerceLocaleTest
 
     ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.

@@ -1,5 +1,5 @@
 
-''' <summary>Goods and sales, rentals, contracts, agenda and inventory (issues 15 and 17).</summary>
+''' <summary>Goods and sales, rentals, contracts, agenda and inventory.</summary>
 Public Class MerceTest
 
     Private Const PENNA As String = "8001234567897"

@@ -5,7 +5,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Under Mono: pictures loaded and saved by path, attachments copied by name, the restart after
-''' Server / Client, the towns' cadastral codes (issue 28).
+''' Server / Client, the towns' cadastral codes.
 ''' </summary>
 Public Class MonoPercorsiTest
 

@@ -1,4 +1,4 @@
-''' <summary>Goods with invoice, cart, marketing, rentals, contracts, cash book, users and letters in server mode (issue 27).</summary>
+''' <summary>Goods with invoice, cart, marketing, rentals, contracts, cash book, users and letters in server mode.</summary>
 Public Class ServerTest
 
     ' A user's click on a row of a grid: the current cell moves there, then the form's handler runs.
