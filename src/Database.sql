@@ -2,7 +2,7 @@
 -- which keeps it as an SQLite file. The build runs this script through sqlite3 when the output folder
 -- has no Database.mdb; an existing file is never touched.
 --
--- Only the base tables: those the program's Access SQL uses and AggiornaDB (Principale.6.vb) does not
+-- Only the base tables: those the program's Access SQL uses and AggiornaDB (Principale.AggiornamentoDB.vb) does not
 -- create. AggiornaDB probes each of its tables and columns at every start and creates or appends what
 -- its probe finds missing, so none of them is here: on this file its first run takes the same path as on
 -- a new Access file. The code reads rows by position after SELECT *, so columns stand in the order the
@@ -15,7 +15,7 @@
 BEGIN;
 
 -- Customers, staff, suppliers and agents share the layout of the INSERT in assegnaDatiHardware
--- (Principale.23.vb).
+-- (Principale.ControlliAvvio.vb).
 CREATE TABLE Anagrafica (
   ID INTEGER PRIMARY KEY AUTOINCREMENT, RagioneSociale TEXT(255) COLLATE NOCASE,
   Cognome TEXT(255) COLLATE NOCASE, Nome TEXT(255) COLLATE NOCASE,
