@@ -88,7 +88,7 @@ CREATE TABLE Rappresentanti (
 );
 
 -- Documents: ID, number, date, payment, ST/SIN/SIM expenses, ARTIVA (as FattureR in AggiornaDB).
--- AggiornaDB appends Numerazione, IPC, MarchioCE, Pagata, DataPag (Contratti.4.vb reads 10).
+-- AggiornaDB appends Numerazione, IPC, MarchioCE, Pagata, DataPag (Contratti.DettaglioContratto.vb reads 10).
 CREATE TABLE Fatture (
   ID INTEGER PRIMARY KEY AUTOINCREMENT, Numero LONG, Giorno LONG, Mese LONG, Anno LONG,
   Pagamento TEXT(255) COLLATE NOCASE, ST DOUBLE, SIN DOUBLE, SIM DOUBLE,
