@@ -271,7 +271,7 @@ CREATE TABLE DatiPreventivi (
   Reg TEXT(255) COLLATE NOCASE, Logo TEXT(255) COLLATE NOCASE
 );
 
--- Goods (INSERT in CaricoMerce.5.vb); prices are text such as '0,00'. AggiornaDB appends Immagine (19)
+-- Goods (INSERT in CaricoMerce.SalvataggioMerce.vb); prices are text such as '0,00'. AggiornaDB appends Immagine (19)
 -- and MultiBC (20).
 CREATE TABLE Merce (
   ID INTEGER PRIMARY KEY AUTOINCREMENT, CODBAR TEXT(255) COLLATE NOCASE,
@@ -332,7 +332,7 @@ CREATE TABLE Movimenti (
   Tipologia TEXT(255) COLLATE NOCASE, Quantita DOUBLE, Magazzino1 LONG, Magazzino2 LONG
 );
 
--- Price list looked up by barcode (CaricoMerce.2.vb): columns 2-11 fill the Merce fields named here,
+-- Price list looked up by barcode (CaricoMerce.RicercaArticolo.vb): columns 2-11 fill the Merce fields named here,
 -- 12 the department.
 CREATE TABLE Listini (
   ID INTEGER PRIMARY KEY AUTOINCREMENT, CODBAR TEXT(255) COLLATE NOCASE,
