@@ -188,7 +188,7 @@ CREATE TABLE ContenutoRicevutaFiscale (
   Sconto CURRENCY, CODICE TEXT(255) COLLATE NOCASE
 );
 
--- Orders and quotes read Prez3 at 10: one more base column, IDM (InsOrdinazione.7.vb).
+-- Orders and quotes read Prez3 at 10: one more base column, IDM (InsOrdinazione.Emissione.vb).
 -- AggiornaDB appends Prez3, then IDMerce and Caricata to ContenutoOrdinazione.
 CREATE TABLE ContenutoOrdinazione (
   ID INTEGER PRIMARY KEY AUTOINCREMENT, Fattura LONG, Descrizione TEXT(255) COLLATE NOCASE,
