@@ -73,7 +73,7 @@ Public Class CaclocaCodFisc
     End Sub
 
 
-    Private Sub FormCF_genera_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub CaclocaCodFisc_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         riempicombo()
     End Sub
     Private Sub assegnacodice()

@@ -173,7 +173,7 @@ Partial Public Class CaricoMerceConFattura
         'fine controllo 2.0
     End Function
 
-    Private Sub CaricoMerce_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
+    Private Sub CaricoMerceConFattura_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
 
         controllo2_0()
         '2.0

@@ -579,7 +579,7 @@ errorhandler:
     ''' ControllaROL runs before the combos are filled. TextBox4 and Label4 are shown only when
     ''' Principale.TextBox1 reads exactly "Amministratore".
     ''' </summary>
-    Private Sub CaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub CaricoMerceConFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ControllaROL()
         If Not Principale.TextBox1.Text = "Amministratore" Then
             TextBox4.Visible = False

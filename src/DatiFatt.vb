@@ -21,7 +21,7 @@ Public Class DatiFatt
 
     Private Sub DatiFatt_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
     End Sub
-    Private Sub DatiRivenditore_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DatiFatt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Save is enabled only by the TextChanged handlers. Filling the boxes in riempicampi fires
         ' them, so non-empty stored data enables Save straight away.
         Button1.Enabled = False

@@ -25,7 +25,7 @@ Partial Public Class DelDDT
     Friend WithEvents TextBox26 As System.Windows.Forms.TextBox
     Friend WithEvents Label35 As System.Windows.Forms.Label
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DelDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo err_InsFattura_Load
 
         ' Four rows, one per VAT class, in the order Esente, 4%, 10%, 20%. Row i matches case i

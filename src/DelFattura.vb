@@ -45,7 +45,7 @@ Partial Public Class DelFattura
         End If
 
     End Sub  'chiude e sblocca la fattura
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DelFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Four rows, one per VAT rate. Row j matches IVA1..IVA4 in order, and the loop bound 3
         ' must stay equal to the row count minus one.
         DataGridView2.Rows.Add(4)

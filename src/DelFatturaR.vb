@@ -27,7 +27,7 @@ Partial Public Class DelFatturaR
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
 
-    Private Sub InsFattura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub DelFatturaR_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' One row per VAT rate, in the same order as IVA1 to IVA4. Amounts start at "0,00" in the
         ' comma-decimal format used by the other fields.

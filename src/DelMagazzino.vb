@@ -96,7 +96,7 @@ errore:
 
     End Sub
 
-    Private Sub ModMagazzino_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DelMagazzino_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         riempicombomagazzini()
     End Sub
 

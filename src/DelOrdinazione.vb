@@ -26,7 +26,7 @@ Partial Public Class DelOrdinazione
     Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
     Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DelOrdinazione_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' There is one row per VAT rate: row i shows the rate from Principale.IVA(i+1), and its
         ' amount columns start at "0,00". Values are strings that use a comma as the decimal
         ' separator.

@@ -25,7 +25,7 @@ Partial Public Class DelPreventivo
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Private Sub InsFattura_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub DelPreventivo_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         ' Adds exactly the four rows, one per VAT rate, that the loop below fills by index 0 to 3.
         DataGridView2.Rows.Add(4)

@@ -31,7 +31,7 @@ Partial Public Class DelRicevutaFiscale
     ''' Sets up four VAT rows, one per rate from Principale IVA1 to IVA4 in that order, with every
     ''' amount as "0,00" text using a comma decimal separator.
     ''' </summary>
-    Private Sub InsFattura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub DelRicevutaFiscale_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         DataGridView2.Rows.Add(4)
         For R = 0 To 3
             DataGridView2.Rows(R).Cells(0).Value = "0,00"

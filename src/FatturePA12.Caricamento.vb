@@ -57,7 +57,7 @@ Partial Public Class FatturePA12
         Maius = IIf(KeyAscii > 96 And KeyAscii < 123, KeyAscii - 32, KeyAscii)
     End Function
 
-    Private Sub FatturePA_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FatturePA12_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If IO.File.Exists(Application.StartupPath & "\FTPADB.mdb") = False Then
             Try
                 Dim strsito As String = "http://download.example/public/Software/FTPADB.mdb.zip"
@@ -92,7 +92,7 @@ Partial Public Class FatturePA12
     End Sub
 
 
-    Private Sub FatturePA_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub FatturePA12_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         RiempiGrigliaDocumenti()
         RiempiComboIDPaese()

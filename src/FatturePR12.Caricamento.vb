@@ -62,7 +62,7 @@ Partial Public Class FatturePR12
         Maius = IIf(KeyAscii > 96 And KeyAscii < 123, KeyAscii - 32, KeyAscii)
     End Function
 
-    Private Sub FatturePA_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FatturePR12_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If File.Exists(Application.StartupPath & "\FTPADB.mdb") = False Then
             Try
                 Dim comptotale As Object
@@ -101,7 +101,7 @@ Partial Public Class FatturePR12
         End If
     End Sub
 
-    Private Sub FatturePA_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub FatturePR12_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         RiempiGrigliaDocumenti()
         RiempiComboIDPaese()
 

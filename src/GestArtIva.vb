@@ -7,7 +7,7 @@ Public Class GestArtIva
     ''' </summary>
     Private objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & My.Forms.Principale.TextBox5.Text & ";Persist Security Info=False")
     '
-    Private Sub GestTipologia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub GestArtIva_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         riempi()
     End Sub
     Private Sub riempi()

@@ -7,7 +7,7 @@ Public Class GestMisura
     ''' later does not affect an open GestMisura.
     ''' </summary>
     Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
-    Private Sub GestTipologia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub GestMisura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         riempi()
     End Sub
 

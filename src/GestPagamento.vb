@@ -7,7 +7,7 @@ Public Class GestPagamento
     ''' methods share this connection: each opens it if closed and closes it at the end.
     ''' </summary>
     Dim objConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
-    Private Sub GestTipologia_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub GestPagamento_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         riempi()
     End Sub
 

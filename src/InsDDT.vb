@@ -27,7 +27,7 @@ Partial Public Class InsDDT
     Friend WithEvents Label34 As System.Windows.Forms.Label
     Friend WithEvents Button10 As System.Windows.Forms.Button
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InsDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errorhandler
         ' Rows 0 to 3 are the fixed VAT rows: exempt, 4%, 10% and 20%, each starting at "0,00"
         ' with a comma decimal separator.

@@ -457,7 +457,7 @@ Eout:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub InsFatturaR_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         controlloDS()
 

@@ -32,7 +32,7 @@ Partial Public Class InsFatturaR
     Friend WithEvents CheckBox3 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker2 As System.Windows.Forms.DateTimePicker
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InsFatturaR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Err1
         ' Rows 0 to 3 are filled by index below, so the grid must be empty when the form loads.
         DataGridView2.Rows.Add(4)

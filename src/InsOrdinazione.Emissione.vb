@@ -444,7 +444,7 @@ err_:
 
     End Sub
 
-    Private Sub InsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub InsOrdinazione_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         controlloDS()
     End Sub
 End Class

@@ -50,7 +50,7 @@ Partial Public Class InsOrdinazione
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
 
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub InsOrdinazione_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         On Error GoTo eh
 
         ' There is one row per VAT rate. Row i shows rate IVA1 to IVA4 in that order, and all
@@ -101,7 +101,7 @@ Partial Public Class InsOrdinazione
 
         riempiiva()
         ' This method has no error handler of its own, so an error here jumps to the handler in
-        ' InsFattura_Load. The order number and the default field values below are then never set.
+        ' InsOrdinazione_Load. The order number and the default field values below are then never set.
         riempiartiva()
         numerofattura()
 

@@ -364,7 +364,7 @@ errore:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
+    Private Sub InsRicevutaFiscale_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
 
         controlloDS()
 

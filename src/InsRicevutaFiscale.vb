@@ -31,7 +31,7 @@ Partial Public Class InsRicevutaFiscale
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InsRicevutaFiscale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo error_handler
 
         Dim t As Integer

@@ -52,7 +52,7 @@ Partial Public Class ModDDT
     ''' Fills the VAT and totals grids with zeros, loads the lists and sets the default field
     ''' values. On an error the rest of the steps are skipped, the error is shown and it is logged.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ModDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' On success, control also falls through to errorLabel. Err.Number is 0 then, so nothing
         ' is shown or logged.
         On Error GoTo errorLabel

@@ -59,7 +59,7 @@ Partial Public Class ModFattura
     ''' Any runtime error jumps to errorhandler, so every fill step after the failing one is skipped
     ''' and the form opens partly filled.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ModFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errorhandler
         ' Row i of the VAT grid holds rate IVA(i+1), in the same order riempiiva adds the rates to
         ' ComboBox3. Amounts are stored as comma-decimal text.

@@ -46,7 +46,7 @@ Partial Public Class ModFatturaR
     ''' controllomoduloPLUS runs last so it can show or hide ComboBox10 after riempicombonumerazione
     ''' has filled it.
     ''' </summary>
-    Private Sub InsFattura_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub ModFatturaR_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errorhandler
         ' Four summary rows, one per VAT rate; row i pairs with IVA(i+1), so row 2 shows IVA3.Text
         ' followed by "%".

@@ -10,7 +10,7 @@ Public Class SchedaDipendente
     Dim TOTcontanti, TOTAssegni, TOTCarta As Double
 
 
-    Private Sub ModCliente_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub SchedaDipendente_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing this record brings the employee list back as an MDI child of the main form,
         ' because the list is closed when this record is shown.
         AnagraficaDipendenti.MdiParent = Principale

@@ -261,7 +261,7 @@ Public Class ScriviMailM
 
 #Region "Load"
 
-    Private Sub ScriviMail_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+    Private Sub ScriviMailM_Load(sender As Object, e As System.EventArgs) Handles Me.Load
 
         riempicampimittente()
 

@@ -52,7 +52,7 @@ Partial Public Class Vendita
         End If
     End Sub
 
-    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Vendita_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'modalità ROL
 

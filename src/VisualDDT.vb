@@ -44,7 +44,7 @@ Partial Public Class VisualDDT
     ''' Load setup for the form. It builds the VAT summary grid and the totals row, fills the year
     ''' filter, then fills the notes grid, and finally resets the total boxes.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VisualDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         On Error GoTo Riepiloghi
 

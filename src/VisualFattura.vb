@@ -40,7 +40,7 @@ Partial Public Class VisualFattura
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents TextBox172 As System.Windows.Forms.TextBox
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VisualFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Any error here or in a called routine without its own handler jumps to ErrorHandler, so
         ' the steps after the failing one are skipped and the form opens partly filled.

@@ -47,7 +47,7 @@ Partial Public Class VisualFatturaR
     Dim objConnection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False") 'dichiaro una coneessione col database
     Private ARTIVA As Object
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VisualFatturaR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errore
         ' The loop below writes rows 0 to 3, so at least four rows must exist first, one for each
         ' VAT rate.

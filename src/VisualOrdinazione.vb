@@ -40,7 +40,7 @@ Partial Public Class VisualOrdinazione
     Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
 
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VisualOrdinazione_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo err_errore
 
         'Popolo la griglia..

@@ -54,7 +54,7 @@ Dim objConnection As New System.data.OleDb.OleDbConnection("Provider=Microsoft.J
     Dim FIVA3 As Integer
     Dim FIVA4 As Integer
 
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VisualPreventivo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Catch1
         ' There are four rows, one for each rate IVA1 to IVA4 read from Principale, with zero
         ' totals written as comma-decimal text.

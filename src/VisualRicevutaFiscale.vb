@@ -31,7 +31,7 @@ Partial Public Class VisualRicevutaFiscale
     '*************************************************** 
     'Funzione di Caricamento Form
     '***************************************************
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VisualRicevutaFiscale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Errore_sqlfunction
 
         ' The four rows match the four tax rates set in the main form, IVA1 to IVA4. The loop

@@ -12,7 +12,7 @@ Public Class zAnagraficaClienti
     Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub AnagraficaClienti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zAnagraficaClienti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Columns 0, 4 and 7 are hidden but still filled. The ID in column 0 is what delete and
         ' the SMS list read.
         DataGridView1.Columns(0).Visible = False 'nascondo la colonna con l'ID
@@ -803,7 +803,7 @@ L0:
 
     End Sub
 
-    Private Sub AnagraficaClienti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zAnagraficaClienti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ControlloModuloSMS()
     End Sub
     ''' <summary>

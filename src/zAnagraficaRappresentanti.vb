@@ -15,7 +15,7 @@ Public Class zAnagraficaRappresentanti
     ''' The ID column stays in the grid but is hidden, because the delete command reads the agent's
     ''' ID from cell 0.
     ''' </summary>
-    Private Sub AnagraficaClienti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zAnagraficaRappresentanti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DataGridView1.Columns(0).Visible = False
         TextBox1.Focus()
         riempilista()

@@ -25,7 +25,7 @@ Public Class zArchivioOperazioni
     Dim objCurrencyManager As CurrencyManager
 
 
-    Private Sub ArchivioOperazioni_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zArchivioOperazioni_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Call Mostra()
 

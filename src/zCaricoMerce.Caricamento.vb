@@ -146,7 +146,7 @@ Err_riempicampi2:
         End If
     End Sub
 
-    Private Sub CaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zCaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ControllaROL()
         If Principale.TextBox1.Text <> "Amministratore" Then
             TextBox4.Visible = False
@@ -163,7 +163,7 @@ Err_riempicampi2:
         riempiiva()
     End Sub
 
-    Private Sub CaricoMerce_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zCaricoMerce_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         controllo2_0()
     End Sub
 

@@ -166,7 +166,7 @@ Partial Public Class zCaricoMerceConFattura
         End If
     End Function
 
-    Private Sub CaricoMerce_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub zCaricoMerceConFattura_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         controllo2_0()
 

@@ -60,7 +60,7 @@ Partial Public Class zCarrello
     ''' This runs only when the cart was opened for a specific customer. The customer card is closed
     ''' and shown again as an MDI child of Principale.
     ''' </summary>
-    Private Sub Carrello_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub zCarrello_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         If TextBoxIDCli.Text <> "" Then
             SchedaCliente.Close()
@@ -75,7 +75,7 @@ Partial Public Class zCarrello
     ''' "Amministratore". Column 6 of the search grid, CheckBox6 and the TOT2 box TextBox21 are
     ''' shown only then.
     ''' </summary>
-    Private Sub Carrello_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub zCarrello_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         If Principale.TextBox1.Text <> "Amministratore" Then
 
             DataGridView2.Columns(6).Visible = False
@@ -91,7 +91,7 @@ Partial Public Class zCarrello
         End If
     End Sub
 
-    Private Sub Carrello_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zCarrello_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' This must run before any product search, because the search path depends on
         ' controlloDUE_ZERO.

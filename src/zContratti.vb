@@ -1,7 +1,7 @@
 Partial Public Class zContratti
     Inherits System.Windows.Forms.Form
 
-    Private Sub Contratti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zContratti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Contratti is checked before Allegati, its subfolder. Each folder is created only when
         ' missing.
         If IO.Directory.Exists(Principale.PercorsoDati & "\Contratti") = False Then
@@ -11,7 +11,7 @@ Partial Public Class zContratti
             IO.Directory.CreateDirectory(Principale.PercorsoDati & "\Contratti\Allegati")
         End If
     End Sub
-    Private Sub Contratti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zContratti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ' Order matters: riempicomboclienti selects a customer, which raises the selection events
         ' that set CFCli and PIVACli before the two grid loaders run.
         LoadTipologieContratti()
@@ -27,7 +27,7 @@ Partial Public Class zContratti
         DataGridView2.Rows.Clear()
         ComboBox3.Items.Clear()
         ComboBox4.Items.Clear()
-        ' This method has no On Error handler, so a database error goes back to Contratti_Shown.
+        ' This method has no On Error handler, so a database error goes back to zContratti_Shown.
         If objConnection.State = ConnectionState.Closed Then
             objConnection.Open()
         End If

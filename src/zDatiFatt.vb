@@ -12,7 +12,7 @@ Public Class zDatiFatt
     Dim objDataView As DataView
     Dim objCurrencyManager As CurrencyManager
     Dim LOGO As String = ""
-    Private Sub DatiRivenditore_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub zDatiFatt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Save starts disabled. riempicampi then fills the boxes, and their TextChanged handlers
         ' enable it only if the required fields come back non-empty.
         Button1.Enabled = False

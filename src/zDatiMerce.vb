@@ -10,11 +10,11 @@ Public Class zDatiMerce
     Private objConnectionLOC As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Principale.TextBox5.Text & ";Persist Security Info=False")
     Dim objConnection As MySqlConnection = New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub DatiMerce_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub zDatiMerce_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
 
-    Private Sub DatiMerce_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub zDatiMerce_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         ' Loading runs once the form is visible, so the boxes appear empty until the query
         ' returns.
         CaricaDati()

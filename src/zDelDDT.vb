@@ -40,7 +40,7 @@ Partial Public Class zDelDDT
     Friend WithEvents ComboBox8 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zDelDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' A failure here skips every remaining step, including the default text box values. Errors
         ' inside the fill methods are handled there and do not reach this handler.

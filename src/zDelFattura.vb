@@ -30,7 +30,7 @@ Partial Public Class zDelFattura
     Friend WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Private Sub DelFattura_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub zDelFattura_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         'SE SONO SU UNA FATTURA ONLINE...
         If Principale.TextBoxFOL.Text <> 0 Then
             ' The unlock is skipped while zModFattura or zInsFattura is still visible, so closing
@@ -42,7 +42,7 @@ Partial Public Class zDelFattura
         End If
     End Sub
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zDelFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'AGGIUNGO LE ROWS: 
         DataGridView2.Rows.Add(4)
         Dim a As Integer

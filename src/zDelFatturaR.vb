@@ -42,7 +42,7 @@ Partial Public Class zDelFatturaR
     ' **************************************************************************
     ' Caricamenti iniziali
     ' **************************************************************************
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zDelFatturaR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim senit As Integer
 
         ' Four rows, one per VAT rate IVA1 to IVA4 of the main form; the loop below fills rows 0
@@ -152,7 +152,7 @@ Partial Public Class zDelFatturaR
 
 
     ''' <summary>
-    ''' This filler has no error handler, so a database error reaches the caller, InsFattura_Load.
+    ''' This filler has no error handler, so a database error reaches the caller, zDelFatturaR_Load.
     ''' ComboBox6 is not cleared here, so each call appends to its items.
     ''' </summary>
     Private Sub riempiartiva()

@@ -25,7 +25,7 @@ Partial Public Class zDelOrdinazione
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintPreviewDialog1 As System.Windows.Forms.PrintPreviewDialog
 
-    Private Sub InsFattura_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub zDelOrdinazione_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' There are four rows, one per VAT rate, in the order IVA1 to IVA4. Amounts start as
         ' comma-decimal text "0,00".

@@ -23,7 +23,7 @@ Partial Public Class zDelPreventivo
     Friend WithEvents Column7 As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents Column8 As System.Windows.Forms.DataGridViewTextBoxColumn
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zDelPreventivo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' One row per VAT rate, in the same order as IVA1 to IVA4, with every amount starting at
         ' "0,00" in comma-decimal form.

@@ -25,7 +25,7 @@ Partial Public Class zDelRicevutaFiscale
     ''' Builds four VAT rows, one per rate in Principale IVA1 to IVA4, plus one totals row. Amounts
     ''' are text with a comma decimal separator.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zDelRicevutaFiscale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Four rows are added because the loop below indexes rows 0 to 3.
         Me.DataGridView2.Rows.Add(4)
         Dim c As Integer

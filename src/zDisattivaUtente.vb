@@ -22,7 +22,7 @@ Public Class zDisattivaUtente
     Dim objDataView As DataView
     Dim objCurrencyManager As CurrencyManager
 
-    Private Sub DisattivaUtente_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zDisattivaUtente_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         riempilista()
     End Sub
 

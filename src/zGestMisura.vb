@@ -9,7 +9,7 @@ Public Class zGestMisura
     Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
 
-    Private Sub GestTipologia_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zGestMisura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         DataGridView1.Rows.Clear()
         riempi()

@@ -8,7 +8,7 @@ Public Class zGestPagamento
     ''' </summary>
     Private objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub GestTipologia_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub zGestPagamento_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         DataGridView1.Rows.Clear()
         riempi()
     End Sub

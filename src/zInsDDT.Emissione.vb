@@ -369,7 +369,7 @@ errore:
 
     End Sub
 
-    Private Sub InsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zInsDDT_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         controlloDS()
 
     End Sub

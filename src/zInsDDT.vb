@@ -31,7 +31,7 @@ Partial Public Class zInsDDT
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zInsDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Error_Handler
         '' METTO 4 NELLA DATAGRID PER CAD ALIQUOTA IVA
         DataGridView2.Rows.Add(4)

@@ -514,7 +514,7 @@ L0:
     Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
     End Sub
 
-    Private Sub InsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zInsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
 
         ''' Controllo dei dati sensibili.......

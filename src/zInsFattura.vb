@@ -37,7 +37,7 @@ Partial Public Class zInsFattura
     Friend WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
 
-    Private Sub InsFattura_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub zInsFattura_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' The text is compared with 0 numerically, so it must hold a number.
         If Principale.TextBoxFOL.Text <> 0 Then                'Se avevo scelto di  Ordini Online
             ' While the edit or delete invoice form is open, its orders stay locked.
@@ -47,7 +47,7 @@ Partial Public Class zInsFattura
         End If
     End Sub
 
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zInsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Errore
 
         Dim riga As Integer

@@ -11,7 +11,7 @@ Imports System.Globalization
 ''' </summary>
 Public Class zInsFatturaR
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zInsFatturaR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo Err1
         ' Rows 0 to 3 are filled by index below, so the grid must be empty when the form loads.
         DataGridView2.Rows.Add(4)
@@ -2410,7 +2410,7 @@ Eout:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub zInsFatturaR_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         controlloDS()
 

@@ -16,7 +16,7 @@ Partial Public Class zInsOrdinazione
 
     End Sub
 
-    Private Sub InsFattura_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zInsOrdinazione_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         controlloDS()
     End Sub
 

@@ -55,7 +55,7 @@ Partial Public Class zInsOrdinazione
     ''' fills the lists and proposes the order number. Any error stops the remaining steps, shows a
     ''' message and appends a line to Error.log in the startup folder.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zInsOrdinazione_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo err_Renamed
         DataGridView2.Rows.Add(4)
         Dim i As Integer

@@ -389,7 +389,7 @@ errore:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub zInsPreventivo_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         controlloDS()
     End Sub
 

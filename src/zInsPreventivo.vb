@@ -45,7 +45,7 @@ Partial Public Class zInsPreventivo
     ''' their own handlers, and loading goes on. An error in riempiartiva or riempiiva jumps
     ''' straight to the handler below and skips every later step, including the default totals.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zInsPreventivo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo ErrorHandler
 
         ' Four rows, one per rate IVA1 to IVA4, in the same order that riempiiva adds the rates to

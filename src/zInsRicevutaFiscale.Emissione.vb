@@ -427,7 +427,7 @@ errprog:
 
     End Sub
 
-    Private Sub InsFattura_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zInsRicevutaFiscale_Shown(sender As Object, e As System.EventArgs) Handles MyBase.Shown
         controlloDS()
     End Sub
 

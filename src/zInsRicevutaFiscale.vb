@@ -45,7 +45,7 @@ Partial Public Class zInsRicevutaFiscale
 
     Dim objConnection As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zInsRicevutaFiscale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' riempiartiva, riempiiva and controllomoduloPLUS have no handler of their own, so their
         ' errors arrive here. The steps after the failing call are skipped, so a failure in
         ' riempiartiva leaves the receipt number, the default boxes and the date unset.

@@ -130,7 +130,7 @@ Public Class zLettere
         Next
     End Sub
 
-    Private Sub Lettere_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zLettere_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TextBox1.Text = zSchedaCliente.TextBox35.Text
         ' TextBox1 must hold a number, since it is converted to Integer here.
         IDCliente = TextBox1.Text
@@ -323,7 +323,7 @@ L0:
     ''' <summary>
     ''' The company data check runs before the recipient is filled in.
     ''' </summary>
-    Private Sub Lettere_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zLettere_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Call controlloDS()
         If Me.IsDisposed Then Exit Sub
         Call RiempiDestinatario()

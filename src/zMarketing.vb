@@ -41,11 +41,11 @@ Partial Public Class zMarketing
     Dim objConnectiontris As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim objConnectionquod As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub Marketing_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub zMarketing_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         riempiCombo()
     End Sub
 
-    Private Sub Marketing_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub zMarketing_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         SituazioneAnagrafica()
 

@@ -49,7 +49,7 @@ Partial Public Class zModDDT
     ''' Fills every list and resets every amount when the form opens. objConnection must already be
     ''' created before this runs, because each fill method only opens it when it is Closed.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zModDDT_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Normal completion also falls through to L0. Err.Number is 0 then, so nothing is shown or
         ' logged.
         On Error GoTo L0

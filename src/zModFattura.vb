@@ -37,7 +37,7 @@ Partial Public Class zModFattura
     Friend WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
 
-    Private Sub ModFattura_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub zModFattura_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         If Principale.TextBoxFOL.Text <> 0 Then
             ' Online invoices stay locked while the insert or delete invoice window is still
             ' showing.
@@ -48,7 +48,7 @@ Partial Public Class zModFattura
     End Sub
 
 #Region "Caricamento maschera"
-    Private Sub InsFattura_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub zModFattura_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         ' Errors raised inside any called filler that has no handler of its own also end up here,
         ' and the rest of the setup is skipped.

@@ -43,7 +43,7 @@ Partial Public Class zModFatturaR
     ''' errorHandler and skips every later step, including the default totals and
     ''' controllomoduloPLUS.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zModFatturaR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errorHandler
         ' Rows 0 to 3 line up with the four VAT rates IVA1 to IVA4 in that order, the same order
         ' riempiiva uses for ComboBox3, so the four must stay in step.

@@ -27,7 +27,7 @@ Partial Public Class zModRicevutaFiscale
     ''' An error in riempiartiva, riempiiva or controllomoduloPLUS comes back here instead, and
     ''' every step after it is skipped.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zModRicevutaFiscale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errore
         ' Rows 0 to 3 used below are the rows added here only if the grid starts empty. Amounts
         ' use a comma as the decimal separator, as in "0,00".

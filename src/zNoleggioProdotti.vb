@@ -8,7 +8,7 @@ Public Class zNoleggioProdotti
     Dim objConnection2 As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
     Dim Apertura As Integer = 1 '0 se è già stata aperta, 1 se deve ancora aprirsi
 
-    Private Sub NoleggioProdotti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zNoleggioProdotti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Image folders created by CreaProdotto and ModificaProdotto go under this Noleggio
         ' directory.
         If System.IO.Directory.Exists(Principale.PercorsoDati & "\Noleggio") = False Then
@@ -16,7 +16,7 @@ Public Class zNoleggioProdotti
         End If
     End Sub
 
-    Private Sub NoleggioProdotti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub zNoleggioProdotti_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         riempicomboPuntiNoleggio()
         CercaProdottiNoleggio()
         Apertura = 0

@@ -35,10 +35,10 @@ Public Class zNumerazioniDateContabilità
     Dim IDM As Integer = 0
 
 
-    Private Sub NumerazioniDateContabilità_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zNumerazioniDateContabilità_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
-    Private Sub NumerazioniDateContabilità_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zNumerazioniDateContabilità_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         controllomoduloPLUS()
         riempicombonumerazione()
         ' NumericUpDown1 only accepts 1000 to 3000, so the current year is always in range.

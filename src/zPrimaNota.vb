@@ -23,7 +23,7 @@ Public Class zPrimaNota
 
 #Region "MAIN"
 
-    Private Sub PrimaNota_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub zPrimaNota_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
 
     Private Sub TextBox1_KeyPress(sender As Object, e As Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
@@ -36,7 +36,7 @@ Public Class zPrimaNota
         ' exact text.
         e.Handled = True
     End Sub
-    Private Sub PrimaNota_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zPrimaNota_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         ' The string is converted to Date with the current culture, so it gives the first of the
         ' month only where the day precedes the month.
         DateTimePicker1.Value = "01/" & DateTime.Today.Month & "/" & DateTime.Today.Year

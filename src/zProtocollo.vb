@@ -5,7 +5,7 @@ Public Class zProtocollo
     ''' </summary>
     Dim objConnection As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";Database=" & Principale.TextBoxiDatabase.Text & ";User=" & Principale.TextBoxiUser.Text & ";Password=" & Principale.TextBoxiPassword.Text & ";Connect Timeout=30;")
 
-    Private Sub Protocollo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zProtocollo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 
@@ -107,7 +107,7 @@ Public Class zProtocollo
     ''' <summary>
     ''' The first load happens here, since the Load handler does nothing.
     ''' </summary>
-    Private Sub Protocollo_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub zProtocollo_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Aggiorna()
     End Sub
 

@@ -44,7 +44,7 @@ Partial Public Class zRevOrdinazione
     ''' (riempiartiva, riempiiva) pass errors up to this handler, which then skips every later step,
     ''' including the text box defaults.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zRevOrdinazione_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo ErrHandler
         ' Rows 0-3 below are the rows added here, so the grid has to start empty.
         DataGridView2.Rows.Add(4)

@@ -12,7 +12,7 @@ Public Class zRiattivaUtente
     Private objDataSet As DataSet
     Private objDataView As DataView
     Private objCurrencyManager As CurrencyManager
-    Private Sub RiattivaUtente_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zRiattivaUtente_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call riempilista()
     End Sub
     ''-----------------------------------------------------------------------------------------------------

@@ -426,7 +426,7 @@ Partial Public Class zSchedaCliente
     End Sub
 
 
-    Private Sub SchedaCliente_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub zSchedaCliente_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ControlloModuloSMS()
 
     End Sub

@@ -21,7 +21,7 @@ Public Class zScriviMail2
     ''' <summary>
     ''' Sender fields must be filled first, because the order path builds the subject from TextBox1.
     ''' </summary>
-    Private Sub ScriviMail2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zScriviMail2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         riempicampimittente()
         ' Only a visible zSchedaFornitore selects the supplier path. In every other case the form
         ' assumes it was opened from an order.

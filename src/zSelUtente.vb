@@ -284,7 +284,7 @@ Errore:
         Me.Close()
     End Sub
 
-    Private Sub SelUtente_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zSelUtente_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
     Private Sub compleanni()

@@ -33,7 +33,7 @@ Public Class zSpostaMerce
     Private objConnectionbis As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" + Principale.TextBoxiIndirizzo.Text + ";Database=" + Principale.TextBoxiDatabase.Text + ";User=" + Principale.TextBoxiUser.Text + ";Password=" + Principale.TextBoxiPassword.Text + ";Connect Timeout=30;")
     Private objConnectionbis2 As New MySql.Data.MySqlClient.MySqlConnection("Data Source=" + Principale.TextBoxiIndirizzo.Text + ";Database=" + Principale.TextBoxiDatabase.Text + ";User=" + Principale.TextBoxiUser.Text + ";Password=" + Principale.TextBoxiPassword.Text + ";Connect Timeout=30;")
 
-    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zSpostaMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     End Sub
 
     ''' <summary>
@@ -1037,7 +1037,7 @@ Errore:
     ''' The mode is read after the lists are filled. Search by code or description, and the search
     ''' text box, are available only in the Table20 path.
     ''' </summary>
-    Private Sub SpostaMerce_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zSpostaMerce_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         riempicombomagazzini()
         controllo2_0()
         If controlloDUE_ZERO = 1 Then

@@ -7,7 +7,7 @@ Public Class zStoricoMerce
     ' The movements of each product are read on a second connection while rdr111 keeps its reader
     ' open on objConnection: a MySQL connection runs only one reader at a time.
     Private objConnection2 As New MySqlConnection("Data Source=" & Principale.TextBoxiIndirizzo.Text & ";" & "Database=" & Principale.TextBoxiDatabase.Text & ";" & "User=" & Principale.TextBoxiUser.Text & ";" & "Password=" & Principale.TextBoxiPassword.Text & ";" & "Connect Timeout=30;")
-    Private Sub StoricoMerce_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub zStoricoMerce_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The ID column is hidden but still filled for each row.
         DataGridView1.Columns(0).Visible = False
     End Sub

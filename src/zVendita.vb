@@ -60,14 +60,14 @@ Partial Public Class zVendita
     Dim VenditaOK As Integer    'variale per vedere se la vendita è avvenuta con successo
     Dim PresenzaClienti As Integer  'verifica se bisogna inserire la vendita nella tabella StatCli
 
-    Private Sub Vendita_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub zVendita_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' A non-empty sales list is saved when the form closes so that recorded rows are kept.
         If DataGridView1.Rows.Count > 0 Then
             SalvaListaVendite()
         End If
     End Sub
 
-    Private Sub ScaricoMerce_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVendita_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ControllaROL()
         ' Only the "Amministratore" user sees TextBox4, Label4 and CheckBox1. The other branch
         ' leaves TextBox9 in its current enabled state.

@@ -33,7 +33,7 @@ Partial Public Class zVisualDDT
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents TextBox24 As System.Windows.Forms.TextBox
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVisualDDT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo gestione
 
         ' Adds exactly four rows, one per VAT rate, which the loop below fills by index 0 to 3.

@@ -71,7 +71,7 @@ Partial Public Class zVisualFattura
             conn.Dispose()
         End Try
     End Sub
-    Private Sub VisualFattura_Shown(sender As System.Object, e As System.EventArgs) Handles MyBase.Shown
+    Private Sub zVisualFattura_Shown(sender As System.Object, e As System.EventArgs) Handles MyBase.Shown
         Dim percFOL As Double
         ' Empty or non-numeric text is treated as zero.
         Double.TryParse(Principale.TextBoxFOL.Text, percFOL)

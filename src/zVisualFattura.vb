@@ -56,7 +56,7 @@ Partial Public Class zVisualFattura
     ''' and skips every later step, including controllomoduloPLUS, so the title and field limits
     ''' stay as the designer set them.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVisualFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo MiEnd
 
         Dim x As Integer

@@ -55,7 +55,7 @@ Partial Public Class zVisualFatturaR
     ''' Runs on the normal path as well: with no error, execution falls through into error_handler,
     ''' and the Err.Number check there keeps the message and log from firing.
     ''' </summary>
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVisualFatturaR_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         On Error GoTo error_handler
 

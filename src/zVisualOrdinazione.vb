@@ -33,7 +33,7 @@ Partial Public Class zVisualOrdinazione
     Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
     Friend WithEvents Button2 As System.Windows.Forms.Button
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVisualOrdinazione_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo errore
         Dim i As Integer = 0
         ' Adds four rows, one per VAT rate; the loop below fills indices 0 to 3, so the row count

@@ -39,7 +39,7 @@ Partial Public Class zVisualPreventivo
     Dim ARTIVA As Object
     Dim FIVA1, FIVA2, FIVA3, FIVA4 As Integer
 
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVisualPreventivo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Both success and failure reach msgerror, so the Err.Number check alone decides whether
         ' anything is reported.

@@ -42,7 +42,7 @@ Partial Public Class zVisualRicevutaFiscale
     Dim FIVA3 As Integer
     Dim FIVA4 As Integer
 #End Region
-    Private Sub InsFattura_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub zVisualRicevutaFiscale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This handler also catches errors from called procedures that have no handler of their
         ' own, so those are reported under this form's name.
         On Error GoTo Errore
