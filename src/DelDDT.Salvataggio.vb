@@ -214,6 +214,17 @@ Partial Public Class DelDDT
             TextBox21.Text = TextBox21.Text.Replace("'", "''")
             TextBox22.Text = TextBox22.Text.Replace("'", "''")
             TextBox18.Text = TextBox18.Text.Replace("'", "''")
+            ragsociale = TextBox20.Text
+            cognome = TextBox19.Text
+            nome = TextBox21.Text
+            via = TextBox4.Text
+            n = TextBox5.Text
+            cap = TextBox7.Text
+            città = TextBox3.Text
+            piva = TextBox8.Text
+            cf = TextBox9.Text
+            stato = TextBox18.Text
+            provincia = TextBox22.Text
             Dim intestazionedocumento As Object = ""
             If RadioButton1.Checked = True Then
                 intestazionedocumento = "R"

@@ -239,7 +239,6 @@ Partial Public Class ModDDT
       idTesta = readerIDFAT.Item(0)
       readerIDFAT.Close()
       '------------------------------------------
-      ComboBox4.Text = ComboBox4.Text.Replace("'", "''")
 
       '------------------------------IMPOSTO IL GIORNO PER RISTAMPARE LA FATTURA NELLO STESSO GIORNO IN CUI E' STATA CREATA INZIALMENTE
       If Not (TextBox1.Text = "") Then
@@ -247,14 +246,21 @@ Partial Public Class ModDDT
       End If
       Dim comtest1 As OleDb.OleDbCommand
 
-      strdata = ("UPDATE DDT SET Numero=" & ComboBox7.Text & ",Giorno=" & GIORNO & ",Mese=" & ComboBox9.Text & ",Anno=" & ComboBox1.Text & ",Pagamento='" & ComboBox4.Text & "',ST=" & TextBox15.Text.Replace(",", ".") & ",SIN=" & TextBox16.Text.Replace(",", ".") & ",SIM=" & TextBox17.Text.Replace(",", ".") & " WHERE ID=" & idTesta & "")
+      strdata = ("UPDATE DDT SET Numero=?,Giorno=?,Mese=?,Anno=?,Pagamento=?,ST=?,SIN=?,SIM=? WHERE ID=" & idTesta & "")
 
 
       '--------------Creazione di un comando che esegue una query ossia un'istruzione SQL valida
       comtest1 = New OleDbCommand(strdata, objConnection)
+      comtest1.Parameters.AddWithValue("Numero", ComboBox7.Text)
+      comtest1.Parameters.AddWithValue("Giorno", GIORNO)
+      comtest1.Parameters.AddWithValue("Mese", ComboBox9.Text)
+      comtest1.Parameters.AddWithValue("Anno", ComboBox1.Text)
+      comtest1.Parameters.AddWithValue("Pagamento", ComboBox4.Text)
+      comtest1.Parameters.AddWithValue("ST", TextBox15.Text)
+      comtest1.Parameters.AddWithValue("SIN", TextBox16.Text)
+      comtest1.Parameters.AddWithValue("SIM", TextBox17.Text)
       DataAdapterTestata = comtest1.ExecuteScalar
       '-----------------------------------------------------------------------------------
-      ComboBox4.Text = ComboBox4.Text.Replace("''", "'")
       Dim comfat1 As OleDbCommand
       strfat = "SELECT count(*) FROM DatiDDT"
       comfat1 = New OleDbCommand(strfat, objConnection)
@@ -444,7 +450,6 @@ Partial Public Class ModDDT
          Descrizione06 = DataGridView1.Rows(NumeroRigheDdt).Cells(6).Value
          SCONTO = DataGridView1.Rows(NumeroRigheDdt).Cells(7).Value
          Q = DataGridView1.Rows(NumeroRigheDdt).Cells(2).Value
-         Descrizione01 = Descrizione01.Replace("'", "''")
          '--------------NUOVO CONTROLLO PER iva ------------------------------------------------------------------------------------
          If Descrizione06 = "4" Then
             aliquotaIVA = 0.04
@@ -459,10 +464,16 @@ Partial Public Class ModDDT
             aliquotaIVA = 0
          End If
          '------------------------------------------------------------------------------------------------------------------------
-         Descrizione02 = Descrizione02.Replace("'", "''")
-         strdata = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & idTesta & ",'" & Descrizione01 & "','" & Descrizione02 & "','" & Descrizione03 & "','" & Descrizione05 & "','" & aliquotaIVA & "','" & SCONTO & "','" & Q & "')"
+         strdata = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & idTesta & ",?,?,?,?,?,?,?)"
          comcontenuto = New OleDbCommand(strdata, objConnection)
          comcontenuto.Transaction = transazione
+         comcontenuto.Parameters.AddWithValue("Descrizione", Descrizione01)
+         comcontenuto.Parameters.AddWithValue("Un", Descrizione02)
+         comcontenuto.Parameters.AddWithValue("Quantità", Descrizione03)
+         comcontenuto.Parameters.AddWithValue("PrezzoUni", Descrizione05)
+         comcontenuto.Parameters.AddWithValue("AliquotaIVA", aliquotaIVA)
+         comcontenuto.Parameters.AddWithValue("Sconto", SCONTO)
+         comcontenuto.Parameters.AddWithValue("CODICE", Q)
          dataAdapterContenuto = comcontenuto.ExecuteScalar()
       Next
       transazione.Commit()

@@ -174,6 +174,17 @@ Partial Class zDelDDT
             DataReader4s = objCommand4.ExecuteScalar
         Else
             MsgBox("I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "La fattura sarà emessa con i dati visualizzati.", MsgBoxStyle.Exclamation)
+            ragsoc = TextBox20.Text
+            cognome = TextBox19.Text
+            nome = TextBox21.Text
+            via = TextBox4.Text
+            num = TextBox5.Text
+            cap = TextBox7.Text
+            città = TextBox3.Text
+            piva = TextBox8.Text
+            cf = TextBox9.Text
+            stato = TextBox18.Text
+            prov = TextBox22.Text
 
             ComboBox1.Text = ComboBox1.Text.Replace("'", "''")
             TextBox8.Text = TextBox8.Text.Replace("'", "''")

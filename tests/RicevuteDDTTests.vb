@@ -342,14 +342,19 @@ Public Class RicevuteDDTTest
                Scegli(f, 2)
                Clic(f, 0)
                f.TextBox10.Text = "3"
+               ' A code with an apostrophe, and a transport cost pasted with its thousands point.
+               f.ComboBox5.Text = "L'ORO"
                f.Button2.PerformClick()
                f.TextBox26.Text = "Corriere"
+               f.TextBox15.Text = "1.234,50"
            End Sub)
         Messaggi()
         Ui(Sub() My.Forms.ModDDT.Button6.PerformClick())
         Assert.Contains("DDT modificato", Messaggi())
         Assert.Equal(3.0, CDbl(Valore("SELECT Quantità FROM ContenutoDDT WHERE Fattura=" & id)))
         Assert.Equal("Corriere", Valore("SELECT CampoA3 FROM Table02 WHERE CampoA1='" & id & "'"))
+        Assert.Equal("L'ORO", Valore("SELECT CODICE FROM ContenutoDDT WHERE Fattura=" & id))
+        Assert.Equal(1234.5, CDbl(Valore("SELECT ST FROM DDT WHERE ID=" & id)))
         ' Cancella: DDT 1, the month's first, shown as the month is chosen; its supplier is the one picked in the list.
         Ui(Sub() My.Forms.Principale.CancellaToolStripMenuItem.PerformClick())
         Ui(Sub() Scegli(My.Forms.DelDDT, 1))
