@@ -189,7 +189,7 @@ Fine:
             'INSERISCO NUOVO PRODOTTO
             SQLSync = "INSERT INTO `TAB" & IDRete & "` (`ID`, `Qt`, `CodBar`, `Desc`, `NomeLocale`, `Data`, `MultiBC`) VALUES " & "(NULL,@Qt,@CodBar,@Desc,@NomeLocale,'" & DateTime.Today.Year.ToString & "-" & DateTime.Today.Month.ToString & "-" & DateTime.Today.Day.ToString & "',@MultiBC);"
             sqlcmd3 = New MySql.Data.MySqlClient.MySqlCommand(SQLSync, objConnection3)
-            sqlcmd3.Parameters.AddWithValue("@Qt", Convert.ToString(DataGridView1.Item(3, ii).Value))
+            sqlcmd3.Parameters.AddWithValue("@Qt", Convert.ToString(-Int(DataGridView1.Item(3, ii).Value)))
             sqlcmd3.Parameters.AddWithValue("@CodBar", CodBar)
             sqlcmd3.Parameters.AddWithValue("@Desc", DataGridView1.Item(2, ii).Value.ToString())
             sqlcmd3.Parameters.AddWithValue("@NomeLocale", NomeLocale)

@@ -174,7 +174,7 @@ ErrorHandler:
         reader1.Close()
 
         ' An existing row has the sold quantity subtracted. With no row, a new one is inserted
-        ' carrying the sold quantity and the item description.
+        ' carrying the sold quantity as negative stock and the item description.
         If Recordesiste > 0 Then
             'Scarico la Quantità
             Dim qta1 As Integer
@@ -217,7 +217,7 @@ ErrorHandler:
             Dim bb3 As MySqlDataAdapter
 
             comando3 = New MySqlCommand(sqlQuery, objConnection3)
-            comando3.Parameters.AddWithValue("@qt", Convert.ToString(DataGridView1.Item(3, ii).Value))
+            comando3.Parameters.AddWithValue("@qt", Convert.ToString(-Int(DataGridView1.Item(3, ii).Value)))
             comando3.Parameters.AddWithValue("@codbar", ReaderCB)
             comando3.Parameters.AddWithValue("@desc", DataGridView1.Item(2, ii).Value.ToString)
             comando3.Parameters.AddWithValue("@nomelocale", NomeLocale)
