@@ -110,7 +110,7 @@ Partial Public Class Contratti
             Case "Altro"
                 RadioButton8.Checked = True
         End Select
-        If Stato = 0 Then CheckBox8.Checked = False
+        If Stato = 0 Then CheckBox8.Checked = False Else CheckBox8.Checked = True
         If Stato <> 0 Then
             ' ComboBox2 holds the Stato values and ComboBox1 is kept at the same index, like the
             ' ComboBox3/ComboBox4 pair.
@@ -169,15 +169,16 @@ Partial Public Class Contratti
         TextBox13.Text = reader9(7).ToString()
         TextBox14.Text = reader9(8).ToString()
         TextBox11.Text = reader9(9).ToString()
+        TextBox9.Text = reader9(10).ToString()
         ' The logo is loaded only when a path is stored and the file exists. If not, TextBox38,
         ' PictureBox1 and Logo keep their earlier values. Image.FromFile keeps the file locked
         ' while the image is alive.
-        If reader9(10) <> "" Then
-            If System.IO.File.Exists(reader9(10)) Then
-                TextBox38.Text = reader9(10)
+        If reader9(11) <> "" Then
+            If System.IO.File.Exists(reader9(11)) Then
+                TextBox38.Text = reader9(11)
                 If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
-                PictureBox1.Image = Image.FromFile(reader9(10))
-                Logo = reader9(10)
+                PictureBox1.Image = Image.FromFile(reader9(11))
+                Logo = reader9(11)
             End If
         End If
         End If

@@ -175,7 +175,7 @@ Partial Public Class Contratti
 
             End If
             '-----------------------------------------------------------------------------------------
-            If DataGridView6.RowCount > 9 And DataGridView6.RowCount < 13 Then
+            If DataGridView6.RowCount > 9 Then
 
 
                 For c = 0 To 2 '1 colonna

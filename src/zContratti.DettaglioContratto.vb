@@ -140,6 +140,8 @@ Partial Public Class zContratti
         ' searched, and ComboBox2 shows "0".
         If IDContratto = 0 Then
             CheckBox8.Checked = False
+        Else
+            CheckBox8.Checked = True
         End If
         If IDContratto <> 0 Then
             ComboBox1.SelectedIndex = ComboBox2.Items.IndexOf(IDContratto)
@@ -199,15 +201,16 @@ Partial Public Class zContratti
         TextBox13.Text = objDataReader3.Item(7).ToString
         TextBox14.Text = objDataReader3.Item(8).ToString
         TextBox11.Text = objDataReader3.Item(9).ToString
-        If objDataReader3.Item(10) <> "" Then
-            If File.Exists(objDataReader3.Item(10)) Then
-                TextBox38.Text = objDataReader3.Item(10)
+        TextBox9.Text = objDataReader3.Item(10).ToString
+        If objDataReader3.Item(11) <> "" Then
+            If File.Exists(objDataReader3.Item(11)) Then
+                TextBox38.Text = objDataReader3.Item(11)
                 ' Image.FromFile keeps the logo file locked until the image is disposed. If the
                 ' path is empty or missing, PictureBox1, TextBox38 and Logo keep whatever the
                 ' previous contract left in them.
                 If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
-                PictureBox1.Image = Image.FromFile(objDataReader3.Item(10))
-                Logo = objDataReader3.Item(10)
+                PictureBox1.Image = Image.FromFile(objDataReader3.Item(11))
+                Logo = objDataReader3.Item(11)
             End If
         End If
         End If

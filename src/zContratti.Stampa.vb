@@ -134,8 +134,9 @@ Partial Public Class zContratti
             e.Graphics.DrawString(Dettaglio, Titolone, Brushes.Black, 30, 755)
 
             stringaprova = ""
-            ' Attachments print three per line. Each branch covers one range of counts (1-3, 4-6,
-            ' 7-9, 10-12) and uses one to four lines about 23 units apart, starting at 778 or 780.
+            ' Attachments print three per line, from the tenth on all on the fourth. Each branch
+            ' covers one range of counts (1-3, 4-6, 7-9, 10 or more) and uses one to four lines
+            ' about 23 units apart, starting at 778 or 780.
             If DataGridView6.RowCount > 0 And DataGridView6.RowCount < 4 Then
                 For NumeroVariabili = 0 To DataGridView6.RowCount - 1
                     ' Each row adds "(column 1 column 2)", so two rows with the values A B and C D
@@ -180,7 +181,7 @@ Partial Public Class zContratti
                 e.Graphics.DrawString(Dettaglio, Pic, Brushes.Black, 30, 824)
             End If
 
-            If DataGridView6.RowCount > 9 And DataGridView6.RowCount < 13 Then
+            If DataGridView6.RowCount > 9 Then
                 For NumeroVariabili = 0 To 2
                     stringaprova = stringaprova & "(" & DataGridView6.Item(1, NumeroVariabili).Value & " " & DataGridView6.Item(2, NumeroVariabili).Value & ")"
                 Next

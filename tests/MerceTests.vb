@@ -472,8 +472,23 @@ Public Class MerceTest
         Esegui("INSERT INTO Contratti (IDTipologia,IDCliente,IDIntestaztione,DataStipula,DataScadenzaCheck,DataScadenza,Firmato,Saldato,Cifra,Modalitàcifra,IDFattura,IDPreventivo,Oggetto,percorso,ModalitàPagamento,CoordinatePagamento) " &
                "VALUES (" & tipo & ",0,0,'2026-01-01 00:00:00',0,'2026-12-31 00:00:00',0,0,100,'Totale',0,0,'Noleggio furgone','','Bonifico Bancario','')")
         Dim id = CStr(Valore("SELECT max(ID) FROM Contratti"))
-        Esegui("INSERT INTO ContrattiIntestazione (IDContratto,Nome) VALUES (" & id & ",'Negozio')")
+        Dim logo = IO.Path.Combine(IO.Path.GetTempPath(), "logo-" & Guid.NewGuid().ToString("N") & ".png")
+        Using b As New Drawing.Bitmap(2, 2)
+            b.Save(logo, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Esegui("INSERT INTO ContrattiIntestazione (IDContratto,Nome,CCIAA,Logo) VALUES (" & id & ",'Negozio','MI-123','" & logo & "')")
         Esegui("INSERT INTO ContrattiCliente (IDContratto,RagSociale,Cognome,Nome) VALUES (" & id & ",'','Neri','Ugo')")
+        ' A second contract, with a customer.
+        Esegui("INSERT INTO Contratti (IDTipologia,IDCliente,IDIntestaztione,DataStipula,DataScadenzaCheck,DataScadenza,Firmato,Saldato,Cifra,Modalitàcifra,IDFattura,IDPreventivo,Oggetto,percorso,ModalitàPagamento,CoordinatePagamento) " &
+               "VALUES (" & tipo & ",5,0,'2026-01-01 00:00:00',0,'2026-12-31 00:00:00',0,0,100,'Totale',0,0,'Con cliente','','Bonifico Bancario','')")
+        Dim id2 = CStr(Valore("SELECT max(ID) FROM Contratti"))
+        Dim espandi = Sub(n As String)
+                          Risposte(MsgBoxResult.Yes)
+                          Ui(Sub()
+                                 Dim g = My.Forms.Contratti.DataGridView1
+                                 Clic(My.Forms.Contratti, g, g.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = n).Index)
+                             End Sub)
+                      End Sub
         Dim cartella = IO.Path.Combine(Ui(Function() My.Forms.Principale.PercorsoDati), "Contratti", id)
         IO.Directory.CreateDirectory(cartella)
         IO.File.WriteAllText(IO.Path.Combine(cartella, "vecchio.txt"), "vecchio")
@@ -481,6 +496,26 @@ Public Class MerceTest
         Esegui("DELETE FROM Anagrafica")
         Try
             Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+            ' Expanding shows each contract's own customer check, CCIAA and logo.
+            espandi(id)
+            espandi(id2)
+            Assert.True(Ui(Function() My.Forms.Contratti.CheckBox8.Checked))
+            espandi(id)
+            Assert.Equal({"False", "MI-123", logo}, Ui(Function() {CStr(My.Forms.Contratti.CheckBox8.Checked), My.Forms.Contratti.TextBox9.Text, My.Forms.Contratti.TextBox38.Text}))
+            ' With 13 attachments the print still lists them, from the line under the count.
+            Dim inchiostro = Ui(Function()
+                                    Dim f = My.Forms.Contratti
+                                    For i = 1 To 13
+                                        f.DataGridView6.Rows.Add(i, "N" & i, "Allegato", "")
+                                    Next
+                                    Using b As New Drawing.Bitmap(800, 1200), g = Drawing.Graphics.FromImage(b)
+                                        g.Clear(Drawing.Color.White)
+                                        f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                            Invoke(f, {f.PrintDocument1, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 800, 1200), New Drawing.Rectangle(0, 0, 800, 1200), Nothing)})
+                                        Return Enumerable.Range(786, 9).Any(Function(y) Enumerable.Range(30, 700).Any(Function(x) b.GetPixel(x, y).R < 128))
+                                    End Using
+                                End Function)
+            Assert.True(inchiostro)
             ' Saved without a customer: the old copies go, the type's attachment is copied anew.
             Messaggi()
             Risposte(MsgBoxResult.Yes)
@@ -494,6 +529,7 @@ Public Class MerceTest
                    f.Button10.PerformClick()
                End Sub)
             Assert.Contains("Contratto Modificato!", Messaggi())
+            Assert.Equal({"MI-123", logo}, {CStr(Valore("SELECT CCIAA FROM ContrattiIntestazione WHERE IDContratto=" & id)), CStr(Valore("SELECT Logo FROM ContrattiIntestazione WHERE IDContratto=" & id))})
             Assert.Equal({IO.Path.GetFileName(modello)}, IO.Directory.GetFiles(cartella).Select(Function(x) IO.Path.GetFileName(x)).ToArray())
             ' Deleting the contract removes its folder with the copies in it.
             Risposte(MsgBoxResult.Yes)
@@ -765,9 +801,15 @@ Public Class MerceTest
            End Sub)
         Assert.Equal(New Date(Date.Today.Year, 12, 15), Server("SELECT DataCreazione FROM ContrattiTipologia WHERE Nome='Assistenza annuale'"))
         Messaggi()
+        Dim logo = IO.Path.Combine(IO.Path.GetTempPath(), "logo-" & Guid.NewGuid().ToString("N") & ".png")
+        Using b As New Drawing.Bitmap(2, 2)
+            b.Save(logo, Drawing.Imaging.ImageFormat.Png)
+        End Using
         Ui(Sub()
                Dim f = My.Forms.zContratti
                f.ComboBox3.SelectedItem = "Assistenza annuale"
+               f.TextBox9.Text = "MI-123"
+               f.TextBox38.Text = logo
                f.TextBox34.Text = "Assistenza cassa"
                f.TextBox35.Text = "120,00"
                f.DateTimePicker3.Value = New Date(Date.Today.Year, 4, 2)
@@ -777,6 +819,30 @@ Public Class MerceTest
         Assert.Equal(New Date(Date.Today.Year, 4, 2), Server("SELECT DataStipula FROM Contratti WHERE Oggetto='Assistenza cassa'"))
         Assert.Equal(120.0, CDbl(Server("SELECT Cifra FROM Contratti WHERE Oggetto='Assistenza cassa'")))
         Assert.Contains("Assistenza cassa", Ui(Function() My.Forms.zContratti.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        ' Expanded after a contract without customer, it shows its customer check, CCIAA and logo.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zContratti
+               f.CheckBox8.Checked = False
+               f.TextBox9.Text = ""
+               f.TextBox38.Text = ""
+               Clic(f, f.DataGridView1, f.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(3).Value) = "Assistenza cassa").Index)
+           End Sub)
+        Assert.Equal({"True", "MI-123", logo}, Ui(Function() {CStr(My.Forms.zContratti.CheckBox8.Checked), My.Forms.zContratti.TextBox9.Text, My.Forms.zContratti.TextBox38.Text}))
+        ' With 13 attachments the print still lists them, from the line under the count.
+        Dim inchiostro = Ui(Function()
+                                Dim f = My.Forms.zContratti
+                                For i = 1 To 13
+                                    f.DataGridView6.Rows.Add(i, "N" & i, "Allegato", "")
+                                Next
+                                Using b As New Drawing.Bitmap(800, 1200), g = Drawing.Graphics.FromImage(b)
+                                    g.Clear(Drawing.Color.White)
+                                    f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                        Invoke(f, {f.PrintDocument1, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 800, 1200), New Drawing.Rectangle(0, 0, 800, 1200), Nothing)})
+                                    Return Enumerable.Range(786, 9).Any(Function(y) Enumerable.Range(30, 700).Any(Function(x) b.GetPixel(x, y).R < 128))
+                                End Using
+                            End Function)
+        Assert.True(inchiostro)
     End Sub
 
     <Fact>
