@@ -148,10 +148,10 @@ err_Renamed:
             Dim objCommand9 As OleDbCommand 'Comando che permette di contare il numero di righe del database
             Dim objReader9 As OleDbDataReader
 
-            ' When no IvaPreventivi row exists, Read returns False and reading a field raises an
+            ' When no IvaFatture row exists, Read returns False and reading a field raises an
             ' error. The Catch then falls back to the form's FIVA1..FIVA4 rates.
-            Dim IVA As Object = "SELECT iva1,iva2,iva3,iva4 FROM IvaPreventivi WHERE IDfattura=" & IDF & ""
-            'se ce un preventivo asociato, cerca l'iva corrispondente e la carica, se no carica quella del database
+            Dim IVA As Object = "SELECT iva1,iva2,iva3,iva4 FROM IvaFatture WHERE IDfattura=" & IDF & ""
+            'se la fattura ha la sua iva, cerca l'iva corrispondente e la carica, se no carica quella del database
             objCommand9 = New OleDbCommand(IVA, objConnection)
             objReader9 = objCommand9.ExecuteReader
             objReader9.Read()

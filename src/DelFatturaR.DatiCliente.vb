@@ -45,9 +45,9 @@ Partial Public Class DelFatturaR
             objConnection.Open()
         End If
         Dim stringa1 As String
-        ' CLIENTE must hold one ID per ComboBox1 item, in the same order. SelectedIndex -1 raises
+        ' CLIENTE must hold one ID per ComboBox8 item, in the same order. SelectedIndex -1 raises
         ' an error that ends at Fine.
-        Stringa1 = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Stringa1 = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Dim Comandooleclienti = New OleDbCommand(Stringa1, objConnection)
         Dim myReadere As OleDbDataReader = Comandooleclienti.ExecuteReader()
         ' If there is no matching row, Item raises an error that is handled at Fine.
@@ -62,7 +62,7 @@ Partial Public Class DelFatturaR
         TextBox18.Text = myReadere.Item(11).ToString
         TextBox8.Text = myReadere.Item(17).ToString
         TextBox9.Text = myReadere.Item(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         If IsDBNull(myReadere.Item(31)) = True Then
             TextBox22.Text = ""
         Else

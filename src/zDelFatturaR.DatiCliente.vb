@@ -58,10 +58,10 @@ Partial Public Class zDelFatturaR
 
         Dim idfatt As Integer
 
-        ' CLIENTE must hold supplier IDs in the same order as ComboBox1's items. Fields are read
+        ' CLIENTE must hold supplier IDs in the same order as ComboBox8's items. Fields are read
         ' by column position, so a change to the Fornitori column order moves data into the wrong
         ' boxes.
-        Sserver = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        Sserver = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
         Cserver1 = New MySqlCommand(Sserver, objConnectionbis)
         Rserver1 = Cserver1.ExecuteReader
         Rserver1.Read()
@@ -76,7 +76,7 @@ Partial Public Class zDelFatturaR
         TextBox18.Text = Rserver1.Item(11).ToString
         TextBox8.Text = Rserver1.Item(17).ToString
         TextBox9.Text = Rserver1.Item(4).ToString
-        TextBox6.Text = CLIENTE(ComboBox1.SelectedIndex)
+        TextBox6.Text = CLIENTE(ComboBox8.SelectedIndex)
         TextBox22.Text = Rserver1.Item(31).ToString
         Rserver1.Close()
 

@@ -302,12 +302,15 @@ Public Class FattureTest
         Fattura(2, "Fatturato", "Primo", {New Object() {1, "A", 10, 22}})
         ' Pagata NO and no DataPag, as FatturePR12's save issues it.
         Esegui("UPDATE Fatture SET DataPag=NULL WHERE ID=" & id)
+        ' The invoice's own rates (IvaFatture) head the VAT summary.
+        Esegui("UPDATE IvaFatture SET IVA4=21 WHERE IDFattura=" & id)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
         Messaggi()
         ' The month's first invoice, which choosing the month shows.
         Ui(Sub() Scegli(My.Forms.DelFattura, Date.Today.Year, Date.Today.Month, 1))
         Assert.Equal(11.0, Ui(Function() Totale(My.Forms.DelFattura)))
         Assert.Equal("Fatturato Secondo", Ui(Function() My.Forms.DelFattura.ComboBox8.SelectedItem))
+        Assert.Equal("21%", Ui(Function() My.Forms.DelFattura.DataGridView2.Rows(3).Cells(1).Value))
         Assert.DoesNotContain(Messaggi(), Function(m) m.Contains("Unexpected error"))
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.DelFattura.Button6.PerformClick())
@@ -608,8 +611,13 @@ Public Class FattureTest
         Esegui("UPDATE FattureR SET Numerazione='B' WHERE ID=" & serie)
         Esegui("UPDATE ClienteFatturaR SET RagSociale='Serie B Srl' WHERE Fattura=" & serie)
         Dim id = FatturaR(1, "F-55", {New Object() {1, "Toner", 35, 22}})
+        ' A supplier listed before the invoice's one: the supplier code is the chosen supplier's.
+        Esegui("DELETE FROM Fornitori WHERE RagioneSociale='Alfa Fatture Srl'")
+        Esegui("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome) VALUES ('Alfa Fatture Srl','','')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
         Ui(Sub() Scegli(My.Forms.DelFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        Esegui("DELETE FROM Fornitori WHERE RagioneSociale='Alfa Fatture Srl'")
+        Assert.Equal(CStr(Valore("SELECT ID FROM Fornitori WHERE RagioneSociale='Ingrosso Fatture Spa'")), Ui(Function() My.Forms.DelFatturaR.TextBox6.Text))
         ' The month's first invoice, which choosing the month shows.
         Assert.Equal({"Toner"}, Ui(Function() My.Forms.DelFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
         Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.DelFatturaR.TextBox20.Text))
@@ -772,10 +780,12 @@ Public Class FattureTest
         Dim oggi = Date.Today
         Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','F-57')")
         Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & Server("SELECT max(ID) FROM FattureR") & ",'Ingrosso Fatture Spa','','','','','','Bergamo','','','','','R')")
+        Server("INSERT INTO Fornitori (RagioneSociale,Cognome,Nome) VALUES ('Alfa Fatture Srl','',''),('Ingrosso Fatture Spa','','')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
         Messaggi()
         Ui(Sub() Scegli(My.Forms.zDelFatturaR, oggi.Year, oggi.Month, 1))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(CStr(Server("SELECT ID FROM Fornitori WHERE RagioneSociale='Ingrosso Fatture Spa'")), Ui(Function() My.Forms.zDelFatturaR.TextBox6.Text))
         Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.zDelFatturaR.TextBox20.Text))
     End Sub
 
