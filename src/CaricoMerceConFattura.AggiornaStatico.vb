@@ -58,7 +58,7 @@ Partial Public Class CaricoMerceConFattura
         idmag = objReader2.Item(0)
         objReader2.Close()
 
-        strSQL = "SELECT Count(*) FROM Table20 WHERE CampoA1='" & TextBox1.Text.Replace("'", "''") & "' AND CampoN2=" & idmag & " AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "'"
+        strSQL = "SELECT Count(*) FROM Table20 WHERE CampoA1='" & TextBox1.Text.Replace("'", "''") & "' AND CampoA1<>'' AND CampoN2=" & idmag & " AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "'"
         objCommand1 = New OleDbCommand(strSQL, objConnection)
         objReader = objCommand1.ExecuteReader
         objReader.Read()

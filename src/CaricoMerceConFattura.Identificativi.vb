@@ -85,12 +85,12 @@ Partial Public Class CaricoMerceConFattura
         Dim resulta As Object
         Dim objCommand, objCommand2 As OleDbCommand
         Dim objDataAdapter, objDataAdapter2 As OleDbDataAdapter
-        ' The CODINT<>'' guard stops an empty internal code from matching every product that has
-        ' no internal code. Doubled quotes keep user text inside the SQL literal.
-        resulta = "UPDATE Merce SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CODBAR='" & Me.TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "') OR (CODINT='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
+        ' The CODBAR<>'' and CODINT<>'' guards stop an empty code from matching every product that
+        ' has no such code. Doubled quotes keep user text inside the SQL literal.
+        resulta = "UPDATE Merce SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CODBAR='" & Me.TextBox1.Text.Replace("'", "''") & "' AND CODBAR<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "') OR (CODINT='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
         objCommand = New OleDbCommand(resulta, Me.objConnection)
         objDataAdapter = objCommand.ExecuteScalar
-        resulta = "UPDATE Table20 SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CampoA1='" & Me.TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "') OR (CampoA2='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CODINT<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
+        resulta = "UPDATE Table20 SET MultiBC='" & Me.TextBox33.Text.Replace("'", "''") & "' WHERE (CampoA1='" & Me.TextBox1.Text.Replace("'", "''") & "' AND CampoA1<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "') OR (CampoA2='" & Me.TextBox2.Text.Replace("'", "''") & "' AND CampoA2<>'' AND MultiBC='" & Me.TextBox35.Text.Replace("'", "''") & "')"
         objCommand2 = New OleDbCommand(resulta, Me.objConnection)
         objDataAdapter2 = objCommand2.ExecuteScalar
         If Me.objConnection.State = ConnectionState.Open Then

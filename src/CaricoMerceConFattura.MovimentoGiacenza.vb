@@ -187,7 +187,7 @@ L0:
             vary = Date.Today
             stry = vary.Month & "/" & vary.Day & "/" & vary.Year
             stry = DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year
-            strx = "SELECT count(*) FROM Merce WHERE (CODBAR='" & TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "') or (CODINT='" & TextBox2.Text.Replace("'", "''") & "' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "')"
+            strx = "SELECT count(*) FROM Merce WHERE (CODBAR='" & TextBox1.Text.Replace("'", "''") & "' AND CODBAR<>'' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "') or (CODINT='" & TextBox2.Text.Replace("'", "''") & "' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "')"
             cst = New OleDbCommand(strx, objConnection)
             SourceTablex = cst.ExecuteReader()
             SourceTablex.Read()
@@ -197,7 +197,7 @@ L0:
                 TextBox14.Text = "0"
             Else
                 TextBox13.Enabled = True
-                strx = "SELECT ID FROM Merce WHERE (CODBAR='" & TextBox1.Text.Replace("'", "''") & "' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "') or (CODINT='" & TextBox2.Text.Replace("'", "''") & "' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "')"
+                strx = "SELECT ID FROM Merce WHERE (CODBAR='" & TextBox1.Text.Replace("'", "''") & "' AND CODBAR<>'' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "') or (CODINT='" & TextBox2.Text.Replace("'", "''") & "' AND MultiBC='" & TextBox35.Text.Replace("'", "''") & "')"
                 cst9 = New OleDbCommand(strx, objConnection)
                 SourceTable9x = cst9.ExecuteReader()
                 SourceTable9x.Read()

@@ -16,9 +16,11 @@ Partial Public Class CaricoMerceConFattura
         Dim ObjComm As OleDb.OleDbCommand
         Dim ExecRead As OleDb.OleDbDataReader
         Dim Sql As String
-        Sql = "SELECT * FROM Merce WHERE CODBAR=? AND MultiBC=?"
+        Sql = "SELECT * FROM Merce WHERE (CODBAR=? AND CODBAR<>'' AND MultiBC=?) OR (CODINT=? AND CODINT<>'' AND MultiBC=?)"
         ObjComm = New OleDb.OleDbCommand(Sql, objConnection)
         ObjComm.Parameters.AddWithValue("@CODBAR", TextBox1.Text)
+        ObjComm.Parameters.AddWithValue("@MultiBC", TextBox33.Text)
+        ObjComm.Parameters.AddWithValue("@CODINT", TextBox2.Text)
         ObjComm.Parameters.AddWithValue("@MultiBC", TextBox33.Text)
         ExecRead = ObjComm.ExecuteReader()
 
@@ -157,7 +159,7 @@ Catch_Err:
             ObjComm2 = New OleDb.OleDbCommand(Sql, objConnection)
             adp2 = ObjComm2.ExecuteScalar
         Else
-            Sql = "UPDATE Merce SET CODBAR='" & TextBox1.Text & "',CODINT='" & TextBox2.Text & "',Campo1='" & TextBox3.Text & "',Campo2='" & TextBox4.Text & "',Campo3='" & TextBox5.Text & "',Campo4='" & TextBox6.Text & "',Campo5='" & TextBox7.Text & "',Campo6='" & TextBox8.Text & "',Campo7='" & TextBox9.Text & "',Campo8='" & TextBox10.Text & "',Campo9='" & TextBox11.Text & "',Campo10='" & TextBox12.Text & "',Nota1='" & NoteInseriteComeStringa(0) & "',Nota2='" & NoteInseriteComeStringa(1) & "',Nota3='" & NoteInseriteComeStringa(2) & "',Nota4='" & NoteInseriteComeStringa(3) & "',FornitoreNome='" & ForCode & "',FornitoreID=" & Forcode2 & " WHERE (CODBAR='" & TextBox1.Text & "' AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text & "' AND CODINT<>'' AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "')"
+            Sql = "UPDATE Merce SET CODBAR='" & TextBox1.Text & "',CODINT='" & TextBox2.Text & "',Campo1='" & TextBox3.Text & "',Campo2='" & TextBox4.Text & "',Campo3='" & TextBox5.Text & "',Campo4='" & TextBox6.Text & "',Campo5='" & TextBox7.Text & "',Campo6='" & TextBox8.Text & "',Campo7='" & TextBox9.Text & "',Campo8='" & TextBox10.Text & "',Campo9='" & TextBox11.Text & "',Campo10='" & TextBox12.Text & "',Nota1='" & NoteInseriteComeStringa(0) & "',Nota2='" & NoteInseriteComeStringa(1) & "',Nota3='" & NoteInseriteComeStringa(2) & "',Nota4='" & NoteInseriteComeStringa(3) & "',FornitoreNome='" & ForCode & "',FornitoreID=" & Forcode2 & " WHERE (CODBAR='" & TextBox1.Text & "' AND CODBAR<>'' AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "') OR (CODINT='" & TextBox2.Text & "' AND CODINT<>'' AND MultiBC='" & TextBox33.Text.Replace("'", "''") & "')"
             ObjComm2 = New OleDb.OleDbCommand(Sql, objConnection)
             adp2 = ObjComm2.ExecuteScalar
         End If

@@ -60,7 +60,7 @@ Partial Public Class zCaricoMerceConFattura
         Dim sqlquery2 As String
         ' R and CODICE are integers, so they are concatenated straight into the SQL, while the
         ' text fields go through parameters.
-        sqlquery2 = "SELECT Count(*) FROM Table20 WHERE CampoA1=@campoa1 AND CampoN2=" & R & " AND MultiBC=@multibc"
+        sqlquery2 = "SELECT Count(*) FROM Table20 WHERE CampoA1=@campoa1 AND CampoA1<>'' AND CampoN2=" & R & " AND MultiBC=@multibc"
         comando2 = New MySqlCommand(sqlquery2, objConnection)
         comando2.Parameters.AddWithValue("@campoa1", TextBox1.Text)
         comando2.Parameters.AddWithValue("@multibc", TextBox33.Text)

@@ -97,16 +97,16 @@ Partial Public Class zCaricoMerceConFattura
         Dim cmd2 As MySqlCommand
         Dim Modificato2 As MySqlDataAdapter
         Dim sqlstring
-        ' Rows match by barcode or by internal code; CODINT<>'' keeps an empty internal code from
-        ' matching every product that has none.
-        sqlstring = "UPDATE Merce SET MultiBC=@nuovo WHERE (CODBAR=@codbar AND MultiBC=@vecchio) OR (CODINT=@codint AND CODINT<>'' AND MultiBC=@vecchio)"
+        ' Rows match by barcode or by internal code; CODBAR<>'' and CODINT<>'' keep an empty code
+        ' from matching every product that has none.
+        sqlstring = "UPDATE Merce SET MultiBC=@nuovo WHERE (CODBAR=@codbar AND CODBAR<>'' AND MultiBC=@vecchio) OR (CODINT=@codint AND CODINT<>'' AND MultiBC=@vecchio)"
         cmd = New MySqlCommand(sqlstring, objConnection)
         cmd.Parameters.AddWithValue("@nuovo", Me.TextBox33.Text)
         cmd.Parameters.AddWithValue("@codbar", Me.TextBox1.Text)
         cmd.Parameters.AddWithValue("@vecchio", Me.TextBox35.Text)
         cmd.Parameters.AddWithValue("@codint", Me.TextBox2.Text)
         Modificato = cmd.ExecuteScalar
-        sqlstring = "UPDATE Table20 SET MultiBC=@nuovo WHERE (CampoA1=@codbar AND MultiBC=@vecchio) OR (CampoA2=@codint AND CODINT<>'' AND MultiBC=@vecchio)"
+        sqlstring = "UPDATE Table20 SET MultiBC=@nuovo WHERE (CampoA1=@codbar AND CampoA1<>'' AND MultiBC=@vecchio) OR (CampoA2=@codint AND CampoA2<>'' AND MultiBC=@vecchio)"
         cmd2 = New MySqlCommand(sqlstring, objConnection)
         cmd2.Parameters.AddWithValue("@nuovo", Me.TextBox33.Text)
         cmd2.Parameters.AddWithValue("@codbar", Me.TextBox1.Text)

@@ -140,8 +140,11 @@ pippo:
             Dim datago As String = datago1.Month & "/" & datago1.Day & "/" & datago1.Year
 
             datago = Principale.DataMySql(DateTimePicker1.Value.Date, "D")
-            Dim sql As String = "SELECT count(*) FROM Merce WHERE (CODBAR='" + TextBox1.Text + "' AND MultiBC='" + TextBox35.Text.Replace("'", "''") + "') or (CODINT='" + TextBox2.Text.Replace("'", "''") + "' AND MultiBC='" + TextBox35.Text.Replace("'", "''") + "')"
+            Dim sql As String = "SELECT count(*) FROM Merce WHERE (CODBAR=@codbar AND CODBAR<>'' AND MultiBC=@multibc) or (CODINT=@codint AND MultiBC=@multibc)"
             Dim cm As New MySqlCommand(sql, objConnection)
+            cm.Parameters.AddWithValue("@codbar", TextBox1.Text)
+            cm.Parameters.AddWithValue("@multibc", TextBox35.Text)
+            cm.Parameters.AddWithValue("@codint", TextBox2.Text)
             Dim reader As MySqlDataReader = cm.ExecuteReader()
             reader.Read()
             Dim num As Integer = reader(0)
@@ -152,8 +155,11 @@ pippo:
             Else
                 TextBox13.Enabled = True
             End If
-            sql = "SELECT ID FROM Merce WHERE (CODBAR='" + TextBox1.Text + "' AND MultiBC='" + TextBox35.Text.Replace("'", "''") + "') or (CODINT='" + TextBox2.Text.Replace("'", "''") + "' AND MultiBC='" + TextBox35.Text.Replace("'", "''") + "')"
+            sql = "SELECT ID FROM Merce WHERE (CODBAR=@codbar AND CODBAR<>'' AND MultiBC=@multibc) or (CODINT=@codint AND MultiBC=@multibc)"
             Dim cm2 As New MySqlCommand(sql, objConnection)
+            cm2.Parameters.AddWithValue("@codbar", TextBox1.Text)
+            cm2.Parameters.AddWithValue("@multibc", TextBox35.Text)
+            cm2.Parameters.AddWithValue("@codint", TextBox2.Text)
             Dim reader2 As MySqlDataReader = cm2.ExecuteReader()
             reader2.Read()
             Dim MERCID As Object = reader2(0)

@@ -29,9 +29,10 @@ Partial Public Class zCaricoMerceConFattura
 
         ' The Merce row must already exist. With no match, Read returns False, Item(0) raises an
         ' error and the handler below reports it.
-        sql = "SELECT * FROM Merce WHERE CODBAR=@CodBar AND MultiBC=@MultiBC"
+        sql = "SELECT * FROM Merce WHERE (CODBAR=@CodBar AND CODBAR<>'' AND MultiBC=@MultiBC) OR (CODINT=@CodInt AND CODINT<>'' AND MultiBC=@MultiBC)"
         cmdCerca = New MySqlCommand(sql, objConnection)
         cmdCerca.Parameters.AddWithValue("@CodBar", TextBox1.Text)
+        cmdCerca.Parameters.AddWithValue("@CodInt", TextBox2.Text)
         cmdCerca.Parameters.AddWithValue("@MultiBC", TextBox33.Text)
         Found = cmdCerca.ExecuteReader
 
@@ -246,7 +247,7 @@ Errore:
 
 
         Else
-            sql = "UPDATE Merce SET CODBAR=@CodBar,CODINT=@CodInt,Campo1=@Campo1,Campo2=@Campo2,Campo3=@Campo3,Campo4=@Campo4,Campo5=@Campo5,Campo6=@Campo6,Campo7=@Campo7,Campo8=@Campo8,Campo9=@Campo9,Campo10=@Campo10,Nota1=@Nota1,Nota2=@Nota2,Nota3=@Nota3,Nota4=@Nota4,FornitoreNome=@FornitoreNome,FornitoreID=@FornitoreID WHERE (CODBAR=@CodBar AND MultiBC=@MultiBC) OR (CODINT=@CodInt AND CODINT<>'' AND MultiBC=@MultiBC)"
+            sql = "UPDATE Merce SET CODBAR=@CodBar,CODINT=@CodInt,Campo1=@Campo1,Campo2=@Campo2,Campo3=@Campo3,Campo4=@Campo4,Campo5=@Campo5,Campo6=@Campo6,Campo7=@Campo7,Campo8=@Campo8,Campo9=@Campo9,Campo10=@Campo10,Nota1=@Nota1,Nota2=@Nota2,Nota3=@Nota3,Nota4=@Nota4,FornitoreNome=@FornitoreNome,FornitoreID=@FornitoreID WHERE (CODBAR=@CodBar AND CODBAR<>'' AND MultiBC=@MultiBC) OR (CODINT=@CodInt AND CODINT<>'' AND MultiBC=@MultiBC)"
 
             Dim cmdCerca2 As New MySqlCommand(sql, objConnection)
             AggiungiParametriMerce(cmdCerca2, N1, N2, N3, N4, Fornitore, FornitoreID)

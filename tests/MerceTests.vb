@@ -216,6 +216,35 @@ Public Class MerceTest
         Assert.Contains("La merce è stata caricata.", Messaggi())
         ' The internal code in use gets a number after it; its apostrophe stays single.
         Assert.StartsWith("AB'C(", CStr(Valore("SELECT CODINT FROM Merce WHERE CODBAR='8001234569013'")))
+        ' Two goods without a barcode share an identifier: loading one by its internal code leaves
+        ' the other as it was, and the article row, the stock and a new identifier are its own.
+        Esegui("INSERT INTO Merce (CODBAR,CODINT,Campo1,MultiBC) VALUES ('','GOM2','Gomma','Gomma'),('','GOM1','Gomma','Gomma')")
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.RadioButton2.Checked = True
+               f.TextBox2.Text = "GOM1"
+               f.TextBox3.Text = "Gomma"
+               f.TextBox4.Text = "0,20"
+               f.TextBox9.Text = "0,60"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "3"
+               f.Button1.PerformClick()
+           End Sub)
+        Assert.Equal("GOM2 0|GOM1 1", Valore("SELECT group_concat(CODINT || ' ' || (SELECT count(*) FROM Materiale m WHERE m.Merce=g.ID), '|') FROM (SELECT * FROM Merce WHERE Campo1='Gomma' ORDER BY ID) g"))
+        Ui(Sub()
+               Dim f = My.Forms.CaricoMerceConFattura
+               f.RadioButton2.Checked = True
+               f.TextBox2.Text = "GOM1"
+               f.CheckBox3.Checked = True
+               f.TextBox35.Text = "Gomma"
+           End Sub)
+        Assert.Equal("3", Ui(Function() My.Forms.CaricoMerceConFattura.TextBox14.Text))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               My.Forms.CaricoMerceConFattura.TextBox33.Text = "Gomma blu"
+               My.Forms.CaricoMerceConFattura.Button11.PerformClick()
+           End Sub)
+        Assert.Equal("GOM2 Gomma|GOM1 Gomma blu", Valore("SELECT group_concat(CODINT || ' ' || MultiBC, '|') FROM (SELECT * FROM Merce WHERE Campo1='Gomma' ORDER BY ID) g"))
         Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
     End Sub
 
@@ -784,6 +813,42 @@ Public Class MerceTest
         Assert.Contains("Fattura Registrata", Messaggi())
         ' Numbered after the last invoice of its own year, and its line goes to it.
         Assert.Equal(anno & "|8|1", CStr(Server("SELECT concat(Anno,'|',Numero,'|',(SELECT count(*) FROM ContenutoFatturaR c WHERE c.Fattura=f.ID)) FROM FattureR f ORDER BY ID DESC LIMIT 1")))
+        ' A barcode with an apostrophe is looked up without an error.
+        Messaggi()
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.TextBox1.Text = "L'ORO")
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.TextBox1.Text = "")
+        ' Two goods without a barcode share an identifier: loading one by its internal code leaves
+        ' the other as it was, and the article row, the stock and a new identifier are its own.
+        Server("INSERT INTO Merce (CODBAR,CODINT,Campo1,MultiBC) VALUES ('','GOM2','Gomma','Gomma'),('','GOM1','Gomma','Gomma')")
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.RadioButton2.Checked = True
+               f.TextBox2.Text = "GOM1"
+               f.TextBox3.Text = "Gomma"
+               f.TextBox4.Text = "0,20"
+               f.TextBox9.Text = "0,60"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "3"
+               f.Button1.PerformClick()
+           End Sub)
+        Const GOMME = "SELECT group_concat(concat(CODINT,' ',{0}) ORDER BY ID SEPARATOR '|') FROM Merce g WHERE Campo1='Gomma'"
+        Assert.Equal("GOM2 0|GOM1 1", CStr(Server(String.Format(GOMME, "(SELECT count(*) FROM Materiale m WHERE m.Merce=g.ID)"))))
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.RadioButton2.Checked = True
+               f.TextBox2.Text = "GOM1"
+               f.CheckBox3.Checked = True
+               f.TextBox35.Text = "Gomma"
+           End Sub)
+        Assert.Equal("3", Ui(Function() My.Forms.zCaricoMerceConFattura.TextBox14.Text))
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               My.Forms.zCaricoMerceConFattura.TextBox33.Text = "Gomma blu"
+               My.Forms.zCaricoMerceConFattura.Button11.PerformClick()
+           End Sub)
+        Assert.Equal("GOM2 Gomma|GOM1 Gomma blu", CStr(Server(String.Format(GOMME, "MultiBC"))))
     End Sub
 
     <Fact>
