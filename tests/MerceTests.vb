@@ -38,6 +38,20 @@ Public Class MerceTest
         Messaggi()
     End Sub
 
+    ' Adds 13 attachments to the contract window's grid and draws its print page on a bitmap:
+    ' True when the line under the count holds ink.
+    Private Shared Function StampaTrediciAllegati(f As Form, allegati As DataGridView, documento As Drawing.Printing.PrintDocument) As Boolean
+        For i = 1 To 13
+            allegati.Rows.Add(i, "N" & i, "Allegato", "")
+        Next
+        Using b As New Drawing.Bitmap(800, 1200), g = Drawing.Graphics.FromImage(b)
+            g.Clear(Drawing.Color.White)
+            f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                Invoke(f, {documento, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 800, 1200), New Drawing.Rectangle(0, 0, 800, 1200), Nothing)})
+            Return Enumerable.Range(786, 9).Any(Function(y) Enumerable.Range(30, 700).Any(Function(x) b.GetPixel(x, y).R < 128))
+        End Using
+    End Function
+
     Private Shared Function Scarichi(codbar As String) As Object
         Return Valore("SELECT sum(m.Quantita) FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & codbar & "' AND m.Tipologia='SCARICO'")
     End Function
@@ -532,19 +546,7 @@ Public Class MerceTest
             espandi(id)
             Assert.Equal({"False", "MI-123", logo}, Ui(Function() {CStr(My.Forms.Contratti.CheckBox8.Checked), My.Forms.Contratti.TextBox9.Text, My.Forms.Contratti.TextBox38.Text}))
             ' With 13 attachments the print still lists them, from the line under the count.
-            Dim inchiostro = Ui(Function()
-                                    Dim f = My.Forms.Contratti
-                                    For i = 1 To 13
-                                        f.DataGridView6.Rows.Add(i, "N" & i, "Allegato", "")
-                                    Next
-                                    Using b As New Drawing.Bitmap(800, 1200), g = Drawing.Graphics.FromImage(b)
-                                        g.Clear(Drawing.Color.White)
-                                        f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-                                            Invoke(f, {f.PrintDocument1, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 800, 1200), New Drawing.Rectangle(0, 0, 800, 1200), Nothing)})
-                                        Return Enumerable.Range(786, 9).Any(Function(y) Enumerable.Range(30, 700).Any(Function(x) b.GetPixel(x, y).R < 128))
-                                    End Using
-                                End Function)
-            Assert.True(inchiostro)
+            Assert.True(Ui(Function() StampaTrediciAllegati(My.Forms.Contratti, My.Forms.Contratti.DataGridView6, My.Forms.Contratti.PrintDocument1)))
             ' Saved without a customer: the old copies go, the type's attachment is copied anew.
             Messaggi()
             Risposte(MsgBoxResult.Yes)
@@ -895,19 +897,7 @@ Public Class MerceTest
            End Sub)
         Assert.Equal({"True", "MI-123", logo}, Ui(Function() {CStr(My.Forms.zContratti.CheckBox8.Checked), My.Forms.zContratti.TextBox9.Text, My.Forms.zContratti.TextBox38.Text}))
         ' With 13 attachments the print still lists them, from the line under the count.
-        Dim inchiostro = Ui(Function()
-                                Dim f = My.Forms.zContratti
-                                For i = 1 To 13
-                                    f.DataGridView6.Rows.Add(i, "N" & i, "Allegato", "")
-                                Next
-                                Using b As New Drawing.Bitmap(800, 1200), g = Drawing.Graphics.FromImage(b)
-                                    g.Clear(Drawing.Color.White)
-                                    f.GetType().GetMethod("PrintDocument1_PrintPage", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-                                        Invoke(f, {f.PrintDocument1, New Drawing.Printing.PrintPageEventArgs(g, New Drawing.Rectangle(0, 0, 800, 1200), New Drawing.Rectangle(0, 0, 800, 1200), Nothing)})
-                                    Return Enumerable.Range(786, 9).Any(Function(y) Enumerable.Range(30, 700).Any(Function(x) b.GetPixel(x, y).R < 128))
-                                End Using
-                            End Function)
-        Assert.True(inchiostro)
+        Assert.True(Ui(Function() StampaTrediciAllegati(My.Forms.zContratti, My.Forms.zContratti.DataGridView6, My.Forms.zContratti.PrintDocument1)))
     End Sub
 
     <Fact>
