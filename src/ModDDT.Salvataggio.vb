@@ -312,7 +312,7 @@ Partial Public Class ModDDT
       Dim readfatt As OleDbDataReader
       Dim strfatt As String
 
-      strfatt = ("SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & "")
+      strfatt = ("SELECT count(*) FROM Fornitori WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & "")
       comfatt = New OleDbCommand(strfatt, objConnection)
       readfatt = comfatt.ExecuteReader
       readfatt.Read()

@@ -186,9 +186,9 @@ Partial Public Class zModDDT
         strSQL = "SELECT count(*) FROM Fornitori WHERE ID=@ID"
 
         cmd5 = New MySqlCommand(strSQL, objConnection)
-        ' The ID comes from CLIENTE at ComboBox8's selected index. An index of -1, or one past the
-        ' array's end, throws.
-        cmd5.Parameters.AddWithValue("@ID", CLIENTE(ComboBox8.SelectedIndex))
+        ' The ID comes from CLIENTE at ComboBox8's selected index; with no supplier chosen (the
+        ' document's supplier is no longer in the list) it is 0, which matches no row.
+        cmd5.Parameters.AddWithValue("@ID", If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)))
 
 
         objReader1 = cmd5.ExecuteReader

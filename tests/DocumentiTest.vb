@@ -582,6 +582,8 @@ Public Class DocumentiTest
         AvviaServer()
         ArchiviDDT(True)
         Dim id = Ddt(True, 1, {New Object() {2, "Manuale", 12, 0}, New Object() {2, "Toner", 45, 20}})
+        ' The DDT's supplier is no longer in the archive: the save takes the fields on screen.
+        Server("DELETE FROM Fornitori WHERE Cognome='Spedito'")
         Ui(Function() Mese(My.Forms.Principale.ModificaToolStripMenuItem, "zModDDT"))
         Messaggi()
         Dim f = Ui(Function() My.Forms.zModDDT)

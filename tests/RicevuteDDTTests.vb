@@ -335,7 +335,9 @@ Public Class RicevuteDDTTest
         ' Choosing the month opens the first DDT; the second is chosen.
         Dim id1 = Ddt(1, {"Cartiera Prova Spa", "", ""}, {New Object() {1, "Risma", 4, 20}})
         Dim id = Ddt(2, {"", "Spedito", "Paolo"}, {New Object() {2, "Toner", 45, 20}})
-        ' Modifica: the line taken back with three pieces, the carrier changed, then saved.
+        ' Modifica: the line taken back with three pieces, the carrier changed, then saved with the
+        ' fields on screen, since the DDT's supplier is no longer in the archive.
+        Esegui("DELETE FROM Fornitori WHERE Cognome='Spedito'")
         Ui(Sub() My.Forms.Principale.ModificaToolStripMenuItem.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.ModDDT
