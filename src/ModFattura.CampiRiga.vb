@@ -284,8 +284,9 @@ gestErrore:
         If Button3.Enabled = True And ComboBox4.Text <> "" Or (TextBox20.Text <> "" Or TextBox21.Text <> "" And TextBox19.Text <> "") Then Button6.Enabled = True Else Button6.Enabled = False
         ' Order matters: the line is inserted and totals recalculated before sistemadecimali pads
         ' the last row and the totals grids.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
         sistemadecimali()
         Button2.Visible = False
     End Sub

@@ -51,6 +51,7 @@ ErrorHandler:
 
     Private Sub inserisciriga()
         On Error GoTo ErrorHandler
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         Dim decimali As Object
         ' Price text with exactly one comma keeps its own decimals. Otherwise ",00" is appended,
@@ -114,6 +115,7 @@ ErrorHandler:
         End If
 ErrorHandler:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim Path As String = Application.StartupPath & "\Error.log"
             Dim ErrorString As String

@@ -415,8 +415,9 @@ fine:
         ' Order matters: the line is inserted, then totals are recomputed, and only then
         ' sistemadecimali pads the last row and the total grids, so the padding sees the final
         ' values.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
         sistemadecimali()
         Button2.Visible = False
 

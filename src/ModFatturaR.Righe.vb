@@ -55,6 +55,7 @@ ErroreH:
     Private Sub inserisciriga()
         On Error GoTo ErroreH
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
 
@@ -127,6 +128,7 @@ ErroreH:
 
 ErroreH:
         If Err.Number Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             Dim filelog As String
             filelog = Application.StartupPath & "\Error.log"

@@ -349,10 +349,11 @@ errHandler:
         Else
             Button6.Enabled = False
         End If
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
         ' Must run after inserisciriga. aggiornatotali reads the last row of DataGridView1 as the
         ' line just added, so swapping the two calls would total the previous line instead.
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
 
@@ -406,6 +407,7 @@ errHandler:
     Private Sub inserisciriga()
         On Error GoTo errHandler
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         Dim s As Object
         ' Split is limited to the text length. UBound 1 means exactly one comma, so the price
@@ -449,6 +451,7 @@ errHandler:
 
 errHandler:
         If Err.Number Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & " " & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", MsgBoxStyle.OkOnly)
             IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " " & "Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - " & "Error Number: " & Err.Number & " " & "Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbCrLf)
         Else

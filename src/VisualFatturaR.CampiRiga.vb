@@ -339,8 +339,9 @@ Err_Control:
             Button6.Enabled = False
         End If
         ' Order matters, because aggiornatotali reads the row that inserisciriga has just added.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
     Private Sub aggiornatotali()
         'controllo degli errori
@@ -393,6 +394,7 @@ Err_control:
         On Error GoTo err_control
 
         Dim decimali2
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         ' A price with exactly one comma is kept as typed. Otherwise ",00" is appended, so "12" is
         ' stored as "12,00".
@@ -436,6 +438,7 @@ Err_control:
                         SUBTOTALE * (DataGridView1.Rows.Item(DataGridView1.Rows.Count - 1).Cells(6).Value / 100)
 Err_control:
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.", , )
             File.AppendAllText(Application.StartupPath & "\Error.log", _
             "" & Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)   'scrive in un file

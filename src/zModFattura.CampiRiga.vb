@@ -401,8 +401,9 @@ gestioneErrore:
         End If
         ' The order matters: sistemadecimali pads the last grid row and the totals, so it must run
         ' after the row is inserted and the totals are recomputed.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
         sistemadecimali()
         Button2.Visible = False

@@ -67,6 +67,7 @@ oopsie:
 
         Dim t As Object
 
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
 
@@ -144,6 +145,7 @@ oopsie:
 oopsie:
 
         If Err.Number <> 0 Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbCrLf _
                 & "Contattare il Fornitore del Software per segnalare l'errore.")
 

@@ -314,8 +314,9 @@ errorHandler:
         End If
         ' sistemadecimali works on the last row of DataGridView1 and on the totals grids, so it
         ' runs after these two calls.
+        Dim righe As Integer = DataGridView1.Rows.Count
         InserisciRiga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
         sistemadecimali()
         Button2.Visible = False
     End Sub

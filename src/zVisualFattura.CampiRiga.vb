@@ -220,8 +220,9 @@ errr:
     ''' </summary>
     Private Sub Button5_Click(sender As System.Object, e As System.EventArgs) Handles Button5.Click
         If Button3.Enabled And ComboBox4.Text <> "" Then Button6.Enabled = True Else Button6.Enabled = False
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
     End Sub
 
     ''' <summary>

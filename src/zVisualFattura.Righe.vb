@@ -21,6 +21,7 @@ Partial Public Class zVisualFattura
         'SE AGGIUNGE RIGHE IN FATTURA CREA UNA NUOVA RIGA E PERMETTE IL VICLOLO DI INSERIMENTO 
 
         ' aggiungo 1 riga al datagrid1
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
 
@@ -75,6 +76,7 @@ Partial Public Class zVisualFattura
 
 ErrorHandler:
         If Err.Number Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.")
             File.AppendAllText(Application.StartupPath & "\Error.log", Now.Day.ToString & "/" & Now.Month.ToString & "/" & Now.Year.ToString & " Ora:" & Now.Hour & ":" & Now.Minute & " - " & "Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - " & "Descrizione Tecnica: " & Err.Description & vbNewLine)
         End If

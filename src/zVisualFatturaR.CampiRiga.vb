@@ -349,8 +349,9 @@ ERRORE:
 
         ' Order matters: aggiornatotali reads the last row of DataGridView1, which inserisciriga
         ' has to add first.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
     ''' <summary>

@@ -8,8 +8,9 @@ Partial Public Class zVisualFatturaR
 
     Private Sub inserisciriga()
         On Error GoTo 1
-        ' The row is added before any conversion. If a later step raises, the handler runs and the
-        ' partly filled row stays in the grid.
+        ' The row is added before any conversion. If a later step raises, the handler takes the
+        ' partly filled row out again.
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
 
         'controllo se devo aggiungere la virgola 
@@ -57,6 +58,7 @@ Partial Public Class zVisualFatturaR
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value = DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value - DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value) * DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value / 100
         Exit Sub
 1:
+        If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
         MsgBox("Unexpected error" & Err.Number.ToString & " in Form " & Me.Name.ToString & vbNewLine & "Contattare il Fornitore del Software per segnalare l'errore.", vbOKOnly)
         File.AppendAllText(Application.StartupPath & "\Error.log", DateTime.Now.Day.ToString & "/" & DateTime.Now.Month.ToString & "/" & DateTime.Now.Year.ToString & " Ora:" & DateTime.Now.Hour & ":" & DateTime.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbNewLine)
         Exit Sub

@@ -279,6 +279,12 @@ Public Class FattureTest
                ' (12,50 + 22%) x 2 = 30,50.
                RigaDocumento(f, "PZ", "2", "Mouse", "12,5", "22", "0")
                Assert.Equal(30.5, Math.Round(CDbl(f.DataGridView1.Rows(2).Cells(8).Value), 2))
+               ' A line whose discount is no number is not added, and the totals stay.
+               Dim prima = Totale(f)
+               RigaDocumento(f, "PZ", "1", "Penna", "2", "22", ",")
+               Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+               Assert.Equal(3, f.DataGridView1.Rows.Count)
+               Assert.Equal(prima, Totale(f))
                Voce(f.ComboBox3, "10")
                f.TextBox10.Text = "3"
                f.TextBox12.Text = "2"
@@ -600,6 +606,11 @@ Public Class FattureTest
            End Sub)
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal(192.8, Ui(Function() Totale(My.Forms.ModFatturaR)))
+        ' A line whose quantity is no number is not added, and the totals stay.
+        Ui(Sub() RigaDocumento(My.Forms.ModFatturaR, "PZ", ",", "Penna", "2", "22", "0"))
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(4, Ui(Function() My.Forms.ModFatturaR.DataGridView1.Rows.Count))
+        Assert.Equal(192.8, Ui(Function() Totale(My.Forms.ModFatturaR)))
     End Sub
 
     <Fact>
@@ -676,6 +687,25 @@ Public Class FattureTest
            End Sub)
         Assert.Equal("F-55", Ui(Function() My.Forms.VisualFatturaR.TextBox24.Text))
         Assert.Equal(54.9, Ui(Function() Totale(My.Forms.VisualFatturaR)))
+        ' A line whose quantity is emptied after "Inserisci Riga" came on is not added, and the
+        ' totals stay. The unit and rate lists are empty here: unit and rate are pasted into their
+        ' boxes.
+        Messaggi()
+        Ui(Sub()
+               Dim f = My.Forms.VisualFatturaR
+               f.TextBox11.Text = "Penne"
+               f.ComboBox2.Text = "PZ"
+               f.ComboBox3.Text = "10"
+               f.TextBox10.Text = "2"
+               f.TextBox12.Text = "3"
+               f.TextBox14.Text = "0"
+               Assert.True(f.Button5.Enabled)
+               f.TextBox10.Text = ""
+               f.Button5.PerformClick()
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(1, Ui(Function() My.Forms.VisualFatturaR.DataGridView1.Rows.Count))
+        Assert.Equal(54.9, Ui(Function() Totale(My.Forms.VisualFatturaR)))
         Ui(Sub() My.Forms.VisualFatturaR.Button6.PerformClick())
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM FattureR WHERE ID=" & id))
     End Sub
@@ -693,6 +723,7 @@ Public Class FattureTest
         Server("INSERT INTO IntestazioneFattura (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
         Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','','','','Milano','','','','','CN')")
         Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Cavo HDMI','PZ',3,12.5,0.22,0,'',12.5)")
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
         Server("INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & id & "','')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
         Messaggi()
@@ -711,6 +742,10 @@ Public Class FattureTest
            End Sub)
         Assert.Empty(Messaggi())
         Assert.Equal(61.0, Ui(Function() CDbl(My.Forms.zModFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        ' A line whose discount is no number is not added.
+        Ui(Sub() RigaDocumento(My.Forms.zModFattura, "PZ", "1", "Penna", "2", "22", ","))
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(1, Ui(Function() My.Forms.zModFattura.DataGridView1.Rows.Count))
         Ui(Sub() My.Forms.zModFattura.Button6.PerformClick())
         Assert.Contains("Fattura modificata", Messaggi())
         Assert.Equal(50.0, CDbl(Server("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id)))
