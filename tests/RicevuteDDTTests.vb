@@ -207,6 +207,8 @@ Public Class RicevuteDDTTest
         ' 20 + 10% = 22; 16 + 4% = 16,64.
         Assert.Equal(38.64, Ui(Function() Colonna(My.Forms.VisualRicevutaFiscale, "DataGridView3", 1)(0)))
         ' Cancella: receipt 1, the month's first, shown as the month is chosen, with its lines and Table01 row.
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Scelto'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Scelto','Secondo','Pavia','Via Pavia','7','27100')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
         Messaggi()
         Ui(Sub() Scegli(My.Forms.DelRicevutaFiscale, 1))
@@ -214,6 +216,10 @@ Public Class RicevuteDDTTest
         Assert.Equal("Ricevuto", Ui(Function() My.Forms.DelRicevutaFiscale.TextBox19.Text))
         ' 7,50 + 22% = 9,15.
         Assert.Equal(9.15, Ui(Function() Colonna(My.Forms.DelRicevutaFiscale, "DataGridView3", 1)(0)))
+        ' Another customer picked in the list is the one loaded, with its own ID.
+        Ui(Sub() Voce(My.Forms.DelRicevutaFiscale.ComboBox8, "Scelto Secondo"))
+        Assert.Equal({"Scelto", CStr(Valore("SELECT ID FROM Anagrafica WHERE Cognome='Scelto'"))}, Ui(Function() {My.Forms.DelRicevutaFiscale.TextBox19.Text, My.Forms.DelRicevutaFiscale.TextBox6.Text}))
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Scelto'")
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.DelRicevutaFiscale.Button6.PerformClick())
         Assert.Contains("Ricevuta Fiscale eliminata", Messaggi())
