@@ -323,8 +323,8 @@ Partial Public Class ModDDT
          readcommessa.Read()
 
          ragsoc = readcommessa.Item(1).ToString
-         cognome = readcommessa.Item(3).ToString
-         nome = readcommessa.Item(2).ToString
+         cognome = readcommessa.Item(2).ToString
+         nome = readcommessa.Item(3).ToString
          via = readcommessa.Item(8).ToString
          cap = readcommessa.Item(9).ToString
          citta = readcommessa.Item(10).ToString
@@ -451,6 +451,7 @@ Partial Public Class ModDDT
          SCONTO = DataGridView1.Rows(NumeroRigheDdt).Cells(7).Value
          Q = DataGridView1.Rows(NumeroRigheDdt).Cells(2).Value
          '--------------NUOVO CONTROLLO PER iva ------------------------------------------------------------------------------------
+         aliquotaIVA = 0
          If Descrizione06 = "4" Then
             aliquotaIVA = 0.04
          End If

@@ -299,13 +299,13 @@ generr:
             Dim dSI As OleDbDataReader
             dSI = fEI.ExecuteReader
             dSI.Read()
-            CNA = dSI(1).ToString()
-            VIA = dSI(2).ToString()
-            NC = dSI(3).ToString()
-            CAPC = dSI(4).ToString()
-            CITTAC = dSI(5).ToString()
-            PIVAC = dSI(6).ToString()
-            CFC = dSI(7).ToString()
+            CNA = dSI(3).ToString()
+            VIA = dSI(8).ToString()
+            NC = dSI(9).ToString()
+            CAPC = dSI(10).ToString()
+            CITTAC = dSI(7).ToString()
+            PIVAC = dSI(17).ToString()
+            CFC = dSI(4).ToString()
             ' Fornitori is read by position. Column 31 supplies Prov and column 11 supplies Stato.
             Dim pROV = dSI(31).ToString
             Dim sTAt As String = dSI(11).ToString()
@@ -399,9 +399,9 @@ generr:
             If aliquota = "Esente" Then
                 iVa = 0
             End If
-            ' Each row gets IDfattura written into the SQL text. The six ? marks are filled in the
+            ' Each row gets IDfattura written into the SQL text. The seven ? marks are filled in the
             ' order the parameters are added, not by their names.
-            strSQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & IDfattura & ",?,?,?,?,?,?)"
+            strSQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (" & IDfattura & ",?,?,?,?,?,?,?)"
             Dim dA7 As New OleDbCommand(strSQL, objConnection)
             dA7.Transaction = transazione
             ' If() turns an empty cell (Nothing) into "", so no null goes to the database.
@@ -412,6 +412,7 @@ generr:
             ' CStr follows the current culture, so with Italian settings 0.1 is stored as "0,1".
             dA7.Parameters.AddWithValue("@AliquotaIVA", CStr(iVa))
             dA7.Parameters.AddWithValue("@Sconto", If(idarticolo, String.Empty))
+            dA7.Parameters.AddWithValue("@CODICE", If(unita, String.Empty))
             Dim dA8 As OleDbDataAdapter
             dA8 = dA7.ExecuteScalar
         Next

@@ -207,11 +207,11 @@ Partial Public Class zModDDT
             cmd.Parameters.AddWithValue("@ID", CLIENTE(ComboBox8.SelectedIndex))
             objReader = cmd.ExecuteReader
             objReader.Read()
-            ' Fornitori columns are read by position and not in order (for example, Nome is column
-            ' 2 and Cognome column 3), so the ordinals must follow the table layout.
+            ' Fornitori columns are read by position and not in order (for example, Via is column
+            ' 8 and Città column 7), so the ordinals must follow the table layout.
             RagSociale = objReader(1).ToString
-            Cognome = objReader(3).ToString
-            Nome = objReader(2).ToString
+            Cognome = objReader(2).ToString
+            Nome = objReader(3).ToString
             Via = objReader(8).ToString
             NUMERO = objReader(9).ToString
             CAP = objReader(10).ToString
@@ -314,8 +314,8 @@ Partial Public Class zModDDT
 
 
             ' The grid text maps to a rate: "4" gives 0.04, "10" gives 0.1, "20" gives 0.2,
-            ' "Esente" gives 0. Any other text leaves ValoreIva at the previous row's value, or 0
-            ' on the first row.
+            ' "Esente" gives 0. Any other text, such as the "0" of an exempt line, gives 0 too.
+            ValoreIva = 0
             If ALIQUOTAIVA = "4" Then
                 ValoreIva = 0.04
             End If

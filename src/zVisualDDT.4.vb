@@ -303,13 +303,13 @@ Err_Testo:
             'ESTRAPOLO I DATI DAL DATABASE
             Dim PROV
             READER4.Read()
-            RESULT1 = (READER4(1)).ToString
-            ADDR = (READER4(2)).ToString
-            NUM = (READER4(3)).ToString
-            CAP = (READER4(4)).ToString
-            CITY = (READER4(5)).ToString
-            PIVA = (READER4(6)).ToString
-            CF = (READER4(7)).ToString
+            RESULT1 = (READER4(3)).ToString
+            ADDR = (READER4(8)).ToString
+            NUM = (READER4(9)).ToString
+            CAP = (READER4(10)).ToString
+            CITY = (READER4(7)).ToString
+            PIVA = (READER4(17)).ToString
+            CF = (READER4(4)).ToString
             ' Read by position: column 31 becomes Prov and column 11 becomes Stato.
             PROV = (READER4(31)).ToString
             REGSOC = (READER4(11)).ToString
@@ -395,7 +395,7 @@ Err_Testo:
             If ALIQUOTAORD = "Esente" Then ALIQUOTE = 0
 
             'MODIFICA PER il problema dell'arrotondamento
-            SQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto)"
+            SQL = "INSERT INTO ContenutoDDT (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto,@CODICE)"
             Dim CMD8 As New MySqlCommand(SQL, objConnection)
             CMD8.Transaction = TRANS
             CMD8.Parameters.AddWithValue("@Fattura", IDF)
@@ -405,6 +405,7 @@ Err_Testo:
             CMD8.Parameters.AddWithValue("@PrezzoUni", ALIQUOTA)
             CMD8.Parameters.AddWithValue("@AliquotaIVA", CStr(ALIQUOTE))
             CMD8.Parameters.AddWithValue("@Sconto", SCONTO)
+            CMD8.Parameters.AddWithValue("@CODICE", PRZ)
             REGADP9 = CMD8.ExecuteScalar
         Next
         TRANS.Commit()

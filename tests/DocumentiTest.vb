@@ -258,6 +258,17 @@ Public Class DocumentiTest
                Voce(My.Forms.ModDDT.ComboBox9, Date.Today.Month)
            End Sub)
         Assert.Equal(107.4, Ui(Function() Numeri(My.Forms.ModDDT.DataGridView1, 8)(0)))
+        ' An exempt line added after the 4% line, saved with the supplier's archive data: the line
+        ' stays exempt and the supplier keeps surname and name in their places.
+        Messaggi()
+        Ui(Sub()
+               RigaDocumento(My.Forms.ModDDT, "PZ", "1", "Manuale", "12", "Esente", "0")
+               My.Forms.ModDDT.CheckBox2.Checked = True
+               My.Forms.ModDDT.Button6.PerformClick()
+           End Sub)
+        Assert.Contains("DDT modificato", Messaggi())
+        Assert.Equal("0", CStr(Valore("SELECT AliquotaIVA FROM ContenutoDDT WHERE Descrizione='Manuale'")))
+        Assert.Equal("Spedito Paolo", CStr(Valore("SELECT Cognome || ' ' || Nome FROM ClienteDDT")))
         Ui(Sub() My.Forms.ModDDT.Close())
     End Sub
 
@@ -521,9 +532,15 @@ Public Class DocumentiTest
                        End Function)
         Assert.Equal({"1:Penna", "1:Toner", "1:Trapano", "1:Porta blindata"}, righe)
         Messaggi()
-        Ui(Sub() My.Forms.zModDDT.Button6.PerformClick())
+        ' An exempt line after the 20% line, saved with the supplier's archive data.
+        Ui(Sub()
+               RigaDocumento(My.Forms.zModDDT, "PZ", "1", "Manuale", "12", "Esente", "0")
+               My.Forms.zModDDT.CheckBox2.Checked = True
+               My.Forms.zModDDT.Button6.PerformClick()
+           End Sub)
         Assert.Contains("DDT modificato", Messaggi())
-        Assert.Equal("Toner", Server("SELECT group_concat(Descrizione) FROM ContenutoDDT WHERE Fattura=" & idDdt))
+        Assert.Equal("Toner:20,Manuale:0", Server("SELECT group_concat(Descrizione,':',CAST(AliquotaIVA*100 AS SIGNED) ORDER BY ID) FROM ContenutoDDT WHERE Fattura=" & idDdt))
+        Assert.Equal("Spedito Paolo", Server("SELECT concat(Cognome,' ',Nome) FROM ClienteDDT WHERE Fattura=" & idDdt))
     End Sub
 
     ' Lista Preventivi: a line with 0,50 off keeps the discount off the whole line; a line typed with
@@ -651,10 +668,11 @@ Public Class DocumentiTest
     End Sub
 
     ' Lista DDT (VisualDDT or zVisualDDT): "Salva Modifiche" on a DDT opened from the list leaves
-    ' the DDT in its year.
+    ' the DDT in its year, each line with its article code and the supplier's address in place.
     Private Shared Sub ListaDDTSalvaNellAnno(server As Boolean)
         ArchiviDDT(server)
         Dim id = Ddt(server, 1, {New Object() {2, "Toner", 45, 20}})
+        Db(server, "UPDATE ContenutoDDT SET CODICE='TN-45' WHERE Fattura=" & id)
         Ui(Sub() My.Forms.Principale.ListaToolStripMenuItem.PerformClick())
         Dim f As Form = Ui(Function() If(server, CType(My.Forms.zVisualDDT, Form), My.Forms.VisualDDT))
         Ui(Sub()
@@ -663,6 +681,10 @@ Public Class DocumentiTest
            End Sub)
         Assert.Equal({"DDT modificato"}, Messaggi().ToArray())
         Assert.Equal(CLng(Date.Today.Year), CLng(Db(server, "SELECT Anno FROM DDT WHERE ID=" & id)))
+        ' The line keeps its article code and the addressee its name and address.
+        Assert.Equal("TN-45", CStr(Db(server, "SELECT CODICE FROM ContenutoDDT WHERE Fattura=" & id)))
+        Assert.Equal({"Spedito", "Paolo", "Corso Cavour", "8", "27100", "Pavia"},
+                     {"Cognome", "Nome", "Via", "N", "CAP", "Città"}.Select(Function(c) CStr(Db(server, "SELECT " & c & " FROM ClienteDDT WHERE Fattura=" & id))).ToArray())
         Ui(Sub() f.Close())
     End Sub
 
