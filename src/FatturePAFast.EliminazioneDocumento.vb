@@ -82,8 +82,6 @@ Partial Public Class FatturePAFast
                     If rsrmqr IsNot Nothing Then rsrmqr.Close()
                 End Try
 
-                RowDoc.Close()
-
                 '*************************************************
                 '*************************************************
                 '*************************************************
@@ -282,6 +280,7 @@ Partial Public Class FatturePAFast
                 adpan2 = cmdcrd2.ExecuteScalar
 
             Next
+            RowDoc.Close()
 
         End If
 
