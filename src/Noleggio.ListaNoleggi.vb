@@ -123,6 +123,9 @@ Partial Public Class Noleggio
                     whereStoricoProdotto = whereStoricoProdotto & "IDProdotto=" & ReadercercaProdottiPerStorico.Item(0) & " OR "
                 Next
                 whereStoricoProdotto = whereStoricoProdotto & ") "
+            Else
+                ' A product never rented matches no rental.
+                whereStoricoProdotto = whereStoricoProdotto & "False) "
             End If
 
             ' The loop leaves a trailing " OR " before the closing bracket, and this Replace

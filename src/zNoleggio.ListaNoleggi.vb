@@ -119,6 +119,9 @@ Partial Public Class zNoleggio
                     AttribProdotto &= "IDProdotto=" & myReaderAttrib2(0) & " OR "
                 Next
                 AttribProdotto = AttribProdotto + ") "
+            Else
+                ' A product never rented matches no rental.
+                AttribProdotto = AttribProdotto + "False) "
             End If
             FiltroProdotto = AttribProdotto.Replace(" OR ) ", ") ")
 

@@ -435,6 +435,7 @@ Public Class MerceTest
         Esegui("DELETE FROM NoleggioPunti")
         Esegui("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Centro','051111','Via Roma 1'),('Punto Mare','0541222','Lungomare 5')")
         Esegui("INSERT INTO NoleggioProdotti (Identificativo,Targa,Modello,NSerie,Colore,Descrizione,Immagine,IDPunto) SELECT 'BICI01','','','','','Bicicletta','',ID FROM NoleggioPunti WHERE Denominazione='Punto Centro'")
+        Esegui("INSERT INTO NoleggioProdotti (Identificativo,Targa,Modello,NSerie,Colore,Descrizione,Immagine,IDPunto) SELECT 'BICI02','','','','','Bicicletta','',ID FROM NoleggioPunti WHERE Denominazione='Punto Mare'")
         Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
         Messaggi()
         Risposte(MsgBoxResult.Yes, MsgBoxResult.Yes)
@@ -469,6 +470,20 @@ Public Class MerceTest
         ' The list shows the point where the item came back, and nothing fails on the way.
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal(riconsegna, Ui(Function() CStr(My.Forms.Noleggio.DataGridView3.Rows(0).Cells(16).Value)))
+        ' Filtered by a product never rented, the list is empty and nothing fails; by the rented one, it shows its rental.
+        Dim nuovo = Valore("SELECT ID FROM NoleggioProdotti WHERE Identificativo='BICI02'")
+        Dim bici = Valore("SELECT ID FROM NoleggioProdotti WHERE Identificativo='BICI01'")
+        Dim righe = Function(prodotto As Object) Ui(Function()
+                                                        Dim f = My.Forms.Noleggio
+                                                        f.CheckBox2.Checked = True
+                                                        f.ComboBox2.SelectedIndex = f.ComboBox4.Items.Cast(Of Object)().ToList().FindIndex(Function(x) CStr(x) = CStr(prodotto))
+                                                        f.Button3.PerformClick()
+                                                        Return f.DataGridView3.Rows.Count
+                                                    End Function)
+        Assert.Equal(0, righe(nuovo))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(1, righe(bici))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
     <Fact>
