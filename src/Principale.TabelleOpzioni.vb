@@ -111,7 +111,8 @@ Partial Public Class Principale
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
-            Query = "UPDATE Fatture SET DataPag=Giorno/Mese/Anno"
+            ' DataPag takes the document's own date, as day/month/year text built from its parts.
+            Query = "UPDATE Fatture SET DataPag=Giorno & '/' & Mese & '/' & Anno"
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
@@ -136,7 +137,7 @@ Partial Public Class Principale
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
-            Query = "UPDATE FattureR SET DataPag=Giorno/Mese/Anno"
+            Query = "UPDATE FattureR SET DataPag=Giorno & '/' & Mese & '/' & Anno"
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
@@ -152,7 +153,7 @@ Partial Public Class Principale
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 
-            Query = "UPDATE RicevuteFiscali SET DataPag=Giorno/Mese/Anno"
+            Query = "UPDATE RicevuteFiscali SET DataPag=Giorno & '/' & Mese & '/' & Anno"
             Comando = New System.Data.OleDb.OleDbCommand(Query, Connessione)
             Comando.ExecuteScalar()
 

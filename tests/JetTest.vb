@@ -24,6 +24,31 @@ Public Class JetTest
     End Sub
 
     <Fact>
+    Public Sub AggiornaDB_FatturePagata_DataPagamentoDallaDataDelDocumento()
+        Pronto()
+        ' Invoices, received invoices and receipts as an older database holds them, before the paid
+        ' columns: each one of 5 March 2024.
+        For Each t In {"Fatture", "FattureR", "RicevuteFiscali"}
+            Esegui("ALTER TABLE " & t & " DROP COLUMN Pagata")
+            Esegui("ALTER TABLE " & t & " DROP COLUMN DataPag")
+        Next
+        Esegui("ALTER TABLE FattureR DROP COLUMN Protocollo")
+        Try
+            For Each t In {"Fatture", "FattureR", "RicevuteFiscali"}
+                Esegui("INSERT INTO " & t & " (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (901,5,3,2024,'Contanti',0,0,0,'')")
+            Next
+            Ui(Sub() My.Forms.Principale.AggiornaDB())
+            For Each t In {"Fatture", "FattureR", "RicevuteFiscali"}
+                Assert.Equal("SI|2024-03-05 00:00:00", Valore("SELECT Pagata || '|' || DataPag FROM " & t & " WHERE Numero=901 AND Anno=2024"))
+            Next
+        Finally
+            For Each t In {"Fatture", "FattureR", "RicevuteFiscali"}
+                Esegui("DELETE FROM " & t & " WHERE Numero=901 AND Anno=2024")
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ArchivioOperazioni_LeggeLaDataMeseGiornoAnno()
         Pronto()
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem53.PerformClick())
