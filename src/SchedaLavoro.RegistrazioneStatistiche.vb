@@ -249,7 +249,7 @@ Partial Public Class SchedaLavoro
                 Stringa = Stringa & "(" & ClienteServito & ",?,?,"
                 ' Ora is the current clock time, not the picker's. Hour and minute have no
                 ' padding, so 9:05 is written as 9:5.
-                Stringa = Stringa & "?,#" & DateTimePicker1.Value.Date & "#,#" & Date.Now.Hour & ":" & Date.Now.Minute & "#,"
+                Stringa = Stringa & "?,#" & DateTimePicker1.Value.Month & "/" & DateTimePicker1.Value.Day & "/" & DateTimePicker1.Value.Year & "#,#" & Date.Now.Hour & ":" & Date.Now.Minute & "#,"
                 Stringa = Stringa & "'1','" & CheckX & "',?,"
                 Stringa = Stringa & "?,?,?,"
                 Stringa = Stringa & "?,?)"

@@ -95,6 +95,19 @@ Public Class EventiTest
         Esegui("INSERT INTO Servizi (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
         Esegui("INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
         Dim idc = Cliente("Galli", "Marco")
+        Cliente("Neri", "Anna")
+        Esegui("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
+        Ui(Sub()
+               Dim c = My.Forms.CaricoMerce
+               c.TextBox1.Text = "8001234567897"
+               c.TextBox3.Text = "Gel"
+               c.TextBox4.Text = "1,50"
+               c.TextBox9.Text = "3,00"
+               c.TextBox13.Text = "5"
+               c.Button1.PerformClick()
+               c.Close()
+           End Sub)
         Messaggi()
         ApriSchedaLavoro("50,00")
         Ui(Sub()
@@ -121,6 +134,25 @@ Public Class EventiTest
         Assert.Contains("Dati salvati.", Messaggi())
         Assert.Equal("20.0|0.0|Carta", Valore("SELECT Pagato||'|'||Insoluto||'|'||ModPagamento FROM Servito WHERE IDCliente='" & idc & "'"))
         Assert.Equal(20.0, CDbl(Valore("SELECT Carta FROM SchedeLavoro")))
+        ' The product of the warehouse used on 5 March: the customer's purchase keeps that day.
+        Dim marzo = New Date(Date.Today.Year - 1, 3, 5)
+        Ui(Sub()
+               Dim f = My.Forms.SchedaLavoro
+               NelDialogo("OK", "10,00", Sub() f.DateTimePicker2.Value = marzo)
+               Clic(f, f.DataGridView2, f.DataGridView2.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value) = "Neri Anna").Index)
+               f.Button1.PerformClick()
+               Clic(f, f.DataGridView3, 0)
+               f.ComboBox2.SelectedIndex = 1
+               f.ComboBox3.SelectedIndex = 1
+               f.Button2.PerformClick()
+               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(1)
+               f.Button3.PerformClick()
+               f.CheckBox4.Checked = True
+               f.Button8.PerformClick()
+               f.ComboBox5.SelectedItem = "Carta"
+               f.Button4.PerformClick()
+           End Sub)
+        Assert.Equal(marzo.ToString("yyyy-MM-dd"), Valore("SELECT strftime('%Y-%m-%d', Data) FROM StatCli WHERE NomeCli='Neri Anna'"))
     End Sub
 
     <Fact>
