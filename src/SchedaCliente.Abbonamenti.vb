@@ -160,17 +160,17 @@ Partial Public Class SchedaCliente
                                     End If
                                     dr2big.Close()
                                 Next
-                                For k = 0 To 5
-                                    If dr4(6 + (k * 2)) > qtaservizioDB(k) Then
+                                For k = 1 To 5
+                                    If qtaservizio(k) > qtaservizioDB(k) Then
                                         qtaRISULTATO(k) += 0
-                                    ElseIf dr4(6 + (k * 2)) < qtaservizioDB(k) Or dr4(6 + (k * 2)) = qtaservizioDB(k) Then
+                                    ElseIf qtaservizio(k) < qtaservizioDB(k) Or qtaservizio(k) = qtaservizioDB(k) Then
                                         qtaRISULTATO(k) += 1
                                     End If
                                 Next
-                                For k = 0 To 5
-                                    If dr4(6 + (k * 2)) > qtaservizioDB(k) Then
+                                For k = 1 To 5
+                                    If qtaprodotto(k) > qtaprodottoDB(k) Then
                                         qtaRISULTATO(k + 5) += 0
-                                    ElseIf dr4(6 + (k * 2)) < qtaservizioDB(k) Or dr4(6 + (k * 2)) = qtaservizioDB(k) Then
+                                    ElseIf qtaprodotto(k) < qtaprodottoDB(k) Or qtaprodotto(k) = qtaprodottoDB(k) Then
                                         qtaRISULTATO(k + 5) += 1
                                     End If
                                 Next

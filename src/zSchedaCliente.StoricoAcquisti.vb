@@ -286,7 +286,13 @@ Partial Public Class zSchedaCliente
             DataGridView1.Rows.Add(numero)
             Ordine = "SELECT * FROM StatisticheClienti WHERE IDCliente='" & ID & "' AND (DATA>'" & Principale.DataMySql(Data_In, "D") & "' AND DATA<'" & Principale.DataMySql(Data_Out, "D") & "')" & intervento & " ORDER BY DATA DESC"
             Dim objCommand As MySqlCommand = New MySqlCommand(Ordine, objConnection)
-            Dim objReader As MySqlDataReader = objCommand.ExecuteReader()
+            ' The rows are read into a table first, so that the lookups below can use the same
+            ' connection, which allows one open MySqlDataReader at a time.
+            Dim src As MySqlDataReader = objCommand.ExecuteReader()
+            Dim tab As New DataTable
+            tab.Load(src)
+            src.Close()
+            Dim objReader As DataTableReader = tab.CreateDataReader
 
             For I = 0 To (numero - 1)
 

@@ -153,7 +153,7 @@ Partial Public Class zSchedaCliente
                             Dim myCommandIS As MySqlCommand = New MySqlCommand(strSQL, objConnection)
                             ' The lower bound is the day before the start date because the test is
                             ' strictly greater, so usage on the start day itself still counts.
-                            myCommandIS.Parameters.AddWithValue("@Data", My.Forms.Principale.DataMySql(CType(((DataA.AddDays(-1D)).Month) & "/" & ((DataA.AddDays(-1D)).Day) & "/" & ((DataA.AddDays(-1D)).Year), Date), "D"))
+                            myCommandIS.Parameters.AddWithValue("@Data", My.Forms.Principale.DataMySql(DataA.AddDays(-1D), "D"))
                             myCommandIS.Parameters.AddWithValue("@IDPacchetto", (objReader4.Item(0)).ToString)
                             Dim objReaderIS As MySqlDataReader = myCommandIS.ExecuteReader()
                             objReaderIS.Read()
@@ -168,7 +168,7 @@ Partial Public Class zSchedaCliente
                                 For i As Integer = 1 To 5
                                     strSQL = "SELECT SUM(QTA) FROM StatisticheClienti WHERE Data>@Data AND IDServizio=@IDServizio AND IDPacchetto=@IDPacchetto"
                                     Dim myCommandISE As MySqlCommand = New MySqlCommand(strSQL, objConnection)
-                                    myCommandISE.Parameters.AddWithValue("@Data", My.Forms.Principale.DataMySql(CType(((DataA.AddDays(-1D)).Month) & "/" & ((DataA.AddDays(-1D)).Day) & "/" & ((DataA.AddDays(-1D)).Year), Date), "D"))
+                                    myCommandISE.Parameters.AddWithValue("@Data", My.Forms.Principale.DataMySql(DataA.AddDays(-1D), "D"))
                                     myCommandISE.Parameters.AddWithValue("@IDServizio", ServN(i))
                                     myCommandISE.Parameters.AddWithValue("@IDPacchetto", (objReader4.Item(0)).ToString)
                                     Dim objReaderISE As MySqlDataReader = myCommandISE.ExecuteReader()
@@ -182,7 +182,7 @@ Partial Public Class zSchedaCliente
 
                                     strSQL = "SELECT SUM(QTA) FROM StatisticheClienti WHERE Data>@Data AND IDProdotto=@IDProdotto AND IDPacchetto=@IDPacchetto"
                                     Dim myCommandISE2 As MySqlCommand = New MySqlCommand(strSQL, objConnection)
-                                    myCommandISE2.Parameters.AddWithValue("@Data", My.Forms.Principale.DataMySql(CType(((DataA.AddDays(-1D)).Month) & "/" & ((DataA.AddDays(-1D)).Day) & "/" & ((DataA.AddDays(-1D)).Year), Date), "D"))
+                                    myCommandISE2.Parameters.AddWithValue("@Data", My.Forms.Principale.DataMySql(DataA.AddDays(-1D), "D"))
                                     myCommandISE2.Parameters.AddWithValue("@IDProdotto", UtilS(i))
                                     myCommandISE2.Parameters.AddWithValue("@IDPacchetto", (objReader4.Item(0)).ToString)
                                     Dim objReaderISE2 As MySqlDataReader = myCommandISE2.ExecuteReader()
@@ -194,17 +194,17 @@ Partial Public Class zSchedaCliente
 
                                 Next
 
-                                For i As Integer = 0 To 5
-                                    If objReader4.Item(6 + (i * 2)) > ServVE(i) Then
+                                For i As Integer = 1 To 5
+                                    If ServV(i) > ServVE(i) Then
                                         Scadut(i) += 0
-                                    ElseIf objReader4.Item(6 + (i * 2)) < ServVE(i) Or objReader4.Item(6 + (i * 2)) = ServVE(i) Then
+                                    ElseIf ServV(i) < ServVE(i) Or ServV(i) = ServVE(i) Then
                                         Scadut(i) += 1
                                     End If
                                 Next
-                                For i As Integer = 0 To 5
-                                    If objReader4.Item(6 + (i * 2)) > ServVE(i) Then
+                                For i As Integer = 1 To 5
+                                    If UtilV(i) > UtilVE(i) Then
                                         Scadut(5 + i) += 0
-                                    ElseIf objReader4.Item(6 + (i * 2)) < ServVE(i) Or objReader4.Item(6 + (i * 2)) = ServVE(i) Then
+                                    ElseIf UtilV(i) < UtilVE(i) Or UtilV(i) = UtilVE(i) Then
                                         Scadut(5 + i) += 1
                                     End If
                                 Next

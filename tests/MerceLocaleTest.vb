@@ -377,6 +377,14 @@ Public Class MerceLocaleTest
         Dim idc = Cliente("D''Angelo", "Rita")
         Esegui("INSERT INTO StatCli (IDCliente,CodBar,Descrizione,Prezzo,Data,Ora,Qta,CH,PAG,IDMerce,NomeCli,IDDipendente,NomeDip,PrezzoListino,MultiBC) VALUES " &
                "(" & idc & ",'800','Shampoo',8,'" & Date.Today.ToString("yyyy-MM-dd") & " 00:00:00','1899-12-30 10:00:00',1,'S','Contanti',1,'D''Angelo Rita',1,'OP',8,'')")
+        ' A package of two services S1 and one product P1, whose product is used up and services not.
+        Esegui("INSERT INTO Pacchetti (Codice,Descrizione,Tipo,Durata,IDServizio1,NumeroS1,IDServizio2,NumeroS2,IDServizio3,NumeroS3,IDServizio4,NumeroS4,IDServizio5,NumeroS5," &
+               "IDProdotto1,NumeroP1,IDProdotto2,NumeroP2,IDProdotto3,NumeroP3,IDProdotto4,NumeroP4,IDProdotto5,NumeroP5,Modo,Prezzo,Sconto) VALUES " &
+               "('PK1','Piega e balsamo','QUANTITA',12,'S1',2,'',0,'',0,'',0,'',0,'P1',1,'',0,'',0,'',0,'',0,'',50,0)")
+        Dim pk = Valore("SELECT MAX(ID) FROM Pacchetti").ToString()
+        Esegui("INSERT INTO Abbonamenti (IDPacchetto,IDCliente,DataInserimento,Prezzo) VALUES (" & pk & "," & idc & ",'" & Date.Today.ToString("yyyy-MM-dd") & " 00:00:00',50)")
+        Esegui("INSERT INTO StatisticheClienti (IDServito,IDCliente,IDServizio,IDProdotto,IDOperatore,IDPacchetto,Data,QTA,Checkx,IVA,Sconto) VALUES " &
+               "('1','" & idc & "','','P1','1','" & pk & "','" & Date.Today.ToString("yyyy-MM-dd") & " 00:00:00',1,'NO',22,0)")
         Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
         Ui(Sub()
                Dim a = My.Forms.AnagraficaClienti
@@ -384,6 +392,8 @@ Public Class MerceLocaleTest
                a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "D'Angelo").Cells(2)
                a.Button5.PerformClick()
            End Sub)
+        ' The package is partly used (blue), not used up (red).
+        Assert.Equal(Drawing.Color.Blue, Ui(Function() My.Forms.SchedaCliente.DataGridView2.Rows(0).Cells(2).Style.ForeColor))
         Messaggi()
         ' An apostrophe as the 250th character of a note: the note is cut into 250-character parts.
         Ui(Sub()

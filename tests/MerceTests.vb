@@ -633,6 +633,37 @@ Public Class MerceTest
         Assert.Contains(PENNA, Ui(Function() My.Forms.zCarrello.DataGridView2.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(2).Value)).ToArray()))
     End Sub
 
+    <Fact>
+    Public Sub zSchedaCliente_PacchettoColCliente()
+        ModoServer()
+        ' A package of two services S1 and one product P1, whose product is used up and services not.
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita) VALUES ('','Abbonata','Ada','1980-03-05')")
+        Dim idc = Server("SELECT MAX(ID) FROM Anagrafica").ToString()
+        Dim idd = Server("SELECT MIN(ID) FROM Dipendenti").ToString()
+        Server("INSERT INTO Pacchetti (Codice,Descrizione,Tipo,Durata,IDServizio1,NumeroS1,IDServizio2,NumeroS2,IDServizio3,NumeroS3,IDServizio4,NumeroS4,IDServizio5,NumeroS5," &
+               "IDProdotto1,NumeroP1,IDProdotto2,NumeroP2,IDProdotto3,NumeroP3,IDProdotto4,NumeroP4,IDProdotto5,NumeroP5,Modo,Prezzo,Sconto) VALUES " &
+               "('PK1','Piega e balsamo','QUANTITA',12,'S1',2,'',0,'',0,'',0,'',0,'P1',1,'',0,'',0,'',0,'',0,'',50,0)")
+        Dim pk = Server("SELECT MAX(ID) FROM Pacchetti").ToString()
+        Server("INSERT INTO Abbonamenti (IDPacchetto,IDCliente,DataInserimento,Prezzo) VALUES (" & pk & "," & idc & ",CURDATE(),50)")
+        Server("INSERT INTO StatisticheClienti (IDServito,IDCliente,IDServizio,IDProdotto,IDOperatore,IDPacchetto,Data,QTA,Checkx,IVA,Sconto) VALUES " &
+               "('1','" & idc & "','','P1','" & idd & "','" & pk & "',CURDATE(),1,'NO',22,0)")
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.zAnagraficaClienti
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Abbonata").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        ' The card opens with the use in its purchases, and the package is partly used (blue), not used up (red).
+        Assert.Equal(1, Ui(Function() My.Forms.zSchedaCliente.DataGridView1.Rows.Count))
+        Assert.Equal(Drawing.Color.Blue, Ui(Function() My.Forms.zSchedaCliente.DataGridView2.Rows(0).Cells(2).Style.ForeColor))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub()
+               My.Forms.zSchedaCliente.Close()
+               My.Forms.zAnagraficaClienti.Close()
+           End Sub)
+    End Sub
+
     ' Loads quantita pieces of a new product at the selling price prezzo, VAT 22, through Prodotti > Carico Prodotti (zCaricoMerce).
     Private Shared Sub zCarica(codbar As String, codint As String, descrizione As String, prezzo As String, quantita As Integer)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
