@@ -69,9 +69,10 @@ Partial Public Class Vendita
             CALCOLASTATICOSTORNO()
         End If
 
-        ' CLIENTE is indexed by the ComboBox3 position. With no selection the index is -1, which
-        ' raises an error after the movement is already inserted.
-        Dim IDCLI As Integer = CLIENTE(ComboBox3.SelectedIndex)
+        ' CLIENTE is indexed by the ComboBox3 position. With no customer chosen (none in the
+        ' register) the sale has no customer statistic, and IDCLI 0 matches none below.
+        Dim IDCLI As Integer = 0
+        If ComboBox3.SelectedIndex >= 0 Then IDCLI = CLIENTE(ComboBox3.SelectedIndex)
 
         'controllo se mancava lo storico dati del cliente lo ri-inserisco
         If objConnection.State = ConnectionState.Closed Then
@@ -79,8 +80,8 @@ Partial Public Class Vendita
         End If
 
         ' MAX(ID) picks the most recent matching statistic. When several identical sales exist,
-        ' only that one is removed. With no match the result is NULL, the Integer assignment fails
-        ' and control goes to Canceled.
+        ' only that one is removed. With no match the result is NULL, IDStatCli stays 0 and the
+        ' DELETE below removes nothing.
         strSQL = "SELECT MAX(ID) FROM StatCli WHERE Descrizione=? AND "
         strSQL &= "Qta=? AND IDCliente=" & IDCLI & " AND "
         strSQL &= "CodBar=? AND "
@@ -94,7 +95,7 @@ Partial Public Class Vendita
         olecmd.Parameters.AddWithValue("?", Convert.ToString(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(10).Value))
         oleDatareader = olecmd.ExecuteReader()
         oleDatareader.Read()
-        IDStatCli = oleDatareader(0)
+        If Not IsDBNull(oleDatareader(0)) Then IDStatCli = oleDatareader(0)
         oleDatareader.Close()
 
         ' This deletes a single row, chosen by the ID found above.

@@ -370,6 +370,41 @@ Public Class MerceTest
         Ui(Sub() My.Forms.Vendita.TextBox1.Text = QUADERNO)
         Assert.Equal(CStr(giacenza - 3), Ui(Function() My.Forms.Vendita.TextBox14.Text))
         Assert.Equal(1, Ui(Function() My.Forms.Vendita.DataGridView1.Rows.Count))
+        ' With no customer in the register a sale goes to no customer's statistics; its reversal
+        ' (right click on the row, Yes) puts the pieces back once and takes the row off the list.
+        Esegui("CREATE TABLE AnagraficaDaParte AS SELECT * FROM Anagrafica")
+        Esegui("DELETE FROM Anagrafica")
+        Try
+            Ui(Sub() My.Forms.Vendita.Close())
+            Ui(Sub() My.Forms.Principale.ToolStripMenuItem11.PerformClick())
+            Ui(Sub() My.Forms.Vendita.TextBox1.Text = QUADERNO)
+            Messaggi()
+            Ui(Sub()
+                   Dim f = My.Forms.Vendita
+                   f.TextBox13.Text = "2"
+                   f.Button1.PerformClick()
+               End Sub)
+            Assert.Contains("La merce è stata Venduta (vendita non inserita nelle statistiche clienti)", Messaggi())
+            Dim carichi = Function() Valore("SELECT count(*) FROM Movimenti m JOIN Merce g ON g.ID=m.Merce WHERE g.CODBAR='" & QUADERNO & "' AND m.Tipologia='CARICO'")
+            Dim prima2 = carichi()
+            Risposte(MsgBoxResult.Yes)
+            Ui(Sub()
+                   Dim f = My.Forms.Vendita
+                   f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(1)
+                   f.GetType().GetMethod("DataGridView1_MouseDown1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                       Invoke(f, {f.DataGridView1, New MouseEventArgs(MouseButtons.Right, 1, 10, 10, 0)})
+               End Sub)
+            Dim m = Messaggi()
+            Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+            Assert.Contains("Merce Stornata.", m)
+            Assert.Equal(0, Ui(Function() My.Forms.Vendita.DataGridView1.Rows.Count))
+            Assert.Equal(CLng(prima2) + 1, CLng(carichi()))
+            Assert.Equal(statico - 3, Valore("SELECT CampoN1 FROM Table20 WHERE CampoA1='" & QUADERNO & "'"))
+        Finally
+            Esegui("INSERT INTO Anagrafica SELECT * FROM AnagraficaDaParte")
+            Esegui("DROP TABLE AnagraficaDaParte")
+            Ui(Sub() My.Forms.Vendita.Close())
+        End Try
     End Sub
 
     <Fact>
