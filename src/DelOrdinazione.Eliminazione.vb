@@ -30,30 +30,32 @@ Partial Public Class DelOrdinazione
             If MsgBox("Eliminare la riga selezionata? " & Chr(13) & Chr(10) & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Dim numriga As Integer = 0
                 Dim iva As Integer
-                ' The VAT label picks the DataGridView2 row: Esente is row 0, 4 is row 1, 10 is
-                ' row 2 and 20 is row 3. Any other label leaves numriga at 0.
-                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
-                    Case "Esente"
+                ' The line's VAT rate (cell 6) picks the DataGridView2 row: Esente or FIVA1 is row
+                ' 0, FIVA2 row 1, FIVA3 row 2 and FIVA4 row 3, as when the line was added. Any other
+                ' rate leaves numriga at 0.
+                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+                    Case "Esente", CStr(FIVA1)
                         numriga = 0
-                        iva = 0
-                    Case "4"
+                        iva = FIVA1
+                    Case CStr(FIVA2)
                         numriga = 1
-                        iva = 4
-                    Case "10"
+                        iva = FIVA2
+                    Case CStr(FIVA3)
                         numriga = 2
-                        iva = 10
-                    Case "20"
+                        iva = FIVA3
+                    Case CStr(FIVA4)
                         numriga = 3
-                        iva = 20
+                        iva = FIVA4
                 End Select
                 ' The subtractions must run before RemoveAt, because they read the values through
-                ' CurrentRow. For example, a line with cell 6 = 10,00 and cell 7 = 2,20 lowers its
-                ' band's columns 2 and 3 and the grand totals by those amounts.
-                DataGridView2.Rows(numriga).Cells(0).Value = DataGridView2.Rows(numriga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(numriga).Cells(2).Value = DataGridView2.Rows(numriga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(numriga).Cells(3).Value = DataGridView2.Rows(numriga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' CurrentRow. For example, a line with cell 7 = 10,00 and cell 8 = 99,00 lowers its
+                ' band's columns 2 and 3 and the grand totals by those amounts, and its gross (cell
+                ' 5) comes off the band's column 0.
+                DataGridView2.Rows(numriga).Cells(0).Value = DataGridView2.Rows(numriga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(numriga).Cells(2).Value = DataGridView2.Rows(numriga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(numriga).Cells(3).Value = DataGridView2.Rows(numriga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
                 ' Once the last line is gone, all totals are reset to the literal "0,00" rather
                 ' than left as the result of repeated subtraction. Button6 is disabled, so an

@@ -29,8 +29,8 @@ Partial Public Class DelOrdinazione
     Friend WithEvents Button3 As System.Windows.Forms.Button
 
     ''' <summary>
-    ''' Typing is blocked so the VAT rate can only be a list entry. aggiornatotali and inserisciriga
-    ''' only recognise the exact texts "Esente", "4", "10" and "20".
+    ''' Typing is blocked so the VAT rate can only be a list entry, one of the form's rates FIVA1 to
+    ''' FIVA4 that aggiornatotali and inserisciriga recognise.
     ''' </summary>
     Private Sub ComboBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox3.KeyPress
         'Disabilita la digitazione nella textbox
@@ -407,21 +407,22 @@ ErrorHandler:
     Private Sub aggiornatotali()
         Dim RIGA As Integer
         Dim IVA As Integer = 0
-        ' The rows map as Esente→0, 4→1, 10→2, 20→3. Any other text leaves RIGA at 0, so the line
-        ' is added to the exempt row.
+        ' The rows map as Esente or FIVA1→0, FIVA2→1, FIVA3→2, FIVA4→3 (the form's rates, as the
+        ' load and the print use them). Any other text leaves RIGA at 0, so the line is added to
+        ' the first row.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 RIGA = 0
-                IVA = 0
-            Case "4"
+                IVA = FIVA1
+            Case CStr(FIVA2)
                 RIGA = 1
-                IVA = 4
-            Case "10"
+                IVA = FIVA2
+            Case CStr(FIVA3)
                 RIGA = 2
-                IVA = 10
-            Case "20"
+                IVA = FIVA3
+            Case CStr(FIVA4)
                 RIGA = 3
-                IVA = 20
+                IVA = FIVA4
         End Select
 
         ' Row totals are cell 0 += gross (cell 5), cell 2 += discount (cell 7) and cell 3 +=
@@ -465,7 +466,7 @@ ErrorHandler:
             ARTIVA = 1
             ComboBox6.Enabled = False
         End If
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+        If ComboBox3.Text <> "Esente" Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
         If UBound(Split(TextBox14.Text, ",")) = 1 Then

@@ -19,30 +19,32 @@ Partial Public Class zDelOrdinazione
                 Dim contasorter As Integer = 0
                 Dim aliquota As Integer
                 Dim contatore As Integer = 0
-                ' The rate label picks the summary row: Esente to 0, 4 to 1, 10 to 2, 20 to 3. Any
-                ' other label leaves contasorter at 0, so the amounts come off the Esente row.
-                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
-                    Case "Esente"
+                ' The line's rate (cell 6) picks the summary row: Esente or FIVA1 to 0, FIVA2 to 1,
+                ' FIVA3 to 2, FIVA4 to 3, as when the line was added. Any other rate leaves
+                ' contasorter at 0, so the amounts come off the first row.
+                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+                    Case "Esente", CStr(FIVA1)
                         contasorter = 0
-                        aliquota = 0
-                    Case "4"
+                        aliquota = FIVA1
+                    Case CStr(FIVA2)
                         contasorter = 1
-                        aliquota = 4
-                    Case "10"
+                        aliquota = FIVA2
+                    Case CStr(FIVA3)
                         contasorter = 2
-                        aliquota = 10
-                    Case "20"
+                        aliquota = FIVA3
+                    Case CStr(FIVA4)
                         contasorter = 3
-                        aliquota = 20
+                        aliquota = FIVA4
                 End Select
                 ' The cells are late-bound Objects, so text such as "0,00" is converted with the
-                ' current culture before subtracting. For example, a 10 row holding 100,00 minus a
-                ' line of 30,00 leaves 70,00.
-                DataGridView2.Rows(contasorter).Cells(0).Value = DataGridView2.Rows(contasorter).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(contasorter).Cells(2).Value = DataGridView2.Rows(contasorter).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(contasorter).Cells(3).Value = DataGridView2.Rows(contasorter).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' current culture before subtracting. Gross (cell 5), discount (cell 7) and total
+                ' with VAT (cell 8) come off the row's columns 0, 2 and 3; for example, a 10 row
+                ' holding 100,00 minus a line of 30,00 leaves 70,00.
+                DataGridView2.Rows(contasorter).Cells(0).Value = DataGridView2.Rows(contasorter).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(contasorter).Cells(2).Value = DataGridView2.Rows(contasorter).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(contasorter).Cells(3).Value = DataGridView2.Rows(contasorter).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
                 ' Once the last line is gone, the four summary rows and the totals are set back to
                 ' "0,00" rather than left to the subtractions. The delete-order button is turned

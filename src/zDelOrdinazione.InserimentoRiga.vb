@@ -382,25 +382,26 @@ errore:
 
     ''' <summary>
     ''' Adds only the last grid row to the running totals, so it must run once per added line and
-    ''' after inserisciriga. The rate picks the summary row: Esente 0, 4 is 1, 10 is 2, 20 is 3. Any
-    ''' other text falls into row 0.
+    ''' after inserisciriga. The rate picks the summary row: Esente or FIVA1 is 0, FIVA2 is 1, FIVA3
+    ''' is 2, FIVA4 is 3 (the form's rates, as the load and the print use them). Any other text falls
+    ''' into row 0.
     ''' </summary>
     Private Sub aggiornatotali()
         Dim ordinata As Integer
         Dim Iva As Integer = 0
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 Iva = 0
-                ordinata = 0
-            Case "4"
+                ordinata = FIVA1
+            Case CStr(FIVA2)
                 Iva = 1
-                ordinata = 4
-            Case "10"
+                ordinata = FIVA2
+            Case CStr(FIVA3)
                 Iva = 2
-                ordinata = 10
-            Case "20"
+                ordinata = FIVA3
+            Case CStr(FIVA4)
                 Iva = 3
-                ordinata = 20
+                ordinata = FIVA4
         End Select
 
 
@@ -444,7 +445,7 @@ errore:
             ComboBox6.Enabled = False
 
         End If
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+        If ComboBox3.Text <> "Esente" Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
 

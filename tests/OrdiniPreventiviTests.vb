@@ -70,6 +70,23 @@ Public Class OrdiniPreventiviTest
             Invoke(f, {g, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
     End Sub
 
+    ' In a Cancella form with order or quote 1 shown: a line of 2 x 10,00 at 22% is added, then line
+    ' riga is taken off by a right click, answered Yes. Gives the new line's total, the 22% row's
+    ' total after the addition, then the 10% row's total and the document's total after the removal.
+    Private Shared Function RigaAl22ERigaTolta(f As Form, riga As Integer) As Double()
+        Dim g = DirectCast(C(f, "DataGridView1"), DataGridView)
+        Dim iva = DirectCast(C(f, "DataGridView2"), DataGridView)
+        RigaDocumento(f, "pz", "2", "Tasselli", "10", "22", "0")
+        Dim r As New List(Of Double) From {CDbl(g.Rows(g.Rows.Count - 1).Cells(8).Value), CDbl(iva.Rows(3).Cells(3).Value)}
+        g.CurrentCell = g.Rows(riga).Cells(0)
+        Risposte(MsgBoxResult.Yes)
+        f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        r.Add(CDbl(iva.Rows(2).Cells(3).Value))
+        r.Add(CDbl(DirectCast(C(f, "DataGridView3"), DataGridView).Rows(0).Cells(1).Value))
+        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
+    End Function
+
     ' Order 1 of Bianchi, confirmed: 100 screws at 0,50 + VAT 22% and 2 drills at 50,00 + VAT 10%
     ' with 10,00 off, saved through Nuova Ordinazione.
     Private Shared Sub NuovaOrdinazione()
@@ -190,6 +207,29 @@ Public Class OrdiniPreventiviTest
         Assert.Equal(0L, Valore("SELECT count(*) FROM ContenutoOrdinazione WHERE Fattura=" & id))
         Assert.Equal(0L, Valore("SELECT count(*) FROM Table01 WHERE CampoA3='" & id & "'"))
         Ui(Sub() My.Forms.DelOrdinazione.Close())
+    End Sub
+
+    ' Cancella Ordinazione: a line added at 22% gets its VAT and counts in the 22% row beside the
+    ' screws' 61,00; taking the drills off takes their 99,00 off the 10% row and the total.
+    <Fact>
+    Public Sub DelOrdinazione_RigaAl22ERigaTolta_Totali()
+        Pronto()
+        DatiLocali()
+        NuovaOrdinazione()
+        Ui(Sub() My.Forms.InsOrdinazione.Button6.PerformClick())
+        Ui(Sub() My.Forms.InsOrdinazione.Close())
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Messaggi()
+        Dim totali = Ui(Function()
+                            Dim f = My.Forms.DelOrdinazione
+                            Voce(f.ComboBox1, Date.Today.Year)
+                            Voce(f.ComboBox9, Date.Today.Month)
+                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            f.Close()
+                            Return t
+                        End Function)
+        Assert.Equal({24.4, 85.4, 0.0, 85.4}, totali)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
     ' The line entry of Cancella Ordinazione: a discount up to price x quantity is allowed whichever
@@ -526,6 +566,35 @@ Public Class OrdiniPreventiviTest
                Assert.Equal(totale, CStr(f.DataGridView3.Rows(0).Cells(1).Value))
                f.Close()
            End Sub)
+    End Sub
+
+    ' zDelOrdinazione: choosing the month shows its first order; a supplier picked in the list is
+    ' the one whose card is loaded; a line at 22% and a line taken off keep the totals right.
+    <Fact>
+    Public Sub zDelOrdinazione_IlMeseMostraLaPrima_FornitoreScelto_RigaAl22ERigaTolta()
+        ModoServer()
+        OrdinazioneServer()
+        Dim verdi = CStr(Server("SELECT ID FROM Fornitori WHERE Cognome='Verdi'"))
+        Dim bianchi = CStr(Server("SELECT ID FROM Fornitori WHERE Cognome='Bianchi'"))
+        Ui(Sub() My.Forms.Principale.CancellaOrdinazioneToolStripMenuItem.PerformClick())
+        Messaggi()
+        Dim totali = Ui(Function()
+                            Dim f = My.Forms.zDelOrdinazione
+                            Voce(f.ComboBox1, Date.Today.Year)
+                            Voce(f.ComboBox9, Date.Today.Month)
+                            Assert.Equal("1", f.ComboBox7.Text)
+                            Assert.Equal({"Vite 10mm", "Trapano"}, Celle(f.DataGridView1, 3))
+                            Assert.Equal("160,00", CStr(f.DataGridView3.Rows(0).Cells(1).Value))
+                            Voce(f.ComboBox8, "Verdi Anna")
+                            Assert.Equal({"Verdi", verdi}, {f.TextBox19.Text, f.TextBox6.Text})
+                            Voce(f.ComboBox8, "Ferramenta Bianchi srl (Bianchi Luca)")
+                            Assert.Equal({"Bianchi", bianchi}, {f.TextBox19.Text, f.TextBox6.Text})
+                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            f.Close()
+                            Return t
+                        End Function)
+        Assert.Equal({24.4, 85.4, 0.0, 85.4}, totali)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
     <Fact>
