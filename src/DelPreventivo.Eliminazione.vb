@@ -34,42 +34,44 @@ Partial Public Class DelPreventivo
                 ''scalo i totali a seconda dell'aliquota iva della riga
                 ''scelgo quale riga devo scalare nei totali
                 RowS = 0
-                ' Only the texts Esente, 4, 10 and 20 are mapped. Any other rate leaves RowS at 0,
-                ' so its amounts come off the first (Esente) totals row.
-                qualiva = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                ' The line's rate (cell 6) is mapped through the form's rates: Esente or FIVA1,
+                ' FIVA2, FIVA3, FIVA4, as when the line was added. Any other rate leaves RowS at 0,
+                ' so its amounts come off the first totals row.
+                qualiva = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
                 ''controllo quale aliquota
                 Select Case qualiva
-                    Case "Esente"
+                    Case "Esente", CStr(FIVA1)
                         ''prima riga esente
                         RowS = 0
-                        quale = 0
-                    Case "4"
+                        quale = FIVA1
+                    Case CStr(FIVA2)
                         ''seconda riga 4%
                         RowS = 1
-                        quale = 4
-                    Case "10"
+                        quale = FIVA2
+                    Case CStr(FIVA3)
                         ''terza riga 10%
                         RowS = 2
-                        quale = 10
-                    Case "20"''evrebbe essere 22%
+                        quale = FIVA3
+                    Case CStr(FIVA4)
                         ''quarta riga 22%
                         RowS = 3
-                        quale = 20
+                        quale = FIVA4
                 End Select
                 ' These subtractions read the row that is still current, so they have to run
-                ' before RemoveAt below. With a rate bucket at 100,00 and a line whose cell 4 is
-                ' 30,00, the bucket becomes 70,00.
-                DataGridView2.Rows(RowS).Cells(0).Value = DataGridView2.Rows(RowS).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(RowS).Cells(2).Value = DataGridView2.Rows(RowS).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(RowS).Cells(3).Value = DataGridView2.Rows(RowS).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' before RemoveAt below. Gross (cell 5), discount (cell 7) and total with VAT (cell
+                ' 8) come off the bucket's columns 0, 2 and 3: with a bucket at 100,00 and a line
+                ' whose cell 5 is 30,00, the bucket becomes 70,00.
+                DataGridView2.Rows(RowS).Cells(0).Value = DataGridView2.Rows(RowS).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(RowS).Cells(2).Value = DataGridView2.Rows(RowS).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(RowS).Cells(3).Value = DataGridView2.Rows(RowS).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
 
                 ''devo vedere se non e' piu presente un aliquota iva
                 If DataGridView1.Rows.Count = 0 Then
-                    ' DataGridView2 must hold exactly four rows, 0 to 3, in the order Esente, 4,
-                    ' 10, 20. Once the last line is gone, the totals are set to "0,00" instead of
+                    ' DataGridView2 must hold exactly four rows, 0 to 3, in the order FIVA1 to
+                    ' FIVA4. Once the last line is gone, the totals are set to "0,00" instead of
                     ' keeping whatever the subtractions left.
                     For tmp As Integer = 0 To 3 Step 1
                         DataGridView2.Rows(tmp).Cells(0).Value = "0,00"

@@ -339,22 +339,22 @@ errhand:
     Private Sub aggiornatotali()
         Dim posizione As Integer
         Dim scelta As Integer = 0
-        ' VAT text picks the DataGridView2 row: Esente 0, 4 row 1, 10 row 2, 20 row 3. Any other
-        ' text leaves scelta at 0, so it adds to the Esente row. DataGridView2 needs at least four
-        ' rows.
+        ' VAT text picks the DataGridView2 row: Esente or FIVA1 row 0, FIVA2 row 1, FIVA3 row 2,
+        ' FIVA4 row 3 (the form's rates, as the load and the print use them). Any other text leaves
+        ' scelta at 0, so it adds to the first row. DataGridView2 needs at least four rows.
         Select Case ComboBox3.Text
-            Case Is = "Esente"
+            Case Is = "Esente", CStr(FIVA1)
                 scelta = 0
-                posizione = 0
-            Case Is = "4"
+                posizione = FIVA1
+            Case Is = CStr(FIVA2)
                 scelta = 1
-                posizione = 4
-            Case Is = "10"
+                posizione = FIVA2
+            Case Is = CStr(FIVA3)
                 scelta = 2
-                posizione = 10
-            Case Is = "20"
+                posizione = FIVA3
+            Case Is = CStr(FIVA4)
                 scelta = 3
-                posizione = 20
+                posizione = FIVA4
         End Select
         DataGridView2.Rows(scelta).Cells(0).Value = (DataGridView2.Rows(scelta).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
         ' Column 7 holds text such as "15,00"; multiplying by 1 turns it into a number, so + adds

@@ -16,37 +16,38 @@ Partial Public Class zDelPreventivo
                 ''''''''controllo aliquota riga selezionata
                 Dim aliquotariga As String
 
-                aliquotariga = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                aliquotariga = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
 
-                ' The rate text picks the summary row: Esente goes to row 0, 4 to row 1, 10 to row
-                ' 2 and 20 to row 3. Any other text leaves riga at 0, so its amounts come off the
-                ' Esente row.
-                If aliquotariga = "Esente" Then
+                ' The line's rate (cell 6) picks the summary row: Esente or FIVA1 goes to row 0,
+                ' FIVA2 to row 1, FIVA3 to row 2 and FIVA4 to row 3, as when the line was added. Any
+                ' other text leaves riga at 0, so its amounts come off the first row.
+                If aliquotariga = "Esente" Or aliquotariga = CStr(FIVA1) Then
                     riga = 0
-                    aliquota = 0
-                ElseIf aliquotariga = "4" Then
+                    aliquota = FIVA1
+                ElseIf aliquotariga = CStr(FIVA2) Then
                     riga = 1
-                    aliquota = 4
-                ElseIf aliquotariga = "10" Then
+                    aliquota = FIVA2
+                ElseIf aliquotariga = CStr(FIVA3) Then
                     riga = 2
-                    aliquota = 10
-                ElseIf aliquotariga = "20" Then
+                    aliquota = FIVA3
+                ElseIf aliquotariga = CStr(FIVA4) Then
                     riga = 3
-                    aliquota = 20
+                    aliquota = FIVA4
                 End If
 
                 ''''''aggiorniamo la tabella per le varie aliquote (in base al tasto pressato)
-                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
+                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
 
-                ' Columns 6 and 7 of the selected line come off columns 2 and 3 of the matching
-                ' rate row, and also off the two overall totals in DataGridView3.
-                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' Columns 7 (discount) and 8 (total with VAT) of the selected line come off columns
+                ' 2 and 3 of the matching rate row, and also off the two overall totals in
+                ' DataGridView3.
+                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
                 '''''''aggiorno la tabella riepilogo delle imposte
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
 
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
 
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)

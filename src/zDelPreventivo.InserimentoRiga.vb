@@ -444,23 +444,24 @@ MsgErr:
         Dim rigaiva As Integer = 0
         Select Case ComboBox3.Text
 
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 rigaiva = 0
-                iva = 0
-            Case "4"
+                iva = FIVA1
+            Case CStr(FIVA2)
                 rigaiva = 1
-                iva = 4
-            Case "10"
+                iva = FIVA2
+            Case CStr(FIVA3)
                 rigaiva = 2
-                iva = 10
-            Case "20"
+                iva = FIVA3
+            Case CStr(FIVA4)
                 rigaiva = 3
-                iva = 20
+                iva = FIVA4
 
         End Select
 
-        ' These are running totals per VAT rate in DataGridView2: row 0 is Esente, row 1 is 4, row
-        ' 2 is 10 and row 3 is 20, and any other rate text falls back to row 0. Column 0 sums
+        ' These are running totals per VAT rate in DataGridView2: row 0 is Esente or FIVA1, row 1
+        ' FIVA2, row 2 FIVA3 and row 3 FIVA4 (the form's rates, as the load and the print use
+        ' them), and any other rate text falls back to row 0. Column 0 sums
         ' quantity times price, column 2 sums column 7 of the lines, and column 3 sums the
         ' VAT-inclusive line totals. All four rows must already exist.
         DataGridView2.Rows(rigaiva).Cells(0).Value = (DataGridView2.Rows(rigaiva).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1

@@ -408,6 +408,27 @@ Public Class OrdiniPreventiviTest
         Ui(Sub() My.Forms.DelPreventivo.Close())
     End Sub
 
+    ' Cancella Preventivo: a line added at 22% counts in the 22% row beside the screws' 6,10; taking
+    ' the drill off takes its 93,39 off the 10% row and the total.
+    <Fact>
+    Public Sub DelPreventivo_RigaAl22ERigaTolta_Totali()
+        Pronto()
+        DatiLocali()
+        PreventivoLocale()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
+        Messaggi()
+        Dim totali = Ui(Function()
+                            Dim f = My.Forms.DelPreventivo
+                            Voce(f.ComboBox1, Date.Today.Year)
+                            Voce(f.ComboBox9, Date.Today.Month)
+                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            f.Close()
+                            Return t
+                        End Function)
+        Assert.Equal({24.4, 30.5, 0.0, 30.5}, totali)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
     ' Cancella Preventivo: a line with 0,50 off keeps the discount off the whole line, a quote
     ' without lines opens empty, and a line typed with the VAT rate chosen last can be added.
     <Fact>
@@ -660,6 +681,39 @@ Public Class OrdiniPreventiviTest
         Assert.Equal({"35,99", "0"}, stato)
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Ui(Sub() My.Forms.zDelPreventivo.Close())
+    End Sub
+
+    ' zDelPreventivo: a customer picked in the list is the one whose card is loaded; a line at 22%
+    ' and a line taken off keep the totals right.
+    <Fact>
+    Public Sub zDelPreventivo_ClienteScelto_RigaAl22ERigaTolta()
+        ModoServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Verdi','Luca','Roma')")
+        Dim oggi = Date.Today
+        Server("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id = CLng(Server("SELECT ID FROM Preventivi WHERE Numero=1"))
+        Server("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Intestazione) VALUES (" & id & ",'Bar Centrale snc','Gialli','Marco','Asti','R')")
+        Server("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES " &
+               "(" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'VITE10',0.5),(" & id & ",'Trapano','pz',1,89.9,0.1,5,'TRAP01',89.9)")
+        Dim verdi = CStr(Server("SELECT ID FROM Anagrafica WHERE Cognome='Verdi'"))
+        Dim gialli = CStr(Server("SELECT ID FROM Anagrafica WHERE Cognome='Gialli'"))
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem25.PerformClick())
+        Messaggi()
+        Dim totali = Ui(Function()
+                            Dim f = My.Forms.zDelPreventivo
+                            Voce(f.ComboBox1, Date.Today.Year)
+                            Voce(f.ComboBox9, Date.Today.Month)
+                            Voce(f.ComboBox8, "Verdi Luca")
+                            Assert.Equal({"Verdi", verdi}, {f.TextBox19.Text, f.TextBox6.Text})
+                            Voce(f.ComboBox8, "Bar Centrale snc (Gialli Marco)")
+                            Assert.Equal({"Gialli", gialli}, {f.TextBox19.Text, f.TextBox6.Text})
+                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            f.Close()
+                            Return t
+                        End Function)
+        Assert.Equal({24.4, 30.5, 0.0, 30.5}, totali)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
     <Fact>
