@@ -500,6 +500,27 @@ Public Class RicevuteDDTTest
         Assert.Equal("Ricevuto", Ui(Function() My.Forms.DelRicevutaFiscale.TextBox19.Text))
     End Sub
 
+    ' zDelRicevutaFiscale: the month's first receipt opens with its customer; another customer picked
+    ' in the list is the one loaded, with its own ID.
+    <Fact>
+    Public Sub zCancellaRicevuta_ClienteSceltoNellaLista()
+        ModoServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Bianchi','Anna','Roma'),('','Verdi','Luca','Pavia')")
+        Dim oggi = Date.Today
+        Server("INSERT INTO RicevuteFiscali (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'')")
+        Dim id = Server("SELECT max(ID) FROM RicevuteFiscali")
+        Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Bianchi','Anna','','','','Roma','','','','','CN')")
+        Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
+        Messaggi()
+        Ui(Sub() Scegli(My.Forms.zDelRicevutaFiscale, 1))
+        Assert.Equal("Bianchi", Ui(Function() My.Forms.zDelRicevutaFiscale.TextBox19.Text))
+        Ui(Sub() Voce(My.Forms.zDelRicevutaFiscale.ComboBox8, "Verdi Luca"))
+        Assert.Equal({"Verdi", "Pavia", CStr(Server("SELECT ID FROM Anagrafica WHERE Cognome='Verdi'"))}, Ui(Function() {My.Forms.zDelRicevutaFiscale.TextBox19.Text, My.Forms.zDelRicevutaFiscale.TextBox3.Text, My.Forms.zDelRicevutaFiscale.TextBox6.Text}))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
     ' Inserisci Riga with a discount that cannot be read (",") keeps no half-filled line and totals
     ' nothing; a receipt to a company name typed by hand, with no heading choice shown, is saved
     ' with the company heading (R).
