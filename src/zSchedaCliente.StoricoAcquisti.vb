@@ -310,7 +310,13 @@ Partial Public Class zSchedaCliente
                 If Integer.TryParse(objReader(3).ToString, numeroselezionato) Then
                     stringaMySql_5 = "SELECT Descrizione,Prezzo FROM ServiziOLD WHERE ID=" & objReader(3) & ""
                     Dim objCommand_5 As MySqlCommand = New MySqlCommand(stringaMySql_5, objConnection)
-                    Dim objReader_5 As MySqlDataReader = objCommand_5.ExecuteReader()
+                    ' Read into a table too, so that the counts and package lookups below can use
+                    ' the same connection.
+                    Dim src_5 As MySqlDataReader = objCommand_5.ExecuteReader()
+                    Dim tab_5 As New DataTable
+                    tab_5.Load(src_5)
+                    src_5.Close()
+                    Dim objReader_5 As DataTableReader = tab_5.CreateDataReader
                     objReader_5.Read()
                     ' inizio codice aggiunta per vedere se servizio cancellato 
                     If objReader(6).ToString = "" Then
@@ -375,7 +381,11 @@ Partial Public Class zSchedaCliente
                 If Integer.TryParse(objReader(4).ToString, numeroselezionato) Then
                     stringaMySql_5 = "SELECT CampoA3,CampoV2 FROM Table20 WHERE Codice='" & objReader(4).ToString & "'"
                     Dim objCommand_5 As MySqlCommand = New MySqlCommand(stringaMySql_5, objConnection)
-                    Dim objReader_5 As MySqlDataReader = objCommand_5.ExecuteReader()
+                    Dim src_5 As MySqlDataReader = objCommand_5.ExecuteReader()
+                    Dim tab_5 As New DataTable
+                    tab_5.Load(src_5)
+                    src_5.Close()
+                    Dim objReader_5 As DataTableReader = tab_5.CreateDataReader
                     objReader_5.Read()
                     If objReader(6).ToString = "" Then
                         DataGridView1.Item(1, I).Value = objReader_5(0).ToString

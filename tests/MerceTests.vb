@@ -699,6 +699,39 @@ Public Class MerceTest
            End Sub)
     End Sub
 
+    <Fact>
+    Public Sub zSchedaCliente_AcquistiDiServiziEProdotti()
+        ModoServer()
+        ' A service bought alone, the same service and a product bought with a 10% discount package.
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,DataNascita) VALUES ('','Servita','Sara','1982-04-06')")
+        Dim idc = Server("SELECT MAX(ID) FROM Anagrafica").ToString()
+        Dim idd = Server("SELECT MIN(ID) FROM Dipendenti").ToString()
+        Server("INSERT INTO ServiziOLD (Codice,Descrizione,Prezzo) VALUES ('T1','Taglio',20)")
+        Dim ids = Server("SELECT MAX(ID) FROM ServiziOLD").ToString()
+        Server("INSERT INTO Table20 (CODICE,CampoA3,CampoV2) VALUES ('7','Shampoo','8')")
+        Server("INSERT INTO Pacchetti (Codice,Descrizione,Tipo,Durata,Modo,Prezzo,Sconto) VALUES ('PK2','Fedeltà','QUANTITA',12,'SCONTO',0,10)")
+        Dim pk = Server("SELECT MAX(ID) FROM Pacchetti").ToString()
+        Server("INSERT INTO StatisticheClienti (IDServito,IDCliente,IDServizio,IDProdotto,IDOperatore,IDPacchetto,Data,QTA,Checkx,IVA,Sconto) VALUES " &
+               "('1','" & idc & "','" & ids & "','','" & idd & "','',CURDATE(),2,'NO',22,0)," &
+               "('1','" & idc & "','" & ids & "','','" & idd & "','" & pk & "',CURDATE(),1,'NO',22,0)," &
+               "('1','" & idc & "','','7','" & idd & "','" & pk & "',CURDATE(),1,'NO',22,0)")
+        Messaggi()
+        Ui(Sub() My.Forms.Principale.ClientiToolStripMenuItem1.PerformClick())
+        Ui(Sub()
+               Dim a = My.Forms.zAnagraficaClienti
+               a.DataGridView1.CurrentCell = a.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(2).Value) = "Servita").Cells(2)
+               a.Button5.PerformClick()
+           End Sub)
+        ' Each purchase shows its name and price: 2 x 20, 20 less 10%, 8 less 10%.
+        Assert.Equal({"Shampoo 7.2", "Taglio 18", "Taglio 40"}, Ui(Function() My.Forms.zSchedaCliente.DataGridView1.Rows.Cast(Of DataGridViewRow)().
+                         Select(Function(r) r.Cells(1).Value & " " & CDbl(r.Cells(5).Value).ToString(Globalization.CultureInfo.InvariantCulture)).OrderBy(Function(x) x).ToArray()))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub()
+               My.Forms.zSchedaCliente.Close()
+               My.Forms.zAnagraficaClienti.Close()
+           End Sub)
+    End Sub
+
     ' Loads quantita pieces of a new product at the selling price prezzo, VAT 22, through Prodotti > Carico Prodotti (zCaricoMerce).
     Private Shared Sub zCarica(codbar As String, codint As String, descrizione As String, prezzo As String, quantita As Integer)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem21.PerformClick())
