@@ -197,7 +197,16 @@ Public Class ServerTest
     <Fact>
     Public Sub zContratti_DueContratti()
         ModoServer()
+        ' The customer's quote and invoice, found by tax code, fill their grids.
+        Server("UPDATE Anagrafica SET CodiceFiscale='NREUGO80E04A944X'")
+        Server("INSERT INTO Preventivi (ID,Numero,Giorno,Mese,Anno) VALUES (7,3,5,6,2026)")
+        Server("INSERT INTO ClientePreventivo (Fattura,CF) VALUES (7,'NREUGO80E04A944X')")
+        Server("INSERT INTO Fatture (ID,Numero,Giorno,Mese,Anno) VALUES (9,4,6,6,2026)")
+        Server("INSERT INTO ClienteFattura (Fattura,CF) VALUES (9,'NREUGO80E04A944X')")
         Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(x) x.StartsWith("Unexpected error"))
+        Assert.Equal({"7 3 5/6/2026", "9 4 6/6/2026"}, Ui(Function() {My.Forms.zContratti.DataGridView4, My.Forms.zContratti.DataGridView5}.
+                         Select(Function(g) g.Rows(0).Cells(0).Value & " " & g.Rows(0).Cells(1).Value & " " & g.Rows(0).Cells(2).Value).ToArray()))
         Ui(Sub()
                Dim f = My.Forms.zContratti
                f.TextBox2.Text = "Assistenza annuale"
