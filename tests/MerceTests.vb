@@ -850,6 +850,26 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub zSpostaMerce_TabellaDue_CercaPerCodiceABarre()
+        ModoServer()
+        Server("INSERT INTO Table19 (CODICE) VALUES ('2.0')")
+        Const RIGA = "8001234568153"
+        zCarica(RIGA, "RIG1", "Riga 50 cm", "2,00", 7)
+        ' With the stock table the search by barcode lists the good (its Merce ID) with its stock.
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem32.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zSpostaMerce
+               f.ComboBox1.SelectedIndex = 0
+               f.RadioButton2.Checked = True
+               f.TextBox1.Text = RIGA
+               f.Button2.PerformClick()
+           End Sub)
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal({Server("SELECT ID FROM Merce WHERE CODBAR='" & RIGA & "'").ToString(), "7"},
+                     Ui(Function() {CStr(My.Forms.zSpostaMerce.DataGridView1.Rows(0).Cells(0).Value), CStr(My.Forms.zSpostaMerce.DataGridView1.Rows(0).Cells(1).Value)}))
+    End Sub
+
+    <Fact>
     Public Sub zCaricoMerceConFattura_DueRighe_PrezzoEIvaInFattura()
         ' A new server without ModoServer's pen: its hand-written Materiale row has the empty external
         ' code that the program never stores, and the form's code list would pick it up.
