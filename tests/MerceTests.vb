@@ -882,6 +882,10 @@ Public Class MerceTest
                My.Forms.zGestMisura.Button3.PerformClick()
            End Sub)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        ' Genera Codice on a server with no 13-digit code of the 100 series gives the first valid EAN-13.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.Button4.PerformClick())
+        Assert.Equal("1000000000009", Ui(Function() My.Forms.zCaricoMerceConFattura.TextBox1.Text))
         For Each p In {({"8001234568078", "Calcolatrice", "25,50", "3"}), ({"8001234568085", "Cucitrice", "7,25", "2"})}
             ' No goods type: the form asks whether to load all the same.
             Risposte(MsgBoxResult.Yes)
@@ -1133,6 +1137,41 @@ Public Class MerceTest
            End Sub)
         Assert.Equal(23.91, Ui(Function() CDbl(My.Forms.CaricoMerceConFattura.DataGridView1.Rows(0).Cells(8).Value)))
         Ui(Sub() My.Forms.CaricoMerceConFattura.Close())
+    End Sub
+
+    <Fact>
+    Public Sub zCaricoMerceConFattura_ScontoSottoUnEuro_RigaScontataUnaVolta()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem27.PerformClick())
+        ' No goods type: the form asks whether to load all the same.
+        Risposte(MsgBoxResult.Yes)
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               f.TextBox1.Text = "8001234569051"
+               f.TextBox3.Text = "Goniometro"
+               f.TextBox4.Text = "10,00"
+               f.TextBox9.Text = "20,00"
+               f.ComboBox8.SelectedItem = "22"
+               f.TextBox13.Text = "2"
+               f.Button1.PerformClick()
+               f.ComboBox6.SelectedItem = "22"
+               f.TextBox28.Text = "0,50"
+               f.Button7.PerformClick()
+           End Sub)
+        Messaggi()
+        ' (2 x 10 - 0,50) + 22% = 23,79; then the row modified with 0,40: (20 - 0,40) + 22% = 23,91.
+        Assert.Equal(23.79, Ui(Function() CDbl(My.Forms.zCaricoMerceConFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        Ui(Sub()
+               Dim f = My.Forms.zCaricoMerceConFattura
+               Clic(f, f.DataGridView1, 0)
+               f.TextBox28.Text = "0,40"
+               f.Button10.PerformClick()
+           End Sub)
+        Assert.Equal(23.91, Ui(Function() CDbl(My.Forms.zCaricoMerceConFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zCaricoMerceConFattura.Close())
     End Sub
 
     <Fact>
