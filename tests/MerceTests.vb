@@ -522,6 +522,26 @@ Public Class MerceTest
     End Sub
 
     <Fact>
+    Public Sub zNoleggio_FiltroPerUnProdottoMaiNoleggiato()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO NoleggioPunti (Denominazione,Telefono,Indirizzo) VALUES ('Punto Centro','051111','Via Roma 1')")
+        Server("INSERT INTO NoleggioProdotti (Identificativo,Targa,Modello,NSerie,Colore,Descrizione,Immagine,IDPunto) SELECT 'BICI01','','','','','Bicicletta','',ID FROM NoleggioPunti")
+        Ui(Sub() My.Forms.Principale.GestioneNoleggioToolStripMenuItem.PerformClick())
+        Messaggi()
+        ' Filtered by a product never rented, the list is empty and nothing fails.
+        Assert.Equal(0, Ui(Function()
+                               Dim f = My.Forms.zNoleggio
+                               f.CheckBox2.Checked = True
+                               f.ComboBox2.SelectedIndex = 0
+                               f.Button3.PerformClick()
+                               Return f.DataGridView3.Rows.Count
+                           End Function))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() My.Forms.zNoleggio.Close())
+    End Sub
+
+    <Fact>
     Public Sub Contratti_TipologiaDiContratto()
         Pronto()
         Ui(Sub() My.Forms.Principale.ContrattiToolStripMenuItem.PerformClick())
