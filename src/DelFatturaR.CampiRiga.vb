@@ -352,9 +352,10 @@ Err_Handler:
         End If
 
         ' aggiornatotali reads the last grid row, so inserisciriga must run first. If
-        ' inserisciriga stops partway, the partly filled row still goes into the totals.
+        ' inserisciriga stops partway, it takes the row out again and nothing is totalled.
+        Dim righe As Integer = DataGridView1.Rows.Count
         inserisciriga()
-        aggiornatotali()
+        If DataGridView1.Rows.Count > righe Then aggiornatotali()
 
     End Sub
 
@@ -400,6 +401,7 @@ Err_Handler:
     End Sub
     Private Sub inserisciriga()
         On Error GoTo Err_Handler
+        Dim righe As Integer = DataGridView1.Rows.Count
         DataGridView1.Rows.Add(1)
         Dim appoggiostringa
         ' Exactly one comma means the amount already has decimals; otherwise ",00" is appended, so
@@ -445,6 +447,7 @@ Err_Handler:
 Err_Handler:
 
         If Err.Number Then
+            If DataGridView1.Rows.Count > righe Then DataGridView1.Rows.RemoveAt(DataGridView1.Rows.Count - 1)
             MsgBox("Unexpected error" & Str(Err.Number) & " in Form " & Me.Name.ToString & vbCrLf & "Contattare il Fornitore del Software per segnalare l'errore.")
             Call System.IO.File.AppendAllText(Application.StartupPath & "\Error.log", Date.Now.Day.ToString & "/" & Date.Now.Month.ToString & "/" & Date.Now.Year.ToString & " Ora:" & Date.Now.Hour & ":" & Date.Now.Minute & " - Error Number: " & Err.Number & " Line:" & Err.Erl & " in Form " & Me.Name.ToString & " - Descrizione Tecnica: " & Err.Description & vbCrLf)
 

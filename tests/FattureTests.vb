@@ -633,7 +633,16 @@ Public Class FattureTest
         Assert.Equal({"Toner"}, Ui(Function() My.Forms.DelFatturaR.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
         Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.DelFatturaR.TextBox20.Text))
         Assert.Equal(42.7, Ui(Function() Totale(My.Forms.DelFatturaR)))
+        ' An exempt line (rate 0) adds its amount untaxed; a line whose quantity is no number is
+        ' not added, and the totals stay.
         Messaggi()
+        Ui(Sub() RigaDocumento(My.Forms.DelFatturaR, "PZ", "2", "Manuale", "5", "0", "0"))
+        Assert.Empty(Messaggi())
+        Assert.Equal(52.7, Ui(Function() Totale(My.Forms.DelFatturaR)))
+        Ui(Sub() RigaDocumento(My.Forms.DelFatturaR, "PZ", ",", "Penna", "2", "22", "0"))
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(2, Ui(Function() My.Forms.DelFatturaR.DataGridView1.Rows.Count))
+        Assert.Equal(52.7, Ui(Function() Totale(My.Forms.DelFatturaR)))
         Risposte(MsgBoxResult.Yes)
         Ui(Sub() My.Forms.DelFatturaR.Button6.PerformClick())
         Assert.Equal(0L, Valore("SELECT count(*) FROM FattureR WHERE ID=" & id))
