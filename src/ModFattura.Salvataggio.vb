@@ -169,7 +169,7 @@ Partial Public Class ModFattura
         Dim DataIntestazione As OleDbDataAdapter
         DataIntestazione = NFX.ExecuteScalar
 
-        ControlloIncasso = New OleDbCommand("SELECT count(*) FROM Anagrafica WHERE ID=" + CLIENTE(ComboBox8.SelectedIndex).ToString + "", objConnection)
+        ControlloIncasso = New OleDbCommand("SELECT count(*) FROM Anagrafica WHERE ID=" + If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)).ToString + "", objConnection)
         Dim ReaderD As OleDbDataReader
         ReaderD = ControlloIncasso.ExecuteReader()
         ReaderD.Read()

@@ -189,7 +189,7 @@ Partial Public Class zModFattura
         da9 = cmd9.ExecuteScalar()
 
         'CLIENTE
-        CCLIENTE = CLIENTE(ComboBox8.SelectedIndex)
+        CCLIENTE = If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex))
         sql = "SELECT count(*) FROM Anagrafica WHERE ID=" & CCLIENTE & ""
         cmd7 = New MySqlCommand(sql, objConnection)
         dr7 = cmd7.ExecuteReader()

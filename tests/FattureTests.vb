@@ -260,6 +260,23 @@ Public Class FattureTest
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
     End Sub
 
+    ' Modifica Fattura on an invoice whose customer is no longer in the archive: it is saved with
+    ' the customer shown.
+    <Fact>
+    Public Sub ModificaFattura_ClienteNonPiuInArchivio()
+        Pronto()
+        Archivi()
+        Dim id = Fattura(1, "Fatturato", "Terzo", {New Object() {1, "Libro", 10, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Ui(Sub() Scegli(My.Forms.ModFattura, Date.Today.Year, Date.Today.Month, 1))
+        Messaggi()
+        Ui(Sub() My.Forms.ModFattura.Button6.PerformClick())
+        Dim m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura modificata", m)
+        Assert.Equal("Fatturato Terzo Milano", Valore("SELECT Cognome || ' ' || Nome || ' ' || Città FROM ClienteFattura WHERE Fattura=" & id))
+    End Sub
+
     ' Modifica Fattura: a line with a discount below 1, one with a decimal price and no discount,
     ' a discount above the unit price but within price x quantity with the rate chosen last, and
     ' a save that fails on an empty amount box.
@@ -758,6 +775,31 @@ Public Class FattureTest
         Ui(Sub() My.Forms.zModFattura.Button6.PerformClick())
         Assert.Contains("Fattura modificata", Messaggi())
         Assert.Equal(50.0, CDbl(Server("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id)))
+    End Sub
+
+    ' Server mode: an invoice whose customer is no longer in the archive is saved with the
+    ' customer shown.
+    <Fact>
+    Public Sub zModificaFattura_ClienteNonPiuInArchivio()
+        Pronto()
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ',0,'NO')")
+        Dim id = Server("SELECT max(ID) FROM Fatture")
+        Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneFattura (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Terzo','','','','Milano','','','','','CN')")
+        Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Libro','PZ',1,10,0.22,0,'',10)")
+        Server("INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & id & "','')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem13.PerformClick())
+        Ui(Sub() Scegli(My.Forms.zModFattura, oggi.Year, oggi.Month, 1))
+        Messaggi()
+        Ui(Sub() My.Forms.zModFattura.Button6.PerformClick())
+        Dim m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura modificata", m)
+        Assert.Equal("Fatturato Terzo Milano", Server("SELECT concat(Cognome,' ',Nome,' ',Città) FROM ClienteFattura WHERE Fattura=" & id))
+        Assert.Equal(1L, CLng(Server("SELECT count(*) FROM ContenutoFattura WHERE Fattura=" & id)))
     End Sub
 
     ' Lista Fatture: a line of 3 at 10,00 with 22% VAT and a discount of 0,50 totals (30 - 0,50) * 1,22
