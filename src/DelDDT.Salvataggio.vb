@@ -147,14 +147,14 @@ Partial Public Class DelDDT
         '############################################################################
         'CONTROLLA SE IL CLIENTE VIENE MODIFICATO DOPO LA CONVERSIONE DI DDT O RIMANE INVARIATO
         '############################################################################
-        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
         cercacliente = New OleDbCommand(sql, objConnection)
         rdr = cercacliente.ExecuteReader
         rdr.Read()
         ' Customer data is copied from Fornitori only when exactly one record has that ID.
         ' Otherwise a warning is shown and the other branch runs.
         If rdr.Item(0) = 1 Then
-            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             lfornitori = New OleDbCommand(sql, objConnection)
             rddd = lfornitori.ExecuteReader
             rddd.Read()

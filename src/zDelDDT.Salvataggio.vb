@@ -120,7 +120,7 @@ Partial Class zDelDDT
         DataReader12 = objCommand12.ExecuteScalar
 
         'controllo se il CLIENTE è presente nel database
-        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
         objCommand2 = New MySqlCommand(sql, objConnection)
         DataReader4 = objCommand2.ExecuteReader
         DataReader4.Read()
@@ -128,7 +128,7 @@ Partial Class zDelDDT
         DataReader4.Close()
         If presente = 1 Then
 
-            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sql = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             Dim objCommand3 As New MySqlCommand(sql, objConnection)
             Dim DataReader3 As MySqlDataReader
             DataReader3 = objCommand3.ExecuteReader
