@@ -162,9 +162,9 @@ Partial Public Class ModFatturaR
         SD.Parameters.AddWithValue("Reg", Regime)
         SD.Parameters.AddWithValue("Logo", Logo)
         amm = SD.ExecuteScalar
-        ' CLIENTE is indexed by ComboBox8's selected position. With no selection the index is -1
-        ' and the lookup throws.
-        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
+        ' CLIENTE is indexed by ComboBox8's selected position. With no selection no supplier is
+        ' found.
+        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
         cmodRR = New OleDb.OleDbCommand(sql, objConnection)
         penna = cmodRR.ExecuteReader
         penna.Read()

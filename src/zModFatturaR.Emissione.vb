@@ -184,9 +184,9 @@ Partial Public Class zModFatturaR
         comando.Parameters.AddWithValue("@logo", LOGODIT)
         DescrizioneFattura = comando.ExecuteScalar()
 
-        ' The supplier ID comes from CLIENTE at the index selected in ComboBox8. CLIENTE must have
-        ' an entry for that index, or the lookup raises an error.
-        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
+        ' The supplier ID comes from CLIENTE at the index selected in ComboBox8. With no selection
+        ' no supplier is found.
+        sql = "SELECT count(*) FROM Fornitori WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
         comamdoclientetrovato = New MySqlCommand(sql, objConnection)
         readercliente = comamdoclientetrovato.ExecuteReader
         readercliente.Read()

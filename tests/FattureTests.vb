@@ -630,6 +630,40 @@ Public Class FattureTest
         Assert.Equal(192.8, Ui(Function() Totale(My.Forms.ModFatturaR)))
     End Sub
 
+    ' Modifica Fattura Ricevuta on an invoice whose supplier is no longer in the archive, local and
+    ' on the server: it is saved with the supplier shown.
+    <Fact>
+    Public Sub ModificaFatturaRicevuta_FornitoreNonPiuInArchivio()
+        Pronto()
+        Archivi()
+        Dim id = FatturaR(1, "779", {New Object() {1, "Sedia", 60, 22}})
+        Esegui("DELETE FROM Fornitori WHERE RagioneSociale='Ingrosso Fatture Spa'")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem17.PerformClick())
+        Ui(Sub() Scegli(My.Forms.ModFatturaR, Date.Today.Year, Date.Today.Month, 1))
+        Messaggi()
+        Ui(Sub() My.Forms.ModFatturaR.Button6.PerformClick())
+        Dim m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura modificata", m)
+        Assert.Equal("Ingrosso Fatture Spa Bergamo", Valore("SELECT RagSociale || ' ' || Città FROM ClienteFatturaR WHERE Fattura=" & id))
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','779')")
+        id = Server("SELECT max(ID) FROM FattureR")
+        Server("INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneFatturaR (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'Ingrosso Fatture Spa','','','','','','Bergamo','','','','','R')")
+        Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Sedia','PZ',1,60,0.22,0,'',60)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem17.PerformClick())
+        Ui(Sub() Scegli(My.Forms.zModFatturaR, oggi.Year, oggi.Month, 1))
+        Messaggi()
+        Ui(Sub() My.Forms.zModFatturaR.Button6.PerformClick())
+        m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura modificata", m)
+        Assert.Equal("Ingrosso Fatture Spa Bergamo", Server("SELECT concat(RagSociale,' ',Città) FROM ClienteFatturaR WHERE Fattura=" & id))
+    End Sub
+
     <Fact>
     Public Sub CancellaFatturaRicevuta_TogliFatturaRigheEProtocollo()
         Pronto()
