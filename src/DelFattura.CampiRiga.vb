@@ -329,21 +329,22 @@ errore:
 
     Private Sub aggiornatotali()
         Dim indice, art As Integer
-        ' VAT choices map to fixed rows of DataGridView2: Esente → 0, 4 → 1, 10 → 2, 20 → 3. Any
-        ' other text leaves indice at 0.
+        ' VAT choices map to rows of DataGridView2: Esente or FIVA1 → 0, FIVA2 → 1, FIVA3 → 2,
+        ' FIVA4 → 3 (the form's rates, as the load and the print use them). Any other text leaves
+        ' indice at 0.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 indice = 0
-                art = 0
-            Case "4"
+                art = FIVA1
+            Case CStr(FIVA2)
                 indice = 1
-                art = 4
-            Case "10"
+                art = FIVA2
+            Case CStr(FIVA3)
                 indice = 2
-                art = 10
-            Case "20"
+                art = FIVA3
+            Case CStr(FIVA4)
                 indice = 3
-                art = 20
+                art = FIVA4
         End Select
         ' aggiornatotali always reads the last grid row, which is the line that inserisciriga has
         ' just added.
@@ -385,7 +386,7 @@ errore:
             ARTIVA = 1
             ComboBox6.Enabled = False
         End If
-        If ComboBox3.Text = ("4") Or ComboBox3.Text = ("10") Or ComboBox3.Text = ("20") Then
+        If ComboBox3.Text <> ("Esente") Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
         If UBound(Split(TextBox14.Text, ",")) = 1 Then

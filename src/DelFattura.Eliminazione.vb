@@ -19,7 +19,7 @@ Partial Public Class DelFattura
 
                 ' The rate is matched as text against CStr of each FIVA value, so the cell text
                 ' must be in exactly that form.
-                testoiva = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                testoiva = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
                 ' riga starts at 0, so the amounts of a rate that matches none of the four are
                 ' subtracted from the first summary row.
                 If testoiva = CStr(FIVA1) Then
@@ -36,14 +36,14 @@ Partial Public Class DelFattura
                     iva = FIVA4
                 End If
 
-                ' Summary rows 0 to 3 hold FIVA1 to FIVA4. Columns 4, 6 and 7 of the line feed
+                ' Summary rows 0 to 3 hold FIVA1 to FIVA4. Columns 5, 7 and 8 of the line feed
                 ' cells 0, 2 and 3. DataGridView3 row 0 keeps the overall imponibile and importo.
-                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value 'imp.riga
-                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value 'imponibile
-                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value 'importo
+                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value 'imp.riga
+                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value 'imponibile
+                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value 'importo
 
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value 'imponibile
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value 'importo
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value 'imponibile
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value 'importo
 
                 ' Must run after the subtractions, which read the values through CurrentRow.
                 ' Removing the row first would subtract another row's amounts.

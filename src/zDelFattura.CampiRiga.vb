@@ -318,23 +318,23 @@ ErrorHandler:
         Dim Aliquota As Integer
         Dim Riga = 0
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 Riga = 0
-                Aliquota = 0
-            Case "4"
+                Aliquota = FIVA1
+            Case CStr(FIVA2)
                 Riga = 1
-                Aliquota = 4
-            Case "10"
+                Aliquota = FIVA2
+            Case CStr(FIVA3)
                 Riga = 2
-                Aliquota = 10
-            Case "20"
+                Aliquota = FIVA3
+            Case CStr(FIVA4)
                 Riga = 3
-                Aliquota = 20
+                Aliquota = FIVA4
 
         End Select
         ' Must run after inserisciriga, because it reads the last row of DataGridView1. Riga picks
-        ' the summary row: "Esente" is 0, "4" is 1, "10" is 2 and "20" is 3. Any other text leaves
-        ' Riga at 0. Cell 0 gets quantity times price, cell 2 gets the discount and cell 3 gets
+        ' the summary row: "Esente" or FIVA1 is 0, FIVA2 is 1, FIVA3 is 2 and FIVA4 is 3 (the form's
+        ' rates, as the load and the print use them). Any other text leaves Riga at 0. Cell 0 gets quantity times price, cell 2 gets the discount and cell 3 gets
         ' the total with VAT.
         DataGridView2.Rows(Riga).Cells(0).Value = (DataGridView2.Rows(Riga).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
         DataGridView2.Rows(Riga).Cells(2).Value = DataGridView2.Rows(Riga).Cells(2).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
@@ -371,14 +371,13 @@ ErrorHandler:
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(2).Value = ComboBox5.Text
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(3).Value = TextBox11.Text
         DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(4).Value = TextBox12.Text & pad
-        ' Cell 6 is set only for "Esente" (0) or for 4, 10 and 20. The VAT in cell 8 depends on
-        ' it.
+        ' Cell 6 is 0 for "Esente", else the rate chosen. The VAT in cell 8 depends on it.
         If ComboBox3.Text = "Esente" Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = 0
             ARTIVA = 1
             ComboBox6.Enabled = False
         End If
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+        If ComboBox3.Text <> "Esente" Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
 
         End If

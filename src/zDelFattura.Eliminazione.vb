@@ -5,7 +5,7 @@ Partial Public Class zDelFattura
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' These are the rates tested against column 5 of each line, mapping in order to rows 0 to 3 of
+    ''' These are the rates tested against column 6 of each line, mapping in order to rows 0 to 3 of
     ''' DataGridView2.
     ''' </summary>
     Dim FIVA1, FIVA2, FIVA3, FIVA4 As Integer
@@ -22,9 +22,9 @@ Partial Public Class zDelFattura
         If e.Button = MouseButtons.Right And DataGridView1.Rows.Count > 0 Then 'tasto destro
             If MsgBox("Eliminare la riga selezionata? " & vbCrLf & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, vbYesNo) = vbYes Then
                 Dim IndiceIVA, AV4 As Integer
-                Dim Riga As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                Dim Riga As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
 
-                ' The VAT rate in column 5 is matched as text against FIVA1 to FIVA4, in that
+                ' The VAT rate in column 6 is matched as text against FIVA1 to FIVA4, in that
                 ' order, to pick rows 0 to 3 of DataGridView2. If two rates are equal, the first
                 ' one wins. If none matches, IndiceIVA keeps its default of 0.
                 If Riga = CStr(FIVA1) Then
@@ -41,16 +41,16 @@ Partial Public Class zDelFattura
                     AV4 = FIVA4
                 End If
 
-                ' Column 4 of the line is subtracted from VAT column 0, column 6 from column 2 and
-                ' column 7 from column 3. The totals grid loses the same columns 6 and 7. For
+                ' Column 5 of the line is subtracted from VAT column 0, column 7 from column 2 and
+                ' column 8 from column 3. The totals grid loses the same columns 7 and 8. For
                 ' example, a line with 10,00 and 2,20 turns totals of 100,00 and 22,00 into 90,00
                 ' and 19,80.
-                DataGridView2.Rows(IndiceIVA).Cells(0).Value = DataGridView2.Rows(IndiceIVA).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(IndiceIVA).Cells(2).Value = DataGridView2.Rows(IndiceIVA).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(IndiceIVA).Cells(3).Value = DataGridView2.Rows(IndiceIVA).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(IndiceIVA).Cells(0).Value = DataGridView2.Rows(IndiceIVA).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(IndiceIVA).Cells(2).Value = DataGridView2.Rows(IndiceIVA).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(IndiceIVA).Cells(3).Value = DataGridView2.Rows(IndiceIVA).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
                 ' The row is removed only after the grids are updated, because every subtraction
                 ' above reads the current row.

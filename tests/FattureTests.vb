@@ -884,6 +884,49 @@ Public Class FattureTest
         Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.zDelFattura.DataGridView1.Rows(0).Cells(8).Value)))
     End Sub
 
+    ' In a Cancella form showing invoice 1 (a toner at 35,00 + 22% = 42,70): a line of 2 x 10,00 at
+    ' 22% is added, then the toner is taken off by a right click, answered Yes. Gives the new line's
+    ' total, the 22% row's total after the addition, then that row's total and the invoice's total.
+    Private Shared Function RigaAl22ERigaTolta(f As Form) As Double()
+        Scegli(f, Date.Today.Year, Date.Today.Month, 1)
+        Dim g = DirectCast(C(f, "DataGridView1"), DataGridView)
+        Dim iva = DirectCast(C(f, "DataGridView2"), DataGridView)
+        RigaDocumento(f, "PZ", "2", "Tasselli", "10", "22", "0")
+        Dim r As New List(Of Double) From {CDbl(g.Rows(1).Cells(8).Value), CDbl(iva.Rows(3).Cells(3).Value)}
+        g.CurrentCell = g.Rows(0).Cells(0)
+        Risposte(MsgBoxResult.Yes)
+        f.GetType().GetMethod("DataGridView1_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        r.Add(CDbl(iva.Rows(3).Cells(3).Value))
+        r.Add(Totale(f))
+        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
+    End Function
+
+    ' Cancella Fattura, local and server: a line at the invoice's 22% gets its VAT and counts in
+    ' the 22% row; taking the toner off takes its 42,70 off that row and the total.
+    <Fact>
+    Public Sub CancellaFattura_RigaAl22ERigaTolta()
+        Pronto()
+        Archivi()
+        Fattura(1, "Fatturato", "Primo", {New Object() {1, "Toner", 35, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Messaggi()
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelFattura)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ',0,'NO')")
+        Dim id = Server("SELECT max(ID) FROM Fatture")
+        Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','','','','Milano','','','','','CN')")
+        Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Toner','PZ',1,35,0.22,0,'',35)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
+        Messaggi()
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelFattura)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
     ' A received invoice without lines loads with no error box, in the local file and on the
     ' server, there also without its VAT-rates row (the default rates are shown).
     <Fact>
