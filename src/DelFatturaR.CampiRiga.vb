@@ -363,23 +363,24 @@ Err_Handler:
 
         Dim indicetotale As Integer
         Dim aliquota As Integer
-        ' Any other text, including "0", leaves indicetotale at 0 and adds the line to the first
-        ' totals row. DataGridView2 needs at least four rows and DataGridView3 at least one, and
-        ' this method has no error handler.
+        ' The form's rates FIVA1 to FIVA4 pick rows 0 to 3, as the load and the print use them.
+        ' Any other text leaves indicetotale at 0 and adds the line to the first totals row.
+        ' DataGridView2 needs at least four rows and DataGridView3 at least one, and this method
+        ' has no error handler.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 indicetotale = 0
-                aliquota = 0
-            Case "4"
+                aliquota = FIVA1
+            Case CStr(FIVA2)
                 indicetotale = 1
-                aliquota = 4
-            Case "10"
+                aliquota = FIVA2
+            Case CStr(FIVA3)
                 indicetotale = 2
-                aliquota = 10
+                aliquota = FIVA3
 
-            Case "20"
+            Case CStr(FIVA4)
                 indicetotale = 3
-                aliquota = 20
+                aliquota = FIVA4
         End Select
 
         ' Adding a number to an empty cell yields the number, so the first line of each rate

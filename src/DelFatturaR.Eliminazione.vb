@@ -13,30 +13,31 @@ Partial Public Class DelFatturaR
                 Dim IVA As Integer
                 Dim riga As Integer = 0
                 Dim a As Integer
-                ' Maps the line's VAT label to its row in DataGridView2: Esente is row 0, 4 is row
-                ' 1, 10 is row 2, 20 is row 3.
-                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
-                    Case "Esente"
+                ' Maps the line's VAT rate (cell 6) to its row in DataGridView2: Esente or FIVA1 is
+                ' row 0, FIVA2 row 1, FIVA3 row 2, FIVA4 row 3, as when the line was added.
+                Select Case DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+                    Case "Esente", CStr(FIVA1)
                         riga = 0
-                        IVA = 0
-                    Case "4"
+                        IVA = FIVA1
+                    Case CStr(FIVA2)
                         riga = 1
-                        IVA = 4
-                    Case "10"
+                        IVA = FIVA2
+                    Case CStr(FIVA3)
                         riga = 2
-                        IVA = 10
-                    Case "20"
+                        IVA = FIVA3
+                    Case CStr(FIVA4)
                         riga = 3
-                        IVA = 20
+                        IVA = FIVA4
                 End Select
-                ' The removed line's amounts are taken off both its VAT row and the invoice
-                ' totals. For example, a "10" line whose cell 6 is 22,00 lowers DataGridView2 row
-                ' 2, column 2 and DataGridView3 column 0 by 22,00 each.
-                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' The removed line's gross (cell 5), discount (cell 7) and total (cell 8) are taken
+                ' off its VAT row's columns 0, 2 and 3, and discount and total off the invoice
+                ' totals. For example, a line whose cell 7 is 2,00 lowers its row's column 2 and
+                ' DataGridView3 column 0 by 2,00 each.
+                DataGridView2.Rows(riga).Cells(0).Value = DataGridView2.Rows(riga).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(riga).Cells(2).Value = DataGridView2.Rows(riga).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(riga).Cells(3).Value = DataGridView2.Rows(riga).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
                 ' Once the last line is gone, the totals are set back to the literal "0,00" rather

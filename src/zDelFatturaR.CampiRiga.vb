@@ -429,21 +429,21 @@ ERR_gest_errori:
         Dim IVA As Integer
 
         Dim Indice As Integer = 0
-        ' Text other than the four listed leaves Indice and IVA at 0, so the line is added to row
-        ' 0.
+        ' "Esente" or the form's rates FIVA1 to FIVA4 pick rows 0 to 3, as the load and the print
+        ' use them. Other text leaves Indice and IVA at 0, so the line is added to row 0.
         Select Case ComboBox3.Text
-            Case Is = "Esente"
+            Case Is = "Esente", CStr(FIVA1)
                 Indice = 0
-                IVA = 0
-            Case Is = "4"
+                IVA = FIVA1
+            Case Is = CStr(FIVA2)
                 Indice = 1
-                IVA = 4
-            Case Is = "10"
+                IVA = FIVA2
+            Case Is = CStr(FIVA3)
                 Indice = 2
-                IVA = 10
-            Case Is = "20"
+                IVA = FIVA3
+            Case Is = CStr(FIVA4)
                 Indice = 3
-                IVA = 20
+                IVA = FIVA4
 
         End Select
         ' This reads the last grid row, so it must run after inserisciriga has added the line.

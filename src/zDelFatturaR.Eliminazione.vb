@@ -30,29 +30,30 @@ Partial Public Class zDelFatturaR
    MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 'RIALLINEO I VALORI SULLA GRIGLIA DEI TOTALI
                 Dim i1 As Integer = 0, i2 As Integer
-                Dim e1 As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
-                ' The rate text in cell 5 picks the totals row: "Esente" row 0, "4" row 1, "10"
-                ' row 2, "20" row 3. Any other text leaves i1 at 0, so the amounts come off the
-                ' exempt row.
-                If e1 = "Esente" Then
-                    i1 = 0 : i2 = 0
-                ElseIf e1 = "4" Then
-                    i1 = 1 : i2 = 4
-                ElseIf e1 = "10" Then
-                    i1 = 2 : i2 = 10
-                ElseIf e1 = "20" Then
-                    i1 = 3 : i2 = 20
+                Dim e1 As String = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+                ' The rate in cell 6 picks the totals row: "Esente" or FIVA1 row 0, FIVA2 row 1,
+                ' FIVA3 row 2, FIVA4 row 3, as when the line was added. Any other text leaves i1
+                ' at 0, so the amounts come off the first row.
+                If e1 = "Esente" Or e1 = CStr(FIVA1) Then
+                    i1 = 0 : i2 = FIVA1
+                ElseIf e1 = CStr(FIVA2) Then
+                    i1 = 1 : i2 = FIVA2
+                ElseIf e1 = CStr(FIVA3) Then
+                    i1 = 2 : i2 = FIVA3
+                ElseIf e1 = CStr(FIVA4) Then
+                    i1 = 3 : i2 = FIVA4
                 End If
-                ' Each totals cell drops by the matching line cell, so a row holding 250 and a
-                ' line of 100 leaves 150. Cell 1 of the totals row is not adjusted.
-                DataGridView2.Rows(i1).Cells(0).Value = DataGridView2.Rows(i1).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(i1).Cells(2).Value = DataGridView2.Rows(i1).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(i1).Cells(3).Value = DataGridView2.Rows(i1).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' Each totals cell drops by the matching line cell (gross 5, discount 7, total 8),
+                ' so a row holding 250 and a line of 100 leaves 150. Cell 1 of the totals row is
+                ' not adjusted.
+                DataGridView2.Rows(i1).Cells(0).Value = DataGridView2.Rows(i1).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(i1).Cells(2).Value = DataGridView2.Rows(i1).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(i1).Cells(3).Value = DataGridView2.Rows(i1).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
                 'GRIGLIA DATAGRID3
                 'imponibile
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
                 'imposta
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
                 ' Remove the row only after the totals are adjusted: those steps read CurrentRow,
                 ' which moves to another row once this one is gone.

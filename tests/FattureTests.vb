@@ -952,6 +952,31 @@ Public Class FattureTest
         Assert.Equal("Ingrosso Fatture Spa", Ui(Function() My.Forms.zDelFatturaR.TextBox20.Text))
     End Sub
 
+    ' Cancella Fattura Ricevuta, local and server: a line at the invoice's 22% counts in the 22%
+    ' row; taking the toner off takes its 42,70 off that row and the total.
+    <Fact>
+    Public Sub CancellaFatturaRicevuta_RigaAl22ERigaTolta()
+        Pronto()
+        Archivi()
+        FatturaR(1, "F-58", {New Object() {1, "Toner", 35, 22}})
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
+        Messaggi()
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelFatturaR)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
+        Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','F-58')")
+        Dim id = Server("SELECT max(ID) FROM FattureR")
+        Server("INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'Ingrosso Fatture Spa','','','','','','Bergamo','','','','','R')")
+        Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Toner','PZ',1,35,0.22,0,'',35)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
+        Messaggi()
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelFatturaR)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+    End Sub
+
     ' Server mode: an invoice whose exemption note row is missing fails to load with an error box,
     ' and the next invoice chosen loads all the same.
     <Fact>
