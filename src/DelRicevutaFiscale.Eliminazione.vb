@@ -24,41 +24,43 @@ Partial Public Class DelRicevutaFiscale
 
         If e.Button = MouseButtons.Right And DataGridView1.Rows.Count > 0 Then
             If MsgBox("Eliminare la riga selezionata? " & vbNewLine & "Descrizione: " & DataGridView1.CurrentRow.Cells(2).Value, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                'N.B: 0=esente 4%;1=4%;2=10%;3=20%
+                'N.B: 0=esente o FIVA1;1=FIVA2;2=FIVA3;3=FIVA4
 
                 Dim nrigadg, iva As Integer
                 Dim aliquota As String
 
-                ' If the rate text is none of the four values, nrigadg stays 0 and the amounts are
-                ' taken from the "Esente" summary row.
+                ' The line's rate (cell 6) picks the summary row: Esente or FIVA1 is row 0, FIVA2
+                ' row 1, FIVA3 row 2 and FIVA4 row 3, as when the line was added. If the rate is
+                ' none of these, nrigadg stays 0 and the amounts are taken from the first row.
                 nrigadg = 0
-                aliquota = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
+                aliquota = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
 
-                If aliquota = "Esente" Then
+                If aliquota = "Esente" Or aliquota = CStr(FIVA1) Then
                     nrigadg = 0
-                    iva = 0
-                ElseIf aliquota = "4" Then
+                    iva = FIVA1
+                ElseIf aliquota = CStr(FIVA2) Then
                     nrigadg = 1
-                    iva = 4
-                ElseIf aliquota = "10" Then
+                    iva = FIVA2
+                ElseIf aliquota = CStr(FIVA3) Then
                     nrigadg = 2
-                    iva = 10
-                ElseIf aliquota = "20" Then
+                    iva = FIVA3
+                ElseIf aliquota = CStr(FIVA4) Then
                     nrigadg = 3
-                    iva = 20
+                    iva = FIVA4
                 End If
 
-                ' This subtracts the removed line from its VAT summary row: cell 4 comes off
-                ' column 0, cell 6 off column 2 and cell 7 off column 3. For example, if row 2
-                ' holds 50 in column 0 and the line has 20 in cell 4, the row drops to 30.
-                DataGridView2.Rows(nrigadg).Cells(0).Value = DataGridView2.Rows(nrigadg).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(nrigadg).Cells(2).Value = DataGridView2.Rows(nrigadg).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(nrigadg).Cells(3).Value = DataGridView2.Rows(nrigadg).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' This subtracts the removed line from its VAT summary row: cell 5 (gross) comes
+                ' off column 0, cell 7 (discount) off column 2 and cell 8 (total) off column 3.
+                ' For example, if row 2 holds 50 in column 0 and the line has 20 in cell 5, the
+                ' row drops to 30.
+                DataGridView2.Rows(nrigadg).Cells(0).Value = DataGridView2.Rows(nrigadg).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(nrigadg).Cells(2).Value = DataGridView2.Rows(nrigadg).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(nrigadg).Cells(3).Value = DataGridView2.Rows(nrigadg).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
-                ' The grand totals in DataGridView3 drop by the same cells 6 and 7 that came off
+                ' The grand totals in DataGridView3 drop by the same cells 7 and 8 that came off
                 ' the summary row, so the two grids stay in step.
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
                 ' The amounts above are read from CurrentRow, so the row is removed only after
                 ' they have been subtracted. Removing it first would move CurrentRow and subtract

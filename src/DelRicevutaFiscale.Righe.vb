@@ -353,22 +353,22 @@ L0:
         Dim j As Integer
         Dim jj As Integer
         j = 0
-        ' This maps the rate to its row in the VAT summary grid: Esente to row 0, 4 to row 1, 10
-        ' to row 2 and 20 to row 3, so that grid must already hold four rows. Any other text falls
-        ' to row 0.
+        ' This maps the rate to its row in the VAT summary grid: Esente or FIVA1 to row 0, FIVA2
+        ' to row 1, FIVA3 to row 2 and FIVA4 to row 3 (the form's rates, as the load and the print
+        ' use them), so that grid must already hold four rows. Any other text falls to row 0.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 j = 0
-                jj = 0
-            Case "4"
+                jj = FIVA1
+            Case CStr(FIVA2)
                 j = 1
-                jj = 4
-            Case "10"
+                jj = FIVA2
+            Case CStr(FIVA3)
                 j = 2
-                jj = 10
-            Case "20"
+                jj = FIVA3
+            Case CStr(FIVA4)
                 j = 3
-                jj = 20
+                jj = FIVA4
         End Select
         'aggiornato imponibile 
         DataGridView2.Rows(j).Cells(0).Value = (DataGridView2.Rows(j).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
@@ -418,7 +418,7 @@ L0:
             ARTIVA = 1
             ComboBox6.Enabled = False
         End If
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
+        If ComboBox3.Text <> "Esente" Then DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
 
         a = Split(TextBox14.Text, ",")
         nv = UBound(a)

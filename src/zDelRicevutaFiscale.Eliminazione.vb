@@ -14,31 +14,32 @@ Partial Public Class zDelRicevutaFiscale
                 Dim indice As Integer
                 Dim stringaaliquota As String
 
-                stringaaliquota = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value.ToString
-                ' Rate text maps to the fixed row order of DataGridView2: Esente is row 0, 4 is
-                ' row 1, 10 is row 2, 20 is row 3. Any other text keeps the default of row 0.
-                If stringaaliquota = "Esente" Then
+                stringaaliquota = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value.ToString
+                ' The line's rate (cell 6) maps to the row order of DataGridView2: Esente or FIVA1
+                ' is row 0, FIVA2 row 1, FIVA3 row 2, FIVA4 row 3, as when the line was added. Any
+                ' other text keeps the default of row 0.
+                If stringaaliquota = "Esente" Or stringaaliquota = CStr(FIVA1) Then
                     datagridindex = 0
-                    indice = 0
-                ElseIf stringaaliquota = "4" Then
+                    indice = FIVA1
+                ElseIf stringaaliquota = CStr(FIVA2) Then
                     datagridindex = 1
-                    indice = 4
-                ElseIf stringaaliquota = "10" Then
+                    indice = FIVA2
+                ElseIf stringaaliquota = CStr(FIVA3) Then
                     datagridindex = 2
-                    indice = 10
-                ElseIf stringaaliquota = "20" Then
+                    indice = FIVA3
+                ElseIf stringaaliquota = CStr(FIVA4) Then
                     datagridindex = 3
-                    indice = 20
+                    indice = FIVA4
                 End If
                 ' These subtractions read the current row, so they must run before RemoveAt below;
-                ' afterwards CurrentRow points at another row or none. Cell 4 comes off column 0,
-                ' and cells 6 and 7 come off columns 2 and 3 of the rate row and off the grand
-                ' totals in DataGridView3.
-                DataGridView2.Rows(datagridindex).Cells(0).Value = DataGridView2.Rows(datagridindex).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(4).Value
-                DataGridView2.Rows(datagridindex).Cells(2).Value = DataGridView2.Rows(datagridindex).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView2.Rows(datagridindex).Cells(3).Value = DataGridView2.Rows(datagridindex).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
-                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(6).Value
-                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                ' afterwards CurrentRow points at another row or none. Cell 5 (gross) comes off
+                ' column 0, and cells 7 (discount) and 8 (total) come off columns 2 and 3 of the
+                ' rate row and off the grand totals in DataGridView3.
+                DataGridView2.Rows(datagridindex).Cells(0).Value = DataGridView2.Rows(datagridindex).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(5).Value
+                DataGridView2.Rows(datagridindex).Cells(2).Value = DataGridView2.Rows(datagridindex).Cells(2).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView2.Rows(datagridindex).Cells(3).Value = DataGridView2.Rows(datagridindex).Cells(3).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
+                DataGridView3.Rows(0).Cells(0).Value = DataGridView3.Rows(0).Cells(0).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(7).Value
+                DataGridView3.Rows(0).Cells(1).Value = DataGridView3.Rows(0).Cells(1).Value - DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(8).Value
 
                 DataGridView1.Rows.RemoveAt(DataGridView1.CurrentRow.Index)
 

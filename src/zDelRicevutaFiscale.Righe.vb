@@ -406,21 +406,22 @@ errore:
     Private Sub aggiornatotali()
         Dim riga As Integer
         Dim perc As Integer = 0
-        ' DataGridView2 has one row per rate: Esente is row 0, 4 is row 1, 10 is row 2 and 20 is
-        ' row 3. Any other text leaves perc at 0, so that line is added to the exempt row.
+        ' DataGridView2 has one row per rate: Esente or FIVA1 is row 0, FIVA2 is row 1, FIVA3 is
+        ' row 2 and FIVA4 is row 3 (the form's rates, as the load and the print use them). Any
+        ' other text leaves perc at 0, so that line is added to the first row.
         Select Case ComboBox3.Text
-            Case "Esente"
+            Case "Esente", CStr(FIVA1)
                 perc = 0
-                riga = 0
-            Case "4"
+                riga = FIVA1
+            Case CStr(FIVA2)
                 perc = 1
-                riga = 4
-            Case "10"
+                riga = FIVA2
+            Case CStr(FIVA3)
                 perc = 2
-                riga = 10
-            Case "20"
+                riga = FIVA3
+            Case CStr(FIVA4)
                 perc = 3
-                riga = 20
+                riga = FIVA4
         End Select
 
         ' This reads the last row of DataGridView1, so it must run right after inserisciriga has
@@ -466,7 +467,7 @@ errore:
             ARTIVA = 1
             ComboBox6.Enabled = False
         End If
-        If ComboBox3.Text = "4" Or ComboBox3.Text = "10" Or ComboBox3.Text = "20" Then
+        If ComboBox3.Text <> "Esente" Then
             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(6).Value = ComboBox3.Text
         End If
 

@@ -85,6 +85,24 @@ Public Class RicevuteDDTTest
         Return CType(C(f, griglia), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) Math.Round(CDbl(r.Cells(cella).Value), 2)).ToArray()
     End Function
 
+    ' In a Cancella Ricevuta form with a receipt shown: a line of 2 x 10,00 at 22% is added, then
+    ' line 0 is taken off by a right click, answered Yes. Gives the new line's total and the 22%
+    ' row's total (summary row riga22), then that row's total and the receipt's total after the
+    ' removal.
+    Private Shared Function RigaAl22ERigaTolta(f As Form, riga22 As Integer) As Double()
+        Dim g As DataGridView = C(f, "DataGridView1")
+        Dim iva As DataGridView = C(f, "DataGridView2")
+        RigaDocumento(f, "PZ", "2", "Gomma", "10", "22", "0")
+        Dim r As New List(Of Double) From {CDbl(g.Rows(g.Rows.Count - 1).Cells(8).Value), CDbl(iva.Rows(riga22).Cells(3).Value)}
+        g.CurrentCell = g.Rows(0).Cells(0)
+        Risposte(MsgBoxResult.Yes)
+        f.GetType().GetMethod("DataGridView1_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        r.Add(CDbl(iva.Rows(riga22).Cells(3).Value))
+        r.Add(CDbl(CType(C(f, "DataGridView3"), DataGridView).Rows(0).Cells(1).Value))
+        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
+    End Function
+
     <Fact>
     Public Sub EmettiRicevuta_RigheIvaTotaliESalvataggio()
         Pronto()
@@ -258,6 +276,10 @@ Public Class RicevuteDDTTest
            End Sub)
         Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal({"Penna"}, Ui(Function() My.Forms.DelRicevutaFiscale.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
+        ' A line at the receipt's 22% gets its VAT (24,40) and joins the Penna's 9,15 in the 22%
+        ' row; taking the Penna off takes its 9,15 off that row and the total.
+        Assert.Equal({24.4, 33.55, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelRicevutaFiscale, 3)))
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Ui(Sub() My.Forms.DelRicevutaFiscale.Close())
     End Sub
 
@@ -512,12 +534,16 @@ Public Class RicevuteDDTTest
         Server("INSERT INTO IvaRicFisc (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
         Server("INSERT INTO ClienteRicevutaFiscale (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Bianchi','Anna','','','','Roma','','','','','CN')")
         Server("INSERT INTO ContenutoRicevutaFiscale (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Penna','PZ',3,2.5,0.22,0,'',2.5)")
+        Server("DELETE FROM Misura")
+        Server("INSERT INTO Misura (Nome) VALUES ('PZ')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem9.PerformClick())
         Messaggi()
         Ui(Sub() Scegli(My.Forms.zDelRicevutaFiscale, 1))
         Assert.Equal("Bianchi", Ui(Function() My.Forms.zDelRicevutaFiscale.TextBox19.Text))
         Ui(Sub() Voce(My.Forms.zDelRicevutaFiscale.ComboBox8, "Verdi Luca"))
         Assert.Equal({"Verdi", "Pavia", CStr(Server("SELECT ID FROM Anagrafica WHERE Cognome='Verdi'"))}, Ui(Function() {My.Forms.zDelRicevutaFiscale.TextBox19.Text, My.Forms.zDelRicevutaFiscale.TextBox3.Text, My.Forms.zDelRicevutaFiscale.TextBox6.Text}))
+        ' A line at 22% and the Penna taken off keep the 22% row and the total right.
+        Assert.Equal({24.4, 33.55, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelRicevutaFiscale, 3)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
