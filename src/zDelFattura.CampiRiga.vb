@@ -334,8 +334,8 @@ ErrorHandler:
         End Select
         ' Must run after inserisciriga, because it reads the last row of DataGridView1. Riga picks
         ' the summary row: "Esente" or FIVA1 is 0, FIVA2 is 1, FIVA3 is 2 and FIVA4 is 3 (the form's
-        ' rates, as the load and the print use them). Any other text leaves Riga at 0. Cell 0 gets quantity times price, cell 2 gets the discount and cell 3 gets
-        ' the total with VAT.
+        ' rates, as the load and the print use them). Any other text leaves Riga at 0. Cell 0 gets
+        ' quantity times price, cell 2 gets the discount and cell 3 gets the total with VAT.
         DataGridView2.Rows(Riga).Cells(0).Value = (DataGridView2.Rows(Riga).Cells(0).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(5).Value) * 1
         DataGridView2.Rows(Riga).Cells(2).Value = DataGridView2.Rows(Riga).Cells(2).Value + (DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(7).Value * 1)
         DataGridView2.Rows(Riga).Cells(3).Value = (DataGridView2.Rows(Riga).Cells(3).Value + DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(8).Value) * 1

@@ -884,22 +884,11 @@ Public Class FattureTest
         Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.zDelFattura.DataGridView1.Rows(0).Cells(8).Value)))
     End Sub
 
-    ' In a Cancella form showing invoice 1 (a toner at 35,00 + 22% = 42,70): a line of 2 x 10,00 at
-    ' 22% is added, then the toner is taken off by a right click, answered Yes. Gives the new line's
-    ' total, the 22% row's total after the addition, then that row's total and the invoice's total.
-    Private Shared Function RigaAl22ERigaTolta(f As Form) As Double()
+    ' In a Cancella form showing invoice 1 (a toner at 35,00 + 22% = 42,70): a line at 22% is added
+    ' and the toner taken off (Harness.RigaAl22ERigaTolta), the 22% row read after both.
+    Private Shared Function TonerTolto(f As Form) As Double()
         Scegli(f, Date.Today.Year, Date.Today.Month, 1)
-        Dim g = DirectCast(C(f, "DataGridView1"), DataGridView)
-        Dim iva = DirectCast(C(f, "DataGridView2"), DataGridView)
-        RigaDocumento(f, "PZ", "2", "Tasselli", "10", "22", "0")
-        Dim r As New List(Of Double) From {CDbl(g.Rows(1).Cells(8).Value), CDbl(iva.Rows(3).Cells(3).Value)}
-        g.CurrentCell = g.Rows(0).Cells(0)
-        Risposte(MsgBoxResult.Yes)
-        f.GetType().GetMethod("DataGridView1_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
-            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
-        r.Add(CDbl(iva.Rows(3).Cells(3).Value))
-        r.Add(Totale(f))
-        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
+        Return RigaAl22ERigaTolta(f, "PZ", 0, 3)
     End Function
 
     ' Cancella Fattura, local and server: a line at the invoice's 22% gets its VAT and counts in
@@ -911,7 +900,7 @@ Public Class FattureTest
         Fattura(1, "Fatturato", "Primo", {New Object() {1, "Toner", 35, 22}})
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
         Messaggi()
-        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelFattura)))
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() TonerTolto(My.Forms.DelFattura)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         AvviaServer()
         Dim oggi = Date.Today
@@ -923,7 +912,7 @@ Public Class FattureTest
         Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Toner','PZ',1,35,0.22,0,'',35)")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem14.PerformClick())
         Messaggi()
-        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelFattura)))
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() TonerTolto(My.Forms.zDelFattura)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
@@ -961,7 +950,7 @@ Public Class FattureTest
         FatturaR(1, "F-58", {New Object() {1, "Toner", 35, 22}})
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
         Messaggi()
-        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelFatturaR)))
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() TonerTolto(My.Forms.DelFatturaR)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         AvviaServer()
         Dim oggi = Date.Today
@@ -973,7 +962,7 @@ Public Class FattureTest
         Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Toner','PZ',1,35,0.22,0,'',35)")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem18.PerformClick())
         Messaggi()
-        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelFatturaR)))
+        Assert.Equal({24.4, 67.1, 24.4, 24.4}, Ui(Function() TonerTolto(My.Forms.zDelFatturaR)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 

@@ -413,4 +413,24 @@ Public Module Harness
         C(f, "Button5").PerformClick()
     End Sub
 
+    ''' <summary>
+    ''' In a Cancella form with a document shown: a line of 2 x 10,00 at 22% is added, then line riga
+    ''' is taken off by a right click, answered Yes. Gives the new line's total and the 22% row's
+    ''' total (summary row 3) after the addition, then summary row rigaDopo's total and the
+    ''' document's total after the removal.
+    ''' </summary>
+    Public Function RigaAl22ERigaTolta(f As Form, um As String, riga As Integer, rigaDopo As Integer) As Double()
+        Dim g As DataGridView = C(f, "DataGridView1")
+        Dim iva As DataGridView = C(f, "DataGridView2")
+        RigaDocumento(f, um, "2", "Tasselli", "10", "22", "0")
+        Dim r As New List(Of Double) From {CDbl(g.Rows(g.Rows.Count - 1).Cells(8).Value), CDbl(iva.Rows(3).Cells(3).Value)}
+        g.CurrentCell = g.Rows(riga).Cells(0)
+        Risposte(MsgBoxResult.Yes)
+        f.GetType().GetMethod("DataGridView1_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+        r.Add(CDbl(iva.Rows(rigaDopo).Cells(3).Value))
+        r.Add(CDbl(CType(C(f, "DataGridView3"), DataGridView).Rows(0).Cells(1).Value))
+        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
+    End Function
+
 End Module

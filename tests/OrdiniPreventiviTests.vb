@@ -70,23 +70,6 @@ Public Class OrdiniPreventiviTest
             Invoke(f, {g, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
     End Sub
 
-    ' In a Cancella form with order or quote 1 shown: a line of 2 x 10,00 at 22% is added, then line
-    ' riga is taken off by a right click, answered Yes. Gives the new line's total, the 22% row's
-    ' total after the addition, then the 10% row's total and the document's total after the removal.
-    Private Shared Function RigaAl22ERigaTolta(f As Form, riga As Integer) As Double()
-        Dim g = DirectCast(C(f, "DataGridView1"), DataGridView)
-        Dim iva = DirectCast(C(f, "DataGridView2"), DataGridView)
-        RigaDocumento(f, "pz", "2", "Tasselli", "10", "22", "0")
-        Dim r As New List(Of Double) From {CDbl(g.Rows(g.Rows.Count - 1).Cells(8).Value), CDbl(iva.Rows(3).Cells(3).Value)}
-        g.CurrentCell = g.Rows(riga).Cells(0)
-        Risposte(MsgBoxResult.Yes)
-        f.GetType().GetMethod("DataGridView1_MouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
-            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
-        r.Add(CDbl(iva.Rows(2).Cells(3).Value))
-        r.Add(CDbl(DirectCast(C(f, "DataGridView3"), DataGridView).Rows(0).Cells(1).Value))
-        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
-    End Function
-
     ' Order 1 of Bianchi, confirmed: 100 screws at 0,50 + VAT 22% and 2 drills at 50,00 + VAT 10%
     ' with 10,00 off, saved through Nuova Ordinazione.
     Private Shared Sub NuovaOrdinazione()
@@ -224,7 +207,7 @@ Public Class OrdiniPreventiviTest
                             Dim f = My.Forms.DelOrdinazione
                             Voce(f.ComboBox1, Date.Today.Year)
                             Voce(f.ComboBox9, Date.Today.Month)
-                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            Dim t = RigaAl22ERigaTolta(f, "pz", 1, 2)
                             f.Close()
                             Return t
                         End Function)
@@ -421,7 +404,7 @@ Public Class OrdiniPreventiviTest
                             Dim f = My.Forms.DelPreventivo
                             Voce(f.ComboBox1, Date.Today.Year)
                             Voce(f.ComboBox9, Date.Today.Month)
-                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            Dim t = RigaAl22ERigaTolta(f, "pz", 1, 2)
                             f.Close()
                             Return t
                         End Function)
@@ -610,7 +593,7 @@ Public Class OrdiniPreventiviTest
                             Assert.Equal({"Verdi", verdi}, {f.TextBox19.Text, f.TextBox6.Text})
                             Voce(f.ComboBox8, "Ferramenta Bianchi srl (Bianchi Luca)")
                             Assert.Equal({"Bianchi", bianchi}, {f.TextBox19.Text, f.TextBox6.Text})
-                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            Dim t = RigaAl22ERigaTolta(f, "pz", 1, 2)
                             f.Close()
                             Return t
                         End Function)
@@ -708,7 +691,7 @@ Public Class OrdiniPreventiviTest
                             Assert.Equal({"Verdi", verdi}, {f.TextBox19.Text, f.TextBox6.Text})
                             Voce(f.ComboBox8, "Bar Centrale snc (Gialli Marco)")
                             Assert.Equal({"Gialli", gialli}, {f.TextBox19.Text, f.TextBox6.Text})
-                            Dim t = RigaAl22ERigaTolta(f, 1)
+                            Dim t = RigaAl22ERigaTolta(f, "pz", 1, 2)
                             f.Close()
                             Return t
                         End Function)

@@ -85,24 +85,6 @@ Public Class RicevuteDDTTest
         Return CType(C(f, griglia), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) Math.Round(CDbl(r.Cells(cella).Value), 2)).ToArray()
     End Function
 
-    ' In a Cancella Ricevuta form with a receipt shown: a line of 2 x 10,00 at 22% is added, then
-    ' line 0 is taken off by a right click, answered Yes. Gives the new line's total and the 22%
-    ' row's total (summary row riga22), then that row's total and the receipt's total after the
-    ' removal.
-    Private Shared Function RigaAl22ERigaTolta(f As Form, riga22 As Integer) As Double()
-        Dim g As DataGridView = C(f, "DataGridView1")
-        Dim iva As DataGridView = C(f, "DataGridView2")
-        RigaDocumento(f, "PZ", "2", "Gomma", "10", "22", "0")
-        Dim r As New List(Of Double) From {CDbl(g.Rows(g.Rows.Count - 1).Cells(8).Value), CDbl(iva.Rows(riga22).Cells(3).Value)}
-        g.CurrentCell = g.Rows(0).Cells(0)
-        Risposte(MsgBoxResult.Yes)
-        f.GetType().GetMethod("DataGridView1_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
-            Invoke(f, {g, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
-        r.Add(CDbl(iva.Rows(riga22).Cells(3).Value))
-        r.Add(CDbl(CType(C(f, "DataGridView3"), DataGridView).Rows(0).Cells(1).Value))
-        Return r.Select(Function(x) Math.Round(x, 2)).ToArray()
-    End Function
-
     <Fact>
     Public Sub EmettiRicevuta_RigheIvaTotaliESalvataggio()
         Pronto()
@@ -278,7 +260,7 @@ Public Class RicevuteDDTTest
         Assert.Equal({"Penna"}, Ui(Function() My.Forms.DelRicevutaFiscale.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
         ' A line at the receipt's 22% gets its VAT (24,40) and joins the Penna's 9,15 in the 22%
         ' row; taking the Penna off takes its 9,15 off that row and the total.
-        Assert.Equal({24.4, 33.55, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelRicevutaFiscale, 3)))
+        Assert.Equal({24.4, 33.55, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.DelRicevutaFiscale, "PZ", 0, 3)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Ui(Sub() My.Forms.DelRicevutaFiscale.Close())
     End Sub
@@ -543,7 +525,7 @@ Public Class RicevuteDDTTest
         Ui(Sub() Voce(My.Forms.zDelRicevutaFiscale.ComboBox8, "Verdi Luca"))
         Assert.Equal({"Verdi", "Pavia", CStr(Server("SELECT ID FROM Anagrafica WHERE Cognome='Verdi'"))}, Ui(Function() {My.Forms.zDelRicevutaFiscale.TextBox19.Text, My.Forms.zDelRicevutaFiscale.TextBox3.Text, My.Forms.zDelRicevutaFiscale.TextBox6.Text}))
         ' A line at 22% and the Penna taken off keep the 22% row and the total right.
-        Assert.Equal({24.4, 33.55, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelRicevutaFiscale, 3)))
+        Assert.Equal({24.4, 33.55, 24.4, 24.4}, Ui(Function() RigaAl22ERigaTolta(My.Forms.zDelRicevutaFiscale, "PZ", 0, 3)))
         Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
     End Sub
 
