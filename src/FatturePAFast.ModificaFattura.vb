@@ -217,9 +217,9 @@ Partial Public Class FatturePAFast
         myCommand6 = New OleDb.OleDbCommand(sSQL, objConnection, trans)
         rowRange6 = myCommand6.ExecuteScalar
         If CheckBox10.Checked = True Then
-            ' This table name carries no TipoTrasmissione suffix, so the pension fund row always
-            ' goes to the same table.
-            sSQL = "INSERT INTO FattureElettronicheCorpoSalvaDatiGeneraliCP (IDFattura,IDFatt,Tipo,Importo,"
+            ' The pension fund row goes, like every other section, to the family that
+            ' TipoTrasmissione picks, where the load and the delete look for it.
+            sSQL = "INSERT INTO FattureElettroniche" & TipoTrasmissione & "CorpoSalvaDatiGeneraliCP (IDFattura,IDFatt,Tipo,Importo,"
             sSQL = sSQL & "Aliquota,Imponibile,AliquotaIVA,Ritenuta,Natura,RifAmministrazione)"
             sSQL = sSQL & " VALUES "
             sSQL = sSQL & "(" & IDFtNuova & "," & CStr(n) & ",'" & ComboBox16.Text.Replace("'", "''") & "','" & TextBox83.Text.Replace("'", "''") & "',"

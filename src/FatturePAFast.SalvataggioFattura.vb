@@ -252,9 +252,9 @@ Partial Public Class FatturePAFast
 
         ' FT Corpo CP
         If CheckBox10.Checked Then
-            ' This table name has no TipoTrasmissione suffix, so rows from every transmission type
-            ' go to the same table.
-            StrSQL = "INSERT INTO FattureElettronicheCorpoSalvaDatiGeneraliCP (IDFattura,IDFatt,Tipo,Importo,"
+            ' The pension fund row goes, like every other section, to the family that
+            ' TipoTrasmissione picks, where the load and the delete look for it.
+            StrSQL = "INSERT INTO FattureElettroniche" + TipoTrasmissione + "CorpoSalvaDatiGeneraliCP (IDFattura,IDFatt,Tipo,Importo,"
             StrSQL &= "Aliquota,Imponibile,AliquotaIVA,Ritenuta,Natura,RifAmministrazione)"
             StrSQL &= " VALUES "
             StrSQL &= "(" & NumDT & "," & FatturaID & ",'" & ComboBox16.Text.Replace("'", "''") & "','" & TextBox83.Text.Replace("'", "''") & "',"
