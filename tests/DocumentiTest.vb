@@ -461,11 +461,20 @@ Public Class DocumentiTest
         Avviato()
         AvviaServer()
         ArchiviDDT(True)
+        Server("INSERT INTO Materiale (Nome,CodInterno,PrezzoV) VALUES ('Graffette','GR1','1,20'),('Colla','CO1','2,40')")
         DdtScontiSottoUnoEsenteENonNumerici(True)
         ' The chosen client removed from the registry before the DDT is issued: the warning shows.
         Server("DELETE FROM Fornitori WHERE Cognome='Spedito'")
         Ui(Sub() My.Forms.zInsDDT.Button6.PerformClick())
         Assert.Contains(Messaggi(), Function(m) m.StartsWith("I Dati del Cliente sono stati rimossi"))
+        ' A code of the list removed from the materials meanwhile shows the error; the next code
+        ' picked still fills its description and price.
+        Server("DELETE FROM Materiale WHERE CodInterno='GR1'")
+        Ui(Sub() Voce(My.Forms.zInsDDT.ComboBox5, "GR1"))
+        Assert.Single(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Ui(Sub() Voce(My.Forms.zInsDDT.ComboBox5, "CO1"))
+        Assert.Empty(Messaggi())
+        Assert.Equal({"Colla", "2,40"}, Ui(Function() {My.Forms.zInsDDT.TextBox11.Text, My.Forms.zInsDDT.TextBox12.Text}))
     End Sub
 
     ' Lista DDT > "Da DDT a Fattura": the invoice opens with the DDT's lines, each in the VAT row of
