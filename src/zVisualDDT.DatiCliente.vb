@@ -28,7 +28,7 @@ Partial Public Class zVisualDDT
 #End Region
 #Region "Riempi dati clienti"
     ''' <summary>
-    ''' Fills the supplier fields. CLIENTE must be index-aligned with ComboBox1's items: the
+    ''' Fills the supplier fields. CLIENTE must be index-aligned with ComboBox8's items: the
     ''' selected index picks the Fornitori ID.
     ''' </summary>
     Private Sub riempidaticlienti()
