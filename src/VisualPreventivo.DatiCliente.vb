@@ -57,9 +57,9 @@ Partial Public Class VisualPreventivo
         TextBox20.Text = reader1(1).ToString
         TextBox19.Text = reader1(2).ToString
         TextBox21.Text = reader1(3).ToString
-        TextBox5.Text = reader1(7).ToString
+        TextBox3.Text = reader1(7).ToString
         TextBox4.Text = reader1(8).ToString
-        TextBox3.Text = reader1(9).ToString
+        TextBox5.Text = reader1(9).ToString
         TextBox7.Text = reader1(10).ToString
         TextBox18.Text = reader1(11).ToString
         TextBox8.Text = reader1(17).ToString

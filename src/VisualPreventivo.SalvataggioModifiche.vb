@@ -249,9 +249,9 @@ ErrorHandler:
         objCommand10.Parameters.AddWithValue("@Logo", Foto)
         numero3 = objCommand10.ExecuteScalar
 
-        ' CLIENTE must stay parallel to the items of ComboBox8. A SelectedIndex of -1 or beyond
-        ' the array throws here.
-        strSQL = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
+        ' CLIENTE must stay parallel to the items of ComboBox8. With no selection no customer is
+        ' found; a SelectedIndex beyond the array throws here.
+        strSQL = "SELECT count(*) FROM Anagrafica WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
 
         Dim objCommand15 As OleDbCommand
         Dim objDataReader15 As OleDbDataReader
@@ -326,12 +326,12 @@ ErrorHandler:
             End If
             strSQL = "UPDATE ClientePreventivo SET Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=? WHERE Fattura=" & ID & ""
             objCommand13 = New OleDbCommand(strSQL, objConnection)
-            objCommand13.Parameters.AddWithValue("@Nome", ComboBox1.Text)
-            objCommand13.Parameters.AddWithValue("@Via", TextBox8.Text)
-            objCommand13.Parameters.AddWithValue("@N", TextBox3.Text)
-            objCommand13.Parameters.AddWithValue("@CAP", TextBox4.Text)
-            objCommand13.Parameters.AddWithValue("@Citta", TextBox5.Text)
-            objCommand13.Parameters.AddWithValue("@Piva", TextBox7.Text)
+            objCommand13.Parameters.AddWithValue("@Nome", TextBox21.Text)
+            objCommand13.Parameters.AddWithValue("@Via", TextBox4.Text)
+            objCommand13.Parameters.AddWithValue("@N", TextBox5.Text)
+            objCommand13.Parameters.AddWithValue("@CAP", TextBox7.Text)
+            objCommand13.Parameters.AddWithValue("@Citta", TextBox3.Text)
+            objCommand13.Parameters.AddWithValue("@Piva", TextBox8.Text)
             objCommand13.Parameters.AddWithValue("@CF", TextBox9.Text)
             objCommand13.Parameters.AddWithValue("@Stato", TextBox18.Text)
             objCommand13.Parameters.AddWithValue("@Prov", TextBox22.Text)

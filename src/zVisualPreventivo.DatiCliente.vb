@@ -57,9 +57,9 @@ Partial Public Class zVisualPreventivo
         TextBox20.Text = objReader.Item(1).ToString
         TextBox19.Text = objReader.Item(2).ToString
         TextBox21.Text = objReader.Item(3).ToString
-        TextBox5.Text = objReader.Item(7).ToString ' Provincia
+        TextBox3.Text = objReader.Item(7).ToString ' Citta
         TextBox4.Text = objReader.Item(8).ToString ' Localita
-        TextBox3.Text = objReader.Item(9).ToString ' Citta
+        TextBox5.Text = objReader.Item(9).ToString ' N
         TextBox7.Text = objReader.Item(10).ToString ' Indirizzo
         TextBox18.Text = objReader.Item(11).ToString ' CAP
         TextBox8.Text = objReader.Item(17).ToString ' Telefono

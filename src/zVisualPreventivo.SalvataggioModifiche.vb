@@ -137,8 +137,8 @@ Partial Public Class zVisualPreventivo
         Dim controlloanag As MySqlCommand
         controlloanag = New MySqlCommand("SELECT count(*) FROM Anagrafica WHERE ID=@id", objConnection)
         ' The ID is taken from CLIENTE at the position selected in ComboBox8, so CLIENTE must be
-        ' kept in the same order as that combo's items.
-        controlloanag.Parameters.AddWithValue("@id", CLIENTE(ComboBox8.SelectedIndex))
+        ' kept in the same order as that combo's items. With no selection no customer is found.
+        controlloanag.Parameters.AddWithValue("@id", If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)))
         Dim mycontroranag As MySqlDataReader
         mycontroranag = controlloanag.ExecuteReader()
         mycontroranag.Read()
@@ -217,12 +217,12 @@ Partial Public Class zVisualPreventivo
             sqlstrupdateHD = "UPDATE ClientePreventivo SET Nome=@nome,Via=@via,N=@n" &
                  ",CAP=@cap,Città=@citta,Piva=@piva,CF=@cf,Stato=@stato,Prov=@prov,Intestazione=@intestazione WHERE Fattura=@fattura"
             cmdupdateHD = New MySqlCommand(sqlstrupdateHD, objConnection)
-            cmdupdateHD.Parameters.AddWithValue("@nome", ComboBox1.Text)
-            cmdupdateHD.Parameters.AddWithValue("@via", TextBox8.Text)
-            cmdupdateHD.Parameters.AddWithValue("@n", TextBox3.Text)
-            cmdupdateHD.Parameters.AddWithValue("@cap", TextBox4.Text)
-            cmdupdateHD.Parameters.AddWithValue("@citta", TextBox5.Text)
-            cmdupdateHD.Parameters.AddWithValue("@piva", TextBox7.Text)
+            cmdupdateHD.Parameters.AddWithValue("@nome", TextBox21.Text)
+            cmdupdateHD.Parameters.AddWithValue("@via", TextBox4.Text)
+            cmdupdateHD.Parameters.AddWithValue("@n", TextBox5.Text)
+            cmdupdateHD.Parameters.AddWithValue("@cap", TextBox7.Text)
+            cmdupdateHD.Parameters.AddWithValue("@citta", TextBox3.Text)
+            cmdupdateHD.Parameters.AddWithValue("@piva", TextBox8.Text)
             cmdupdateHD.Parameters.AddWithValue("@cf", TextBox9.Text)
             cmdupdateHD.Parameters.AddWithValue("@stato", TextBox18.Text)
             cmdupdateHD.Parameters.AddWithValue("@prov", TextBox22.Text)

@@ -365,6 +365,36 @@ Public Class OrdiniPreventiviTest
         Assert.Empty(Messaggi())
     End Sub
 
+    ' Modifica Preventivo: a customer picked in the list shows its town in Città and its number in
+    ' N°, where the print reads them; a quote whose customer has left the archive is saved with the
+    ' customer shown.
+    <Fact>
+    Public Sub VisualPreventivo_ClienteScelto_ClienteRimossoSalvaQuelloMostrato()
+        Pronto()
+        DatiLocali()
+        PreventivoLocale()
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Verdi'")
+        Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Verdi','Luca','Roma','Via Po','7','00100')")
+        Dim id = Valore("SELECT ID FROM Preventivi WHERE Numero=1")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.VisualPreventivo
+               ClicLista(f, f.DataGridView4, 0)
+               Voce(f.ComboBox8, "Verdi Luca")
+               Assert.Equal({"Via Po", "7", "00100", "Roma"}, {f.TextBox4.Text, f.TextBox5.Text, f.TextBox7.Text, f.TextBox3.Text})
+               f.Close()
+           End Sub)
+        Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub() ClicLista(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4, 0))
+        Messaggi()
+        Ui(Sub() My.Forms.VisualPreventivo.Button6.PerformClick())
+        Assert.Equal({"I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "Il preventivo sarà emessa con i dati visualizzati.", "Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("Marco|Piazza Alfieri|1|14100|Asti|05556667778|GLLMRC80A01A479Z|Italia",
+                     Valore("SELECT Nome||'|'||Via||'|'||N||'|'||CAP||'|'||Città||'|'||Piva||'|'||CF||'|'||Stato FROM ClientePreventivo WHERE Fattura=" & id))
+        Ui(Sub() My.Forms.VisualPreventivo.Close())
+    End Sub
+
     <Fact>
     Public Sub DelPreventivo_Elimina()
         Pronto()
@@ -634,6 +664,40 @@ Public Class OrdiniPreventiviTest
                f.Close()
            End Sub)
         Assert.Empty(Messaggi())
+    End Sub
+
+    ' zVisualPreventivo: a customer picked in the list shows its town in Città and its number in
+    ' N°, where the print reads them; a quote whose customer has left the archive is saved with the
+    ' customer shown.
+    <Fact>
+    Public Sub zVisualPreventivo_ClienteScelto_ClienteRimossoSalvaQuelloMostrato()
+        ModoServer()
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Verdi','Luca','Roma','Via Po','7','00100')")
+        Dim oggi = Date.Today
+        Server("INSERT INTO Preventivi (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Bonifico 30 gg',0,0,0,'')")
+        Dim id = CLng(Server("SELECT ID FROM Preventivi WHERE Numero=1"))
+        Server("INSERT INTO IntestazionePreventivi (Fattura,Nome,Via,N,CAP,Citta,Stato,Piva,CF,Reg,Logo) VALUES (" & id & ",'Negozio Rossi','Via Garibaldi','5','10121','Torino','Italia','11122233344','','','')")
+        Server("INSERT INTO IvaPreventivi (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
+               ",'Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100','05556667778','GLLMRC80A01A479Z','Italia','AT','R')")
+        Server("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'VITE10',0.5)")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zVisualPreventivo
+               ClicLista(f, f.DataGridView4, 0)
+               Voce(f.ComboBox8, "Verdi Luca")
+               Assert.Equal({"Via Po", "7", "00100", "Roma"}, {f.TextBox4.Text, f.TextBox5.Text, f.TextBox7.Text, f.TextBox3.Text})
+               f.Close()
+           End Sub)
+        Server("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub() ClicLista(My.Forms.zVisualPreventivo, My.Forms.zVisualPreventivo.DataGridView4, 0))
+        Messaggi()
+        Ui(Sub() My.Forms.zVisualPreventivo.Button6.PerformClick())
+        Assert.Equal({"I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "Il preventivo sarà emessa con i dati visualizzati.", "Preventivi modificata"}, Messaggi().ToArray())
+        Assert.Equal("Marco|Piazza Alfieri|1|14100|Asti|05556667778|GLLMRC80A01A479Z|Italia|AT",
+                     CStr(Server("SELECT concat_ws('|',Nome,Via,N,CAP,Città,Piva,CF,Stato,Prov) FROM ClientePreventivo WHERE Fattura=" & id)))
+        Ui(Sub() My.Forms.zVisualPreventivo.Close())
     End Sub
 
     ' zDelPreventivo: a line with 0,50 off keeps the discount off the whole line, and a quote
