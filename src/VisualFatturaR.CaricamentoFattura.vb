@@ -338,6 +338,12 @@ Err_:
         TextBox8.Text = lettoreusr2(8).ToString
         TextBox9.Text = lettoreusr2(9).ToString
         TextBox22.Text = lettoreusr2(10).ToString
+        ' The heading of the invoice ("R" company name) sets the option that saving writes back.
+        If lettoreusr2(11).ToString = "R" Then
+            RadioButton1.Checked = True
+        Else
+            RadioButton2.Checked = True
+        End If
         lettoreusr2.Close()
 
         prova = 1

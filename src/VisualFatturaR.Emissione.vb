@@ -235,7 +235,7 @@ errore:
         objDataSetQ = IntFattt.ExecuteScalar
 
         '################    CONTROLLO SE IL CLIENTE E' STATO CANCELLATO DAL DATABASE    #################
-        sqlstring = "SELECT count(*) FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+        sqlstring = "SELECT count(*) FROM Fornitori WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
         Dim nomeclie As New OleDbCommand(sqlstring, objConnection)
         Dim read As OleDbDataReader = nomeclie.ExecuteReader
         read.Read()
@@ -243,7 +243,7 @@ errore:
         ' other count, the values shown on the form are saved instead.
         If read(0) = 1 Then
             'ANAGRAFE SE PRESENTE
-            sqlstring = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox1.SelectedIndex) & ""
+            sqlstring = "SELECT * FROM Fornitori WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             Dim clien = New OleDbCommand(sqlstring, objConnection)
             Dim clien1 As OleDb.OleDbDataReader = clien.ExecuteReader()
             clien1.Read()
@@ -289,14 +289,15 @@ errore:
             Else
                 citp = "CN"
             End If
-            sqlstring = "UPDATE ClienteFattura SET (Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=" & citp & ") WHERE Fattura=" & fattura & ""
+            ' The shown supplier goes to this received invoice's row, each box to its own column.
+            sqlstring = "UPDATE ClienteFatturaR SET (Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Provincia=?,Intestazione='" & citp & "') WHERE Fattura=" & fattura & ""
             Dim clifatt = New OleDbCommand(sqlstring, objConnection)
-            clifatt.Parameters.AddWithValue("?", ComboBox1.Text)
-            clifatt.Parameters.AddWithValue("?", TextBox8.Text)
-            clifatt.Parameters.AddWithValue("?", TextBox3.Text)
+            clifatt.Parameters.AddWithValue("?", TextBox21.Text)
             clifatt.Parameters.AddWithValue("?", TextBox4.Text)
             clifatt.Parameters.AddWithValue("?", TextBox5.Text)
             clifatt.Parameters.AddWithValue("?", TextBox7.Text)
+            clifatt.Parameters.AddWithValue("?", TextBox3.Text)
+            clifatt.Parameters.AddWithValue("?", TextBox8.Text)
             clifatt.Parameters.AddWithValue("?", TextBox9.Text)
             clifatt.Parameters.AddWithValue("?", TextBox18.Text)
             clifatt.Parameters.AddWithValue("?", TextBox22.Text)
@@ -321,9 +322,8 @@ errore:
         Dim txtcod As String
         Dim Txtdestext As String
         Dim txtpercentuale As String
-        ' Declared outside the loop, so a row whose VAT cell is not "4", "10", "20" or "Esente"
-        ' keeps the previous row's rate, and the first row gets 0. For example, a "10" row
-        ' followed by a "22" row stores 0.1 for both.
+        ' Each row takes its own rate from its VAT cell, so "22" gives 0.22 and the "0" of an
+        ' exempt row gives 0; the four checks below give the same values.
         Dim txtsconto As Double
         For i As Integer = 0 To DataGridView1.RowCount - 1 Step 1
 
@@ -335,6 +335,7 @@ errore:
             txtpercentuale = DataGridView1.Rows(i).Cells(6).Value
             Txtdestext = DataGridView1.Rows(i).Cells(7).Value
 
+            txtsconto = txtpercentuale / 100
             If txtpercentuale = "4" Then
                 txtsconto = 0.04
             End If
@@ -348,7 +349,7 @@ errore:
                 txtsconto = 0.0
             End If
 
-            sqlstring = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & fattura & ",?,?,?,?,?,?)"
+            sqlstring = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & fattura & ",?,?,?,?,?,?,?,?)"
             Dim nuovacont = New OleDbCommand(sqlstring, objConnection)
             ' An empty grid cell gives Nothing, which If() turns into an empty string so that the
             ' parameter still has a value.
@@ -358,6 +359,10 @@ errore:
             nuovacont.Parameters.AddWithValue("?", If(txtcod, ""))
             nuovacont.Parameters.AddWithValue("?", CStr(txtsconto))
             nuovacont.Parameters.AddWithValue("?", If(Txtdestext, ""))
+            ' The code (cell 2) and the shown price go to CODICE and Prez3, which loading the
+            ' invoice reads.
+            nuovacont.Parameters.AddWithValue("?", If(DataGridView1.Rows(i).Cells(2).Value, ""))
+            nuovacont.Parameters.AddWithValue("?", If(txtcod, ""))
             objDataSetQ = nuovacont.ExecuteScalar
         Next
 

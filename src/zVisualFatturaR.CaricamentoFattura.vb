@@ -153,6 +153,12 @@ Partial Public Class zVisualFatturaR
         TextBox8.Text = objReader2bis.Item(8).ToString()
         TextBox9.Text = objReader2bis.Item(9).ToString()
         TextBox22.Text = objReader2bis.Item(10).ToString()
+        ' The heading of the invoice ("R" company name) sets the option that saving writes back.
+        If objReader2bis.Item(11).ToString = "R" Then
+            RadioButton1.Checked = True
+        Else
+            RadioButton2.Checked = True
+        End If
         objReader2bis.Close()
         ' alternativa is always 1 here, so riempicampicliente always runs once the customer fields
         ' are loaded.

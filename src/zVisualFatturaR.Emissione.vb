@@ -123,21 +123,25 @@ Partial Public Class zVisualFatturaR
 
         Testo = "SELECT count(*) FROM Fornitori WHERE ID=@ID"
         Dim myQuery As New MySqlCommand(Testo, objConnection)
-        ' The supplier ID is taken from CLIENTE at the position selected in ComboBox1. CLIENTE
-        ' must therefore be kept in the same order as ComboBox1's items.
-        myQuery.Parameters.AddWithValue("@ID", CLIENTE(ComboBox1.SelectedIndex))
+        ' The supplier ID is taken from CLIENTE at the position selected in ComboBox8, the supplier
+        ' list. With no supplier chosen no supplier is found.
+        myQuery.Parameters.AddWithValue("@ID", If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)))
         Dim myRead As MySqlDataReader
 
         myRead = myQuery.ExecuteReader
         myRead.Read()
+        ' The count is kept and the reader closed, since the commands below run on the same
+        ' connection.
+        Dim presente As Integer = myRead(0)
+        myRead.Close()
         ' A count of exactly 1 means the supplier still exists and its stored data is copied.
         ' Otherwise the values shown on screen are written.
-        If myRead(0) = 1 Then
+        If presente = 1 Then
             'il clioente esiste
 
             Testo = "SELECT * FROM Fornitori WHERE ID=@ID"
             Dim myQueryClienti As New MySqlCommand(Testo, objConnection)
-            myQueryClienti.Parameters.AddWithValue("@ID", CLIENTE(ComboBox1.SelectedIndex))
+            myQueryClienti.Parameters.AddWithValue("@ID", CLIENTE(ComboBox8.SelectedIndex))
             Dim myReaderClienti As MySqlDataReader
 
 
@@ -201,17 +205,18 @@ Partial Public Class zVisualFatturaR
                 Intestazione = "CN"
             End If
 
-            Testo = "UPDATE ClienteFattura SET Nome=@Nome,Via=@Via,N=@N," &
+            ' The shown supplier goes to this received invoice's row, each box to its own column.
+            Testo = "UPDATE ClienteFatturaR SET Nome=@Nome,Via=@Via,N=@N," &
             "CAP=@CAP,Città=@Citta,Piva=@Piva,CF=@CF," &
-            "Stato=@Stato,Prov=@Prov,Intestazione=@Intestazione WHERE Fattura=@Fattura"
+            "Stato=@Stato,Provincia=@Prov,Intestazione=@Intestazione WHERE Fattura=@Fattura"
 
             Dim myCommand9 As New MySqlCommand(Testo, objConnection)
-            myCommand9.Parameters.AddWithValue("@Nome", ComboBox1.Text)
-            myCommand9.Parameters.AddWithValue("@Via", TextBox8.Text)
-            myCommand9.Parameters.AddWithValue("@N", TextBox3.Text)
-            myCommand9.Parameters.AddWithValue("@CAP", TextBox4.Text)
-            myCommand9.Parameters.AddWithValue("@Citta", TextBox5.Text)
-            myCommand9.Parameters.AddWithValue("@Piva", TextBox7.Text)
+            myCommand9.Parameters.AddWithValue("@Nome", TextBox21.Text)
+            myCommand9.Parameters.AddWithValue("@Via", TextBox4.Text)
+            myCommand9.Parameters.AddWithValue("@N", TextBox5.Text)
+            myCommand9.Parameters.AddWithValue("@CAP", TextBox7.Text)
+            myCommand9.Parameters.AddWithValue("@Citta", TextBox3.Text)
+            myCommand9.Parameters.AddWithValue("@Piva", TextBox8.Text)
             myCommand9.Parameters.AddWithValue("@CF", TextBox9.Text)
             myCommand9.Parameters.AddWithValue("@Stato", TextBox18.Text)
             myCommand9.Parameters.AddWithValue("@Prov", TextBox22.Text)
@@ -249,8 +254,9 @@ Partial Public Class zVisualFatturaR
 
             Sconto = DataGridView1.Rows(i).Cells(7).Value
 
-            ' IVA starts at 0 and is only changed by these four checks, so an unlisted rate such
-            ' as "22" keeps the rate of the previous row. After a "10" row it would store 0.1.
+            ' Each row takes its own rate from its cell, so "22" gives 0.22 and the "0" of an exempt
+            ' row gives 0; the four checks below give the same values.
+            IVA = AliquotaIVA / 100
             If AliquotaIVA = "4" Then
                 IVA = 0.04
             End If
@@ -264,8 +270,8 @@ Partial Public Class zVisualFatturaR
                 IVA = 0
             End If
 
-            Testo = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (" & _
-              "@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto)"
+            Testo = "INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & _
+              "@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto,@CODICE,@Prez3)"
 
             Dim myCommand7 As New MySqlCommand(Testo, objConnection)
             myCommand7.Parameters.AddWithValue("@Fattura", IDFattura)
@@ -273,11 +279,14 @@ Partial Public Class zVisualFatturaR
             myCommand7.Parameters.AddWithValue("@Descrizione", If(Descrizione, ""))
             myCommand7.Parameters.AddWithValue("@Un", If(ProdottoiId, ""))
             myCommand7.Parameters.AddWithValue("@Quantita", If(um, ""))
-            myCommand7.Parameters.AddWithValue("@PrezzoUni", If(prezzo, ""))
-            ' The rate is stored as a fraction, not as the grid text. CStr follows the current
-            ' culture, so 0.1 becomes "0,1" under Italian settings.
-            myCommand7.Parameters.AddWithValue("@AliquotaIVA", CStr(IVA))
-            myCommand7.Parameters.AddWithValue("@Sconto", If(Sconto, ""))
+            ' Amounts go with a decimal point, as the server reads "4,50" as 4. The rate is stored
+            ' as a fraction, not as the grid text. The code (cell 2) and the shown price go to
+            ' CODICE and Prez3, which loading the invoice reads.
+            myCommand7.Parameters.AddWithValue("@PrezzoUni", If(prezzo, "").Replace(",", "."))
+            myCommand7.Parameters.AddWithValue("@AliquotaIVA", IVA)
+            myCommand7.Parameters.AddWithValue("@Sconto", If(Sconto, "").Replace(",", "."))
+            myCommand7.Parameters.AddWithValue("@CODICE", If(qty, ""))
+            myCommand7.Parameters.AddWithValue("@Prez3", If(prezzo, "").Replace(",", "."))
 
             Dim myAdapter7 As MySqlDataAdapter
 

@@ -737,6 +737,8 @@ Public Class FattureTest
         Pronto()
         Archivi()
         Dim id = FatturaR(1, "F-55", {New Object() {10, "Risme carta", 4.5, 22}})
+        Esegui("UPDATE ContenutoFatturaR SET CODICE='RC-1' WHERE Fattura=" & id)
+        Esegui("UPDATE ClienteFatturaR SET Via='Via Bergamo',N='7',CAP='24100' WHERE Fattura=" & id)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem19.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.VisualFatturaR
@@ -747,6 +749,15 @@ Public Class FattureTest
            End Sub)
         Assert.Equal("F-55", Ui(Function() My.Forms.VisualFatturaR.TextBox24.Text))
         Assert.Equal(54.9, Ui(Function() Totale(My.Forms.VisualFatturaR)))
+        ' Salva Modifiche: the line keeps its rate, code and price; the supplier its address, in
+        ' place, and heading.
+        Messaggi()
+        Ui(Sub() My.Forms.VisualFatturaR.Button6.PerformClick())
+        Dim salva = Messaggi()
+        Assert.DoesNotContain(salva, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura modificata", salva)
+        Assert.Equal("Risme carta:0.22:RC-1:4.5", Valore("SELECT Descrizione||':'||AliquotaIVA||':'||CODICE||':'||Prez3 FROM ContenutoFatturaR WHERE Fattura=" & id))
+        Assert.Equal("Via Bergamo 7 24100 Bergamo R", Valore("SELECT Via||' '||N||' '||CAP||' '||Città||' '||Intestazione FROM ClienteFatturaR WHERE Fattura=" & id))
         ' A line whose quantity is emptied after "Inserisci Riga" came on is not added, and the
         ' totals stay. The unit and rate lists are empty here: unit and rate are pasted into their
         ' boxes.
@@ -768,6 +779,40 @@ Public Class FattureTest
         Assert.Equal(54.9, Ui(Function() Totale(My.Forms.VisualFatturaR)))
         Ui(Sub() My.Forms.VisualFatturaR.Button6.PerformClick())
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM FattureR WHERE ID=" & id))
+    End Sub
+
+    ' Server mode, Lista Fatture Ricevute: "Salva Modifiche" rewrites the lines with their rate, code,
+    ' decimal price and discount and the supplier shown into the received invoice, and leaves the
+    ' issued invoice with the same ID alone.
+    <Fact>
+    Public Sub zListaFattureRicevute_SalvaRigheEFornitore()
+        Pronto()
+        AvviaServer()
+        Dim oggi = Date.Today
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Server("INSERT INTO FattureR (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,NumeroRBis) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'','','F-60')")
+        Dim id = Server("SELECT max(ID) FROM FattureR")
+        Server("INSERT INTO IvaFattureR (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneFatturaR (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Server("INSERT INTO ClienteFatturaR (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'Ingrosso Fatture Spa','','','Via Bergamo','7','24100','Bergamo','09876543210','','','BG','R')")
+        Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Sedia','PZ',1,60.5,0.22,0.5,'SD-1',60.5)")
+        Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','Via Milano','5','20100','Milano','','','','','CN')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem19.PerformClick())
+        Ui(Sub()
+               Dim f = My.Forms.zVisualFatturaR
+               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(0)
+               f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                   Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+           End Sub)
+        Assert.Equal(73.2, Ui(Function() Totale(My.Forms.zVisualFatturaR)))
+        Messaggi()
+        Ui(Sub() My.Forms.zVisualFatturaR.Button6.PerformClick())
+        Dim m = Messaggi()
+        Assert.DoesNotContain(m, Function(x) x.StartsWith("Unexpected error"))
+        Assert.Contains("Fattura modificata", m)
+        Assert.Equal("Sedia:22:SD-1:60.50:0.50:60.50", CStr(Server("SELECT concat(Descrizione,':',round(AliquotaIVA*100),':',CODICE,':',PrezzoUni,':',Sconto,':',round(Prez3,2)) FROM ContenutoFatturaR WHERE Fattura=" & id)))
+        Assert.Equal("Via Bergamo 7 24100 Bergamo BG R", CStr(Server("SELECT concat_ws(' ',Via,N,CAP,Città,Provincia,Intestazione) FROM ClienteFatturaR WHERE Fattura=" & id)))
+        Assert.Equal("Primo Via Milano", CStr(Server("SELECT concat(Nome,' ',Via) FROM ClienteFattura WHERE Fattura=" & id)))
     End Sub
 
     <Fact>
