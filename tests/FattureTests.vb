@@ -628,6 +628,14 @@ Public Class FattureTest
         Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal(4, Ui(Function() My.Forms.ModFatturaR.DataGridView1.Rows.Count))
         Assert.Equal(192.8, Ui(Function() Totale(My.Forms.ModFatturaR)))
+        ' Nor is a line whose discount, typed first, is no number.
+        Ui(Sub()
+               My.Forms.ModFatturaR.TextBox14.Text = ","
+               RigaDocumento(My.Forms.ModFatturaR, "PZ", "1", "Gomma", "2", "22", ",")
+           End Sub)
+        Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(4, Ui(Function() My.Forms.ModFatturaR.DataGridView1.Rows.Count))
+        Assert.Equal(192.8, Ui(Function() Totale(My.Forms.ModFatturaR)))
     End Sub
 
     ' Modifica Fattura Ricevuta on an invoice whose supplier is no longer in the archive, local and
