@@ -187,8 +187,8 @@ Partial Public Class ModFattura
             Reader3.Read()
 
             RagSoc = Reader3(1).ToString
-            Cognome = Reader3(3).ToString
-            Nome = Reader3(2).ToString
+            Cognome = Reader3(2).ToString
+            Nome = Reader3(3).ToString
             ViaDest = Reader3(8).ToString
             CivicoDest = Reader3(9).ToString
             CapDest = Reader3(10).ToString

@@ -208,8 +208,8 @@ Partial Public Class zModFattura
             dr15.Read()
             ' Anagrafica is read by column position, so its column order matters.
             nparti = dr15(1).ToString()
-            npartiN = dr15(3).ToString()
-            npart = dr15(2).ToString()
+            npartiN = dr15(2).ToString()
+            npart = dr15(3).ToString()
             prov = dr15(8).ToString()
             ncivico = dr15(9).ToString()
             cap = dr15(10).ToString()

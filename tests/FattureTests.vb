@@ -258,6 +258,16 @@ Public Class FattureTest
         Assert.Equal("Secondo", Valore("SELECT Nome FROM ClienteFattura WHERE Fattura=" & id))
         Assert.Equal("Torino", Valore("SELECT Città FROM ClienteFattura WHERE Fattura=" & id))
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
+        ' With "Copia intestazione" the customer chosen in the list is copied from the archive,
+        ' surname and name each in its own column.
+        Ui(Sub()
+               Scegli(My.Forms.ModFattura, Date.Today.Year, Date.Today.Month, 1)
+               Voce(My.Forms.ModFattura.ComboBox8, "Fatturato Secondo")
+               My.Forms.ModFattura.CheckBox2.Checked = True
+               My.Forms.ModFattura.Button6.PerformClick()
+           End Sub)
+        Assert.Equal({"Fattura modificata"}, Messaggi().ToArray())
+        Assert.Equal("Fatturato Secondo Corso Francia 12 Torino", Valore("SELECT Cognome || ' ' || Nome || ' ' || Via || ' ' || N || ' ' || Città FROM ClienteFattura WHERE Fattura=" & id))
     End Sub
 
     ' Modifica Fattura on an invoice whose customer is no longer in the archive: it is saved with
@@ -828,7 +838,8 @@ Public Class FattureTest
         Pronto()
         AvviaServer()
         Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
-        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Fatturato','Primo','Milano')")
+        ' Another customer comes first in the list.
+        Server("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta) VALUES ('','Fatturato','Primo','Milano'),('','Altro','Cliente','Roma')")
         Dim oggi = Date.Today
         Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (1," & oggi.Day & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ',0,'NO')")
         Dim id = Server("SELECT max(ID) FROM Fatture")
@@ -859,8 +870,13 @@ Public Class FattureTest
         Ui(Sub() RigaDocumento(My.Forms.zModFattura, "PZ", "1", "Penna", "2", "22", ","))
         Assert.Contains(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal(1, Ui(Function() My.Forms.zModFattura.DataGridView1.Rows.Count))
-        Ui(Sub() My.Forms.zModFattura.Button6.PerformClick())
-        Assert.Contains("Fattura modificata", Messaggi())
+        ' With "Copia intestazione" the customer is copied from the archive, surname and name each
+        ' in its own column.
+        Ui(Sub()
+               My.Forms.zModFattura.CheckBox2.Checked = True
+               My.Forms.zModFattura.Button6.PerformClick()
+           End Sub)
+        Assert.Equal({"Fattura modificata"}, Messaggi().ToArray())
         Assert.Equal(50.0, CDbl(Server("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id)))
     End Sub
 
@@ -900,6 +916,7 @@ Public Class FattureTest
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
         Ui(Sub() ScegliNellaLista(My.Forms.VisualFattura, 0))
         Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.VisualFattura.DataGridView1.Rows(0).Cells(8).Value)))
+        Assert.Equal("Fatturato Primo", Server("SELECT concat(Cognome,' ',Nome) FROM ClienteFattura WHERE Fattura=" & id))
     End Sub
 
     ' Cancella Fattura: a line of 3 at 10,00 with 22% VAT and a discount of 0,50 totals
