@@ -271,7 +271,8 @@ Err_:
 
         myCommandExe = New OleDbCommand(sExe1, objConnection)
         myCommandExe.Parameters.AddWithValue("@Numero", ComboBox7.Text)
-        myCommandExe.Parameters.AddWithValue("@Giorno", GIORNO)
+        ' The invoice keeps its own day (read by riempifattura), not today's.
+        myCommandExe.Parameters.AddWithValue("@Giorno", Me.GIORNO)
         myCommandExe.Parameters.AddWithValue("@Mese", ComboBox9.Text)
         myCommandExe.Parameters.AddWithValue("@Anno", ComboBox1.Text)
         myCommandExe.Parameters.AddWithValue("@Pagamento", ComboBox4.Text)
@@ -334,7 +335,8 @@ Err_:
 
         '******************************************************************************
 
-        sExe3 = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
+        ' With no customer chosen in ComboBox8 (the list is not filled here) none is found.
+        sExe3 = "SELECT count(*) FROM Anagrafica WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
 
         Dim ECommand As OleDbCommand
         ECommand = New OleDbCommand(sExe3, objConnection)
@@ -361,13 +363,13 @@ Err_:
             Dim NomeC, ViaC, civicoC, CAPC, CittàC, StatoC, PivaC, CFC, Provincia, Intestazione As String
 
 
-            NomeC = Freader(1).ToString
-            ViaC = Freader(2).ToString
-            civicoC = Freader(3).ToString
-            CAPC = Freader(4).ToString
-            CittàC = Freader(5).ToString
-            PivaC = Freader(6).ToString
-            CFC = Freader(7).ToString
+            NomeC = Freader(3).ToString
+            ViaC = Freader(8).ToString
+            civicoC = Freader(9).ToString
+            CAPC = Freader(10).ToString
+            CittàC = Freader(7).ToString
+            PivaC = Freader(17).ToString
+            CFC = Freader(4).ToString
             ' The ordinals follow the column layout of Anagrafica: the province is column 31 and
             ' the country is column 11, so they are read out of field order.
             Provincia = Freader(31).ToString
@@ -413,12 +415,12 @@ Err_:
             End If
             sExe3 = "UPDATE ClienteFattura SET Nome=?,Via=?,N=?,CAP=?,Città=?,Piva=?,CF=?,Stato=?,Prov=?,Intestazione=? WHERE Fattura=?"
             myCommandExe = New OleDbCommand(sExe3, objConnection)
-            myCommandExe.Parameters.AddWithValue("@Nome", ComboBox1.Text)
-            myCommandExe.Parameters.AddWithValue("@Via", TextBox8.Text)
-            myCommandExe.Parameters.AddWithValue("@N", TextBox3.Text)
-            myCommandExe.Parameters.AddWithValue("@CAP", TextBox4.Text)
-            myCommandExe.Parameters.AddWithValue("@Citta", TextBox5.Text)
-            myCommandExe.Parameters.AddWithValue("@Piva", TextBox7.Text)
+            myCommandExe.Parameters.AddWithValue("@Nome", TextBox21.Text)
+            myCommandExe.Parameters.AddWithValue("@Via", TextBox4.Text)
+            myCommandExe.Parameters.AddWithValue("@N", TextBox5.Text)
+            myCommandExe.Parameters.AddWithValue("@CAP", TextBox7.Text)
+            myCommandExe.Parameters.AddWithValue("@Citta", TextBox3.Text)
+            myCommandExe.Parameters.AddWithValue("@Piva", TextBox8.Text)
             myCommandExe.Parameters.AddWithValue("@CF", TextBox9.Text)
             myCommandExe.Parameters.AddWithValue("@Stato", TextBox18.Text)
             myCommandExe.Parameters.AddWithValue("@Prov", TextBox22.Text)
@@ -439,8 +441,8 @@ Err_:
 
         sqlda4 = HCommand.ExecuteScalar()
 
-        ' CALCOLOIVA lives outside the loop and is never reset. A rate not listed below keeps the
-        ' previous row's value, or 0 on the first row.
+        ' CALCOLOIVA is each row's rate cell as a fraction ("22" gives 0.22, "0" gives 0); the
+        ' tests below give the same values for the rates they list.
         Dim DESCRIZIONE, IVA, UN, QT, PREZZOU, ALIQUOTA, SCONTO As String
         Dim CALCOLOIVA As Double
 
@@ -456,6 +458,7 @@ Err_:
 
             ' The rate text becomes a fraction, e.g. "10" gives 0.1. CStr follows the current
             ' culture, so with Italian settings 0.1 is stored as "0,1".
+            CALCOLOIVA = Val(ALIQUOTA) / 100
             If ALIQUOTA = "4" Then
                 CALCOLOIVA = 0.04
             End If
@@ -469,7 +472,7 @@ Err_:
                 CALCOLOIVA = 0
             End If
 
-            sExe4 = "INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (?,?,?,?,?,?,?)"
+            sExe4 = "INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (?,?,?,?,?,?,?,?,?)"
 
             Dim KCommand As OleDbCommand
             KCommand = New OleDbCommand(sExe4, objConnection)
@@ -480,6 +483,9 @@ Err_:
             KCommand.Parameters.AddWithValue("@PrezzoUni", IVA)
             KCommand.Parameters.AddWithValue("@AliquotaIVA", CStr(CALCOLOIVA))
             KCommand.Parameters.AddWithValue("@Sconto", SCONTO)
+            ' Cell 2 is the article code and cell 4 the unit price that the load reads from Prez3.
+            KCommand.Parameters.AddWithValue("@CODICE", PREZZOU)
+            KCommand.Parameters.AddWithValue("@Prez3", IVA)
 
             sqlda5 = KCommand.ExecuteScalar()
 

@@ -109,14 +109,18 @@ Partial Public Class zVisualFattura
         mycommand1B.Parameters.AddWithValue("@Fattura", IDFattura)
         myadapter1B = mycommand1B.ExecuteScalar()
 
-        sqlString = "SELECT count(*) FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
+        ' With no customer chosen in ComboBox8 (the list is not filled here) none is found.
+        sqlString = "SELECT count(*) FROM Anagrafica WHERE ID=" & If(ComboBox8.SelectedIndex < 0, 0, CLIENTE(ComboBox8.SelectedIndex)) & ""
         Dim mycommandexists As MySqlCommand
         mycommandexists = New MySqlCommand(sqlString, objConnection)
         Dim myReaderexists As MySqlDataReader
         myReaderexists = mycommandexists.ExecuteReader()
         myReaderexists.Read()
+        ' The count is kept and the reader closed, so the customer's reader below can open.
+        Dim esiste As Integer = myReaderexists.Item(0)
+        myReaderexists.Close()
         'un cliente esistente
-        If myReaderexists.Item(0) = 1 Then
+        If esiste = 1 Then
             'prendo i dati del cliente e li salvo nella fattura cosi se cambia il cliente la fattura rimane integra
             sqlStringA = "SELECT * FROM Anagrafica WHERE ID=" & CLIENTE(ComboBox8.SelectedIndex) & ""
             Dim mycommand1A2 As MySqlCommand
@@ -127,13 +131,13 @@ Partial Public Class zVisualFattura
 
             ' Customer fields are read by position. The province comes from column 31 and the
             ' state from column 11, so changes to the Anagrafica layout shift them.
-            Dim NOME As String = myReader1A2.Item(1).ToString
-            Dim VIA As String = myReader1A2.Item(2).ToString
-            Dim N As String = myReader1A2.Item(3).ToString
-            Dim CAP As String = myReader1A2.Item(4).ToString
-            Dim CITTA As String = myReader1A2.Item(5).ToString
-            Dim PIVA As String = myReader1A2.Item(6).ToString
-            Dim CF As String = myReader1A2.Item(7).ToString
+            Dim NOME As String = myReader1A2.Item(3).ToString
+            Dim VIA As String = myReader1A2.Item(8).ToString
+            Dim N As String = myReader1A2.Item(9).ToString
+            Dim CAP As String = myReader1A2.Item(10).ToString
+            Dim CITTA As String = myReader1A2.Item(7).ToString
+            Dim PIVA As String = myReader1A2.Item(17).ToString
+            Dim CF As String = myReader1A2.Item(4).ToString
             Dim PROVINCIA As Object = myReader1A2.Item(31).ToString
             Dim STATO As String = myReader1A2.Item(11).ToString
             myReader1A2.Close()
@@ -148,7 +152,7 @@ Partial Public Class zVisualFattura
 
             'aggiorno i dati della fattura e li sostituisco con i dati del cliente della fattura anadrafica
             sqlStringA = "UPDATE ClienteFattura SET " & _
-                         "(Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Città=@Citta,Piva=@Piva,CF=@CF,Stato=@Stato,Prov=@Prov,Intestazione=@Intestazione)  WHERE Fattura=@Fattura"
+                         "Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Città=@Citta,Piva=@Piva,CF=@CF,Stato=@Stato,Prov=@Prov,Intestazione=@Intestazione  WHERE Fattura=@Fattura"
             Dim mycommand1C As MySqlCommand
             Dim myadapter1C As MySqlDataAdapter
             mycommand1C = New MySqlCommand(sqlStringA, objConnection)
@@ -179,16 +183,16 @@ Partial Public Class zVisualFattura
 
             'aggiorno i dati della fattura e li sostituisco con i dati del cliente della fattura anagrafica
             sqlStringA = "UPDATE ClienteFattura SET " & _
-                         "(Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Città=@Citta,Piva=@Piva,CF=@CF,Stato=@Stato,Prov=@Prov,Intestazione=@Intestazione) WHERE Fattura=@Fattura"
+                         "Nome=@Nome,Via=@Via,N=@N,CAP=@CAP,Città=@Citta,Piva=@Piva,CF=@CF,Stato=@Stato,Prov=@Prov,Intestazione=@Intestazione WHERE Fattura=@Fattura"
             Dim mycommand1C As MySqlCommand
             Dim myadapter1C As MySqlDataAdapter
             mycommand1C = New MySqlCommand(sqlStringA, objConnection)
-            mycommand1C.Parameters.AddWithValue("@Nome", ComboBox1.Text)
-            mycommand1C.Parameters.AddWithValue("@Via", TextBox8.Text)
-            mycommand1C.Parameters.AddWithValue("@N", TextBox3.Text)
-            mycommand1C.Parameters.AddWithValue("@CAP", TextBox4.Text)
-            mycommand1C.Parameters.AddWithValue("@Citta", TextBox5.Text)
-            mycommand1C.Parameters.AddWithValue("@Piva", TextBox7.Text)
+            mycommand1C.Parameters.AddWithValue("@Nome", TextBox21.Text)
+            mycommand1C.Parameters.AddWithValue("@Via", TextBox4.Text)
+            mycommand1C.Parameters.AddWithValue("@N", TextBox5.Text)
+            mycommand1C.Parameters.AddWithValue("@CAP", TextBox7.Text)
+            mycommand1C.Parameters.AddWithValue("@Citta", TextBox3.Text)
+            mycommand1C.Parameters.AddWithValue("@Piva", TextBox8.Text)
             mycommand1C.Parameters.AddWithValue("@CF", TextBox9.Text)
             mycommand1C.Parameters.AddWithValue("@Stato", TextBox18.Text)
             mycommand1C.Parameters.AddWithValue("@Prov", TextBox22.Text)
@@ -207,8 +211,8 @@ Partial Public Class zVisualFattura
         mycommand2 = New MySqlCommand(sqlString, objConnection)
         myadapter2 = mycommand2.ExecuteScalar()
 
-        ' Declared outside the loop, so a rate cell that is not "4", "10", "20" or "Esente" keeps
-        ' the previous row's rate, or 0 on the first row.
+        ' Each row's rate cell as a fraction ("22" gives 0.22, "0" gives 0); the tests below give
+        ' the same values for the rates they list.
         Dim Aliquota As Double
         For z As Integer = 0 To DataGridView1.RowCount - 1
 
@@ -223,6 +227,7 @@ Partial Public Class zVisualFattura
             Dim s7 As String = DataGridView1.Rows(z).Cells(7).Value
 
             'imposto l'aliquota
+            Aliquota = Val(s6) / 100
             If s6 = "4" Then
                 Aliquota = 0.04
             End If
@@ -236,7 +241,7 @@ Partial Public Class zVisualFattura
                 Aliquota = 0
             End If
 
-            sqlString = "INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto)"
+            sqlString = "INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (@Fattura,@Descrizione,@Un,@Quantita,@PrezzoUni,@AliquotaIVA,@Sconto,@CODICE,@Prez3)"
             Dim mycommand4 As MySqlCommand
             Dim myadapter4 As MySqlDataAdapter
             mycommand4 = New MySqlCommand(sqlString, objConnection)
@@ -244,9 +249,14 @@ Partial Public Class zVisualFattura
             mycommand4.Parameters.AddWithValue("@Descrizione", s1)
             mycommand4.Parameters.AddWithValue("@Un", s2)
             mycommand4.Parameters.AddWithValue("@Quantita", s3)
-            mycommand4.Parameters.AddWithValue("@PrezzoUni", s5)
+            ' Price and discount cells hold Italian numbers ("12,50"): they go as numbers, which
+            ' MySQL would otherwise cut at the comma.
+            mycommand4.Parameters.AddWithValue("@PrezzoUni", CDbl(s5))
             mycommand4.Parameters.AddWithValue("@AliquotaIVA", Aliquota)
-            mycommand4.Parameters.AddWithValue("@Sconto", s7)
+            mycommand4.Parameters.AddWithValue("@Sconto", CDbl(s7))
+            ' Cell 2 is the article code and cell 4 the unit price that the load reads from Prez3.
+            mycommand4.Parameters.AddWithValue("@CODICE", s4)
+            mycommand4.Parameters.AddWithValue("@Prez3", CDbl(s5))
             myadapter4 = mycommand4.ExecuteScalar()
 
         Next

@@ -420,7 +420,11 @@ Public Class FattureTest
         Dim serie = Fattura(1, "Fatturato", "Primo", {New Object() {1, "Libro", 12.35, 4}})
         Dim altroMese = Date.Today.Month Mod 12 + 1
         Esegui("UPDATE Fatture SET Numerazione='B', Mese=" & altroMese & " WHERE ID=" & serie)
-        Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}})
+        Dim id = Fattura(1, "Fatturato", "Primo", {New Object() {3, "Cavo HDMI", 10, 22}, New Object() {1, "Libro", 12.35, 4}}, piva:="12345678901")
+        ' A day other than today's and an article code, which the save keeps.
+        Dim giorno = Date.Today.Day Mod 28 + 1
+        Esegui("UPDATE Fatture SET Giorno=" & giorno & " WHERE ID=" & id)
+        Esegui("UPDATE ContenutoFattura SET CODICE='HD-1' WHERE Descrizione='Cavo HDMI' AND Fattura=" & id)
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
         Ui(Sub()
                Dim f = My.Forms.VisualFattura
@@ -431,18 +435,52 @@ Public Class FattureTest
            End Sub)
         Assert.Equal({"Cavo HDMI", "Libro"}, Ui(Function() My.Forms.VisualFattura.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(3).Value)).ToArray()))
         Assert.Equal(49.44, Ui(Function() Totale(My.Forms.VisualFattura)))
-        ' Saving from the list keeps the invoice in its year.
+        ' Saving from the list keeps the invoice in its year and day, the customer shown in its
+        ' columns, and each line with its rate, code and unit price.
+        Messaggi()
         Ui(Sub() My.Forms.VisualFattura.Button6.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
         Assert.Equal(CLng(Date.Today.Year), Valore("SELECT Anno FROM Fatture WHERE ID=" & id))
         Assert.Equal(CLng(Date.Today.Month), Valore("SELECT Mese FROM Fatture WHERE ID=" & id))
+        Assert.Equal(CLng(giorno), Valore("SELECT Giorno FROM Fatture WHERE ID=" & id))
         Assert.Equal(CLng(altroMese), Valore("SELECT Mese FROM Fatture WHERE ID=" & serie))
+        Assert.Equal("Fatturato Primo Via Milano 5 20100 Milano 12345678901", Valore("SELECT Cognome||' '||Nome||' '||Via||' '||N||' '||CAP||' '||Città||' '||Piva FROM ClienteFattura WHERE Fattura=" & id))
+        Assert.Equal({"HD-1", "0.22", "10"}, {"CODICE", "AliquotaIVA", "Prez3"}.Select(Function(c) Convert.ToString(Valore("SELECT " & c & " FROM ContenutoFattura WHERE Descrizione='Cavo HDMI' AND Fattura=" & id), CultureInfo.InvariantCulture)).ToArray())
+        Assert.Equal(0.04, Valore("SELECT AliquotaIVA FROM ContenutoFattura WHERE Descrizione='Libro' AND Fattura=" & id))
     End Sub
 
     ' A click on row riga of Lista Fatture's list (DataGridView4), which loads that invoice.
-    Private Shared Sub ScegliNellaLista(f As VisualFattura, riga As Integer)
-        f.DataGridView4.CurrentCell = f.DataGridView4.Rows(riga).Cells(0)
+    Private Shared Sub ScegliNellaLista(f As Form, riga As Integer)
+        Dim g As DataGridView = C(f, "DataGridView4")
+        g.CurrentCell = g.Rows(riga).Cells(0)
         f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
-            Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+            Invoke(f, {g, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+    End Sub
+
+    ' Server mode, Lista Fatture: the save keeps the invoice's day, the customer shown in its
+    ' columns, and a line with its code, rate, and decimal price and discount.
+    <Fact>
+    Public Sub zListaFatture_SalvaClienteERighe()
+        Pronto()
+        AvviaServer()
+        Server("INSERT INTO DatiFatture (ID,Nome,Via,N,CAP,Citta,Stato,Piva,CF) VALUES (1,'Negozio Prova Srl','Via Roma','10','00100','Roma (RM)','Italia','01234567890','01234567890')")
+        Dim oggi = Date.Today
+        Dim giorno = oggi.Day Mod 28 + 1
+        Server("INSERT INTO Fatture (Numero,Giorno,Mese,Anno,Pagamento,ST,SIN,SIM,ARTIVA,Numerazione,IPC,MarchioCE) VALUES (1," & giorno & "," & oggi.Month & "," & oggi.Year & ",'Contanti',0,0,0,'',' ',0,'NO')")
+        Dim id = Server("SELECT max(ID) FROM Fatture")
+        Server("INSERT INTO IvaFatture (IDFattura,IVA1,IVA2,IVA3,IVA4) VALUES (" & id & ",0,4,10,22)")
+        Server("INSERT INTO IntestazioneFattura (Fattura,Nome) VALUES (" & id & ",'Negozio Prova Srl')")
+        Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','Via Milano','5','20100','Milano','12345678901','','Italia','MI','CN')")
+        Server("INSERT INTO ContenutoFattura (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Cavo HDMI','PZ',3,12.5,0.22,0.5,'HD-1',12.5)")
+        Server("INSERT INTO Table01 (CampoA1,CampoA2) VALUES ('" & id & "','')")
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
+        Ui(Sub() ScegliNellaLista(My.Forms.zVisualFattura, 0))
+        Messaggi()
+        Ui(Sub() My.Forms.zVisualFattura.Button6.PerformClick())
+        Assert.DoesNotContain(Messaggi(), Function(m) m.StartsWith("Unexpected error"))
+        Assert.Equal(CLng(giorno), CLng(Server("SELECT Giorno FROM Fatture WHERE ID=" & id)))
+        Assert.Equal("Fatturato Primo Via Milano 5 20100 Milano 12345678901", Server("SELECT concat_ws(' ',Cognome,Nome,Via,N,CAP,Città,Piva) FROM ClienteFattura WHERE Fattura=" & id))
+        Assert.Equal("HD-1 12.50 0.2200 0.50 12.5000", Server("SELECT concat_ws(' ',CODICE,PrezzoUni,AliquotaIVA,Sconto,Prez3) FROM ContenutoFattura WHERE Fattura=" & id))
     End Sub
 
     Private Shared Sub SvuotaFattureElettroniche()
@@ -878,6 +916,7 @@ Public Class FattureTest
            End Sub)
         Assert.Equal({"Fattura modificata"}, Messaggi().ToArray())
         Assert.Equal(50.0, CDbl(Server("SELECT Quantità*PrezzoUni FROM ContenutoFattura WHERE Fattura=" & id)))
+        Assert.Equal("Fatturato Primo", Server("SELECT concat(Cognome,' ',Nome) FROM ClienteFattura WHERE Fattura=" & id))
     End Sub
 
     ' Server mode: an invoice whose customer is no longer in the archive is saved with the
@@ -916,7 +955,6 @@ Public Class FattureTest
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem15.PerformClick())
         Ui(Sub() ScegliNellaLista(My.Forms.VisualFattura, 0))
         Assert.Equal(35.99, Ui(Function() CDbl(My.Forms.VisualFattura.DataGridView1.Rows(0).Cells(8).Value)))
-        Assert.Equal("Fatturato Primo", Server("SELECT concat(Cognome,' ',Nome) FROM ClienteFattura WHERE Fattura=" & id))
     End Sub
 
     ' Cancella Fattura: a line of 3 at 10,00 with 22% VAT and a discount of 0,50 totals
