@@ -365,6 +365,26 @@ Public Class OrdiniPreventiviTest
         Assert.Empty(Messaggi())
     End Sub
 
+    ' Modifica Preventivo (the local or the server form, as modulo gives it): picking Verdi Luca in
+    ' the customer list fills street, number, postcode and town; with the quote's customer then
+    ' taken off the archive (togli), Salva Modifiche warns and saves the customer shown.
+    Private Shared Sub ClienteSceltoEClienteRimosso(modulo As Func(Of Form), togli As Action)
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub()
+               Dim f = modulo()
+               ClicLista(f, C(f, "DataGridView4"), 0)
+               Voce(C(f, "ComboBox8"), "Verdi Luca")
+               Assert.Equal({"Via Po", "7", "00100", "Roma"}, {C(f, "TextBox4").Text, C(f, "TextBox5").Text, C(f, "TextBox7").Text, C(f, "TextBox3").Text})
+               f.Close()
+           End Sub)
+        togli()
+        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
+        Ui(Sub() ClicLista(modulo(), C(modulo(), "DataGridView4"), 0))
+        Messaggi()
+        Ui(Sub() C(modulo(), "Button6").PerformClick())
+        Assert.Equal({"I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "Il preventivo sarà emessa con i dati visualizzati.", "Preventivi modificata"}, Messaggi().ToArray())
+    End Sub
+
     ' Modifica Preventivo: a customer picked in the list shows its town in Città and its number in
     ' N°, where the print reads them; a quote whose customer has left the archive is saved with the
     ' customer shown.
@@ -376,20 +396,7 @@ Public Class OrdiniPreventiviTest
         Esegui("DELETE FROM Anagrafica WHERE Cognome='Verdi'")
         Esegui("INSERT INTO Anagrafica (RagioneSociale,Cognome,Nome,ResCitta,ResVia,ResN,ResCap) VALUES ('','Verdi','Luca','Roma','Via Po','7','00100')")
         Dim id = Valore("SELECT ID FROM Preventivi WHERE Numero=1")
-        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
-        Ui(Sub()
-               Dim f = My.Forms.VisualPreventivo
-               ClicLista(f, f.DataGridView4, 0)
-               Voce(f.ComboBox8, "Verdi Luca")
-               Assert.Equal({"Via Po", "7", "00100", "Roma"}, {f.TextBox4.Text, f.TextBox5.Text, f.TextBox7.Text, f.TextBox3.Text})
-               f.Close()
-           End Sub)
-        Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
-        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
-        Ui(Sub() ClicLista(My.Forms.VisualPreventivo, My.Forms.VisualPreventivo.DataGridView4, 0))
-        Messaggi()
-        Ui(Sub() My.Forms.VisualPreventivo.Button6.PerformClick())
-        Assert.Equal({"I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "Il preventivo sarà emessa con i dati visualizzati.", "Preventivi modificata"}, Messaggi().ToArray())
+        ClienteSceltoEClienteRimosso(Function() My.Forms.VisualPreventivo, Sub() Esegui("DELETE FROM Anagrafica WHERE Cognome='Gialli'"))
         Assert.Equal("Marco|Piazza Alfieri|1|14100|Asti|05556667778|GLLMRC80A01A479Z|Italia",
                      Valore("SELECT Nome||'|'||Via||'|'||N||'|'||CAP||'|'||Città||'|'||Piva||'|'||CF||'|'||Stato FROM ClientePreventivo WHERE Fattura=" & id))
         Ui(Sub() My.Forms.VisualPreventivo.Close())
@@ -681,20 +688,7 @@ Public Class OrdiniPreventiviTest
         Server("INSERT INTO ClientePreventivo (Fattura,RagSociale,Cognome,Nome,Città,Via,N,CAP,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id &
                ",'Bar Centrale snc','Gialli','Marco','Asti','Piazza Alfieri','1','14100','05556667778','GLLMRC80A01A479Z','Italia','AT','R')")
         Server("INSERT INTO ContenutoPreventivo (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Vite 10mm','pz',10,0.5,0.22,0,'VITE10',0.5)")
-        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
-        Ui(Sub()
-               Dim f = My.Forms.zVisualPreventivo
-               ClicLista(f, f.DataGridView4, 0)
-               Voce(f.ComboBox8, "Verdi Luca")
-               Assert.Equal({"Via Po", "7", "00100", "Roma"}, {f.TextBox4.Text, f.TextBox5.Text, f.TextBox7.Text, f.TextBox3.Text})
-               f.Close()
-           End Sub)
-        Server("DELETE FROM Anagrafica WHERE Cognome='Gialli'")
-        Ui(Sub() My.Forms.Principale.ToolStripMenuItem26.PerformClick())
-        Ui(Sub() ClicLista(My.Forms.zVisualPreventivo, My.Forms.zVisualPreventivo.DataGridView4, 0))
-        Messaggi()
-        Ui(Sub() My.Forms.zVisualPreventivo.Button6.PerformClick())
-        Assert.Equal({"I Dati del Cliente sono stati rimossi dal DataBase!" & vbCr & "Il preventivo sarà emessa con i dati visualizzati.", "Preventivi modificata"}, Messaggi().ToArray())
+        ClienteSceltoEClienteRimosso(Function() My.Forms.zVisualPreventivo, Sub() Server("DELETE FROM Anagrafica WHERE Cognome='Gialli'"))
         Assert.Equal("Marco|Piazza Alfieri|1|14100|Asti|05556667778|GLLMRC80A01A479Z|Italia|AT",
                      CStr(Server("SELECT concat_ws('|',Nome,Via,N,CAP,Città,Piva,CF,Stato,Prov) FROM ClientePreventivo WHERE Fattura=" & id)))
         Ui(Sub() My.Forms.zVisualPreventivo.Close())
