@@ -249,14 +249,13 @@ Partial Public Class zVisualFattura
             mycommand4.Parameters.AddWithValue("@Descrizione", s1)
             mycommand4.Parameters.AddWithValue("@Un", s2)
             mycommand4.Parameters.AddWithValue("@Quantita", s3)
-            ' Price and discount cells hold Italian numbers ("12,50"): they go as numbers, which
-            ' MySQL would otherwise cut at the comma.
-            mycommand4.Parameters.AddWithValue("@PrezzoUni", CDbl(s5))
+            ' Price and discount go with a decimal point, as the server reads "12,50" as 12.
+            mycommand4.Parameters.AddWithValue("@PrezzoUni", If(s5, "").Replace(",", "."))
             mycommand4.Parameters.AddWithValue("@AliquotaIVA", Aliquota)
-            mycommand4.Parameters.AddWithValue("@Sconto", CDbl(s7))
+            mycommand4.Parameters.AddWithValue("@Sconto", If(s7, "").Replace(",", "."))
             ' Cell 2 is the article code and cell 4 the unit price that the load reads from Prez3.
             mycommand4.Parameters.AddWithValue("@CODICE", s4)
-            mycommand4.Parameters.AddWithValue("@Prez3", CDbl(s5))
+            mycommand4.Parameters.AddWithValue("@Prez3", If(s5, "").Replace(",", "."))
             myadapter4 = mycommand4.ExecuteScalar()
 
         Next

@@ -449,7 +449,8 @@ Public Class FattureTest
         Assert.Equal(0.04, Valore("SELECT AliquotaIVA FROM ContenutoFattura WHERE Descrizione='Libro' AND Fattura=" & id))
     End Sub
 
-    ' A click on row riga of Lista Fatture's list (DataGridView4), which loads that invoice.
+    ' A click on row riga of Lista Fatture's (or Lista Fatture Ricevute's) list (DataGridView4),
+    ' which loads that invoice.
     Private Shared Sub ScegliNellaLista(f As Form, riga As Integer)
         Dim g As DataGridView = C(f, "DataGridView4")
         g.CurrentCell = g.Rows(riga).Cells(0)
@@ -854,12 +855,7 @@ Public Class FattureTest
         Server("INSERT INTO ContenutoFatturaR (Fattura,Descrizione,Un,Quantità,PrezzoUni,AliquotaIVA,Sconto,CODICE,Prez3) VALUES (" & id & ",'Sedia','PZ',1,60.5,0.22,0.5,'SD-1',60.5)")
         Server("INSERT INTO ClienteFattura (Fattura,RagSociale,Cognome,Nome,Via,N,CAP,Città,Piva,CF,Stato,Provincia,Intestazione) VALUES (" & id & ",'','Fatturato','Primo','Via Milano','5','20100','Milano','','','','','CN')")
         Ui(Sub() My.Forms.Principale.ToolStripMenuItem19.PerformClick())
-        Ui(Sub()
-               Dim f = My.Forms.zVisualFatturaR
-               f.DataGridView4.CurrentCell = f.DataGridView4.Rows(0).Cells(0)
-               f.GetType().GetMethod("DataGridView4_MouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).
-                   Invoke(f, {f.DataGridView4, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
-           End Sub)
+        Ui(Sub() ScegliNellaLista(My.Forms.zVisualFatturaR, 0))
         Assert.Equal(73.2, Ui(Function() Totale(My.Forms.zVisualFatturaR)))
         Messaggi()
         Ui(Sub() My.Forms.zVisualFatturaR.Button6.PerformClick())
